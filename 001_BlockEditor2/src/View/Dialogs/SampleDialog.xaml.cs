@@ -1,0 +1,12 @@
+namespace BlockEditor2.View.Dialogs;
+
+public partial class SampleDialog : System.Windows.Controls.Page
+{
+    /// <summary>
+    /// Dialog page that only loads its XAML; its behaviour comes from bindings.
+    /// </summary>
+    public SampleDialog()
+    {
+        InitializeComponent();
+    }
+}

@@ -1,0 +1,13 @@
+namespace BlockEditor2.View.Pages;
+
+public partial class BlockSetting07h : System.Windows.Controls.Page
+{
+    /// <summary>
+    /// Code-behind only loads the XAML; all settings for this block type are bound through the
+    /// page's DataContext.
+    /// </summary>
+    public BlockSetting07h()
+    {
+        InitializeComponent();
+    }
+}

@@ -1,0 +1,109 @@
+Namespace Project1
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Class FrmFrqSav
+    Inherits System.Windows.Forms.Form
+
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
+        If Disposing Then
+            If Not components Is Nothing Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(Disposing)
+    End Sub
+
+    'Windows フォーム デザイナーで必要です。
+    Private components As System.ComponentModel.IContainer
+	Public ToolTip1 As System.Windows.Forms.ToolTip
+	Public WithEvents _OptSaveMode_2 As System.Windows.Forms.RadioButton
+	Public WithEvents _OptSaveMode_1 As System.Windows.Forms.RadioButton
+	Public WithEvents _OptSaveMode_0 As System.Windows.Forms.RadioButton
+	Public WithEvents Frame1 As System.Windows.Forms.GroupBox
+	Public WithEvents CmdOk As System.Windows.Forms.Button
+	Public WithEvents Command1 As System.Windows.Forms.Button
+	'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
+	'Windows フォーム デザイナーを使用して変更できます。  
+	'コード エディターを使って変更しないでください。
+	<System.Diagnostics.DebuggerStepThrough()> _
+	Private Sub InitializeComponent()
+		Me.components = New System.ComponentModel.Container()
+		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmFrqSav))
+		Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+		Me.Frame1 = New System.Windows.Forms.GroupBox()
+		Me._OptSaveMode_2 = New System.Windows.Forms.RadioButton()
+		Me._OptSaveMode_1 = New System.Windows.Forms.RadioButton()
+		Me._OptSaveMode_0 = New System.Windows.Forms.RadioButton()
+		Me.CmdOk = New System.Windows.Forms.Button()
+		Me.Command1 = New System.Windows.Forms.Button()
+		Me.Frame1.SuspendLayout()
+		Me.SuspendLayout()
+		'
+		'Frame1
+		'
+		Me.Frame1.Controls.Add(Me._OptSaveMode_2)
+		Me.Frame1.Controls.Add(Me._OptSaveMode_1)
+		Me.Frame1.Controls.Add(Me._OptSaveMode_0)
+		resources.ApplyResources(Me.Frame1, "Frame1")
+		Me.Frame1.Name = "Frame1"
+		Me.Frame1.TabStop = False
+		Me.ToolTip1.SetToolTip(Me.Frame1, resources.GetString("Frame1.ToolTip"))
+		'
+		'_OptSaveMode_2
+		'
+		resources.ApplyResources(Me._OptSaveMode_2, "_OptSaveMode_2")
+		Me._OptSaveMode_2.Checked = True
+		Me._OptSaveMode_2.Name = "_OptSaveMode_2"
+		Me._OptSaveMode_2.TabStop = True
+		Me.ToolTip1.SetToolTip(Me._OptSaveMode_2, resources.GetString("_OptSaveMode_2.ToolTip"))
+		Me._OptSaveMode_2.UseVisualStyleBackColor = False
+		'
+		'_OptSaveMode_1
+		'
+		resources.ApplyResources(Me._OptSaveMode_1, "_OptSaveMode_1")
+		Me._OptSaveMode_1.Name = "_OptSaveMode_1"
+		Me.ToolTip1.SetToolTip(Me._OptSaveMode_1, resources.GetString("_OptSaveMode_1.ToolTip"))
+		Me._OptSaveMode_1.UseVisualStyleBackColor = False
+		'
+		'_OptSaveMode_0
+		'
+		resources.ApplyResources(Me._OptSaveMode_0, "_OptSaveMode_0")
+		Me._OptSaveMode_0.Name = "_OptSaveMode_0"
+		Me.ToolTip1.SetToolTip(Me._OptSaveMode_0, resources.GetString("_OptSaveMode_0.ToolTip"))
+		Me._OptSaveMode_0.UseVisualStyleBackColor = False
+		'
+		'CmdOk
+		'
+		resources.ApplyResources(Me.CmdOk, "CmdOk")
+		Me.CmdOk.Name = "CmdOk"
+		Me.ToolTip1.SetToolTip(Me.CmdOk, resources.GetString("CmdOk.ToolTip"))
+		Me.CmdOk.UseVisualStyleBackColor = False
+		'
+		'Command1
+		'
+		Me.Command1.DialogResult = System.Windows.Forms.DialogResult.Cancel
+		resources.ApplyResources(Me.Command1, "Command1")
+		Me.Command1.Name = "Command1"
+		Me.ToolTip1.SetToolTip(Me.Command1, resources.GetString("Command1.ToolTip"))
+		Me.Command1.UseVisualStyleBackColor = False
+		'
+		'FrmFrqSav
+		'
+		Me.AcceptButton = Me.CmdOk
+		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
+		Me.CancelButton = Me.Command1
+		resources.ApplyResources(Me, "$this")
+		Me.Controls.Add(Me.Frame1)
+		Me.Controls.Add(Me.CmdOk)
+		Me.Controls.Add(Me.Command1)
+		Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+		Me.MaximizeBox = False
+		Me.MinimizeBox = False
+		Me.Name = "FrmFrqSav"
+		Me.Frame1.ResumeLayout(False)
+		Me.Frame1.PerformLayout()
+		Me.ResumeLayout(False)
+
+	End Sub
+End Class
+End Namespace

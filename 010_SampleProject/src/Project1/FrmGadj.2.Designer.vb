@@ -1,0 +1,74 @@
+Namespace Project1
+Partial Friend Class FrmGadj
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents Tabstrip1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents _lblMessage_4 As System.Windows.Forms.Label
+    Friend WithEvents _lblMessage_2 As System.Windows.Forms.Label
+    Friend WithEvents _lblMessage_1 As System.Windows.Forms.Label
+    Friend WithEvents _lblMessage_3 As System.Windows.Forms.Label
+    Friend WithEvents _lblMessage_0 As System.Windows.Forms.Label
+    Public WithEvents _lblParam_0 As System.Windows.Forms.Label
+    Public WithEvents _cobParam_0 As System.Windows.Forms.ComboBox
+    Friend WithEvents _PnlWaku_0 As System.Windows.Forms.Panel
+    Public WithEvents CmdCust As System.Windows.Forms.Button
+    Public WithEvents _lblParam_1 As System.Windows.Forms.Label
+    Public WithEvents _cobParam_1 As System.Windows.Forms.ComboBox
+    Public WithEvents _lblParam_2 As System.Windows.Forms.Label
+    Public WithEvents _cobParam_2 As System.Windows.Forms.ComboBox
+    Public WithEvents _lblParam_3 As System.Windows.Forms.Label
+    Public WithEvents _cobParam_3 As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Public WithEvents dvgParam_0 As DataGridViewEx
+    Public WithEvents dvgParam_2 As DataGridViewEx6
+    Public WithEvents dvgParam_1 As DataGridViewEx6
+    Public WithEvents dvgParam_3 As DataGridViewEx
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents cobMeasure As System.Windows.Forms.ComboBox
+    Friend WithEvents CmdMeasure As System.Windows.Forms.CheckBox
+    Public WithEvents dvgMon As DataGridViewEx
+    Friend WithEvents txtMeasureTime As System.Windows.Forms.NumericUpDown
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents txtMeasureCount As System.Windows.Forms.NumericUpDown
+    Public WithEvents _CmdSend_0 As System.Windows.Forms.Button
+    Friend WithEvents _CmdMode_0 As System.Windows.Forms.CheckBox
+    Public WithEvents _CmdSend_3 As System.Windows.Forms.Button
+    Friend WithEvents _CmdMode_3 As System.Windows.Forms.CheckBox
+    Public WithEvents _CmdSend_2 As System.Windows.Forms.Button
+    Friend WithEvents _CmdMode_2 As System.Windows.Forms.CheckBox
+    Public WithEvents _CmdSend_1 As System.Windows.Forms.Button
+    Friend WithEvents _CmdMode_1 As System.Windows.Forms.CheckBox
+    Friend WithEvents _PnlWaku_1 As System.Windows.Forms.Panel
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents lblOutouUnit As System.Windows.Forms.Label
+    Public WithEvents lblOutou As System.Windows.Forms.Label
+    Public WithEvents TimReDisp As System.Windows.Forms.Timer
+    Public WithEvents ChkAuto As System.Windows.Forms.CheckBox
+    Public WithEvents lblKyoushinUnit As System.Windows.Forms.Label
+    Public WithEvents lblKyoushin As System.Windows.Forms.Label
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents lblShindouUnit As System.Windows.Forms.Label
+    Public WithEvents lblShindou As System.Windows.Forms.Label
+    Public WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents cmdGouseiUp As System.Windows.Forms.Button
+    Friend WithEvents cmdGouseiDown As System.Windows.Forms.Button
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents _PnlCmd_0 As System.Windows.Forms.Panel
+    Friend WithEvents _PnlCmd_2 As System.Windows.Forms.Panel
+    Friend WithEvents _PnlCmd_1 As System.Windows.Forms.Panel
+    Friend WithEvents _PnlCmd_3 As System.Windows.Forms.Panel
+    Public WithEvents txtGousei As System.Windows.Forms.Label
+    Friend WithEvents ChkAutoLevel As System.Windows.Forms.NumericUpDown
+End Class
+End Namespace

@@ -1,0 +1,2070 @@
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Linq;
+using System.Linq.Expressions;
+using System.Runtime.CompilerServices;
+using System.Threading;
+using System.Windows;
+using System.Windows.Controls;
+using System.Windows.Media;
+using System.Windows.Media.Imaging;
+using SolveRex;
+using EncryptionLib;
+using CyleVik;
+using CyleVik.Models;
+using SampleProject.Drivers;
+using SampleProject.Drivers.WELVAREX7;
+using SampleProject.Drivers.WELVAREX7.A6Command;
+using SampleProject.Drivers.WELVAREX7.A7Command;
+using SampleProject.Drivers.WELVAREX7.Enums;
+using SampleProject.Model.A7StandardTuning;
+using SampleProject.Model.ABSManager;
+using SampleProject.Model.Alarm;
+using SampleProject.Model.Analysis;
+using SampleProject.Model.ChargeCurrentWarning;
+using SampleProject.Model.DeviceInformation;
+using SampleProject.Model.DeviceInformation.EncoderInfo;
+using SampleProject.Model.DeviceInformation.FirmwareVersionInfo;
+using SampleProject.Model.DriveRecorder;
+using SampleProject.Model.EepromIO;
+using SampleProject.Model.EtherCat;
+using SampleProject.Model.FrequencyCharacteristic;
+using SampleProject.Model.Logs;
+using SampleProject.Model.Managers;
+using SampleProject.Model.ParameterSettings;
+using SampleProject.Model.ProjectFile;
+using SampleProject.Model.RegenerativeResistor;
+using SampleProject.Model.TactileTuning;
+using SampleProject.Model.WaveGraphic;
+using SampleProject.PageSwitcher;
+using SampleProject.Properties;
+using SampleProject.Types.Enums;
+using SampleProject.UserControls.Pt7DeviceTree;
+using SampleProject.Utility;
+using SampleProject.ViewModel;
+using SampleProject.ViewModel.WaveGraphic;
+using Settings = SampleProject.Properties.Settings;
+
+namespace SampleProject.Model.Device
+{
+	public class A7ServoAmp : ServoAmp
+	{
+		public A7ServoAmp(ICom com) : base(com)
+		{
+			this.IsA6 = false;
+			this.VersionInfo = new A7FirmwareVersionInfo(new Func<ICom>(base.GetCom));
+			this.EncoderInfo = new A7EncoderInfo(new Func<ICom>(base.GetCom));
+			this.AlarmAndWarnings = new AlarmAndWarningsInfo(this.alarmListLength, this.simultaneousAlarmListLength);
+			this.AmpInfo = new A7AmpInfo(new Func<ICom>(base.GetCom), new Func<string>(this.GetProductNo));
+			this.DriveRecorder = new DriveRecorder(new Func<ICom>(base.GetCom), new Func<string>(this.GetProductNo), new Func<int>(this.GetSequenceNo), new Func<string>(this.GetProductNo), new Func<Parameter, long, ParameterWriteResult>(this.WriteParameterToRAMAndROMSingle));
+			ICom com2 = base.Comm;
+			if (com2 != null)
+			{
+				com2.ConnectionChanged += new Action<object, int>(this.OnConnectionChaned);
+			}
+			this.CreateReloadParameterFilter();
+		}
+
+		public const string ReadErrorProductNo = "ErrA7ProductNo";
+
+		private Func<Parameter, bool> reloadParameterFilter;
+
+		private int challengeReqRetryCount;
+
+		private readonly int alarmListLength = 31;
+
+		private readonly int simultaneousAlarmListLength = 8;
+
+		/// <summary>
+		/// Group and number pairs of parameters that CreateReloadParameterFilter turns into a
+		/// single filter. Adding a pair here widens that filter, and no other code change is
+		/// needed.
+		/// </summary>
+		private readonly List<ValueTuple<int, int>> reloadParameterList = new List<ValueTuple<int, int>>
+		{
+			new ValueTuple<int, int>(0, 4),
+
+			new ValueTuple<int, int>(1, 0),
+			new ValueTuple<int, int>(1, 1),
+			new ValueTuple<int, int>(1, 2),
+			new ValueTuple<int, int>(1, 3),
+			new ValueTuple<int, int>(1, 4),
+			new ValueTuple<int, int>(1, 5),
+			new ValueTuple<int, int>(1, 6),
+			new ValueTuple<int, int>(1, 7),
+			new ValueTuple<int, int>(1, 8),
+			new ValueTuple<int, int>(1, 9),
+			new ValueTuple<int, int>(1, 10),
+			new ValueTuple<int, int>(1, 11),
+			new ValueTuple<int, int>(1, 12),
+			new ValueTuple<int, int>(1, 13),
+			new ValueTuple<int, int>(1, 14),
+			new ValueTuple<int, int>(1, 15),
+			new ValueTuple<int, int>(1, 16),
+			new ValueTuple<int, int>(1, 17),
+			new ValueTuple<int, int>(1, 18),
+			new ValueTuple<int, int>(1, 19),
+			new ValueTuple<int, int>(1, 20),
+			new ValueTuple<int, int>(1, 21),
+			new ValueTuple<int, int>(1, 22),
+			new ValueTuple<int, int>(1, 23),
+			new ValueTuple<int, int>(1, 24),
+			new ValueTuple<int, int>(1, 25),
+			new ValueTuple<int, int>(1, 26),
+			new ValueTuple<int, int>(1, 27),
+
+			new ValueTuple<int, int>(2, 22),
+			
+			new ValueTuple<int, int>(6, 5),
+			new ValueTuple<int, int>(6, 6),
+			new ValueTuple<int, int>(6, 7),
+			new ValueTuple<int, int>(6, 8),
+			new ValueTuple<int, int>(6, 9),
+			new ValueTuple<int, int>(6, 10),
+			new ValueTuple<int, int>(6, 23),
+			new ValueTuple<int, int>(6, 24),
+			new ValueTuple<int, int>(6, 48),
+			new ValueTuple<int, int>(6, 49),
+			new ValueTuple<int, int>(6, 50),
+			new ValueTuple<int, int>(6, 73),
+			new ValueTuple<int, int>(6, 74),
+			new ValueTuple<int, int>(6, 75),
+			new ValueTuple<int, int>(6, 76),
+		};
+
+		public override ImageSource Icon
+		{
+			get
+			{
+				return new BitmapImage(new Uri("../../Images/A7amp56.png", UriKind.Relative));
+			}
+		}
+
+		[DefaultValue(0)]
+		public ulong TimeStamp { get; set; }
+
+		[DefaultValue(false)]
+		public bool IsPCClock { get; set; }
+
+		[DefaultValue(false)]
+		public bool IsMasterClock { get; private set; }
+
+		[DefaultValue(false)]
+		public bool IsEnableEtherCATClock { get; private set; }
+
+		[DefaultValue(false)]
+		public bool IsEnableRTEXClock { get; private set; }
+
+		public override int MaxMotorCount
+		{
+			get
+			{
+				return 1;
+			}
+		}
+
+		public bool ShouldGetAlarmHistory { get; set; }
+
+		/// <summary>
+		/// Connects the amp: serial, product number, nickname, parameter database, versions, then
+		/// the motors. A serial failure aborts. A product failure stores ReadErrorProductNo. A
+		/// nickname failure is only logged.
+		/// </summary>
+		public override bool UpdateForOnline()
+		{
+			ComSerialNo comSerialNo = new ComSerialNo();
+			if (!(base.Comm != null && base.Comm.SendCommand(comSerialNo)))
+			{
+				P7Log.Print(P7LogTypes.Abnormal, "シリアル番号取得エラー", 1);
+				return false;
+			}
+			this.SerialNo = comSerialNo.SerialNo;
+			ComProductNo comProductNo = new ComProductNo();
+			if (!(base.Comm != null && base.Comm.SendCommand(comProductNo)))
+			{
+				P7Log.Print(P7LogTypes.Abnormal, "プロダクト番号取得エラー", 1);
+				this.ProductNo = ReadErrorProductNo;
+				return false;
+			}
+			this.ProductNo = comProductNo.ProductNo;
+			if (!this.GetAmpNickName())
+			{
+				P7Log.Print(P7LogTypes.Abnormal, "ニックネーム取得エラー", 1);
+			}
+			List<Parameter> parameterDB = WelvarexManager.Instance.GetParameterDB(this.ProductNo);
+			if (parameterDB != null)
+			{
+				this.Parameters = (from p in parameterDB
+				where p.IsEnable
+				select p).ToList<Parameter>();
+			}
+			this.VersionInfo.Update();
+			base.IsOfflineMode = false;
+			int maxMotorCount = this.MaxMotorCount;
+			// Childs[0] is read further down, so an axis that fails to initialise here makes
+			// SetWaveGraphItemsDB throw.
+			if (maxMotorCount == 1 && base.Childs.Count == 0)
+			{
+				A7Motor a7Motor = new A7Motor(base.Comm, this.Parameters);
+				if (!a7Motor.UpdateForOnline())
+				{
+					P7Log.Print(P7LogTypes.Abnormal, "単軸の初期化エラー", 1);
+				}
+				else
+				{
+					a7Motor.AxisNo = 0;
+					base.Childs.Add(a7Motor);
+				}
+			}
+			else if (maxMotorCount > 1 && base.Childs.Count < maxMotorCount)
+			{
+				int num = maxMotorCount - base.Childs.Count;
+				for (int i = 1; i <= num; i++)
+				{
+					A7Motor a7Motor2 = new A7Motor(base.Comm, this.Parameters);
+					if (!a7Motor2.UpdateForOnline())
+					{
+						P7Log.Print(P7LogTypes.Abnormal, string.Format("モータ{0}の初期化エラー", i), 1);
+					}
+					else
+					{
+						a7Motor2.AxisNo = (byte)i;
+						base.Childs.Add(a7Motor2);
+					}
+				}
+			}
+			base.IsOnline = true;
+			base.InitPinSettingItem(false);
+			base.SetWaveGraphicItemsDB(base.Childs[0].LinearAmpType);
+			this.CreateElectronicGearSetting();
+			this.CreateFrequencyParameter();
+			return true;
+		}
+
+		/// <summary>
+		/// Same as the motor part of UpdateForOnline, but for a product number supplied by the
+		/// caller and without the serial and product reads. It returns false when the database has
+		/// no entry.
+		/// </summary>
+		public override bool SeriesUnkwonAmpsUpdateForOnline(string productNo)
+		{
+			List<Parameter> parameterDB = WelvarexManager.Instance.GetParameterDB(productNo);
+			bool result;
+			if (parameterDB == null)
+			{
+				result = false;
+			}
+			else
+			{
+				this.Parameters = (from p in parameterDB
+				where p.IsEnable
+				select p).ToList<Parameter>();
+				this.VersionInfo.Update();
+				base.IsOfflineMode = false;
+				int maxMotorCount = this.MaxMotorCount;
+				if (maxMotorCount == 1 && base.Childs.Count == 0)
+				{
+					A7Motor a7Motor = new A7Motor(base.Comm, this.Parameters);
+					if (!a7Motor.UpdateForOnline())
+					{
+						P7Log.Print(P7LogTypes.Abnormal, "単軸の初期化エラー", 1);
+					}
+					else
+					{
+						a7Motor.AxisNo = 0;
+						base.Childs.Add(a7Motor);
+					}
+				}
+				else if (maxMotorCount > 1 && base.Childs.Count < maxMotorCount)
+				{
+					int num = maxMotorCount - base.Childs.Count;
+					for (int i = 1; i <= num; i++)
+					{
+						A7Motor a7Motor2 = new A7Motor(base.Comm, this.Parameters);
+						if (!a7Motor2.UpdateForOnline())
+						{
+							P7Log.Print(P7LogTypes.Abnormal, string.Format("モータ{0}の初期化エラー", i), 1);
+						}
+						else
+						{
+							a7Motor2.AxisNo = (byte)i;
+							base.Childs.Add(a7Motor2);
+						}
+					}
+				}
+				base.IsOnline = true;
+				base.InitPinSettingItem(false);
+				base.SetWaveGraphicItemsDB(base.Childs[0].LinearAmpType);
+				result = true;
+			}
+			return result;
+		}
+
+		/// <summary>
+		/// Offline setup from stored identity. For linear amps, motorType "0" selects Liner, other
+		/// numbers must be defined MotorType values, and anything unparsable fails. int.Parse
+		/// throws if the text is not numeric.
+		/// </summary>
+		public override bool UpdateForOffline(string ampProductNo, string ampSerialNo, string ampNickName, bool isLoadParameter = true, ServoAmpVersionInfo ampVersionInfo = null, string motorType = "")
+		{
+			this.ProductNo = ampProductNo;
+			if (!SeriesInfo.Instance.IsLinearAmp(this.ProductNo))
+			{
+				base.SetWaveGraphicItemsDB(Motor.MotorType.Basic);
+			}
+			else if (motorType == string.Empty)
+			{
+				base.SetWaveGraphicItemsDB(Motor.MotorType.Basic);
+			}
+			else
+			{
+				if (int.Parse(motorType) == 0)
+				{
+					base.SetWaveGraphicItemsDB(Motor.MotorType.Liner);
+				}
+				else
+				{
+					Motor.MotorType motorType2;
+					if (!Enum.TryParse<Motor.MotorType>(motorType, out motorType2))
+					{
+						return false;
+					}
+					if (Enum.IsDefined(typeof(Motor.MotorType), motorType2))
+					{
+						base.SetWaveGraphicItemsDB(motorType2);
+					}
+					else
+					{
+						return false;
+					}
+				}
+			}
+			// A full load keeps only enabled parameters and fails on an empty set. Otherwise,
+			// child parameters (ParentId above 0) missing by id are appended to the existing list.
+			// That path needs Parameters already set and a database hit.
+			if (isLoadParameter)
+			{
+				List<Parameter> parameterDB = WelvarexManager.Instance.GetParameterDB(this.ProductNo);
+				this.Parameters = ((parameterDB == null) ? null : (from p in parameterDB
+				where p.IsEnable
+				select p).ToList<Parameter>());
+				List<Parameter> parameters = this.Parameters;
+				if (parameters == null || parameters.Count == 0)
+				{
+					return false;
+				}
+			}
+			else
+			{
+				List<Parameter> parameterDB2 = WelvarexManager.Instance.GetParameterDB(this.ProductNo);
+				List<Parameter> list;
+				if (parameterDB2 == null)
+				{
+					list = null;
+				}
+				else
+				{
+					list = (from p in parameterDB2
+					where p.ParentId > 0
+					select p).ToList<Parameter>();
+				}
+				List<Parameter> list2 = list;
+				using (List<Parameter>.Enumerator enumerator = list2.GetEnumerator())
+				{
+					while (enumerator.MoveNext())
+					{
+						Parameter p2 = enumerator.Current;
+						if (!this.Parameters.Any((Parameter x) => x.Id == p2.Id))
+						{
+							this.Parameters.Add(p2);
+						}
+					}
+				}
+			}
+			if (ampVersionInfo != null)
+			{
+				A7FirmwareVersionInfo a7FirmwareVersionInfo = this.VersionInfo as A7FirmwareVersionInfo;
+				if (a7FirmwareVersionInfo != null)
+				{
+					a7FirmwareVersionInfo.ReadServoAmpVersionInfo(ampVersionInfo);
+				}
+			}
+			this.SerialNo = ampSerialNo;
+			this.NickName = ampNickName;
+			base.IsOnline = false;
+			int maxMotorCount = this.MaxMotorCount;
+			if (maxMotorCount == 1 && base.Childs.Count == 0)
+			{
+				A7Motor a7Motor = new A7Motor(null, this.Parameters);
+				if (!a7Motor.UpdateForOffline(string.Empty, string.Empty, string.Empty, null, "", false))
+				{
+					P7Log.Print(P7LogTypes.Abnormal, "単軸の初期化エラー", 1);
+				}
+				else
+				{
+					a7Motor.AxisNo = 0;
+					base.Childs.Add(a7Motor);
+				}
+			}
+			else if (maxMotorCount > 1 && base.Childs.Count < maxMotorCount)
+			{
+				int num = maxMotorCount - base.Childs.Count;
+				for (int i = 1; i <= num; i++)
+				{
+					A7Motor a7Motor2 = new A7Motor(null, this.Parameters);
+					if (!a7Motor2.UpdateForOffline(string.Empty, string.Empty, string.Empty, null, "", false))
+					{
+						P7Log.Print(P7LogTypes.Abnormal, string.Format("モータ{0}の初期化エラー", i), 1);
+					}
+					else
+					{
+						a7Motor2.AxisNo = (byte)i;
+						base.Childs.Add(a7Motor2);
+					}
+				}
+			}
+			base.IsOfflineMode = true;
+			base.InitPinSettingItem(false);
+			this.LoadDataBeseDefaultParameters();
+			this.CreateElectronicGearSetting();
+			this.CreateFrequencyParameter();
+			return true;
+		}
+
+		/// <summary>
+		/// Reconnects the amp by serial and product number, falling back to a mock device. The
+		/// existing session key is handed to the new port before authenticating, so
+		/// ExecAuthenticateAmp can close that session first.
+		/// </summary>
+		public override void UpdateOnlineState()
+		{
+			ServoAmp servoAmp = WelvarexManager.Instance.ConnectModule(this.SerialNo, this.ProductNo, false) ?? WelvarexManager.Instance.ConnectMockModule(this.SerialNo, this.ProductNo);
+			if (servoAmp != null)
+			{
+				A7SerialCom comm;
+				if ((comm = (base.Comm as A7SerialCom)) != null)
+				{
+					A7SerialCom comm2;
+					if ((comm2 = (servoAmp.Comm as A7SerialCom)) != null && comm.EncryptLib != null)
+					{
+						comm2.EncryptLib = comm.EncryptLib;
+					}
+				}
+				base.Comm = servoAmp.Comm;
+				if (!this.AuthenticateAmp())
+				{
+					return;
+				}
+				this.UpdateUsbMode();
+				// Goes online only when no other client holds the execution right. Otherwise the
+				// user is told once, and the flag suppresses repeat dialogs until a connection
+				// succeeds.
+				if (!servoAmp.IsUsingGetExecutionRight())
+				{
+					this.IsViewedEnableGetExecutionRightMsg = false;
+					base.Comm.ConnectionChanged += new Action<object, int>(this.OnConnectionChaned);
+					base.IsOnline = true;
+					foreach (Motor motor in base.Childs)
+					{
+						motor.Comm = base.Comm;
+						int num = 0;
+						// Each motor gets up to RetryMax extra attempts. A motor that never
+						// updates is left as it is, and nothing is reported.
+						while (num < ServoAmp.RetryMax && !motor.UpdateForOnline())
+						{
+							num++;
+						}
+					}
+					return;
+				}
+				if (!this.IsViewedEnableGetExecutionRightMsg)
+				{
+					Application.Current.Dispatcher.Invoke(delegate()
+					{
+						string messageBoxText = string.Format(Resources.MsgErrorCannotConnectForGetExecutionRight, servoAmp.DisplayPIN);
+						string title = Resources.TitleError;
+						MessageDialog.ShowDialog(MessageDialog.MessageTypes.OK, messageBoxText, Application.Current.MainWindow, MessageDialog.DefaultButton.OK, title, MessageDialog.MessageBoxIcon.Hand);
+					});
+					this.IsViewedEnableGetExecutionRightMsg = true;
+				}
+				base.IsOnline = false;
+				base.Comm.DisConnect();
+				return;
+			}
+			if (base.Comm == null)
+			{
+				base.IsOnline = false;
+				this.TimeStamp = 0UL;
+				return;
+			}
+			// With no module found but a port still present, the amp stays online only if the port
+			// still answers with the same serial number.
+			if (base.IsOnline)
+			{
+				ComSerialNo comSerialNo = new ComSerialNo();
+				if (base.Comm != null && base.Comm.SendCommand(comSerialNo) && this.SerialNo == comSerialNo.SerialNo)
+				{
+					base.IsOnline = true;
+					this.UpdateForAllMotor();
+					return;
+				}
+			}
+			base.Comm.DisConnect();
+			base.IsOnline = false;
+		}
+
+		public override bool GetExternalServoOnState()
+		{
+			ComGetCurrentStatus comGetCurrentStatus = new ComGetCurrentStatus(this.alarmListLength, this.simultaneousAlarmListLength);
+			return base.Comm != null && base.Comm.SendCommand(comGetCurrentStatus) && comGetCurrentStatus.IsServoON;
+		}
+
+		/// <summary>
+		/// Refreshes the status under the manager's alarm lock. Only slot 0 of AlarmList is
+		/// replaced, so history slots from GetAlarmHistory survive.
+		/// </summary>
+		public override void UpdateAmpStatus()
+		{
+			this.GetAmpNickName();
+			ComGetCurrentStatus comGetCurrentStatus = new ComGetCurrentStatus(this.alarmListLength, this.simultaneousAlarmListLength);
+			if (base.Comm != null && base.Comm.SendCommand(comGetCurrentStatus))
+			{
+				object lockAlarmAndWarnings = WelvarexManager.Instance.LockAlarmAndWarnings;
+				lock (lockAlarmAndWarnings)
+				{
+					this.AlarmAndWarnings.AlarmList[0] = comGetCurrentStatus.AlarmAndWarnings.AlarmList[0];
+					this.AlarmAndWarnings.SimultaneousAlarmList = comGetCurrentStatus.AlarmAndWarnings.SimultaneousAlarmList;
+					this.AlarmAndWarnings.CurrentWarning = comGetCurrentStatus.AlarmAndWarnings.CurrentWarning;
+					this.AlarmAndWarnings.WarningFlg = comGetCurrentStatus.AlarmAndWarnings.WarningFlg;
+					this.AlarmAndWarnings.WarningFlg2 = comGetCurrentStatus.AlarmAndWarnings.WarningFlg2;
+					this.SetAlarmCount();
+					this.SetWarningCount();
+					if (this.ShouldGetAlarmHistory)
+					{
+						this.GetAlarmHistories();
+					}
+				}
+				this.IsExternalServoOn = comGetCurrentStatus.IsServoON;
+				this.IsUsbBP = comGetCurrentStatus.IsUsbBP;
+				// A zero timestamp from the drive is read as "clock not set", and the PC time is
+				// written to it. IsPCClock records whether that write succeeded.
+				if (comGetCurrentStatus.Result == CommandResultTypes.OK && comGetCurrentStatus.TimeStamp == 0UL)
+				{
+					this.IsPCClock = this.SetTimestamp(DateTime.Now);
+					return;
+				}
+				this.IsPCClock = false;
+				this.TimeStamp = 0UL;
+				return;
+			}
+			else
+			{
+				P7Log.Print(P7LogTypes.Abnormal, string.Format("ComGetCurrentStatusコマンド失敗 {0}", comGetCurrentStatus.Result), 1);
+				base.IsOnline = false;
+			}
+		}
+
+		public void UpdateUsbMode()
+		{
+			if (base.Comm == null)
+			{
+				return;
+			}
+			ComGetCurrentStatus comGetCurrentStatus = new ComGetCurrentStatus(this.alarmListLength, this.simultaneousAlarmListLength);
+			if (!base.Comm.SendCommand(comGetCurrentStatus))
+			{
+				return;
+			}
+			this.IsUsbBP = comGetCurrentStatus.IsUsbBP;
+		}
+
+		public override AmpState GetReadArrays(byte axisNo, byte[] pinList = null)
+		{
+			ComBulkReadArray comBulkReadArray = new ComBulkReadArray(axisNo);
+			if (pinList != null)
+			{
+				if (pinList.Length < comBulkReadArray.PinNoList.Length)
+				{
+					return null;
+				}
+				for (int i = 0; i < comBulkReadArray.PinNoList.Length; i++)
+				{
+					comBulkReadArray.PinNoList[i] = pinList[i];
+				}
+			}
+			if (base.Comm != null && base.Comm.SendCommand(comBulkReadArray))
+			{
+				return comBulkReadArray.State;
+			}
+			P7Log.Print(P7LogTypes.Abnormal, "内部変数一括読み込みエラー", 1);
+			return null;
+		}
+
+		/// <summary>
+		/// The command is sent but its result is not copied, so the alarm numbers come from the
+		/// AlarmAndWarnings already held.
+		/// </summary>
+		public override bool HasAlarm()
+		{
+			ComGetCurrentStatus cmd = new ComGetCurrentStatus(this.AlarmAndWarnings.AlarmList.Length, this.AlarmAndWarnings.SimultaneousAlarmList.Length);
+			if (base.Comm != null && base.Comm.SendCommand(cmd))
+			{
+				bool result = this.AlarmAndWarnings.AlarmList[0].AlarmNoMain > 0;
+				this.AlarmNoMain = this.AlarmAndWarnings.AlarmList[0].AlarmNoMain;
+				this.AlarmNoSub = this.AlarmAndWarnings.AlarmList[0].AlarmNoSub;
+				return result;
+			}
+			return false;
+		}
+
+		/// <summary>
+		/// Unlike SetTimestamp, this stores the timestamp the drive sends back.
+		/// </summary>
+		public bool SetTime(DateTime dateTime)
+		{
+			ComSetTimeOffset comSetTimeOffset = new ComSetTimeOffset(dateTime.ConvertDateTimeToTimeStampA7Format());
+			if (base.Comm != null && base.Comm.SendCommand(comSetTimeOffset))
+			{
+				this.TimeStamp = comSetTimeOffset.RecieveTimeStamp;
+				return true;
+			}
+			return false;
+		}
+
+		/// <summary>
+		/// The history is read before the whole status object is swapped in. The history written
+		/// then is lost when AlarmAndWarnings is replaced.
+		/// </summary>
+		public override bool GetAlarms()
+		{
+			if (base.Comm == null)
+			{
+				return false;
+			}
+			AlarmAndWarningsInfo alarmAndWarnings = this.AlarmAndWarnings;
+			int num = (alarmAndWarnings != null) ? alarmAndWarnings.AlarmList.Length : 0;
+			AlarmAndWarningsInfo alarmAndWarnings2 = this.AlarmAndWarnings;
+			ComGetCurrentStatus comGetCurrentStatus = new ComGetCurrentStatus(num, (alarmAndWarnings2 != null) ? alarmAndWarnings2.SimultaneousAlarmList.Length : 0);
+			if (!(base.Comm != null && base.Comm.SendCommand(comGetCurrentStatus)))
+			{
+				P7Log.Print(P7LogTypes.Abnormal, "エラー", 1);
+				return false;
+			}
+			if (this.ShouldGetAlarmHistory)
+			{
+				this.GetAlarmHistories();
+			}
+			this.AlarmAndWarnings = comGetCurrentStatus.AlarmAndWarnings;
+			return true;
+		}
+
+		/// <summary>
+		/// Reboot is a three-step sequence with counters 0, 1 and 2, spaced 100 ms apart. The first
+		/// two steps must be acknowledged with error code 0.
+		/// </summary>
+		public override bool Reboot(Motor motor, out RebootErrorType rebootErrorType, RebootMode rebootMode = RebootMode.Config)
+		{
+			rebootErrorType = RebootErrorType.Success;
+			if (!base.IsOnline)
+			{
+				rebootErrorType = RebootErrorType.OfflineError;
+				return false;
+			}
+			try
+			{
+				ComReboot comReboot = new ComReboot(0, rebootMode);
+				comReboot.CmdCounter = 0;
+				if (base.Comm == null || !base.Comm.SendCommand(comReboot) || comReboot.ErrorResultCode != 0)
+				{
+					P7Log.Print(P7LogTypes.Abnormal, "Reboolエラー(ユーザー) 0", 1);
+					rebootErrorType = this.GetRebootErrorType(comReboot.ErrorResultCode, comReboot.Result);
+					return false;
+				}
+				Thread.Sleep(100);
+				comReboot.CmdCounter = 1;
+				if (base.Comm == null || !base.Comm.SendCommand(comReboot) || comReboot.ErrorResultCode != 0)
+				{
+					P7Log.Print(P7LogTypes.Abnormal, "Reboolエラー(ユーザー) 1", 1);
+					rebootErrorType = this.GetRebootErrorType(comReboot.ErrorResultCode, comReboot.Result);
+					return false;
+				}
+				Thread.Sleep(100);
+				comReboot.CmdCounter = 2;
+				// In a real reboot the drive may restart before it answers step 2, so a timeout
+				// there counts as success unless the mode is RebootMode.None.
+				if (base.Comm != null && !base.Comm.SendCommand(comReboot))
+				{
+					rebootErrorType = this.GetRebootErrorType(comReboot.ErrorResultCode, comReboot.Result);
+					if (rebootMode == RebootMode.None)
+					{
+						return false;
+					}
+					if (comReboot.Result == CommandResultTypes.Timeout)
+					{
+						return true;
+					}
+					P7Log.Print(P7LogTypes.Abnormal, "Reboolエラー(ユーザー) 2", 1);
+					return false;
+				}
+			}
+			catch (Exception ex)
+			{
+				P7Log.Print(P7LogTypes.Exception, ex.Message, 1);
+			}
+			// Reached when step 2 got a normal reply or an exception was caught. For a reboot mode
+			// other than None, a normal reply is treated as a failure: the drive did not restart.
+			// The error is chosen from the last known external servo-on state.
+			if (rebootMode == RebootMode.None)
+			{
+				return true;
+			}
+			rebootErrorType = (this.IsExternalServoOn ? RebootErrorType.PowerOFFError : RebootErrorType.PowerONError);
+			return false;
+		}
+
+		public override void GetAlarmHistories()
+		{
+			this.GetAlarmHistory();
+		}
+
+		/// <summary>
+		/// Battery refresh needs axis 0 online and an active alarm. It is still refused for alarm
+		/// 21-0 and for the listed error bits.
+		/// </summary>
+		public override bool CanBootBatteryRefresh()
+		{
+			bool flag = true;
+			flag &= this.Childs[0].IsOnline;
+			bool flag2 = false;
+			if (this.HasAlarm(ref flag2))
+			{
+				if (this.AlarmAndWarnings.AlarmList[0].AlarmNoMain == 21 && this.AlarmAndWarnings.AlarmList[0].AlarmNoSub == 0)
+				{
+					flag = false;
+				}
+				else if ((this.AlarmAndWarnings.SimultaneousAlarmList[4].SoftErr & 64) > 0 || (this.AlarmAndWarnings.SimultaneousAlarmList[4].SoftErr & 32) > 0 || (this.AlarmAndWarnings.SimultaneousAlarmList[0].HardErr & 8) > 0)
+				{
+					flag = false;
+				}
+			}
+			else
+			{
+				flag = false;
+			}
+			return flag;
+		}
+
+		public override bool IsForceOutput()
+		{
+			ComGetCurrentStatus comGetCurrentStatus = new ComGetCurrentStatus(this.alarmListLength, this.simultaneousAlarmListLength);
+			return base.Comm != null && base.Comm.SendCommand(comGetCurrentStatus) && comGetCurrentStatus.IsAbsOutputMode;
+		}
+
+		public override void GetEtherCatState()
+		{
+			this.EtherCatState = EtherCatState.Unknown;
+			if (!base.IsOnline)
+			{
+				return;
+			}
+			byte etherCatState;
+			if (this.GetEtherCatState(out etherCatState))
+			{
+				if (etherCatState == 1)
+				{
+					this.EtherCatState = EtherCatState.Init;
+					return;
+				}
+				this.EtherCatState = EtherCatState.OtherThanInit;
+			}
+		}
+
+		/// <summary>
+		/// Only serial ports authenticate. Mock ports always pass, and anything else fails.
+		/// </summary>
+		public bool AuthenticateAmp()
+		{
+			switch (base.Comm)
+			{
+			case A7SerialCom a7SerialCom:
+				return this.ExecAuthenticateAmp(a7SerialCom);
+			case MockCom _:
+				return true;
+			default:
+				return false;
+			}
+		}
+
+		/// <summary>
+		/// Servo-on first applies the FFT servo parameter. On send failure the flag is cleared only
+		/// when turning off, so a failed servo-on keeps the previous state.
+		/// </summary>
+		public override bool ChangeFFTServoOnOff(bool servoOn)
+		{
+			if (servoOn && !base.ChangeEnableFFTServoParameter(this.IsFFTAutoServoOn))
+			{
+				return false;
+			}
+			FftMeasureMode measurementMode = servoOn ? FftMeasureMode.ServoOn : FftMeasureMode.ServoOff;
+			ComApplyWhiteNoise comApplyWhiteNoise = new ComApplyWhiteNoise(FftApplyMode.SetConditionAndCreate, measurementMode, this.FrequencyParameter);
+			if (base.Comm.SendCommand(comApplyWhiteNoise) && comApplyWhiteNoise.ErrorResultCode == 0)
+			{
+				this.IsFFTServoOn = servoOn;
+				if (this.IsFFTServoOn)
+				{
+					this.StartFFTServoON();
+				}
+				else
+				{
+					this.CallStopFFT();
+				}
+				return true;
+			}
+			if (!servoOn)
+			{
+				this.IsFFTServoOn = false;
+			}
+			return false;
+		}
+
+		public override bool FftCreateSignal(out FftErrorFactor fftErrorFactor)
+		{
+			fftErrorFactor = FftErrorFactor.ConnectionFaildError;
+			if (base.Comm == null)
+			{
+				return false;
+			}
+			ComApplyWhiteNoise comApplyWhiteNoise = new ComApplyWhiteNoise(FftApplyMode.SetConditionAndCreate, (FftMeasureMode)this.FrequencyParameter.MeasurementMode, this.FrequencyParameter);
+			if (base.Comm.SendCommand(comApplyWhiteNoise))
+			{
+				fftErrorFactor = FftErrorFactor.Normal;
+				return true;
+			}
+			if (comApplyWhiteNoise.ResultIsServoOffError)
+			{
+				fftErrorFactor = FftErrorFactor.MeasurementFaildError;
+			}
+			return false;
+		}
+
+		public override bool ApplySignal(out FftErrorFactor fftErrorFactor)
+		{
+			fftErrorFactor = FftErrorFactor.ConnectionFaildError;
+			if (base.Comm == null)
+			{
+				return false;
+			}
+			ComApplyWhiteNoise comApplyWhiteNoise = new ComApplyWhiteNoise(FftApplyMode.StartTest, (FftMeasureMode)this.FrequencyParameter.MeasurementMode, this.FrequencyParameter);
+			if (base.Comm.SendCommand(comApplyWhiteNoise))
+			{
+				fftErrorFactor = FftErrorFactor.Normal;
+				return true;
+			}
+			if (comApplyWhiteNoise.ResultIsServoOffError)
+			{
+				fftErrorFactor = FftErrorFactor.MeasurementFaildError;
+			}
+			return false;
+		}
+
+		public override bool GetFftProgressState(out FFTStatus status, out byte rate, out FftErrorFactor fftErrorFactor)
+		{
+			status = FFTStatus.Init;
+			rate = 0;
+			fftErrorFactor = FftErrorFactor.ConnectionFaildError;
+			if (base.Comm == null)
+			{
+				return false;
+			}
+			ComApplyWhiteNoise comApplyWhiteNoise = new ComApplyWhiteNoise(FftApplyMode.ConfirmProgress, (FftMeasureMode)this.FrequencyParameter.MeasurementMode, this.FrequencyParameter);
+			if (base.Comm.SendCommand(comApplyWhiteNoise))
+			{
+				status = (FFTStatus)comApplyWhiteNoise.Status;
+				rate = comApplyWhiteNoise.ProgressRate;
+				fftErrorFactor = FftErrorFactor.Normal;
+				// While the UI is waiting, finished, or in servo-off wait, the polled status is
+				// returned but not stored, so those states are not overwritten.
+				if (base.FFTStatus != FFTStatus.Waiting && base.FFTStatus != FFTStatus.Finish && base.FFTStatus != FFTStatus.ServoOffWaiting)
+				{
+					base.FFTStatus = status;
+					base.FFTProgress = rate;
+				}
+				return true;
+			}
+			if (comApplyWhiteNoise.ResultIsServoOffError)
+			{
+				fftErrorFactor = FftErrorFactor.MeasurementFaildError;
+			}
+			return false;
+		}
+
+		/// <summary>
+		/// Reads input, output, gain and phase, then takes frequencies from the database for the
+		/// sampling rate. Points below 0.1 Hz are dropped from Datas.
+		/// </summary>
+		public override bool GetTotalFftData(FrequencyData frequencyData, out FftErrorFactor fftErrorFactor)
+		{
+			FftDataType[] array = new FftDataType[]
+			{
+				FftDataType.Input,
+				FftDataType.Output1,
+				FftDataType.Gain1,
+				FftDataType.Phase1
+			};
+			fftErrorFactor = FftErrorFactor.ConnectionFaildError;
+			byte b = 0;
+			while ((int)b < array.Count<FftDataType>())
+			{
+				List<int> resultData;
+				List<double> resultDoubleData;
+				List<short> resultShortData;
+				if (!this.ReadFftData(array[(int)b], out resultData, out resultDoubleData, out resultShortData, out fftErrorFactor))
+				{
+					return false;
+				}
+				switch (array[(int)b])
+				{
+				case FftDataType.Input:
+					frequencyData.InputDataList = resultData;
+					break;
+				case FftDataType.Output1:
+					frequencyData.OutputData1List = resultData;
+					break;
+				case FftDataType.Gain1:
+					frequencyData.Gain1List = resultDoubleData;
+					break;
+				case FftDataType.Phase1:
+					frequencyData.Phase1List = resultDoubleData;
+					break;
+				}
+				b += 1;
+			}
+			try
+			{
+				frequencyData.FreqList = SampleProject.Model.Managers.WelvarexManager.Instance.GetFrequencyDataDB(this.ProductNo, (long)this.FrequencyParameter.SamplingRate).ToList<double>();
+				if (frequencyData.Gain1List.Count != frequencyData.FreqList.Count || frequencyData.Gain1List.Count != frequencyData.FreqList.Count)
+				{
+					return false;
+				}
+				for (int i = 0; i < frequencyData.FreqList.Count; i++)
+				{
+					if (!(frequencyData.FreqList[i] < 0.1))
+					{
+						frequencyData.Datas.Add(new FrequencyData.MeasurementData(frequencyData.FreqList[i], frequencyData.Gain1List[i], frequencyData.Phase1List[i]));
+					}
+				}
+			}
+			catch (Exception)
+			{
+				P7Log.Print(P7LogTypes.Exception, string.Format("CSVから周波数データの取得に失敗  サンプリングレート:{0}", this.FrequencyParameter.SamplingRate), 1);
+				return false;
+			}
+			return true;
+		}
+
+		public override bool A7TuningGetTotalFftData(FrequencyData frequencyData, out FftErrorFactor fftErrorFactor)
+		{
+			FftDataType[] array = new FftDataType[]
+			{
+				FftDataType.TuningFrequency,
+				FftDataType.TuningGain,
+				FftDataType.TuningPhase,
+				FftDataType.DataNo
+			};
+			fftErrorFactor = FftErrorFactor.ConnectionFaildError;
+			byte b = 0;
+			while ((int)b < array.Count<FftDataType>())
+			{
+				List<int> resultData;
+				List<double> resultDoubleData;
+				List<short> resultShortData;
+				if (!this.ReadFftData(array[(int)b], out resultData, out resultDoubleData, out resultShortData, out fftErrorFactor))
+				{
+					return false;
+				}
+				FftDataType fftDataType = array[(int)b];
+				if (fftDataType != FftDataType.TuningFrequency)
+				{
+					if (fftDataType != FftDataType.TuningGain)
+					{
+						if (fftDataType != FftDataType.TuningPhase)
+						{
+							if (fftDataType == FftDataType.DataNo)
+							{
+								frequencyData.StabilityMargin = new FrequencyData.StabilityMarginData(resultDoubleData);
+								// The DataNo block packs up to 20 resonance indices and then 20
+								// anti-resonance indices. These are 1-based into FreqList, and
+								// pairs out of range are skipped. FreqList, gain and phase must
+								// already be loaded, which the array order ensures.
+								IEnumerable<short> first = resultShortData.Take(20);
+								IEnumerable<short> second = resultShortData.Skip(20).Take(20);
+								IEnumerable<Tuple<short, short>> enumerable = first.Zip(second, (short r, short a) => Tuple.Create<short, short>(r, a));
+								int num = 1;
+								foreach (Tuple<short, short> tuple in enumerable)
+								{
+									if (tuple.Item1 >= 1 && (int)tuple.Item1 <= frequencyData.FreqList.Count<double>() && tuple.Item2 >= 1 && (int)tuple.Item2 <= frequencyData.FreqList.Count<double>())
+									{
+										FrequencyData.MeasurementData resonanceMeasurementData = new FrequencyData.MeasurementData(frequencyData.FreqList[(int)(tuple.Item1 - 1)], frequencyData.Gain1List[(int)(tuple.Item1 - 1)], frequencyData.Phase1List[(int)(tuple.Item1 - 1)]);
+										FrequencyData.MeasurementData antiresonanceMeasurementData = new FrequencyData.MeasurementData(frequencyData.FreqList[(int)(tuple.Item2 - 1)], frequencyData.Gain1List[(int)(tuple.Item2 - 1)], frequencyData.Phase1List[(int)(tuple.Item2 - 1)]);
+										frequencyData.ResonanceDatas.Add(new FrequencyData.ResonanceData(num, resonanceMeasurementData, antiresonanceMeasurementData));
+										num++;
+									}
+								}
+							}
+						}
+						else
+						{
+							frequencyData.Phase1List = resultDoubleData;
+						}
+					}
+					else
+					{
+						frequencyData.Gain1List = resultDoubleData;
+					}
+				}
+				else
+				{
+					frequencyData.FreqList = resultDoubleData;
+				}
+				b += 1;
+			}
+			try
+			{
+				if (frequencyData.Gain1List.Count != frequencyData.FreqList.Count || frequencyData.Gain1List.Count != frequencyData.FreqList.Count)
+				{
+					return false;
+				}
+				for (int i = 0; i < frequencyData.FreqList.Count; i++)
+				{
+					if (!(frequencyData.FreqList[i] < 0.1))
+					{
+						frequencyData.Datas.Add(new FrequencyData.MeasurementData(frequencyData.FreqList[i], frequencyData.Gain1List[i], frequencyData.Phase1List[i]));
+					}
+				}
+			}
+			catch (Exception)
+			{
+				P7Log.Print(P7LogTypes.Exception, string.Format("CSVから周波数データの取得に失敗  サンプリングレート:{0}", this.FrequencyParameter.SamplingRate), 1);
+				return false;
+			}
+			return true;
+		}
+
+		/// <summary>
+		/// Reads one FFT data type in 64-point blocks. The expected total depends on type, family
+		/// and mode. For example, 2356 points need ceil(2356/64) = 37 blocks, and 2100 points need
+		/// 33.
+		/// </summary>
+		public override bool ReadFftData(FftDataType type, out List<int> resultData, out List<double> resultDoubleData, out List<short> resultShortData, out FftErrorFactor fftErrorFactor)
+		{
+			resultData = new List<int>();
+			resultDoubleData = new List<double>();
+			resultShortData = new List<short>();
+			fftErrorFactor = FftErrorFactor.ConnectionFaildError;
+			if (base.Comm == null)
+			{
+				return false;
+			}
+			int num = 0;
+			bool flag = SeriesInfo.Instance.IsFamilyC7(this.ProductNo);
+			double num2 = 0.0;
+			switch (type)
+			{
+			case FftDataType.Input:
+			case FftDataType.Output1:
+				num2 = 4096.0;
+				break;
+			case FftDataType.Gain1:
+			case FftDataType.Phase1:
+				if (this.FrequencyParameter.MeasurementMode == 10)
+				{
+					num2 = (flag ? 2100.0 : 2356.0);
+				}
+				else
+				{
+					num2 = 2048.0;
+				}
+				break;
+			case FftDataType.TuningFrequency:
+			case FftDataType.TuningGain:
+			case FftDataType.TuningPhase:
+				num2 = (flag ? 2100.0 : 2356.0);
+				break;
+			case FftDataType.DataNo:
+				num2 = 64.0;
+				break;
+			}
+			double num3 = 64.0;
+			int num4 = (int)Math.Ceiling(num2 / num3);
+			for (byte b = 0; b < (byte)num4; b += 1)
+			{
+				ComReadA7ExtendFFTData comReadA7ExtendFFTData = new ComReadA7ExtendFFTData(type, b);
+				// Torque saturation still delivers data, so it only sets a warning factor. A servo
+				// alarm aborts the read even when the command succeeded.
+				if ((base.Comm == null || !base.Comm.SendCommand(comReadA7ExtendFFTData)) && !comReadA7ExtendFFTData.ResultIsTorqueSaturationError)
+				{
+					if (comReadA7ExtendFFTData.ResultIsServoAlarmError)
+					{
+						fftErrorFactor = FftErrorFactor.MeasurementFaildError;
+					}
+					return false;
+				}
+				if (comReadA7ExtendFFTData.ResultIsServoAlarmError)
+				{
+					fftErrorFactor = FftErrorFactor.MeasurementFaildError;
+					return false;
+				}
+				if (comReadA7ExtendFFTData.ResultIsTorqueSaturationError)
+				{
+					fftErrorFactor = FftErrorFactor.TorqueSaturationError;
+				}
+				num += comReadA7ExtendFFTData.DataNum;
+				switch (type)
+				{
+				case FftDataType.Input:
+				case FftDataType.Output1:
+					resultData.AddRange(comReadA7ExtendFFTData.ResultData.ToList<int>());
+					break;
+				case FftDataType.Gain1:
+				case FftDataType.Phase1:
+				case FftDataType.TuningFrequency:
+				case FftDataType.TuningGain:
+				case FftDataType.TuningPhase:
+					resultDoubleData.AddRange(comReadA7ExtendFFTData.ResultDoubleData.ToList<double>());
+					break;
+				case FftDataType.DataNo:
+					resultShortData.AddRange(comReadA7ExtendFFTData.ResultShortData.ToList<short>());
+					resultDoubleData.AddRange(comReadA7ExtendFFTData.ResultDoubleData.ToList<double>());
+					break;
+				}
+			}
+			// The last block is padded, so double data is cut back to the count the device
+			// reported.
+			if ((type == FftDataType.Gain1 || type == FftDataType.Phase1 || type == FftDataType.TuningGain || type == FftDataType.TuningPhase || type == FftDataType.TuningFrequency) && num < resultDoubleData.Count)
+			{
+				resultDoubleData.RemoveRange(num, resultDoubleData.Count - num);
+			}
+			// Torque saturation survives as the result factor even though the call returns true.
+			if (fftErrorFactor != FftErrorFactor.TorqueSaturationError)
+			{
+				fftErrorFactor = FftErrorFactor.Normal;
+			}
+			return true;
+		}
+
+		/// <summary>
+		/// Only mode 0 is checked. Amplitude plus the absolute offset must stay below
+		/// AmplitudeOffsetMax. For example, 300 + |-250| = 550 is rejected when the maximum is 500.
+		/// </summary>
+		public override bool CheckFftStart(out string errorMessage)
+		{
+			errorMessage = string.Empty;
+			if (this.FrequencyParameter.MeasurementMode != 0)
+			{
+				return true;
+			}
+			int num = this.FrequencyParameter.InputSignal1AmplitudeValue + Math.Abs(this.FrequencyParameter.InputSignal1OffsetValue);
+			if (num >= (int)this.FrequencyParameter.AmplitudeOffsetMax)
+			{
+				errorMessage = string.Format(Resources.MsgErrFftCondition, this.FrequencyParameter.AmplitudeOffsetMax);
+				P7Log.Print(P7LogTypes.Abnormal, string.Format("測定モード速度閉ループ特性、測定設定エラー 振幅＋オフセット絶対値{0}以上 v:{1}", this.FrequencyParameter.AmplitudeOffsetMax, num), 1);
+				return false;
+			}
+			return true;
+		}
+
+		/// <summary>
+		/// Reads one channel in blocks of 128 16-bit samples, or 64 wider ones. An unknown item is
+		/// treated as 16-bit. The block count is cast to byte, so more than 255 blocks wrap.
+		/// </summary>
+		public override bool SplitReadingWaveGraphic(byte channel, out ulong timeStamp, out int[] resultData, out byte errorCode)
+		{
+			errorCode = 0;
+			timeStamp = 0UL;
+			resultData = new int[base.WaveGraphicParameter.SamplingDataNum];
+			if (string.IsNullOrEmpty(this.ProductNo))
+			{
+				return false;
+			}
+			WaveGraphItem waveGraphItem = (from x in WelvarexManager.Instance.GetWaveGraphItemDB(this.ProductNo, Motor.MotorType.Basic)
+			where x.Id == this.WaveGraphicParameter.MeasurementParameter.Channels[(int)channel]
+			select x).FirstOrDefault<WaveGraphItem>();
+			byte b;
+			bool flag = true;
+			if (waveGraphItem == null)
+			{
+				b = (byte)(this.WaveGraphicParameter.SamplingDataNum / 128L);
+			}
+			else
+			{
+				flag = (waveGraphItem.Size <= 16);
+				if (flag)
+				{
+					b = (byte)(this.WaveGraphicParameter.SamplingDataNum / 128L);
+				}
+				else
+				{
+					b = (byte)(this.WaveGraphicParameter.SamplingDataNum / 64L);
+				}
+			}
+			for (byte b2 = 0; b2 < b; b2 += 1)
+			{
+				ComA7WaveGraphicSplitReading cmd = new ComA7WaveGraphicSplitReading(b2, channel, flag);
+				MockCom mockCom = base.Comm as MockCom;
+				if (mockCom != null)
+				{
+					bool flag2;
+					if (base.Comm != null)
+					{
+						flag2 = base.Comm.SendCommand(cmd);
+					}
+					else
+					{
+						flag2 = false;
+					}
+					errorCode = cmd.ErrorResultCode;
+					if (!flag2)
+					{
+						return false;
+					}
+					if (errorCode != 0)
+					{
+						return true;
+					}
+				}
+				else
+				{
+					bool flag3 = base.Comm != null && base.Comm.SendCommandForGetMotorError(cmd);
+					errorCode = cmd.ErrorResultCode;
+					if (base.Comm == null || (cmd.Result != CommandResultTypes.OK && cmd.Result != CommandResultTypes.ErrorResponse))
+					{
+						return false;
+					}
+					bool mustSucceed = true;
+					bool isNotReady = false;
+					// Bits 1 and 4 mean sampling or trigger is still pending. That is returned as
+					// success without data so the poller can retry.
+					if ((errorCode & 1) != 0 || (errorCode & 4) != 0)
+					{
+						mustSucceed = false;
+						isNotReady = true;
+					}
+					if (cmd.Result != CommandResultTypes.OK && mustSucceed)
+					{
+						return false;
+					}
+					if (isNotReady)
+					{
+						return true;
+					}
+				}
+				timeStamp = cmd.TimeStampData;
+				for (int i = 0; i < cmd.ResultData.Length; i++)
+				{
+					// Each block fills its own slice. Block b starts at b times the block length.
+					resultData[(int)b2 * cmd.ResultData.Length + i] = cmd.ResultData[i];
+				}
+			}
+			// Mock devices with a moving start trigger must be told the channel was read, or the
+			// mock keeps the trigger pending.
+			MockCom mockCom2 = base.Comm as MockCom;
+			if (mockCom2 != null)
+			{
+				CyleVik.Device mockDevice = MockManager.Instance.GetMockDevice(mockCom2.ProductNo, mockCom2.SerialNo);
+				if (mockDevice != null && mockDevice.IsUseMovingStartTrigger)
+				{
+					mockDevice.SetWaveTriggerReadedFlag(channel);
+				}
+			}
+			return true;
+		}
+
+		/// <summary>
+		/// Falls back to 62500 ns when offline or when the read fails.
+		/// </summary>
+		public override long GetSamplingCycleMin()
+		{
+			int result;
+			if (base.IsOnline)
+			{
+				ComGeneralPurpose comGeneralPurpose = new ComGeneralPurpose(Expansion1Classification.WAVEGRAPHIC_DATA)
+				{
+					FuncNo = 1,
+					Expansion1 = 8,
+					Expansion2 = 0,
+					Expansion3 = 0,
+					Expansion4 = 0
+				};
+				if (base.Comm != null && base.Comm.SendCommand(comGeneralPurpose))
+				{
+					result = comGeneralPurpose.ResultValue;
+				}
+				else
+				{
+					P7Log.Print(P7LogTypes.Abnormal, "波形グラフィック最小サンプリング周期読み出しエラー 暫定で" + 62500.ToString() + "nsecをセット", 1);
+					result = 62500;
+				}
+			}
+			else
+			{
+				P7Log.Print(P7LogTypes.Abnormal, "波形グラフィック最小サンプリング周期読み出しエラー 暫定で" + 62500.ToString() + "nsecをセット", 1);
+				result = 62500;
+			}
+			return (long)result;
+		}
+
+		/// <summary>
+		/// Ends the authenticated session. The session key is dropped even if the request cannot be
+		/// sent, so the port is never left holding a stale key.
+		/// </summary>
+		public void ExecuteUnauthReq(A7SerialCom comm)
+		{
+			ComUnauthReq cmd = new ComUnauthReq();
+			if (base.Comm != null)
+			{
+				base.Comm.SendCommand(cmd);
+			}
+			comm.EncryptLib = null;
+		}
+
+		public override bool GetAmpNickName()
+		{
+			if (base.Comm == null)
+			{
+				return true;
+			}
+			ComGetA7AmpNickName comGetA7AmpNickName = new ComGetA7AmpNickName();
+			if (!base.Comm.SendCommand(comGetA7AmpNickName))
+			{
+				P7Log.Print(P7LogTypes.Abnormal, "ニックネーム取得エラー", 1);
+				return false;
+			}
+			this.NickName = comGetA7AmpNickName.NickName;
+			return true;
+		}
+
+		/// <summary>
+		/// Authenticates, runs the embed command under the execution right, then always closes the
+		/// session. An exception is logged and reported as success.
+		/// </summary>
+		public bool DoAmpEmbededUncertified()
+		{
+			try
+			{
+				if (!this.AuthenticateAmp())
+				{
+					return false;
+				}
+				bool flag = false;
+				if (WelvarexManager.Instance.GetExecutionRight(this))
+				{
+					ComAmpEmbeded cmd = new ComAmpEmbeded();
+					flag = (base.Comm != null && base.Comm.SendCommand(cmd));
+					WelvarexManager.Instance.ReleaseExecutionRight(this);
+				}
+				A7SerialCom comm;
+				if ((comm = (base.Comm as A7SerialCom)) != null)
+				{
+					this.ExecuteUnauthReq(comm);
+				}
+				if (!flag)
+				{
+					return false;
+				}
+			}
+			catch (Exception ex)
+			{
+				P7Log.Print(P7LogTypes.Exception, ex.Message, 1);
+				return true;
+			}
+			return true;
+		}
+
+		public override bool ReadCurrentMeasurementData()
+		{
+			WaveGraphicParameter waveGraphicParameter = new WaveGraphicParameter(this.ProductNo);
+			if (!this.GetWaveGraphicParameter(waveGraphicParameter))
+			{
+				return false;
+			}
+			int[,] array = new int[waveGraphicParameter.MeasurementParameter.ChNum, (int)waveGraphicParameter.SamplingDataNum];
+			ulong num = 0UL;
+			for (byte b = 0; b < (byte)array.GetLength(0); b += 1)
+			{
+				if (waveGraphicParameter.MeasurementParameter.IsUsed(b))
+				{
+					int[] array2;
+					byte b2;
+					if (!this.SplitReadingWaveGraphic(b, out num, out array2, out b2) || b2 != 0)
+					{
+						return false;
+					}
+					for (int i = 0; i < array2.Length; i++)
+					{
+						array[(int)b, i] = array2[i];
+					}
+				}
+			}
+			WaveGraphicData waveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.Measurement, 0, this.DisplayName, DateTime.Now, num, this.ProductNo, this.SequenceNo);
+			for (byte b3 = 0; b3 < waveGraphicParameter.MeasurementParameter.ChNum; b3 += 1)
+			{
+				List<WaveGraphItem> waveGraphItemDB = WelvarexManager.Instance.GetWaveGraphItemDB(this.ProductNo, Motor.MotorType.Basic);
+				if (waveGraphItemDB != null)
+				{
+					ushort num2 = waveGraphicParameter.MeasurementParameter.Channels[(int)b3];
+					if (num2 != 255)
+					{
+						waveGraphicData.DataList.Add(num2, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
+						double scaling;
+						if (num2 == 60)
+						{
+							scaling = 1.0;
+						}
+						else
+						{
+							WaveGraphItem waveGraphItem = (from x in waveGraphItemDB
+							where x.Id == (int)num2
+							select x).FirstOrDefault<WaveGraphItem>();
+							if (waveGraphItem == null)
+							{
+								continue;
+							}
+							scaling = (double)waveGraphItem.Scaling;
+						}
+						double num3 = waveGraphicParameter.BootParameter.SamplingCycle / 1000.0 / 1000.0;
+						double num4 = 0.0;
+						for (int j = 0; j < array.GetLength(1); j++)
+						{
+							WaveGraphicMeasurementGraphItem.MeasurementData item2 = new WaveGraphicMeasurementGraphItem.MeasurementData
+							{
+								Time = num4,
+								Value = (double)array[(int)b3, j] * scaling
+							};
+							waveGraphicData.DataList[num2].Add(item2);
+							num4 += num3;
+						}
+					}
+				}
+			}
+			waveGraphicData.WaveGraphicParameter = new WaveGraphicParameter(waveGraphicParameter);
+			int num5 = 1;
+			foreach (WaveGraphicData waveGraphicData2 in this.WaveGraphicDataList.Reverse<WaveGraphicData>())
+			{
+				if (waveGraphicData2.Index >= num5++)
+				{
+					break;
+				}
+				waveGraphicData2.Index++;
+			}
+			this.WaveGraphicDataList.Add(waveGraphicData);
+			return true;
+		}
+
+		/// <summary>
+		/// TimeStamp is updated only after the drive accepts the new value.
+		/// </summary>
+		public bool SetTimestamp(DateTime time)
+		{
+			if (base.Comm == null)
+			{
+				return false;
+			}
+			ulong num = time.ConvertDateTimeToTimeStampA7Format();
+			ComSetTimestamp cmd = new ComSetTimestamp(num);
+			if (base.Comm != null && base.Comm.SendCommand(cmd))
+			{
+				this.TimeStamp = num;
+				return true;
+			}
+			return false;
+		}
+
+		/// <summary>
+		/// Id 35 is the occurrence time. Ids 37 and 38 are read only for the current alarm in slot
+		/// 0. A missing item throws.
+		/// </summary>
+		public override void SetAlarmOccurTimestamp(int cnt)
+		{
+			long value = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
+			where x.Id == 35
+			select x).FirstOrDefault<IncidentalItem>().Value;
+			this.AlarmAndWarnings.AlarmList[cnt].AlarmOccurTime = (ulong)value;
+			if (cnt != 0)
+			{
+				return;
+			}
+			long value2 = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
+			where x.Id == 37
+			select x).FirstOrDefault<IncidentalItem>().Value;
+			long value3 = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
+			where x.Id == 38
+			select x).FirstOrDefault<IncidentalItem>().Value;
+			this.AlarmAndWarnings.AlarmList[cnt].PowerOnAccrualDetailTime = (uint)value2;
+			this.AlarmAndWarnings.AlarmList[cnt].PowerOnAccrualDetailCount = (uint)value3;
+		}
+
+		/// <summary>
+		/// Returns axis 0 setting parameters after a reload. It returns null on any exception.
+		/// </summary>
+		public override List<WaveGraphicData.LightParameter> GetBackupParameters()
+		{
+			List<WaveGraphicData.LightParameter> list = new List<WaveGraphicData.LightParameter>();
+			List<WaveGraphicData.LightParameter> result;
+			try
+			{
+				base.ReadParameters(true, null);
+				foreach (Parameter parameter in base.Childs[0].SettingParameters)
+				{
+					list.Add(new WaveGraphicData.LightParameter(parameter));
+				}
+				result = list;
+			}
+			catch (Exception ex)
+			{
+				P7Log.Print(P7LogTypes.Exception, ex.Message, 1);
+				result = null;
+			}
+			return result;
+		}
+
+		public override bool AutoTuning(out A7TuningResult.TuningResultMonitors monitor)
+		{
+			ComA7Tuning comA7Tuning = new ComA7Tuning(0, base.AutoTuningMeasurementMode, (byte)base.AutoTuningMeasurementNum, (short)base.AutoTuningMeasurementTime, (byte)(this.IsEnableProtective ? 1 : 0), (short)base.OscillationDetectionLevel);
+			if (!(base.Comm != null && base.Comm.SendCommand(comA7Tuning)))
+			{
+				monitor = default(A7TuningResult.TuningResultMonitors);
+				return false;
+			}
+			monitor = comA7Tuning.TuningResult;
+			return true;
+		}
+
+		public override bool StartA7Tuning(short startCommand, ref byte statusMonitor, ref byte tuningError, ref short alert, ref A7TuningResult.TuningResultMonitors tuningResult)
+		{
+			AutoTuningMeasurementMode autoTuningMeasurementMode = AutoTuningMeasurementMode.STOP;
+			byte autoTuningMeasurementNum = 0;
+			short autoTuningMeasurementTime = 0;
+			byte isProtectiveFunction = 0;
+			short oscillationDetectionLevel = 0;
+			ComA7Tuning comA7Tuning = new ComA7Tuning(startCommand, autoTuningMeasurementMode, autoTuningMeasurementNum, autoTuningMeasurementTime, isProtectiveFunction, oscillationDetectionLevel);
+			P7Log.Print(P7LogTypes.Normal, string.Format("Send A7Tuning Command 開始指示＝{0}", startCommand), 1);
+			if (base.Comm != null && base.Comm.SendCommand(comA7Tuning))
+			{
+				statusMonitor = comA7Tuning.StatusMonitor;
+				tuningError = comA7Tuning.TuningError;
+				alert = comA7Tuning.Alert;
+				tuningResult = comA7Tuning.TuningResult;
+				return true;
+			}
+			P7Log.Print(P7LogTypes.Abnormal, "Send A7Tuning Command Error", 1);
+			return false;
+		}
+
+		/// <summary>
+		/// Polling callback. A pending flag ends this tick without data. Any other error bit, or a
+		/// read failure, stops acquisition. When every channel completes, a scaled data set is
+		/// built.
+		/// </summary>
+		protected override void GetWaveGraphicData(object sender, PollingEventArgs arg)
+		{
+			int[,] array = new int[base.WaveGraphicParameter.MeasurementParameter.ChNum, (int)base.WaveGraphicParameter.SamplingDataNum];
+			bool flag = true;
+			bool flag2 = false;
+			ulong num = 0UL;
+			for (byte b = 0; b < (byte)array.GetLength(0); b += 1)
+			{
+				if (base.WaveGraphicParameter.MeasurementParameter.IsUsed(b))
+				{
+					int[] array2;
+					byte b2;
+					bool flag3 = this.SplitReadingWaveGraphic(b, out num, out array2, out b2);
+					if (flag3 && ((b2 & 1) != 0 || (b2 & 4) != 0))
+					{
+						flag = true;
+						flag2 = true;
+						if ((b2 & 4) != 0)
+						{
+							this.WaveMeasurementStatus = WaveMeasurementStatus.Trigger;
+							break;
+						}
+						if ((b2 & 1) != 0)
+						{
+							this.WaveMeasurementStatus = WaveMeasurementStatus.Sampling;
+							break;
+						}
+						this.WaveMeasurementStatus = WaveMeasurementStatus.Non;
+						break;
+					}
+					else if (!flag3 || (b2 & 2) != 0 || (b2 & 8) != 0 || (b2 & 16) != 0 || (b2 & 32) != 0 || (b2 & 64) != 0 || (b2 & 128) != 0)
+					{
+						flag = false;
+						this.WaveMeasurementStatus = WaveMeasurementStatus.Error;
+						break;
+					}
+					else
+					{
+						for (int i = 0; i < array2.Length; i++)
+						{
+							array[(int)b, i] = array2[i];
+						}
+					}
+				}
+			}
+			if (!flag)
+			{
+				this.IsMeasurementCompleted = false;
+				this.IsMeasuring = false;
+				this.IsMeasuringFromA7Tuning = false;
+				this.IsMeasuringFromAITuning = false;
+				base.StopReadingWaveGraphic(false);
+				return;
+			}
+			if (flag2)
+			{
+				return;
+			}
+			WaveGraphicData waveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.Measurement, 0, this.DisplayName, DateTime.Now, num, this.ProductNo, this.SequenceNo);
+			for (byte b3 = 0; b3 < base.WaveGraphicParameter.MeasurementParameter.ChNum; b3 += 1)
+			{
+				List<WaveGraphItem> waveGraphItemDB = WelvarexManager.Instance.GetWaveGraphItemDB(this.ProductNo, Motor.MotorType.Basic);
+				if (waveGraphItemDB != null)
+				{
+					ushort num2 = base.WaveGraphicParameter.MeasurementParameter.Channels[(int)b3];
+					if (num2 != 255)
+					{
+						waveGraphicData.DataList.Add(num2, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
+						double scaling;
+						if (num2 == 60)
+						{
+							scaling = 1.0;
+						}
+						else
+						{
+							WaveGraphItem waveGraphItem = (from x in waveGraphItemDB
+							where x.Id == (int)num2
+							select x).FirstOrDefault<WaveGraphItem>();
+							if (waveGraphItem == null)
+							{
+								continue;
+							}
+							scaling = (double)waveGraphItem.Scaling;
+						}
+						// SamplingCycle is divided by 10^6 for the time step. A cycle of 62500
+						// gives 0.0625 per sample.
+						double num3 = (double)base.WaveGraphicParameter.BootParameter.SamplingCycle / 1000.0 / 1000.0;
+						double num4 = 0.0;
+						for (int j = 0; j < array.GetLength(1); j++)
+						{
+							WaveGraphicMeasurementGraphItem.MeasurementData item2 = new WaveGraphicMeasurementGraphItem.MeasurementData
+							{
+								Time = num4,
+								Value = (double)array[(int)b3, j] * scaling
+							};
+							waveGraphicData.DataList[num2].Add(item2);
+							num4 += num3;
+						}
+					}
+				}
+			}
+			waveGraphicData.WaveGraphicParameter = new WaveGraphicParameter(base.WaveGraphicParameter);
+			if (this.IsMock)
+			{
+				string mockWaveGraphDataFilePath = MockManager.Instance.GetMockWaveGraphDataFilePath();
+				if (mockWaveGraphDataFilePath != string.Empty)
+				{
+					waveGraphicData.DataList.Clear();
+					WaveGraphicData waveGraphicData2;
+					WaveGraphicMeasurementGraphItem.AxisRangeInfo axisRangeInfo;
+					List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> list;
+					List<WaveGraphicParameter> list2;
+					double v;
+					double v2;
+					WaveGraphFileViewState wgFileState;
+					WgdFileIO.LoadWgd7File(mockWaveGraphDataFilePath, out waveGraphicData2, out axisRangeInfo, out list, out list2, out v, out v2, out wgFileState);
+					waveGraphicData.DataList = waveGraphicData2.DataList;
+					waveGraphicData.WaveGraphicParameter = new WaveGraphicParameter(waveGraphicData2.WaveGraphicParameter);
+				}
+			}
+			if (this.IsMeasuringFromA7Tuning)
+			{
+				A7TuningModel.Instance.Result.ResultWaveGraphicData = waveGraphicData;
+			}
+			else
+			{
+				// Shifts the trailing run of consecutive indices up by one so the new set can take
+				// index 0.
+				int num5 = 1;
+				foreach (WaveGraphicData waveGraphicData3 in base.WaveGraphicDataList.Reverse<WaveGraphicData>())
+				{
+					if (waveGraphicData3.Index >= num5++)
+					{
+						break;
+					}
+					waveGraphicData3.Index++;
+				}
+				base.WaveGraphicDataList.Add(waveGraphicData);
+			}
+			this.IsMeasurementCompleted = true;
+			// Single trigger stops after one set. Continuous mode re-arms the measurement and
+			// stops only if re-arming fails.
+			if (base.IsSingleTrigger)
+			{
+				bool isSaveAutoTuningData = !this.IsMeasuringFromAITuning;
+				this.SetWaveGraphicBindingParameters(waveGraphicData, isSaveAutoTuningData);
+				base.StopReadingWaveGraphic(true);
+			}
+			else if (!this.SetWaveGraphicParameter())
+			{
+				base.StopReadingWaveGraphic(false);
+			}
+			base.CallReceiveWaveGraphicEvent();
+		}
+
+		protected override bool SetWaveGraphic()
+		{
+			ComA7WaveGraphicMeasurement comA7WaveGraphicMeasurement = new ComA7WaveGraphicMeasurement
+			{
+				SendParameter = base.WaveGraphicParameter.MeasurementParameter
+			};
+			comA7WaveGraphicMeasurement.SendParameter.Mode = WaveGraphicMode.Write;
+			return base.Comm != null && base.Comm.SendCommand(comA7WaveGraphicMeasurement);
+		}
+
+		/// <summary>
+		/// A mock device gets its parameters from the first preset in the database instead of from
+		/// the reply.
+		/// </summary>
+		protected override bool GetWaveGraphic(WaveGraphicParameter waveGraphicParameter)
+		{
+			ComA7WaveGraphicMeasurement comA7WaveGraphicMeasurement = new ComA7WaveGraphicMeasurement
+			{
+				SendParameter = waveGraphicParameter.MeasurementParameter
+			};
+			comA7WaveGraphicMeasurement.SendParameter.Mode = WaveGraphicMode.Read;
+			if (base.Comm == null)
+			{
+				return false;
+			}
+			bool flag = base.Comm != null && base.Comm.SendCommand(comA7WaveGraphicMeasurement);
+			if (flag)
+			{
+				if (!(base.Comm is MockCom))
+				{
+					waveGraphicParameter.MeasurementParameter = new WaveGraphicMeasurementParameter(comA7WaveGraphicMeasurement.RecvParameter);
+					return flag;
+				}
+				List<PresetDataInfo> presetDataInfoDB = WelvarexManager.Instance.GetPresetDataInfoDB(this.ProductNo);
+				if (presetDataInfoDB != null)
+				{
+					waveGraphicParameter.MeasurementParameter.SetPresetData(presetDataInfoDB[0]);
+					return flag;
+				}
+			}
+			else
+			{
+				P7Log.Print(P7LogTypes.Abnormal, "測定データの取得に失敗", 1);
+			}
+			return flag;
+		}
+
+		/// <summary>
+		/// Probes block 0 of the input data. Bit 0 of the error code means sampling is still
+		/// running.
+		/// </summary>
+		protected override bool CheckFFTSamplingFinished(out bool isSampling, out FftErrorFactor fftErrorFactor)
+		{
+			fftErrorFactor = FftErrorFactor.ConnectionFaildError;
+			ComReadA7ExtendFFTData comReadA7ExtendFFTData = new ComReadA7ExtendFFTData(FftDataType.Input, 0);
+			if (!(base.Comm != null && base.Comm.SendCommandForGetMotorError(comReadA7ExtendFFTData)))
+			{
+				isSampling = false;
+				if (comReadA7ExtendFFTData.ResultIsServoAlarmError)
+				{
+					fftErrorFactor = FftErrorFactor.MeasurementFaildError;
+				}
+				return false;
+			}
+			if (comReadA7ExtendFFTData.ResultIsServoAlarmError)
+			{
+				fftErrorFactor = FftErrorFactor.MeasurementFaildError;
+				isSampling = false;
+				return false;
+			}
+			isSampling = ((1 & comReadA7ExtendFFTData.ErrorResultCode) == 1);
+			if (comReadA7ExtendFFTData.ResultIsTorqueSaturationError)
+			{
+				fftErrorFactor = FftErrorFactor.TorqueSaturationError;
+			}
+			else
+			{
+				fftErrorFactor = FftErrorFactor.Normal;
+			}
+			return true;
+		}
+
+		/// <summary>
+		/// Reads two history pages and copies them into AlarmList starting at index 1. Index 0
+		/// holds the current alarm from the status command. A page that fails to read is skipped
+		/// silently. More than 30 entries in total would overrun the 31-slot list.
+		/// </summary>
+		private bool GetAlarmHistory()
+		{
+			List<AlarmAndWarningsInfo.AlarmInfo> list = new List<AlarmAndWarningsInfo.AlarmInfo>();
+			for (int i = 0; i < 2; i++)
+			{
+				ComGetAlarmHistories comGetAlarmHistories = new ComGetAlarmHistories(i, WelvarexManager.Instance.IsMakerMode);
+				if (base.Comm != null && base.Comm.SendCommand(comGetAlarmHistories))
+				{
+					list.AddRange(comGetAlarmHistories.AlarmInfos);
+				}
+			}
+			for (int j = 0; j < list.Count; j++)
+			{
+				// Offset by one so the current alarm in slot 0 is never overwritten.
+				int num = j + 1;
+				this.AlarmAndWarnings.AlarmList[num].AlarmNoMain = list[j].AlarmNoMain;
+				this.AlarmAndWarnings.AlarmList[num].AlarmNoSub = list[j].AlarmNoSub;
+				this.AlarmAndWarnings.AlarmList[num].AlarmNoFactor = list[j].AlarmNoFactor;
+				this.AlarmAndWarnings.AlarmList[num].Time = list[j].Time;
+				this.AlarmAndWarnings.AlarmList[num].TimeStamp = list[j].TimeStamp;
+				this.AlarmAndWarnings.AlarmList[num].AlarmOccurTime = list[j].AlarmOccurTime;
+				this.AlarmAndWarnings.AlarmList[num].PowerOnAccrualDetailTime = list[j].PowerOnAccrualDetailTime;
+				this.AlarmAndWarnings.AlarmList[num].PowerOnAccrualDetailCount = list[j].PowerOnAccrualDetailCount;
+				this.AlarmAndWarnings.AlarmList[num].RecoveryDetailTime = list[j].RecoveryDetailTime;
+				this.AlarmAndWarnings.AlarmList[num].RecoveryDetailCount = list[j].RecoveryDetailCount;
+			}
+			return true;
+		}
+
+		/// <summary>
+		/// Challenge-response handshake. Any existing session is dropped first, then a challenge is
+		/// requested and answered through the encryption library keyed by product number.
+		/// EncryptLib is attached to the port only after the device accepts the answer, so a failed
+		/// handshake leaves the port without a session.
+		/// </summary>
+		private bool ExecAuthenticateAmp(A7SerialCom comm)
+		{
+			byte[] array2 = null;
+			if (comm.EncryptLib != null)
+			{
+				this.ExecuteUnauthReq(comm);
+			}
+			ComChallengeRequest comChallengeRequest = new ComChallengeRequest();
+			if (!(base.Comm != null && base.Comm.SendCommand(comChallengeRequest)))
+			{
+				if (!this.SecurityExtendedErrorHandling(comChallengeRequest.SecurityExtendedErrorCode, true))
+				{
+					return false;
+				}
+				// RecieveReSendDataError passes the handler as "handled" but still fails the
+				// authentication here.
+				if (comChallengeRequest.SecurityExtendedErrorCode == SecurityExtendedErrorCode.RecieveReSendDataError)
+				{
+					return false;
+				}
+				// These two codes reach this line only after the handler has already run a nested
+				// AuthenticateAmp that returned true, so success is reported without going
+				// further.
+				if (comChallengeRequest.SecurityExtendedErrorCode == SecurityExtendedErrorCode.InvalidAuthStatus || comChallengeRequest.SecurityExtendedErrorCode == SecurityExtendedErrorCode.InvalidCounter)
+				{
+					return true;
+				}
+				return false;
+			}
+			byte[] array = new byte[comChallengeRequest.ChallengeResponseDataSize];
+			Array.Copy(comChallengeRequest.ChallengeResponse, array, comChallengeRequest.ChallengeResponseDataSize);
+			EncryptDllClass encryptDllClass = new EncryptDllClass();
+			string keyProductNo = SeriesInfo.Instance.GetProductNoOrDefault(this.ProductNo);
+			uint num = encryptDllClass.CRYPT_SetID(keyProductNo);
+			if (num != 0U)
+			{
+				P7Log.Print(P7LogTypes.Abnormal, string.Format("鍵ID設定NG; エラーコード{0}", num), 1);
+				return false;
+			}
+			List<string> list = new List<string>();
+			// Only the first 64 challenge bytes are logged, so a long challenge does not flood the
+			// log.
+			for (int i = 0; i < array.Length && i < 64; i++)
+			{
+				list.Add(array[i].ToString());
+			}
+			P7Log.Print(P7LogTypes.Normal, "CRYPT_CharengeReqCmd()入力データ:" + string.Join(",", list), 1);
+			uint num2 = encryptDllClass.CRYPT_CharengeReqCmd(ref array, ref array2);
+			list.Clear();
+			for (int j = 0; j < array2.Length; j++)
+			{
+				list.Add(array2[j].ToString());
+			}
+			P7Log.Print(P7LogTypes.Normal, "CRYPT_CharengeReqCmd()出力データ:" + string.Join(",", list), 1);
+			if (num2 != 0U)
+			{
+				// Library return codes 1 to 3 do not abort, and the auth request is still sent.
+				// Only codes above 3 fail the handshake.
+				if (num2 > 3U)
+				{
+					P7Log.Print(P7LogTypes.Abnormal, "チャレンジ要求NG 戻り値:" + num2.ToString(), 1);
+					return false;
+				}
+			}
+			else
+			{
+				P7Log.Print(P7LogTypes.Normal, "チャレンジ要求OK:" + num2.ToString(), 1);
+			}
+			ComAuthReq comAuthReq = new ComAuthReq(array2);
+			if (!(base.Comm != null && base.Comm.SendCommand(comAuthReq)))
+			{
+				// The security code checked here is the one from the challenge request, not from
+				// comAuthReq.
+				if (!this.SecurityExtendedErrorHandling(comChallengeRequest.SecurityExtendedErrorCode, true))
+				{
+					return false;
+				}
+				if (comChallengeRequest.SecurityExtendedErrorCode == SecurityExtendedErrorCode.RecieveReSendDataError)
+				{
+					return false;
+				}
+				if (comChallengeRequest.SecurityExtendedErrorCode == SecurityExtendedErrorCode.InvalidAuthStatus || comChallengeRequest.SecurityExtendedErrorCode == SecurityExtendedErrorCode.InvalidCounter)
+				{
+					return true;
+				}
+				P7Log.Print(P7LogTypes.Abnormal, string.Format("認証要求NG; エラーコード{0}", comAuthReq.ErrorResultCode), 1);
+				return false;
+			}
+			if (comAuthReq.ErrorResultCode != 0)
+			{
+				P7Log.Print(P7LogTypes.Abnormal, string.Format("認証要求NG; エラーコード{0}", comAuthReq.ErrorResultCode), 1);
+				return false;
+			}
+			P7Log.Print(P7LogTypes.Normal, "認証要求OK", 1);
+			// Storing the library on the port is what marks this connection as authenticated.
+			// ExecuteUnauthReq clears it again.
+			comm.EncryptLib = encryptDllClass;
+			return true;
+		}
+
+		/// <summary>
+		/// Port connection errors carry a security code. Handling them can re-authenticate or take
+		/// the amp offline.
+		/// </summary>
+		private void OnConnectionChaned(object sender, int err)
+		{
+			SecurityExtendedErrorCode err2 = (SecurityExtendedErrorCode)err;
+			this.SecurityExtendedErrorHandling(err2, false);
+		}
+
+		/// <summary>
+		/// Maps a security error code to recovery. OK and RecieveReSendDataError count as handled.
+		/// InvalidCounter waits 1 s and authenticates again. InvalidAuthStatus outside a challenge
+		/// request waits 1 s and authenticates again. Any other code shows the authentication
+		/// failure dialog and marks the amp offline.
+		/// </summary>
+		private bool SecurityExtendedErrorHandling(SecurityExtendedErrorCode err, bool isChallengeReq = false)
+		{
+			switch (err)
+			{
+			case SecurityExtendedErrorCode.OK:
+			case SecurityExtendedErrorCode.RecieveReSendDataError:
+				return true;
+			case SecurityExtendedErrorCode.InvalidAuthStatus:
+			{
+				if (!isChallengeReq)
+				{
+					Thread.Sleep(1000);
+					return this.AuthenticateAmp();
+				}
+				// During a challenge request, InvalidAuthStatus backs off in steps of 6 s, 12 s
+				// and 18 s. The counter is a field because each retry re-enters this method
+				// through AuthenticateAmp. A success resets it to zero. A fourth failure resets
+				// it, shows the dialog and goes offline.
+				int num = this.challengeReqRetryCount;
+				if (num == 0)
+				{
+					Thread.Sleep(6000);
+					this.challengeReqRetryCount++;
+					bool flag = this.AuthenticateAmp();
+					if (flag)
+					{
+						this.challengeReqRetryCount = 0;
+					}
+					return flag;
+				}
+				if (num == 1)
+				{
+					Thread.Sleep(12000);
+					this.challengeReqRetryCount++;
+					bool flag2 = this.AuthenticateAmp();
+					if (flag2)
+					{
+						this.challengeReqRetryCount = 0;
+					}
+					return flag2;
+				}
+				if (num == 2)
+				{
+					Thread.Sleep(18000);
+					this.challengeReqRetryCount++;
+					bool flag3 = this.AuthenticateAmp();
+					if (flag3)
+					{
+						this.challengeReqRetryCount = 0;
+					}
+					return flag3;
+				}
+				this.challengeReqRetryCount = 0;
+				Application.Current.Dispatcher.Invoke(delegate()
+				{
+					string messageBoxText = Resources.MsgAuthNg;
+					string title = Resources.TitleAuthNgMessageBox;
+					MessageDialog.ShowDialog(MessageDialog.MessageTypes.OK, messageBoxText, Application.Current.MainWindow, MessageDialog.DefaultButton.OK, title, MessageDialog.MessageBoxIcon.Hand);
+				});
+				base.IsOnline = false;
+				return false;
+			}
+			case SecurityExtendedErrorCode.InvalidCounter:
+				Thread.Sleep(1000);
+				return this.AuthenticateAmp();
+			}
+			Application.Current.Dispatcher.Invoke(delegate()
+			{
+				string messageBoxText = Resources.MsgAuthNg;
+				string title = Resources.TitleAuthNgMessageBox;
+				MessageDialog.ShowDialog(MessageDialog.MessageTypes.OK, messageBoxText, Application.Current.MainWindow, MessageDialog.DefaultButton.OK, title, MessageDialog.MessageBoxIcon.Hand);
+			});
+			base.IsOnline = false;
+			return false;
+		}
+
+		/// <summary>
+		/// Builds one compiled predicate that is an OR of the reload list. Each entry matches an
+		/// enabled top-level parameter, meaning ParentId below zero, with that id. Every lambda
+		/// body is rebound to the first lambda's parameter so they can be combined. The list must
+		/// not be empty, because First() would throw.
+		/// </summary>
+		private void CreateReloadParameterFilter()
+		{
+			List<Expression<Func<Parameter, bool>>> list = new List<Expression<Func<Parameter, bool>>>();
+			foreach (ValueTuple<int, int> valueTuple in this.reloadParameterList)
+			{
+				// The id is copied into a per-iteration local so each closure captures its own
+				// value.
+				int id = Parameter.GetId(valueTuple.Item1, valueTuple.Item2);
+				list.Add((Parameter x) => x.Id == id && x.IsEnable && x.ParentId < 0);
+			}
+			Expression<Func<Parameter, bool>> expression = list.First<Expression<Func<Parameter, bool>>>();
+			System.Linq.Expressions.Expression expression2 = expression.Body;
+			ParameterExpression expression3 = expression.Parameters[0];
+			foreach (Expression<Func<Parameter, bool>> expression4 in from x in list.Skip(1)
+			select x)
+			{
+				expression2 = System.Linq.Expressions.Expression.OrElse(expression2, new ParameterReplaceVisitor(expression4.Parameters[0], expression3).Visit(expression4.Body));
+			}
+			this.reloadParameterFilter = System.Linq.Expressions.Expression.Lambda<Func<Parameter, bool>>(expression2, new ParameterExpression[]
+			{
+				expression3
+			}).Compile();
+		}
+
+		public delegate void UpdateStatusEventHandler(object sender, EventArgs e);
+	}
+}

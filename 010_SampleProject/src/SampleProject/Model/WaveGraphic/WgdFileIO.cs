@@ -1,0 +1,2521 @@
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+using System.Diagnostics.CodeAnalysis;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Text;
+using System.Text.RegularExpressions;
+using System.Windows.Media;
+using OxyPlot.Axes;
+using SampleProject.Model.Device;
+using SampleProject.Model.Device.Motor;
+using SampleProject.Model.DriveRecorder;
+using SampleProject.Model.Linear;
+using SampleProject.Model.Logs;
+using SampleProject.Model.Managers;
+using SampleProject.Model.ParameterSettings;
+using SampleProject.Properties;
+using SampleProject.Types.Enums;
+using SampleProject.Utility;
+using SampleProject.ViewModel.WaveGraphic;
+
+namespace SampleProject.Model.WaveGraphic
+{
+  public class WgdFileIO
+  {
+    protected const string WelvarexFileIOSeparatorLine = "#----------------------------------------------";
+    protected const string FileHedderFileVersion = "FileVersion";
+    protected const string FileHedderFileVersion0 = "FileVersion,0";
+    protected const string FileHedderModel = "Model";
+    protected const string FileHedderModel2 = "MODEL";
+    protected const string FileHeaderMotorProductId = "MOTOR PRODUCT ID";
+    protected const string FileHeaderMotorSerial = "MOTOR SERIAL";
+    protected const string FileHeaderParameter = "PARAMETER";
+    protected const string FileHeaderPreset = "PRESET";
+    protected const string FileHeaderRectBold = "VIEW RECT BOLD";
+    protected const string FileHeaderRectColor = "VIEW RECT COLOR";
+    protected const string FileHeaderRectSmoothing = "VIEW RECT SMOOTHING";
+    protected const string FileHeaderViewRectX = "VIEW RECT X";
+    protected const string FileHeaderViewRectY = "VIEW RECT Y";
+    protected const string FileHeaderWaveGraphData2 = "WAVE GRAPH DATA";
+    protected const string FileHeaderWaveGraphData = "WAVE GRAPH DATA,";
+    protected const string FileHeaderWaveGraphDate = "WAVE GRAPH DATE";
+    protected const string FileHeaderWaveGraphDispTriggerTimeStamp2 = "WAVE GRAPH DISP TRIGGER TIMESTAMP";
+    protected const string FileHeaderWaveGraphDispTriggerTimeStamp = "WAVE GRAPH DISP TRIGGER TIMESTAMP,";
+    protected const string FileHeaderWaveGraphNum = "WAVE GRAPH NUM";
+    protected const string FileHeaderWaveGraphSampling = "WAVE GRAPH SAMPLING";
+    protected const string FileHeaderWaveGraphSingnalNo = "WAVE GRAPH SIGNALNO";
+    protected const string FileHeaderWaveGraphStatusEvaluationStartTime = "WAVE GRAPH STATUS EVALUATION START TIME";
+    protected const string FileHeaderWaveGraphStatusEvaluationValue = "WAVE GRAPH STATUS EVALUATION VALUE";
+    protected const string FileHeaderWaveGraphStatusNum = "WAVE GRAPH STATUS NUM";
+    protected const string FileHeaderWaveGraphStatisSampling = "WAVE GRAPH STATUS SAMPLING";
+    protected const string FileHeaderWaveGraphStatusSignalNo = "WAVE GRAPH STATUS SIGNALNO";
+    protected const string FileHeaderWaveGraphStatusSubSetA = "WAVE GRAPH STATUS SUBSET_A";
+    protected const string FileHeaderWaveGraphStatusSubSetB = "WAVE GRAPH STATUS SUBSET_B";
+    protected const string FileHeaderWaveGraphStatusTrigerSet = "WAVE GRAPH STATUS TRIGERSET";
+    protected const string FileHeaderWaveGraphSubSetA = "WAVE GRAPH SUBSET_A";
+    protected const string FileHeaderWaveGraphSubSetB = "WAVE GRAPH SUBSET_B";
+    protected const string FileHeaderWaveGraphTrigerSet = "WAVE GRAPH TRIGERSET";
+
+    public class Wgd7FileList
+    {
+      public List<WaveGraphicParameter> PresetList { get; set; }
+
+      public ObservableCollection<WaveGraphicMeasurementGraphItem> WaveGraphList { get; set; }
+
+      public ObservableCollection<GraphTargetMeasureData>[] GraphTargetMeasureDataList { get; set; }
+
+      public bool IsSavePreset { get; set; }
+    }
+
+    public class Wgd7FileData
+    {
+      public const string WaveGraphFileExtension = ".wgd7";
+
+      public SaveMeasurementDataDialogVm.SaveMeasurementData SaveMeasurementData { get; set; }
+
+      public string FileName { get; set; }
+
+      public WaveGraphicData WaveData { get; set; }
+
+      public double EvaluationStartTime { get; set; }
+
+      public double EvaluationValue { get; set; }
+    }
+
+    public static bool SaveWgd7File(
+      ObservableCollection<SaveMeasurementDataDialogVm.SaveMeasurementData> saveMeasurementDatas,
+      WgdFileIO.Wgd7FileList wgd7FileList,
+      string baseFolderPath,
+      ref Exception errFileWrite,
+      ref string ngFilePath)
+    {
+      bool flag = true;
+      errFileWrite = (Exception) null;
+      ngFilePath = string.Empty;
+      // Only entries marked IsSaveTarget are written. Each one becomes its own file, named from
+      // its FileName.
+      foreach (SaveMeasurementDataDialogVm.SaveMeasurementData saveMeasurementData1 in ((IEnumerable<SaveMeasurementDataDialogVm.SaveMeasurementData>) saveMeasurementDatas).Where<SaveMeasurementDataDialogVm.SaveMeasurementData>((Func<SaveMeasurementDataDialogVm.SaveMeasurementData, bool>) (v => v.IsSaveTarget)))
+      {
+        WgdFileIO.Wgd7FileData saveMeasurementData2 = new WgdFileIO.Wgd7FileData();
+        saveMeasurementData2.FileName = saveMeasurementData1.FileName;
+        saveMeasurementData2.WaveData = saveMeasurementData1.WaveGraphicData;
+        saveMeasurementData2.EvaluationValue = 0.0;
+        saveMeasurementData2.EvaluationStartTime = 0.0;
+        saveMeasurementData2.SaveMeasurementData = saveMeasurementData1;
+        bool isSaveRange = false;
+        // Index 0 of the graph name list adds no range section. Any higher index writes the view
+        // range, colours, bold flags and smoothing of the graph with that tab title.
+        if (saveMeasurementData1.SelectedNameIndex > 0)
+          isSaveRange = true;
+        List<List<string>> wgd7File = WgdFileIO.CreateWgd7File(saveMeasurementData1.Amp, saveMeasurementData2, wgd7FileList, isSaveRange);
+        string str1 = saveMeasurementData2.FileName + ".wgd7";
+        string str2 = baseFolderPath + "\\" + str1;
+        // An existing file is never overwritten here. The name gets a counter suffix instead, e.g.
+        // "run.wgd7" is taken, so "run(1).wgd7" is tried next, then "run(2).wgd7".
+        int num = 1;
+        while (File.Exists(str2))
+        {
+          str1 = string.Format("{0}({1}){2}", (object) saveMeasurementData2.FileName, (object) num, (object) ".wgd7");
+          str2 = baseFolderPath + "\\" + str1;
+          ++num;
+        }
+        try
+        {
+          using (StreamWriter streamWriter = new StreamWriter(str2, false, Encoding.UTF8))
+          {
+            foreach (IEnumerable<string> strings in wgd7File)
+            {
+              foreach (string str3 in strings)
+                streamWriter.WriteLine(str3);
+            }
+          }
+        }
+        catch (Exception ex)
+        {
+          flag = false;
+          errFileWrite = ex;
+          // ngFilePath gathers every path that failed to write, each one preceded by a newline, so
+          // the caller can list them all. errFileWrite keeps only the most recent exception.
+          StringBuilder stringBuilder = new StringBuilder(ngFilePath);
+          stringBuilder.Append("\n");
+          stringBuilder.Append(str2);
+          ngFilePath = stringBuilder.ToString();
+        }
+        // When a failed write carries this particular HResult, the remaining targets are not
+        // attempted and false is returned straight away. Any other write error lets the loop go on
+        // to the next target.
+        if (!flag && errFileWrite.HResult == -2147024784)
+          return flag;
+        saveMeasurementData1.WaveGraphicData.IsSaved = true;
+      }
+      return flag;
+    }
+
+    public static List<List<string>> CreateWgd7File(
+      ServoAmp amp,
+      WgdFileIO.Wgd7FileData data,
+      WgdFileIO.Wgd7FileList wgd7FileList,
+      bool isSaveRange)
+    {
+      // Section order matters on load. The lookups use Contains with FirstOrDefault, and preset
+      // lines repeat the setting headers behind a "PRESETnn " prefix. The main setting section has
+      // to come before the presets so that the first match is the main one.
+      List<List<string>> wgd7File = new List<List<string>>();
+      wgd7File.Add(WgdFileIO.CreateInfoDataList(amp, data));
+      wgd7File.Add(WgdFileIO.CreateSettingDataList(amp, data));
+      // A6 amplifiers get no trigger timestamp section; the loader falls back to 0 when the line
+      // is absent.
+      if (!amp.IsA6)
+        wgd7File.Add(WgdFileIO.CreateTimestampDataList(amp, data));
+      wgd7File.Add(WgdFileIO.CreateMeasurementDataList(amp, data));
+      wgd7File.Add(WgdFileIO.CreateParameterDataList(data));
+      if (wgd7FileList.IsSavePreset)
+        wgd7File.Add(WgdFileIO.CreatePresetList(amp.ProductNo, wgd7FileList.PresetList));
+      if (isSaveRange)
+        wgd7File.Add(WgdFileIO.CreateRangeList(data.SaveMeasurementData, wgd7FileList.WaveGraphList, wgd7FileList.GraphTargetMeasureDataList));
+      wgd7File.Add(WgdFileIO.CreateSystemInfoDataList());
+      return wgd7File;
+    }
+
+    /// <summary>
+    /// This overload writes evaluation values in place of presets and ranges. With isOverwrite
+    /// true, an existing file of the same name is replaced; with false, the "(n)" suffix scheme is
+    /// used.
+    /// </summary>
+    public static void SaveWgd7File(
+      ServoAmp amp,
+      string baseFolderPath,
+      List<WgdFileIO.Wgd7FileData> dataList,
+      bool isOverwrite = true)
+    {
+      foreach (WgdFileIO.Wgd7FileData data in dataList)
+      {
+        List<List<string>> stringListList = new List<List<string>>();
+        stringListList.Add(WgdFileIO.CreateInfoDataList(amp, data));
+        stringListList.Add(WgdFileIO.CreateSettingDataList(amp, data));
+        if (!amp.IsA6)
+          stringListList.Add(WgdFileIO.CreateTimestampDataList(amp, data));
+        stringListList.Add(WgdFileIO.CreateMeasurementDataList(amp, data));
+        stringListList.Add(WgdFileIO.CreateParameterDataList(data));
+        stringListList.Add(WgdFileIO.CreateEvaluationDataList(data));
+        stringListList.Add(WgdFileIO.CreateSystemInfoDataList());
+        string str1 = data.FileName + ".wgd7";
+        string str2 = string.Format("{0}\\{1}", (object) baseFolderPath, (object) str1);
+        int num = 1;
+        while (File.Exists(str2))
+        {
+          if (isOverwrite)
+          {
+            // On overwrite the original path in str2 is kept unchanged, and the loop ends after
+            // the first existence check.
+            str1 = data.FileName + ".wgd7";
+            break;
+          }
+          str1 = string.Format("{0}({1}){2}", (object) data.FileName, (object) num, (object) ".wgd7");
+          str2 = string.Format("{0}\\{1}", (object) baseFolderPath, (object) str1);
+          ++num;
+        }
+        try
+        {
+          using (StreamWriter streamWriter = new StreamWriter(str2, false, Encoding.UTF8))
+          {
+            foreach (List<string> stringList in stringListList)
+            {
+              foreach (string str3 in stringList)
+                streamWriter.WriteLine(str3);
+            }
+          }
+        }
+        catch (Exception ex)
+        {
+          // Failed writes are otherwise ignored here. Only an IOException with this HResult stops
+          // the remaining files from being written.
+          if (ex is IOException && ex.HResult == -2147024784)
+            break;
+        }
+      }
+    }
+
+    public static FileLoadResult LoadWgd7File(
+      string filePath,
+      out WaveGraphicData loadWaveGraphicData,
+      out WaveGraphicMeasurementGraphItem.AxisRangeInfo xRangeInfo,
+      out List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfos,
+      out List<WaveGraphicParameter> presetSettings,
+      out double evaluationValue,
+      out double evaluationStartTime,
+      out WaveGraphFileViewState waveGraphFileViewState)
+    {
+      int fileVersion = -1;
+      loadWaveGraphicData = (WaveGraphicData) null;
+      xRangeInfo = (WaveGraphicMeasurementGraphItem.AxisRangeInfo) null;
+      yRangeInfos = (List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) null;
+      presetSettings = (List<WaveGraphicParameter>) null;
+      // -10000 means "not present in the file"; callers have to treat it as a missing value rather
+      // than a real measurement.
+      evaluationValue = -10000.0;
+      evaluationStartTime = -10000.0;
+      waveGraphFileViewState = (WaveGraphFileViewState) null;
+      bool flag1 = WgdFileIO.CheckIsWelvarex6WaveFile(filePath);
+      bool flag2 = WgdFileIO.CheckIsWelvarex7WaveFile(filePath);
+      // Exactly one of the two extension checks has to match; a path that matches both patterns or
+      // neither ends here as AnotherError before the file is opened.
+      if (flag1 == flag2)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("Extension Errror filePath:" + filePath));
+        return FileLoadResult.AnotherError;
+      }
+      if (!flag2 && !flag1)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("Welvarex7以外のファイルのため読込エラー filePath:" + filePath));
+        return FileLoadResult.NotSupportExtension;
+      }
+      try
+      {
+        List<string> stringList = new List<string>();
+        using (StreamReader streamReader = new StreamReader(filePath))
+        {
+          while (!streamReader.EndOfStream)
+          {
+            string str = streamReader.ReadLine();
+            // Every line that starts with '#' is dropped, so the separator lines and any comment
+            // lines never reach the section parsers. A '#' later in a line, such as a hex colour
+            // field, is kept.
+            if (str.IndexOf("#") != 0)
+              stringList.Add(str);
+          }
+        }
+        // When no FileVersion line parses, fileVersion stays -1. The parameter parser then reads
+        // columns in the legacy order, with the value in column 4 and the name in column 3.
+        if (WgdFileIO.GetFileVersion(stringList, out int version))
+          fileVersion = version;
+        string productId = string.Empty;
+        MotorType motorType = MotorType.Basic;
+        // Legacy files carry no MOTOR PRODUCT ID line; their motor type comes from the MODEL line.
+        // Current files must have that line, or the load fails with AnotherError.
+        if (flag1)
+        {
+          if (!WgdFileIO.ParseModelSectionForWELVAREX6File(stringList, out productId, out string _, out motorType))
+            return string.IsNullOrEmpty(productId) ? FileLoadResult.NotSupportVersion : FileLoadResult.AnotherError;
+        }
+        else
+        {
+          string serialNo;
+          if (!WgdFileIO.ParseModelSectionForWELVAREX7File(stringList, out productId, out serialNo))
+            return string.IsNullOrEmpty(productId) ? FileLoadResult.NotSupportVersion : FileLoadResult.AnotherError;
+          if (!WgdFileIO.ParseMotorProductIdSectionForWELVAREX7File(stringList, productId, out motorType))
+            return FileLoadResult.AnotherError;
+        }
+        WaveGraphicParameter parameter = (WaveGraphicParameter) null;
+        if (flag1)
+        {
+          // Legacy .wgc files use the plain "WAVE GRAPH ..." setting headers, while the other
+          // legacy extensions use the "WAVE GRAPH STATUS ..." headers.
+          if (!WgdFileIO.ParseSettingSectionWELVAREX6File(stringList, WgdFileIO.CheckWgcFile(filePath), productId, out parameter))
+            return string.IsNullOrEmpty(productId) ? FileLoadResult.NotSupportVersion : FileLoadResult.AnotherError;
+        }
+        else if (!WgdFileIO.ParseSettingSectionWELVAREX7File(stringList, fileVersion, productId, out parameter))
+          return string.IsNullOrEmpty(productId) ? FileLoadResult.NotSupportVersion : FileLoadResult.AnotherError;
+        // These values overwrite whatever the setting parser put on the parameter. They come from
+        // the model and motor sections, which have already been validated.
+        parameter.MotorType = motorType;
+        parameter.ProductId = productId;
+        parameter.WaveGraphicParameterName = $"{Resources.MeasurementCondition}_{Path.GetFileName(filePath)}";
+        parameter.SeriesName = SeriesInfo.Instance.GetSeriesName(productId);
+        WgdFileIO.ParseDateTimeSection(stringList, out DateTime dateTime);
+        // Only current-format files carry a trigger timestamp. Legacy files always get 0, and so
+        // does a current file that has no timestamp line.
+        ulong timestamp = flag2 ? WgdFileIO.ParseDateTimestamp(stringList) : 0UL;
+        loadWaveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.File, 0, Path.GetFileName(filePath), dateTime, timestamp, productId)
+        {
+          WaveGraphicParameter = parameter
+        };
+        // A file that is already loaded under the same name gets the next SameFileCount (highest
+        // existing count + 1), so several copies of one file can be told apart.
+        IEnumerable<WaveGraphicData> source = ((IEnumerable<WaveGraphicData>) WelvarexManager.Instance.WaveGraphicFileDatas).Where<WaveGraphicData>((Func<WaveGraphicData, bool>) (x => x.FileName == Path.GetFileName(filePath)));
+        if (source.Count<WaveGraphicData>() > 0)
+          loadWaveGraphicData.SameFileCount = source.Max<WaveGraphicData>((Func<WaveGraphicData, int>) (x => x.SameFileCount)) + 1;
+        // Preset parsing never fails the load. Bad or incomplete presets just leave presetSettings
+        // empty or shorter.
+        WgdFileIO.ParsePresetSettingSection(stringList, fileVersion, productId, filePath, out presetSettings);
+        if (flag1)
+        {
+          // A failed data or parameter section leaves DataList or Parameters at whatever the
+          // constructor set, and the load still returns Success.
+          if (WgdFileIO.ParseWaveGraphDataSectionWELVAREX6File(stringList, productId, parameter, out Dictionary<ushort, List<WaveGraphicMeasurementGraphItem.MeasurementData>> waveDatas))
+            loadWaveGraphicData.DataList = waveDatas;
+        }
+        else if (WgdFileIO.ParseWaveGraphDataSectionWELVAREX7File(stringList, productId, parameter, out Dictionary<ushort, List<WaveGraphicMeasurementGraphItem.MeasurementData>> waveDatas))
+          loadWaveGraphicData.DataList = waveDatas;
+        if (flag1)
+        {
+          if (WgdFileIO.ParseParameterSectionWELVAREX6File(stringList, productId, out List<WaveGraphicData.LightParameter> lightParameters))
+            loadWaveGraphicData.Parameters = lightParameters;
+        }
+        else if (WgdFileIO.ParseParameterSectionWELVAREX7File(stringList, productId, fileVersion, motorType, out List<WaveGraphicData.LightParameter> lightParameters))
+          loadWaveGraphicData.Parameters = lightParameters;
+        if (flag1)
+        {
+          WaveGraphicMeasurementGraphItem.AxisRangeInfo xRangeInfo1;
+          List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfoList;
+          if (WgdFileIO.ParseViewRectSectionWELVAREX6File(stringList, productId, parameter, out xRangeInfo1, out yRangeInfoList, out waveGraphFileViewState))
+          {
+            xRangeInfo = xRangeInfo1;
+            yRangeInfos = yRangeInfoList;
+          }
+        }
+        else
+        {
+          WaveGraphicMeasurementGraphItem.AxisRangeInfo xRangeInfo2;
+          List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfo;
+          if (WgdFileIO.ParseViewRectSectionWELVAREX7File(stringList, parameter, out xRangeInfo2, out yRangeInfo, out waveGraphFileViewState))
+          {
+            xRangeInfo = xRangeInfo2;
+            yRangeInfos = yRangeInfo;
+          }
+        }
+        // The evaluation values exist only in current-format files. When the line is absent or
+        // does not parse, the -10000 default set at the start stays in place.
+        if (flag2)
+        {
+          string input1 = ((IEnumerable<string>) stringList).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusEvaluationValue))).FirstOrDefault<string>();
+          if (input1 != null)
+          {
+            string[] strArray = input1.Split(',');
+            double result;
+            if (((IEnumerable<string>) strArray).Count<string>() > 1 && double.TryParse(strArray[1], out result))
+              evaluationValue = result;
+          }
+          string input2 = ((IEnumerable<string>) stringList).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusEvaluationStartTime))).FirstOrDefault<string>();
+          if (input2 != null)
+          {
+            string[] strArray = input2.Split(',');
+            double result;
+            if (((IEnumerable<string>) strArray).Count<string>() > 1 && double.TryParse(strArray[1], out result))
+              evaluationStartTime = result;
+          }
+        }
+        return FileLoadResult.Success;
+      }
+      catch (UnauthorizedAccessException ex)
+      {
+        P7Log.Print(P7LogTypes.Exception, (object) ("アクセス権限エラー StackTrace:" + ex.StackTrace + "\nMessage:" + ex.Message));
+        return FileLoadResult.AcessDeniedError;
+      }
+      catch (Exception ex)
+      {
+        P7Log.Print(P7LogTypes.Exception, (object) ("ファイルロードエラー StackTrace:" + ex.StackTrace + "\nMessage:" + ex.Message));
+        return FileLoadResult.AnotherError;
+      }
+    }
+
+    /// <summary>
+    /// The patterns are not anchored, so any extension that contains one of the letter groups
+    /// matches, e.g. ".wgd5", ".wgc6" or ".wgp5".
+    /// </summary>
+    public static bool CheckIsWelvarex6WaveFile(string filePath)
+    {
+      return Regex.IsMatch(Path.GetExtension(filePath), "wg[cdp][56]");
+    }
+
+    public static bool CheckIsWelvarex7WaveFile(string filePath)
+    {
+      return Regex.IsMatch(Path.GetExtension(filePath), "wgd7");
+    }
+
+    /// <summary>
+    /// This must stay consistent with CheckIsWelvarex6WaveFile: .wgc files are the legacy subset
+    /// whose setting headers carry no "STATUS" word.
+    /// </summary>
+    public static bool CheckWgcFile(string filePath)
+    {
+      return Regex.IsMatch(Path.GetExtension(filePath), "wgc[56]");
+    }
+
+    /// <summary>
+    /// Parameters are deduplicated by the id built from assortment and number, and the first
+    /// occurrence wins. Names of SYSTEM-type parameters are replaced by the manufacturer-use label
+    /// before they are written.
+    /// </summary>
+    public static void CreateSaveParameterList(
+      List<WaveGraphicData.LightParameter> parameters,
+      out List<string> parameterCsvDatas)
+    {
+      parameterCsvDatas = new List<string>();
+      List<int> intList = new List<int>();
+      foreach (WaveGraphicData.LightParameter parameter in parameters)
+      {
+        int id = Parameter.GetId(parameter.Assrotment, parameter.No);
+        if (!intList.Contains(id))
+        {
+          intList.Add(id);
+          string name = parameter.Name;
+          if (Parameter.GetParameterType(parameter.Assrotment) == ParameterType.SYSTEM)
+            name = Resources.ForManufacturerUse;
+          // Column order is assortment, number, value, name. The current-format reader
+          // (fileVersion >= 0) depends on this order.
+          parameterCsvDatas.Add($"{WgdFileIO.FileHeaderParameter},{parameter.Assrotment.ToString()},{parameter.No.ToString()},{parameter.Value.ToString()},{name}");
+        }
+      }
+      parameterCsvDatas.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
+    }
+
+    /// <summary>
+    /// The first line that contains "FileVersion" anywhere is used, and field 1 must be an integer.
+    /// The writer always emits "FileVersion,0".
+    /// </summary>
+    protected static bool GetFileVersion(List<string> fileDatas, out int fileVersion)
+    {
+      fileVersion = -1;
+      string input = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHedderFileVersion))).FirstOrDefault<string>();
+      if (input != null)
+      {
+        string[] strArray = input.Split(',');
+        int result;
+        if (((IEnumerable<string>) strArray).Count<string>() > 1 && int.TryParse(strArray[1], out result))
+        {
+          fileVersion = result;
+          return true;
+        }
+      }
+      return false;
+    }
+
+    protected static List<string> CreateInfoDataList(
+      ServoAmp amp,
+      WgdFileIO.Wgd7FileData saveMeasurementData)
+    {
+      List<string> source = new List<string>();
+      source.Add(FileIOHelper.CreateToolVersionInfo());
+      source.Add(WgdFileIO.FileHedderFileVersion0);
+      string str = amp?.SeriesName ?? string.Empty;
+      // Field order is Model, nickname, series, product number, serial. The reader takes the
+      // product id from index 3 and the serial from index 4, so at least 5 fields are required.
+      source.Add($"{WgdFileIO.FileHedderModel},{amp.NickName},{str},{amp.ProductNo},{amp.SerialNo}");
+      // Linear amplifiers store a motor product id derived from the motor type, with an empty
+      // serial. Other amplifiers store the first child's product number and serial. With no child,
+      // no motor line is written, and the current-format loader rejects a file that has none.
+      if (SeriesInfo.Instance.IsLinearAmp(amp.ProductNo))
+      {
+        source.Add($"{WgdFileIO.FileHeaderMotorProductId},{MotorProductIdConverter.GetMotorProductId((byte) saveMeasurementData.WaveData.WaveGraphicParameter.MotorType)}");
+        source.Add(WgdFileIO.FileHeaderMotorSerial + ",");
+      }
+      else if (amp.Childs != null && amp.Childs.Count > 0)
+      {
+        source.Add($"{WgdFileIO.FileHeaderMotorProductId},{amp.Childs[0].ProductNo}");
+        source.Add($"{WgdFileIO.FileHeaderMotorSerial},{amp.Childs[0].SerialNo}");
+      }
+      source.AddRange((IEnumerable<string>) FileIOHelper.CreateAmpVersionInfo(amp.VersionInfo));
+      source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
+      return source;
+    }
+
+    protected static List<string> CreateSystemInfoDataList()
+    {
+      List<string> stringList = new List<string>();
+      stringList.AddRange((IEnumerable<string>) FileIOHelper.CreateSystemInfoDataList());
+      stringList.AddRange((IEnumerable<string>) FileIOHelper.CreateEOF());
+      return stringList;
+    }
+
+    protected static List<string> CreateSettingDataList(
+      ServoAmp amp,
+      WgdFileIO.Wgd7FileData saveMeasurementData)
+    {
+      List<string> source = new List<string>();
+      WaveGraphicParameter waveGraphicParameterForPolymorphism = saveMeasurementData.WaveData.WaveGraphicParameterForPolymorphism;
+      // The signal row holds ChNum analog slots followed by exactly 16 digital slots. The reader
+      // checks for this same layout.
+      string[] strArray1 = new string[waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + 16];
+      string[] strArray2 = new string[2];
+      string[] strArray3 = new string[2];
+      string[] strArray4 = new string[4];
+      string[] strArray5 = new string[4];
+      List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(amp.ProductNo, MotorType.Basic);
+      for (int index1 = 0; index1 < 5; ++index1)
+      {
+        switch (index1)
+        {
+          case 0:
+            for (int chNum = 0; chNum < waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum; ++chNum)
+            {
+              string[] strArray6 = strArray1;
+              int index2 = chNum;
+              int? nullable;
+              // Unused analog slots are written as -1. The reader turns -1 back into 255, the
+              // unused marker.
+              if (!waveGraphicParameterForPolymorphism.MeasurementParameter.IsUsed(chNum))
+                nullable = new int?(-1);
+              else
+                nullable = new int?((int) waveGraphicParameterForPolymorphism.MeasurementParameter.Channels[chNum]);
+              int num = nullable.Value;
+              string str = num.ToString();
+              strArray6[index2] = str;
+            }
+            int index3 = 0;
+            while (index3 < 16)
+            {
+              // A digital slot whose id is not in the signal database for this product is written
+              // as -1, so the reader never meets an unknown id there.
+              WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[index3])).FirstOrDefault<WaveGraphItem>();
+              string[] strArray7 = strArray1;
+              int index4 = waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + index3;
+              int? nullable;
+              if (waveGraphItem != null)
+                nullable = new int?((int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[index3]);
+              else
+                nullable = new int?(-1);
+              int num1 = nullable.Value;
+              string str = num1.ToString();
+              strArray7[index4] = str;
+              int num2 = index3;
+              index3 = num2 + 1;
+              continue;
+            }
+            continue;
+          case 1:
+            // The sampling cycle is stored divided by 1000, and the reader multiplies by 1000. For
+            // example, a cycle of 62500 is written as 62.5.
+            strArray2[0] = (waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.SamplingCycle / 1000.0).ToString();
+            strArray2[1] = waveGraphicParameterForPolymorphism.TriggerAveraging ? "1" : "0";
+            continue;
+          case 2:
+            strArray3[0] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TrgPosition).ToString();
+            strArray3[1] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TrgCombination).ToString();
+            continue;
+          case 3:
+            int trgTarget1 = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].TrgTarget;
+            int trgLevels1 = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].TrgLevels;
+            int item1;
+            int item2;
+            (item1, item2) = ConversionTriggerIdForDriveRecorder(trgTarget1, trgLevels1);
+            strArray4[0] = item1.ToString();
+            strArray4[1] = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].Filter.ToString();
+            strArray4[2] = item2.ToString();
+            strArray4[3] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].TrgSlope).ToString();
+            continue;
+          case 4:
+            int trgTarget2 = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].TrgTarget;
+            int trgLevels2 = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].TrgLevels;
+            int item3;
+            int item4;
+            (item3, item4) = ConversionTriggerIdForDriveRecorder(trgTarget2, trgLevels2);
+            strArray5[0] = item3.ToString();
+            strArray5[1] = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].Filter.ToString();
+            strArray5[2] = item4.ToString();
+            strArray5[3] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].TrgSlope).ToString();
+            continue;
+          default:
+            continue;
+        }
+      }
+      // The date is formatted in the current culture. In a custom format string '/' and ':' stand
+      // for the culture's separators, so the date reads back only under a culture with matching
+      // separators.
+      source.Add("WAVE GRAPH DATE," + saveMeasurementData.WaveData.MeasurementTime.ToString("yyyy/MM/dd HH:mm:ss.fff"));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSignalNo, strArray1));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatisSampling, strArray2));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusTrigerSet, strArray3));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSubSetA, strArray4));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSubSetB, strArray5));
+      source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
+      return source;
+
+      (int, int) ConversionTriggerIdForDriveRecorder(int trgTarget, int trgLevel)
+      {
+        switch (trgTarget)
+        {
+          case 44:
+            return (129, 0);
+          case byte.MaxValue:
+            return (0, 0);
+          default:
+            return (trgTarget, trgLevel);
+        }
+      }
+    }
+
+    protected static List<string> CreateTimestampDataList(
+      ServoAmp amp,
+      WgdFileIO.Wgd7FileData saveMeasurementData)
+    {
+      List<string> source = new List<string>();
+      // The header constant already ends in a comma, so the line reads "…TIMESTAMP,<value>". The
+      // reader parses field 1 as a ulong.
+      string str = saveMeasurementData.WaveData.TimeStamp.ToString();
+      source.Add(WgdFileIO.FileHeaderWaveGraphDispTriggerTimeStamp + str);
+      source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
+      return source;
+    }
+
+    protected static List<string> CreateMeasurementDataList(
+      ServoAmp amp,
+      WgdFileIO.Wgd7FileData saveMeasurementData)
+    {
+      List<string> source = new List<string>();
+      Dictionary<ushort, List<WaveGraphicMeasurementGraphItem.MeasurementData>> dataList = saveMeasurementData.WaveData.DataList;
+      List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(amp.ProductNo, MotorType.Basic);
+      // Columns follow the dictionary's key order. The reader assigns columns to channels in
+      // channel-slot order, so the two orders have to agree for values to land on the right
+      // signal.
+      List<ushort> list = ((IEnumerable<ushort>) dataList.Keys).ToList<ushort>();
+      List<List<double>> doubleListList = new List<List<double>>();
+      // One row is written per sample index up to SamplingDataNum. Every channel list must hold at
+      // least that many samples, or the indexer throws.
+      for (int index = 0; index < saveMeasurementData.WaveData.WaveGraphicParameterForPolymorphism.SamplingDataNum; ++index)
+      {
+        List<double> doubleList = new List<double>();
+        foreach (ushort key in list)
+        {
+          double num = dataList[key][index].Value;
+          double scaling = 1.0;
+          WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) key)).FirstOrDefault<WaveGraphItem>();
+          // Values are stored divided by the database scaling, and the reader multiplies by it
+          // again. With scaling 0.1, a value of 5 is written as 50 and read back as 5. Ids not in
+          // the database are written unscaled.
+          if (waveGraphItem != null)
+            scaling = 1.0 / waveGraphItem.Scaling;
+          doubleList.Add(num * scaling);
+        }
+        doubleListList.Add(doubleList);
+      }
+      for (int index = 0; index < doubleListList.Count; ++index)
+        source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphData + string.Format("{0:0000}", (object) (index + 1)), doubleListList[index]));
+      source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
+      return source;
+    }
+
+    protected static List<string> CreateParameterDataList(
+      WgdFileIO.Wgd7FileData saveMeasurementData)
+    {
+      List<string> parameterCsvDatas;
+      WgdFileIO.CreateSaveParameterList(saveMeasurementData.WaveData.Parameters, out parameterCsvDatas);
+      return parameterCsvDatas;
+    }
+
+    protected static List<string> CreateEvaluationDataList(
+      WgdFileIO.Wgd7FileData saveMeasurementData)
+    {
+      List<string> source = new List<string>();
+      // Written only by the overload that saves evaluation data. The loader reads field 1 of each
+      // line as a double.
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusEvaluationValue, new string[1]
+      {
+        saveMeasurementData.EvaluationValue.ToString()
+      }));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusEvaluationStartTime, new string[1]
+      {
+        saveMeasurementData.EvaluationStartTime.ToString()
+      }));
+      source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
+      return source;
+    }
+
+    protected static void ParsePresetSettingSection(
+      List<string> fileDatas,
+      int fileVersion,
+      string productId,
+      string filePath,
+      out List<WaveGraphicParameter> presetSettings)
+    {
+      presetSettings = new List<WaveGraphicParameter>();
+      // Every line that contains "PRESET" counts, in file order. Each preset has to contribute
+      // exactly the five setting lines written by CreatePresetList.
+      List<string> list = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderPreset))).ToList<string>();
+      int num = 5;
+      // When the number of preset lines is zero or not a multiple of 5, no presets are loaded at
+      // all.
+      if (list.Count <= 0 || list.Count % num != 0)
+        return;
+      int splitSize = num;
+      // Lines are grouped in fives by position, e.g. lines 0-4 form preset 0 and lines 5-9 form
+      // preset 1. A group that fails to parse is skipped, but its index is still used up.
+      foreach (var grouping in list.Select((v, i) => new { v, i }).GroupBy(x => x.i / splitSize).Select(g => g.Select(x => x.v)).Select((value, index) => new { value, index }))
+      {
+        WaveGraphicParameter parameter;
+        if (WgdFileIO.ParseSettingSectionWELVAREX7File(grouping.value.ToList<string>(), fileVersion, productId, out parameter))
+        {
+          // The preset number in the name is the zero-based group index, padded to three digits,
+          // e.g. "000".
+          parameter.WaveGraphicParameterName = string.Format(Resources.PresetCondition, (object) $"{grouping.index:d3}", (object) Path.GetFileName(filePath));
+          parameter.SeriesName = SeriesInfo.Instance.GetSeriesName(productId);
+          ((List<WaveGraphicParameter>) presetSettings).Add(parameter);
+        }
+      }
+    }
+
+    protected static bool ParseModelSectionForWELVAREX7File(
+      List<string> fileDatas,
+      out string productId,
+      out string serialNo)
+    {
+      productId = string.Empty;
+      serialNo = string.Empty;
+      // The search is case-sensitive. "Model" finds the current header, while legacy files use
+      // "MODEL" and are handled by the WELVAREX6 parser.
+      string input = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHedderModel))).FirstOrDefault<string>();
+      if (input == null)
+        return false;
+      string[] strArray = input.Split(',');
+      if (((IEnumerable<string>) strArray).Count<string>() < 5)
+        return false;
+      productId = strArray[3];
+      serialNo = strArray[4];
+      // An unknown series still fills productId, and the caller then reports AnotherError rather
+      // than NotSupportVersion.
+      return SeriesInfo.Instance.GetSeriesName(productId) != null;
+    }
+
+    protected static bool ParseMotorProductIdSectionForWELVAREX7File(
+      List<string> fileDatas,
+      string productId,
+      out MotorType motorType)
+    {
+      motorType = MotorType.Basic;
+      string input = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderMotorProductId))).FirstOrDefault<string>();
+      if (input == null)
+        return false;
+      string[] strArray = input.Split(',');
+      // A motor line with an empty product field still counts as present. Only linear amplifiers
+      // turn the value into a motor type; all others keep Basic.
+      if (((IEnumerable<string>) strArray).Count<string>() < 2)
+        return false;
+      string str = strArray[1];
+      if (SeriesInfo.Instance.IsLinearAmp(productId))
+        motorType = MotorProductIdConverter.GetMotorTypeValue(str);
+      return true;
+    }
+
+    /// <summary>
+    /// Every setting line has to be present and in range, or the whole parameter is rejected. Each
+    /// failure is logged with the field that caused it.
+    /// </summary>
+    protected static bool ParseSettingSectionWELVAREX7File(
+      List<string> fileDatas,
+      int fileVersion,
+      string productId,
+      out WaveGraphicParameter waveGraphicParameter,
+      bool isDriveRecorderMode = false)
+    {
+      if (isDriveRecorderMode)
+        waveGraphicParameter = (WaveGraphicParameter) new DriveRecorderWaveGraphicParameter(productId);
+      else
+        waveGraphicParameter = new WaveGraphicParameter(productId);
+      // These are first-match Contains lookups. When called on a full file they find the main
+      // settings only because those come before any "PRESETnn" lines.
+      string productid = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSignalNo))).FirstOrDefault<string>();
+      if (productid == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatusSignalNo}が存在しない");
+        return false;
+      }
+      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatisSampling))).FirstOrDefault<string>();
+      if (input1 == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatisSampling}が存在しない");
+        return false;
+      }
+      string input2 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusTrigerSet))).FirstOrDefault<string>();
+      if (input2 == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatusTrigerSet}が存在しない");
+        return false;
+      }
+      string input3 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSubSetA))).FirstOrDefault<string>();
+      if (input3 == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatusSubSetA}が存在しない");
+        return false;
+      }
+      string input4 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSubSetB))).FirstOrDefault<string>();
+      if (input4 == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatusSubSetB}が存在しない");
+        return false;
+      }
+      List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(productId, MotorType.Basic);
+      if (waveGraphitemDb == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) "DBが見つからない");
+        return false;
+      }
+      string[] strArray1 = productid.Split(',');
+      int num1 = 0;
+      // Signals whose database entry is wider than one bit count as analog channels; -1 and 60 are
+      // not counted. When the file holds more of them than the default ChNum, the channel array is
+      // enlarged and filled with the unused marker 255.
+      for (int index = 1; index < strArray1.Length; ++index)
+      {
+        short data;
+        if (short.TryParse(strArray1[index], out data))
+        {
+          short chData = data;
+          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData && (int) item.Size != 1)).FirstOrDefault<WaveGraphItem>() != null && (int) chData != -1 && (int) chData != 60)
+            ++num1;
+        }
+        else
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) "測定項目にintでない値が含まれる");
+          return false;
+        }
+      }
+      if ((int) waveGraphicParameter.MeasurementParameter.ChNum < num1)
+      {
+        waveGraphicParameter.MeasurementParameter.ChNum = num1;
+        waveGraphicParameter.MeasurementParameter.Channels = new ushort[num1];
+        for (int index = 0; index < num1; ++index)
+          waveGraphicParameter.MeasurementParameter.Channels[index] = (ushort) byte.MaxValue;
+      }
+      int chNum = (int) waveGraphicParameter.MeasurementParameter.ChNum;
+      int num2 = 16;
+      // Field count after the header must be ChNum + 16. One fewer analog slot is also accepted:
+      // with ChNum 8, a row of 24 or 23 values passes.
+      if (((IEnumerable<string>) strArray1).Count<string>() - 1 != chNum + num2)
+      {
+        --chNum;
+        if (((IEnumerable<string>) strArray1).Count<string>() - 1 != chNum + num2)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数が不一致 期待値:{chNum + num2} ファイル内:{((IEnumerable<string>) strArray1).Count<string>()}");
+          return false;
+        }
+      }
+      for (int index = 0; index < chNum; ++index)
+      {
+        short data;
+        if (short.TryParse(strArray1[index + 1], out data))
+        {
+          short chData = data;
+          // Ids -1 and 60 are accepted even when the database has no entry for them. -1 is stored
+          // as 255.
+          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData)).FirstOrDefault<WaveGraphItem>() == null && (int) chData != -1 && (int) chData != 60)
+          {
+            P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目にDBに存在しないIDが含まれる ID:{chData}");
+            return false;
+          }
+          waveGraphicParameter.MeasurementParameter.Channels[index] = (int) chData == -1 ? (ushort) byte.MaxValue : (ushort) chData;
+        }
+        else
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) "測定項目にintでない値が含まれる");
+          return false;
+        }
+      }
+      for (int index = 0; index < num2; ++index)
+      {
+        int result;
+        if (int.TryParse(strArray1[index + 1 + chNum], out result))
+        {
+          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == result)).FirstOrDefault<WaveGraphItem>() == null && result != -1 && result != 60)
+          {
+            P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目にDBに存在しないIDが含まれる ID:{result}");
+            return false;
+          }
+          // Digital slots are cast to byte, so -1 is stored as 255, the unused marker the view
+          // parsers skip.
+          waveGraphicParameter.DigitalSignalPackageParameter.DataType[index] = (byte) result;
+        }
+        else
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) "測定項目にintでない値が含まれる");
+          return false;
+        }
+      }
+      string[] strArray2 = input1.Split(',');
+      if (((IEnumerable<string>) strArray2).Count<string>() < 2)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) "サンプリング周期が不足");
+        return false;
+      }
+      double result1;
+      if (double.TryParse(strArray2[1], out result1))
+        waveGraphicParameter.BootParameter.SamplingCycle = (long) (result1 * 1000.0);
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("サンプリング周期がParseできない " + strArray2[1]));
+        return false;
+      }
+      if (productId != null)
+      {
+        // The cycle must be a whole multiple of the series minimum, no smaller than the minimum
+        // and no larger than 32000 times it. For A7 the minimum is 62500, so 125000 passes, 100000
+        // fails, and the upper bound is 2000000000.
+        long samplingCycleMin = SeriesInfo.Instance.IsA7(productId) ? 62500L : A6ServoAmp.GetSamplingCycleMin(productId);
+        if (waveGraphicParameter.BootParameter.SamplingCycle < samplingCycleMin || waveGraphicParameter.BootParameter.SamplingCycle > samplingCycleMin * 32000L || waveGraphicParameter.BootParameter.SamplingCycle % samplingCycleMin > 0L)
+          return false;
+      }
+      // The averaging flag is optional for compatibility. When it is absent, averaging is on; when
+      // it is present, it must be exactly "0" or "1".
+      if (((IEnumerable<string>) strArray2).Count<string>() > 2)
+      {
+        if (!(strArray2[2] == "0") && !(strArray2[2] == "1"))
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("データ平均が許容範囲でない " + strArray2[2]));
+          return false;
+        }
+        waveGraphicParameter.TriggerAveraging = strArray2[2] == "1";
+      }
+      else
+        waveGraphicParameter.TriggerAveraging = true;
+      string[] strArray3 = input2.Split(',');
+      if (((IEnumerable<string>) strArray3).Count<string>() < 3)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) "トリガ設定が不足");
+        return false;
+      }
+      // Enum.TryParse also accepts numeric strings outside the defined members, so the byte value
+      // is bounded separately.
+      if (Enum.TryParse<TriggerPosition>(strArray3[1], out TriggerPosition result2) && (byte) result2 <= 7)
+        waveGraphicParameter.BootParameter.TrgPosition = result2;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerPositionにParseできない " + strArray3[1]));
+        return false;
+      }
+      if (Enum.TryParse<TriggerCombination>(strArray3[2], out TriggerCombination result3) && (byte) result3 <= 4)
+        waveGraphicParameter.BootParameter.TrgCombination = result3;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerCombinationにParseできない " + strArray3[2]));
+        return false;
+      }
+      string[] strArray4 = input3.Split(',');
+      if (((IEnumerable<string>) strArray4).Count<string>() < 5)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1が不足 " + input3));
+        return false;
+      }
+      byte result4;
+      if (byte.TryParse(strArray4[1], out result4))
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = (int) result4;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1ターゲットにParseできない " + strArray4[1]));
+        return false;
+      }
+      byte result5;
+      // The filter is an index into TriggerFilterList and must be smaller than its count.
+      if (byte.TryParse(strArray4[2], out result5) && (int) result5 < WelvarexManager.Instance.TriggerFilterList.Count)
+        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = (int) result5;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1FilterにParseできない " + strArray4[2]));
+        return false;
+      }
+      int result6;
+      if (int.TryParse(strArray4[3], out result6))
+      {
+        // The level is checked against the width of the target signal: a 1-bit signal allows only
+        // 0 or 1, and a 16-bit signal allows the short range. A target not found in the database
+        // is rejected.
+        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) result4)).FirstOrDefault<WaveGraphItem>();
+        if (waveGraphItem == null)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + strArray4[3]));
+          return false;
+        }
+        if ((int) waveGraphItem.Size == 1 && result6 != 0 && result6 != 1 || (int) waveGraphItem.Size == 16 && (result6 < (int) short.MinValue || result6 > (int) short.MaxValue))
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + strArray4[3]));
+          return false;
+        }
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgLevels = result6;
+      }
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + strArray4[3]));
+        return false;
+      }
+      TriggerSlope result7;
+      if (Enum.TryParse<TriggerSlope>(strArray4[4], out result7) && (byte) result7 <= 5)
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgSlope = result7;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1SlopeにParseできない " + strArray4[4]));
+        return false;
+      }
+      string[] strArray5 = input4.Split(',');
+      if (((IEnumerable<string>) strArray5).Count<string>() < 5)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2が不足 " + input4));
+        return false;
+      }
+      byte result8;
+      if (byte.TryParse(strArray5[1], out result8))
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = (int) result8;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2ターゲットにParseできない " + strArray5[1]));
+        return false;
+      }
+      byte result9;
+      if (byte.TryParse(strArray5[2], out result9) && (int) result9 < WelvarexManager.Instance.TriggerFilterList.Count)
+        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = (int) result9;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2FilterにParseできない " + strArray5[2]));
+        return false;
+      }
+      int result10;
+      if (int.TryParse(strArray5[3], out result10))
+      {
+        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) result8)).FirstOrDefault<WaveGraphItem>();
+        if (waveGraphItem == null)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + strArray5[3]));
+          return false;
+        }
+        if ((int) waveGraphItem.Size == 1 && result10 != 0 && result10 != 1 || (int) waveGraphItem.Size == 16 && (result10 < (int) short.MinValue || result10 > (int) short.MaxValue))
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + strArray5[3]));
+          return false;
+        }
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgLevels = result10;
+      }
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + strArray5[3]));
+        return false;
+      }
+      TriggerSlope result11;
+      if (Enum.TryParse<TriggerSlope>(strArray5[4], out result11) && (byte) result11 <= 5)
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgSlope = result11;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2SlopeにParseできない " + strArray5[4]));
+        return false;
+      }
+      return true;
+    }
+
+    protected static bool ParseWaveGraphDataSectionWELVAREX7File(
+      List<string> fileDatas,
+      string productId,
+      WaveGraphicParameter parameter,
+      out Dictionary<ushort, List<WaveGraphicMeasurementGraphItem.MeasurementData>> waveDatas)
+    {
+      waveDatas = new Dictionary<ushort, List<WaveGraphicMeasurementGraphItem.MeasurementData>>();
+      WaveGraphicMeasurementParameter measurementParameter = parameter.MeasurementParameter;
+      List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(productId, MotorType.Basic);
+      if (waveGraphitemDb == null)
+        return false;
+      int num = 0;
+      // A row is any line that contains "WAVE GRAPH DATA"; the row number is in field 1 and the
+      // values start at field 2.
+      foreach (string input in ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphData2))).ToList<string>())
+      {
+        string[] strArray = input.Split(',');
+        int usedChNum = measurementParameter.GetUsedChNum();
+        // Fields minus the header and row number must equal the number of used channels; e.g. 3
+        // used channels need 5 fields.
+        if (((IEnumerable<string>) strArray).Count<string>() - 2 != usedChNum)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数とデータ列数が不一致のためエラー File:{((IEnumerable<string>) strArray).Count<string>() - 1} 設定:{usedChNum}");
+          return false;
+        }
+        int index1 = 0;
+        for (int chNum = 0; chNum < (int) measurementParameter.ChNum; ++chNum)
+        {
+          if (measurementParameter.IsUsed(chNum))
+          {
+            ushort channel = measurementParameter.Channels[chNum];
+            if (!waveDatas.ContainsKey(channel))
+              waveDatas.Add(channel, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
+            WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (d => (int) d.Id == (int) channel)).FirstOrDefault<WaveGraphItem>();
+            // Id 60 may be missing from the database; its values are then kept with scaling 1.
+            if (waveGraphItem == null && (int) channel != 60)
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) $"DBに存在しない測定項目 SignalId:{channel}");
+              return false;
+            }
+            double num1 = waveGraphItem == null ? 1.0 : waveGraphItem.Scaling;
+            WaveGraphicMeasurementGraphItem.MeasurementData measurementData = new WaveGraphicMeasurementGraphItem.MeasurementData();
+            double result;
+            if (double.TryParse(strArray[index1 + 2], out result))
+              measurementData.Value = double.Parse(strArray[index1 + 2]) * num1;
+            else
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("Parseできないためエラー " + strArray[index1 + 2]));
+              return false;
+            }
+            double num2;
+            if (double.TryParse(strArray[1], out num2))
+            {
+              // Rows must be numbered 1, 2, 3, … with no gaps. Time in seconds is cycle / 1e6 ×
+              // (row - 1); with a cycle of 62500 and row 3, that gives 0.125. The division is done
+              // in float.
+              if (num2 == (double) (num + 1))
+                measurementData.Time = parameter.BootParameter.SamplingCycle / 1000f / 1000f * (num2 - 1.0);
+              else
+              {
+                P7Log.Print(P7LogTypes.Abnormal, (object) ("Timeが不連続 " + strArray[1]));
+                return false;
+              }
+            }
+            else
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("TimeをParseできないためエラー " + strArray[1]));
+              return false;
+            }
+            waveDatas[channel].Add(measurementData);
+            ++index1;
+          }
+        }
+        ++num;
+      }
+      return true;
+    }
+
+    protected static bool ParseParameterSectionWELVAREX7File(
+      List<string> fileDatas,
+      string productId,
+      int fileVersion,
+      MotorType motorType,
+      out List<WaveGraphicData.LightParameter> lightParameters)
+    {
+      lightParameters = new List<WaveGraphicData.LightParameter>();
+      List<Parameter> parameterDb = WelvarexManager.Instance.GetParameterDB(productId);
+      if (parameterDb == null)
+        return false;
+      foreach (string input in ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderParameter))).ToList<string>())
+      {
+        string str1;
+        if (((IEnumerable<string>) input.Split(',')).Count<string>() >= 4)
+        {
+          int result2 = -1;
+          int result3 = -1;
+          long result4 = -1;
+          // A versioned file stores the value in column 3 and the name in column 4. An unversioned
+          // file swaps them. Lines with non-numeric ids or value are skipped without failing the
+          // section.
+          if (fileVersion >= 0)
+          {
+            if (!int.TryParse(input.Split(',')[1], out result2) || !int.TryParse(input.Split(',')[2], out result3) || !long.TryParse(input.Split(',')[3], out result4))
+              continue;
+            str1 = input.Split(',')[4];
+          }
+          else
+          {
+            if (!int.TryParse(input.Split(',')[1], out result2) || !int.TryParse(input.Split(',')[2], out result3) || !long.TryParse(input.Split(',')[4], out result4))
+              continue;
+            str1 = input.Split(',')[3];
+          }
+          int id1 = Parameter.GetId(result2, result3);
+          string str8;
+          string str9;
+          InputTypes inputType;
+          Parameter parameter1 = ((IEnumerable<Parameter>) parameterDb).Where<Parameter>((Func<Parameter, bool>) (p => p.Id == id1)).FirstOrDefault<Parameter>();
+          // An id that is not in the parameter database still shows up, using a placeholder built
+          // from the name and value in the file.
+          if (parameter1 == null)
+          {
+            Parameter parameter2 = new Parameter(new Parameter(id1, -1, -1, (short) -1, (byte) 0, str1, "-", string.Empty, "-", 0, 0, result4, 0, 0, str1, string.Empty, 1.0, (byte) 0, (byte) 0, (short) 0, (short) 0, 0, 0, 0, 0, 1, (byte) 0, (byte) 1, 0, (byte) 0, (short) 0, (short) 0, (short) 0, (short) 0, string.Empty, (ushort) 0, (ushort) 0), false, true)
+            {
+              Value = result4
+            };
+            str9 = parameter2.DisplayValue;
+            inputType = parameter2.InputType;
+            str8 = parameter2.Unit;
+          }
+          else
+          {
+            // Disabled database entries are listed under the manufacturer-use name with unit "-".
+            // The file's own name is not used for them.
+            if (parameter1.IsEnable)
+            {
+              str1 = parameter1.Name;
+              str8 = parameter1.Unit;
+            }
+            else
+            {
+              str1 = Resources.ForManufacturerUse;
+              str8 = "-";
+            }
+            Parameter parameter3 = new Parameter(parameter1, false, true)
+            {
+              Value = result4
+            };
+            str9 = parameter3.DisplayValue;
+            inputType = parameter3.InputType;
+          }
+          ((List<WaveGraphicData.LightParameter>) lightParameters).Add(new WaveGraphicData.LightParameter(Parameter.GetId(result2, result3), result2, result3, str8, str1, false, true)
+          {
+            DisplayValue = str9,
+            Value = result4,
+            InputType = inputType
+          });
+          // For linear amplifiers, names, units and enum texts are replaced from the motor-type
+          // table. Each replacement covers every parameter collected up to that point.
+          if (SeriesInfo.Instance.IsLinearAmp(productId))
+          {
+            List<MotorTypeParameter> motorTypeParameterDb = WelvarexManager.Instance.GetMotorTypeParameterDB(productId, (byte) motorType);
+            if (motorTypeParameterDb != null)
+              WgdFileIO.ConvertParameterDB(lightParameters, motorTypeParameterDb);
+          }
+        }
+      }
+      return true;
+    }
+
+    protected static ulong ParseDateTimestamp(List<string> fileDatas)
+    {
+      string input = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphDispTriggerTimeStamp2))).FirstOrDefault<string>();
+      if (input == null)
+        return 0;
+      string[] strArray = input.Split(',');
+      if (((IEnumerable<string>) strArray).Count<string>() < 2)
+        return 0;
+      ulong result;
+      // A missing, short or non-numeric timestamp line gives 0 instead of failing.
+      return !ulong.TryParse(strArray[1], out result) ? 0UL : result;
+    }
+
+    protected static bool ParseDateTimeSection(List<string> fileDatas, out DateTime dateTime)
+    {
+      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphDate))).FirstOrDefault<string>();
+      if (input1 == null)
+      {
+        dateTime = DateTime.Now;
+        return true;
+      }
+      string[] strArray = input1.Split(',');
+      if (((IEnumerable<string>) strArray).Count<string>() >= 2)
+      {
+        CultureInfo currentCulture = CultureInfo.CurrentCulture;
+        DateTimeStyles none = DateTimeStyles.None;
+        // Dates with milliseconds are tried first, then without. Anything else, or a missing line,
+        // falls back to the current time, so this method always returns true.
+        if (!DateTime.TryParseExact(strArray[1], "yyyy/MM/dd HH:mm:ss.fff", (IFormatProvider) currentCulture, none, out dateTime) && !DateTime.TryParseExact(strArray[1], "yyyy/MM/dd HH:mm:ss", (IFormatProvider) currentCulture, none, out dateTime))
+          dateTime = DateTime.Now;
+      }
+      else
+        dateTime = DateTime.Now;
+      return true;
+    }
+
+    protected static bool ParseViewRectSectionWELVAREX7File(
+      List<string> fileDatas,
+      WaveGraphicParameter waveGraphicParameter,
+      out WaveGraphicMeasurementGraphItem.AxisRangeInfo xRangeInfo,
+      out List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfo,
+      out WaveGraphFileViewState waveGraphFileState)
+    {
+      // The counts of used analog and digital channels decide how many colour and bold fields must
+      // be present.
+      int usedAnalogChNum = waveGraphicParameter.MeasurementParameter.GetUsedAnalogChNum();
+      int usedChNum = waveGraphicParameter.DigitalSignalPackageParameter.GetUsedChNum();
+      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderViewRectX))).FirstOrDefault<string>();
+      List<string> list1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderViewRectY))).ToList<string>();
+      string input2 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectColor))).FirstOrDefault<string>();
+      string input3 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectBold))).FirstOrDefault<string>();
+      string input4 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectSmoothing))).FirstOrDefault<string>();
+      xRangeInfo = new WaveGraphicMeasurementGraphItem.AxisRangeInfo(false, -1.0, -1.0);
+      yRangeInfo = new List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>();
+      waveGraphFileState = new WaveGraphFileViewState();
+      // A current-format view section needs the X range line. Without it, or when it does not have
+      // exactly three fields, the whole view state is rejected.
+      if (input1 != null)
+      {
+        string[] strArray = input1.Split(',');
+        if (((IEnumerable<string>) strArray).Count<string>() == 3)
+        {
+          double result1 = 0.0;
+          double result2 = 0.0;
+          if (double.TryParse(strArray[1], out result1) && double.TryParse(strArray[2], out result2))
+          {
+            // IsAutoRange is set from CheckRangeData. For X this only requires min <= max.
+            xRangeInfo.IsAutoRange = WgdFileIO.CheckRangeData(result1, result2, false);
+            xRangeInfo.Minimum = result1;
+            xRangeInfo.Maximum = result2;
+          }
+          else
+            return false;
+        }
+        else
+          return false;
+      }
+      else
+        return false;
+      foreach (string input5 in list1)
+      {
+        string[] strArray = input5.Split(',');
+        // Y lines must be "VIEW RECT Y,<channel>,<min>,<max>". The channel field is not read, so
+        // ranges are matched to analog channels by their order in the file.
+        if (((IEnumerable<string>) strArray).Count<string>() == 4)
+        {
+          double result3 = 0.0;
+          double result4 = 0.0;
+          if (double.TryParse(strArray[2], out result3) && double.TryParse(strArray[3], out result4))
+            ((List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) yRangeInfo).Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(result3, result4, true), result3, result4));
+          else
+            return false;
+        }
+        else
+          return false;
+      }
+      if (input2 != null)
+      {
+        string[] strArray = input2.Split(',');
+        // Analog colours come first, in channel-slot order, then digital colours in data-type
+        // order. Slots holding 60 or 255 use no field.
+        if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定が不足 " + input2));
+          return false;
+        }
+        int num = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num < usedAnalogChNum; ++chNum)
+        {
+          ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
+          switch (channel)
+          {
+            case 60:
+            case (ushort) byte.MaxValue:
+              continue;
+            default:
+              if (WgdFileIO.ParseLineColor(strArray, num, channel, waveGraphFileState.Color))
+              {
+                ++num;
+                continue;
+              }
+              return false;
+          }
+        }
+        for (int chNum1 = 0; chNum1 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num < usedAnalogChNum + usedChNum; ++chNum1)
+        {
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum1];
+          if ((int) channel != (int) byte.MaxValue)
+          {
+            if (!WgdFileIO.ParseLineColor(strArray, num, (ushort) channel, waveGraphFileState.Color))
+              return false;
+            ++num;
+          }
+        }
+      }
+      if (input3 != null)
+      {
+        string[] strArray = input3.Split(',');
+        if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定が不足 " + input3));
+          return false;
+        }
+        int num = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num < usedAnalogChNum; ++chNum)
+        {
+          ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
+          switch (channel)
+          {
+            case 60:
+            case (ushort) byte.MaxValue:
+              continue;
+            default:
+              int result;
+              if (int.TryParse(strArray[num + 1], out result))
+              {
+                // BoldState.Add throws on a repeated channel id. The exception reaches the
+                // caller's catch, and the load returns AnotherError.
+                waveGraphFileState.BoldState.Add((ushort) (byte) channel, result > 0);
+                ++num;
+                continue;
+              }
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[num + 1]));
+              return false;
+          }
+        }
+        for (int chNum2 = 0; chNum2 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num < usedAnalogChNum + usedChNum; ++chNum2)
+        {
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum2];
+          if ((int) channel != (int) byte.MaxValue)
+          {
+            int result;
+            if (int.TryParse(strArray[num + 1], out result))
+            {
+              waveGraphFileState.BoldState.Add((ushort) channel, result > 0);
+              ++num;
+            }
+            else
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[num + 1]));
+              return false;
+            }
+          }
+        }
+      }
+      if (input4 != null)
+      {
+        string[] strArray = input4.Split(',');
+        if (((IEnumerable<string>) strArray).Count<string>() < 2)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("スムージング値が不足 " + input4));
+          return false;
+        }
+        int result;
+        if (int.TryParse(strArray[1], out result))
+          waveGraphFileState.Smoothing = result;
+        else
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("スムージング値にParseできない " + strArray[1]));
+          return false;
+        }
+      }
+      // Succeeds only when there is exactly one Y range per used analog channel.
+      return yRangeInfo.Count == usedAnalogChNum;
+    }
+
+    private static List<string> CreatePresetList(
+      string productNo,
+      List<WaveGraphicParameter> presetList)
+    {
+      List<string> source = new List<string>();
+      // Preset signal ids are checked against the database of the first device being edited, not
+      // that of productNo.
+      List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(WelvarexManager.Instance.EditDevices[0].ProductNo, MotorType.Basic);
+      string seriesName = SeriesInfo.Instance.GetSeriesName(productNo);
+      int num = 1;
+      foreach (WaveGraphicParameter waveGraphicParameter1 in presetList)
+      {
+        // Only presets of the same series as the amplifier are written. They are numbered 01, 02,
+        // … in list order.
+        if (!(seriesName != waveGraphicParameter1.SeriesName))
+        {
+          WaveGraphicParameter target = waveGraphicParameter1;
+          string[] strArray1 = new string[(int) target.MeasurementParameter.ChNum + 16];
+          string[] strArray2 = new string[2];
+          string[] strArray3 = new string[2];
+          string[] strArray4 = new string[4];
+          string[] strArray5 = new string[4];
+          for (int index1 = 0; index1 < 5; ++index1)
+          {
+            switch (index1)
+            {
+              case 0:
+                for (int chNum = 0; chNum < (int) target.MeasurementParameter.ChNum; ++chNum)
+                {
+                  string[] strArray6 = strArray1;
+                  int index2 = chNum;
+                  int? nullable;
+                  if (!target.MeasurementParameter.IsUsed(chNum))
+                    nullable = new int?(-1);
+                  else
+                    nullable = new int?((int) target.MeasurementParameter.Channels[chNum]);
+                  int num2 = nullable.Value;
+                  string str = num2.ToString();
+                  strArray6[index2] = str;
+                }
+                int index3 = 0;
+                while (index3 < 16)
+                {
+                  WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) target.DigitalSignalPackageParameter.DataType[index3])).FirstOrDefault<WaveGraphItem>();
+                  string[] strArray7 = strArray1;
+                  int index4 = target.MeasurementParameter.ChNum + index3;
+                  int? nullable;
+                  if (waveGraphItem != null)
+                    nullable = new int?((int) target.DigitalSignalPackageParameter.DataType[index3]);
+                  else
+                    nullable = new int?(-1);
+                  int num3 = nullable.Value;
+                  string str = num3.ToString();
+                  strArray7[index4] = str;
+                  int num4 = index3;
+                  index3 = num4 + 1;
+                  continue;
+                }
+                continue;
+              case 1:
+                strArray2[0] = (target.BootParameter.SamplingCycle / 1000.0).ToString();
+                strArray2[1] = target.TriggerAveraging ? "1" : "0";
+                continue;
+              case 2:
+                strArray3[0] = ((int) target.BootParameter.TrgPosition).ToString();
+                strArray3[1] = ((int) target.BootParameter.TrgCombination).ToString();
+                continue;
+              case 3:
+                // Preset trigger targets and levels are written as stored, without the remapping
+                // applied to the main settings.
+                strArray4[0] = target.BootParameter.TriggerParameters[0].TrgTarget.ToString();
+                strArray4[1] = target.BootParameter.TriggerParameters[0].Filter.ToString();
+                strArray4[2] = target.BootParameter.TriggerParameters[0].TrgLevels.ToString();
+                strArray4[3] = ((int) target.BootParameter.TriggerParameters[0].TrgSlope).ToString();
+                continue;
+              case 4:
+                strArray5[0] = target.BootParameter.TriggerParameters[1].TrgTarget.ToString();
+                strArray5[1] = target.BootParameter.TriggerParameters[1].Filter.ToString();
+                strArray5[2] = target.BootParameter.TriggerParameters[1].TrgLevels.ToString();
+                strArray5[3] = ((int) target.BootParameter.TriggerParameters[1].TrgSlope).ToString();
+                continue;
+              default:
+                continue;
+            }
+          }
+          // The "PRESETnn " prefix keeps these lines distinct from the main settings, while each
+          // line still contains the setting header that the preset parser looks for.
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatusSignalNo, strArray1));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatisSampling, strArray2));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatusTrigerSet, strArray3));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatusSubSetA, strArray4));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatusSubSetB, strArray5));
+          source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
+          ++num;
+        }
+      }
+      return source;
+    }
+
+    private static List<string> CreateRangeList(
+      SaveMeasurementDataDialogVm.SaveMeasurementData saveMeasurementData,
+      ObservableCollection<WaveGraphicMeasurementGraphItem> waveGraphList,
+      ObservableCollection<GraphTargetMeasureData>[] graphTargetMeasureDataList)
+    {
+      List<string> source = new List<string>();
+      // The graph is found by tab title at SelectedNameIndex. The same index is then used for both
+      // the graph list and the target list.
+      WaveGraphicMeasurementGraphItem target = ((IEnumerable<WaveGraphicMeasurementGraphItem>) waveGraphList).Where<WaveGraphicMeasurementGraphItem>((Func<WaveGraphicMeasurementGraphItem, bool>) (x => x.GraphTabTitle == saveMeasurementData.GraphNameList[saveMeasurementData.SelectedNameIndex])).FirstOrDefault<WaveGraphicMeasurementGraphItem>();
+      int index = waveGraphList.IndexOf(target);
+      bool flag1 = false;
+      WaveGraphicMeasurementParameter measurementParameter = saveMeasurementData.WaveGraphicData.WaveGraphicParameter.MeasurementParameter;
+      // The X range comes from the analog plot when at least one used channel is analog, and
+      // otherwise from the digital plot.
+      for (byte chNum = 0; (int) chNum < (int) measurementParameter.ChNum; ++chNum)
+      {
+        if (measurementParameter.IsUsed(chNum) && !measurementParameter.IsDigitalCh(chNum))
+        {
+          flag1 = true;
+          break;
+        }
+      }
+      // A visible line supplies the plot's current axis range. Otherwise the backed-up range for
+      // this line tag is used, and with no backup no X line is written.
+      if (((IEnumerable<GraphTargetMeasureData>) graphTargetMeasureDataList[index]).Any<GraphTargetMeasureData>((Func<GraphTargetMeasureData, bool>) (x => x.WaveGraphicData == saveMeasurementData.WaveGraphicData && x.IsVisible)))
+      {
+        if (flag1)
+        {
+          Axis axisX = target.PlotData.GetAxisX();
+          double num3 = axisX.ActualMaximum;
+          double num4 = axisX.ActualMinimum;
+          source.Add($"{WgdFileIO.FileHeaderViewRectX},{num4.ToString()},{num3.ToString()}");
+        }
+        else
+        {
+          Axis axisX = target.DigitalPlotData.GetAxisX();
+          double num5 = axisX.ActualMaximum;
+          double num6 = axisX.ActualMinimum;
+          source.Add($"{WgdFileIO.FileHeaderViewRectX},{num6.ToString()},{num5.ToString()}");
+        }
+      }
+      else if (target.XValueBackUp.ContainsKey(saveMeasurementData.WaveGraphicData.LineTag))
+      {
+        double maximum = target.XValueBackUp[saveMeasurementData.WaveGraphicData.LineTag].Maximum;
+        double minimum = target.XValueBackUp[saveMeasurementData.WaveGraphicData.LineTag].Minimum;
+        source.Add($"{WgdFileIO.FileHeaderViewRectX},{minimum.ToString()},{maximum.ToString()}");
+      }
+      if (flag1)
+      {
+        for (byte chNum = 0; (int) chNum < (int) measurementParameter.ChNum; ++chNum)
+        {
+          if (measurementParameter.IsUsed(chNum) && !measurementParameter.IsDigitalCh(chNum))
+          {
+            ushort channel = measurementParameter.Channels[(int) chNum];
+            string itemName = WelvarexManager.Instance.GetWaveGraphicMeasurementItemName(saveMeasurementData.WaveGraphicData.AmpProductId, (int) channel, saveMeasurementData.WaveGraphicData.Parameters, saveMeasurementData.WaveGraphicData.WaveGraphicParameter.MotorType);
+            string yaxisTag = WaveGraphItem.GetYAxisTag(channel, itemName);
+            // A line that is not plotted supplies its backed-up Y range instead; with no backup it
+            // gets no Y line, and on load that makes the Y count fall short.
+            if (target.PlotData.GetLine(yaxisTag, saveMeasurementData.WaveGraphicData.LineTag) != null)
+            {
+              MultiLinearAxis multiLinearAxis = target.PlotData.GetAxisY(yaxisTag);
+              source.Add($"{WgdFileIO.FileHeaderViewRectY},{chNum.ToString()},{((Axis) multiLinearAxis).ActualMinimum.ToString()},{((Axis) multiLinearAxis).ActualMaximum.ToString()}");
+            }
+            else
+            {
+              GraphTargetMeasureData graphTargetMeasureData = ((IEnumerable<GraphTargetMeasureData>) graphTargetMeasureDataList[index]).Where<GraphTargetMeasureData>((Func<GraphTargetMeasureData, bool>) (x => x.Code == channel && x.ItemName == itemName && x.WaveGraphicData == saveMeasurementData.WaveGraphicData)).FirstOrDefault<GraphTargetMeasureData>();
+              if (graphTargetMeasureData != null && graphTargetMeasureData.YValueBackUp != null)
+                source.Add($"{WgdFileIO.FileHeaderViewRectY},{chNum.ToString()},{graphTargetMeasureData.YValueBackUp.Minimum.ToString()},{graphTargetMeasureData.YValueBackUp.Maximum.ToString()}");
+            }
+          }
+        }
+      }
+      ObservableCollection<GraphTargetMeasureData> observableCollection = graphTargetMeasureDataList[index];
+      string[] strArray1 = new string[observableCollection.Count];
+      string[] strArray2 = new string[observableCollection.Count];
+      for (int index1 = 0; index1 < observableCollection.Count; ++index1)
+      {
+        // One colour and one bold flag are written per target-list entry, as "#RRGGBB" and as 1/0.
+        strArray1[index1] = "#" + observableCollection[index1].LineColor.R.ToString("X2") + observableCollection[index1].LineColor.G.ToString("X2") + observableCollection[index1].LineColor.B.ToString("X2");
+        strArray2[index1] = !observableCollection[index1].IsBold ? "0" : "1";
+      }
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectColor, strArray1));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectBold, strArray2));
+      if (waveGraphList != null)
+        source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectSmoothing, new string[1]
+        {
+          waveGraphList[index].Smoothing.ToString()
+        }));
+      source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
+      return source;
+    }
+
+    private static string CreateFileTag(string header, string[] body)
+    {
+      StringBuilder stringBuilder = new StringBuilder(header);
+      for (int index = 0; index < body.Length; ++index)
+        stringBuilder.Append("," + body[index]);
+      return stringBuilder.ToString();
+    }
+
+    private static string CreateFileTag(string header, List<double> body)
+    {
+      StringBuilder stringBuilder = new StringBuilder(header);
+      for (int index = 0; index < body.Count; ++index)
+        stringBuilder.Append($",{body[index]}");
+      return stringBuilder.ToString();
+    }
+
+    private static bool ParseWaveGraphDataSectionWELVAREX6File(
+      List<string> fileDatas,
+      string productId,
+      WaveGraphicParameter parameter,
+      out Dictionary<ushort, List<WaveGraphicMeasurementGraphItem.MeasurementData>> waveDatas)
+    {
+      waveDatas = new Dictionary<ushort, List<WaveGraphicMeasurementGraphItem.MeasurementData>>();
+      List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(productId, MotorType.Basic);
+      if (waveGraphitemDb == null)
+        return false;
+      WaveGraphicMeasurementParameter measurementParameter = parameter.MeasurementParameter;
+      WaveGraphicDigitalSignalPackageParameter signalPackageParameter = parameter.DigitalSignalPackageParameter;
+      int usedAnalogChNum = measurementParameter.GetUsedAnalogChNum();
+      int usedChNum = signalPackageParameter.GetUsedChNum();
+      int num = 0;
+      foreach (string input in ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphData2))).ToList<string>())
+      {
+        string[] strArray = input.Split(',');
+        // Empty fields are not counted in legacy rows. Analog plus digital used channels must
+        // equal the count of non-empty fields minus 2.
+        int count = ((IEnumerable<string>) strArray).Count<string>((Func<string, bool>) (d => !string.IsNullOrEmpty(d))) - 2;
+        if (count != usedAnalogChNum + usedChNum)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目設定とデータ数が不一致 データ数:{count},アナログ設定:{usedAnalogChNum},デジタル設定:{usedChNum} ファイル行:{input}");
+          return false;
+        }
+        int index1 = 2;
+        for (int chNum1 = 0; chNum1 < usedAnalogChNum; ++chNum1)
+        {
+          if (parameter.MeasurementParameter.IsUsed(chNum1))
+          {
+            ushort channel = measurementParameter.Channels[chNum1];
+            if (!waveDatas.ContainsKey(channel))
+              waveDatas.Add(channel, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
+            WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (d => d.Id == channel)).FirstOrDefault<WaveGraphItem>();
+            if (waveGraphItem == null)
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) $"DBに存在しない測定項目 SignalId:{channel}");
+              return false;
+            }
+            WaveGraphicMeasurementGraphItem.MeasurementData measurementData = new WaveGraphicMeasurementGraphItem.MeasurementData();
+            double result1;
+            if (double.TryParse(strArray[index1], out result1))
+              measurementData.Value = double.Parse(strArray[index1]) * waveGraphItem.Scaling;
+            else
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("Parseできないためエラー ファイル行内容:" + input));
+              return false;
+            }
+            double result2;
+            if (double.TryParse(strArray[1], out result2))
+            {
+              measurementData.Time = parameter.BootParameter.SamplingCycle / 1000f / 1000f * (result2 - 1.0);
+            }
+            else
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("TimeをParseできないためエラー " + strArray[1]));
+              return false;
+            }
+            waveDatas[channel].Add(measurementData);
+            ++index1;
+          }
+        }
+        // All digital signals of a legacy row are packed into a single value under key 60: a
+        // nonzero value in digital column i sets bit i. For example, columns 1, 0, 1 give 5.
+        if (!waveDatas.ContainsKey((ushort) 60))
+          waveDatas.Add((ushort) 60, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
+        int index2 = 2 + usedAnalogChNum;
+        int num1 = 0;
+        for (int dataType = 0; dataType < usedChNum; ++dataType)
+        {
+          if (signalPackageParameter.IsUsed(dataType))
+          {
+            double result4;
+            if (double.TryParse(strArray[index2], out result4))
+            {
+              if (result4 != 0.0)
+                num1 |= 1 << dataType;
+            }
+            else
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) $"Parseできないためエラー ファイル行内容:{input}, Index:{index2}");
+              return false;
+            }
+            ++index2;
+          }
+        }
+        double time = 0.0;
+        int result3;
+        if (int.TryParse(strArray[1], out result3))
+        {
+          // The packed digital sample uses the same time rule as the analog ones: cycle × (row -
+          // 1) / 1e6, with rows numbered from 1 and no gaps.
+          if (result3 == num + 1)
+            time = (double) parameter.BootParameter.SamplingCycle * (double) (result3 - 1);
+          else
+          {
+            P7Log.Print(P7LogTypes.Abnormal, (object) ("Timeが不連続 " + strArray[1]));
+            return false;
+          }
+        }
+        else
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("TimeをParseできないためエラー " + strArray[1]));
+          return false;
+        }
+        WaveGraphicMeasurementGraphItem.MeasurementData measurementData1 = new WaveGraphicMeasurementGraphItem.MeasurementData()
+        {
+          Time = time / 1000.0 / 1000.0,
+          Value = (double) num1
+        };
+        waveDatas[(ushort) 60].Add(measurementData1);
+        ++num;
+      }
+      return true;
+    }
+
+    private static bool ParseModelSectionForWELVAREX6File(
+      List<string> fileDatas,
+      out string productId,
+      out string serialNo,
+      out MotorType motorType)
+    {
+      productId = string.Empty;
+      serialNo = string.Empty;
+      motorType = MotorType.Basic;
+      string input = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHedderModel2))).FirstOrDefault<string>();
+      if (input == null)
+        return false;
+      string[] strArray = input.Split(',');
+      if (((IEnumerable<string>) strArray).Count<string>() < 4)
+        return false;
+      // Only the part of the product field before the first '_' is used as product id.
+      productId = strArray[2].Split('_')[0];
+      serialNo = strArray[3];
+      // Legacy files store no motor type, so linear amplifiers are assumed to use the linear type.
+      if (SeriesInfo.Instance.IsLinearAmp(productId))
+        motorType = MotorType.Liner;
+      return SeriesInfo.Instance.GetSeriesName(productId) != null;
+    }
+
+    private static bool ParseParameterSectionWELVAREX6File(
+      List<string> fileDatas,
+      string productId,
+      out List<WaveGraphicData.LightParameter> lightParameters)
+    {
+      lightParameters = new List<WaveGraphicData.LightParameter>();
+      List<Parameter> parameterDb = WelvarexManager.Instance.GetParameterDB(productId);
+      if (parameterDb == null)
+        return false;
+      // Legacy parameter lines are found by ",#" and read as assortment, number, value, "#name".
+      // The leading '#' is stripped from the name. Any malformed line fails the whole section.
+      foreach (string input in ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(",#"))).ToList<string>())
+      {
+        string[] strArray = input.Split(',');
+        if (((IEnumerable<string>) strArray).Count<string>() < 4)
+          return false;
+        int result1 = -1;
+        int result2 = -1;
+        long result3 = -1;
+        if (!int.TryParse(strArray[0], out result1) || !int.TryParse(strArray[1], out result2) || !long.TryParse(strArray[2], out result3))
+          return false;
+        string str1 = strArray[3].Substring(1);
+        int id1 = Parameter.GetId(result1, result2);
+        string str2 = string.Empty;
+        string str3;
+        Parameter parameter1 = ((IEnumerable<Parameter>) parameterDb).Where<Parameter>((Func<Parameter, bool>) (p => p.Id == id1)).FirstOrDefault<Parameter>();
+        if (parameter1 == null)
+        {
+          Parameter parameter2 = new Parameter(new Parameter(id1, -1, -1, (short) -1, (byte) 0, str1, "-", string.Empty, "-", 0, 0, result3, 0, 0, str1, string.Empty, 1.0, (byte) 0, (byte) 0, (short) 0, (short) 0, 0, 0, 0, 0, 1, (byte) 0, (byte) 1, 0, (byte) 0, (short) 0, (short) 0, (short) 0, (short) 0, string.Empty, (ushort) 0, (ushort) 0), false, true)
+          {
+            Value = result3
+          };
+          str3 = parameter2.DisplayValue;
+          str2 = parameter2.Unit;
+        }
+        else
+        {
+          if (parameter1.IsEnable)
+          {
+            str1 = parameter1.Name;
+            str2 = parameter1.Unit;
+          }
+          else
+          {
+            str1 = Resources.ForManufacturerUse;
+            str2 = "-";
+          }
+          Parameter parameter3 = new Parameter(parameter1, false, true)
+          {
+            Value = result3
+          };
+          str3 = parameter3.DisplayValue;
+        }
+        ((List<WaveGraphicData.LightParameter>) lightParameters).Add(new WaveGraphicData.LightParameter(Parameter.GetId(result1, result2), result1, result2, str2, str1, false, true)
+        {
+          DisplayValue = str3,
+          Value = result3
+        });
+      }
+      return true;
+    }
+
+    private static bool ParseSettingSectionWELVAREX6File(
+      List<string> fileDatas,
+      bool isWgcFile,
+      string productId,
+      out WaveGraphicParameter waveGraphicParameter)
+    {
+      waveGraphicParameter = new WaveGraphicParameter(productId);
+      string key = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSingnalNo : WgdFileIO.FileHeaderWaveGraphStatusSignalNo;
+      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(key))).FirstOrDefault<string>();
+      if (input1 == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) (key + "がない"));
+        return false;
+      }
+      string header1 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphNum : WgdFileIO.FileHeaderWaveGraphStatusNum;
+      string input2 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header1))).FirstOrDefault<string>();
+      if (input2 == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) (header1 + "がない"));
+        return false;
+      }
+      string header2 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSampling : WgdFileIO.FileHeaderWaveGraphStatisSampling;
+      string input3 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header2))).FirstOrDefault<string>();
+      if (input3 == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) (header2 + "がない"));
+        return false;
+      }
+      string header3 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphTrigerSet : WgdFileIO.FileHeaderWaveGraphStatusTrigerSet;
+      string input4 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header3))).FirstOrDefault<string>();
+      if (input4 == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) (header3 + "がない"));
+        return false;
+      }
+      string header4 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSubSetA : WgdFileIO.FileHeaderWaveGraphStatusSubSetA;
+      string input5 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header4))).FirstOrDefault<string>();
+      if (input5 == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) (header4 + "がない"));
+        return false;
+      }
+      string header5 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSubSetB : WgdFileIO.FileHeaderWaveGraphStatusSubSetB;
+      string input6 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header5))).FirstOrDefault<string>();
+      if (input6 == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) (header5 + "がない"));
+        return false;
+      }
+      string[] strArray1 = input2.Split(',');
+      int result1;
+      if (((IEnumerable<string>) strArray1).Count<string>() < 2 || !int.TryParse(strArray1[1], out result1))
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) "列数が見つからない");
+        return false;
+      }
+      string[] strArray2 = input1.Split(',');
+      int chNum = (int) waveGraphicParameter.MeasurementParameter.ChNum;
+      int num1 = 16;
+      // Legacy signal rows must have exactly ChNum + 16 fields, the header included.
+      if (((IEnumerable<string>) strArray2).Count<string>() != chNum + num1)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数が不一致 期待値:{chNum + num1} ファイル内:{((IEnumerable<string>) strArray2).Count<string>()}");
+        return false;
+      }
+      List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(productId, MotorType.Basic);
+      if (waveGraphitemDb == null)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) "DBが見つからない");
+        return false;
+      }
+      int num2 = 0;
+      int num3 = 0;
+      for (int index = 1; index < chNum + num1; ++index)
+      {
+        int result2;
+        // Empty fields after the declared column count are skipped. Up to that count every field
+        // must be an integer.
+        if (!string.IsNullOrEmpty(strArray2[index]) || index <= result1)
+        {
+          if (int.TryParse(strArray2[index], out result2))
+          {
+            if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == result2)).FirstOrDefault<WaveGraphItem>() == null && result2 != 60)
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) $"DBに存在しない項目 ID:{result2}");
+              return false;
+            }
+            // Ids of 60 and above go to the digital slots, and each one also marks the last unused
+            // analog slot as digital. Lower ids fill the analog slots in order.
+            if (result2 >= 60)
+            {
+              waveGraphicParameter.DigitalSignalPackageParameter.DataType[num3++] = (byte) result2;
+              waveGraphicParameter.MeasurementParameter.SetDigitalSignalUseToLastUnUsedCh();
+            }
+            else
+              waveGraphicParameter.MeasurementParameter.Channels[num2++] = (byte) result2;
+          }
+          else
+          {
+            P7Log.Print(P7LogTypes.Abnormal, (object) "測定項目にintでない値が含まれる");
+            return false;
+          }
+        }
+      }
+      string[] strArray3 = input3.Split(',');
+      if (((IEnumerable<string>) strArray3).Count<string>() < 2)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) "サンプリング周期が不足");
+        return false;
+      }
+      double result3;
+      int result4;
+      // Legacy sampling is stored as a time in seconds plus a multiplier, and the cycle is their
+      // product × 1e9. For example, 0.0000625 × 1 gives 62500.
+      if (double.TryParse(strArray3[1], out result3) && int.TryParse(strArray3[2], out result4))
+        waveGraphicParameter.BootParameter.SamplingCycle = (long) (result3 * (double) result4 * 1000.0 * 1000.0 * 1000.0);
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("サンプリング周期がParseできない " + input3));
+        return false;
+      }
+      string[] strArray4 = input4.Split(',');
+      if (((IEnumerable<string>) strArray4).Count<string>() < 3)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) "トリガ設定が不足");
+        return false;
+      }
+      TriggerPosition result5;
+      if (Enum.TryParse<TriggerPosition>(strArray4[1], out result5))
+        waveGraphicParameter.BootParameter.TrgPosition = result5;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerPositionにParseできない " + strArray4[1]));
+        return false;
+      }
+      TriggerCombination result6;
+      if (Enum.TryParse<TriggerCombination>(strArray4[3], out result6))
+        waveGraphicParameter.BootParameter.TrgCombination = result6;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerCombinationにParseできない " + strArray4[3]));
+        return false;
+      }
+      // A bad averaging value is only logged; averaging then defaults to on.
+      TriggerAveraging result7;
+      if (Enum.TryParse<TriggerAveraging>(strArray4[4], out result7))
+        waveGraphicParameter.TriggerAveraging = result7 == TriggerAveraging.Enable;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerAveragingにParseできない " + strArray4[4]));
+        waveGraphicParameter.TriggerAveraging = true;
+      }
+      string[] strArray5 = input5.Split(',');
+      if (((IEnumerable<string>) strArray5).Count<string>() < 4)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1が不足 " + input5));
+        return false;
+      }
+      byte result8;
+      if (byte.TryParse(strArray5[1], out result8))
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = (int) result8;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1ターゲットにParseできない " + strArray5[1]));
+        return false;
+      }
+      byte result9;
+      // A filter of "-1" is accepted and stored as filter 0.
+      if (!byte.TryParse(strArray5[2], out result9))
+      {
+        if (!(strArray5[2] == "-1"))
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1FilterにParseできない " + strArray5[2]));
+          return false;
+        }
+        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = 0;
+      }
+      else
+        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = (int) result9;
+      int result10;
+      if (int.TryParse(strArray5[3], out result10))
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgLevels = result10;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + strArray5[3]));
+        return false;
+      }
+      TriggerSlope result11;
+      if (Enum.TryParse<TriggerSlope>(strArray5[4], out result11))
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgSlope = result11;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1SlopeにParseできない " + strArray5[4]));
+        return false;
+      }
+      string[] strArray6 = input6.Split(',');
+      if (((IEnumerable<string>) strArray6).Count<string>() < 4)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2が不足 " + input6));
+        return false;
+      }
+      byte result12;
+      if (byte.TryParse(strArray6[1], out result12))
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = (int) result12;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2ターゲットにParseできない " + strArray6[1]));
+        return false;
+      }
+      byte result13;
+      if (!byte.TryParse(strArray6[2], out result13))
+      {
+        if (!(strArray6[2] == "-1"))
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2FilterにParseできない " + strArray6[2]));
+          return false;
+        }
+        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = 0;
+      }
+      else
+        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = (int) result13;
+      int result14;
+      if (int.TryParse(strArray6[3], out result14))
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgLevels = result14;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + strArray6[3]));
+        return false;
+      }
+      TriggerSlope result15;
+      if (Enum.TryParse<TriggerSlope>(strArray6[4], out result15))
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgSlope = result15;
+      else
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2SlopeにParseできない " + strArray6[4]));
+        return false;
+      }
+      return true;
+    }
+
+    private static bool ParseViewRectSectionWELVAREX6File(
+      List<string> fileDatas,
+      string productNo,
+      WaveGraphicParameter waveGraphicParameter,
+      out WaveGraphicMeasurementGraphItem.AxisRangeInfo xRangeInfo,
+      out List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfoList,
+      out WaveGraphFileViewState waveGraphFileState)
+    {
+      int usedAnalogChNum = waveGraphicParameter.MeasurementParameter.GetUsedAnalogChNum();
+      int usedChNum = waveGraphicParameter.DigitalSignalPackageParameter.GetUsedChNum();
+      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH TIME"))).FirstOrDefault<string>();
+      string input2 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH OFFSET"))).FirstOrDefault<string>();
+      string input3 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH RANGE"))).FirstOrDefault<string>();
+      string input4 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH COLOR"))).FirstOrDefault<string>();
+      string input5 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH BOLD"))).FirstOrDefault<string>();
+      string input6 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH SMOOTHING"))).FirstOrDefault<string>();
+      string input7 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH DISP"))).FirstOrDefault<string>();
+      xRangeInfo = (WaveGraphicMeasurementGraphItem.AxisRangeInfo) null;
+      yRangeInfoList = (List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) null;
+      waveGraphFileState = new WaveGraphFileViewState();
+      if (input1 != null)
+      {
+        string[] strArray = input1.Split(',');
+        if (((IEnumerable<string>) strArray).Count<string>() < 4)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH TIMEが不足 " + input1));
+          return false;
+        }
+        int result1;
+        // Scroll position must be in 0..1024 and zoom in 1..64. A zoom of 1 leaves xRangeInfo
+        // null.
+        if (!int.TryParse(strArray[3], out result1) || result1 < 0 || result1 > 1024)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("スクロール量にParseできない " + strArray[1]));
+          return false;
+        }
+        int result2;
+        if (!int.TryParse(strArray[2], out result2) || result2 < 1 || result2 > (int) Math.Pow(2.0, 6.0))
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率にParseできない " + strArray[2]));
+          return false;
+        }
+        if (result2 > 1)
+        {
+          xRangeInfo = new WaveGraphicMeasurementGraphItem.AxisRangeInfo(true, -1.0, -1.0);
+          // Full span = cycle / 1e6 × samples, window = span / zoom, and the start is shifted by
+          // scroll / 1024 of the remaining span. With span 1.0, zoom 4 and scroll 512, the window
+          // is 0.25, the shift 0.375, and the range 0.375..0.625.
+          double num1 = waveGraphicParameter.BootParameter.SamplingCycle / 1000f / 1000f * waveGraphicParameter.SamplingDataNum;
+          double num2 = num1 / (double) result2;
+          double num3 = (num1 - num2) * (double) result1 / 1024.0;
+          xRangeInfo.Maximum = num2 + num3;
+          xRangeInfo.Minimum = xRangeInfo.Maximum - num2;
+          xRangeInfo.IsAutoRange = WgdFileIO.CheckRangeData(xRangeInfo.Minimum, xRangeInfo.Maximum, false);
+        }
+      }
+      // The Y ranges are rebuilt only when both the offset and the range lines are present;
+      // otherwise yRangeInfoList stays null.
+      if (input2 != null && input3 != null)
+      {
+        string[] strArray1 = input2.Split(',');
+        if (((IEnumerable<string>) strArray1).Count<string>() < waveGraphicParameter.MeasurementParameter.GetUsedChNum() + 1)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH OFFSETが不足 " + input2));
+          return false;
+        }
+        int num = 0;
+        List<double> doubleList = new List<double>();
+        for (int index = 0; index < strArray1.Length && num < usedAnalogChNum && index < (int) waveGraphicParameter.MeasurementParameter.ChNum; ++index)
+        {
+          switch (waveGraphicParameter.MeasurementParameter.Channels[index])
+          {
+            case 60:
+            case (ushort) byte.MaxValue:
+              continue;
+            default:
+              double result1;
+              if (double.TryParse(strArray1[index + 1], out result1))
+              {
+                doubleList.Add(result1);
+                ++num;
+                continue;
+              }
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("スクロール量にParseできない " + strArray1[index + 1]));
+              return false;
+          }
+        }
+        string[] strArray2 = input3.Split(',');
+        if (((IEnumerable<string>) strArray2).Count<string>() < waveGraphicParameter.MeasurementParameter.GetUsedAnalogChNum() + 1)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH RANGEが不足 " + input3));
+          return false;
+        }
+        int num1 = 0;
+        List<int> intList = new List<int>();
+        for (int index = 0; index < strArray2.Length && num1 < usedAnalogChNum && index < (int) waveGraphicParameter.MeasurementParameter.ChNum; ++index)
+        {
+          switch (waveGraphicParameter.MeasurementParameter.Channels[index])
+          {
+            case 60:
+            case (ushort) byte.MaxValue:
+              continue;
+            default:
+              int result;
+              if (int.TryParse(strArray2[index + 1], out result))
+              {
+                if (result >= 0)
+                {
+                  // A range index has to point into the 40-entry table below.
+                  if (result < 40)
+                  {
+                    intList.Add(result);
+                    ++num1;
+                    continue;
+                  }
+                  P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスが範囲外 " + strArray2[index + 1]));
+                  return false;
+                }
+                P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスが範囲外 " + strArray2[index + 1]));
+                return false;
+              }
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスにParseできない " + strArray2[index + 1]));
+              return false;
+          }
+        }
+        // The table starts at 0.0005, and each later entry is the previous one times the next rate
+        // in RateListItems, cycling through that list.
+        decimal[] numArray = new decimal[40];
+        numArray[0] = 0.0005m;
+        for (int index = 1; index < numArray.Length; ++index)
+          numArray[index] = numArray[index - 1] * WelvarexManager.Instance.RateListItems[(index - 1) % WelvarexManager.Instance.RateListItems.Count];
+        List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(productNo, MotorType.Basic);
+        if (waveGraphitemDb == null)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("プロダクト番号からシリーズ特定が不可 " + productNo));
+          return false;
+        }
+        int num2 = 0;
+        yRangeInfoList = new List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>();
+        for (int index = 0; index < (int) waveGraphicParameter.MeasurementParameter.ChNum && num2 < doubleList.Count; ++index)
+        {
+          ushort channel = waveGraphicParameter.MeasurementParameter.Channels[index];
+          if ((int) channel != 60 && (int) channel != (int) byte.MaxValue)
+          {
+            WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (a => (int) a.Id == (int) channel)).FirstOrDefault<WaveGraphItem>();
+            if (waveGraphItem == null)
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目が取得できない {channel}");
+              return false;
+            }
+            // A unit is one fifth of the table value, and the axis covers ±5 units around the
+            // offset. With a table value of 1 and offset 0, the range is -1..1; with offset 1, it
+            // is -1.2..0.8.
+            double num10 = (double) (decimal.ToDouble(numArray[intList[num2]]) / 5.0);
+            double num11 = (5.0 - doubleList[num2]) * num10;
+            double num12 = (-5.0 - doubleList[num2]) * num10;
+            ((List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) yRangeInfoList).Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(num12, num11, true), num12, num11));
+            ++num2;
+          }
+        }
+      }
+      if (input4 != null)
+      {
+        string[] strArray = input4.Split(',');
+        if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定が不足 " + input4));
+          return false;
+        }
+        string[] colorList = new string[strArray.Length];
+        for (int index = 0; index < strArray.Length; ++index)
+        {
+          if (index == 0)
+          {
+            colorList[index] = strArray[index];
+          }
+          else if (string.IsNullOrWhiteSpace(strArray[index]))
+          {
+            colorList[index] = string.Empty;
+          }
+          else
+          {
+            int result;
+            if (int.TryParse(strArray[index], out result))
+            {
+              // The colour is a packed integer whose low byte comes first, written out as "#" plus
+              // three hex pairs. For example, 255 becomes "#FF0000".
+              long bitRangeValue1 = BitValueUtility.GetBitRangeValue((long) result, 0, 8);
+              long bitRangeValue2 = BitValueUtility.GetBitRangeValue((long) result, 8, 8);
+              long bitRangeValue3 = BitValueUtility.GetBitRangeValue((long) result, 16, 8);
+              colorList[index] = "#" + bitRangeValue1.ToString("X2") + bitRangeValue2.ToString("X2") + bitRangeValue3.ToString("X2");
+            }
+            else
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("色にParseできない " + strArray[index]));
+              return false;
+            }
+          }
+        }
+        int num1 = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num1 < usedAnalogChNum; ++chNum)
+        {
+          ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
+          switch (channel)
+          {
+            case 60:
+            case (ushort) byte.MaxValue:
+              continue;
+            default:
+              if (WgdFileIO.ParseLineColor(colorList, num1, channel, waveGraphFileState.Color))
+              {
+                ++num1;
+                continue;
+              }
+              return false;
+          }
+        }
+        for (int chNum1 = 0; chNum1 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num1 < usedAnalogChNum + usedChNum; ++chNum1)
+        {
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum1];
+          if ((int) channel != (int) byte.MaxValue)
+          {
+            if (!WgdFileIO.ParseLineColor(colorList, num1, (ushort) channel, waveGraphFileState.Color))
+              return false;
+            ++num1;
+          }
+        }
+      }
+      if (input5 != null)
+      {
+        string[] strArray = input5.Split(',');
+        if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定が不足 " + input5));
+          return false;
+        }
+        int num = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num < usedAnalogChNum; ++chNum)
+        {
+          ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
+          switch (channel)
+          {
+            case 60:
+            case (ushort) byte.MaxValue:
+              continue;
+            default:
+              int result;
+              if (int.TryParse(strArray[num + 1], out result))
+              {
+                waveGraphFileState.BoldState.Add((ushort) (byte) channel, result > 0);
+                ++num;
+                continue;
+              }
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[num + 1]));
+              return false;
+          }
+        }
+        for (int chNum1 = 0; chNum1 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num < usedAnalogChNum + usedChNum; ++chNum1)
+        {
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum1];
+          if ((int) channel != (int) byte.MaxValue)
+          {
+            int result;
+            if (int.TryParse(strArray[num + 1], out result))
+            {
+              waveGraphFileState.BoldState.Add((ushort) channel, result > 0);
+              ++num;
+            }
+            else
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[num + 1]));
+              return false;
+            }
+          }
+        }
+      }
+      if (input7 != null)
+      {
+        string[] strArray = input7.Split(',');
+        if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示設定が不足 " + input7));
+          return false;
+        }
+        int num = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num < usedAnalogChNum; ++chNum)
+        {
+          ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
+          switch (channel)
+          {
+            case 60:
+            case (ushort) byte.MaxValue:
+              continue;
+            default:
+              int result;
+              if (int.TryParse(strArray[num + 1], out result))
+              {
+                waveGraphFileState.ViewState.Add((ushort) (byte) channel, result != 0);
+                ++num;
+                continue;
+              }
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示にParseできない " + strArray[num + 1]));
+              return false;
+          }
+        }
+        for (int chNum1 = 0; chNum1 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num < usedAnalogChNum + usedChNum; ++chNum1)
+        {
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum1];
+          if ((int) channel != (int) byte.MaxValue)
+          {
+            int result;
+            if (int.TryParse(strArray[num + 1], out result))
+            {
+              waveGraphFileState.ViewState.Add((ushort) channel, result != 0);
+              ++num;
+            }
+            else
+            {
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示にParseできない " + strArray[num + 1]));
+              return false;
+            }
+          }
+        }
+      }
+      if (input6 != null)
+      {
+        string[] strArray = input6.Split(',');
+        if (((IEnumerable<string>) strArray).Count<string>() < 2)
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("スムージング値が不足 " + input6));
+          return false;
+        }
+        int result;
+        if (int.TryParse(strArray[1], out result))
+          waveGraphFileState.Smoothing = result;
+        else
+        {
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("スムージング値にParseできない " + strArray[1]));
+          return false;
+        }
+      }
+      return true;
+    }
+
+    private static bool ParseLineColor(
+      string[] colorList,
+      int dataCount,
+      ushort code,
+      Dictionary<ushort, Color> colors)
+    {
+      // Expects exactly "#" followed by six hex digits. A colour already recorded for the same
+      // code makes Dictionary.Add throw.
+      if (colorList[dataCount + 1].Length != 7 || colorList[dataCount + 1].IndexOf("#") != 0)
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定にParseできない " + colorList[dataCount + 1]));
+        return false;
+      }
+      string s1 = colorList[dataCount + 1].Substring(1, 2);
+      string s2 = colorList[dataCount + 1].Substring(3, 2);
+      string s3 = colorList[dataCount + 1].Substring(5, 2);
+      byte result1;
+      byte result2;
+      byte result3;
+      if (!byte.TryParse(s1, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out result1) || !byte.TryParse(s2, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out result2) || !byte.TryParse(s3, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out result3))
+      {
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定にParseできない " + colorList[dataCount + 1]));
+        return false;
+      }
+      colors.Add(code, Color.FromRgb(result1, result2, result3));
+      return true;
+    }
+
+    private static bool CheckRangeData(double min, double max, bool isYAxis)
+    {
+      if (max < min)
+        return false;
+      if (!isYAxis)
+        return true;
+      // Y ranges count as valid only when max >= min and the span divided by 10 is a whole number:
+      // 0..50 passes, 0..25 fails.
+      double num = Math.Abs(max - min) / 10.0;
+      return num == (double) (int) num;
+    }
+
+    private static void ConvertParameterDB(
+      List<WaveGraphicData.LightParameter> db,
+      List<MotorTypeParameter> linearDb)
+    {
+      // ToDictionary throws when two motor-type entries share an id.
+      Dictionary<int, MotorTypeParameter> dictionary = ((IEnumerable<MotorTypeParameter>) linearDb).ToDictionary<MotorTypeParameter, int>((Func<MotorTypeParameter, int>) (x => x.Id));
+      foreach (WaveGraphicData.LightParameter lightParameter in db)
+      {
+        MotorTypeParameter motorTypeParameter;
+        if (dictionary.TryGetValue(lightParameter.Id, out motorTypeParameter))
+        {
+          lightParameter.Name = motorTypeParameter.Name;
+          lightParameter.Unit = motorTypeParameter.Unit;
+          if (lightParameter.InputType == InputTypes.ENUM)
+            lightParameter.DisplayValue = motorTypeParameter.SelectItems[lightParameter.Value];
+        }
+      }
+    }
+  }
+}

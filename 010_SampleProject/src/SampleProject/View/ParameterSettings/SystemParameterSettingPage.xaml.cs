@@ -1,0 +1,634 @@
+using SolveRex.CustomControls;
+using System;
+using System.Linq;
+using System.Collections.Generic;
+using System.Windows;
+using System.Windows.Controls;
+using System.Windows.Data;
+using SampleProject.ViewModel.ParameterSettings;
+using SampleProject.Model.ParameterSettings;
+using System.Windows.Media;
+using SampleProject.Model.Managers;
+using System.Text;
+
+namespace SampleProject.View.ParameterSettings
+{
+    /// <summary>
+    /// システム-パラメータ設定画面のコードビハインドクラス
+    /// </summary>
+    public partial class SystemParameterSettingPage : Page
+    {
+        private SystemParameterSettingPageVm prevViewModel = null;
+
+        /// <summary>
+        /// Keys are compared by reference, since List&lt;Parameter&gt; does not override Equals, so
+        /// lookups only succeed with the same list instance used when the grid was built. The value
+        /// is the absolute column index in paramDataGrid, fixed columns included.
+        /// </summary>
+        private Dictionary<List<Parameter>, int> parameterDataGridColumnDictionary = new Dictionary<List<Parameter>, int>();
+
+        /// <summary>
+        /// コンストラクタ
+        /// </summary>
+        public SystemParameterSettingPage()
+        {
+            InitializeComponent();
+        }
+
+        /// <summary>
+        /// PageのDataContextChangedイベントハンドラ
+        /// </summary>
+        /// <param name="sender">イベント発生元のインスタンス</param>
+        /// <param name="e">イベントが発生したときの状態を格納した情報</param>
+        private void Page_DataContextChanged(object sender, DependencyPropertyChangedEventArgs e)
+        {
+            var viewModel = (SystemParameterSettingPageVm)this.DataContext;
+
+            if (viewModel == null)
+            {
+                if (prevViewModel != null)
+                {
+                    // The page's delegates are detached from the old view model so that it no
+                    // longer drives this page's grid after the DataContext is cleared.
+                    prevViewModel.InitDataGridColumnsAction = null;
+                    prevViewModel.ChangeDataGridColumnsVisibility = null;
+                    prevViewModel.ChangeDataGridColumnsHeader = null;
+                    prevViewModel.UpdateDataGridVisibleWidth = null;
+                }
+
+                return;
+            }
+
+            // The delegates must be set before the calls below, because those calls may invoke
+            // them to build the columns and change their visibility.
+            viewModel.InitDataGridColumnsAction = new Action(InitParameterDataGrid);
+            viewModel.ChangeDataGridColumnsVisibility = new Action<List<Parameter>, Visibility>(ChangeDataGridColiumnsVisibility);
+            viewModel.ChangeDataGridColumnsHeader = new Action<List<Parameter>, string>(ChangeDataGridColiumnsHeader);
+            viewModel.UpdateDataGridVisibleWidth = new Action(UpdateDataGridVisibleWidth);
+            this.prevViewModel = viewModel;
+
+            // Items are initialised first, then column visibility is applied, then the page update
+            // runs.
+            viewModel.InitParameterDataGridItems();
+            viewModel.ChangeDataGridColumnVisibility();
+            viewModel.UpdatePageDataContextChanged();
+        }
+
+        private void ChangeDataGridColiumnsVisibility(List<Parameter> columnParameterData, Visibility visibility)
+        {
+            int index;
+            if (parameterDataGridColumnDictionary.TryGetValue(columnParameterData, out index))
+            {
+                paramDataGrid.Columns[index].Visibility = visibility;
+            }
+        }
+
+        private void ChangeDataGridColiumnsHeader(List<Parameter> columnParameterData, string headerName)
+        {
+            int index;
+            if (parameterDataGridColumnDictionary.TryGetValue(columnParameterData, out index))
+            {
+                // The header is set through the dispatcher so this action can be called from a
+                // thread other than the UI thread.
+                Application.Current.Dispatcher.Invoke(() => paramDataGrid.Columns[index].Header = headerName);
+            }
+        }
+
+        /// <summary>
+        /// パラメータグリッドの初期化
+        /// </summary>
+        private void InitParameterDataGrid()
+        {
+            var viewModel = (SystemParameterSettingPageVm)this.DataContext;
+            if (viewModel is null) return;
+            // Visibilities are copied before the clear so that columns for parameter lists that
+            // survive a rebuild keep their shown or hidden state.
+            var prevVisibilities = new Dictionary<List<Parameter>, Visibility>();
+            foreach (KeyValuePair<List<Parameter>, Visibility> kvp in viewModel.ParameterVisibiliy)
+            {
+                prevVisibilities.Add(kvp.Key, kvp.Value);
+            }
+            viewModel.ParameterVisibiliy.Clear();
+            parameterDataGridColumnDictionary.Clear();
+            // The first 7 columns are the fixed ones and are kept. Only the per-drive columns
+            // generated by an earlier call are removed.
+            while (paramDataGrid.Columns.Count > 7)
+            {
+                paramDataGrid.Columns.RemoveAt(paramDataGrid.Columns.Count - 1);
+            }
+
+            int fixedColumnsCount = paramDataGrid.Columns.Count;
+            var count = 0;
+            // This seeds the running count of visible columns with those that were already
+            // visible, so the limit below counts old and new columns together.
+            var newColumnCount = prevVisibilities.Count(x => x.Value == Visibility.Visible);
+            // The column order follows the enumeration order of ParameterDatas. Count is the index
+            // used in every Parameters[...] and IsDifferFlags[...] binding, so each row item must
+            // list its parameters in that same order.
+            foreach (var kvp in WelvarexManager.Instance.ParameterDatas)
+            {
+                var isFileData = WelvarexManager.Instance.ParameterFileDatas.ContainsKey(kvp.Key);
+                var templateSelector = new ParameterDataGridCellEditTemplateSelector(7)
+                {
+                    NumericTemplate = CreateNumericEditTemplate(count, isFileData, viewModel.IsHexInputMode),
+                    EnumTemplate = CreateEnumEditTemplate(count, isFileData),
+                    BoolTemplate = CreateBoolEditTemplate(count, isFileData),
+                    NullTemplate = CreateNullTemplate()
+                };
+
+                // In out-of-range mode the whole selector is replaced. Enum cells then get a
+                // numeric editor in place of the combo box, and the double template takes limits
+                // from MaxValueOutOfRange and MinValueOutOfRange.
+                if (viewModel.EnableOutOfRange)
+                {
+                    templateSelector = new ParameterDataGridCellEditTemplateSelector(7)
+                    {
+                        UseDoubleTemplate = true,
+                        NumericTemplate = CreateOutOfRangeNumericEditTemplate(count, isFileData, viewModel.IsHexInputMode),
+                        DoubleTemplate = CreateOutOfRangeDoubleEditTemplate(count, isFileData, viewModel.IsHexInputMode),
+                        EnumTemplate = CreateOutOfRangeNumericEditTemplate(count, isFileData, viewModel.IsHexInputMode),
+                        BoolTemplate = CreateBoolEditTemplate(count, isFileData),
+                        NullTemplate = CreateNullTemplate()
+                    };
+                }
+
+                // The trigger value is the string "True". WPF converts it to the bound property's
+                // type for the comparison.
+                var isDifferTrigger = new DataTrigger
+                {
+                    // IsDifferFlags[列番号]バインディングで差異ありのフラグを参照
+
+                    Binding = new Binding($"IsDifferFlags[{count}]"),
+                    Value = "True",
+                    Setters = { new System.Windows.Setter { Property = System.Windows.Controls.Control.BackgroundProperty, Value = new SolidColorBrush(Color.FromRgb(255, 224, 178)) } }
+                };
+
+                var isCellSelectedTrigger = true;
+                // This trigger is added to Triggers before isDifferTrigger. When both match, the
+                // later trigger's Background wins, so a differing cell keeps its highlight colour
+                // while selected. Only the border takes the selection colour.
+                var welvarexSelectedTrigger = new Trigger
+                {
+                    // DataGridCell.IsSelectedのフラグを参照
+
+                    Property = DataGridCell.IsSelectedProperty,
+                    Value = isCellSelectedTrigger,
+                    Setters =
+                    {
+                        new System.Windows.Setter
+                        {
+                            Property = System.Windows.Controls.Control.BackgroundProperty,
+                            Value = new SolidColorBrush(Color.FromRgb(215, 225, 255))
+                        },
+                        new System.Windows.Setter
+                        {
+                            Property = System.Windows.Controls.Control.BorderBrushProperty,
+                            Value = new SolidColorBrush(Color.FromRgb(215, 225, 255))
+                        }
+                    }
+                };
+
+                // DataGridCellのスタイル
+                var dataGridCellStyle = new Style(typeof(DataGridCell))
+                {
+                    Setters =
+                    {
+                        new System.Windows.Setter
+                        {
+                            Property = System.Windows.Controls.Control.BorderBrushProperty,
+                            Value = new SolidColorBrush(Color.FromRgb(189, 189, 189))
+                        }
+                    },
+                    Triggers =
+                    {
+                        welvarexSelectedTrigger,
+                        isDifferTrigger
+                    }
+                };
+
+                var dataGridTemplateColumn = new DataGridTemplateColumn()
+                {
+                    Header = new TextBlock()
+                    {
+                        Text = kvp.Key,
+                        TextTrimming = TextTrimming.CharacterEllipsis
+                    },
+                    Width = 270,
+                    CellTemplateSelector = templateSelector,
+                    CellStyle = dataGridCellStyle
+                };
+
+                // Columns whose parameter list existed before keep their old visibility.
+                if (prevVisibilities.ContainsKey(kvp.Value))
+                {
+                    dataGridTemplateColumn.Visibility = prevVisibilities[kvp.Value];
+                }
+                else if (newColumnCount < 32)
+                {
+                    ++newColumnCount;
+                }
+                else
+                {
+                    dataGridTemplateColumn.Visibility = Visibility.Collapsed;
+                }
+
+                paramDataGrid.Columns.Add(dataGridTemplateColumn);
+                // The view model's visibility map is refilled in column order with the same list
+                // instances, which keeps it in step with parameterDataGridColumnDictionary.
+                viewModel.ParameterVisibiliy.Add(kvp.Value, dataGridTemplateColumn.Visibility);
+                // This is the absolute column index. With 7 fixed columns, the third generated
+                // column (count 2) is stored as 9.
+                parameterDataGridColumnDictionary.Add(kvp.Value, count + fixedColumnsCount);
+
+                ++count;
+            }
+        }
+
+        /// <summary>
+        /// 数値編集用テンプレート作成
+        /// </summary>
+        /// <param name="columnNo">列番号</param>
+        /// <param name="isFileData">ファイルデータ判定。</param>
+        /// <returns>DataTemplate</returns>
+        private DataTemplate CreateNumericEditTemplate(int columnNo, bool isFileData, bool isHexInputMode)
+        {
+            // The binding path indexes the row item's Parameters collection by column number. For
+            // example, column 3 binds to "Parameters[3].NumericValue".
+            string bindTarget = "Parameters[" + columnNo.ToString() + "]";
+
+            if (isHexInputMode)
+            {
+                var editTemplate = new FrameworkElementFactory(typeof(NumericBoxHex));
+                editTemplate.SetValue(NumericBoxHex.MarginProperty, new Thickness(4));
+
+                editTemplate.SetValue(
+                    NumericBoxHex.I64ValueProperty,
+                    new Binding(bindTarget + ".NumericValue")
+                    {
+                        Mode = BindingMode.TwoWay,
+                        UpdateSourceTrigger = UpdateSourceTrigger.PropertyChanged
+                    });
+
+                editTemplate.SetValue(NumericBoxHex.MaximumProperty, new Binding(bindTarget + ".MaxValue"));
+                editTemplate.SetValue(NumericBoxHex.MinimumProperty, new Binding(bindTarget + ".MinValue"));
+
+                editTemplate.SetValue(NumericBoxHex.StyleProperty, (Style)FindResource("ConetTextBox"));
+                editTemplate.SetValue(NumericBoxHex.IsI64ValueProperty, true);
+
+                // Columns for file data are always read-only. Other columns follow the parameter's
+                // CanEdit.
+                if (isFileData)
+                {
+                    editTemplate.SetValue(NumericBoxHex.IsEnabledProperty, false);
+                }
+                else
+                {
+                    editTemplate.SetValue(NumericBoxHex.IsEnabledProperty, new Binding(bindTarget + ".CanEdit"));
+                }
+
+                editTemplate.AddHandler(Control.GotFocusEvent, new RoutedEventHandler(NumericBoxHex_GotFocus));
+                // Tag carries the cell's Parameter so that the GotFocus handler can report which
+                // parameter was focused.
+                editTemplate.SetValue(NumericBoxHex.TagProperty, new Binding(bindTarget));
+                return new DataTemplate() { VisualTree = editTemplate };
+            }
+            else
+            {
+                var editTemplate = new FrameworkElementFactory(typeof(NumericBox));
+
+                editTemplate.SetValue(NumericBoxHex.MarginProperty, new Thickness(4));
+
+                editTemplate.SetValue(
+                    NumericBox.DecimalPlacesProperty,
+                    new Binding(bindTarget + ".DecimalPlaces"));
+
+                editTemplate.SetValue(
+                    NumericBox.LongValueProperty,
+                    new Binding(bindTarget + ".NumericValue")
+                    {
+                        Mode = BindingMode.TwoWay,
+                        UpdateSourceTrigger = UpdateSourceTrigger.PropertyChanged
+                    });
+
+                editTemplate.SetValue(NumericBox.MaximumProperty, new Binding(bindTarget + ".MaxValue"));
+                editTemplate.SetValue(NumericBox.MinimumProperty, new Binding(bindTarget + ".MinValue"));
+
+                editTemplate.SetValue(NumericBox.StyleProperty, (Style)FindResource("ConetTextBox"));
+                editTemplate.SetValue(NumericBox.IsLongValueProperty, true);
+
+                // Value and LongValue are both bound two-way to the same NumericValue.
+                editTemplate.SetValue(
+                    NumericBox.ValueProperty,
+                    new Binding(bindTarget + ".NumericValue")
+                    {
+                        Mode = BindingMode.TwoWay,
+                        UpdateSourceTrigger = UpdateSourceTrigger.PropertyChanged
+                    });
+
+                if (isFileData)
+                {
+                    editTemplate.SetValue(NumericBoxHex.IsEnabledProperty, false);
+                }
+                else
+                {
+                    editTemplate.SetValue(NumericBoxHex.IsEnabledProperty, new Binding(bindTarget + ".CanEdit"));
+                }
+
+                editTemplate.AddHandler(Control.GotFocusEvent, new RoutedEventHandler(NumericBox_GotFocus));
+                editTemplate.SetValue(NumericBox.TagProperty, new Binding(bindTarget));
+                return new DataTemplate() { VisualTree = editTemplate };
+            }
+        }
+
+        private void NumericBox_GotFocus(object sender, RoutedEventArgs e)
+        {
+            var textBox = e.OriginalSource as NumericBox;
+            if (textBox is null)
+            {
+                return;
+            }
+
+            SetNumericBoxSelectedParameter(textBox);
+        }
+
+        private void NumericBoxHex_GotFocus(object sender, RoutedEventArgs e)
+        {
+            var textBox = e.OriginalSource as NumericBoxHex;
+            if (textBox is null)
+            {
+                return;
+            }
+
+            SetNumericBoxSelectedParameter(textBox);
+        }
+
+        /// <summary>
+        /// This records the focused row and parameter on the view model. It returns without change
+        /// if the row item, the view model or the Tag is not of the expected type.
+        /// </summary>
+        private void SetNumericBoxSelectedParameter(TextBox textBox)
+        {
+            var rowItem = textBox.DataContext as ParameterDataGridRowItem;
+            if (rowItem is null)
+            {
+                return;
+            }
+
+            var viewModel = this.DataContext as SystemParameterSettingPageVm;
+            if (viewModel is null)
+            {
+                return;
+            }
+
+            var parameter = textBox.Tag as Parameter;
+            if (parameter is null)
+            {
+                return;
+            }
+
+            // The index is the row's position in ParameterDataGridRows, or -1 when the row is not
+            // in that collection.
+            var index = viewModel.ParameterDataGridRows.Select((RowItem, Index) => new { RowItem, Index })
+                                                       .FirstOrDefault(x => x.RowItem == rowItem)?.Index ?? -1;
+
+            viewModel.SelectedParameterIndex = index;
+            viewModel.NumericBoxSelectedParameter = parameter;
+        }
+
+        /// <summary>
+        /// Enum編集用テンプレート作成
+        /// </summary>
+        /// <param name="columnNo">列番号</param>
+        /// <param name="isFileData">ファイルデータ判定。</param>
+        /// <returns>DataTemplate</returns>
+        private DataTemplate CreateEnumEditTemplate(int columnNo, bool isFileData)
+        {
+            string bindTarget = "Parameters[" + columnNo.ToString() + "]";
+            // The doubled braces in the interpolated string produce literal braces, giving
+            // IsEnabled='{Binding Parameters[n].CanEdit}' in the XAML.
+            var xamlIsEnabled = $"IsEnabled='{{Binding {bindTarget}.CanEdit}}'";
+            if (isFileData)
+            {
+                xamlIsEnabled = "IsEnabled='False'";
+            }
+
+            var sb = new System.Text.StringBuilder();
+            sb.Append("<DataTemplate ");
+            sb.Append("xmlns='http://schemas.microsoft.com/winfx/2006/xaml/presentation' ");
+            sb.Append("xmlns:x='http://schemas.microsoft.com/winfx/2006/xaml' ");
+            sb.Append("xmlns:custom='clr-namespace:SolveRex.CustomControls;assembly=SolveRex'>");
+            sb.Append("<ComboBox Width='Auto' Margin='4' HorizontalAlignment='Stretch' ItemsSource='{Binding " + bindTarget + ".SelectItems}'  SelectedIndex='{Binding " + bindTarget + ".SelectedIndex, UpdateSourceTrigger=PropertyChanged}' " + xamlIsEnabled + "/>");
+            sb.Append("</DataTemplate> ");
+
+            return (DataTemplate)System.Windows.Markup.XamlReader.Load(
+                System.Xml.XmlReader.Create(
+                    new System.IO.StringReader(sb.ToString())));
+        }
+
+        /// <summary>
+        /// BOOL編集用テンプレート作成
+        /// </summary>
+        /// <param name="columnNo">列番号</param>
+        /// <param name="isFileData">ファイルデータ判定。</param>
+        /// <returns>DataTemplate</returns>
+        private DataTemplate CreateBoolEditTemplate(int columnNo, bool isFileData)
+        {
+            string bindTarget = "Parameters[" + columnNo.ToString() + "]";
+            var xamlIsEnabled = $"IsEnabled='{{Binding {bindTarget}.CanEdit}}'";
+            if (isFileData)
+            {
+                xamlIsEnabled = "IsEnabled='False'";
+            }
+
+            var sb = new System.Text.StringBuilder();
+            sb.Append("<DataTemplate ");
+            sb.Append("xmlns='http://schemas.microsoft.com/winfx/2006/xaml/presentation' ");
+            sb.Append("xmlns:x='http://schemas.microsoft.com/winfx/2006/xaml' ");
+            sb.Append("xmlns:custom='clr-namespace:SolveRex.CustomControls;assembly=SolveRex'>");
+            // IsEnabled is set on the WrapPanel, so it disables both radio buttons together.
+            sb.Append("<WrapPanel " + xamlIsEnabled + "> ");
+            sb.Append("<RadioButton Margin='0,-2' Style='{StaticResource ResourceKey=ConetRadioButton}' IsChecked='{Binding " + bindTarget + ".IsCheckedItem0,  UpdateSourceTrigger=PropertyChanged}'  Content='{Binding " + bindTarget + ".SelectItems[0]}' />");
+            sb.Append("<RadioButton Margin='4,-2' Content='{Binding " + bindTarget + ".SelectItems[1]}'>");
+            sb.Append("<RadioButton.Style>");
+            sb.Append("<Style TargetType='{x:Type RadioButton}' BasedOn='{StaticResource ResourceKey=ConetRadioButton}'>");
+            sb.Append("<Style.Triggers>");
+            // The second button is only checked by this trigger when IsCheckedItem0 is false. It
+            // has no IsChecked binding of its own, so the value is written back only through the
+            // first button.
+            sb.Append("<DataTrigger Binding='{Binding " + bindTarget + ".IsCheckedItem0}' Value='false'>");
+            sb.Append("<Setter Property='IsChecked' Value='True' />");
+            sb.Append("</DataTrigger>");
+            sb.Append("</Style.Triggers>");
+            sb.Append("</Style>");
+            sb.Append("</RadioButton.Style>");
+            sb.Append("</RadioButton>");
+            sb.Append("</WrapPanel> ");
+            sb.Append("</DataTemplate> ");
+
+            return (DataTemplate)System.Windows.Markup.XamlReader.Load(
+                System.Xml.XmlReader.Create(
+                    new System.IO.StringReader(sb.ToString())));
+        }
+
+        /// <summary>
+        /// 数値編集用テンプレート作成 (範囲外入力用)
+        /// </summary>
+        /// <param name="columnNo">列番号</param>
+        /// <param name="isFileData">ファイルデータ判定。</param>
+        /// <returns>DataTemplate</returns>
+        private DataTemplate CreateOutOfRangeNumericEditTemplate(int columnNo, bool isFileData, bool isHexInputMode)
+        {
+            string bindTarget = "Parameters[" + columnNo.ToString() + "]";
+
+            var xamlIsEnabled = $"IsEnabled='{{Binding {bindTarget}.CanEdit}}'";
+            if (isFileData)
+            {
+                xamlIsEnabled = "IsEnabled='False'";
+            }
+
+            // Out-of-range numeric input is limited only by the int range, not by the parameter's
+            // own limits.
+            int maximum = int.MaxValue;
+            int minimum = int.MinValue;
+
+            var sb = new System.Text.StringBuilder();
+            sb.Append("<DataTemplate ");
+            sb.Append("xmlns='http://schemas.microsoft.com/winfx/2006/xaml/presentation' ");
+            sb.Append("xmlns:x='http://schemas.microsoft.com/winfx/2006/xaml' ");
+            sb.Append("xmlns:custom='clr-namespace:SolveRex.CustomControls;assembly=SolveRex'>");
+
+            if (isHexInputMode)
+            {
+                sb.Append("<custom:NumericBoxHex Margin='4' I64Value='{Binding " + bindTarget + ".NumericValue, Mode=TwoWay, UpdateSourceTrigger=PropertyChanged }'  Maximum='" + maximum.ToString() + "' Minimum='" + minimum.ToString() + "' Style='{StaticResource ResourceKey=ConetTextBox}' IsI64Value='True' " + xamlIsEnabled + " />");
+            }
+            else
+            {
+                sb.Append("<custom:NumericBox Margin='4' DecimalPlaces='{Binding " + bindTarget + ".DecimalPlaces}'  LongValue='{Binding " + bindTarget + ".NumericValue, Mode=TwoWay, UpdateSourceTrigger=PropertyChanged }'  Maximum='" + maximum.ToString() + "' Minimum='" + minimum.ToString() + "' Style='{StaticResource ResourceKey=ConetTextBox}'  IsLongValue='True' Value='{Binding " + bindTarget + ".NumericValue, Mode=TwoWay, UpdateSourceTrigger=PropertyChanged}' " + xamlIsEnabled + " />");
+            }
+
+            sb.Append("</DataTemplate> ");
+
+            return (DataTemplate)System.Windows.Markup.XamlReader.Load(
+                System.Xml.XmlReader.Create(
+                    new System.IO.StringReader(sb.ToString())));
+        }
+
+        /// <summary>
+        /// 数値編集用テンプレート作成 (範囲外入力用)
+        /// </summary>
+        /// <param name="columnNo">列番号</param>
+        /// <param name="isFileData">ファイルデータ判定。</param>
+        /// <returns>DataTemplate</returns>
+        private DataTemplate CreateOutOfRangeDoubleEditTemplate(int columnNo, bool isFileData, bool isHexInputMode)
+        {
+            string bindTarget = "Parameters[" + columnNo.ToString() + "]";
+
+            var xamlIsEnabled = $"IsEnabled='{{Binding {bindTarget}.CanEdit}}'";
+            if (isFileData)
+            {
+                xamlIsEnabled = "IsEnabled='False'";
+            }
+
+            var sb = new StringBuilder();
+            sb.Append("<DataTemplate ");
+            sb.Append("xmlns='http://schemas.microsoft.com/winfx/2006/xaml/presentation' ");
+            sb.Append("xmlns:x='http://schemas.microsoft.com/winfx/2006/xaml' ");
+            sb.Append("xmlns:custom='clr-namespace:SolveRex.CustomControls;assembly=SolveRex'>");
+
+            if (isHexInputMode)
+            {
+                sb.Append("<custom:NumericBoxHex Margin='4' I64Value='{Binding " + bindTarget + ".NumericValue, Mode=TwoWay, UpdateSourceTrigger=PropertyChanged }'  Maximum='{Binding " + bindTarget + ".MaxValueOutOfRange}' Minimum='{Binding " + bindTarget + ".MinValueOutOfRange}' Style='{StaticResource ResourceKey=ConetTextBox}' IsI64Value='True' " + xamlIsEnabled + " />");
+            }
+            else
+            {
+                sb.Append("<custom:NumericBox Margin='4' DecimalPlaces='{Binding " + bindTarget + ".DecimalPlaces}'  LongValue='{Binding " + bindTarget + ".NumericValue, Mode=TwoWay, UpdateSourceTrigger=PropertyChanged }'  Maximum='{Binding " + bindTarget + ".MaxValueOutOfRange}' Minimum='{Binding " + bindTarget + ".MinValueOutOfRange}' Style='{StaticResource ResourceKey=ConetTextBox}'  IsLongValue='True' Value='{Binding " + bindTarget + ".NumericValue, Mode=TwoWay, UpdateSourceTrigger=PropertyChanged}' " + xamlIsEnabled + " />");
+            }
+
+            sb.Append("</DataTemplate> ");
+
+            return (DataTemplate)System.Windows.Markup.XamlReader.Load(
+                System.Xml.XmlReader.Create(
+                    new System.IO.StringReader(sb.ToString())));
+        }
+
+        /// <summary>
+        /// Null編集用テンプレート作成
+        /// </summary>
+        /// <returns>DataTemplate</returns>
+        private DataTemplate CreateNullTemplate()
+        {
+            // Cells with no parameter show an empty grey border and offer no editor.
+            var sb = new System.Text.StringBuilder();
+            sb.Append("<DataTemplate ");
+            sb.Append("xmlns='http://schemas.microsoft.com/winfx/2006/xaml/presentation' ");
+            sb.Append("xmlns:x='http://schemas.microsoft.com/winfx/2006/xaml' ");
+            sb.Append("xmlns:custom='clr-namespace:SolveRex.CustomControls;assembly=SolveRex'>");
+            sb.Append("<Border Background='LightGray' /> ");
+            sb.Append("</DataTemplate> ");
+
+            return (DataTemplate)System.Windows.Markup.XamlReader.Load(
+                System.Xml.XmlReader.Create(
+                    new System.IO.StringReader(sb.ToString())));
+        }
+
+        /// <summary>
+        /// パラメータ一覧表示部分のサイズ変更イベントハンドラ
+        /// </summary>
+        /// <param name="sender">イベント発生元のインスタンス</param>
+        /// <param name="e">イベントが発生したときの状態を格納した情報</param>
+        private void Grid_SizeChanged(object sender, SizeChangedEventArgs e)
+        {
+            UpdateDataGridVisibleWidth();
+        }
+
+        /// <summary>
+        /// パラメータ一覧のレイアウトが更新されたときに発生
+        /// </summary>
+        /// <param name="sender">イベント発生元のインスタンス</param>
+        /// <param name="e">イベントが発生したときの状態を格納した情報</param>
+        private void ParamDataGrid_LayoutUpdated(object sender, EventArgs e)
+        {
+            UpdateDataGridVisibleWidth();
+        }
+
+        /// <summary>
+        /// データグリッドの横幅を表示列の最大幅に更新
+        /// </summary>
+        private void UpdateDataGridVisibleWidth()
+        {
+            // 固定列の幅 + 可変列の最大幅を表示列の幅とする
+            double columnsWidth = paramDataGrid.Columns.Take(7).Sum(x => x.ActualWidth);
+            // The visible width is the sum of the fixed columns plus only the widest generated
+            // column. For example, fixed columns totalling 500 and a widest column of 270 give
+            // 770.
+            columnsWidth += paramDataGrid.Columns.Skip(7).Max(x => x.ActualWidth);
+
+            if (scrollViewer.ActualWidth >= columnsWidth)
+            {
+                scrollViewer.HorizontalScrollBarVisibility = ScrollBarVisibility.Disabled;
+                // A width of NaN means Auto, so the grid fills the scroll viewer when everything
+                // fits.
+                paramDataGrid.Width = double.NaN;
+            }
+            else
+            {
+                scrollViewer.HorizontalScrollBarVisibility = ScrollBarVisibility.Auto;
+                // When the columns do not fit, the grid is given an explicit width so that the
+                // horizontal scroll bar can appear.
+                paramDataGrid.Width = columnsWidth;
+            }
+        }
+
+        /// <summary>
+        /// ポップアップMouseDown時処理
+        /// </summary>
+        /// <param name="sender">送信元</param>
+        /// <param name="e">イベント引数</param>
+        private void CustomPopup_MouseDown(object sender, System.Windows.Input.MouseButtonEventArgs e)
+        {
+            // Marking the event handled stops the mouse-down from routing on to elements beyond
+            // the popup.
+            e.Handled = true;
+        }
+    }
+}

@@ -1,0 +1,32 @@
+using System.Windows.Controls;
+using System.Windows.Navigation;
+
+namespace SampleProject.View.Setup
+{
+    /// <summary>
+    /// SetupPage.xaml の相互作用ロジック
+    /// </summary>
+    public partial class SetupPage : Page
+    {
+        public SetupPage()
+        {
+            InitializeComponent();
+        }
+
+        /// <summary>
+        /// Back, Forward and Refresh are cancelled so the frame never leaves its page through
+        /// history.
+        /// </summary>
+        private void CurrentFrame_Navigating(object sender, NavigatingCancelEventArgs e)
+        {
+            switch (e.NavigationMode)
+            {
+                case NavigationMode.Back:
+                case NavigationMode.Forward:
+                case NavigationMode.Refresh:
+                    e.Cancel = true;
+                    break;                   
+            }
+        }
+    }
+}

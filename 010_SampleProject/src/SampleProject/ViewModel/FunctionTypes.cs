@@ -1,0 +1,23 @@
+namespace SampleProject.ViewModel
+{
+    /// <summary>
+    /// Function types
+    /// </summary>
+    public enum FunctionTypes
+    {
+        /// <summary> パラメータ設定</summary>
+        ParamererSetting = 0,
+
+        /// <summary> モニタ</summary>
+        Monitor,
+
+        /// <summary> ロギング</summary>
+        Logging,
+
+        /// <summary>チューニング</summary>
+        Adjustment,
+
+        /// <summary> 機器情報 </summary>
+        DeviceInfo,
+    }
+}

@@ -1,0 +1,76 @@
+using System;
+
+namespace SampleProject.ViewModel.SettingCommon
+{
+    /// <summary>
+    /// 比較モード
+    /// </summary>
+    public enum ComparisonMode
+    {
+        None,
+        Column,             // 他列のパラメータとの比較
+        DefaultValue,       // 出荷時との比較
+        /// <summary>
+        /// Factory-default comparison that pairs with the TypicalModel comparison types.
+        /// </summary>
+        DefaultValueOfTypicalValue,     // 出荷時との比較
+    }
+
+    /// <summary>
+    /// 比較のタイプ
+    /// </summary>
+    public enum ComparisonType
+    {
+        /// <summary>
+        /// Every mode except None appears here twice, once plain and once WithFilter.
+        /// </summary>
+        None,
+        DiffOtherColumnParameter,
+        DiffOtherColumnParameterWithFilter,
+        DiffFactoryDefaultValue,
+        DiffFactoryDefaultValueWithFilter,
+        DiffFactoryDefaultValueOfTypicalModel,
+        DiffFactoryDefaultValueWithFilterOfTypicalModel,
+    }
+
+    /// <summary>
+    /// Shared contract for setting pages, covering search, hex input, setting checks and
+    /// post-render work.
+    /// </summary>
+    public interface ISettingPage
+    {
+        /// <summary>
+        /// Pageのデータコンテキストを更新したときのイベント
+        /// </summary>
+        event EventHandler UpdatePageDataContextChangedHandler;
+
+        /// <summary>
+        /// Read-only here, so callers cannot switch search on or off through this interface.
+        /// </summary>
+        bool IsEnableSearch { get; }
+        /// <summary>
+        /// 検索語
+        /// </summary>
+        string SearchWord { get; set; }
+
+        /// <summary>
+        /// 16進数入力モードか
+        /// </summary>
+        bool IsHexInputMode { get; set; }
+
+        /// <summary>
+        /// 検索語を更新する
+        /// </summary>
+        void UpdateSearchWord(string searchWord);
+
+        /// <summary>
+        /// 設定値チェック処理
+        /// </summary>
+        bool CheckSetting();
+        /// <summary>
+        /// ページ表示切替時(ParameterDataGridの設定が終わった後)に呼び出されるレンダリング後の処理
+        /// パラメータレイアウトの関係で、ParameterDataGridの内部的な処理が終わった後に処理したいものを書く
+        /// </summary>
+        void ContentRendered();
+    }
+}
