@@ -224,7 +224,30 @@ namespace SolveRex
             /// <summary>
             /// 「はい」ボタン、「いいえ」ボタン、「キャンセル」ボタンを表示する場合に指定します。
             /// </summary>
-            YesNoCancel
+            YesNoCancel,
+
+            /// <summary>
+            /// 「はい」ボタン、「キャンセル」ボタンを表示する場合に指定します。
+            /// </summary>
+            YesCancel,
+
+            /// <summary>
+            /// The names below are the ones the callers use; ButtonsOf gives the buttons each one
+            /// shows, and IconOf the icon it shows when the caller passes none.
+            /// </summary>
+            Ok, OkOnly, OnlyOK, OkDialog, Normal, Message,
+            OKCancel, OkAndCancel, AcceptCancel, OkNg,
+            YesOrNo, SelectYesNoCancel, Ynq,
+            Error, ERROR, Information, Info, Informative, Alert, Forbidden,
+            Warning, Question, Confirm, Confirmation, Conf,
+        }
+
+        /// <summary>
+        /// ダイアログの結果を表します。
+        /// </summary>
+        public enum MessageResults
+        {
+            None,
         }
 
         /// <summary>
@@ -239,6 +262,12 @@ namespace SolveRex
             Yes,
             No,
             Cancel,
+            /// <summary>
+            /// The first button shown (Yes or OK).
+            /// </summary>
+            Button1 = Yes,
+            First = Yes,
+            OK = Yes,
         }
 
         /// <summary>
@@ -254,6 +283,8 @@ namespace SolveRex
             Information, 
             Question,
             Warning,
+            Stop,
+            QuestToResetParam,
             /// <summary>
             /// Loading shows the rotating WaitIcon instead of a system bitmap.
             /// </summary>
@@ -272,8 +303,8 @@ namespace SolveRex
             {
                 // This also replaces a Result that was set before such a close, so only the
                 // command handlers can yield Yes, OK or a chosen No/Cancel.
-                this.Result = this.messageTypes == MessageTypes.YesNo ? 
-                    MessageBoxResult.No : this.messageTypes == MessageTypes.OkCancel ? 
+                this.Result = ButtonsOf(this.messageTypes) == MessageTypes.YesNo ? 
+                    MessageBoxResult.No : ButtonsOf(this.messageTypes) == MessageTypes.OkCancel || ButtonsOf(this.messageTypes) == MessageTypes.YesCancel ? 
                     MessageBoxResult.Cancel : MessageBoxResult.None;
             }
 
@@ -323,7 +354,7 @@ namespace SolveRex
             // OnClosing picks the result.
             this.ESCKeyCommand = new DelegateCommand(base.Close);
 
-            switch (type)
+            switch (ButtonsOf(type))
             {
                 case MessageTypes.None:
                     this.YesCommand = null;
@@ -404,6 +435,20 @@ namespace SolveRex
                             break;
                     }
                     break;
+                case MessageTypes.YesCancel:
+                    this.YesCommand = new DelegateCommand(this.ExecuteYesCommand);
+                    this.NoCommand = null;
+                    this.OkCommand = null;
+                    this.CancelCommand = new DelegateCommand(this.ExecuteCancelCommand);
+                    if (defaultButton == DefaultButton.Cancel)
+                    {
+                        this.CancelButton.Focus();
+                    }
+                    else
+                    {
+                        this.YesButton.Focus();
+                    }
+                    break;
             }
             // OnClosing reads this to choose the result when the dialog is dismissed without a
             // button.
@@ -430,7 +475,7 @@ namespace SolveRex
         /// <returns>結果(Yes/No/OK/キャンセル)</returns>
         public static MessageBoxResult ShowDialog(MessageTypes type,
             string message,
-            Window owner,
+            Window owner = null,
             DefaultButton defaultButton = DefaultButton.Yes,
             string title = "",
             MessageBoxIcon iconType = MessageBoxIcon.None,
@@ -440,7 +485,7 @@ namespace SolveRex
 
             dialog.Title = title;
             dialog.message.Text = message;
-            SetDialogIcon(dialog, iconType);
+            SetDialogIcon(dialog, iconType == MessageBoxIcon.None ? IconOf(type) : iconType);
 
             // 0 means the process default culture. DefaultThreadCurrentCulture is null unless it
             // has been set somewhere, and then this line throws NullReferenceException.
@@ -463,23 +508,23 @@ namespace SolveRex
         /// ダイアログ(メッセージボックスの代替)を表示します
         /// </summary>
         /// <param name="type">メッセージボックスの種類</param>
-        /// <param name="message">メッセージ</param>
-        /// <param name="owner">メッセージボックスを発行するウィンドウ</param>
-        /// <param name="buttonContents">ボタン名<para>配列0 [OK/はい]配列1 [いいえ/キャンセル]の順</para><para>使わないボタンは""で渡します。</para></param>
-        /// <param name="iconType">アイコンの種類</param>
+        /// <param name="msg">メッセージ</param>
+        /// <param name="parent">メッセージボックスを発行するウィンドウ</param>
+        /// <param name="buttonLabels">ボタン名<para>配列0 [OK/はい]配列1 [いいえ/キャンセル]の順</para><para>使わないボタンは""で渡します。</para></param>
+        /// <param name="icon">アイコンの種類</param>
         /// <param name="culture">言語 1033(英語)/1042(韓国語)/1041(日本語)/2052(簡体中国語)</param>
         /// <returns>結果(Yes/No/OK/キャンセル)</returns>
         public static MessageBoxResult ShowDialogEx(MessageTypes type,
-            string message,
-            Window owner,
-            string[] buttonContents,
-            MessageBoxIcon iconType = MessageBoxIcon.None,
+            string msg,
+            Window parent,
+            string[] buttonLabels,
+            MessageBoxIcon icon = MessageBoxIcon.None,
             int culture = 0)
         {
             // An empty checkbox caption keeps the checkbox collapsed through its style triggers;
             // the checked state is discarded.
             bool isCheckResult;
-            return ShowDialogEx(type, message, owner, buttonContents, string.Empty, out isCheckResult, iconType, culture);
+            return ShowDialogEx(type, msg, parent, buttonLabels, string.Empty, out isCheckResult, icon, culture);
         }
 
         /// <summary>
@@ -513,7 +558,7 @@ namespace SolveRex
             // returns.
             isCheckResult = false;
 
-            SetDialogIcon(dialog, iconType);
+            SetDialogIcon(dialog, iconType == MessageBoxIcon.None ? IconOf(type) : iconType);
 
             // The localized captions come first, and a non-empty entry in buttonContents then
             // overrides one caption.
@@ -527,7 +572,7 @@ namespace SolveRex
             // Entries map by position to the buttons shown: OK → [0]; YesNo and OkCancel → [0],
             // [1]; YesNoCancel → [0] Yes, [1] No, [2] Cancel. If the array is shorter than the
             // type needs, none of the captions are replaced, and a null array throws.
-            switch (type)
+            switch (ButtonsOf(type))
             {
                 case MessageTypes.OK:
                     if (buttonContents.Length >= 1)
@@ -559,6 +604,19 @@ namespace SolveRex
                         if (buttonContents[0] != string.Empty)
                         {
                             dialog.OKButton.Content = buttonContents[0];
+                        }
+                        if (buttonContents[1] != string.Empty)
+                        {
+                            dialog.CancelButton.Content = buttonContents[1];
+                        }
+                    }
+                    break;
+                case MessageTypes.YesCancel:
+                    if (buttonContents.Length >= 2)
+                    {
+                        if (buttonContents[0] != string.Empty)
+                        {
+                            dialog.YesButton.Content = buttonContents[0];
                         }
                         if (buttonContents[1] != string.Empty)
                         {
@@ -627,10 +685,75 @@ namespace SolveRex
         #region private static method
 
         /// <summary>
+        /// The button layout a message type shows: None, OK, YesNo, OkCancel, YesNoCancel or
+        /// YesCancel.
+        /// </summary>
+        public static MessageTypes ButtonsOf(MessageTypes type)
+        {
+            switch (type)
+            {
+                case MessageTypes.None:
+                case MessageTypes.YesNo:
+                case MessageTypes.OkCancel:
+                case MessageTypes.YesNoCancel:
+                case MessageTypes.YesCancel:
+                    return type;
+                case MessageTypes.YesOrNo:
+                case MessageTypes.Warning:
+                case MessageTypes.Question:
+                case MessageTypes.Confirm:
+                case MessageTypes.Confirmation:
+                case MessageTypes.Conf:
+                    return MessageTypes.YesNo;
+                case MessageTypes.OKCancel:
+                case MessageTypes.OkAndCancel:
+                case MessageTypes.AcceptCancel:
+                case MessageTypes.OkNg:
+                    return MessageTypes.OkCancel;
+                case MessageTypes.SelectYesNoCancel:
+                case MessageTypes.Ynq:
+                    return MessageTypes.YesNoCancel;
+                default:
+                    return MessageTypes.OK;
+            }
+        }
+
+        /// <summary>
+        /// The icon a message type shows when the caller gives none.
+        /// </summary>
+        public static MessageBoxIcon IconOf(MessageTypes type)
+        {
+            switch (type)
+            {
+                case MessageTypes.Error:
+                case MessageTypes.ERROR:
+                    return MessageBoxIcon.Error;
+                case MessageTypes.Information:
+                case MessageTypes.Info:
+                case MessageTypes.Informative:
+                    return MessageBoxIcon.Information;
+                case MessageTypes.Alert:
+                    return MessageBoxIcon.Exclamation;
+                case MessageTypes.Forbidden:
+                    return MessageBoxIcon.Hand;
+                case MessageTypes.Warning:
+                    return MessageBoxIcon.Warning;
+                case MessageTypes.Question:
+                case MessageTypes.Confirm:
+                case MessageTypes.Confirmation:
+                case MessageTypes.Conf:
+                case MessageTypes.Ynq:
+                    return MessageBoxIcon.Question;
+                default:
+                    return MessageBoxIcon.None;
+            }
+        }
+
+        /// <summary>
         /// Both icon hosts are collapsed first, so at most one becomes visible, and with None the
         /// icon column stays empty.
         /// </summary>
-        private static void SetDialogIcon(MessageDialog dialog, MessageBoxIcon iconType)
+        internal static void SetDialogIcon(MessageDialog dialog, MessageBoxIcon iconType)
         {
             Icon icon = null;
 
@@ -652,6 +775,7 @@ namespace SolveRex
                     dialog.Icon_1.Visibility = Visibility.Visible;
                     break;
                 case MessageBoxIcon.Hand:
+                case MessageBoxIcon.Stop:
                     icon = SystemIcons.Hand;
                     dialog.Icon_1.Visibility = Visibility.Visible;
                     break;
@@ -660,6 +784,7 @@ namespace SolveRex
                     dialog.Icon_1.Visibility = Visibility.Visible;
                     break;
                 case MessageBoxIcon.Question:
+                case MessageBoxIcon.QuestToResetParam:
                     icon = SystemIcons.Question;
                     dialog.Icon_1.Visibility = Visibility.Visible;
                     break;
@@ -779,7 +904,7 @@ namespace SolveRex
         /// <summary>
         /// リソース定義4言語対応(暫定対応)
         /// </summary>
-        static class Resource
+        internal static class Resource
         {
             /// <summary>
             /// Values are used as list indexes, so this order must match the order of every caption

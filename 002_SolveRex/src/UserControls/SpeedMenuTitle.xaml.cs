@@ -14,7 +14,6 @@ using System.Windows.Interop;
 using System.Windows.Media;
 using System.Windows.Media.Animation;
 using System.Windows.Media.Imaging;
-using SolriroCommon.Domain;
 using SolriroCommon.Utilities.Helpers;
 using SolveRex.CustomControls;
 using SolveRex.View.Adorners;

@@ -21,7 +21,12 @@ namespace MotorAutoSetup.Model
             LinearEqualRotary,
             RotaryEqualVCM,
             LinearEqualVCM,
-            AllDifferent
+            AllDifferent,
+            LinearAndRotary = LinearEqualRotary,
+            None = LinearEqualRotary,
+            B2 = RotaryEqualVCM,
+            B3 = LinearEqualVCM,
+            Abnormal = AllDifferent
         }
 
         /// <summary>

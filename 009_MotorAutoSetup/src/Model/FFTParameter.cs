@@ -15,7 +15,10 @@ namespace MotorAutoSetup.Model
             DataGet,
             Sampling,
             Success,
-            Error
+            Error,
+            Requested = DataGet,
+            Compleated = Success,
+            Aborted = Error
         }
         public int Amplitude { get; set; } = 30;
         public int DataNum { get; set; } = 4096;

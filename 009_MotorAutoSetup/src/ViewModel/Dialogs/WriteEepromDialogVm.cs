@@ -1,5 +1,4 @@
-using SolveRex.Logger;
-using SolveRex.MessageDialog;
+using static SolveRex.MessageDialog;
 using SolveRex.ViewModel;
 using MotorAutoSetup.Model;
 using MotorAutoSetup.Properties;
@@ -9,6 +8,7 @@ using System.Threading;
 using System.Threading.Tasks;
 using System.Windows;
 using System.Windows.Input;
+using AmpState = MotorAutoSetup.Model.ServoAmp.ConnectionState;
 
 namespace MotorAutoSetup.ViewModel.Dialogs
 {
