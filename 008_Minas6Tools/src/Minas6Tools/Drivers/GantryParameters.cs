@@ -8,11 +8,16 @@ namespace Minas6Tools.Drivers
         {
             AXIS1,
             AXIS2,
+            Axis1 = AXIS1,
+            Axis2 = AXIS2,
         }
         public enum WriteTypes
         {
             RAM,
             EEPROM,
+            Ram = RAM,
+            Eep = EEPROM,
+            Eeprom = EEPROM,
         }
         /// <summary>
         /// Values starts empty, never null.

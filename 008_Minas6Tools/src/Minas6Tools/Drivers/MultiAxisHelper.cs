@@ -18,8 +18,8 @@ namespace Minas6Tools.Drivers
         /// <param name="accel">加速度「パルス/秒^2」</param>
         public static void MoveSync(IComm axis1, IComm axis2, int delta, int velocity, int accel)
         {
-            ITestRun ctrl1 = new TestRunMinas(axis1);
-            ITestRun ctrl2 = new TestRunMinas(axis2);
+            ITestRun ctrl1 = new TestRunA5CiA(axis1);
+            ITestRun ctrl2 = new TestRunA5CiA(axis2);
 
             // Negative deltas wrap to large uints when cast; WarmUp passes -delta through this
             // path.
@@ -47,8 +47,8 @@ namespace Minas6Tools.Drivers
         /// <param name="accel">加速度「パルス/秒^2」</param>
         public static void MoveSyncSp(IComm axis1, IComm axis2, int delta, int velocity, int accel)
         {
-            ITestRun ctrl1 = new TestRunMinas(axis1);
-            ITestRun ctrl2 = new TestRunMinas(axis2);
+            ITestRun ctrl1 = new TestRunA5CiA(axis1);
+            ITestRun ctrl2 = new TestRunA5CiA(axis2);
 
             // Here velocity goes in the first slot and accel in the second and third, unlike
             // MoveSync, and the move is started explicitly.
@@ -71,8 +71,8 @@ namespace Minas6Tools.Drivers
 
         public static void MoveToOneByOne(IComm axis1, IComm axis2, int pos1, int pos2, int velocity, int accel)
         {
-            ITestRun ctrl1 = new TestRunMinas(axis1);
-            ITestRun ctrl2 = new TestRunMinas(axis2);
+            ITestRun ctrl1 = new TestRunA5CiA(axis1);
+            ITestRun ctrl2 = new TestRunA5CiA(axis2);
 
             // The second axis is servoed off while the first moves, then servoed on for its own
             // move.
