@@ -30,7 +30,7 @@ namespace BlockEditor2.Model
                 // store 0xFF.
                 if (value == 0xFF) return;
                 // Example: value 0x70 with First 0x12345678 gives 0x70345678.
-                UInt32 tmp = Convert.ToUInt32((value & 0xFF) << 24) | (First & 0x00FFFFFF);
+                UInt32 tmp = (Convert.ToUInt32(value & 0xFF) << 24) | (First & 0x00FFFFFF);
                 First = tmp;
             }
         }
@@ -297,7 +297,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0xFF) << 24) | (Second & 0x00FFFFFF);
+                UInt32 tmp = (Convert.ToUInt32(value & 0xFF) << 24) | (Second & 0x00FFFFFF);
                 Second = tmp;
             }
         }
@@ -557,7 +557,7 @@ namespace BlockEditor2.Model
         /// </summary>
         public void ForceUpdateCode(byte code)
         {
-            UInt32 tmp = Convert.ToUInt32((code & 0xFF) << 24) | (First & 0x00FFFFFF);
+            UInt32 tmp = (Convert.ToUInt32(code & 0xFF) << 24) | (First & 0x00FFFFFF);
             First = tmp;
         }
 

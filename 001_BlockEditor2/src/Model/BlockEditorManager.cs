@@ -16,9 +16,9 @@ namespace BlockEditor2.Model
         /// <summary>
         /// Singleton; the private constructor allows only Instance.
         /// </summary>
-        public enum ConnectionState { Connect, DisConnect, ReConnect }
+        public enum ConnectionState { Connect, DisConnect, ReConnect, Online = Connect, Offline = DisConnect, Disconnect = DisConnect }
         /// <summary>モーター種別</summary>
-        public enum MotorTypes { Rotary, Linear } // 列挙型
+        public enum MotorTypes { Rotary, Linear, Rotation = Rotary } // 列挙型
         /// <summary>編集中のパラメータ種別</summary>
         internal enum Modes
         {
@@ -48,7 +48,12 @@ namespace BlockEditor2.Model
             /// <summary>ファイルを開く</summary>
             File,
             /// <summary>デフォルトファイルを開く</summary>
-            Default
+            Default,
+            // 呼び出し元（メニュー26, SampleProject）での名前
+            FromAmp = Online,
+            FromFile = File,
+            FromDefault = Default,
+            Offline = Default,
         }
         public static BlockEditorManager Instance { get; } = new BlockEditorManager();
 

@@ -38,6 +38,9 @@ namespace BlockEditor2.Model
         {
             ENUM,
             INT,
+            Selection = ENUM,
+            SelectionList = ENUM,
+            Numeric = INT,
         }
     }
 }

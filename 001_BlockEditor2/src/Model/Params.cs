@@ -112,6 +112,7 @@ namespace BlockEditor2.Model
         {
             RAM,
             EEPROM,
+            EEP = EEPROM,
         }
 
         /// <summary>

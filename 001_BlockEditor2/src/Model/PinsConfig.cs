@@ -16,6 +16,8 @@ namespace BlockEditor2.Model
         {
             Input,
             Output,
+            DigitalIn = Input,
+            DigitalOut = Output,
         }
     }
 }

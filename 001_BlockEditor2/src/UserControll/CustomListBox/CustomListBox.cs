@@ -1,9 +1,7 @@
 using System.Windows;
 using System.Windows.Automation.Peers;
 using System.Windows.Controls;
-using ConetCommon;
 using BlockEditor2.Model;
-using ConetCommon.Loggings;
 using System.Windows.Threading;
 using System.Linq.Expressions;
 using System.Windows.Shell;

@@ -1,10 +1,7 @@
 using BlockEditor2.Model;
-using BlockEditor2.Model.List;
 using BlockEditor2.ViewModel;
 using BlockEditor2.ViewModel.Dialogs;
 using BlockEditor2.ViewModel.Pages;
-using ConetCommon.Loggings;
-using SolveRex.MessageDialog;
 using SolveRex.ViewModel;
 using System;
 using System.Windows;

@@ -1,11 +1,7 @@
-using BlockEditor2.Common;
+using DelegateCommand = BlockEditor2.Common.DelegateCommand;
 using BlockEditor2.Model;
-using BlockEditor2.Model.ImageBlockUtil;
-using BlockEditor2.Model.List;
 using BlockEditor2.ViewModel;
-using BlockEditor2.ViewModel.List;
-using ConetCommon.Loggings;
-using SolveRex.MessageDialog;
+using SolveRex;
 using SolveRex.ViewModel;
 using System;
 using System.Linq.Expressions;

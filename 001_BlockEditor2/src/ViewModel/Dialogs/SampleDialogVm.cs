@@ -1,7 +1,6 @@
 using BlockEditor2.Model;
 using BlockEditor2.ViewModel.Pages;
-using ConetCommon.Loggings;
-using SolveRex.MessageDialog;
+using SolveRex;
 using SolveRex.ViewModel;
 using System;
 using System.Linq.Expressions;

@@ -138,7 +138,7 @@ namespace BlockEditor2.ViewModel.Pages
                     // meaning does not carry over.
                     switch (currentItem.Block.Arg1)
                     {
-                        case (byte)CompareTargets.SelectedSignalInput:
+                        case (byte)CompareTargets.InputSignal:
                             CompareOperatorComboEnabled = false;
                             CompareTargetInputEnabled = true;
                             CompareTargetInputHeight = 30;
@@ -147,7 +147,7 @@ namespace BlockEditor2.ViewModel.Pages
 
                             // Signal comparisons are fixed to NotEqualTo and the operator combo is
                             // disabled, so Code must be forced here to match.
-                            currentItem.Block.Code =(byte)CompareOperators.NotEqualTo;
+                            currentItem.Block.Code =(byte)CompareOperators.CommandPosition;
                             // Each signal property maps to a pair of Arg7 bits. All ten input
                             // pairs are reset to NoCompere so that no stale condition remains.
                             currentItem.Block.Arg7_Byte0_Bit0_and_Byte2_Bit0 = Convert.ToUInt32(SignalSettings.NoCompere);
@@ -179,14 +179,14 @@ namespace BlockEditor2.ViewModel.Pages
                             this.OnPropertyChanged(() => this.SignalInputSI10);
                             break;
                         
-                        case (byte)CompareTargets.SelectedSignalOutput:
+                        case (byte)CompareTargets.OutputSignal:
                             CompareOperatorComboEnabled = false;
                             CompareTargetOutputEnabled = true;
                             CompareTargetInputHeight = 0;
                             CompareTargetOutputHeight = 30;
                             CompareTargetOtherHeight = 0;
 
-                            currentItem.Block.Code = (byte)CompareOperators.NotEqualTo;
+                            currentItem.Block.Code = (byte)CompareOperators.CommandPosition;
                             // The output signals occupy a different set of Arg7 bit pairs than the
                             // inputs, including pairs in byte 1 and byte 3, and only those pairs
                             // are reset.
@@ -808,8 +808,8 @@ namespace BlockEditor2.ViewModel.Pages
 
             switch ((CompareTargets)item.Block.Arg1)
             {
-                case CompareTargets.SelectedSignalInput:
-                case CompareTargets.SelectedSignalOutput:
+                case CompareTargets.InputSignal:
+                case CompareTargets.OutputSignal:
                     // Signal conditions have no single operator or value to show, so only the
                     // target is listed.
                     return "(IF " + target + " ... )";
@@ -929,11 +929,11 @@ namespace BlockEditor2.ViewModel.Pages
 
             switch (currentItem.Block.Arg1)
             {
-                case (byte)CompareTargets.SelectedSignalInput:
+                case (byte)CompareTargets.InputSignal:
                     {
-                        // Forces Code to NotEqualTo for signal targets even on load, without an
+                        // Forces Code to the equal operator for signal targets even on load, without an
                         // undo snapshot, so stored blocks match the disabled operator combo.
-                        currentItem.Block.Code = (byte)CompareOperators.NotEqualTo;
+                        currentItem.Block.Code = (byte)CompareOperators.CommandPosition;
                         CompareOperatorComboEnabled = false;
                         CompareTargetInputEnabled = true;
                         CompareTargetInputHeight = 30;
@@ -942,9 +942,9 @@ namespace BlockEditor2.ViewModel.Pages
                     }
                     break;
 
-                case (byte)CompareTargets.SelectedSignalOutput:
+                case (byte)CompareTargets.OutputSignal:
                     {
-                        currentItem.Block.Code = (byte)CompareOperators.NotEqualTo;
+                        currentItem.Block.Code = (byte)CompareOperators.CommandPosition;
                         CompareOperatorComboEnabled = false;
                         CompareTargetOutputEnabled = true;
                         CompareTargetInputHeight = 0;

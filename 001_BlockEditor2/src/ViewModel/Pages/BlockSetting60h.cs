@@ -4,7 +4,6 @@ using BlockEditor2.Properties;
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using SolveRex.Common;
 
 namespace BlockEditor2.ViewModel.Pages
 {

@@ -52,7 +52,7 @@ namespace BlockEditor2.ViewModel.Pages
                 }
                 else
                 {
-                    currentItem.Block.Arg5_H = (byte)ConditionTypes.Waiting;
+                    currentItem.Block.Arg5_H = (byte)ConditionTypes.WaitTrue;
                 }
                 currentItem.ParameterChanged();
                 OnPropertyChanged(() => StopThisBlock);

@@ -1,5 +1,4 @@
 using BlockEditor2.Attributes;
-using BlockEditor2.Constants;
 using BlockEditor2.Model;
 using BlockEditor2.Properties;
 using System;

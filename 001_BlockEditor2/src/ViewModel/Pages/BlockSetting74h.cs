@@ -3,7 +3,6 @@ using BlockEditor2.ViewModel.Dialogs;
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using static BlockEditor2.ViewModel.Pages.DeFolderValidation;
 
 namespace BlockEditor2.ViewModel.Pages
 {

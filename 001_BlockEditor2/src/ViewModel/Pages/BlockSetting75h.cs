@@ -305,7 +305,7 @@ namespace BlockEditor2.ViewModel.Pages
         public static string GetParam1(BlockItem item)
         {
             // Arg2 is cast to EntryDestinations without a range check.
-            return ((EntryDestinations)item.Block.Arg2).GetLabel();
+            return EnumDisplayNameAttribute.GetLabel((EntryDestinations)item.Block.Arg2);
         }
 
         /// <summary>

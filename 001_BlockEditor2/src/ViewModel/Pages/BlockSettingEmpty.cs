@@ -1,6 +1,5 @@
 using BlockEditor2.Common;
 using BlockEditor2.Model;
-using BlockEditor2.View.WindowDialog;
 using System;
 using System.Linq;
 using System.Windows;

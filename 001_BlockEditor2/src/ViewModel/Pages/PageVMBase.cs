@@ -1,5 +1,4 @@
 using BlockEditor2.Model;
-using ConetCommon.Loggings;
 using SolveRex.ViewModel;
 using System.Linq.Expressions;
 using System.Windows;
