@@ -396,6 +396,16 @@ namespace FFT2
             return (Define.FFT_TRUE);
         }
 
+        /// <summary>Library version checked at start-up against the definition's minimum (200 = 2.00).</summary>
+        public static int FFT_Version(IntPtr v, IntPtr r) { return 200; }
 
+        /// <summary>Answers a liveness check with the value it was given.</summary>
+        public static short FFT_Ping(short i) { return i; }
+
+        // Byte helpers of the drive protocol: arguments run from the most significant byte down.
+        public static short UTY_BtoS(byte a, byte b) { return (short)(a << 8 | b); }
+        public static int UTY_BtoL(byte a, byte b, byte c, byte d) { return a << 24 | b << 16 | c << 8 | d; }
+        public static short UTY_StoB(short s, ref byte a, ref byte b) { a = (byte)(s >> 8); b = (byte)s; return Define.FFT_TRUE; }
+        public static short UTY_LtoB(int l, ref byte a, ref byte b, ref byte c, ref byte d) { a = (byte)(l >> 24); b = (byte)(l >> 16); c = (byte)(l >> 8); d = (byte)l; return Define.FFT_TRUE; }
     }
 }
