@@ -121,7 +121,7 @@ namespace Gantry.Model
                 }
 
                 // PANATERM6おしゃべりGantry起動
-                if (vm.ConnectType == GantryStartDialogVm.ConnectTypes.Ethernet)
+                if (vm.ConnectType == GantryStartDialogVm.ConnectTypes.Online)
                 {
                     // Both axes are connected even if the first fails; Online shows each result to
                     // the window.

@@ -17,6 +17,7 @@ namespace Gantry.Utilities {
     public enum DifferenceInObjectsAndParametersResult {
         Continuation = 0,
         Failure,
-        Interruption
+        Interruption,
+        Exchange
     }
 }

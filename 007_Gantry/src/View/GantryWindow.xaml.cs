@@ -108,7 +108,7 @@ namespace Gantry.View
                 vm.ConnectType = connectType;
                 switch ( vm.ConnectType )
                 {
-                    case GantryStartDialogVm.ConnectTypes.Dialog:
+                    case GantryStartDialogVm.ConnectTypes.Online:
                         vm.UpdateButtonEnabled();
                         break;
 
@@ -225,7 +225,7 @@ namespace Gantry.View
             if ( vm != null )
             {
                 // 通信方法が「ダイアログで設定」以外ならここで抜ける（ガントリーコメントリセット画面の場合）
-                if ( vm.ConnectType != GantryStartDialogVm.ConnectTypes.Dialog )
+                if ( vm.ConnectType != GantryStartDialogVm.ConnectTypes.Online )
                 {
                     return;
                 }
@@ -257,7 +257,7 @@ namespace Gantry.View
                 }
 
                 // Any other selected function closes without further confirmation.
-                if ( vm.SelectedFunction == GantryFunctionSelectDialogVm.FunctionTypes.Adjustment )
+                if ( vm.SelectedFunction == GantryFunctionSelectDialogVm.FunctionTypes.Torque )
                 {   // 調整機能選択
                     // Cancel must be set before the await. WPF reads it when the handler returns
                     // at its first await, so setting it after would let the window close. Any

@@ -14,9 +14,10 @@ using System.Windows;
 using Gantry.View;
 using static Gantry.ViewModel.Dialogs.GantryFunctionSelectDialogVm;
 using static Gantry.ViewModel.Dialogs.GantryStartDialogVm;
-using Gantry.Types.Enums;
+using static Gantry.Types.Enums;
 using SolveRex;
 using SolveRex.ViewModel;
+using DelegateCommand = Gantry.Common.DelegateCommand;
 
 namespace Gantry.ViewModel
 {
@@ -70,7 +71,7 @@ namespace Gantry.ViewModel
             get
             {
                 // The monitor area is shown only for the Adjustment function.
-                if (this.SelectedFunction == Dialogs.GantryFunctionSelectDialogVm.FunctionTypes.Adjustment)
+                if (this.SelectedFunction == Dialogs.GantryFunctionSelectDialogVm.FunctionTypes.Torque)
                     return Visibility.Visible;
                 else
                     return Visibility.Collapsed;
@@ -501,7 +502,7 @@ namespace Gantry.ViewModel
                 // In Adjustment, choosing Online starts the connection watcher and one state
                 // watcher per axis. Each assignment of Online starts a new set. They all run until
                 // abortReq is set.
-                if (this.SelectedFunction == Dialogs.GantryFunctionSelectDialogVm.FunctionTypes.Adjustment)
+                if (this.SelectedFunction == Dialogs.GantryFunctionSelectDialogVm.FunctionTypes.Torque)
                 {
                     if (value == ConnectTypes.Online)
                     {
@@ -605,7 +606,7 @@ namespace Gantry.ViewModel
 
                 // Only Adjustment and Position change the page. Any other value keeps the current
                 // page.
-                if (value == FunctionTypes.Adjustment)
+                if (value == FunctionTypes.Torque)
                 {
                     this.CurrentPageVm = this.adjustmentPage;
 
@@ -2125,7 +2126,7 @@ namespace Gantry.ViewModel
             }
 
             // 連携状態確認によるパラメータ書き込みは調整画面の場合のみ実施する。　ギャントリ性能確認再接続後に上書きしないように。
-            if (this.SelectedFunction == FunctionTypes.Adjustment)
+            if (this.SelectedFunction == FunctionTypes.Torque)
             {
                 await ProcesseAfterConnectAmp(comm);
             }

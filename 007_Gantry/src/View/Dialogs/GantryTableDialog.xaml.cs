@@ -3,7 +3,7 @@ using System.Runtime.InteropServices;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Interop;
-using SolveRex.MessageDialog;
+using SolveRex;
 using Gantry.ViewModel;
 using Gantry.ViewModel.Dialogs;
 

@@ -1,7 +1,7 @@
 using System;
 using System.Windows;
 using System.Windows.Controls;
-using SolveRex.MessageDialog;
+using SolveRex;
 using Gantry.ViewModel;
 using Gantry.ViewModel.Pages;
 

@@ -1,7 +1,6 @@
 using SolveRex.ViewModel;
 using Gantry.Model;
 using Gantry.Properties;
-using Gantry.ViewModel.Models;
 using System;
 using System.Collections.ObjectModel;
 using System.Windows;

@@ -1,5 +1,4 @@
 using SolveRex.ViewModel;
-using Gantry.ViewModel.Models;
 using System.Linq;
 
 namespace Gantry.ViewModel.Dialogs

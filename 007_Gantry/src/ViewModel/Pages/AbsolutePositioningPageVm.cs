@@ -9,7 +9,6 @@ namespace Gantry.ViewModel.Pages
     using SolveRex.ViewModel;
     using Microsoft.Win32;
     using Minas6Tools.Drivers;
-    using GantryTool;
 
     public class AbsolutePositioningPageVm : PageVMBase
     {

@@ -2,7 +2,7 @@ using SolveRex;
 using Gantry.Common;
 using Gantry.Model;
 using Gantry.Properties;
-using Gantry.Types.Enums;
+using static Gantry.Types.Enums;
 using Gantry.Utilities;
 using Gantry.View.Dialogs;
 using Gantry.ViewModel.Dialogs;

@@ -1,12 +1,12 @@
 using Gantry.Common;
-using Gantry.Types.Enums;
+using static Gantry.Types.Enums;
 using Gantry.Model;
 using Gantry.Properties;
 using Gantry.Utilities;
 using Minas6Tools;
 using System.Threading.Tasks;
 using System.Windows;
-using SolveRex.MessageDialog;
+using SolveRex;
 using Minas6Tools.Common;
 using Minas6Tools.Drivers;
 using System;
@@ -739,7 +739,7 @@ namespace Gantry.ViewModel.Pages
                 // エラーが起きていない且つ、非常停止ではない場合に軸を原点に戻す
                 if (!isError && !abortReq)
                 {
-                    Application.Current.Dispatcher.Invoke(() => { adjustmentPage.OnAdjustment = AdjustmentStatus.Operating; });
+                    Application.Current.Dispatcher.Invoke(() => { adjustmentPage.OnAdjustment = AdjustmentStatus.Progress; });
                     try
                     {
                         var aItem = new AdjustmentItem();
@@ -782,7 +782,7 @@ namespace Gantry.ViewModel.Pages
                     finally
                     {
                         adjustmentPage.ClearAbortReq();
-                        Application.Current.Dispatcher.Invoke(() => { adjustmentPage.OnAdjustment = AdjustmentStatus.None; });
+                        Application.Current.Dispatcher.Invoke(() => { adjustmentPage.OnAdjustment = AdjustmentStatus.Ready; });
                     }
 
                     DebugLog.Print(string.Format("原点復帰実行 Y2軸指令位置：{0}"
