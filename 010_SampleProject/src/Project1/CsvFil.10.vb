@@ -165,7 +165,7 @@ Partial Module CsvFil
                             mRecCount += 1S
                             If mRecCount > 30S Then
                                 mRecCount = 0S
-                                Welvarex.UpdStat(GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString & dataline)
+                                Panaterm.UpdStat(GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString & dataline)
                                 GLB_SelretiaDoEvents()
                             End If
                             If Err.Number <> 0 Then Exit Do

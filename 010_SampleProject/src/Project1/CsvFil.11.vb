@@ -146,7 +146,7 @@ Partial Module CsvFil
                             ' the UI stays responsive without redrawing on every row.
                             If ix > 30 Then
                                 ix = 0
-                                Welvarex.UpdStat(GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString() & FName & GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString() & Discernment)
+                                Panaterm.UpdStat(GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString() & FName & GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString() & Discernment)
                                 Call GLB_SelretiaDoEvents()
                             End If
 
@@ -326,7 +326,7 @@ Partial Module CsvFil
                             ' The status bar update and event pump run once every 31 data rows.
                             If ix > 30 Then
                                 ix = 0
-                                Welvarex.UpdStat(GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString() & FName & GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString() & Discernment)
+                                Panaterm.UpdStat(GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString() & FName & GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString() & Discernment)
                                 Call GLB_SelretiaDoEvents()
                             End If
 

@@ -316,7 +316,7 @@ CSV_GetMasterGain_end:
             Else
                 '成功
                 FrmLog.log(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_OK").ToString & FName, 4)
-                Welvarex.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString)
+                Panaterm.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString)
                 System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
                 Dim LⅯ As String
@@ -427,7 +427,7 @@ CSV_GetMasterGain_end:
                                 ' message pump run once every 31 data rows.
                                 If Points > 30 Then
                                     Points = 0
-                                    Welvarex.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString() & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString() & LineHeader)
+                                    Panaterm.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString() & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString() & LineHeader)
                                     Call GLB_SelretiaDoEvents()
                                 End If
                                 If Err.Number Then Exit Do

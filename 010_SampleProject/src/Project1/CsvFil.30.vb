@@ -385,16 +385,6 @@ Partial Module CsvFil
     End Sub
 
 
-    Private Enum AutoMessageType
-        None
-        AutoMessage
-        Operation
-        Frequency
-        Monitor
-        Parameter
-        Troubleshooting
-    End Enum
-
     Public Enum ExcelFileType
         Csv = 0
         Xls = 1

@@ -93,7 +93,7 @@ Partial Module CsvFil
         Else
             FrmLog.log(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_OK").ToString & FName, 4)
 
-            Welvarex.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString)
+            Panaterm.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString)
 
             ' The cursor is restored below only on this path.
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -348,7 +348,7 @@ Partial Module CsvFil
                     ' repaint happen on every 31st data row (31 > 30, then back to 0).
                     If counter > 30 Then
                         counter = 0
-                        Welvarex.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString & strLine)
+                        Panaterm.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString & strLine)
                         Glb0.GLB_SelretiaDoEvents()	'イベント処理を開放（画面書換えの為）
                     End If
 

@@ -102,7 +102,7 @@ Partial Module CsvFil
         '************************************************************
         '   CSVファイル読み込み
         '************************************************************
-        Welvarex.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString)                  'ステータスバー更新
+        Panaterm.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString)                  'ステータスバー更新
         Cursor.Current = Cursors.WaitCursor                         'マウスカーソル変更
         ' End marker for both a section and the whole file.
         comm = "CSV END"
@@ -204,7 +204,7 @@ Partial Module CsvFil
                             SubCnt += 1
                             If SubCnt > 30 Then
                                 SubCnt = 0
-                                Welvarex.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString & Data)                  'ステータスバー更新
+                                Panaterm.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString & Data)                  'ステータスバー更新
                                 GLB_SelretiaDoEvents()                              '各種メッセージ処理
                             End If
 

@@ -362,7 +362,7 @@ Partial Module CsvFil
             ' every 11 items. A single-item range never triggers them.
             If ii > MaxDataIX Then
                 ii = 0
-                WELVAREX.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_PutCsv_FileWrite").ToString() & Groupe & ":" & CStr(i))
+                Panaterm.UpdStat(rm.GetString("CSVFIL_CSVFIL_FIL_PutCsv_FileWrite").ToString() & Groupe & ":" & CStr(i))
                 GLB_SelretiaDoEvents()
             End If
 

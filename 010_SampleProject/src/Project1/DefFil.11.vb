@@ -9,7 +9,7 @@ Partial Module DefFil
     ''' Writes the version 5 measurement conditions of the live waveform. The order of these writes
     ''' is the file's line layout, so moving one shifts every later line.
     ''' </summary>
-    Private Sub PutWAVEGRAPHCONDITIONVER5(ByRef sw As Gantry.StreamWriterEx, ByRef i As Short)
+    Private Sub PutWAVEGRAPHCONDITIONVER5(ByRef sw As StreamWriterEx, ByRef i As Short)
         Dim wCnt, Cnt As Short
         Dim Comment As String
 
@@ -121,7 +121,7 @@ Partial Module DefFil
     ''' Writes the settings of reference waveform RefNo: count, numbers, data flags, colours and
     ''' line widths. It writes no date, model, sampling, trigger, offset or range lines.
     ''' </summary>
-    Private Sub PutWAVEGRAPHCONDITIONVER5_REF(ByRef sw As Gantry.StreamWriterEx, ByRef i As Short, ByRef RefNo As Short)
+    Private Sub PutWAVEGRAPHCONDITIONVER5_REF(ByRef sw As StreamWriterEx, ByRef i As Short, ByRef RefNo As Short)
         Dim wCnt, Cnt As Short
 
         wCnt = 0
@@ -167,7 +167,7 @@ Partial Module DefFil
 
     End Sub
 
-    Private Sub PutWAVEGRAPHSTATUS(ByRef sw As Gantry.StreamWriterEx, ByRef i As Short)
+    Private Sub PutWAVEGRAPHSTATUS(ByRef sw As StreamWriterEx, ByRef i As Short)
         ' Version 5 uses the detailed layout, and any other value writes the older fixed layout
         ' below.
         If PVT_WavVersion = 5 Then

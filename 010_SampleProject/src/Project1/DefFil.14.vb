@@ -60,7 +60,7 @@ Partial Module DefFil
 
         FrmLog.log(rm.GetString("DEFFIL_DEFFIL_FIL_OpenDef_CantWrite").ToString & FName & ".", MsgLogMode.Log_Txt)
 
-        Welvarex.UpdStat(rm.GetString("DEFFIL_DEFFIL_FIL_PutDef_FileWrite").ToString & FName)
+        Panaterm.UpdStat(rm.GetString("DEFFIL_DEFFIL_FIL_PutDef_FileWrite").ToString & FName)
         ' Callers pass the number of sections they will write, so the progress bar reaches its end
         ' with the last one.
         CtUpPbar(PVarMax)
@@ -110,10 +110,10 @@ Partial Module DefFil
         sw.Close()
         sw.Dispose()
 
-        Welvarex.UpdStat(rm.GetString("FileWritingCompleted").ToString)
+        Panaterm.UpdStat(rm.GetString("FileWritingCompleted").ToString)
         ' Sets the progress to 1 of 1, so the bar shows completion whatever count FIL_OpenDef
         ' started with.
-        Welvarex.UpdPbar(1, 1)
+        Panaterm.UpdPbar(1, 1)
     End Sub
 
     '----------------------------------------------------------------

@@ -116,9 +116,9 @@ Partial Module DefFil
         End If
 
         If pMsg <> "" Then
-            Welvarex.UpdStatFix(pMsg)
+            Panaterm.UpdStatFix(pMsg)
         Else
-            Welvarex.UpdStatFix(rm.GetString("DEFFIL_DEFFIL_FIL_PutDef_FileWrite").ToString & FName)
+            Panaterm.UpdStatFix(rm.GetString("DEFFIL_DEFFIL_FIL_PutDef_FileWrite").ToString & FName)
         End If
         CtUpPbar(PVarMax)
         ColData = Split(DispName, ",") 'Column name capacity calculation
@@ -152,12 +152,12 @@ Partial Module DefFil
 
         CsvFil.FIL_CloseCsv(sw, 5) 'Save file is always version 5
         If pMsg <> "" Then
-            Welvarex.UpdStat(pMsg)
+            Panaterm.UpdStat(pMsg)
         Else
-            Welvarex.UpdStat(rm.GetString("FileWritingCompleted").ToString)
+            Panaterm.UpdStat(rm.GetString("FileWritingCompleted").ToString)
         End If
         ' The bar is forced to full when the file is done, however many steps were counted.
-        Welvarex.UpdPbar(1, 1)
+        Panaterm.UpdPbar(1, 1)
     End Sub
 
     Private PbarCtr As Short 'ProgressBar Counter
@@ -178,7 +178,7 @@ Partial Module DefFil
             PbarCtr += CShort(1)
         End If
 
-        Welvarex.UpdPbarFix(PbarCtr, PbarMax)
+        Panaterm.UpdPbarFix(PbarCtr, PbarMax)
 
     End Sub
 #End Region

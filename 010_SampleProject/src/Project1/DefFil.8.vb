@@ -95,12 +95,12 @@ RefileBlock:
                                     Cnt = Cnt + 1
                                     If Cnt > 30 Then
                                         Cnt = 0
-                                        Welvarex.UpdStat(rm.GetString("DEFFIL_DEFFIL_FIL_LoadName_File").ToString & FName & rm.GetString("DEFFIL_DEFFIL_FIL_LoadName_Read").ToString & DataGroupe & ":" & BlockNumber)
+                                        Panaterm.UpdStat(rm.GetString("DEFFIL_DEFFIL_FIL_LoadName_File").ToString & FName & rm.GetString("DEFFIL_DEFFIL_FIL_LoadName_Read").ToString & DataGroupe & ":" & BlockNumber)
                                         ' The bar's maximum is NumberOfBlock, which this function
                                         ' never assigns except by passing it to
                                         ' DEFFIL_GetDataGroupe. GLB_SelretiaDoEvents runs only once
                                         ' per update, so its cost stays at one call per 31 blocks.
-                                        Welvarex.UpdPbar(BlockNumber, NumberOfBlock) : GLB_SelretiaDoEvents()
+                                        Panaterm.UpdPbar(BlockNumber, NumberOfBlock) : GLB_SelretiaDoEvents()
                                     End If
                                     ' This one check covers both the block number read and the
                                     ' status update.

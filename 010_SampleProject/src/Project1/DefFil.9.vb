@@ -74,8 +74,8 @@ ResumeRead:
                 TmpVal = TmpVal + 1
                 If (TmpVal > 30) Then
                     TmpVal = 0
-                    My.Forms.Welvarex.UpdStat(rm.GetString("DEFFIL_DEFFIL_FIL_LoadName_File").ToString + FName + rm.GetString("DEFFIL_DEFFIL_FIL_LoadName_Read").ToString + DataGroup + ":" & DataNum)
-                    My.Forms.Welvarex.UpdPbar(DataNum, BlocNum)
+                    My.Forms.Panaterm.UpdStat(rm.GetString("DEFFIL_DEFFIL_FIL_LoadName_File").ToString + FName + rm.GetString("DEFFIL_DEFFIL_FIL_LoadName_Read").ToString + DataGroup + ":" & DataNum)
+                    My.Forms.Panaterm.UpdPbar(DataNum, BlocNum)
                     GLB_SelretiaDoEvents()
                 End If
                 ' An error from reading the block number or from the progress calls skips the

@@ -545,12 +545,12 @@ Public Class FitGainExe    ' AllMode for Chudan
                 End If
                 For Each fgd As FitGainChk In objList
                     Try
-                        If fgd.get_data(index).Count > 0 Then           'Exist Measure Data
+                        If fgd.data(index).Count > 0 Then           'Exist Measure Data
                             If fgd.at_mode = m_mode Then         'Same Mode
                                 rangeX.Add(fgd.at_rigidity)  'Rigidity
-                                maxList.Add(fgd.get_max(index))
-                                minList.Add(fgd.get_min(index))
-                                For Each point As Double In fgd.get_data(index)
+                                maxList.Add(fgd.max(index))
+                                minList.Add(fgd.min(index))
+                                For Each point As Double In fgd.data(index)
                                     pointX.Add(fgd.at_rigidity)
                                     pointY.Add(point)
                                 Next
@@ -586,12 +586,12 @@ Public Class FitGainExe    ' AllMode for Chudan
                 End If
                 For Each fgd As FitGainChk In objList
                     Try
-                        If fgd.get_data(index).Count > 0 Then           'Exist Measure Data
+                        If fgd.data(index).Count > 0 Then           'Exist Measure Data
                             If fgd.at_rigidity = rigidity Then         'Same Rigidity
                                 rangeX.Add(fgd.at_mode)  'Mode
-                                maxList.Add(fgd.get_max(index))
-                                minList.Add(fgd.get_min(index))
-                                For Each point As Double In fgd.get_data(index)
+                                maxList.Add(fgd.max(index))
+                                minList.Add(fgd.min(index))
+                                For Each point As Double In fgd.data(index)
                                     pointX.Add(fgd.at_mode)
                                     pointY.Add(point)
                                 Next

@@ -7,8 +7,8 @@ Partial Class FrmAlm
 		'このコールは Windows フォーム デザイナで必要です。
 		InitializeComponent()
 		'Welvarex をアクティブなウィンドウに指定
-		Me.MdiParent = Welvarex
-		Welvarex.Show()
+		Me.MdiParent = Panaterm
+		Panaterm.Show()
 	End Sub
 
 	'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。

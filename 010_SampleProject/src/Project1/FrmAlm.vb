@@ -215,13 +215,13 @@ Friend Class FrmAlm
     Private Sub CmdInfomation_Click()
         Dim AlarmPDFFullPath As String
         AlarmPDFFullPath = uty.UTY_AppDataFullPath("ini\def\" + Glb0.GLB_GetInfoFilePath(Glb0.InfoFile.Alarm, True))
-        Welvarex.dsp_pdf(AlarmPDFFullPath)
+        Panaterm.dsp_pdf(AlarmPDFFullPath)
     End Sub
 
     Private Sub FrmAlm_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         ErrorClose = False
         ' The parent toolbar is disabled during setup and re-enabled at the end of Load.
-        Welvarex.ToolStrip1.Enabled = False
+        Panaterm.ToolStrip1.Enabled = False
         Me.StartPosition = FormStartPosition.Manual
         Me.Location = New Point(0, 0)
         Me.Icon = CType(rm.GetObject("IcoWELVAREX"), System.Drawing.Icon)
@@ -234,7 +234,7 @@ Friend Class FrmAlm
         ' A disabled Clear entry must not open its submenu, and DropDown_Opening cancels it.
         ' MnuFil_Click resets Clear to the online state each time the parent File menu opens.
         AddHandler MnuClear.DropDown.Opening, AddressOf DropDown_Opening
-        AddHandler Welvarex.MnuFil.DropDownOpening, AddressOf MnuFil_Click
+        AddHandler Panaterm.MnuFil.DropDownOpening, AddressOf MnuFil_Click
         ' F1 help is shown only if the language-prefixed Alarm.pdf exists under help. Otherwise it
         ' is turned off.
         Dim Filepath As String = uty.UTY_AppFullPath("help\" + GLB15.rm.GetString("defFileLanguage").ToString() + "Alarm.pdf")
@@ -410,7 +410,7 @@ Friend Class FrmAlm
         End If
         TimScrCap.Enabled = False
 
-        Welvarex.ToolStrip1.Enabled = True
+        Panaterm.ToolStrip1.Enabled = True
 
         ' Removes the screen-capture and system-history entries from the merged menu. Screen
         ' capture remains on the toolbar.
@@ -426,7 +426,7 @@ Friend Class FrmAlm
         If TimScrCap.Enabled Then TimScrCap.Enabled = False
         ' Clears the status-bar message this form set on a communication error.
         If ComErrorSerial Then
-            Welvarex.UpdStat("")
+            Panaterm.UpdStat("")
             ComErrorSerial = False
         End If
         Me.Visible = False
@@ -645,7 +645,7 @@ Friend Class FrmAlm
             ' DoEvents lets a pending close run before the drive is touched. The check below then
             ' stops polling.
             System.Windows.Forms.Application.DoEvents()
-            If Welvarex.IsCloseGoing(Timer1) OrElse ErrorClose Then Exit Sub
+            If Panaterm.IsCloseGoing(Timer1) OrElse ErrorClose Then Exit Sub
 
             If CBool(COM_IsLock()) Then
                 ' A locked port is retried after 500 ms without being treated as an error.
@@ -661,7 +661,7 @@ Friend Class FrmAlm
                 Exit Sub
             Else
                 If ComErrorSerial Then
-                    Welvarex.UpdStat("")
+                    Panaterm.UpdStat("")
                     ComErrorSerial = False
                 End If
             End If
@@ -705,7 +705,7 @@ Friend Class FrmAlm
         If GLB_ComEnable = 0 Then
             ComErrorSerial = True
 
-            Welvarex.UpdStatFix(GLB15.rm.GetString("CommunicationFailed"))
+            Panaterm.UpdStatFix(GLB15.rm.GetString("CommunicationFailed"))
             Timer1.Interval = 10000
         End If
     End Sub

@@ -48,9 +48,9 @@ Public Class FrmAssignIN
         End If
 
         ' The dialog is centred on Welvarex only when that window is not minimized.
-        If Welvarex.WindowState <> FormWindowState.Minimized Then
-            Left = Welvarex.Left + (Welvarex.Width - Width) / 2
-            Top = Welvarex.Top + (Welvarex.Height - Height) / 2
+        If Panaterm.WindowState <> FormWindowState.Minimized Then
+            Left = Panaterm.Left + (Panaterm.Width - Width) / 2
+            Top = Panaterm.Top + (Panaterm.Height - Height) / 2
         End If
         Me.Icon = GLB15.rm.GetObject("IcoWELVAREX")
 

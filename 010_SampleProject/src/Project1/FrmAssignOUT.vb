@@ -60,12 +60,12 @@ Partial Public Class FrmAssignOUT
         End If
 
         ' A minimized Welvarex has no useful bounds to center on, so the default position is kept.
-        If Welvarex.WindowState = FormWindowState.Minimized Then
+        If Panaterm.WindowState = FormWindowState.Minimized Then
         Else
             ' The / operator gives a Double, and assigning it to Left or Top rounds it to an
             ' Integer.
-            Me.Left = Welvarex.Left + ((Welvarex.Width - Me.Width) / 2)
-            Me.Top = Welvarex.Top + ((Welvarex.Height - Me.Height) / 2)
+            Me.Left = Panaterm.Left + ((Panaterm.Width - Me.Width) / 2)
+            Me.Top = Panaterm.Top + ((Panaterm.Height - Me.Height) / 2)
         End If
         '!!! Don't Modify this Block !!!!!!!!!!!!!
 

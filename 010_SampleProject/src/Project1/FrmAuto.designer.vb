@@ -6,8 +6,8 @@ Partial Class FrmAuto
 		MyBase.New()
 		'この呼び出しは Windows フォーム デザイナで必要です。
 		InitializeComponent()
-		MdiParent = Welvarex
-		Welvarex.Show()
+		MdiParent = Panaterm
+		Panaterm.Show()
 	End Sub
 	'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
 	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)

@@ -20,9 +20,9 @@ Friend Class FrmAuto
         CmdZikkou.Enabled = Not working
         SldGouSei.Enabled = Not working
         If working Then
-            Welvarex.UpdStatFix(msg)
+            Panaterm.UpdStatFix(msg)
         Else
-            Welvarex.UpdStat(msg)
+            Panaterm.UpdStat(msg)
         End If
     End Sub
 
@@ -338,7 +338,7 @@ Friend Class FrmAuto
         If ad > 10 Then
             ad = 0
         End If
-        Welvarex.UpdPbar(ad, 10)
+        Panaterm.UpdPbar(ad, 10)
         SetStatus(rm.GetString("InAutoTuning").ToString, True)
 
         Select Case GLB_AutoTuneType

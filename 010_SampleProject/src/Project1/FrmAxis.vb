@@ -52,7 +52,7 @@ Friend Class FrmAxis
             AxisStat(n) = ""
         Next
         ScanAxisSub = -1
-        With Project1.Welvarex
+        With Project1.Panaterm
             .UpdStat(rm.GetString("JikumeiKenshutu").ToString)
             .UpdPbar(n, 31)
         End With
@@ -84,7 +84,7 @@ Friend Class FrmAxis
             ' before each probe, so IDs not yet probed keep the blank status set at the start.
             System.Windows.Forms.Application.DoEvents()
             If SCNCancel Then Exit For
-            With Project1.Welvarex
+            With Project1.Panaterm
                 .UpdStat(rm.GetString("JikumeiKenshutu").ToString)
                 .UpdPbar(n, 31)
             End With
@@ -323,7 +323,7 @@ Friend Class FrmAxis
     End Sub
 
     Private Sub FrmAxis_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Call Project1.Welvarex.UpdCaption()
+        Call Project1.Panaterm.UpdCaption()
         Call com.COM_UnLock(32)
     End Sub
 

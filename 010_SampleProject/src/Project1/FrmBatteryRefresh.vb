@@ -40,8 +40,8 @@ Public Class FrmBatteryRefresh
         InitializeComponent()
 
         ' InitializeComponent() 呼び出しの後で初期化処理を追加します。
-        MdiParent = Welvarex
-        Welvarex.Show()
+        MdiParent = Panaterm
+        Panaterm.Show()
 
     End Sub
 
@@ -54,7 +54,7 @@ Public Class FrmBatteryRefresh
 
     Private Sub FrmSpsr_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The tool strip stays disabled until loading finishes.
-        Welvarex.ToolStrip1.Enabled = False
+        Panaterm.ToolStrip1.Enabled = False
         StartPosition = FormStartPosition.Manual
         Location = New Point(0, 0)
         Me.Icon = rm.GetObject("IcoWELVAREX")
@@ -89,7 +89,7 @@ Public Class FrmBatteryRefresh
         Me.Focus()
         LoadFlg = False
         StopFlg = False
-        Welvarex.ToolStrip1.Enabled = True
+        Panaterm.ToolStrip1.Enabled = True
     End Sub
     Private Sub InitRefreshCondition()
         InitTime = New TimeSpan(0, 5, 0)
@@ -151,7 +151,7 @@ Public Class FrmBatteryRefresh
     Private Sub CmdZikkou_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdZikkou.Click
         '実行中(バッテリリフレッシュ中)開始抑止
         If GLB_StartTime = Nothing Then
-            If Welvarex.IsValidBlockOpeFunc Then
+            If Panaterm.IsValidBlockOpeFunc Then
                 MsgBox(rm.GetString("Welvarex_Welvarex_FunctionExecuteError"))
                 Exit Sub
             End If

@@ -100,7 +100,7 @@ Friend Class FrmBlkChk
 
     Private Sub working(ByRef msg As String, ByRef SW As Boolean)
         ' An empty message leaves the status text unchanged.
-        If msg <> "" Then Welvarex.UpdStat(msg)
+        If msg <> "" Then Panaterm.UpdStat(msg)
         If SW Then
             Cursor.Current = Cursors.WaitCursor
         Else

@@ -272,11 +272,11 @@ Partial Friend Class FrmBlkLoad
 
 	Private Sub FrmBlkLoad_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
-		If Welvarex.WindowState <> FormWindowState.Minimized Then
+		If Panaterm.WindowState <> FormWindowState.Minimized Then
 			' For example, a main window 800 wide and a form 300 wide give an offset of 250. When
 			' the main window is minimized, the designer position is kept.
-			Me.Left = Welvarex.Left + (Welvarex.Width - Me.Width) / 2
-			Me.Top = Welvarex.Top + (Welvarex.Height - Me.Height) / 2
+			Me.Left = Panaterm.Left + (Panaterm.Width - Me.Width) / 2
+			Me.Top = Panaterm.Top + (Panaterm.Height - Me.Height) / 2
 		End If
 
 		Me.Icon = CType(rm.GetObject("IcoWELVAREX"), System.Drawing.Icon)

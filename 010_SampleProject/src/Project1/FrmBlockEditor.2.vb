@@ -27,8 +27,8 @@ Partial Class FrmBlockEditor
         InitializeComponent()
         ' Welvarex must already exist here, since it becomes the MDI parent and is shown before any
         ' sizing.
-        MdiParent = Welvarex
-        Welvarex.Show()
+        MdiParent = Panaterm
+        Panaterm.Show()
         Me.Width() = 930        'default
         Me.Height() = 575       'default
         ' The title is read after InitializeComponent, so frmName keeps the designer text.
@@ -41,8 +41,8 @@ Partial Class FrmBlockEditor
         ' send state and grids are being set up.
         LoadFlg = True
         StopFlg = True
-        Welvarex.MainMenu1.Enabled = False
-        Welvarex.ToolStrip1.Enabled = False
+        Panaterm.MainMenu1.Enabled = False
+        Panaterm.ToolStrip1.Enabled = False
         SwitchingFormEnabled(False)
 
         Dim info As String
@@ -120,8 +120,8 @@ Partial Class FrmBlockEditor
         SwitchingFormEnabled(True)
         StopFlg = False
         LoadFlg = False
-        Welvarex.MainMenu1.Enabled = True
-        Welvarex.ToolStrip1.Enabled = True
+        Panaterm.MainMenu1.Enabled = True
+        Panaterm.ToolStrip1.Enabled = True
         'メニューのスクリーンショットは存在しないため削除 2022/09/21
         MenuScreen.Dispose()
         MnuInSatu.Dispose()

@@ -285,7 +285,7 @@ Partial Friend Class FrmBlockEditor
     Private Sub working(ByRef msg As String, ByRef SW As Boolean)
         ' An empty message leaves the status line as it is; only the cursor changes.
         If msg <> "" Then
-            Welvarex.UpdStat(msg)
+            Panaterm.UpdStat(msg)
         End If
 
         If SW = True Then

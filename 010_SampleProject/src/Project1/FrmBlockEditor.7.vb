@@ -187,7 +187,7 @@ Partial Friend Class FrmBlockEditor
         Me.ToolStrip1.Enabled = SetAble
 
         ' メニューバー　実行中は不可
-        Welvarex.MainMenu1.Enabled = SetAble
+        Panaterm.MainMenu1.Enabled = SetAble
 
         ' データグリッド
         If 0 < Count_BCE Then Me.dgvBlockEdit.Enabled = SetAble
@@ -471,7 +471,7 @@ Partial Friend Class FrmBlockEditor
 
     Private Sub MnuFil_Click(eventSender As Object, eventArgs As EventArgs) Handles MnuFil.DropDownOpening
         ' ファイルの各項目のイネーブルを初期化
-        Welvarex.MnuFilEnable(Me)
+        Panaterm.MnuFilEnable(Me)
 
     End Sub
 

@@ -64,11 +64,11 @@ Friend Class FrmCaution
         Me.Close()
     End Sub
     Private Sub FrmCaution_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        If My.Forms.Welvarex.WindowState <> System.Windows.Forms.FormWindowState.Minimized Then
+        If My.Forms.Panaterm.WindowState <> System.Windows.Forms.FormWindowState.Minimized Then
             ' Centres on Welvarex, e.g. Left 100, Width 800, own Width 400 gives Left 300. Skipped
             ' while Welvarex is minimised.
-            Me.Left = CInt(My.Forms.Welvarex.Left + (My.Forms.Welvarex.Width - Me.Width) / 2)
-            Me.Top = CInt(My.Forms.Welvarex.Top + (My.Forms.Welvarex.Height - Me.Height) / 2)
+            Me.Left = CInt(My.Forms.Panaterm.Left + (My.Forms.Panaterm.Width - Me.Width) / 2)
+            Me.Top = CInt(My.Forms.Panaterm.Top + (My.Forms.Panaterm.Height - Me.Height) / 2)
         End If
         Me.Icon = rm.GetObject("IcoCaution")
         Font = AppFonts.MiddleFont(False)

@@ -39,9 +39,9 @@ Friend Class FrmCom
 		com_adj = adj_Renamed.Cnt >= 6
 		
 		
-		If Welvarex.WindowState <> FormWindowState.Minimized Then
-            Me.Left = Welvarex.Left + (Welvarex.Width - Me.Width) / 2
-            Me.Top = Welvarex.Top + (Welvarex.Height - Me.Height) / 2
+		If Panaterm.WindowState <> FormWindowState.Minimized Then
+            Me.Left = Panaterm.Left + (Panaterm.Width - Me.Width) / 2
+            Me.Top = Panaterm.Top + (Panaterm.Height - Me.Height) / 2
         End If
         Me.Icon = CType(GLB15.rm.GetObject("IcoWELVAREX"), System.Drawing.Icon)
         Me.Font = AppFonts.MiddleFont(False)
@@ -237,7 +237,7 @@ Friend Class FrmCom
 			If Port <> 0 Then
 				Void = com.COM_Open(com.GLB_Port, com.GLB_Baud, True)
 			End If
-			Welvarex.UpdCaption()
+			Panaterm.UpdCaption()
 			'Open the new port and change the screen caption.
 			'-----------------------------------------------------------------------------------------------------------
 			SetComPort = True

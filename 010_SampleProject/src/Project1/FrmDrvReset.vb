@@ -11,10 +11,10 @@ Public Class FrmDrvReset
     End Sub
 
     Private Sub FrmDrvReset_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Welvarex.WindowState <> FormWindowState.Minimized Then
+        If Panaterm.WindowState <> FormWindowState.Minimized Then
             ' Centred over the main window unless that window is minimized.
-            Me.Left = Welvarex.Left + (Welvarex.Width - Me.Width) / 2
-            Me.Top = Welvarex.Top + (Welvarex.Height - Me.Height) / 2
+            Me.Left = Panaterm.Left + (Panaterm.Width - Me.Width) / 2
+            Me.Top = Panaterm.Top + (Panaterm.Height - Me.Height) / 2
         End If
         Me.Icon = CType(rm.GetObject("IcoWELVAREX"), Icon)
         Font = AppFonts.MiddleFont(False)

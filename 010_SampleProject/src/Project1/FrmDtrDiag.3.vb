@@ -517,7 +517,7 @@ Partial Friend Class FrmDtrDiag
 #Region "メニュー・バー：ファイル"
     '**アプリケーション初期設定
     Private Sub MnuFil_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFil.DropDownOpening
-        My.Forms.Welvarex.MnuFilEnable(Me)
+        My.Forms.Panaterm.MnuFilEnable(Me)
     End Sub
 #End Region
 

@@ -39,15 +39,15 @@ Partial Friend Class FrmDtrDiag
         MenuScreen.Enabled = SW
         If SW = False Then
             ' These items are only disabled here. SW = True leaves them as they are.
-            Welvarex.MnuSeTtei(0).Enabled = False
-            Welvarex.MnuSeTtei(1).Enabled = False
-            Welvarex.MnuSeTtei(2).Enabled = False
-            Welvarex.MnuSeTtei(3).Enabled = False
-            Welvarex.MnuSeTtei(5).Enabled = False
-            Welvarex.MnuSeTtei(4).Enabled = False
+            Panaterm.MnuSeTtei(0).Enabled = False
+            Panaterm.MnuSeTtei(1).Enabled = False
+            Panaterm.MnuSeTtei(2).Enabled = False
+            Panaterm.MnuSeTtei(3).Enabled = False
+            Panaterm.MnuSeTtei(5).Enabled = False
+            Panaterm.MnuSeTtei(4).Enabled = False
         End If
-        Welvarex.MnuClose.Enabled = SW
-        Welvarex.MnuSyuuRyou.Enabled = SW
+        Panaterm.MnuClose.Enabled = SW
+        Panaterm.MnuSyuuRyou.Enabled = SW
         'Group
         grbSetting.Enabled = SW
         dgv_DiagMon_Inertia.Enabled = SW

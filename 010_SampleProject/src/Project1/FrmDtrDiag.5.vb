@@ -361,7 +361,7 @@ Partial Friend Class FrmDtrDiag
             For ix = 0 To GLB_SignFacterCount
                 ' A zero status counts as failure. Entries before the failing one keep their new
                 ' values.
-                If Minas6ToolComm.msd_cmd.MSDA_GetDiagnosisData(GLB_SignFacter(ix).FuncNo, data) = 0 Then
+                If msd_cmd.MSDA_GetDiagnosisData(GLB_SignFacter(ix).FuncNo, data) = 0 Then
                     RcvDiagnosisData = False
                     MsgBox(rm.GetString("FrmDtrDiag_FrmDtrDiag_RcvDiagnosis_Failure_Msg"))
                     Exit Function
@@ -558,7 +558,7 @@ Partial Friend Class FrmDtrDiag
 
                 If com.GLB_Port Then
                     working(rm.GetString("FrmPara_FrmPara_CngPmtVal_InWriting").ToString, True)
-                    If Minas6ToolComm.msd_cmd.MSD_check(True, rm.GetString("FrmPara_FrmPara_CngPmtVal_Writing").ToString) Then
+                    If msd_cmd.MSD_check(True, rm.GetString("FrmPara_FrmPara_CngPmtVal_Writing").ToString) Then
                         'Ｄ／Ｉ書き込み(１バイトパラメータ)
                         If MSDA_cmd.MSDA_SendOnePara(P1, P2) Then
                             ' After a successful write, the value is read back so the local copy
@@ -616,7 +616,7 @@ Partial Friend Class FrmDtrDiag
         System.Windows.Forms.Application.DoEvents()
 
         ' DoEvents above can start a close, so this is checked afterwards.
-        If Welvarex.IsCloseGoing(TimPolling) Then
+        If Panaterm.IsCloseGoing(TimPolling) Then
             Exit Sub
         End If
 
@@ -771,7 +771,7 @@ Partial Friend Class FrmDtrDiag
 
         ' An empty message leaves the status text as it is; only the cursor changes.
         If msg <> "" Then
-            Welvarex.UpdStat(msg)
+            Panaterm.UpdStat(msg)
         End If
         If SW = True Then
             Cursor.Current = Cursors.WaitCursor

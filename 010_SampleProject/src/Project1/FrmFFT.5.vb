@@ -56,7 +56,7 @@ Partial Class FrmFft
 			If InStr(LoadItem, "cancel") Then Exit Function
 			If LoadItem = "" Then Exit Function
 
-			Welvarex.UpdStatFix(rm.GetString("FrmFFT_FrmFFT_ReadBuf").ToString)
+			Panaterm.UpdStatFix(rm.GetString("FrmFFT_FrmFFT_ReadBuf").ToString)
 
 			' FileRD starts as a copy of the current RD, with 4107 entries per buffer (indices 0
 			' to 4106). All three buffers must hold at least that many.
@@ -88,7 +88,7 @@ Partial Class FrmFft
 				GLB_SelretiaDoEvents()
 			Next k
 
-			Welvarex.UpdStatFix(rm.GetString("FrmFFT_FrmFFT_ReadData_Read").ToString)
+			Panaterm.UpdStatFix(rm.GetString("FrmFFT_FrmFFT_ReadData_Read").ToString)
 
 			' A part is skipped when its key word is missing from LoadItem. "cond" also matches
 			' "condition", and "result" controls both the comment and the data. Loading into the
@@ -157,12 +157,12 @@ Partial Class FrmFft
 			GLB_DEFFIL_SkipFrqCmt = False
 
 			If Result Then
-				Welvarex.UpdStat(rm.GetString("FileReadingCompleted"))
+				Panaterm.UpdStat(rm.GetString("FileReadingCompleted"))
 			Else
-				Welvarex.UpdStat(rm.GetString("uty_uty_UTY_UTY_ErrBox_error"))
+				Panaterm.UpdStat(rm.GetString("uty_uty_UTY_UTY_ErrBox_error"))
 			End If
 		Case Else
-			Welvarex.UpdStat("")
+			Panaterm.UpdStat("")
 			MsgBox(rm.GetString("WrongFile").ToString, , rm.GetString("ReadError").ToString)
 			Result = 0
 		End Select
@@ -382,7 +382,7 @@ Partial Class FrmFft
             If InStr(LoadItem, "cancel") Then Exit Sub
             If LoadItem = "" Then Exit Sub
 
-            Welvarex.UpdStatFix(rm.GetString("FrmFFT_FrmFFT_ReadBuf").ToString)
+            Panaterm.UpdStatFix(rm.GetString("FrmFFT_FrmFFT_ReadBuf").ToString)
 
             FileRD = RD
             FileRD.Initialize()
@@ -411,7 +411,7 @@ Partial Class FrmFft
                 GLB_SelretiaDoEvents()
             Next k
 
-            Welvarex.UpdStatFix(rm.GetString("FrmFFT_FrmFFT_ReadData_Read").ToString)
+            Panaterm.UpdStatFix(rm.GetString("FrmFFT_FrmFFT_ReadData_Read").ToString)
 
             If InStr(LoadItem, "param") = 0 Then GLB_DEFFIL_SkipPrm = True
             If InStr(LoadItem, "cond") = 0 Then
@@ -472,12 +472,12 @@ Partial Class FrmFft
             GLB_DEFFIL_SkipFrqRefDat = False
             GLB_DEFFIL_SkipFrqCmt = False
             If Result Then
-                Welvarex.UpdStat(rm.GetString("FileReadingCompleted"))
+                Panaterm.UpdStat(rm.GetString("FileReadingCompleted"))
             Else
-                Welvarex.UpdStat(rm.GetString("uty_uty_UTY_UTY_ErrBox_error"))
+                Panaterm.UpdStat(rm.GetString("uty_uty_UTY_UTY_ErrBox_error"))
             End If
         Case Else
-            Welvarex.UpdStat("")
+            Panaterm.UpdStat("")
             MsgBox(rm.GetString("DEFFIL_DEFFIL_FIL_LoadWaveCond_different").ToString, , rm.GetString("ReadError").ToString)
             Result = 0
         End Select

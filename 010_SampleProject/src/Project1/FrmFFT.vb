@@ -123,9 +123,9 @@ Partial Friend Class FrmFft
 
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
 
-        Me.MdiParent = Welvarex
+        Me.MdiParent = Panaterm
         ' Only the parent is shown here; this form stays hidden until its own Show is called.
-        Welvarex.Show()
+        Panaterm.Show()
 
     End Sub
 End Class

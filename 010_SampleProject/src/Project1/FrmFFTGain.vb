@@ -652,7 +652,7 @@ Friend Class FrmFFTGain
                 ' Every exit after this lock must call COM_UnLock(16); both error paths do so
                 ' before leaving.
                 Call com.COM_Lock(16)
-                Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_InWriteEEPSU").ToString())
+                Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_InWriteEEPSU").ToString())
                 ' The system area (1) is written before the user area (0). A failure there stops
                 ' before the user area is written.
                 If SystemParamUpdateCnt > 0 Then
@@ -669,7 +669,7 @@ Friend Class FrmFFTGain
                         Exit Sub
                     End If
                 End If
-                Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CompWriteEEPSU").ToString())
+                Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CompWriteEEPSU").ToString())
                 Call com.COM_UnLock(16)
             End If
 
@@ -824,7 +824,7 @@ Friend Class FrmFFTGain
 
         ' An empty message leaves the status line unchanged. SW selects the wait cursor.
         If msg <> "" Then
-            Welvarex.UpdStat(msg)
+            Panaterm.UpdStat(msg)
         End If
 
         If SW Then

@@ -482,7 +482,7 @@ Partial Friend Class FrmFft
         Dim Winmode As Short
 
         If RD.Mode = 0 Then
-            Void = FFT_BunRi(RD.IBuf(0), RD.OBuf(0), RD.RBuf(0), RD.Amp, RD.Off, GLB_Points)
+            Void = FFT_BunRi(RD.IBuf, RD.OBuf, RD.RBuf, RD.Amp, RD.Off, GLB_Points)
         Else
             Dim pa(1) As Para
             ' RD.TrqがINRは２倍で取得されているのでここで実トルク[％]に変換する
@@ -519,25 +519,25 @@ Partial Friend Class FrmFft
             ' is about 131595 and real_amp is about 75.99.
             real_amp = 10000000 / (0.657973626 * INR * (100 + Vdc) * Kt) ' ['] = [0.1%] / [%]
 
-            Void = FFT_BunRi(RD.IBuf(0), RD.OBuf(0), RD.RBuf(0), RD.Trq * real_amp, RD.Off * real_amp, GLB_Points)
+            Void = FFT_BunRi(RD.IBuf, RD.OBuf, RD.RBuf, RD.Trq * real_amp, RD.Off * real_amp, GLB_Points)
 
         End If
 
-        Void = FFT_EnZan(fd_IN.IXBuf(0), fd_IN.IYBuf(0), RD.IBuf(0), GLB_Points)
-        Void = FFT_EnZan(fd_OUT.OXBuf(0), fd_OUT.OYBuf(0), RD.OBuf(0), GLB_Points)
+        Void = FFT_EnZan(fd_IN.IXBuf, fd_IN.IYBuf, RD.IBuf, GLB_Points)
+        Void = FFT_EnZan(fd_OUT.OXBuf, fd_OUT.OYBuf, RD.OBuf, GLB_Points)
 
         ' AdjWindow runs before CmbWindow.Value is read, so the window mode used is the adjusted
         ' one.
         AdjWindow()
         Winmode = CShort(CmbWindow.Value)
 
-        Void = FFT_ShinPuku(GGD.YBuf(0), fd_IN.IXBuf(0), fd_IN.IYBuf(0), fd_OUT.OXBuf(0), fd_OUT.OYBuf(0), Winmode, GLB_Points)
-        Void = FFT_ISou(PGD.YBuf(0), fd_IN.IXBuf(0), fd_IN.IYBuf(0), fd_OUT.OXBuf(0), fd_OUT.OYBuf(0), Winmode, GLB_Points)
+        Void = FFT_ShinPuku(GGD.YBuf, fd_IN.IXBuf, fd_IN.IYBuf, fd_OUT.OXBuf, fd_OUT.OYBuf, Winmode, GLB_Points)
+        Void = FFT_ISou(PGD.YBuf, fd_IN.IXBuf, fd_IN.IYBuf, fd_OUT.OXBuf, fd_OUT.OYBuf, Winmode, GLB_Points)
         ' TSmp is written back into the caller's structure. With TSrv = 0.000125 and Smp = 1, TSmp
         ' is 0.00025; over 2048 points the frequency step is 1 / 0.512, about 1.95.
         RD.TSmp = RD.TSrv * (RD.Smp + 1)
-        Void = FFT_SyuHaSu(GGD.XBuf(0), 1 / (RD.TSmp * GLB_Points), 1, GLB_Points)
-        Void = FFT_SyuHaSu(PGD.XBuf(0), 1 / (RD.TSmp * GLB_Points), 1, GLB_Points)
+        Void = FFT_SyuHaSu(GGD.XBuf, 1 / (RD.TSmp * GLB_Points), 1, GLB_Points)
+        Void = FFT_SyuHaSu(PGD.XBuf, 1 / (RD.TSmp * GLB_Points), 1, GLB_Points)
     End Sub
 
     Private Sub DoFFT(ByVal GetParaFlg As Boolean)

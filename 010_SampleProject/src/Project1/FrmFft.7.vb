@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 Imports BlockEditor2
-Imports FFTTUNING = FFTTUNING.FFTTUNING
 Imports FFTTUNING.FFTTUNING.net.Element
 Imports Minas6Comm
 Imports Minas6Comm.Axis

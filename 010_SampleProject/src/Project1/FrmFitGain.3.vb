@@ -121,7 +121,7 @@ Partial Friend Class FrmFitGain
 #Region "イベントハンドラ"
     Private Sub FrmFitGain_Load(eventSender As System.Object, eventArgs As System.EventArgs) Handles MyBase.Load
         ' The main toolstrip stays disabled until Shown has read the parameters.
-        My.Forms.Welvarex.ToolStrip1.Enabled = False
+        My.Forms.Panaterm.ToolStrip1.Enabled = False
 
         ErrorClose = False
         LoadFlg = True
@@ -136,7 +136,7 @@ Partial Friend Class FrmFitGain
         'メニュー項目使用时と、メニュー項目使用中でない旨、接続状态を調べておく
         AddHandler MnuHoZon.DropDown.Opening, AddressOf DropDown_Opening
         AddHandler MnuTenSou.DropDown.Opening, AddressOf DropDown_Opening
-        AddHandler My.Forms.Welvarex.MnuFil.DropDownOpening, AddressOf MnuFil_Click
+        AddHandler My.Forms.Panaterm.MnuFil.DropDownOpening, AddressOf MnuFil_Click
 
         Dim fn_def As String = ("help\" & rm.GetString("defFileLanguage").ToString) & "FitGain.pdf"
         Dim fn As String = uty.UTY_AppFullPath(fn_def)
@@ -184,7 +184,7 @@ Partial Friend Class FrmFitGain
         InitParameter()
 
         StopFlg = False
-        My.Forms.Welvarex.ToolStrip1.Enabled = True
+        My.Forms.Panaterm.ToolStrip1.Enabled = True
 
     End Sub
 
@@ -328,7 +328,7 @@ Partial Friend Class FrmFitGain
     ''' </summary>
     Private Sub working(ByRef msg As String, ByRef SW As Boolean)
 
-        My.Forms.Welvarex.UpdStat(msg)
+        My.Forms.Panaterm.UpdStat(msg)
         If SW = True Then
             Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         Else
@@ -522,7 +522,7 @@ Partial Friend Class FrmFitGain
         EEP.Dispose()
         Me.Visible = False
         If GLB_FromWizardFlg Then
-            My.Forms.Welvarex.MnuHyouji_Click(My.Forms.Welvarex.ToolStripButton5, Nothing)
+            My.Forms.Panaterm.MnuHyouji_Click(My.Forms.Panaterm.ToolStripButton5, Nothing)
         End If
         Call UTY_Log("FrmFitGainUnload-E", 1)
         Exit Sub

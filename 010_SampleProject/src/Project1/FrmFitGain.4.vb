@@ -269,7 +269,7 @@ Partial Friend Class FrmFitGain
         Dim sts As Integer
         Dim dItem As Double
 
-        Welvarex.UpdStat(GLB15.rm.GetString("CSVFIL_CSVFIL_Assign_PutCsv_FileWrite").ToString & p_Groupe)
+        Panaterm.UpdStat(GLB15.rm.GetString("CSVFIL_CSVFIL_Assign_PutCsv_FileWrite").ToString & p_Groupe)
 
         Select Case p_Groupe
             Case m_FitGainCondition
@@ -327,13 +327,13 @@ Partial Friend Class FrmFitGain
                                 sbuf.Append(",")
                                 itemcnt += 1
 
-                                sbuf.Append(result.get_max(sts))
+                                sbuf.Append(result.max(sts))
                                 sbuf.Append(",")
                                 itemcnt += 1
-                                sbuf.Append(result.get_min(sts))
+                                sbuf.Append(result.min(sts))
                                 sbuf.Append(",")
                                 itemcnt += 1
-                                For Each dItem In result.get_data(sts)
+                                For Each dItem In result.data(sts)
                                     sbuf.Append(dItem)
                                     sbuf.Append(",")
                                     itemcnt += 1
@@ -463,7 +463,7 @@ Partial Friend Class FrmFitGain
     Private Sub CmdInfomation_Click()
         Dim tmp As String = "ini\def\"
         Dim pdfname As String = UTY_AppDataFullPath(tmp + GLB_GetInfoFilePath(Glb0.InfoFile.FitGain, True))
-        Welvarex.dsp_pdf(pdfname)
+        Panaterm.dsp_pdf(pdfname)
     End Sub
 #End Region
 
@@ -493,7 +493,7 @@ Partial Friend Class FrmFitGain
 
         Application.DoEvents()
 
-        If Welvarex.IsCloseGoing(Timer1) Then Exit Sub
+        If Panaterm.IsCloseGoing(Timer1) Then Exit Sub
         If GLB15.ErrorClose Then Exit Sub
 
         ' While communication is locked, nothing is polled and the same tick is retried later.
@@ -567,7 +567,7 @@ Partial Friend Class FrmFitGain
             Timer2.Tag = False
             Timer2.Enabled = True
         Else
-            If Welvarex.IsCloseGoing(Timer2) Then Exit Sub
+            If Panaterm.IsCloseGoing(Timer2) Then Exit Sub
             If Not GLB15.ErrorClose Then
                 If COM_IsLock() Then
                     Timer2.Enabled = True

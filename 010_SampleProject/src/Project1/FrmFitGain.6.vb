@@ -107,7 +107,7 @@ Partial Class FrmFitGain
                     ComboSource.Add((New indexdata(Sta, Name, Form)))
                     dgvStep4_Index_Header.Add((New indexdata(Sta, Name, Form)))
                 Else
-                    If Glb0.GLB_UserLevel >= E_UserLevel.Administrator Then
+                    If Glb0.GLB_UserLevel >= EnumUserLevel.Maker Then
                         ComboSource.Add((New indexdata(Sta, Name, Form)))
                     End If
                 End If

@@ -62,7 +62,7 @@ Partial Friend Class FrmFitGain2
                 For paramNo = 0 To mesResult.dataNotch.para.Count - 1
                     sbStr.Length = 0
                     k = 0
-                    For dataNo = 0 To Glb.GLB_RealtimeAutoTuningCommandFormatCount - 1
+                    For dataNo = 0 To Glb0.GLB_RealtimeAutoTuningCommandFormatCount - 1
                         ' A cell that cannot be read is left empty but still gets its comma in
                         ' Finally, so the columns after it stay aligned.
                         Try
@@ -89,7 +89,7 @@ Partial Friend Class FrmFitGain2
                             k += 1
                         End Try
                     Next j
-                    For i = 0 To Glb.GLB_FG_UpdateParaCount - 1
+                    For i = 0 To Glb0.GLB_FG_UpdateParaCount - 1
                         Try
                             Try
                                 sbStr.Append(mesResult.dataNotch.para(paramNo)(i))
@@ -132,7 +132,7 @@ Partial Friend Class FrmFitGain2
     ''' </summary>
     Private Sub CmdInfomation_Click()
         Dim infofile As String
-        infofile = "ini\def\" + GLB_GetInfoFilePath(Glb.InfoFile.FitGain, True)
+        infofile = "ini\def\" + GLB_GetInfoFilePath(Glb0.InfoFile.FitGain, True)
         Dim pdfFilePath As String
         pdfFilePath = UTY_AppDataFullPath(infofile)
         My.Forms.Panaterm.dsp_pdf(pdfFilePath)
@@ -194,7 +194,7 @@ Partial Friend Class FrmFitGain2
                         Call Disp_ButtonStep(StatusSenni.Step2_SrvLock)
                         BtnStepNext.Enabled = False
                         If fInertiaErr Then
-                            If Glb.GLB_FG2_MoterType = Glb.FG2_MoterType.Set_Linear Then
+                            If Glb0.GLB_FG2_MoterType = Glb0.FG2_MoterType.Set_Linear Then
                                 MessageBox.Show(rm.GetString("FrmFitGain2_chkStep2_MeasureMass_Err_Msg"), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Else
                                 MessageBox.Show(rm.GetString("FrmFitGain2_chkStep2_MeasureInertia_Err_Msg"), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -209,8 +209,8 @@ Partial Friend Class FrmFitGain2
                         RT_Mes_Count += 1
                         ' Ends Step2 once the latest result reaches Limit_Trq_Effective in load
                         ' inertia or the Step1 torque limit in total torque.
-                        If MesInertiaResult(MesResultCount)(Glb.Gainchk_list.gc_LoadInertia) >= Limit_Trq_Effective OrElse
-                           MesInertiaResult(MesResultCount)(Glb.Gainchk_list.gc_Total_TRQ) >= FGValue(FG.Step1.Torque) Then
+                        If MesInertiaResult(MesResultCount)(Glb0.Gainchk_list.gc_LoadInertia) >= Limit_Trq_Effective OrElse
+                           MesInertiaResult(MesResultCount)(Glb0.Gainchk_list.gc_Total_TRQ) >= FGValue(FG.Step1.Torque) Then
                             '最大速度引きもどし
                             SetInputListStep2()
 
@@ -339,7 +339,7 @@ Partial Friend Class FrmFitGain2
                 InputListStep2(Step3_ActSet).Copy(Step3Input)
                 result = rm.GetString("FrmFitGain2_chkStep2_Start_InputActionCheck_Result")
                 result = Replace(result, "%ACC%", Step3Input.Acc.ToString)
-                If (Glb.GLB_FG2_MoterType = Glb.FG2_MoterType.Set_Linear) Then
+                If (Glb0.GLB_FG2_MoterType = Glb0.FG2_MoterType.Set_Linear) Then
                     ' Linear drives show acceleration as unit^2, rotary drives as unit/s.
                     result = Replace(result, "%ACC_UNIT%", GLB_TesJogSetting(0).Unit & "^2")
                 Else
@@ -372,15 +372,15 @@ Partial Friend Class FrmFitGain2
         Dim FricZeroSpd As Double
         Dim Data As Integer
         Dim flg As Boolean
-        Dim ParaList As New List(Of Glb.WizardPara)
-        Dim WkWizardPara As Glb.WizardPara
+        Dim ParaList As New List(Of Glb0.WizardPara)
+        Dim WkWizardPara As Glb0.WizardPara
         WkWizardPara = Nothing
 
         j = 0
-        For i = 0 To Glb.GLB_RealtimeAutoTuningParameterCount - 1
-            If (Glb.GLB_RealtimeAutoTuningParameter(i).Kind = "LC") Then
-                WkWizardPara.assortment = Glb.GLB_RealtimeAutoTuningParameter(i).Assortment
-                WkWizardPara.no = Glb.GLB_RealtimeAutoTuningParameter(i).No
+        For i = 0 To Glb0.GLB_RealtimeAutoTuningParameterCount - 1
+            If (Glb0.GLB_RealtimeAutoTuningParameter(i).Kind = "LC") Then
+                WkWizardPara.assortment = Glb0.GLB_RealtimeAutoTuningParameter(i).Assortment
+                WkWizardPara.no = Glb0.GLB_RealtimeAutoTuningParameter(i).No
                 ParaList.Add(WkWizardPara)
                 j += 1
             End If
@@ -410,10 +410,10 @@ Partial Friend Class FrmFitGain2
                     '大きかったら終了
                     Exit While
                 ElseIf (accelleration = Data) Then
-                    FricDynamic += MesInertiaResult(j)(Glb.Gainchk_list.gc_FricDynamic)
-                    FricZeroSpd += MesInertiaResult(j)(Glb.Gainchk_list.gc_FricSpd0)
-                    DFrq += MesInertiaResult(j)(Glb.Gainchk_list.gc_DFrq)
-                    VibValue += MesInertiaResult(j)(Glb.Gainchk_list.gc_Vibration)
+                    FricDynamic += MesInertiaResult(j)(Glb0.Gainchk_list.gc_FricDynamic)
+                    FricZeroSpd += MesInertiaResult(j)(Glb0.Gainchk_list.gc_FricSpd0)
+                    DFrq += MesInertiaResult(j)(Glb0.Gainchk_list.gc_DFrq)
+                    VibValue += MesInertiaResult(j)(Glb0.Gainchk_list.gc_Vibration)
                     meascnt += 1
                 End If
                 j -= 1
@@ -424,7 +424,7 @@ Partial Friend Class FrmFitGain2
                 DFrq /= meascnt
                 VibValue /= meascnt
                 '大きな加速設定からもとめる
-                If Glb.GLB_FG2_MoterType = Glb.FG2_MoterType.Set_Linear Then
+                If Glb0.GLB_FG2_MoterType = Glb0.FG2_MoterType.Set_Linear Then
                     ' Worked: Acc 1000, FricDynamic 0 and MF 100 give 1000 / 1000 × 1 × 0.01 × 100
                     ' = 1.0.
                     Inertia = InputListStep2(settingNo).Acc / 1000 * (100.0 + FricDynamic) / 100.0 * (MF * 10 ^ (-4)) * 100
@@ -460,7 +460,7 @@ Partial Friend Class FrmFitGain2
                                 Continue For
                         End Select
 
-                        If Glb.GLB_ParaMenu(ParaList(j).assortment, ParaList(j).no).min_data <= Data AndAlso Glb.GLB_ParaMenu(ParaList(j).assortment, ParaList(j).no).max_data >= Data Then
+                        If Glb0.GLB_ParaMenu(ParaList(j).assortment, ParaList(j).no).min_data <= Data AndAlso Glb0.GLB_ParaMenu(ParaList(j).assortment, ParaList(j).no).max_data >= Data Then
                             '範囲内
                         Else
                             '範囲外
@@ -539,12 +539,12 @@ Partial Friend Class FrmFitGain2
         For ListCnt = MesResultCount To 0 Step -1
             Accelleration = CInt(MesInertiaResult(ListCnt).Item(MesResultAccNo))
             If (MesCnt <> Accelleration) Then
-                If (MesInertiaResult(ListCnt).Item(Glb.Gainchk_list.gc_FricDynamic) <> 0.0 AndAlso
-                    MesInertiaResult(ListCnt).Item(Glb.Gainchk_list.gc_FricSpd0) <> 0.0 AndAlso
-                    MesInertiaResult(ListCnt).Item(Glb.Gainchk_list.gc_Vibration) <> 0.0) Then
-                    FricStaticList.Add(MesInertiaResult(ListCnt).Item(Glb.Gainchk_list.gc_FricSpd0))
-                    FricDynamicList.Add(MesInertiaResult(ListCnt).Item(Glb.Gainchk_list.gc_Vibration))
-                    VibValueList.Add(MesInertiaResult(ListCnt).Item(Glb.Gainchk_list.gc_DFrq))
+                If (MesInertiaResult(ListCnt).Item(Glb0.Gainchk_list.gc_FricDynamic) <> 0.0 AndAlso
+                    MesInertiaResult(ListCnt).Item(Glb0.Gainchk_list.gc_FricSpd0) <> 0.0 AndAlso
+                    MesInertiaResult(ListCnt).Item(Glb0.Gainchk_list.gc_Vibration) <> 0.0) Then
+                    FricStaticList.Add(MesInertiaResult(ListCnt).Item(Glb0.Gainchk_list.gc_FricSpd0))
+                    FricDynamicList.Add(MesInertiaResult(ListCnt).Item(Glb0.Gainchk_list.gc_Vibration))
+                    VibValueList.Add(MesInertiaResult(ListCnt).Item(Glb0.Gainchk_list.gc_DFrq))
                     MesCnt = Accelleration
                 End If
             End If
@@ -602,7 +602,7 @@ Partial Friend Class FrmFitGain2
 
         ' The step is taken before the bounds are snapped to ticks, so the list spacing follows
         ' the unrounded bounds.
-        Dim FricDistance As Double = (MinFricDynamic - FricStatic) / Glb.GLB_FrictionCount
+        Dim FricDistance As Double = (MinFricDynamic - FricStatic) / Glb0.GLB_FrictionCount
         ' A scale of 10 gives a tick of 1, a scale of 100 gives 0.1.
         Dim FricPlusTickValue As Double = 10.0 / GetScale(LS_vfTrq.Assortment, LS_vfTrq.No)
         FricStatic = (System.Math.Round(FricStatic / FricPlusTickValue, MidpointRounding.AwayFromZero)) * FricPlusTickValue
@@ -612,7 +612,7 @@ Partial Friend Class FrmFitGain2
         fricList = New List(Of Integer)
         ' The list holds GLB_FrictionCount + 1 entries, each capped at the upper bound. Worked
         ' with tick 1: bounds 10 and 30 and a count of 4 give 10, 15, 20, 25, 30.
-        For i = 0 To Glb.GLB_FrictionCount
+        For i = 0 To Glb0.GLB_FrictionCount
             ' CInt rounds to the nearest integer, halves to even, before the tick rounding.
             Dim tempFric As Integer = CInt((FricStatic + (FricDistance * i)))
             If (tempFric < MinFricDynamic) Then

@@ -49,7 +49,7 @@ Partial Friend Class FrmFitGain2
         End If
         If ExeFlg = True Then
             Select Case (Step4Select)
-                Case Step4Measure.Fric
+                Case Step4Measure.Friction
                     ' Execute returns True once the friction sweep is complete. vfTrq is updated
                     ' from its results before the response phase starts.
                     If fg_result_fric.Execute(ret) = True Then
@@ -427,7 +427,7 @@ Partial Friend Class FrmFitGain2
         ' A negative trial count suppresses any update.
         If trial_times >= 0 Then
             If sb.Length > 0 Then
-                If Step4Select = Step4Measure.Fric Then
+                If Step4Select = Step4Measure.Friction Then
                     sb.Append(" (")
                     sb.Append(rm.GetString("FrmFitGain_Chart1_AxisX_Title"))
                     sb.Append("=")
@@ -590,7 +590,7 @@ Partial Friend Class FrmFitGain2
             Dim ret As FitGainChk2
             Dim rchk As FitGainExe2
 
-            If Step4Select = Step4Measure.Fric Then
+            If Step4Select = Step4Measure.Friction Then
                 rchk = fg_result_fric
             Else
                 rchk = fg_result_md
@@ -624,7 +624,7 @@ Partial Friend Class FrmFitGain2
         ' Maximum > 0 guards the percentage division.
         If fgdata.at_data(0) >= 0 AndAlso _
             Me.pgbStep4_Status.Maximum > 0 Then
-            If Step4Select = Step4Measure.Fric Then
+            If Step4Select = Step4Measure.Friction Then
                 val = fg_result_fric.at_list.Count
             Else
                 ' In Friction search mode, the friction results also count toward progress.

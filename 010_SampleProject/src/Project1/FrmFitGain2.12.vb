@@ -474,15 +474,15 @@ Partial Friend Class FrmFitGain2
                 Else
                     Select Case Ext_No
                         Case 0
-                            dt = list.get_min(Name_No)
+                            dt = list.min(Name_No)
                         Case 1
-                            dt = list.get_max(Name_No)
+                            dt = list.max(Name_No)
                         Case 2
-                            dt = list.get_avg(Name_No)
+                            dt = list.avg(Name_No)
                         Case 3
-                            dt = list.get_max(Name_No) - list.get_min(Name_No)
+                            dt = list.max(Name_No) - list.min(Name_No)
                         Case 4
-                            dt = list.get_stdv(Name_No)
+                            dt = list.stdv(Name_No)
                         Case Else
                             Exit Function
                     End Select
@@ -566,15 +566,15 @@ Partial Friend Class FrmFitGain2
             Try 'データを取得する
                 Select Case Ext_No
                     Case 0
-                        dt = list.get_min(Name_No)
+                        dt = list.min(Name_No)
                     Case 1
-                        dt = list.get_max(Name_No)
+                        dt = list.max(Name_No)
                     Case 2
-                        dt = list.get_avg(Name_No)
+                        dt = list.avg(Name_No)
                     Case 3
-                        dt = list.get_max(Name_No) - list.get_min(Name_No)
+                        dt = list.max(Name_No) - list.min(Name_No)
                     Case 4
-                        dt = list.get_stdv(Name_No)
+                        dt = list.stdv(Name_No)
                     Case Else
                         Exit Function
                 End Select
@@ -609,20 +609,20 @@ Partial Friend Class FrmFitGain2
                 Else
                     Select Case E
                         Case 0
-                            dt = list.get_min(N)
+                            dt = list.min(N)
                         Case 1
-                            dt = list.get_max(N)
+                            dt = list.max(N)
                         Case 2
-                            dt = list.get_avg(N)
+                            dt = list.avg(N)
                         Case 3
-                            dt = list.get_max(N) - list.get_min(N)
+                            dt = list.max(N) - list.min(N)
                         Case 4
-                            dt = list.get_stdv(N)
+                            dt = list.stdv(N)
                         Case Else
                             Exit Function
                     End Select
                 End If
-                dt_inp = list.get_max(25)
+                dt_inp = list.max(25)
                 GetManualIndexData = True
             Catch ex As Exception
             End Try
@@ -861,7 +861,7 @@ Partial Friend Class FrmFitGain2
 
         ' Mode starts at 1 and InitMode keeps it as the starting value.
         SelectMode = 1
-        SelectResponse = get_FGValue(FG.Step1.Response)
+        SelectResponse = FGValue(FG.Step1.Response)
         InitMode = SelectMode
 
         InitStep1()

@@ -129,7 +129,7 @@ Partial Friend Class FrmFitGain2
             nudStep1_INP.Minimum = GLB_FitGain2Step1(0).min
             Step1INP = GLB_FitGain2Step1(0).def
             nudStep1_INP.Value = Step1INP
-            If get_FGValue(FG.Step1.PosUnit) = FG.PosUnit.pulse Then
+            If FGValue(FG.Step1.PosUnit) = FG.PosUnit.pulse Then
                 Me.lblStep1_INP.Text = rm.GetString("FrmFitGain2_lblStep1_INP_Text")
             End If
         Catch ex As Exception
@@ -630,7 +630,7 @@ Partial Friend Class FrmFitGain2
         '剛性
         Me.txtGousei_Minimum = CInt(GLB_RealtimeAutoTuningGainTable(0).RigiditySetting)
         Me.txtGousei_Maximum = CInt(GLB_RealtimeAutoTuningGainTable(MaxCount - 1).RigiditySetting)
-        Me.txtGousei_Value = get_FGValue(FG.Step1.Rigidity)
+        Me.txtGousei_Value = FGValue(FG.Step1.Rigidity)
 
         'ステップ３　ラベル　単位をグローバルから引き継いで表示する
         Dim s0 As String = Me.lblStep3_OutouUnit.Text

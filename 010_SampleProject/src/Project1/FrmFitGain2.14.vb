@@ -413,7 +413,7 @@ Partial Friend Class FrmFitGain2
                 End If
                 BtnStepBack.Visible = True
                 ' Back is allowed in step 4 only for the internal action.
-                If Step4ActSelect = Step4ActSelectType.Internal Then
+                If Step4ActSelect = Step4ActSelectType.Inside Then
                     BtnStepBack.Enabled = True
                 Else
                     BtnStepBack.Enabled = False

@@ -494,8 +494,8 @@ Partial Friend Class FrmFitGain2
 			dgvStep5_Manual.RowCount = GLB_FitGainResponsePatternNoCount - 1
 		End If
 
-		If Limit_Trq_Max > get_FGValue(FG.Step1.Torque) Then
-			Limit_Trq_Max = get_FGValue(FG.Step1.Torque)
+		If Limit_Trq_Max > FGValue(FG.Step1.Torque) Then
+			Limit_Trq_Max = FGValue(FG.Step1.Torque)
 		End If
 		Limit_Trq_Effective = Limit_Trq_Max / 2.0
 

@@ -249,7 +249,6 @@ Partial Friend Class FrmFitGain2
         Dim init As Integer
     End Structure
 
-	Private Property btnStep3_ON As Button
 
 
 #Region "保存フォルダを選択する際 SpFTL"
@@ -273,7 +272,6 @@ Partial Friend Class FrmFitGain2
     End Structure
 
 
-    Private Property g_TesMotor As Integer
 
 
     Private Structure fricdata

@@ -242,7 +242,7 @@ Partial Friend Class FrmFitGain2
                 If Me.BtnStepBack.Enabled = False Then
                     ' In step 4 the back button is re-enabled only when jog is the selected
                     ' action. In every other step it is always re-enabled.
-                    If GLB_FG_StepCondition <> Glb0.FG_StepCondition.Step4 OrElse Me.Step4ActSelect = Step4ActSelectType.Jog Then
+                    If GLB_FG_StepCondition <> Glb0.FG_StepCondition.Step4 OrElse Me.Step4ActSelect = Step4ActSelectType.Outside Then
                         Me.BtnStepBack.Enabled = True
                     End If
                     chkStart_Checked = False
@@ -313,7 +313,7 @@ Partial Friend Class FrmFitGain2
                 g_TesMotor = 0
                 g_TesMax = 0
                 g_TesMin = 0
-                If GLB_FG_StepCondition <> Glb0.FG_StepCondition.Step4 OrElse Me.Step4ActSelect = Step4ActSelectType.Jog Then
+                If GLB_FG_StepCondition <> Glb0.FG_StepCondition.Step4 OrElse Me.Step4ActSelect = Step4ActSelectType.Outside Then
                     Me.BtnStepBack.Enabled = True
                 End If
                 btnStep5_Save.Enabled = Step2EndFlg

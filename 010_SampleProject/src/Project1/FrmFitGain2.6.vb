@@ -220,7 +220,7 @@ Partial Friend Class FrmFitGain2
         Dim initOk As Boolean = InitSelretiaSequence(Step5Input, False)
         fg_result_chk = New FitGainExe2(Step1INP, Step5Count, txtGousei_Value, Step1Level, 0, 0, NowInput.T_ALL, GetATCustom(False), True)
         If initOk Then
-            fg_result_chk.Measure(get_FGValue(FG.Step1.Response))
+            fg_result_chk.Measure(FGValue(FG.Step1.Response))
             ret = True
         Else
             chkStep5_Start.Tag = False

@@ -633,14 +633,14 @@ Partial Friend Class FrmFitGain2
         Next
 
         'MFKステップをいじる時
-        With GLB_FitGain2Step1(Glb0.FG.Step1.INP)
+        With GLB_FitGain2Step1(FG.Step1.INP)
             temp.assortment = CStr(.assortment)
             temp.no = CStr(.no)
             inipar.Add(temp)
         End With
 
         'MFKステップをいじる時
-        With GLB_FitGain2Step1(Glb0.FG.Step1.INP_MFK)
+        With GLB_FitGain2Step1(FG.Step1.INP_MFK)
             temp.assortment = CStr(.assortment)
             temp.no = CStr(.no)
             inipar.Add(temp)
@@ -690,15 +690,15 @@ Partial Friend Class FrmFitGain2
         Next
 
         'ソフトリミット用の最大/最小値設定
-        txtGousei_Minimum = GLB_FitGain2Step1(Glb0.FG.Step1.INP).min 'paraid.GLB_ST05_min_data
-        txtGousei_Maximum = GLB_FitGain2Step1(Glb0.FG.Step1.INP).max 'paraid.GLB_ST05_max_data
+        txtGousei_Minimum = GLB_FitGain2Step1(FG.Step1.INP).min 'paraid.GLB_ST05_min_data
+        txtGousei_Maximum = GLB_FitGain2Step1(FG.Step1.INP).max 'paraid.GLB_ST05_max_data
 
         ' After the loop idx equals defaultPara.Count, which is the position of the Step1 INP
         ' entry added right after the "ED" entries, so this reads the INP value. Adding anything
         ' to inipar ahead of that entry changes what is read here.
         txtGousei_Value = GLB_user_data(inipar(idx).assortment, inipar(idx).no)
 
-        Me.nudStep1_INP.Value = CDec(get_FGValue(Glb0.FG.Step1.INP))
+        Me.nudStep1_INP.Value = CDec(FGValue(FG.Step1.INP))
 
     End Sub
 

@@ -73,7 +73,7 @@ Partial Friend Class FrmFitGain2
     End Sub
 
     Private Sub working(ByRef msg As String, ByRef SW As Boolean)
-        Welvarex.UpdStat(msg)
+        Panaterm.UpdStat(msg)
 
         If (SW = True) Then
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -153,7 +153,7 @@ Partial Friend Class FrmFitGain2
         Me.Visible = False
 
         If GLB_FromWizardFlg = True Then
-            Welvarex.MnuHyouji_Click(Welvarex.ToolStripButton5, Nothing)
+            Panaterm.MnuHyouji_Click(Panaterm.ToolStripButton5, Nothing)
         End If
 
         nm = "FrmFitGainUnload-E"

@@ -261,7 +261,7 @@ Partial Friend Class FrmFitGain2
         Dim size = 0
 
         ''ステータスバーへ出力内容表示
-        Welvarex.UpdStat(rm.GetString("CSVFIL_CSVFIL_Assign_PutCsv_FileWrite").ToString & p_Groupe)
+        Panaterm.UpdStat(rm.GetString("CSVFIL_CSVFIL_Assign_PutCsv_FileWrite").ToString & p_Groupe)
 
         Select Case p_Groupe
             ' Thirteen condition values in a fixed order. The Finally block still pads and prints

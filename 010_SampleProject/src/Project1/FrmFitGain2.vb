@@ -268,11 +268,6 @@ Partial Friend Class FrmFitGain2
     Private MesFinish As Integer
 
     Private RT_Mes_Count As Integer
-    ''' <summary>
-    ''' Evaluates to 327,670,000, which is 32767 (the largest Int16 value) times 10000. The .0 makes
-    ''' the constant a Double. The product would still fit an Integer, whose limit is 2,147,483,647.
-    ''' </summary>
-    Private Const Limit_Acc_MAX As Double = 32767.0 * 10000
     Private NowInput As Comp_Value
 
     Public Step3_ActSet As Integer

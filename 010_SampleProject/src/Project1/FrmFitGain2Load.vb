@@ -123,8 +123,8 @@ Friend Class FrmFitGain2Load
         InitializeComponent()
 
         ' MDI親の登録
-        MdiParent = Welvarex
-        Welvarex.Show()
+        MdiParent = Panaterm
+        Panaterm.Show()
     End Sub
 
     Private Sub FrmFitGain2Load_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
@@ -1108,7 +1108,7 @@ Friend Class FrmFitGain2Load
 
         Select Case SelectFrm
             Case FG_Select.M_Old
-                If Welvarex.MnuHyouji_Click_FitGain_DispChk() Then
+                If Panaterm.MnuHyouji_Click_FitGain_DispChk() Then
                     FrmFitGain.Show()
                     FrmFitGain.Activate()
                 Else
@@ -1127,11 +1127,11 @@ Friend Class FrmFitGain2Load
                     e.Cancel = True
                 End If
             Case FG_Select.M_2DOF
-                If Welvarex.IsValidBlockOpeFunc() Then
+                If Panaterm.IsValidBlockOpeFunc() Then
                     MsgBox(rm.GetString("Welvarex_Welvarex_MnuHyouji_Click_FitGainDisableError"), , rm.GetString("Welvarex_Welvarex_MnuHyouji_Click_FitGain"))
                 Else
                     GLB_ExecutionRight = MSDA_ExecutionRight(True)
-                    Welvarex.CheckActivateAtCom(FrmMenu.CmdGo(15).Text)
+                    Panaterm.CheckActivateAtCom(FrmMenu.CmdGo(15).Text)
 
                     If MSD_Selretia_Kidou_Check(True, rm.GetString("Welvarex_Welvarex_MnuHyouji_Click_FitGain"), rm.GetString("Welvarex_Welvarex_MnuHyouji_Click_FitGainExclusionError")) Then
                         FrmFitGain2.Show()
@@ -1177,7 +1177,7 @@ Friend Class FrmFitGain2Load
             '受け付けるためにフォームの上にある処理を一旦実行する。
             Call System.Windows.Forms.Application.DoEvents()
 
-            If Welvarex.IsCloseGoing(Me.TimMoniCommand) = False AndAlso ErrorClose = False Then
+            If Panaterm.IsCloseGoing(Me.TimMoniCommand) = False AndAlso ErrorClose = False Then
 
 
                 ' While a selection is being applied, monitoring is skipped and retried on the

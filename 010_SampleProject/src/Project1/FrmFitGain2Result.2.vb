@@ -194,7 +194,7 @@ Partial Public Class FrmFitGain2Result
 
 #Region "メニューFilの点滅"
     Private Sub MnuFil_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFil.DropDownOpening
-        Welvarex.MnuFilEnable(Me)
+        Panaterm.MnuFilEnable(Me)
     End Sub
 #End Region
 
@@ -337,7 +337,7 @@ Partial Public Class FrmFitGain2Result
 
         ' Main toolbar is disabled while this form initialises and turned back on at the end of
         ' Load.
-        Welvarex.ToolStrip1.Enabled = False
+        Panaterm.ToolStrip1.Enabled = False
 
         ErrorClose = False
         LoadFlg = True
@@ -393,7 +393,7 @@ Partial Public Class FrmFitGain2Result
 
         StopFlg = False
 
-        Welvarex.ToolStrip1.Enabled = True
+        Panaterm.ToolStrip1.Enabled = True
 
         ' Disposing MenuScreen means its Click handler can never fire; capture is only reachable
         ' from the toolbar button.

@@ -540,15 +540,15 @@ Partial Public Class FrmFitGain2Result
                 Else
                     Select Case ext
                         Case 0 'Min
-                            dt = list.get_min(fld)
+                            dt = list.min(fld)
                         Case 1 'Max
-                            dt = list.get_max(fld)
+                            dt = list.max(fld)
                         Case 2 'Avg
-                            dt = list.get_avg(fld)
+                            dt = list.avg(fld)
                         Case 3 'PP
-                            dt = list.get_max(fld) - list.get_min(fld)
+                            dt = list.max(fld) - list.min(fld)
                         Case 4 'Std
-                            dt = list.get_stdv(fld)
+                            dt = list.stdv(fld)
                         Case Else
                             Exit Function
                     End Select
@@ -621,15 +621,15 @@ Partial Public Class FrmFitGain2Result
             Try
                 Select Case ext
                     Case 0 'Min
-                        dt = list.get_min(fld)
+                        dt = list.min(fld)
                     Case 1 'Max
-                        dt = list.get_max(fld)
+                        dt = list.max(fld)
                     Case 2 'Avg
-                        dt = list.get_avg(fld)
+                        dt = list.avg(fld)
                     Case 3 'PP
-                        dt = list.get_max(fld) - list.get_min(fld)
+                        dt = list.max(fld) - list.min(fld)
                     Case 4 'Std
-                        dt = list.get_stdv(fld)
+                        dt = list.stdv(fld)
                     Case Else
                         Exit Function
                 End Select
@@ -662,15 +662,15 @@ Partial Public Class FrmFitGain2Result
                 Else
                     Select Case ext
                         Case 0 'Min
-                            dt = list.get_min(fld)
+                            dt = list.min(fld)
                         Case 1 'Max
-                            dt = list.get_max(fld)
+                            dt = list.max(fld)
                         Case 2 'Avg
-                            dt = list.get_avg(fld)
+                            dt = list.avg(fld)
                         Case 3 'PP
-                            dt = list.get_max(fld) - list.get_min(fld)
+                            dt = list.max(fld) - list.min(fld)
                         Case 4 'Std
-                            dt = list.get_stdv(fld)
+                            dt = list.stdv(fld)
                         Case Else
                             Exit Function
                     End Select
@@ -678,7 +678,7 @@ Partial Public Class FrmFitGain2Result
 
                 ' This second output is always the maximum of field 25; the manual grid uses it to
                 ' pick the input colour.
-                dt_inp = list.get_max(25)
+                dt_inp = list.max(25)
 
                 ret = True
             Catch ex As Exception
@@ -745,7 +745,7 @@ Partial Public Class FrmFitGain2Result
 
     Private Sub working(ByRef msg As String, ByRef SW As Boolean)
         'ステータスバースレッド呼び出し【MSBUSY解除】
-        Welvarex.UpdStat(msg)
+        Panaterm.UpdStat(msg)
 
         'マウスポインタアニメーション
         If SW = True Then

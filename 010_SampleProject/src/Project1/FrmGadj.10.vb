@@ -299,7 +299,7 @@ Partial Class FrmGadj
     ''' <summary>
     ''' Acts on the first selected row only; with no selected row nothing is sent.
     ''' </summary>
-    Public Sub CmdUpd() Handles dvgData.CmdUpd
+    Public Sub CmdUpd() Handles dvgData.CmdUpd, CmdUpdVal.Click
         EnterRow = -1
 
         For dataRow As Integer = 0 To dvgData.RowCount - 1

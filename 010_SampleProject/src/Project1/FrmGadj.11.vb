@@ -73,7 +73,7 @@ Partial Friend Class FrmGadj
     '   名称：   アクションイベント処理
     '***************************************************************************
 
-    Private Sub EEP_Click()
+    Private Sub EEP_Click() Handles EEP.Click
         Dim Rtn As Boolean = True
         Dim lstr As String = GLB15.rm.GetString("WritingEEPROM").ToString
         If MSD_check(Rtn, lstr) = True Then
@@ -174,7 +174,7 @@ Partial Friend Class FrmGadj
         MnuPrmZyuShin.Enabled = Recv.Enabled
     End Sub
 
-    Private Sub MnuPrmZyuShin_Click(sender As Object, e As EventArgs) Handles MnuPrmZyuShin.Click
+    Private Sub MnuPrmZyuShin_Click(sender As Object, e As EventArgs) Handles MnuPrmZyuShin.Click, Recv.Click
         ' Static flag blocks re-entry while a reception is running. Finally clears it even if the
         ' reception throws.
         Static _DAE As Boolean
@@ -208,11 +208,11 @@ Partial Friend Class FrmGadj
         EEP_Click()
     End Sub
 
-    Private Sub MenuScreen_Click(sender As Object, e As EventArgs) Handles MenuScreen.Click
+    Private Sub MenuScreen_Click(sender As Object, e As EventArgs) Handles MenuScreen.Click, ScreenCap.Click
         ' The click only starts TimScrCap; no capture is taken inside this handler.
         TimScrCap.Enabled = True
     End Sub
-    Private Sub MnuGadjHelp_Click(sender As Object, e As EventArgs) Handles MnuGadjHelp.Click
+    Private Sub MnuGadjHelp_Click(sender As Object, e As EventArgs) Handles MnuGadjHelp.Click, tbInfo.Click
         CmdInfomation_Click()
     End Sub
 #End Region

@@ -16,7 +16,7 @@ Partial Friend Class FrmGadj
 
 
         ' The toolbar stays off during setup and is turned back on at the end of Load.
-        Welvarex.ToolStrip1.Enabled = False
+        Panaterm.ToolStrip1.Enabled = False
 
         ' ｴﾗｰによりｸﾛｰｽﾞする場合は、ｸﾛ-ｽﾞしないようにｸﾘｱ
         ErrorClose = False
@@ -43,7 +43,7 @@ Partial Friend Class FrmGadj
             m_Extract_Para = New List(Of Extract_Para)
         End If
 
-        AddHandler Welvarex.MnuFil.DropDownOpening, AddressOf Me.MnuFil_Click
+        AddHandler Panaterm.MnuFil.DropDownOpening, AddressOf Me.MnuFil_Click
         ''-------------------------------------------------------------------------------------------------------------------
         ''ﾍﾙﾌﾟﾌｧｲﾙ
         stFName = "help\" & rm.GetString("defFileLanguage").ToString & "AutoTuning.pdf"
@@ -387,7 +387,7 @@ Partial Friend Class FrmGadj
         End Select
 
         ''画面遷移前処理
-        Welvarex.ToolStrip1.Enabled = True
+        Panaterm.ToolStrip1.Enabled = True
 
         Me.MenuScreen.Dispose()
 

@@ -261,7 +261,7 @@ Partial Friend Class FrmGadj
 
         Application.DoEvents()
 
-        If Welvarex.IsCloseGoing(Timer1) Then Exit Sub
+        If Panaterm.IsCloseGoing(Timer1) Then Exit Sub
         If ErrorClose Then Exit Sub
         If com.COM_IsLock() Then
             Timer1.Enabled = True
@@ -592,7 +592,7 @@ Partial Friend Class FrmGadj
                 Exit Sub
             End If
 
-            If Welvarex.IsCloseGoing(Timer2) Then Exit Sub
+            If Panaterm.IsCloseGoing(Timer2) Then Exit Sub
             If ErrorClose Then Exit Sub
             If com.COM_IsLock() Then
                 Timer2.Enabled = True

@@ -22,7 +22,6 @@ Partial Friend Class FrmGadj
     '-- 計測データ格納 --
     ' ## Main画面から複写
 
-    Private Property txtGousei_Value As Integer
 
     Private Sub ReDispGadj()
 

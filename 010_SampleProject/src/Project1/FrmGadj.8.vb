@@ -8,7 +8,6 @@ Partial Friend Class FrmGadj
     ''' <remarks></remarks>
     Private Const m_CustomKind As String = "CS"
 
-    Private Property txtGousei_Value As Integer
 
 
 

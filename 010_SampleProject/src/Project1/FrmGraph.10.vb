@@ -12,7 +12,7 @@ Partial Friend Class FrmGraph
         Dim fStop As Boolean
 
         '// 変換モードの設定
-        If PVT_CngVerType.Type <> CngVerType.None Then
+        If PVT_CngVerType.Type <> CngVerType.NoDefine Then
             '// 表示セットアップ更新
             MSD_RecvOneParaAtr(GLB_CngMsrItmPara.Assort, GLB_CngMsrItmPara.No)
 
@@ -36,7 +36,7 @@ Partial Friend Class FrmGraph
     '// 通信断後の処理
     Public Sub ConnectEnd()
 
-        If PVT_CngVerType.Type <> CngVerType.None Then
+        If PVT_CngVerType.Type <> CngVerType.NoDefine Then
             ' Offline keeps the knowledge that a conversion mode was in use, so ConnectResume
             ' re-evaluates it on reconnect.
             PVT_CngVerType.Type = CngVerType.Offline

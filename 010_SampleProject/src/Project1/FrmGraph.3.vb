@@ -15,8 +15,6 @@ Partial Friend Class FrmGraph
 #End Region
 
 
-    Private ReadOnly Property m_UserCondFile As String
-    Private ReadOnly Property m_OmakaseTempFile As String
 
 #Region "ユーザーコンディション関係"
 

@@ -507,7 +507,7 @@ Partial Friend Class FrmGraph
             DispSubGrid()  '' 測定項目選択画面を表示
 
             ''/*   終了メッセージ出力                                                     */
-            Welvarex.UpdStat(rm.GetString("SetTrigerFinished").ToString)
+            Panaterm.UpdStat(rm.GetString("SetTrigerFinished").ToString)
 
             '/*   作業中のメニュー回復                                                     */
             Void = MSDA_Lock(False)
@@ -516,7 +516,7 @@ Partial Friend Class FrmGraph
         Else
 
             ''/*   中断メッセージ出力 ＆ モードロック返却                                                     */
-            Welvarex.UpdStat(rm.GetString("SetTrigerInterrupted").ToString)
+            Panaterm.UpdStat(rm.GetString("SetTrigerInterrupted").ToString)
             Call com.COM_UnLock(4)
             Void = MSDA_Lock(False)
 
@@ -544,7 +544,7 @@ Partial Friend Class FrmGraph
         Call ChkMatchFrameType(GLB_KiSyuMei, MatchFrameCtrl.WaveFormGraphics)  ''/* 測定フレーム機種整合チェック */
 
         ''/*   計測器情報読込                                                     */
-        Welvarex.UpdStatFix(rm.GetString("MesItemGetting").ToString)
+        Panaterm.UpdStatFix(rm.GetString("MesItemGetting").ToString)
 
         ''/*   計測器測定条件取得 ＆ 表示                                                     */
         If MSD_RecvMesItem() Then
@@ -571,7 +571,7 @@ Partial Friend Class FrmGraph
                     SelectObject.SelectedIndex = 0
                 End If
 
-                Welvarex.UpdStat(rm.GetString("GetMesItemFinished").ToString)
+                Panaterm.UpdStat(rm.GetString("GetMesItemFinished").ToString)
             End If
 
         Else
@@ -587,7 +587,7 @@ Partial Friend Class FrmGraph
         End If
 
         ''/*   計測器条件読込                                                     */
-        Welvarex.UpdStatFix(rm.GetString("TrigerGetting").ToString)
+        Panaterm.UpdStatFix(rm.GetString("TrigerGetting").ToString)
 
         ''/*   計測器へトリガ条件取得 ＆ 表示                                                     */
         If MSD_RecvTrigerPlural(WGD.GLB_WaveMC) Then
@@ -617,13 +617,13 @@ Partial Friend Class FrmGraph
 
             ''/*   終了メッセージ出力                                                     */
             ResrveDrawGraph(False, False)
-            Welvarex.UpdStat(rm.GetString("GetTrigerFinished").ToString)
+            Panaterm.UpdStat(rm.GetString("GetTrigerFinished").ToString)
 
         Else
 
             ''/*   モードロック返却                                                     */
 
-            Welvarex.UpdStat(rm.GetString("GetTrigerInterrupted").ToString)
+            Panaterm.UpdStat(rm.GetString("GetTrigerInterrupted").ToString)
 
         End If
 

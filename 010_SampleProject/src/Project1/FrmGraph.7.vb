@@ -286,7 +286,7 @@ Partial Friend Class FrmGraph
         Void = MSD_measure(ErrByt)
         Select Case Void
             Case -1
-                Welvarex.UpdStat(rm.GetString("CommunicationError").ToString)
+                Panaterm.UpdStat(rm.GetString("CommunicationError").ToString)
                 IsMeasureEnd = -1
             Case 0
 
@@ -307,18 +307,18 @@ Partial Friend Class FrmGraph
         Timer1.Enabled = False
 
         If Me.Visible = False Then
-            Welvarex.UpdStat("")
+            Panaterm.UpdStat("")
             Exit Sub
         End If
 
         ' Pending UI events, such as closing, are processed before checking whether to stop.
         System.Windows.Forms.Application.DoEvents()
-        If Welvarex.IsCloseGoing(Timer1) = True Then
-            Welvarex.UpdStat("")
+        If Panaterm.IsCloseGoing(Timer1) = True Then
+            Panaterm.UpdStat("")
             Exit Sub
         End If
         If (ErrorClose = True) Then
-            Welvarex.UpdStat("")
+            Panaterm.UpdStat("")
             Exit Sub
         End If
 
@@ -340,9 +340,9 @@ Partial Friend Class FrmGraph
             Case 0
                 ' Bit 4 set while still measuring means the drive is waiting for its trigger.
                 If (ErrByt And 4) <> 0 Then
-                    Welvarex.UpdStatFix(rm.GetString("TriggerWaiting").ToString)
+                    Panaterm.UpdStatFix(rm.GetString("TriggerWaiting").ToString)
                 Else
-                    Welvarex.UpdStatFix(rm.GetString("measuring").ToString)
+                    Panaterm.UpdStatFix(rm.GetString("measuring").ToString)
                 End If
                 If PTM = 0 AndAlso Me.Visible Then
                     Mesure.Enabled = False
@@ -356,10 +356,10 @@ Partial Friend Class FrmGraph
 
             Case Else
                 If Me.Visible = False Then
-                    Welvarex.UpdStat("")
+                    Panaterm.UpdStat("")
                     Exit Sub
                 End If
-                Welvarex.UpdStat(rm.GetString("InTransmitting").ToString)
+                Panaterm.UpdStat(rm.GetString("InTransmitting").ToString)
 
                 ' This stays True until the wait for drawing below ends, on every exit path of
                 ' that wait.
@@ -379,7 +379,7 @@ Partial Friend Class FrmGraph
                     ResrveDrawGraph(True, False)
                 End If
 
-                Welvarex.UpdStat(rm.GetString("TransferCompleted").ToString)
+                Panaterm.UpdStat(rm.GetString("TransferCompleted").ToString)
 
                 'MSDAのロックを外す
                 Void = MSDA_Lock(0)
@@ -409,7 +409,7 @@ Label25:
 
                     System.Windows.Forms.Application.DoEvents()
 
-                    If Welvarex.IsCloseGoing(Timer1) = True Then
+                    If Panaterm.IsCloseGoing(Timer1) = True Then
                         pInTransmitting = False
                         Exit Sub
                     End If

@@ -351,7 +351,7 @@ Partial Friend Class FrmGraph
     Private Sub fPreviewGraph()
 
         Try
-            With Welvarex.ComDlgPreview
+            With Panaterm.ComDlgPreview
                 .Document = PRD.pdoc
                 AddHandler PRD.pdoc.PrintPage, AddressOf pdoc_PrintPage
                 AddHandler PRD.pdoc.EndPrint, AddressOf pdoc_EndPrint

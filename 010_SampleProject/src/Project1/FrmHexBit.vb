@@ -168,10 +168,10 @@ Partial Class FrmHexBit
 	Private Sub FrmHexBit_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Dim wDummy As Double
 
-		wDummy = (Welvarex.Width - Me.Width) / 2
-		Me.Left = CInt(Welvarex.Left + wDummy)
-		wDummy = (Welvarex.Height - Me.Height) / 2
-		Me.Top = CInt(Welvarex.Top + wDummy)
+		wDummy = (Panaterm.Width - Me.Width) / 2
+		Me.Left = CInt(Panaterm.Left + wDummy)
+		wDummy = (Panaterm.Height - Me.Height) / 2
+		Me.Top = CInt(Panaterm.Top + wDummy)
 		Me.Icon = GLB15.rm.GetObject("IcoWELVAREX")
 		If GLB15.AutoScrolEnable(Me.Name, Me.GetType) Then
 			Me.AutoScroll = True

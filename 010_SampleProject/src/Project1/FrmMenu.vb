@@ -58,13 +58,13 @@ Friend Class FrmMenu
 		_CmdGo_25.Font = mFont
 
 		' Welvarex has to be an MDI container, or setting MdiParent throws.
-		Me.MdiParent = Welvarex
-		Welvarex.Show()
+		Me.MdiParent = Panaterm
+		Panaterm.Show()
 	End Sub
 	'**************************************************************************************
 	Private Sub CmdAxis_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdAxis.Click
 		'フレームフォームの共通処理実行
-		Welvarex.MnuSeTtei_Click(eventSender, New System.EventArgs())
+		Panaterm.MnuSeTtei_Click(eventSender, New System.EventArgs())
 	End Sub
 
 	''' <summary>
@@ -73,18 +73,18 @@ Friend Class FrmMenu
 	''' </summary>
 	Private Sub CmdModel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdModel.Click
 		'フレームフォームの共通処理実行
-		Welvarex.MnuSeTtei_Click(eventSender, New System.EventArgs())
+		Panaterm.MnuSeTtei_Click(eventSender, New System.EventArgs())
 	End Sub
 
 	Private Sub CmdSetuZoku_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdSetuZoku.Click
 		'フレームフォームの共通処理実行
-		Welvarex.MnuSeTtei_Click(eventSender, New System.EventArgs())
+		Panaterm.MnuSeTtei_Click(eventSender, New System.EventArgs())
 	End Sub
 
 	'**************************************************************************************
 	Private Sub CmdGo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 		'フレームフォームの共通処理実行
-		Welvarex.MnuHyouji_Click(eventSender, New System.EventArgs)
+		Panaterm.MnuHyouji_Click(eventSender, New System.EventArgs)
 	End Sub
 
 	''' <summary>

@@ -10,8 +10,8 @@ Friend Class FrmMoni
         InitializeComponent()
         ' The form becomes an MDI child of Welvarex, which is shown so the child has a visible
         ' parent.
-        MdiParent = Welvarex
-        Welvarex.Show()
+        MdiParent = Panaterm
+        Panaterm.Show()
     End Sub
 
     Dim Picture1Bitmap As Bitmap ' I/O image
@@ -232,7 +232,7 @@ Friend Class FrmMoni
         Timer1.Enabled = False
         If Me.Visible = False Then Exit Sub ' Disp tab
         System.Windows.Forms.Application.DoEvents() ' Other process activate
-        If Welvarex.IsCloseGoing(Me.Timer1) Then Exit Sub 'Close processing
+        If Panaterm.IsCloseGoing(Me.Timer1) Then Exit Sub 'Close processing
         If ErrorClose Then Exit Sub
 
         '//Check comm status

@@ -215,7 +215,7 @@ Partial Friend Class FrmMonitor
 
             If CmdMode.Text = rm.GetString("FrmMonitor_FrmMonitor_CmdMode_AmpReset").ToString Then      '[Control]
                 ' The form switches back to monitor mode only when AmpResetMsgBox returns True.
-                If Welvarex.AmpResetMsgBox(False, 2) = True Then
+                If Panaterm.AmpResetMsgBox(False, 2) = True Then
                     '*** 各ボタンの状態を設定する ***
                     GLB_MonitorCmdMode = MonitorCmdMode.Monitor
                     CmdMode.Text = GetCmdModeText()

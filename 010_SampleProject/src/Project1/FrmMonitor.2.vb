@@ -73,8 +73,8 @@ Partial Friend Class FrmMonitor
         InitializeComponent()
         ' Reading My.Forms.Welvarex creates the main window's default instance if needed; this form
         ' becomes its MDI child and the main window is shown on construction.
-        MdiParent = My.Forms.Welvarex
-        My.Forms.Welvarex.Show()
+        MdiParent = My.Forms.Panaterm
+        My.Forms.Panaterm.Show()
     End Sub
 
     <System.Diagnostics.DebuggerNonUserCode()>

@@ -725,7 +725,7 @@ Partial Friend Class FrmMonitor
                     Dim path As String = UTY_AppDataFullPath(strFName)
 
 
-                    Welvarex.dsp_pdf(path)
+                    Panaterm.dsp_pdf(path)
                 Case "TcmdScreen"
                     ' The capture runs from tmrScrCap's Tick after this handler returns, by which
                     ' time StopFlg is already cleared.

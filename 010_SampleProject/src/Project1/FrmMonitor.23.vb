@@ -180,7 +180,7 @@ Partial Friend Class FrmMonitor
         '*** データーの出力
         For i = p_NoFrom To p_NoTo
             ' The status bar is updated once per row written.
-            Welvarex.UpdStat(rm.GetString("CSVFIL_CSVFIL_Assign_PutCsv_FileWrite").ToString() & p_Groupe)    'ファイル書込み中
+            Panaterm.UpdStat(rm.GetString("CSVFIL_CSVFIL_Assign_PutCsv_FileWrite").ToString() & p_Groupe)    'ファイル書込み中
             Call PutMonDATA(sw, i, p_Groupe)
         Next
 
@@ -343,7 +343,7 @@ Partial Friend Class FrmMonitor
         Try
 
             ' The command is refused while a block-operation function is active.
-            If Welvarex.IsValidBlockOpeFunc Then
+            If Panaterm.IsValidBlockOpeFunc Then
                 MsgBox(rm.GetString("Welvarex_Welvarex_FunctionExecuteError"))
                 Exit Sub
             End If
@@ -559,7 +559,7 @@ Partial Friend Class FrmMonitor
 
             Dim WBuffer As Integer
             '不揮発性メモリに書き込みます。
-            Welvarex.UpdStat(rm.GetString("FrmPara_FrmPara_CngPmtVal_InWriting")) '書込み中
+            Panaterm.UpdStat(rm.GetString("FrmPara_FrmPara_CngPmtVal_InWriting")) '書込み中
             ' The old value is kept so the local copy can be put back if the send fails. After a
             ' later EEPROM failure, GLB_user_data keeps the new value.
             WBuffer = GLB_user_data(6, 58)
@@ -567,7 +567,7 @@ Partial Friend Class FrmMonitor
             bRet = MSDA_SendOnePara(6, 58)                              '該当パラメータ書込み
             If bRet = False OrElse COM_Err(128) Then
                 GLB_user_data(6, 58) = WBuffer
-                Welvarex.UpdStat(rm.GetString("FrmPara_FrmPara_CngPmtVal_Fail")) '書込失敗
+                Panaterm.UpdStat(rm.GetString("FrmPara_FrmPara_CngPmtVal_Fail")) '書込失敗
                 MsgBox(rm.GetString("FrmPara_FrmPara_MnuUsrPrmSouShin_Click_16BitFailed"), , rm.GetString("FrmPara_FrmPara_MnuSysPrmSouShin_Click_Send")) '16ビット送信　失敗しました。
                 Exit Sub
             End If
@@ -576,22 +576,22 @@ Partial Friend Class FrmMonitor
             ' succeeds.
             bRet = MSDA_EepromOne(6, 58)                                'EEPROM書込み
             If bRet = False OrElse COM_Err(128) Then
-                Welvarex.UpdStat(rm.GetString("FrmPara_FrmPara_CngPmtVal_Fail")) '書込失敗
+                Panaterm.UpdStat(rm.GetString("FrmPara_FrmPara_CngPmtVal_Fail")) '書込失敗
                 MsgBox(rm.GetString("WritingEEPROM_ErrorMsg"), , rm.GetString("WritingEEPROM")) 'EEPROMの書込みに失敗しました。
                 Exit Sub
             End If
 
-            Welvarex.UpdStat(rm.GetString("FrmPara_FrmPara_CngPmtVal_InReading")) '書込確認中
+            Panaterm.UpdStat(rm.GetString("FrmPara_FrmPara_CngPmtVal_InReading")) '書込確認中
 
             '-- 確認の為、書き込んだユーザー定数を読み込む --
             bRet = MSDA_RecvOnePara(6, 58)                                   '該当パラメータ再読み込み
             ' The reread value becomes the previous value for the current axis.
             GLB_PrevUserData(GLB_axis_no, 6, 58) = CInt(GLB_user_data(6, 58))
-            Welvarex.UpdStat(rm.GetString("FrmPara_FrmPara_CngPmtVal_Change")) '書込完了
+            Panaterm.UpdStat(rm.GetString("FrmPara_FrmPara_CngPmtVal_Change")) '書込完了
             StrMsg = Replace(rm.GetString("FrmMonitor_FrmMonitor_CmdZphaseShift_NextIndicationMsg"), "%NAME%", Param_Name1)
             MsgBox(StrMsg)
         Catch ex As Exception
-            Welvarex.UpdStat(rm.GetString("FrmPara_FrmPara_CngPmtVal_Fail")) '書込失敗
+            Panaterm.UpdStat(rm.GetString("FrmPara_FrmPara_CngPmtVal_Fail")) '書込失敗
         Finally
             StopFlg = False
         End Try

@@ -327,7 +327,7 @@ Partial Friend Class FrmMonitor
             Catch ex As Exception
                 ' Any exception only updates the main window status line. No message box is shown,
                 ' and setBit is not cleared here.
-                My.Forms.Welvarex.UpdStat(GLB15.rm.GetString("FrmPara_FrmPara_CngPmtVal_Fail"))
+                My.Forms.Panaterm.UpdStat(GLB15.rm.GetString("FrmPara_FrmPara_CngPmtVal_Fail"))
             Finally
                 StopFlg = False
             End Try
@@ -460,7 +460,7 @@ Partial Friend Class FrmMonitor
                     ' After a communication error the poll interval is restored from the speed
                     ' combo and the status line is cleared.
                     If ComErrFlg Then
-                        My.Forms.Welvarex.UpdStat("")
+                        My.Forms.Panaterm.UpdStat("")
                         tmrGetDate.Interval = CInt(GetTcmbSpeed())
                         ComErrFlg = False
                     End If
@@ -532,7 +532,7 @@ Partial Friend Class FrmMonitor
         Dim ret As Boolean = False
 
         Select Case Glb0.GLB_CommType
-            Case Glb0.EnumCommType.RS232C, Glb0.EnumCommType.RS485
+            Case Glb0.EnumCommType.use232, Glb0.EnumCommType.use485
                 If (CsvFil.CSVFILESafetyDataLoaded AndAlso Glb0.GLB_SafetyUnitInfoCount > 0) And Glb0.GLB_SafetyExplanationCount > 0 Then
                     Dim safetyEnable As Boolean
                     If msd_cmd.MSD_RecvSafetyUnitAlarm(True) Then

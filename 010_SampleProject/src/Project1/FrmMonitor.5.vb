@@ -318,7 +318,7 @@ Partial Friend Class FrmMonitor
 
         'エラーフラグがあったら消すようにする
         If ComErrFlg Then
-            Welvarex.UpdStat("")
+            Panaterm.UpdStat("")
             ComErrFlg = False
         End If
 

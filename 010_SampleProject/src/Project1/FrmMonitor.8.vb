@@ -158,7 +158,7 @@ Partial Friend Class FrmMonitor
             Exit Sub
         End If
         Application.DoEvents()
-        If Welvarex.IsCloseGoing(tmrRefresh) = False Then
+        If Panaterm.IsCloseGoing(tmrRefresh) = False Then
             ' This is one-shot: the timer is disabled before drawing, so each SubPicture1_Refresh
             ' gives one redraw. fDelayMon is cleared only when an image exists.
             tmrRefresh.Enabled = False
@@ -182,7 +182,7 @@ Partial Friend Class FrmMonitor
             Exit Sub
         End If
         Application.DoEvents()
-        If Welvarex.IsCloseGoing(tmrCloseCheck) = True Then
+        If Panaterm.IsCloseGoing(tmrCloseCheck) = True Then
             fReq_ThreadEnd = True
             Exit Sub
         End If

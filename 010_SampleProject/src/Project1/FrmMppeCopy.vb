@@ -6,15 +6,15 @@ Public Class FrmMppeCopy
         InitializeComponent()
 
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
-        Me.MdiParent = Welvarex
+        Me.MdiParent = Panaterm
         ' The form is hosted in Welvarex as an MDI child, so the parent is shown first.
-        Welvarex.Show()
+        Panaterm.Show()
     End Sub
 #Region "フォーム初期化"
     Private Sub FrmMppeCopy_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' The main toolbar is blocked while the form initialises and is released at the end of
         ' Load.
-        Welvarex.ToolStrip1.Enabled = False
+        Panaterm.ToolStrip1.Enabled = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Location = New System.Drawing.Point(0, 0)
         Me.Icon = GLB15.rm.GetObject("IcoWELVAREX")
@@ -35,7 +35,7 @@ Public Class FrmMppeCopy
         '
         BtnExecute.Enabled = False          ' 実行ボタン使用不能
         Me.Focus()
-        Welvarex.ToolStrip1.Enabled = True
+        Panaterm.ToolStrip1.Enabled = True
 
     End Sub
 #End Region
@@ -91,7 +91,7 @@ Public Class FrmMppeCopy
             Dim tmpGLB_MotModel As Glb0.MotType = GLB_MotModel.Clone
             '
             dragFilePath = fileNames(0)
-            Glb0.com.ComResume = False
+            com.ComResume = False
             '
             ' 拡張子がパラメータファイル(*.prm5)と一致しない場合
             '
@@ -116,7 +116,7 @@ Public Class FrmMppeCopy
             working(GLB15.rm.GetString("ReadingFailed"), False)
             Exit Sub
         Finally
-            If Glb0.com.ComResume = False Then
+            If com.ComResume = False Then
                 BtnRead.Enabled = True
                 ' Execute is enabled only after a file was read and has parameter 18-9 in use.
                 BtnExecute.Enabled = ret
@@ -148,13 +148,13 @@ Public Class FrmMppeCopy
             Dim tmpGLB_MotModel As Glb0.MotType = GLB_MotModel.Clone
             '
             Dim Dlg As New FrmPrmSel
-            Glb0.com.ComResume = False
+            com.ComResume = False
             FName = Dlg.Exec("prm", "prm", "パラメータファイル", Glb0.PrmSelDefault.MyDocu)
 
             Dlg.Dispose()
 
             ' If a resume happened while the dialog was open, the chosen file is not read.
-            If (Glb0.com.ComResume = False) Then
+            If (com.ComResume = False) Then
                 ' An empty name means the dialog was cancelled.
                 If (FName <> "") Then
                     ret = ReadParameter(FName)
@@ -172,7 +172,7 @@ Public Class FrmMppeCopy
             working(GLB15.rm.GetString("ReadingFailed"), False)
             Exit Sub
         Finally
-            If Glb0.com.ComResume = False Then
+            If com.ComResume = False Then
                 BtnRead.Enabled = True
                 BtnExecute.Enabled = ret
             End If
@@ -230,7 +230,7 @@ Public Class FrmMppeCopy
             BtnExecute.Enabled = False
 
             Dim Dlg As New FrmCaution
-            Glb0.com.ComResume = False
+            com.ComResume = False
 
             ret = Dlg.Exec(8)
             Dlg.Dispose()
@@ -238,7 +238,7 @@ Public Class FrmMppeCopy
             If ret Then
                 ' A resume flagged during the caution dialog means the link was re-established, so
                 ' the write is abandoned.
-                If (Glb0.com.ComResume) Then
+                If (com.ComResume) Then
                     If (GLB_CommType = EnumCommType.usewifi) Then
                         MsgBox(GLB15.rm.GetString("CommunicationResumeError_Wifi"))
                     Else
@@ -295,7 +295,7 @@ Public Class FrmMppeCopy
         Finally
             ' This runs even after the Exit Sub above. When a communication resume happened, both
             ' buttons are left disabled.
-            If Glb0.com.ComResume = False Then
+            If com.ComResume = False Then
                 BtnRead.Enabled = True
                 ' Execute stays usable after a failure or a cancel because the loaded file is
                 ' still in memory.
@@ -318,7 +318,7 @@ Public Class FrmMppeCopy
     '=========================================================================================
     Private Sub working(ByRef msg As String, ByRef SW As Boolean)
         ' An empty message leaves the status text unchanged and only sets the cursor.
-        If msg <> "" Then Welvarex.UpdStat(msg)
+        If msg <> "" Then Panaterm.UpdStat(msg)
         If SW = True Then
             Cursor.Current = Cursors.WaitCursor
         Else

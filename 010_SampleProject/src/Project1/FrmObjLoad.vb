@@ -235,10 +235,10 @@ Friend Class FrmObjLoad
 
     Private Sub FrmObjLoad_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
-        If Welvarex.WindowState <> FormWindowState.Minimized Then
+        If Panaterm.WindowState <> FormWindowState.Minimized Then
             ' Centres on the main window, e.g. width 800 and dialog 300 give an offset of 250.
-            Me.Left = System.Convert.ToInt32(Welvarex.Left + (Welvarex.Width - Me.Width) / 2)
-            Me.Top = System.Convert.ToInt32(Welvarex.Top + (Welvarex.Height - Me.Height) / 2)
+            Me.Left = System.Convert.ToInt32(Panaterm.Left + (Panaterm.Width - Me.Width) / 2)
+            Me.Top = System.Convert.ToInt32(Panaterm.Top + (Panaterm.Height - Me.Height) / 2)
         End If
 
 

@@ -86,8 +86,8 @@ Friend Class FrmObjectMonitor
         InitializeComponent()
 
         'フォームが表示されないため追加
-        Me.MdiParent = Welvarex
-        Welvarex.Show()
+        Me.MdiParent = Panaterm
+        Panaterm.Show()
         'フォームサイズ指定
         Me.Width = Form_Size.Width
         Me.Height = Form_Size.Height
@@ -110,8 +110,8 @@ Friend Class FrmObjectMonitor
         ' StopFlg stays True for the whole load. This keeps grid and tree events, and the redraw
         ' timer started by ReadFromChange, away from a half-built grid.
         StopFlg = True
-        Welvarex.MainMenu1.Enabled = False
-        Welvarex.ToolStrip1.Enabled = False
+        Panaterm.MainMenu1.Enabled = False
+        Panaterm.ToolStrip1.Enabled = False
         SwitchingFormEnabled(False)
 
         txtPdsDisp.ReadOnly = True
@@ -209,8 +209,8 @@ Friend Class FrmObjectMonitor
         SwitchingFormEnabled(True)
         StopFlg = False
 
-        Welvarex.MainMenu1.Enabled = True
-        Welvarex.ToolStrip1.Enabled = True
+        Panaterm.MainMenu1.Enabled = True
+        Panaterm.ToolStrip1.Enabled = True
         ' Disposing removes the print and screen capture entries from the File menu.
         MenuScreen.Dispose()
         MnuInSatu.Dispose()
@@ -1680,7 +1680,7 @@ PhaseChk:
     Private Sub working(ByRef msg As String, ByRef SW As Boolean)
         ' An empty message leaves the status bar text as it is; only the cursor changes.
         If msg <> "" Then
-            Welvarex.UpdStat(msg)
+            Panaterm.UpdStat(msg)
         End If
         If SW = True Then
             Cursor.Current = Cursors.WaitCursor
@@ -2263,7 +2263,7 @@ PhaseChk:
     '========================================================================================
     Private Sub SwitchingFormEnabled(ByVal SetAble As Boolean)
         ToolStrip1.Enabled = SetAble
-        Welvarex.MainMenu1.Enabled = SetAble
+        Panaterm.MainMenu1.Enabled = SetAble
         ' Unlocking while online still leaves the update button off when the phase refuses.
         If fOnline = True Then
             CmdUpdVal.Enabled = fComPhase And SetAble
@@ -2364,7 +2364,7 @@ PhaseChk:
     '戻り値：なし
     '========================================================================================
     Private Sub MnuFil_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFil.DropDownOpening
-        Welvarex.MnuFilEnable(Me)
+        Panaterm.MnuFilEnable(Me)
     End Sub
 
     '========================================================================================

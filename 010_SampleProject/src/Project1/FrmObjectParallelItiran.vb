@@ -458,7 +458,7 @@ Friend Class FrmObjectParallelItiran
 
 		' An empty message leaves the status bar unchanged.
 		If msg <> "" Then
-			Welvarex.UpdStat(msg)
+			Panaterm.UpdStat(msg)
 		End If
 
 		If SW Then

@@ -44,7 +44,7 @@ Friend Class FrmOdsEEP
         Dim ChnCaption As String
         ' Cancel and OK enable this timer after closing; while it is enabled Exec returns at once
         ' and leaves GLB_OK as it was.
-        If Welvarex.TimFrmEEPDisable.Enabled = True Then Exit Sub
+        If Panaterm.TimFrmEEPDisable.Enabled = True Then Exit Sub
         GLB_OK = 0
         PVT_ExecOption = ExecOption
 
@@ -432,7 +432,7 @@ Friend Class FrmOdsEEP
     Private Sub CmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdCancel.Click
         GLB_OK = 0
         Me.Close()
-        Welvarex.TimFrmEEPDisable.Enabled = True
+        Panaterm.TimFrmEEPDisable.Enabled = True
     End Sub
 
     Private Sub CmdOk_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdOK.Click
@@ -444,7 +444,7 @@ Friend Class FrmOdsEEP
         Me.CmdOK.Enabled = False
         If Not msd_cmd.MSD_check(uflg, ("通信エラー")) Then
             MsgBox(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CommunicationFailed").ToString, MsgBoxStyle.OkOnly, GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_WriteEEP").ToString)
-            Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_WriteEEPFail").ToString)
+            Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_WriteEEPFail").ToString)
             GLB_OK = 0
             Exit Sub
         End If
@@ -466,31 +466,31 @@ Friend Class FrmOdsEEP
                     ' command below stores the reset values.
                     SendAll()
                 End If
-                Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_InWriteEEPSU").ToString)
+                Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_InWriteEEPSU").ToString)
                 sts = msd_cmd.MSD_eeprom(4)
                 If sts = False Then
                     MsgBox(GLB15.rm.GetString("WritingEEPROM_ErrorMsg"))
                 Else
-                    Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CompWriteEEPSU").ToString)
+                    Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CompWriteEEPSU").ToString)
                     CheckPoint("/強制設定/ALL", True)
                 End If
             ElseIf VB.InStr(PVT_ExecOption, "/SYSTEM") <> 0 Then
                 If VB.InStr(PVT_ExecOption, "/初期化") <> 0 Then
                     SendAll()
                 End If
-                Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_InWriteEEPS").ToString)
+                Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_InWriteEEPS").ToString)
                 sts = msd_cmd.MSD_eeprom(1)
                 If sts = False Then
                     MsgBox(GLB15.rm.GetString("WritingEEPROM_ErrorMsg"))
                 Else
-                    Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CompWriteEEPS").ToString)
+                    Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CompWriteEEPS").ToString)
                     CheckPoint("/強制設定/SYSTEM", True)
                 End If
             ElseIf VB.InStr(PVT_ExecOption, "/USER") <> 0 Then
                 If VB.InStr(PVT_ExecOption, "/初期化") <> 0 Then
                     SendAll()
                 End If
-                Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_InWriteEEP").ToString)
+                Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_InWriteEEP").ToString)
                 If PVT_GPwriteFlg = True Then
                     sts = msd_cmd.MSD_eeprom(3)
                 Else
@@ -499,19 +499,19 @@ Friend Class FrmOdsEEP
                 If sts = False Then
                     MsgBox(GLB15.rm.GetString("WritingEEPROM_ErrorMsg"))
                 Else
-                    Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CompWriteEEP").ToString)
+                    Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CompWriteEEP").ToString)
                     CheckPoint("/強制設定/USER", PVT_GPwriteFlg)
                 End If
             ElseIf VB.InStr(PVT_ExecOption, "/GP") <> 0 Then
                 If VB.InStr(PVT_ExecOption, "/初期化") <> 0 Then
                     SendAll()
                 End If
-                Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_InWriteEEP").ToString)
+                Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_InWriteEEP").ToString)
                 sts = msd_cmd.MSD_eeprom(2)
                 If sts = False Then
                     MsgBox(GLB15.rm.GetString("WritingEEPROM_ErrorMsg"))
                 Else
-                    Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CompWriteEEP").ToString)
+                    Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CompWriteEEP").ToString)
                     CheckPoint("/強制設定/GP", True)
                 End If
             End If
@@ -527,7 +527,7 @@ Friend Class FrmOdsEEP
             End If
         End If
         Me.Close()
-        Welvarex.TimFrmEEPDisable.Enabled = True
+        Panaterm.TimFrmEEPDisable.Enabled = True
     End Sub
     ''' <summary>
     ''' Reads the parameter blocks back from the drive after a write; with "/未だなら読む" it reads only
@@ -679,7 +679,7 @@ Friend Class FrmOdsEEP
     End Sub
     Private Sub working(ByRef msg As String, ByRef SW As Boolean)
         If msg <> "" Then
-            Welvarex.UpdStat(msg)
+            Panaterm.UpdStat(msg)
         End If
         If SW = True Then
             Cursor.Current = Cursors.WaitCursor

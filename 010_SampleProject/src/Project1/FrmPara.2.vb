@@ -19,8 +19,8 @@ Partial Friend Class FrmPara
         ' clicked on a half-built grid.
         LoadFlg = True
         Me.Enabled = False
-        Welvarex.MnuClose.Enabled = False
-        Welvarex.ToolStrip1.Enabled = False
+        Panaterm.MnuClose.Enabled = False
+        Panaterm.ToolStrip1.Enabled = False
 
         Me.StartPosition = FormStartPosition.Manual
         Me.Location = New Point(0, 0)
@@ -114,8 +114,8 @@ Partial Friend Class FrmPara
         DispDataSource() 'FrmAlm,FrmTrbl描画のため遅延処理
 
         TimScrCap.Enabled = False
-        Welvarex.MnuClose.Enabled = True
-        Welvarex.ToolStrip1.Enabled = True
+        Panaterm.MnuClose.Enabled = True
+        Panaterm.ToolStrip1.Enabled = True
 
         MenuScreen.Dispose()
     End Sub
@@ -402,7 +402,7 @@ Partial Friend Class FrmPara
     End Sub
 
     Public Sub MnuFil_Click(eventSender As Object, eventArgs As EventArgs) Handles MnuFil.DropDownOpening 'パラメータファイル転送
-        Welvarex.MnuFilEnable(Me)
+        Panaterm.MnuFilEnable(Me)
 
     End Sub
 

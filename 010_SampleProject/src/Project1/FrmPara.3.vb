@@ -480,7 +480,7 @@ Partial Friend Class FrmPara
 
     Private Sub working(ByRef msg As String, ByRef SW As Boolean)
         ' An empty message leaves the status text unchanged. SW only switches the wait cursor.
-        If msg <> "" Then Welvarex.UpdStat(msg)
+        If msg <> "" Then Panaterm.UpdStat(msg)
         If SW = True Then
             Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         Else
@@ -541,15 +541,15 @@ Partial Friend Class FrmPara
 
             ' These menus are only switched off here. This method never turns them back on.
             If SW = False Then
-                Welvarex.MnuSeTtei(0).Enabled = False
-                Welvarex.MnuSeTtei(1).Enabled = False
-                Welvarex.MnuSeTtei(2).Enabled = False
-                Welvarex.MnuSeTtei(3).Enabled = False
-                Welvarex.MnuSeTtei(5).Enabled = False
-                Welvarex.MnuSeTtei(4).Enabled = False
+                Panaterm.MnuSeTtei(0).Enabled = False
+                Panaterm.MnuSeTtei(1).Enabled = False
+                Panaterm.MnuSeTtei(2).Enabled = False
+                Panaterm.MnuSeTtei(3).Enabled = False
+                Panaterm.MnuSeTtei(5).Enabled = False
+                Panaterm.MnuSeTtei(4).Enabled = False
             End If
-            Welvarex.MnuClose.Enabled = SW
-            Welvarex.MnuSyuuRyou.Enabled = SW
+            Panaterm.MnuClose.Enabled = SW
+            Panaterm.MnuSyuuRyou.Enabled = SW
 
             cmbTheme.Enabled = SW
             trvFile.Enabled = SW

@@ -63,7 +63,7 @@ Partial Friend Class FrmPara
 
             '読み込み開始を表示-----------------------------------------------------------------------------------start
             ts_mes = rm.GetString("FrmPara_FrmPara_TreeCsv_Select").ToString
-            Welvarex.UpdStatFix(ts_mes)
+            Panaterm.UpdStatFix(ts_mes)
 
             'ＣＳＶ内容をもとにＴｒｅｅ項目数の算出---------------------------------------------------------------start
             'Ｔ、Ｎ、Ｄ項目の数を入れる
@@ -227,15 +227,15 @@ Partial Friend Class FrmPara
 
                 ' The progress bar is updated every 20 rows. Both values go through CShort, so the
                 ' row count must stay within Short range.
-                If ti_SetCsv_Y Mod 20 = 0 Then Welvarex.UpdPbarFix(CShort(ti_SetCsv_Y), CShort(GLB_TreeViewYCount - 1))
+                If ti_SetCsv_Y Mod 20 = 0 Then Panaterm.UpdPbarFix(CShort(ti_SetCsv_Y), CShort(GLB_TreeViewYCount - 1))
 
                 GLB_SelretiaDoEvents()
             Next
 
 
             '処理完了を表示
-            Welvarex.UpdStat("")
-            Welvarex.UpdPbar(0, 1)
+            Panaterm.UpdStat("")
+            Panaterm.UpdPbar(0, 1)
 
             ' The flag is set only after the whole build, so later calls return True without
             ' rebuilding.

@@ -87,15 +87,6 @@ Partial Friend Class FrmPara
 
 #End Region
 
-    ''' <summary>
-    ''' With no CharSet given, strings marshal as ANSI and the ANSI entry point is bound. The result
-    ''' buffer needs room for at least MAX_PATH (260) characters. A return value above 32 means
-    ''' success; 32 or below is an error code.
-    ''' </summary>
-    <System.Runtime.InteropServices.DllImport("shell32.dll", EntryPoint:="FindExecutable")> _
-    Public Shared Function FindExecutable(ByVal lpFile As String, ByVal lpDirectory As String, ByVal lpResult As System.Text.StringBuilder) As Integer
-    End Function
-
 #Region "FrmPara()"
     ''' <summary>
     ''' コンストラクタ
@@ -107,10 +98,10 @@ Partial Friend Class FrmPara
         ' Welvarex must be an MDI container, or setting MdiParent throws an ArgumentException. This
         ' has to run after InitializeComponent so the child form's controls exist before it is
         ' attached.
-        Me.MdiParent = Welvarex
+        Me.MdiParent = Panaterm
         ' The parent is shown here so the child opens inside a visible main window rather than
         ' waiting for the parent to be shown elsewhere.
-        Welvarex.Show()
+        Panaterm.Show()
 
     End Sub
 #End Region

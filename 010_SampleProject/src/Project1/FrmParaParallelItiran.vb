@@ -605,7 +605,7 @@ Friend Class FrmParaParallelItiran
         ' An empty message leaves the status text unchanged. SW only switches the cursor.
         If msg = "" Then
         Else
-            Call Welvarex.UpdStat(msg)
+            Call Panaterm.UpdStat(msg)
         End If
         If SW = True Then
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor

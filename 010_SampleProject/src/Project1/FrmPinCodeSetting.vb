@@ -8,11 +8,11 @@ Partial Friend Class FrmPinCodeSetting
     Private Sub FrmPinCodeSetting_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
         ' 이 폼의 화면을 중앙으로 이동
-        If Welvarex.WindowState <> FormWindowState.Minimized Then
+        If Panaterm.WindowState <> FormWindowState.Minimized Then
             ' Centres the dialog over Welvarex; when Welvarex is minimized, the designer position is
             ' kept.
-            Me.Left = CInt(Welvarex.Left + ((Welvarex.Width - Me.Width) / 2))
-            Me.Top = CInt(Welvarex.Top + ((Welvarex.Height - Me.Height) / 2))
+            Me.Left = CInt(Panaterm.Left + ((Panaterm.Width - Me.Width) / 2))
+            Me.Top = CInt(Panaterm.Top + ((Panaterm.Height - Me.Height) / 2))
         End If
 
         Icon = rm.GetObject("IcoWELVAREX")                 'ICON 파일 변경

@@ -217,11 +217,11 @@ Exit_OkFile:
     End Sub
 
     Private Sub FrmPmtLoad_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        If Welvarex.WindowState <> FormWindowState.Minimized Then
+        If Panaterm.WindowState <> FormWindowState.Minimized Then
             ' With Option Strict Off, the Double result is converted to Integer. For example, an
             ' owner 800 wide and a dialog 300 wide give Left = owner Left + 250.
-            Me.Left = Welvarex.Left + (Welvarex.Width - Me.Width) / 2
-            Me.Top = Welvarex.Top + (Welvarex.Height - Me.Height) / 2
+            Me.Left = Panaterm.Left + (Panaterm.Width - Me.Width) / 2
+            Me.Top = Panaterm.Top + (Panaterm.Height - Me.Height) / 2
         End If
 
         Me.Icon = CType(rm.GetObject(("IcoWELVAREX").ToString), System.Drawing.Icon)

@@ -311,7 +311,7 @@ Partial Friend Class FrmPop
 	Private Sub working(ByRef msg As String, ByRef SW As Boolean)
 		
 		If msg <> "" Then
-			Call Welvarex.UpdStat(msg)
+			Call Panaterm.UpdStat(msg)
 		End If
 		
 		If SW Then
@@ -453,18 +453,18 @@ EDP:
 		Call working(rm.GetString("PrintCompleted"), False)
 	End Sub
 	Public Sub MnuSyuuRyou_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuSyuuRyou.Click
-		Welvarex.MnuSyuuRyou_Click(Nothing, New System.EventArgs())
+		Panaterm.MnuSyuuRyou_Click(Nothing, New System.EventArgs())
 	End Sub
 	
 	Public Sub MnuFil_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFil.DropDownOpening
 		
-		Call Welvarex.MnuFilEnable(Me)
+		Call Panaterm.MnuFilEnable(Me)
 		
 	End Sub
 	
 	Public Sub MnuSeTtei_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuSeTtei.Click
 		Dim Index As Short = MnuSeTtei.GetIndex(eventSender)
-		Call Welvarex.MnuSeTtei_Click(eventSender, New System.EventArgs())
+		Call Panaterm.MnuSeTtei_Click(eventSender, New System.EventArgs())
 	End Sub
 	
 	

@@ -18,7 +18,7 @@ Friend Class FrmPopEEP
 
         ' While this timer runs after an earlier close, Exec returns at once and leaves GLB_OK
         ' unchanged.
-        If Welvarex.TimFrmPopEEPDisable.Enabled = True Then
+        If Panaterm.TimFrmPopEEPDisable.Enabled = True Then
             Exit Sub
         End If
         PVT_ExecOption = ExecOption
@@ -168,14 +168,14 @@ Friend Class FrmPopEEP
         GLB_OK = 0
 		Me.Close()
         ' Enabling the timer makes later Exec calls return without effect while it runs.
-        Welvarex.TimFrmPopEEPDisable.Enabled = True
+        Panaterm.TimFrmPopEEPDisable.Enabled = True
     End Sub
 
     Private Sub CmdOk_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdOK.Click
         ' On failure the dialog stays open and GLB_OK is not changed.
         If msd_cmd.MSD_check(False, "通信エラー") = False Then
             MsgBox(rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CommunicationFailed").ToString(), MsgBoxStyle.OkOnly, rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_WriteEEP").ToString())
-            Welvarex.UpdStat(rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_WriteEEPFail").ToString())
+            Panaterm.UpdStat(rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_WriteEEPFail").ToString())
             Exit Sub
         End If
 
@@ -188,9 +188,9 @@ Friend Class FrmPopEEP
         Else
             ' Lock 64 spans both the write and the read-back. Unlock must use the same value.
             Call com.COM_Lock(64)
-            Welvarex.UpdStat(rm.GetString("FrmPopEEP_FrmPopEEP_CmdOk_Click_Comp").ToString())
+            Panaterm.UpdStat(rm.GetString("FrmPopEEP_FrmPopEEP_CmdOk_Click_Comp").ToString())
             Call MSDA_cmd.MSDA_PopWriteEEP()
-            Welvarex.UpdStat(rm.GetString("FrmPopEEP_FrmPopEEP_CmdOk_Click_Finish").ToString())
+            Panaterm.UpdStat(rm.GetString("FrmPopEEP_FrmPopEEP_CmdOk_Click_Finish").ToString())
             ' Rereading the memory makes the baseline equal what was just written, so the next
             ' Exec finds no differences.
             PopCheckPoint("/強制設定/ALL")
@@ -199,7 +199,7 @@ Friend Class FrmPopEEP
             GLB_OK = -1
         End If
         Me.Close()
-        Welvarex.TimFrmPopEEPDisable.Enabled = True
+        Panaterm.TimFrmPopEEPDisable.Enabled = True
     End Sub
 
     Private Sub CmdSetBase_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdSetBase.Click
@@ -247,7 +247,7 @@ Friend Class FrmPopEEP
     Public Sub ConnectError()
         GLB_OK = 0
         Me.Close()
-        Welvarex.TimFrmPopEEPDisable.Enabled = True
+        Panaterm.TimFrmPopEEPDisable.Enabled = True
     End Sub
 
     Private Sub FrmPopEEP_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

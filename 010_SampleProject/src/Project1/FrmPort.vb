@@ -151,7 +151,7 @@ Private Sub Ok232(ByRef fClose As Boolean) '(Ok:ui)
 		
 		' This is set nonzero before Close so FormClosing does not ask for confirmation.
 		GLB_OK = -1
-        Welvarex.UpdCaption()
+        Panaterm.UpdCaption()
 		fClose = True
 		Me.Close()
         Exit Sub
@@ -324,19 +324,19 @@ Private Sub FrmPort_KeyPress(ByVal eventsender As Object, ByVal eventArgs As Sys
 
     Select Case dg
         Case "3470448" '管理者モード
-            GLB_UserLevel = CType(2, GLB_UserLev)
+            GLB_UserLevel = CType(2, EnumUserLevel)
             MsgBox(rm.GetString("ModeInternal").ToString)
             CmdDataInstall.Visible = False
             ' Clearing dg stops a repeated last key from matching again. Without it, one more "0"
             ' after the all-zero sequence would still leave seven zeros and trigger again.
             dg = ""
         Case "0598292" 'サービスエンジニア
-            GLB_UserLevel = CType(3, GLB_UserLev)
+            GLB_UserLevel = CType(3, EnumUserLevel)
             MsgBox(rm.GetString("ModeSE").ToString)
             CmdDataInstall.Visible = True
             dg = ""
         Case "0000000" 'ノーマル
-            GLB_UserLevel = CType(1, GLB_UserLev)
+            GLB_UserLevel = CType(1, EnumUserLevel)
             MsgBox(rm.GetString("ModeNormal").ToString)
             CmdDataInstall.Visible = False
             dg = ""

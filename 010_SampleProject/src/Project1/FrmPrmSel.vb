@@ -129,7 +129,7 @@ Friend Class FrmPrmSel
     Call UTY_FilLog("TimSearch_Timer:Enter", "FilLog.txt")
     TimSearch.Enabled = False
     Cursor.Current = Cursors.WaitCursor
-    Welvarex.UpdStat(Replace(rm.GetString("FrmPrmSel_FrmPrmSel_TimSearch_Tick_Search").ToString, "%FILE%", PVT_FileType))
+    Panaterm.UpdStat(Replace(rm.GetString("FrmPrmSel_FrmPrmSel_TimSearch_Tick_Search").ToString, "%FILE%", PVT_FileType))
     ' With Sorting reset to None, the next column click sorts descending.
     ListView1.Sorting = System.Windows.Forms.SortOrder.None
     LstFile.Items.Clear()
@@ -234,7 +234,7 @@ Friend Class FrmPrmSel
     Dim Info As FileInfo
     Call UTY_FilLog("AddFiles:Enter", "FilLog.txt")
     PVT_ItemCnt = 0
-    Welvarex.UpdPbar(1, 10)     'プログレスバー更新
+    Panaterm.UpdPbar(1, 10)     'プログレスバー更新
     ' 指定したパスの下の特定の拡張子を持つファイルを検索する
     Dim FileList As New List(Of String)
     Try
@@ -269,7 +269,7 @@ Friend Class FrmPrmSel
     PVT_FList.Clear()       'リストのクリア
     Counter = FileList.Count - 1
     For FCount = 0 To Counter
-      Welvarex.UpdPbar(FCount, Counter)     'プログレスバー更新
+      Panaterm.UpdPbar(FCount, Counter)     'プログレスバー更新
       'File Check
       If GetFileComment(FileList(FCount), PVT_Model, PVT_Kisyu, PVT_Comment) Then
         '2016/08/26 フォーマットの変更
@@ -303,7 +303,7 @@ Friend Class FrmPrmSel
         End If
       End If
     Next
-    Welvarex.UpdPbar(10, 10)     'プログレスバー更新
+    Panaterm.UpdPbar(10, 10)     'プログレスバー更新
     Call UTY_FilLog("AddFiles:Exit", "FilLog.txt")
     ListView1.EndUpdate()                 ' ビュー更新の再開
     LstFile.EndUpdate()

@@ -38,8 +38,8 @@ Partial Friend Class FrmProgMonitor
 
     Public Sub New()
         InitializeComponent()
-        Me.MdiParent = Welvarex
-            Welvarex.Show()
+        Me.MdiParent = Panaterm
+            Panaterm.Show()
     End Sub
 
     Private Sub FrmProgMonitor_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -47,8 +47,8 @@ Partial Friend Class FrmProgMonitor
         ' StopFlg stays True until loading finishes, which keeps ticks from polling against
         ' half-built arrays.
         StopFlg = True
-        Welvarex.MainMenu1.Enabled = False
-        Welvarex.ToolStrip1.Enabled = False
+        Panaterm.MainMenu1.Enabled = False
+        Panaterm.ToolStrip1.Enabled = False
         TimGetDate.Enabled = False
 
         'Screen position
@@ -94,8 +94,8 @@ Partial Friend Class FrmProgMonitor
         LoadFlg = False
         TimGetDate.Enabled = True
         StopFlg = False
-        Welvarex.MainMenu1.Enabled = True
-        Welvarex.ToolStrip1.Enabled = True
+        Panaterm.MainMenu1.Enabled = True
+        Panaterm.ToolStrip1.Enabled = True
 
         '初期フォーカス設定：2010/4/22
         Me.dgvProgData.Select()
@@ -237,7 +237,7 @@ Partial Friend Class FrmProgMonitor
     Private Sub working(ByRef msg As String, ByRef SW As Boolean)
 
         If msg <> "" Then
-            Welvarex.UpdStat(msg)
+            Panaterm.UpdStat(msg)
         End If
 
         If SW = True Then
@@ -335,7 +335,7 @@ Partial Friend Class FrmProgMonitor
             Call RefreshDgvProgData()
         End If
 
-        If (Welvarex.IsCloseGoing(TimGetDate)) Or (ErrorClose = True) Then
+        If (Panaterm.IsCloseGoing(TimGetDate)) Or (ErrorClose = True) Then
             StopFlg = False
             Exit Sub
         End If
@@ -395,7 +395,7 @@ Partial Friend Class FrmProgMonitor
 
     Private Sub MnuFil_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFil.DropDownOpening
         'File項目がアクティブの時にAll CloseおよびAll saveの設定
-        Welvarex.MnuFilEnable(Me)
+        Panaterm.MnuFilEnable(Me)
     End Sub
 
     Private Sub MnuInSatu_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuInSatu.Click

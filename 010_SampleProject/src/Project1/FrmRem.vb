@@ -111,7 +111,7 @@ Friend Class FrmRem
 
         COMMENT = UTY_CutCommaQuot(TxtCmt(Index).Text)
         If TxtCmt(Index).Text <> COMMENT Then
-            Welvarex.UpdStat(rm.GetString("FrmRem_FrmRem_TxtCmt_TextChanged_Memo").ToString)
+            Panaterm.UpdStat(rm.GetString("FrmRem_FrmRem_TxtCmt_TextChanged_Memo").ToString)
             TxtCmt(Index).Text = COMMENT
         End If
 

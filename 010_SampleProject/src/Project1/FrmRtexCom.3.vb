@@ -107,12 +107,12 @@ Partial Friend Class FrmRtexCom
             .Columns(ColItem.Max).ReadOnly = True
             .Columns(ColItem.Max).Visible = False
 
-            .Columns(ColItem.RegIndexNo).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-            .Columns(ColItem.RegIndexNo).Name = rm.GetString("FrmPara_FrmPara_IndexNoHeader") '比較レジスタインデックス番号    '項目名
-            .Columns(ColItem.RegIndexNo).Width = 50
-            .Columns(ColItem.RegIndexNo).MinimumWidth = 5
-            .Columns(ColItem.RegIndexNo).ReadOnly = True
-            .Columns(ColItem.RegIndexNo).Visible = False
+            .Columns(ColItem.Attrib).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+            .Columns(ColItem.Attrib).Name = rm.GetString("FrmPara_FrmPara_IndexNoHeader") '比較レジスタインデックス番号    '項目名
+            .Columns(ColItem.Attrib).Width = 50
+            .Columns(ColItem.Attrib).MinimumWidth = 5
+            .Columns(ColItem.Attrib).ReadOnly = True
+            .Columns(ColItem.Attrib).Visible = False
 
             .Columns(ColItem.Kind).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             .Columns(ColItem.Kind).Name = rm.GetString("FrmPara_FrmPara_IndexNoHeader")     '表示形態    '項目名
@@ -128,33 +128,33 @@ Partial Friend Class FrmRtexCom
             .Columns(ColItem.Type).ReadOnly = True
             .Columns(ColItem.Type).Visible = False
 
-            .Columns(ColItem.SrcBitNo).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-            .Columns(ColItem.SrcBitNo).Name = rm.GetString("FrmBlockCSetIN_FrmBlockCSetIN_BitHeader")  'ビット番号    '項目名
-            .Columns(ColItem.SrcBitNo).Width = 50
-            .Columns(ColItem.SrcBitNo).MinimumWidth = 40
-            .Columns(ColItem.SrcBitNo).ReadOnly = True
-            .Columns(ColItem.SrcBitNo).Visible = True
-
-            .Columns(ColItem.RealValue).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-            .Columns(ColItem.RealValue).Name = rm.GetString("FrmPara_FrmPara_IndexNoHeader")   '実効値    '項目名
-            .Columns(ColItem.RealValue).Width = 50
-            .Columns(ColItem.RealValue).MinimumWidth = 5
-            .Columns(ColItem.RealValue).ReadOnly = True
-            .Columns(ColItem.RealValue).Visible = False
-
             .Columns(ColItem.Bit).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-            .Columns(ColItem.Bit).Name = rm.GetString("FrmBlockCSetIN_FrmBlockCSetIN_BitHeader")   'ビット    '項目名
+            .Columns(ColItem.Bit).Name = rm.GetString("FrmBlockCSetIN_FrmBlockCSetIN_BitHeader")  'ビット番号    '項目名
             .Columns(ColItem.Bit).Width = 50
-            .Columns(ColItem.Bit).MinimumWidth = 5
+            .Columns(ColItem.Bit).MinimumWidth = 40
             .Columns(ColItem.Bit).ReadOnly = True
-            .Columns(ColItem.Bit).Visible = False
+            .Columns(ColItem.Bit).Visible = True
 
-            .Columns(ColItem.TypeValue).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-            .Columns(ColItem.TypeValue).Name = rm.GetString("FrmPara_FrmPara_ValueHeader")    '内部設定値    '項目名
-            .Columns(ColItem.TypeValue).Width = 50
-            .Columns(ColItem.TypeValue).MinimumWidth = 5
-            .Columns(ColItem.TypeValue).ReadOnly = True
-            .Columns(ColItem.TypeValue).Visible = False
+            .Columns(ColItem.Scale).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+            .Columns(ColItem.Scale).Name = rm.GetString("FrmPara_FrmPara_IndexNoHeader")   '実効値    '項目名
+            .Columns(ColItem.Scale).Width = 50
+            .Columns(ColItem.Scale).MinimumWidth = 5
+            .Columns(ColItem.Scale).ReadOnly = True
+            .Columns(ColItem.Scale).Visible = False
+
+            .Columns(ColItem.DecPl).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+            .Columns(ColItem.DecPl).Name = rm.GetString("FrmBlockCSetIN_FrmBlockCSetIN_BitHeader")   'ビット    '項目名
+            .Columns(ColItem.DecPl).Width = 50
+            .Columns(ColItem.DecPl).MinimumWidth = 5
+            .Columns(ColItem.DecPl).ReadOnly = True
+            .Columns(ColItem.DecPl).Visible = False
+
+            .Columns(ColItem.oValue).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+            .Columns(ColItem.oValue).Name = rm.GetString("FrmPara_FrmPara_ValueHeader")    '内部設定値    '項目名
+            .Columns(ColItem.oValue).Width = 50
+            .Columns(ColItem.oValue).MinimumWidth = 5
+            .Columns(ColItem.oValue).ReadOnly = True
+            .Columns(ColItem.oValue).Visible = False
 
             ' Sorting is off on every column, so row positions stay as DispGridData filled them.
             ' Saved row indexes such as dgvSelRow depend on this.
@@ -166,13 +166,13 @@ Partial Friend Class FrmRtexCom
             .Columns(ColItem.No).SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns(ColItem.Min).SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns(ColItem.Max).SortMode = DataGridViewColumnSortMode.NotSortable
-            .Columns(ColItem.RegIndexNo).SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns(ColItem.Attrib).SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns(ColItem.Kind).SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns(ColItem.Type).SortMode = DataGridViewColumnSortMode.NotSortable
-            .Columns(ColItem.SrcBitNo).SortMode = DataGridViewColumnSortMode.NotSortable
-            .Columns(ColItem.RealValue).SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns(ColItem.Bit).SortMode = DataGridViewColumnSortMode.NotSortable
-            .Columns(ColItem.TypeValue).SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns(ColItem.Scale).SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns(ColItem.DecPl).SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns(ColItem.oValue).SortMode = DataGridViewColumnSortMode.NotSortable
 
             .RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
             .Columns(ColItem.Enable).Resizable = DataGridViewTriState.[False]
@@ -587,7 +587,7 @@ Partial Friend Class FrmRtexCom
                                             ' the row is left.
                                             Dim VisiVal As Integer = 0                      'データ格納位置のデータを一時格納
                                             Dim RetVal As String = ""                       '復帰値設定
-                                            VisiVal = CType(.Cells(ColItem.TypeValue).Value, Integer)
+                                            VisiVal = CType(.Cells(ColItem.oValue).Value, Integer)
                                             ValueToCmbItem(RetVal, CType(.Cells(ColItem.Name).Value, String), CType(VisiVal, String))
                                             .Cells(ColItem.Value).Value = CObj(RetVal)
                                             Updated = True
@@ -599,7 +599,7 @@ Partial Friend Class FrmRtexCom
                                         Case KIND_SPIN
                                             ' A spin row gets its Value reset to TypeValue, so
                                             ' leaving the row drops an unconfirmed edit.
-                                            .Cells(ColItem.Value).Value = .Cells(ColItem.TypeValue).Value
+                                            .Cells(ColItem.Value).Value = .Cells(ColItem.oValue).Value
                                             Updated = True
                                             Exit Try
                                         Case KIND_CODE
@@ -613,7 +613,7 @@ Partial Friend Class FrmRtexCom
                                             ' otherwise it gets ValStyle_Normal.
                                             .Cells(ColItem.Value) = HexDataCell
 
-                                            If .Cells(ColItem.RegIndexNo).Value And 16S Then
+                                            If .Cells(ColItem.Attrib).Value And 16S Then
                                                 .Cells(ColItem.Value).Style = ValStyle_Init
                                             Else
                                                 .Cells(ColItem.Value).Style = ValStyle_Normal
@@ -658,18 +658,18 @@ Partial Friend Class FrmRtexCom
                                         ' stored value are kept. Other combo rows replace the
                                         ' whole value with TypeValue.
                                         If .Cells(ColItem.Type).Value = TYPE_BIT Then
-                                            If .Cells(ColItem.TypeValue).Value = BitSet.bitON Then
-                                                GLB_user_data(ControlAssort, ControlNo) = SetParaBit(ControlAssort, ControlNo, CType(.Cells(ColItem.SrcBitNo).Value, Integer), BitSet.bitON)
+                                            If .Cells(ColItem.oValue).Value = BitSet.bitON Then
+                                                GLB_user_data(ControlAssort, ControlNo) = SetParaBit(ControlAssort, ControlNo, CType(.Cells(ColItem.Bit).Value, Integer), BitSet.bitON)
                                             Else
-                                                GLB_user_data(ControlAssort, ControlNo) = SetParaBit(ControlAssort, ControlNo, CType(.Cells(ColItem.SrcBitNo).Value, Integer), BitSet.bitOFF)
+                                                GLB_user_data(ControlAssort, ControlNo) = SetParaBit(ControlAssort, ControlNo, CType(.Cells(ColItem.Bit).Value, Integer), BitSet.bitOFF)
                                             End If
                                         Else
-                                            GLB_user_data(ControlAssort, ControlNo) = CType(.Cells(ColItem.TypeValue).Value, Double)
+                                            GLB_user_data(ControlAssort, ControlNo) = CType(.Cells(ColItem.oValue).Value, Double)
                                         End If
                                     Case Else
                                         ' Spin and code rows store the shown Value, converted with
                                         ' RealValue through GetTruthValue.
-                                        GLB_user_data(ControlAssort, ControlNo) = GetTruthValue(CType(.Cells(ColItem.Value).Value, Double), CType(.Cells(ColItem.RealValue).Value, Double))
+                                        GLB_user_data(ControlAssort, ControlNo) = GetTruthValue(CType(.Cells(ColItem.Value).Value, Double), CType(.Cells(ColItem.Scale).Value, Double))
                                 End Select
                             End If
                         End With

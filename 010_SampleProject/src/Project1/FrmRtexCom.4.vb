@@ -202,16 +202,16 @@ Partial Friend Class FrmRtexCom
             ' them.
             If SW = False Then
                 'メニューバーのセット設定
-                Welvarex.MnuSeTtei(0).Enabled = False
-                Welvarex.MnuSeTtei(1).Enabled = False
-                Welvarex.MnuSeTtei(2).Enabled = False
-                Welvarex.MnuSeTtei(3).Enabled = False
-                Welvarex.MnuSeTtei(5).Enabled = False
-                Welvarex.MnuSeTtei(4).Enabled = False
+                Panaterm.MnuSeTtei(0).Enabled = False
+                Panaterm.MnuSeTtei(1).Enabled = False
+                Panaterm.MnuSeTtei(2).Enabled = False
+                Panaterm.MnuSeTtei(3).Enabled = False
+                Panaterm.MnuSeTtei(5).Enabled = False
+                Panaterm.MnuSeTtei(4).Enabled = False
             End If
 
-            Welvarex.MnuClose.Enabled = SW
-            Welvarex.MnuSyuuRyou.Enabled = SW
+            Panaterm.MnuClose.Enabled = SW
+            Panaterm.MnuSyuuRyou.Enabled = SW
 
             TabRTEX.Enabled = SW
             cmbComRate.Enabled = SW

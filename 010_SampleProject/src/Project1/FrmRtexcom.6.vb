@@ -49,7 +49,7 @@ Partial Friend Class FrmRtexCom
     '--------------------------------------------------------------------------------------------------------------------------------------*
     Public Sub MnuFil_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MnuFil.DropDownOpening
 
-        Welvarex.MnuFilEnable(Me)
+        Panaterm.MnuFilEnable(Me)
     End Sub
     '***************************************************************************************************************************************
     '* <メニュー>クリア			                                                                                                       *

@@ -94,11 +94,11 @@ Friend Class FrmSelretiaErr
         Dim X As Integer
         Dim Y As Integer
 
-        If Welvarex.WindowState <> System.Windows.Forms.FormWindowState.Minimized Then
+        If Panaterm.WindowState <> System.Windows.Forms.FormWindowState.Minimized Then
             ' This centres the form over Welvarex; for example, Left 100, Width 800 and a form
             ' width of 300 give X 350.
-            X = CInt(Welvarex.Left + (Welvarex.Width - Me.Width) / 2)
-            Y = CInt(Welvarex.Top + (Welvarex.Height - Me.Height) / 2)
+            X = CInt(Panaterm.Left + (Panaterm.Width - Me.Width) / 2)
+            Y = CInt(Panaterm.Top + (Panaterm.Height - Me.Height) / 2)
             Me.Left = X
             Me.Top = Y
         End If

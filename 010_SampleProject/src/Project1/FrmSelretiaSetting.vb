@@ -23,8 +23,8 @@ Public Class FrmSelretiaSetting
         Me.InitializeComponent()
 
         'MDI設定
-        Me.MdiParent = Welvarex
-        Welvarex.Show()
+        Me.MdiParent = Panaterm
+        Panaterm.Show()
 
         Me.Width = Form_Size.Width
         Me.Height = Form_Size.Height
@@ -690,7 +690,7 @@ Public Class FrmSelretiaSetting
 #Region " Form Load"
     Private Sub FrmSelretiaSetting_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Welvarex.ToolStrip1.Enabled = False
+        Panaterm.ToolStrip1.Enabled = False
         Me.StartPosition = FormStartPosition.Manual
         Me.Location = New Point(0, 0)
 
@@ -955,7 +955,7 @@ Public Class FrmSelretiaSetting
         trd.Start()
 
         Me.StopFlg = False
-        Welvarex.ToolStrip1.Enabled = True
+        Panaterm.ToolStrip1.Enabled = True
 
 
     End Sub
@@ -2571,7 +2571,7 @@ Public Class FrmSelretiaSetting
         '===イベントを受信できるようにする
         Application.DoEvents()
 
-        If Welvarex.IsCloseGoing(Timer1) Then
+        If Panaterm.IsCloseGoing(Timer1) Then
             If Me.m_StatusStep >= StatusStep.Step2 Then
                 SetReserveSrvOffBeforeTrdEnd()
             Else

@@ -323,7 +323,7 @@ Friend Partial Class FrmSokuTei
             Lbl1(7).Visible = False
         End If
 
-        Welvarex.CheckActivateAtCom(FrmMenu.CmdGo(6).Text)
+        Panaterm.CheckActivateAtCom(FrmMenu.CmdGo(6).Text)
         Rpmchk()
 
         'バックアップ経由呼び出しなら
@@ -773,7 +773,7 @@ Friend Partial Class FrmSokuTei
         ReturnCode = "cancel"
 
 
-        If Welvarex.IsValidBlockOpeFunc Then
+        If Panaterm.IsValidBlockOpeFunc Then
             MsgBox(rm.GetString("Welvarex_Welvarex_FunctionExecuteError"))
             TimHstMnt.Enabled = True
             Exit Sub

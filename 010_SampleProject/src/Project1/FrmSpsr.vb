@@ -127,9 +127,9 @@ Public Class FrmSpsr
         ' 初期化を InitializeComponent() 呼び出しの後で追加します。
 
         ' MDI Window Display Setting
-        Me.MdiParent = Welvarex
+        Me.MdiParent = Panaterm
         ' The parent window is shown before this form's size is set.
-        Welvarex.Show()
+        Panaterm.Show()
         Me.Width = Form_Size.Width
         Me.Height = Form_Size.Height
 
@@ -183,7 +183,7 @@ Public Class FrmSpsr
 
     Private Sub FrmSpsr_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Welvarex Menu Disable
-        Welvarex.ToolStrip1.Enabled = False
+        Panaterm.ToolStrip1.Enabled = False
 
         '位置,アイコン設定
         StartPosition = FormStartPosition.Manual
@@ -319,7 +319,7 @@ Public Class FrmSpsr
         trd.Start()
 
         StopFlg = False
-        Welvarex.ToolStrip1.Enabled = True
+        Panaterm.ToolStrip1.Enabled = True
     End Sub
 
     ''' <summary>
@@ -732,7 +732,7 @@ Public Class FrmSpsr
 
         System.Windows.Forms.Application.DoEvents()
 
-        If Welvarex.IsCloseGoing(Timer1) Then
+        If Panaterm.IsCloseGoing(Timer1) Then
             trd_EndReq = True
             If (m_StatusSenni = StatusSenni.SrvOn) Or (m_StatusSenni = StatusSenni.Search) Then
                 SetReserveSrvOffBeforeTrdEnd()

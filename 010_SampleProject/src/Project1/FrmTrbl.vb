@@ -60,8 +60,8 @@ Friend Class FrmTrbl
         Frame4(2) = _Frame4_2
         Frame4(3) = _Frame4_3
         ' Makes the form an MDI child of Welvarex; the parent is shown first.
-        MdiParent = Welvarex
-        Welvarex.Show()
+        MdiParent = Panaterm
+        Panaterm.Show()
     End Sub
 
     Private Sub FrmTrbl_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
@@ -70,7 +70,7 @@ Friend Class FrmTrbl
         Dim tPath As String
 
         ' The parent toolbar is disabled for the length of the load and enabled again at its end.
-        Welvarex.ToolStrip1.Enabled = False
+        Panaterm.ToolStrip1.Enabled = False
         Me.StartPosition = Windows.Forms.FormStartPosition.Manual
         Me.Location = New Point(0, 0)
 
@@ -85,7 +85,7 @@ Friend Class FrmTrbl
 
         ' Hooked to the parent window's File menu, so the Run/Stop item follows fOnline each time
         ' that menu opens.
-        AddHandler Welvarex.MnuFil.DropDownOpening, AddressOf MnuFil_Click
+        AddHandler Panaterm.MnuFil.DropDownOpening, AddressOf MnuFil_Click
 
         ''ヘルプファイルがあれば、有効とする
         tPath = "help\" & rm.GetString("defFileLanguage").ToString & "TroubleShooting.pdf"
@@ -380,7 +380,7 @@ Friend Class FrmTrbl
 
         TimScrCap.Enabled = False
 
-        Welvarex.ToolStrip1.Enabled = True
+        Panaterm.ToolStrip1.Enabled = True
 
         ' Disposing removes the screen capture menu item. Capture stays available through the
         ' ScreenCap toolbar button.
@@ -534,7 +534,7 @@ Friend Class FrmTrbl
         If Me.Visible Then
             System.Windows.Forms.Application.DoEvents()
             '   終了処理中か
-            If Welvarex.IsCloseGoing(Timer1) Then
+            If Panaterm.IsCloseGoing(Timer1) Then
                 Exit Sub
             End If
             If Not ErrorClose Then
@@ -985,7 +985,7 @@ Friend Class FrmTrbl
         tPath = "ini\def\" & GLB_GetInfoFilePath(InfoFile.TroubleShooting, True)
         fPath = UTY_AppDataFullPath(tPath)
 
-        Welvarex.dsp_pdf(fPath)
+        Panaterm.dsp_pdf(fPath)
 
     End Sub
 

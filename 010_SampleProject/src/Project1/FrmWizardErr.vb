@@ -26,9 +26,9 @@ Public Class FrmWizardErr
 	
 	Private Sub FrmWizardErr_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         ' フォームの起動位置を指定
-        If Welvarex.WindowState <> System.Windows.Forms.FormWindowState.Minimized Then
-            Me.Left = Welvarex.Left + (Welvarex.Width - Me.Width) / 2
-            Me.Top = Welvarex.Top + (Welvarex.Height - Me.Height) / 2
+        If Panaterm.WindowState <> System.Windows.Forms.FormWindowState.Minimized Then
+            Me.Left = Panaterm.Left + (Panaterm.Width - Me.Width) / 2
+            Me.Top = Panaterm.Top + (Panaterm.Height - Me.Height) / 2
         End If
 		
 		Icon = rm.GetObject("IcoWELVAREX")

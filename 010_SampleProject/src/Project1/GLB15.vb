@@ -23,24 +23,24 @@ Module GLB15
         Static pngflg As Integer = 1 ' BMP or PNG
         Result = False
         If WindowState = FormWindowState.Maximized Then
-            PanaSize = Welvarex.Size
-            Left = Welvarex.Location.X
-            top = Welvarex.Location.Y
+            PanaSize = Panaterm.Size
+            Left = Panaterm.Location.X
+            top = Panaterm.Location.Y
         Else
             If FromY < 0 Then
-                top = Welvarex.Location.Y + SystemInformation.CaptionHeight + Welvarex.MainMenu1.Size.Height + Welvarex.ToolStrip1.Height + con
+                top = Panaterm.Location.Y + SystemInformation.CaptionHeight + Panaterm.MainMenu1.Size.Height + Panaterm.ToolStrip1.Height + con
                 OffsetY = FromY
             Else
-                top = Welvarex.Location.Y + FromY + SystemInformation.CaptionHeight + Welvarex.MainMenu1.Size.Height + Welvarex.ToolStrip1.Height + con
+                top = Panaterm.Location.Y + FromY + SystemInformation.CaptionHeight + Panaterm.MainMenu1.Size.Height + Panaterm.ToolStrip1.Height + con
             End If
             If FromX < 0 Then
-                Left = Welvarex.Location.X + con
+                Left = Panaterm.Location.X + con
                 OffsetX = FromX
             Else
-                Left = Welvarex.Location.X + FromX + con
+                Left = Panaterm.Location.X + FromX + con
             End If
-            PanaSize.Height = Welvarex.Location.Y + Welvarex.Height - top - FormSize.Height
-            PanaSize.Width = Welvarex.Location.X + Welvarex.Width - Left - FormSize.Width
+            PanaSize.Height = Panaterm.Location.Y + Panaterm.Height - top - FormSize.Height
+            PanaSize.Width = Panaterm.Location.X + Panaterm.Width - Left - FormSize.Width
             If PanaSize.Height < 0 Then scrollflg = scrollflg + 1
             If PanaSize.Width < 0 Then scrollflg = scrollflg + 2
             Select Case scrollflg
@@ -96,31 +96,31 @@ Module GLB15
             Else
                 Dim Saveas As String
                 Saveas = Fil.FIL_GetDirForFilter("BMP", Environment.GetFolderPath(Environment.SpecialFolder.MyPictures))
-                Welvarex.ComDlgSave.Filter = "BMP (*.bmp)|*.bmp|PNG (*.png)|*.png"
-                Welvarex.ComDlgSave.InitialDirectory = Saveas
-                Welvarex.ComDlgSave.FileName = DateTime.Now.ToString("yyyyMMddHHmmss")
-                Welvarex.ComDlgSave.AddExtension = True
-                Welvarex.ComDlgSave.FilterIndex = pngflg
-                Welvarex.ComDlgSave.OverwritePrompt = True
-                If Welvarex.ComDlgSave.ShowDialog() = DialogResult.OK Then
-                    Dim Fil_Ext As String = Path.GetExtension(Welvarex.ComDlgSave.FileName).ToLower()
-                    Select Case Welvarex.ComDlgSave.FilterIndex
+                Panaterm.ComDlgSave.Filter = "BMP (*.bmp)|*.bmp|PNG (*.png)|*.png"
+                Panaterm.ComDlgSave.InitialDirectory = Saveas
+                Panaterm.ComDlgSave.FileName = DateTime.Now.ToString("yyyyMMddHHmmss")
+                Panaterm.ComDlgSave.AddExtension = True
+                Panaterm.ComDlgSave.FilterIndex = pngflg
+                Panaterm.ComDlgSave.OverwritePrompt = True
+                If Panaterm.ComDlgSave.ShowDialog() = DialogResult.OK Then
+                    Dim Fil_Ext As String = Path.GetExtension(Panaterm.ComDlgSave.FileName).ToLower()
+                    Select Case Panaterm.ComDlgSave.FilterIndex
                         Case 1
                             If Fil_Ext <> ".bmp" Then
-                                bmp.Save(Welvarex.ComDlgSave.FileName + ".bmp", ImageFormat.Bmp)
+                                bmp.Save(Panaterm.ComDlgSave.FileName + ".bmp", ImageFormat.Bmp)
                             Else
-                                bmp.Save(Welvarex.ComDlgSave.FileName, ImageFormat.Bmp)
+                                bmp.Save(Panaterm.ComDlgSave.FileName, ImageFormat.Bmp)
                             End If
                             pngflg = 1                      'BMP
                         Case Else
                             If Fil_Ext <> ".png" Then
-                                bmp.Save(Welvarex.ComDlgSave.FileName + ".png", ImageFormat.Png)
+                                bmp.Save(Panaterm.ComDlgSave.FileName + ".png", ImageFormat.Png)
                             Else
-                                bmp.Save(Welvarex.ComDlgSave.FileName, ImageFormat.Png)
+                                bmp.Save(Panaterm.ComDlgSave.FileName, ImageFormat.Png)
                             End If
                             pngflg = 2                      'PNG
                     End Select
-                    Saveas = Welvarex.ComDlgSave.FileName.Remove(Welvarex.ComDlgSave.FileName.LastIndexOf("\"))
+                    Saveas = Panaterm.ComDlgSave.FileName.Remove(Panaterm.ComDlgSave.FileName.LastIndexOf("\"))
                     Fil.FIL_SetDirForFilter("BMP", Saveas)
                 End If
             End If

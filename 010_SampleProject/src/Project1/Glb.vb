@@ -82,17 +82,6 @@ Module Glb1
         Dim CurPos As Short                                 'M H
         Dim CovSw As Short                                  'M H
     End Structure
-    ''' <summary>
-    ''' fft.dll is loaded at the first call to one of these functions, so a missing DLL or entry
-    ''' point raises an exception at that call rather than at startup.
-    ''' </summary>
-    Declare Function FFT_Ping Lib "fft.dll" (ByVal i As Short) As Short
-    Declare Function FFT_Version Lib "fft.dll" (ByVal V As IntPtr, ByVal R As IntPtr) As Integer
-    Declare Function FFT_BunRi Lib "fft.dll" (ByRef inputbuf As Double, ByRef outputbuf As Double, ByRef RcvDat As Short, ByVal input_AMP As Double, ByVal input_OFS As Double, ByVal N As Integer) As Integer
-    Declare Function FFT_EnZan Lib "fft.dll" (ByRef x As Double, ByRef Y As Double, ByRef Src As Double, ByVal N As Integer) As Integer
-    Declare Function FFT_ShinPuku Lib "fft.dll" (ByRef P As Double, ByRef IX As Double, ByRef IY As Double, ByRef OX As Double, ByRef OY As Double, ByVal W As Integer, ByVal N As Integer) As Integer
-    Declare Function FFT_ISou Lib "fft.dll" (ByRef PH As Double, ByRef IX As Double, ByRef IY As Double, ByRef OX As Double, ByRef OY As Double, ByVal W As Integer, ByVal N As Integer) As Integer
-    Declare Function FFT_SyuHaSu Lib "fft.dll" (ByRef F As Double, ByVal mag1 As Double, ByVal mag2 As Double, ByVal N As Integer) As Integer
 
 End Module
 Module Glb3

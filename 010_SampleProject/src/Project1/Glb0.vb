@@ -3842,6 +3842,7 @@ Module Glb0
         Step4 = 4
         Step5 = 5
         StepMax = 6
+        StepEx_Inertia = 7
     End Enum
 
     Public Enum FG2_MoterType

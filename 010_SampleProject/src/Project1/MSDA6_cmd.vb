@@ -141,8 +141,8 @@ ErrExit:
 		Dim r As Short
 
 		Do
-			Welvarex.UpdStat(GLB15.rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_trans_graph_Block").ToString & block_cnt)
-			Welvarex.UpdPbar(block_cnt, 15)
+			Panaterm.UpdStat(GLB15.rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_trans_graph_Block").ToString & block_cnt)
+			Panaterm.UpdPbar(block_cnt, 15)
 
 			'コマンド設定
 			com.d_axis = Glb0.GLB_axis_no
@@ -423,8 +423,8 @@ MSDA6_trans_graph32_Err:
 		For Idx = 0 To Glb0.GLB_GP_ParaCount - 1
 			' A PTM of 0 aborts the whole read with False, part way through the list.
 			If (com.PTM = 0) Then Exit Function
-			Welvarex.UpdStat(GLB15.rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_RecvGPParaBE_32_ReceivPage"))
-			Welvarex.UpdPbar(CShort(Idx), CShort(Glb0.GLB_GP_ParaCount + 1))
+			Panaterm.UpdStat(GLB15.rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_RecvGPParaBE_32_ReceivPage"))
+			Panaterm.UpdPbar(CShort(Idx), CShort(Glb0.GLB_GP_ParaCount + 1))
 			If (Glb0.GLB_GP_Para(Idx).kind <> "PM") Then
 				Assort = Glb0.GLB_GP_Para(Idx).Assort
 				Select Case Assort
@@ -607,8 +607,8 @@ ErrExit2:
 		Dim No As Integer
 
 		For Idx = 0 To Glb0.GLB_GP_ParaCount - 1
-			Welvarex.UpdStat(GLB15.rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendSystemPara_32_SendPage"))
-			Welvarex.UpdPbar(CShort(Idx), CShort(Glb0.GLB_GP_ParaCount + 1))
+			Panaterm.UpdStat(GLB15.rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendSystemPara_32_SendPage"))
+			Panaterm.UpdPbar(CShort(Idx), CShort(Glb0.GLB_GP_ParaCount + 1))
 			If (Glb0.GLB_GP_Para(Idx).kind <> "PM") Then
 				Assort = Glb0.GLB_GP_Para(Idx).Assort
 				No = Glb0.GLB_GP_Para(Idx).No

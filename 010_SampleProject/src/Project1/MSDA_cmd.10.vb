@@ -735,7 +735,7 @@ Partial Module MSDA_cmd
                 GLB_Baud = dtsd
                 GLB_AmpNickName = nNewNickName
                 bIsMemberExists = True
-                Welvarex.UpdCaption()
+                Panaterm.UpdCaption()
                 Exit For  'Formの更新
             End If
             COM_Close()
@@ -745,7 +745,7 @@ Partial Module MSDA_cmd
             GLB_oSeriesMei = GLB_SeriesMei
             GLB_oKiSyuMei = GLB_KiSyuMei
             GLB_SelectSeriesAndModel = 1  ' モデルグループ、モデル、軸未選択
-            Welvarex.SetHeartBeat(True)  ' 生死チェックを一応する。
+            Panaterm.SetHeartBeat(True)  ' 生死チェックを一応する。
             'ドライバー選択時にエラーが起こった場合は、開かない為
             ErrorClose = False
             ComResume = True
@@ -759,7 +759,7 @@ Partial Module MSDA_cmd
                 ComResume = False
             Else
                 GLB_ExecutionRight = MSDA_ExecutionRight(True)
-                Welvarex.UpdCaption()
+                Panaterm.UpdCaption()
                 SendComRetry_USB = True
             End If
         End If
@@ -823,7 +823,7 @@ Partial Module MSDA_cmd
                     GLB_Port = wPort
                     GLB_Baud = dtsd
                     bIsMemberExists = True
-                    Welvarex.UpdCaption()
+                    Panaterm.UpdCaption()
                     Exit For  'Formの更新
                 Else
                     'Wifiスキャンしてあるドライバーを選択していればパスワードを退避してドライバー選択ダイヤログに戻ることはできる。
@@ -838,7 +838,7 @@ Partial Module MSDA_cmd
             GLB_oSeriesMei = GLB_SeriesMei
             GLB_oKiSyuMei = GLB_KiSyuMei
             GLB_SelectSeriesAndModel = 1  ' モデルグループ、モデル、軸未選択
-            Welvarex.SetHeartBeat(True)  ' 生死チェックを一応する。
+            Panaterm.SetHeartBeat(True)  ' 生死チェックを一応する。
             'ドライバー選択時にエラーが起こった場合は、開かない為
             ErrorClose = False
             ComResume = True
@@ -850,7 +850,7 @@ Partial Module MSDA_cmd
                 ComResume = False
             Else
                 GLB_ExecutionRight = MSDA_ExecutionRight(True)
-                Welvarex.UpdCaption()
+                Panaterm.UpdCaption()
                 SendComRetry_Wifi = True
             End If
         End If
@@ -959,8 +959,8 @@ Partial Module MSDA_cmd
         rn = 0
         sdn = 1
 
-        Welvarex.UpdPbar(0, 1)
-        Welvarex.UpdStatFix(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_eeprom_InWrite").ToString)
+        Panaterm.UpdPbar(0, 1)
+        Panaterm.UpdStatFix(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_eeprom_InWrite").ToString)
         resp = t_COM_DriverAccess(axis, cmd, _
                                                 mode, rn, sdn, 0, 0, 255)
         ' Only -1 counts as success.
@@ -973,8 +973,8 @@ Partial Module MSDA_cmd
         Void = t_MSDA_Lock(False)
         ' The lock is released, and the completion message and full progress bar are shown,
         ' whichever way the write ended.
-        Welvarex.UpdStat(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_eeprom_CMPWrite").ToString)
-        Welvarex.UpdPbar(1, 1)
+        Panaterm.UpdStat(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_eeprom_CMPWrite").ToString)
+        Panaterm.UpdPbar(1, 1)
 
         Exit Function
 

@@ -17,9 +17,9 @@ Partial Module MSDA_cmd
         End If
 
         For lp1 = PageFrom To PageTo
-            Call Welvarex.UpdStat(StatMsg & lp1)
+            Call Panaterm.UpdStat(StatMsg & lp1)
             ' Progress counts pages from 1, e.g. pages 2 to 5 show 1/4 up to 4/4.
-            Call Welvarex.UpdPbar(lp1 - PageFrom + 1, PageTo - PageFrom + 1)
+            Call Panaterm.UpdPbar(lp1 - PageFrom + 1, PageTo - PageFrom + 1)
             d_axis = GLB_axis_no
             d_cmd = 14
             d_mode = 10
@@ -73,9 +73,9 @@ GOUT:
         ' Nothing is sent unless the lock returns -1; the result then stays False.
         If MSDA_Lock(flagLock) = -1 Then
             For lp1 = PageFrom To PageTo
-                Call Welvarex.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendPop32_SendPage").ToString() & lp1)
+                Call Panaterm.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendPop32_SendPage").ToString() & lp1)
 
-                Call Welvarex.UpdPbar(lp1 - PageFrom + 1, PageTo - PageFrom + 1)
+                Call Panaterm.UpdPbar(lp1 - PageFrom + 1, PageTo - PageFrom + 1)
                 buf_pt = 0
                 send_buf(buf_pt) = lp1           'ページ数
                 buf_pt = buf_pt + 1
@@ -161,8 +161,8 @@ GOUT:
             d_mode = 12
             d_N = 0
             d_RN = 1
-            Call Welvarex.UpdPbar(0, 1)
-            Call Welvarex.UpdStatFix(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_PopWriteEEP_InWrite").ToString())
+            Call Panaterm.UpdPbar(0, 1)
+            Call Panaterm.UpdStatFix(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_PopWriteEEP_InWrite").ToString())
 
             Retcd = COM_DriverAccess(d_axis, d_cmd, d_mode, d_N, d_RN, 0, 0, 255)
             ' Only a result of -1 counts as success; any other value returns False.
@@ -174,8 +174,8 @@ GOUT:
             flagLock = False
             Void = MSDA_Lock(flagLock)
 
-            Call Welvarex.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_PopWriteEEP_CMPWrite").ToString())
-            Call Welvarex.UpdPbar(1, 1)
+            Call Panaterm.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_PopWriteEEP_CMPWrite").ToString())
+            Call Panaterm.UpdPbar(1, 1)
         End If
     End Function
     Public Function MSDA_triger(ByRef MC As WGD.MesCond, ByRef ErrByt As Int16) As Int16

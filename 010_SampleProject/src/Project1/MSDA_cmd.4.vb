@@ -19,10 +19,10 @@ Partial Module MSDA_cmd
             ''送受信スレッドが終了していれば、受信停止
             If com.PTM = 0 Then Return result
 
-            Welvarex.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_RecvGPPara_32_ReceivPage"))
+            Panaterm.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_RecvGPPara_32_ReceivPage"))
             ' The total is count + 1, so the bar stays short of full inside the loop. With 20
             ' entries the last step shows 19 of 21.
-            Welvarex.UpdPbar(i, GLB_GP_ParaCount + 1)
+            Panaterm.UpdPbar(i, GLB_GP_ParaCount + 1)
 
             ' Assort 0 to 15 is read with Type 0 and 16 to 76 with Type 1. Each kind keeps its own
             ' batch, so a request never mixes modes. Entries outside 0 to 76 are never read.
@@ -84,8 +84,8 @@ Partial Module MSDA_cmd
             ''送受信スレッドが終了していれば、受信停止
             If com.PTM = 0 Then Return result
 
-            Welvarex.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_RecvGPPara_32_ReceivPage"))
-            Welvarex.UpdPbar(i, paraList.Count - 1)
+            Panaterm.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_RecvGPPara_32_ReceivPage"))
+            Panaterm.UpdPbar(i, paraList.Count - 1)
 
             Select Case GLB_GP_Para(paraList(i)).Assort
                 Case 0 To 15
@@ -330,9 +330,9 @@ Partial Module MSDA_cmd
         Dim p As Integer
         Dim ParaS() As Para
         For Page = PageFrom To PageTo
-            Welvarex.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_RecvSystemPara_32_ReceivPage").ToString)
+            Panaterm.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_RecvSystemPara_32_ReceivPage").ToString)
             ' Pages 2 to 5 show steps 1 to 4 of 4.
-            Welvarex.UpdPbar((Page - PageFrom) + 1, (PageTo - PageFrom) + 1)
+            Panaterm.UpdPbar((Page - PageFrom) + 1, (PageTo - PageFrom) + 1)
             GLB_SelretiaDoEvents()
 
             ' The counter is reset per page and the remainder is flushed at page end, so one
@@ -389,7 +389,7 @@ Partial Module MSDA_cmd
 
         Next
 
-        Welvarex.UpdStat("")
+        Panaterm.UpdStat("")
 
         Return True
 
@@ -624,8 +624,8 @@ Partial Module MSDA_cmd
         Dim p As Integer
         Dim ParaS() As Para
         For Page = PageFrom To PageTo
-            Welvarex.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_RecvUserParaData_32_Axis").ToString)
-            Welvarex.UpdPbar((Page - PageFrom) + 1, (PageTo - PageFrom) + 1)
+            Panaterm.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_RecvUserParaData_32_Axis").ToString)
+            Panaterm.UpdPbar((Page - PageFrom) + 1, (PageTo - PageFrom) + 1)
             GLB_SelretiaDoEvents()
 
             p = -1
@@ -658,7 +658,7 @@ Partial Module MSDA_cmd
 
         Next
 
-        Welvarex.UpdStat("")
+        Panaterm.UpdStat("")
 
         Return True
 

@@ -22,9 +22,9 @@ Partial Module MSDA_cmd
         Dim assort As Integer
         Dim no As Integer
         For i As Integer = 0 To paraList.Count - 1
-            Welvarex.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendGPPara_32_SendPage").ToString)
+            Panaterm.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendGPPara_32_SendPage").ToString)
             ' The bar runs from 0 to Count - 1. An empty list sends nothing and returns True.
-            Welvarex.UpdPbar(CShort(i), CShort(paraList.Count - 1))
+            Panaterm.UpdPbar(CShort(i), CShort(paraList.Count - 1))
             assort = GLB_GP_Para(paraList(i)).Assort
             no = GLB_GP_Para(paraList(i)).No
 
@@ -171,10 +171,10 @@ Partial Module MSDA_cmd
         Dim idx As Integer
         For Page = PageFrom To PageTo
 
-            Welvarex.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendSystemPara_32_SendPage").ToString)
+            Panaterm.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendSystemPara_32_SendPage").ToString)
             ' Progress counts pages from 1. If PageFrom is greater than PageTo, nothing is sent
             ' and True is returned.
-            Welvarex.UpdPbar(CShort(Page - PageFrom + 1), CShort(PageTo - PageFrom + 1))
+            Panaterm.UpdPbar(CShort(Page - PageFrom + 1), CShort(PageTo - PageFrom + 1))
 
 
             rn = -1
@@ -563,9 +563,9 @@ CONTI1:
         Dim Paras(7) As Para
         Dim rn As Integer
         For Page As Short = PageFrom To PageTo
-            Welvarex.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_RecvUserPara_32_ReceivPage").ToString & CInt(Page))
+            Panaterm.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_RecvUserPara_32_ReceivPage").ToString & CInt(Page))
             ' Progress counts pages from 1. For example, pages 3 to 5 show 1/3, 2/3 and 3/3.
-            Welvarex.UpdPbar(CShort(Page - PageFrom + 1), CShort(PageTo - PageFrom + 1))
+            Panaterm.UpdPbar(CShort(Page - PageFrom + 1), CShort(PageTo - PageFrom + 1))
             Call GLB_SelretiaDoEvents()
             rn = -1
             Dim max As Integer = MSDA_RecvParaNoMax(Page)

@@ -401,9 +401,9 @@ Partial Module MSDA_cmd
         ' PopSteps must hold at least (PageTo + 1) * 8 entries, because page p fills indexes p*8
         ' to p*8+7. If a page fails, earlier pages stay filled and 0 is returned.
         For page = PageFrom To PageTo
-            Welvarex.UpdStat(StatMsg & CStr(page))
+            Panaterm.UpdStat(StatMsg & CStr(page))
             ' For example, PageFrom 2 and PageTo 5 show progress from 1/4 up to 4/4.
-            Welvarex.UpdPbar(page - PageFrom + 1, PageTo - PageFrom + 1)
+            Panaterm.UpdPbar(page - PageFrom + 1, PageTo - PageFrom + 1)
 
             d_axis = Glb0.GLB_axis_no
             d_cmd = 14
@@ -451,8 +451,8 @@ RECVPOPSTEP_ERR:
         Dim pcnt As Short
         Dim idx As Short
         For page = PageFrom To PageTo
-            Welvarex.UpdStat(StatMsg & CStr(page))
-            Welvarex.UpdPbar(page - PageFrom + 1, PageTo - PageFrom + 1)
+            Panaterm.UpdStat(StatMsg & CStr(page))
+            Panaterm.UpdPbar(page - PageFrom + 1, PageTo - PageFrom + 1)
 
             d_axis = Glb0.GLB_axis_no
             d_cmd = 14
@@ -497,8 +497,8 @@ RECVPOP16_ERR:
         Dim page As Short
         Dim rslt As Short
         For page = PageFrom To PageTo
-            Welvarex.UpdStat(GLB15.rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendPop16_SecdPage").ToString & CStr(page))
-            Welvarex.UpdPbar(page - PageFrom + 1, PageTo - PageFrom + 1)
+            Panaterm.UpdStat(GLB15.rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendPop16_SecdPage").ToString & CStr(page))
+            Panaterm.UpdPbar(page - PageFrom + 1, PageTo - PageFrom + 1)
 
             send = 0
             send_buf(send) = CByte(page)

@@ -574,12 +574,12 @@ Module ModMotorAutoSetup
         'EEPｱｸｾｽ禁止
         Dim lid As Short = &H10
         Call com.COM_Lock(lid)
-        Call Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_InWriteEEP").ToString)
+        Call Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_InWriteEEP").ToString)
 
         Dim bret As Boolean = MSDA_cmd.t_MSDA_eeprom()
 
         If bret Then
-            Call Welvarex.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CompWriteEEP").ToString)
+            Call Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CompWriteEEP").ToString)
             Call FrmEEP.CheckPoint("/強制設定/USER", True)
             ' The pending-save list is cleared only after a successful write, so a failed write
             ' keeps it for a retry.
@@ -814,7 +814,7 @@ Module ModMotorAutoSetup
         Next
 
         'FFT変換
-        Void = FFT_BunRi(out_f(0), out_d(0), inp_i(0), fftParameter.Amplitude(), fftParameter.Offset(), fftParameter.DataNum())
+        Void = FFT_BunRi(out_f, out_d, inp_i, fftParameter.Amplitude(), fftParameter.Offset(), fftParameter.DataNum())
         Dim PWMmax As Integer = fftParameter.GetPwmMax()
         ' Parameter (9,6) is divided by 10, so a raw value of 2830 becomes 283.
         Dim pnVoltage As Double = GLB_user_data(9, 6) / 10
@@ -839,8 +839,8 @@ Module ModMotorAutoSetup
         Next
 
         'FFTを複素数に変換
-        Void = FFT_EnZan(APh1(0), APhu1(0), out_f(0), fftParameter.DataNum())
-        Void = FFT_EnZan(APn(0), APhn(0), out_d(0), fftParameter.DataNum())
+        Void = FFT_EnZan(APh1, APhu1, out_f, fftParameter.DataNum())
+        Void = FFT_EnZan(APn, APhn, out_d, fftParameter.DataNum())
 
         '入出力データ格納
         For i As Integer = 0 To fftParameter.DataNum() - 1
@@ -848,8 +848,8 @@ Module ModMotorAutoSetup
         Next
 
         'ボード線図データ作成
-        Void = FFT_ShinPuku(fftParameter.DiffAmplitude(0), APh1(0), APhu1(0), APn(0), APhn(0), 1, fftParameter.DataNum())
-        Void = FFT_ISou(fftParameter.DiffPhase(0), APh1(0), APhu1(0), APn(0), APhn(0), 1, fftParameter.DataNum())
+        Void = FFT_ShinPuku(fftParameter.DiffAmplitude, APh1, APhu1, APn, APhn, 1, fftParameter.DataNum())
+        Void = FFT_ISou(fftParameter.DiffPhase, APh1, APhu1, APn, APhn, 1, fftParameter.DataNum())
 
         ExecFFT_Sub = True
     End Function

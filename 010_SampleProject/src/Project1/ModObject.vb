@@ -135,7 +135,7 @@ Module ModObject
     Private Sub working(ByRef msg As String, ByRef SW As Boolean)
         ' An empty message leaves the status text unchanged; only the cursor is switched.
         If msg <> "" Then
-            Welvarex.UpdStat(msg)
+            Panaterm.UpdStat(msg)
         End If
 
         If SW = True Then

@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On
 
-Namespace Project1
+Namespace My
 <Global.System.Runtime.CompilerServices.CompilerGenerated(), _
  Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "16.6.0.0"), _
  Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _

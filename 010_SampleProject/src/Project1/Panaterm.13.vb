@@ -592,13 +592,6 @@ Partial Friend Class Panaterm
 #End Region
 
 #Region "Gantry Control"
-    Private Enum FitGain2_Senni
-        ErrToFitGain = 0
-        FitGain2Active
-        ErrDefRead
-        ErrMotorType
-        ErrCtrlMode
-    End Enum
 
     ''' <summary>
     ''' ガントリ用のデバイスのCOMライン解放

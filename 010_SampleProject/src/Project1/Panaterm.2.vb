@@ -57,7 +57,7 @@ Partial Friend Class Panaterm
     Dim MnuHyouji(28) As ToolStripMenuItem
 
     '設定メニュー配列
-    Dim MnuSeTtei(7 - 1) As ToolStripMenuItem
+    Public MnuSeTtei(7 - 1) As ToolStripMenuItem
 
     'ウィンドウメニュー配列 2008/04/04
     Dim MnuWin(3 - 1) As ToolStripMenuItem

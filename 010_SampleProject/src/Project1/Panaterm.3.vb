@@ -76,7 +76,7 @@ Partial Friend Class Panaterm
                 End Select
             End If
 
-            SetVisibleToolStrip("MenuHelp", MnuPanaHelp, True)
+            SetVisibleToolStrip("MenuHelp", MnuMelbetecHelp, True)
 
             '通信不可能の場合
         Else
@@ -97,7 +97,7 @@ Partial Friend Class Panaterm
                 End Select
             End If
 
-            SetVisibleToolStrip("MenuHelp", MnuPanaHelp, False)
+            SetVisibleToolStrip("MenuHelp", MnuMelbetecHelp, False)
         End If
 
         ' The version item is shown in every state.
@@ -119,7 +119,7 @@ Partial Friend Class Panaterm
 
     End Sub
 
-    Private Sub MnuPanaHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuPanaHelp.Click
+    Private Sub MnuPanaHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuMelbetecHelp.Click
 
         Dim pdfFile As String
         Dim AppPDFPath As String

@@ -85,7 +85,7 @@ Partial Friend Class Panaterm
                 MsgBox(rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_ExclusionErrorForMotorAutoSetup") & vbCrLf & Msg, , StrPls)
                 Return RtnCode
                 '高速通信時は、FFT立ち上げ可
-            ElseIf Glb0.GLB_ComEnable = Glb0.EnumComEnable.Normal Then
+            ElseIf Glb0.GLB_ComEnable = Glb0.EnumComEnable.UseRs232C Then
                 If uty.UTY_IsLoad("FrmFft") Then
                     MsgBox(rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_ExclusionErrorForFFT") & vbCrLf & Msg, , StrPls)
                     Return RtnCode
@@ -176,7 +176,7 @@ Partial Friend Class Panaterm
             ElseIf uty.UTY_IsLoad("FrmWizard") Then
                 MsgBox(rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_ExclusionErrorForWizard").ToString & vbCrLf & Msg, , StrMon)
                 Return RtnCode
-            ElseIf Glb0.GLB_ComEnable = Glb0.EnumComEnable.Normal Then
+            ElseIf Glb0.GLB_ComEnable = Glb0.EnumComEnable.UseRs232C Then
                 '高速通信時は、FFT立ち上げ可
                 If uty.UTY_IsLoad("FrmFft") Then
                     MsgBox(rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_ExclusionErrorForFFT").ToString & vbCrLf & Msg, , StrMon)

@@ -62,6 +62,9 @@ Public Class UscSel4
                 ImageName = New String() {"VelComSel1.png", "VelComSel2.png", "VelComSel3.png", "VelComSel4.png"}
 
             ' An unknown panel number returns False, so the table stays hidden.
+            Case 0, 18               ' パラメータ読込元 / ウィザード終了（UscSelPara, UscWizFin：画像なし）
+                ImageName = New String() {"", "", "", ""}
+
             Case Else
                 Exit Function
         End Select

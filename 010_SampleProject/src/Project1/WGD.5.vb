@@ -22,15 +22,15 @@ Partial Module WGD
             ' The title is drawn at the fixed top line rather than at TopLine + Y, so it stays in
             ' place whatever Y held on entry.
             PRD.CurrentY = TopLine
-            PRD.CurrentX = StartLine + 450
+            PRD.CurrentX = WGD.StartLine + 450
             grp.DrawString(rm.GetString("WaveFormGraphic"), sus_FontB, draw_Brush, grpX(PRD.CurrentX), grpY(PRD.CurrentY))
             PRD.CurrentY = TopLine + Y
             ' The model/date line starts offX left of StartLine, the same left edge DrawJoukenGrid
             ' uses for the trigger table.
-            PRD.CurrentX = StartLine - PV_PrintCursor.offX
+            PRD.CurrentX = WGD.StartLine - PV_PrintCursor.offX
             ' "G" gives the general date pattern with long time, in the current culture's format.
             grp.DrawString(rm.GetString("WGD_WGD_DrawText_ModelDate").ToString + rm.GetString("Colon").ToString + "     " + uty.UTY_AstToNul(GLB_KiSyuMei) + "  /  " + GLB_GraphMesureDate.ToString("G", System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat), sus_Font, draw_Brush, grpX(PRD.CurrentX), grpY(PRD.CurrentY))
-            PRD.CurrentX = StartLine
+            PRD.CurrentX = WGD.StartLine
             Y = Y + sus_FontB.GetHeight(PRD.Dev.Graphics)
             PRD.CurrentY = TopLine + Y
             ' gridstartP records where the grid begins, one bold line-height below the model/date
@@ -38,7 +38,7 @@ Partial Module WGD
             PV_PrintCursor.gridstartP = PRD.CurrentY
             Y = Y + sus_Font.GetHeight(PRD.Dev.Graphics)
             PRD.CurrentY = TopLine + Y
-            PRD.CurrentX = StartLine
+            PRD.CurrentX = WGD.StartLine
 
             sus_FontB.Dispose()
             sus_Font.Dispose()
@@ -64,7 +64,7 @@ Partial Module WGD
         ' After TrigGrid has set TrgPrint, the cursor is left where it is.
         If TrgPrint = False Then
             PRD.CurrentY = x + Y
-            PRD.CurrentX = StartLine - PV_PrintCursor.offX
+            PRD.CurrentX = WGD.StartLine - PV_PrintCursor.offX
         End If
 
         Line = PRD.CurrentY
@@ -82,7 +82,7 @@ Partial Module WGD
         PRD.CurrentY = Line
         Y = LineW
         SubTrigGrid(PRD, x, Y, TrgPrint2)
-        PRD.CurrentX = StartLine
+        PRD.CurrentX = WGD.StartLine
         PRD.Fontsize += 1
     End Sub
 

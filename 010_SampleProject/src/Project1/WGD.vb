@@ -14,6 +14,21 @@ Partial Module WGD
     Public Const MnuIdxFce As Short = 4
     Public Const MnuIdxPoc As Short = 5
     Public Const MnuIdxRsv As Short = 6
+    '旧形式グラフファイル(gh_open)のチャンネル
+    Public Const TAUTUNE As Short = MnuIdxSpd
+    Public Const CURRENT As Short = MnuIdxTrq
+    Public Const D_ERROR As Short = MnuIdxErr
+    Public Const SPEED As Short = MnuIdxCmd
+    '計測条件ファイル(DefFil)のチャンネル
+    Public Const WVMESACT As Short = MnuIdxSpd
+    Public Const WVMESTOR As Short = MnuIdxTrq
+    Public Const WVMESPUL As Short = MnuIdxErr
+    Public Const WVMESINS As Short = MnuIdxCmd
+    'ChkDsp の表示状態
+    Public Enum DispStat
+        Invalid_All = 0
+        Valid_All = -1
+    End Enum
 
     Public Const MesCond_Cnt As Short = 18
 

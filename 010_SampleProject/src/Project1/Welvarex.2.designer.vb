@@ -1,5 +1,5 @@
 Namespace Project1
-Partial Class Welvarex
+Partial Class Panaterm
     Inherits System.Windows.Forms.Form
 
     'メモ : 以下のプロシージャは Windows フォーム デザイナーで必要です。
@@ -8,7 +8,7 @@ Partial Class Welvarex
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Welvarex))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Panaterm))
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.LblStat = New System.Windows.Forms.Label()
         Me.PBar = New System.Windows.Forms.ProgressBar()

@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports System.Text
 Namespace Project1
-Partial Friend Class Welvarex
+Partial Friend Class Panaterm
     Inherits System.Windows.Forms.Form
 
 	Private Sub Welvarex_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load

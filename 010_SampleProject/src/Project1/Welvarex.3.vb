@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Namespace Project1
-Partial Friend Class Welvarex
+Partial Friend Class Panaterm
     Inherits System.Windows.Forms.Form
 
     ''' <summary>

@@ -8,7 +8,7 @@ Imports BlockEditor2.ErrorMessage
 Imports DataGridViewNumericUpDownElements
 
 Namespace Project1
-Partial Friend Class Welvarex
+Partial Friend Class Panaterm
 	Inherits System.Windows.Forms.Form
     ''' <summary>
     ''' Returns True only when no conflicting window is open, the trial-run definition file loads,

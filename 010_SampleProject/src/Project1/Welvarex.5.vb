@@ -5,7 +5,7 @@ Imports Project1.FitGainSub
 
 
 Namespace Project1
-Partial Class Welvarex
+Partial Class Panaterm
     Inherits System.Windows.Forms.Form
 
     '    ========================================================================================

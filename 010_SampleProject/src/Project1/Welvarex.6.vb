@@ -12,7 +12,7 @@ Imports BlockEditor2
 Imports Microsoft.VisualBasic.ApplicationServices
 
 Namespace Project1
-Partial Friend Class Welvarex
+Partial Friend Class Panaterm
     Inherits System.Windows.Forms.Form
 
     ''' <summary>

@@ -1,5 +1,5 @@
 Namespace Project1
-Partial Class Welvarex
+Partial Class Panaterm
     Inherits System.Windows.Forms.Form
 
     'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
@@ -18,20 +18,9 @@ Partial Class Welvarex
     'Windows フォーム デザイナを使用して変更してください。  
     'コード エディタを使って変更しないでください。
     Private components As System.ComponentModel.IContainer
-    Public WithEvents TimAllClose As System.Windows.Forms.Timer
-    Public WithEvents TimFrmPopEEPDisable As System.Windows.Forms.Timer
-    Public WithEvents TimFrmEEPDisable As System.Windows.Forms.Timer
-    Public WithEvents Timer1 As System.Windows.Forms.Timer
-    Public WithEvents LblStat As System.Windows.Forms.Label
-    Public WithEvents PicStat As System.Windows.Forms.Panel
-    Public WithEvents _MnuSeTtei_0 As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents _MnuSeTtei_1 As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents _MnuSeTtei_2 As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents _MnuSeTtei_3 As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents MnuSeTteiOya As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents MnuClose As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents MnuSyuuRyou As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents MnuFil As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents _MnuHyouji_0 As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents _MnuHyouji_1 As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents _MnuHyouji_2 As System.Windows.Forms.ToolStripMenuItem
@@ -40,14 +29,9 @@ Partial Class Welvarex
     Public WithEvents _MnuHyouji_5 As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents _MnuHyouji_6 As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents _MnuHyouji_9 As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents _MnuHyouji_Oya_0 As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents _MnuWin_0 As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents _MnuWin_1 As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents _MnuWin_2 As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents MnuWindow As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents MnuVerGrp As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents MnuHelp As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents MainMenu1 As System.Windows.Forms.MenuStrip
 #End Region
 End Class
 End Namespace

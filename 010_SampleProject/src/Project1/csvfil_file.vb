@@ -67,7 +67,7 @@ Partial Module CsvFil
             Exit Function
         Else
             FrmLog.log((rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_OK").ToString & FName), LogReadType.LogMessageA)
-            WELVAREX.UpdStat((rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString))
+            Panaterm.UpdStat((rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString))
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         End If
 
@@ -155,7 +155,7 @@ Partial Module CsvFil
                 oTimer = oTimer + 1
                 If oTimer > 30 Then
                     oTimer = 0
-                    WELVAREX.UpdStat((rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString & GRP))
+                    Panaterm.UpdStat((rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_File").ToString & FName & rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_Read").ToString & GRP))
                     GLB_SelretiaDoEvents()
                 End If
                 If Err.Number Then Exit While

@@ -136,10 +136,18 @@ Module define
     Declare Function PTM_RcvComCmd2 Lib "PTM.dll" Alias "PTM_RcvCmd2" (ByVal PTM As Integer, ByRef Axis As Short, ByRef cmd As Short,
                         ByRef mode As Short, ByRef Data As Byte, ByRef size As Short) As Short
 
-    Declare Function UTY_BtoS Lib "fft.dll" (ByVal a As Byte, ByVal B As Byte) As Short
-    Declare Function UTY_BtoL Lib "fft.dll" (ByVal a As Byte, ByVal B As Byte, ByVal c As Byte, ByVal D As Byte) As Integer
-    Declare Function UTY_StoB Lib "fft.dll" (ByVal S As Short, ByRef a As Byte, ByRef B As Byte) As Short
-    Declare Function UTY_LtoB Lib "fft.dll" (ByVal L As Integer, ByRef a As Byte, ByRef B As Byte, ByRef c As Byte, ByRef D As Byte) As Short
+    Function UTY_BtoS(ByVal a As Byte, ByVal B As Byte) As Short
+        Return FFT2.FFT_Methods.UTY_BtoS(a, B)
+    End Function
+    Function UTY_BtoL(ByVal a As Byte, ByVal B As Byte, ByVal c As Byte, ByVal D As Byte) As Integer
+        Return FFT2.FFT_Methods.UTY_BtoL(a, B, c, D)
+    End Function
+    Function UTY_StoB(ByVal S As Short, ByRef a As Byte, ByRef B As Byte) As Short
+        Return FFT2.FFT_Methods.UTY_StoB(S, a, B)
+    End Function
+    Function UTY_LtoB(ByVal L As Integer, ByRef a As Byte, ByRef B As Byte, ByRef c As Byte, ByRef D As Byte) As Short
+        Return FFT2.FFT_Methods.UTY_LtoB(L, a, B, c, D)
+    End Function
     ''' <summary>
     ''' Sleep blocks the calling thread for the given number of milliseconds.
     ''' </summary>

@@ -29,7 +29,7 @@ Partial Friend Class FrmGraph
         Call working(mode, windw)
 
         Call ChkMatchFrameType(GLB_KiSyuMei, MatchFrameCtrl.WaveFormGraphics)
-        Welvarex.UpdStatFix(rm.GetString("MesItemGetting").ToString)
+        Panaterm.UpdStatFix(rm.GetString("MesItemGetting").ToString)
         If (MSD_RecvMesItem() = 0) Then
             Call ConvertMesItm(CngVerLast)
             Call MsgBox(rm.GetString("GetMesItemFailed").ToString, , rm.GetString("GetMesItemError").ToString)
@@ -51,9 +51,9 @@ Partial Friend Class FrmGraph
         ' Setting SelectedIndex on an empty combo box throws, so index 0 is set only when items
         ' exist.
         If SelectObject.Items.Count > 0 Then SelectObject.SelectedIndex = 0
-        Welvarex.UpdStat(rm.GetString("GetMesItemFinished").ToString)
+        Panaterm.UpdStat(rm.GetString("GetMesItemFinished").ToString)
 
-        Welvarex.UpdStatFix(rm.GetString("TrigerGetting").ToString)
+        Panaterm.UpdStatFix(rm.GetString("TrigerGetting").ToString)
 
         'トリガデータ読込み
         If (MSD_RecvTrigerPlural(GLB_WaveMC) = 0) Then
@@ -65,7 +65,7 @@ Partial Friend Class FrmGraph
         End If
         DispTrgGrid()
         DispSubGrid()
-        Welvarex.UpdStat(rm.GetString("GetTrigerFinished").ToString)
+        Panaterm.UpdStat(rm.GetString("GetTrigerFinished").ToString)
 
         ' A return of -1 means the drive reported a measurement error in in_measure, and 0 means
         ' no reply. Any other value goes on to transfer the waveform.
@@ -89,7 +89,7 @@ Partial Friend Class FrmGraph
             Exit Sub
         End If
 
-        Welvarex.UpdStat(rm.GetString("InTransmitting").ToString)
+        Panaterm.UpdStat(rm.GetString("InTransmitting").ToString)
         mode = True : windw = True
         Call working(mode, windw)   '操作禁止 2001.01.26.
 
@@ -99,7 +99,7 @@ Partial Friend Class FrmGraph
         Else                          '次の測定グラフを書く
             Call ResrveDrawGraph(True, False)
         End If
-        Welvarex.UpdStat(rm.GetString("TransferCompleted").ToString)
+        Panaterm.UpdStat(rm.GetString("TransferCompleted").ToString)
 
         windw = False : mode = False
         Call working(windw, mode)
@@ -242,15 +242,15 @@ Partial Friend Class FrmGraph
             ' On success the method returns with the lock still held and Timer1 running.
             Timer1.Enabled = True
             If GLB_WaveMC.triger_condition > 0 Then
-                Welvarex.UpdStatFix(rm.GetString("TriggerWaiting").ToString)
+                Panaterm.UpdStatFix(rm.GetString("TriggerWaiting").ToString)
             Else
-                Welvarex.UpdStatFix(rm.GetString("measuring").ToString)
+                Panaterm.UpdStatFix(rm.GetString("measuring").ToString)
             End If
             Exit Sub
         End If
 
         ' This is reached when the trigger send did not return -1.
-        Welvarex.UpdStat(rm.GetString("MeasurementInterrupted").ToString)
+        Panaterm.UpdStat(rm.GetString("MeasurementInterrupted").ToString)
         Call COM_UnLock(4)
         windw = False
         Void = MSDA_Lock(windw)   'パーソナルコンピュータのロック解除
@@ -297,7 +297,7 @@ GetDataMeasureFail:
             Exit Sub
         End If
 
-        Welvarex.UpdStat(rm.GetString("MeasurementInterrupted").ToString)
+        Panaterm.UpdStat(rm.GetString("MeasurementInterrupted").ToString)
         Timer1.Enabled = False
         ' Cancelling resets the vertical magnification to 1.
         RangeNow_multix = 1

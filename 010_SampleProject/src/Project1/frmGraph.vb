@@ -118,8 +118,8 @@ Partial Class FrmGraph
             OptItem(i) = New RadioButton
         Next i
         ' Creating this form also shows the main Welvarex form that it is parented to.
-        MdiParent = My.Forms.Welvarex
-        My.Forms.Welvarex.Show()
+        MdiParent = My.Forms.Panaterm
+        My.Forms.Panaterm.Show()
 
     End Sub
 

@@ -17,10 +17,6 @@ Partial Friend Class FrmMonitor
 #End Region
 
 #Region "Const"
-    ''' <summary>
-    ''' Extra pixels added to the error/warning grid height, not a row count.
-    ''' </summary>
-    Const m_MaxPointCount As System.Int32 = 10
 #End Region
 
 #Region "構造体"

@@ -4,7 +4,6 @@ Namespace Project1
 Partial Friend Class FrmMonitor
     Inherits System.Windows.Forms.Form
 
-    Private Const m_DateCount As Integer = 251
 
     '---------------------------------------------------------------------------
     '   機能説明

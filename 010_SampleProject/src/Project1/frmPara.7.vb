@@ -613,7 +613,7 @@ Partial Friend Class FrmPara
             End If
 
             '2016.1.25 SetFocusが前面にして、Pdf閉じないように
-            My.Forms.Welvarex.PdfProcessKill_ParaHelp(False)
+            My.Forms.Panaterm.PdfProcessKill_ParaHelp(False)
 
             ' Registers the new process so later calls can close it.
             GLB_ParaHelpF = True

@@ -16,8 +16,8 @@ Module msdZ_cmd
         d_N = 0 : d_RN = 1
 
 
-        Welvarex.UpdPbar(0, 1)
-        Welvarex.UpdStatFix(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_eeprom_InWrite").ToString)
+        Panaterm.UpdPbar(0, 1)
+        Panaterm.UpdStatFix(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_eeprom_InWrite").ToString)
 
 
         '通信
@@ -29,8 +29,8 @@ Module msdZ_cmd
 
         Void = MSDA_Lock(False)
 
-        Welvarex.UpdStat(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_eeprom_CMPWrite").ToString)
-        Welvarex.UpdPbar(1, 1)
+        Panaterm.UpdStat(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_eeprom_CMPWrite").ToString)
+        Panaterm.UpdPbar(1, 1)
 
     End Function
 
@@ -91,8 +91,8 @@ Module msdZ_cmd
         If GLB_UserLevel < 2 Then Exit Function
         If MSDA_Lock(True) <> -1 Then Exit Function
 
-        Welvarex.UpdPbar(0, 1)
-        Welvarex.UpdStatFix(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_eepromsys_InWrite").ToString)
+        Panaterm.UpdPbar(0, 1)
+        Panaterm.UpdStatFix(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_eepromsys_InWrite").ToString)
 
 
         d_axis = GLB_axis_no
@@ -104,8 +104,8 @@ Module msdZ_cmd
 
         Void = MSDA_Lock(False)
 
-        Welvarex.UpdStat(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_eepromsys_CMPWrite").ToString)
-        Welvarex.UpdPbar(1, 1)
+        Panaterm.UpdStat(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_eepromsys_CMPWrite").ToString)
+        Panaterm.UpdPbar(1, 1)
 
     End Function
 
@@ -288,39 +288,39 @@ Module msdZ_cmd
             Dim errorSubNo As Integer
             errorNo = rcv_buf(1)
             errorSubNo = rcv_buf(2)
-            Welvarex.PicComConnect.Visible = True
-            Welvarex.PicComDisconnect.Visible = False
-            Welvarex.PicComWaiting.Visible = False
+            Panaterm.PicComConnect.Visible = True
+            Panaterm.PicComDisconnect.Visible = False
+            Panaterm.PicComWaiting.Visible = False
             '通信が確立してるときはアラームステータスに対しコメントを出力する。
             If errorNo > 0 Then
                 ' The label is cleared first so the empty-text test below can detect a failed
                 ' lookup.
-                Welvarex.lblComStatus.Text = ""
+                Panaterm.lblComStatus.Text = ""
                 If Not GLB_ErrorExplanationSub Is Nothing Then
                     If GetErrData("main", errorNo, 0, ws1, ws2) Then
-                        Welvarex.lblComStatus.Text = ws1
+                        Panaterm.lblComStatus.Text = ws1
                     End If
                 End If
-                If Welvarex.lblComStatus.Text = "" Then
-                    Welvarex.lblComStatus.Text = rm.GetString("SendComHeartBeat_Connection_NotDefinedError").ToString() & "(" & errorNo & ")"
+                If Panaterm.lblComStatus.Text = "" Then
+                    Panaterm.lblComStatus.Text = rm.GetString("SendComHeartBeat_Connection_NotDefinedError").ToString() & "(" & errorNo & ")"
                 End If
             ElseIf errorSubNo > 0 Then
-                Welvarex.lblComStatus.Text = ""
+                Panaterm.lblComStatus.Text = ""
 
                 '警告ならニイを検索
                 If Not GLB_WarningExplanation Is Nothing Then
                     For i As Int16 = 0 To CShort(GLB_WarningExplanation.Length - 1)
                         If GLB_WarningExplanation(i).No = errorSubNo Then
-                            Welvarex.lblComStatus.Text = GLB_WarningExplanation(i).Name
+                            Panaterm.lblComStatus.Text = GLB_WarningExplanation(i).Name
                             Exit For
                         End If
                     Next i
                 End If
-                If Welvarex.lblComStatus.Text = "" Then
-                    Welvarex.lblComStatus.Text = rm.GetString("SendComHeartBeat_Connection_NotDefinedKeikoku").ToString() & "(" & errorSubNo & ")"
+                If Panaterm.lblComStatus.Text = "" Then
+                    Panaterm.lblComStatus.Text = rm.GetString("SendComHeartBeat_Connection_NotDefinedKeikoku").ToString() & "(" & errorSubNo & ")"
                 End If
             Else
-                Welvarex.lblComStatus.Text = rm.GetString("Welvarex_lblComStatus_OK").ToString()
+                Panaterm.lblComStatus.Text = rm.GetString("Welvarex_lblComStatus_OK").ToString()
             End If
 
             ' Only bit 0 of byte 0 selects Output mode.
@@ -538,8 +538,8 @@ Module msdZ_cmd
         '　コマンド/モード/サブモードを指定することによって
         '　一定のコマンド・レスポンスを実行する
 
-        Welvarex.UpdPbar(0, 1)
-        Welvarex.UpdStatFix(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_trans_graph_Receiv").ToString)
+        Panaterm.UpdPbar(0, 1)
+        Panaterm.UpdStatFix(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_trans_graph_Receiv").ToString)
 
         d_axis = GLB_axis_no
         d_cmd = 10 : d_mode = CMD_10_3_TRANS_GRAPH
@@ -563,8 +563,8 @@ Module msdZ_cmd
             MSDZ_trans_graph = 0
         End If
 
-        Welvarex.UpdStat(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_trans_graph_Receiv").ToString)
-        Welvarex.UpdPbar(1, 1)
+        Panaterm.UpdStat(rm.GetString("msdZ_cmd_msdZ_cmd_MSDZ_trans_graph_Receiv").ToString)
+        Panaterm.UpdPbar(1, 1)
 
     End Function
 

@@ -902,6 +902,13 @@ Module pmt_Renamed
         End If
 
     End Function
+    'パラメータ属性(Attrib)のビット
+    Public Enum eAtr As Short
+        readonly_id = &H8S          '監視専用パラメータ
+        ID_UserDataDisp = &H10S     'リセットで反映するパラメータ
+        ID_ReserveP01 = &H80S       '前回値未読込反映型パラメータ
+        ID_INVALID = &H100S         'その他制御不能パラメータ
+    End Enum
     ''' <summary>
     ''' Uses the same packing as PMT_SetValue. The result is True when any bit of bit is set in
     ''' Attrib, so 384 tests for 128 or 256.
@@ -971,9 +978,9 @@ Module pmt_Renamed
         PT.ColumHeader(1) = rm.GetString("pmt_pmt_PMT_Print_16Para").ToString
         PT.ColumHeader(2) = rm.GetString("pmt_pmt_PMT_Print_Setting").ToString
 
-        PT.ColumAlign(0) = PRNTBL_ALIGNMENT_CENTER
-        PT.ColumAlign(1) = PRNTBL_ALIGNMENT_LEFT
-        PT.ColumAlign(2) = PRNTBL_ALIGNMENT_RIGHT
+        PT.ColumAlign(0) = PT_CENTER
+        PT.ColumAlign(1) = PT_LEFT
+        PT.ColumAlign(2) = PT_RIGHT
         PT.FontName = MiddleFont(False).Name
 
         TT.Initialize()
@@ -1134,10 +1141,10 @@ Module pmt_Renamed
         PT.ColumHeader(2) = rm.GetString("pmt_pmt_PMT_Print_Para").ToString
         PT.ColumHeader(3) = rm.GetString("pmt_pmt_PMT_Print_Setting").ToString
 
-        PT.ColumAlign(0) = PRNTBL_ALIGNMENT_CENTER
-        PT.ColumAlign(1) = PRNTBL_ALIGNMENT_CENTER
-        PT.ColumAlign(2) = PRNTBL_ALIGNMENT_LEFT
-        PT.ColumAlign(3) = PRNTBL_ALIGNMENT_RIGHT
+        PT.ColumAlign(0) = PT_CENTER
+        PT.ColumAlign(1) = PT_CENTER
+        PT.ColumAlign(2) = PT_LEFT
+        PT.ColumAlign(3) = PT_RIGHT
         PT.FontName = MiddleFont(False).Name
 
         CT.Initialize()
@@ -1341,8 +1348,8 @@ Module pmt_Renamed
 
         PT1.ColumHeader(0) = rm.GetString("pmt_pmt_PMT_Print_ProtectFunction").ToString
         PT1.ColumHeader(1) = rm.GetString("pmt_pmt_PMT_Print_ErrorCD").ToString
-        PT1.ColumAlign(0) = PRNTBL_ALIGNMENT_LEFT
-        PT1.ColumAlign(1) = PRNTBL_ALIGNMENT_LEFT
+        PT1.ColumAlign(0) = PT_LEFT
+        PT1.ColumAlign(1) = PT_LEFT
         PT1.FontName = MiddleFont(False).Name
 
         PT2.Initialize()
@@ -1359,8 +1366,8 @@ Module pmt_Renamed
 
         PT2.ColumHeader(0) = rm.GetString("pmt_pmt_PMT_Print_ProtectFunction").ToString
         PT2.ColumHeader(1) = rm.GetString("pmt_pmt_PMT_Print_ErrorCD").ToString
-        PT2.ColumAlign(0) = PRNTBL_ALIGNMENT_LEFT
-        PT2.ColumAlign(1) = PRNTBL_ALIGNMENT_LEFT
+        PT2.ColumAlign(0) = PT_LEFT
+        PT2.ColumAlign(1) = PT_LEFT
         PT2.FontName = MiddleFont(False).Name
 
         PT3.Initialize()
@@ -1382,10 +1389,10 @@ Module pmt_Renamed
         PT3.ColumHeader(2) = rm.GetString("pmt_pmt_PMT_Print_ErrorCD").ToString
         PT3.ColumHeader(3) = rm.GetString("pmt_pmt_PMT_Print_PowerOnTimeh").ToString
 
-        PT3.ColumAlign(0) = PRNTBL_ALIGNMENT_LEFT
-        PT3.ColumAlign(1) = PRNTBL_ALIGNMENT_LEFT
-        PT3.ColumAlign(2) = PRNTBL_ALIGNMENT_LEFT
-        PT3.ColumAlign(3) = PRNTBL_ALIGNMENT_LEFT
+        PT3.ColumAlign(0) = PT_LEFT
+        PT3.ColumAlign(1) = PT_LEFT
+        PT3.ColumAlign(2) = PT_LEFT
+        PT3.ColumAlign(3) = PT_LEFT
 
         PT3.FontName = MiddleFont(False).Name
 
@@ -1412,12 +1419,12 @@ Module pmt_Renamed
         PT4.ColumHeader(4) = rm.GetString("pmt_pmt_PMT_Print_ThreeAhead").ToString
         PT4.ColumHeader(5) = rm.GetString("pmt_pmt_PMT_Print_Unit").ToString
 
-        PT4.ColumAlign(0) = PRNTBL_ALIGNMENT_LEFT
-        PT4.ColumAlign(1) = PRNTBL_ALIGNMENT_LEFT
-        PT4.ColumAlign(2) = PRNTBL_ALIGNMENT_LEFT
-        PT4.ColumAlign(3) = PRNTBL_ALIGNMENT_LEFT
-        PT4.ColumAlign(4) = PRNTBL_ALIGNMENT_LEFT
-        PT4.ColumAlign(5) = PRNTBL_ALIGNMENT_LEFT
+        PT4.ColumAlign(0) = PT_LEFT
+        PT4.ColumAlign(1) = PT_LEFT
+        PT4.ColumAlign(2) = PT_LEFT
+        PT4.ColumAlign(3) = PT_LEFT
+        PT4.ColumAlign(4) = PT_LEFT
+        PT4.ColumAlign(5) = PT_LEFT
 
         PT4.FontName = MiddleFont(False).Name
 
@@ -1474,6 +1481,33 @@ Module pmt_Renamed
         PMT_Print01()
     End Sub
 
+    ' PMT_Print のページ：16 ビット位置決めパラメータ（名前のある項目）を 1 ページ intPrintMaxRow 行ずつ印刷
+    Private Sub pdoc_PrintPage(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
+        Dim g As System.Drawing.Graphics = ev.Graphics
+        Dim cnt As Integer = 0
+        Dim skip As Integer = prinPage * intPrintMaxRow
+
+        PrtTbl.PRTTBL_Init(ev, PT)
+        PRTTBL_Header(g, PT, 0)
+        For i As Integer = 0 To UBound(GlbPop.GLB_PopParam16)
+            If GlbPop.GLB_PopParam16(i).Name = "" Then Continue For
+            If skip > 0 Then skip -= 1 : Continue For
+            PT.ColumContent(0) = UTY_Hex2(i)
+            PT.ColumContent(1) = PRTTBL_OmitText(g, PT, 1, GlbPop.GLB_PopParam16(i).Name)
+            PT.ColumContent(2) = Str(GlbPop.GLB_PopParam16(i).Value)
+            cnt += 1
+            PRTTBL_line(g, PT, cnt)
+            If cnt = intPrintMaxRow Then Exit For
+        Next
+        PRTTBL_Futa(g, PT, cnt + 1)
+
+        If prinMode = "PMT_Print_NoTest" AndAlso prinPage < prinEndPage Then
+            prinPage = prinPage + 1
+            ev.HasMorePages = True
+        Else
+            ev.HasMorePages = False
+        End If
+    End Sub
     Private Sub pdoc_PrintPage00(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
         Dim IX As Short
         Dim IY As Short
@@ -1807,7 +1841,7 @@ Module pmt_Renamed
             If PTM Then
                 Sini = rm.GetString("pmt_pmt_PMT_Print_NowHappendError").ToString
                 TT1.ColumContent(0) = Sini
-                TT1.ColumAlign(0) = PRNTBL_ALIGNMENT_LEFT
+                TT1.ColumAlign(0) = PT_LEFT
                 PT_SymbolL(g, TT1, 0, 0)
 
                 PRTTBL_Header(g, PT1, 0)
@@ -1831,7 +1865,7 @@ Module pmt_Renamed
 
                 Sini = rm.GetString("pmt_pmt_PMT_Print_NowHappendWarning").ToString
                 TT2.ColumContent(0) = Sini
-                TT2.ColumAlign(0) = PRNTBL_ALIGNMENT_LEFT
+                TT2.ColumAlign(0) = PT_LEFT
                 PT_SymbolL(g, TT2, 0, 0)
 
                 PRTTBL_Header(g, PT2, 0)
@@ -1855,7 +1889,7 @@ Module pmt_Renamed
             End If
             Sini = rm.GetString("pmt_pmt_PMT_Print_PastErrorHistory").ToString
             TT3.ColumContent(0) = Sini
-            TT3.ColumAlign(0) = PRNTBL_ALIGNMENT_LEFT
+            TT3.ColumAlign(0) = PT_LEFT
             PT_SymbolL(g, TT3, 0, 0)
 
             PRTTBL_Header(g, PT3, 0)
@@ -1873,7 +1907,7 @@ Module pmt_Renamed
         Else
             Sini = rm.GetString("pmt_pmt_PMT_Print_ErrorInformation").ToString
             TT4.ColumContent(0) = Sini
-            TT4.ColumAlign(0) = PRNTBL_ALIGNMENT_LEFT
+            TT4.ColumAlign(0) = PT_LEFT
             PT_SymbolL(g, TT4, 0, 0)
 
             PRTTBL_Header(g, PT4, 0)

@@ -1,0 +1,54 @@
+Option Strict Off
+Option Explicit On
+
+Namespace Project1
+Partial Friend Class FrmGraph
+
+    '画面の初期化（スクロールバー配列、サンプリング設定、おまかせボタン、既定の測定項目）
+    Private Sub FrmGraph_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        HScr(0) = _HScr_0
+        HScr(1) = _HScr_1
+        VScr(0) = _VScr_0
+        VScr(1) = _VScr_1
+        For idx As Integer = 0 To 1
+            AddHandler HScr(idx).Scroll, AddressOf HScr_Scroll
+            AddHandler HScr(idx).ValueChanged, AddressOf HScr_Change
+            AddHandler VScr(idx).Scroll, AddressOf VScr_Scroll
+            AddHandler VScr(idx).ValueChanged, AddressOf VScr_Change
+        Next
+
+        InitNumericUpDown()
+        GetSamplingSettings()
+        LoadOmakaseButton(0)        'BUTTON_SETTING_0
+        SetDefaultMesItem()
+    End Sub
+
+    'ドラッグした枠で X 方向を拡大（右下へ）／縮小（左上へ）
+    Private Sub Picture1_MouseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Picture1.MouseUp
+        Dim Button As Short = eventArgs.Button \ &H100000
+        Dim X As Single = eventArgs.X
+        Dim Y As Single = eventArgs.Y
+
+        Select Case Button
+            Case 1    'left
+                Select Case CurIndex
+                    Case 0, 1, 2
+                        'カーソル移動の終了
+                    Case Else
+                        WGD.WGD_DrawBox(Picture1Bitmap, Picture1Bitmap_back, Picture1Bitmap_boxback, False, False, False, False)
+                        Picture1.Invalidate()
+                        If HScr(1).Enabled = False Then Exit Sub
+                        If (CurMouseDownX < X And CurMouseDownY < Y) Or (CurMouseDownX > X And CurMouseDownY > Y) Then
+                            XrangeUPDOWN(X - CurMouseDownX)
+                        End If
+                End Select
+            Case 2    'right
+                If CurIndex = 10 Then
+                    Picture1.Cursor = GetPicture1DefaultCursor()
+                    CurIndex = -1
+                End If
+        End Select
+    End Sub
+
+End Class
+End Namespace
