@@ -11,6 +11,7 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
     Public MustInherit Class BaseControlArray(Of T As Component)
         Inherits Component
         Implements ISupportInitialize
+        Implements IEnumerable(Of T)
 
         Private ReadOnly m_Items As New Dictionary(Of Short, T)
 
@@ -44,6 +45,17 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
         End Sub
+
+        ''' <summary>The controls in the order of their indexes, as For Each takes them.</summary>
+        Public Function GetEnumerator() As IEnumerator(Of T) Implements IEnumerable(Of T).GetEnumerator
+            Dim keys As New List(Of Short)(m_Items.Keys)
+            keys.Sort()
+            Return keys.ConvertAll(Function(k) m_Items(k)).GetEnumerator()
+        End Function
+
+        Private Function GetEnumerator1() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
+            Return GetEnumerator()
+        End Function
     End Class
 
     Public Class LabelArray

@@ -1,7 +1,8 @@
+using SampleProject.Drivers.WELVAREX7;
 using System;
 using System.Linq;
 using SampleProject.Drivers.PANATERM7;
-using SampleProject.Drivers.PANATERM7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.Logs;
 using SampleProject.Drivers.PANATERM7.A6Command;
 

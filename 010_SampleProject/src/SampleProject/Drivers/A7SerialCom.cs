@@ -1,3 +1,4 @@
+using SampleProject.Drivers.WELVAREX7;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -7,7 +8,7 @@ using EncryptionLib;
 using SampleProject.Drivers.HP300;
 using SampleProject.Drivers.HP300.HP300_1;
 using SampleProject.Drivers.PANATERM7;
-using SampleProject.Drivers.PANATERM7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.AmpConnect;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;

@@ -1,5 +1,6 @@
 namespace SampleProject.Drivers
 {
+    using SampleProject.Drivers.WELVAREX7;
     using System;
     using PANATERM7;
 

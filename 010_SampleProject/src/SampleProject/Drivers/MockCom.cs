@@ -1,3 +1,4 @@
+using SampleProject.Drivers.WELVAREX7;
 using System;
 using System.Collections.Generic;
 using System.Linq;

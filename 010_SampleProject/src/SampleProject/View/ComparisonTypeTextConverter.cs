@@ -35,26 +35,26 @@ namespace SampleProject.View
                 }
 
                 // 設定ツールの現在の比較タイプによって比較列の表示を切り替える
-                var comparisonType = (SettingCommon.ComparisonType)value;
+                var comparisonType = (ViewModel.SettingCommon.ComparisonType)value;
                 // Each comparison mode maps to one localized resource string, so adding a mode
                 // needs a case here and a matching resource entry.
                 switch (comparisonType)
                 {
-                    case SettingCommon.ComparisonType.None:
+                    case ViewModel.SettingCommon.ComparisonType.None:
                         return Resources.None;
-                    case SettingCommon.ComparisonType.DiffOtherColumnParameter:
+                    case ViewModel.SettingCommon.ComparisonType.DiffOtherColumnParameter:
                         return Resources.DisplayDiffOtherColumnParameter;
                     // The WithFilter modes use the DisplayAndFilter resources, so the label
                     // differs from the non-filtered mode.
-                    case SettingCommon.ComparisonType.DiffOtherColumnParameterWithFilter:
+                    case ViewModel.SettingCommon.ComparisonType.DiffOtherColumnParameterWithFilter:
                         return Resources.DisplayAndFilterDiffOtherColumnParameter;
-                    case SettingCommon.ComparisonType.DiffFactoryDefaultValue:
+                    case ViewModel.SettingCommon.ComparisonType.DiffFactoryDefaultValue:
                         return Resources.DisplayDiffFactoryDefaultValue;
-                    case SettingCommon.ComparisonType.DiffFactoryDefaultValueWithFilter:
+                    case ViewModel.SettingCommon.ComparisonType.DiffFactoryDefaultValueWithFilter:
                         return Resources.DisplayAndFilterDiffFactoryDefaultValue;
-                    case SettingCommon.ComparisonType.DiffFactoryDefaultValueOfTypicalModel:
+                    case ViewModel.SettingCommon.ComparisonType.DiffFactoryDefaultValueOfTypicalModel:
                         return Resources.DisplayDiffFactoryDefaultValueOfTypicalModel;
-                    case SettingCommon.ComparisonType.DiffFactoryDefaultValueWithFilterOfTypicalModel:
+                    case ViewModel.SettingCommon.ComparisonType.DiffFactoryDefaultValueWithFilterOfTypicalModel:
                         return Resources.DisplayAndFilterDiffFactoryDefaultValueOfTypicalModel;
                     // Any mode without a case here shows no label.
                     default:

@@ -458,7 +458,7 @@ namespace SampleProject.ViewModel
         {
             get
             {
-                if (!SampleProject.Model.Managers.WelvarexManager.Instance.IsMakerMode)
+                if (!SampleProject.Model.Managers.PanatermManager.Instance.IsMakerMode)
                 {
                     //Makerメニューはデフォルト非表示
                     return System.Windows.Visibility.Collapsed;

@@ -36,6 +36,13 @@ namespace SampleProject.Drivers.WELVAREX7
             Z_PHASE = 7,
             EMERGENCY_STOP = 8,
             GET_ERROR_CODE = 9,
+            // ステップ・ジョグ・1ショットは回転方向の指令で送り、量と速度は ComStep の値で決まる
+            PLUS_SIDE_STEP = ROTATE_PLUS,
+            PLUS_1_SHOT = ROTATE_PLUS,
+            JOG_PLUS = ROTATE_PLUS,
+            MINUS_SIDE_STEP = ROTATE_MINUS,
+            MINUS_1_SHOT = ROTATE_MINUS,
+            JOG_MINUS = ROTATE_MINUS,
         }
         public enum CommandResultTypes
         {

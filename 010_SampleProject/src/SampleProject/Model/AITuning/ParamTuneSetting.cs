@@ -313,7 +313,7 @@ namespace SampleProject.Model.AITuning
         {
             var target = AICoreSentinel.Instance.Target;
             // AIチューニング設定のロード
-            var aiParamSettings = Managers.WelvarexManager.Instance.GetAiParameterSettings(target.ProductNo);
+            var aiParamSettings = Managers.PanatermManager.Instance.GetAiParameterSettings(target.ProductNo);
             // Missing settings for the product leave value, range and step as they were.
             if (aiParamSettings == null)
             {

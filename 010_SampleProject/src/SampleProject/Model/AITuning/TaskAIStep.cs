@@ -1,6 +1,7 @@
 using SampleProject.Drivers;
 using SampleProject.Drivers.WELVAREX7.A6Command;
-using SampleProject.Drivers.WELVAREX7.Enums;
+using SampleProject.Drivers.PANATERM7.A6Command;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.Logs;
 using SampleProject.Model.TrialRun;
 using SampleProject.Types.Enums;

@@ -3,7 +3,7 @@ using SampleProject.Common;
 using SampleProject.Common.Parameter;
 using SampleProject.Common.Parameter.RealtimeMonitor;
 using SampleProject.Model.Device;
-using SampleProject.Model.Device.Motor;
+using static SampleProject.Model.Device.Motor;
 using SampleProject.Model.Entity.BlockEditor;
 using SampleProject.Model.IOSetting;
 using SampleProject.Model.Logs;

@@ -17,7 +17,7 @@ using SampleProject.Drivers;
 using SampleProject.Drivers.WELVAREX7;
 using SampleProject.Drivers.WELVAREX7.A6Command;
 using SampleProject.Drivers.WELVAREX7.A7Command;
-using SampleProject.Drivers.WELVAREX7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.A7StandardTuning;
 using SampleProject.Model.ABSManager;
 using SampleProject.Model.Alarm;
@@ -942,7 +942,7 @@ namespace SampleProject.Model.Device
 			}
 			try
 			{
-				frequencyData.FreqList = SampleProject.Model.Managers.WelvarexManager.Instance.GetFrequencyDataDB(this.ProductNo, (long)this.FrequencyParameter.SamplingRate).ToList<double>();
+				frequencyData.FreqList = SampleProject.Model.Managers.PanatermManager.Instance.GetFrequencyDataDB(this.ProductNo, (long)this.FrequencyParameter.SamplingRate).ToList<double>();
 				if (frequencyData.Gain1List.Count != frequencyData.FreqList.Count || frequencyData.Gain1List.Count != frequencyData.FreqList.Count)
 				{
 					return false;

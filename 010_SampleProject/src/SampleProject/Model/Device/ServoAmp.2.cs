@@ -13,7 +13,7 @@ using SampleProject.Drivers;
 using SampleProject.Drivers.PANATERM7;
 using SampleProject.Drivers.PANATERM7.A6Command;
 using SampleProject.Drivers.CyleVik;
-using SampleProject.Drivers.PANATERM7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.Adjustor;
 using SampleProject.Model.Alarm;
 using SampleProject.Model.Command;

@@ -1,9 +1,10 @@
+using SampleProject.Drivers.WELVAREX7;
 using CyleVik;
 using SampleProject.Drivers;
 using SampleProject.Drivers.PANATERM7;
 using SampleProject.Drivers.PANATERM7.A6Command;
 using SampleProject.Drivers.PANATERM7.A7Command.C7Model;
-using SampleProject.Drivers.PANATERM7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.A7StandardTuning;
 using SampleProject.Model.Common;
 using SampleProject.Model.Communication;

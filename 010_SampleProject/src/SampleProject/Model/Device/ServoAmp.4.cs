@@ -21,7 +21,7 @@ using SampleProject.Model.UserSetting;
 using SampleProject.Model.EasyFFT;
 using SampleProject.Drivers.PANATERM7;
 using SampleProject.Drivers.PANATERM7.A6Command;
-using SampleProject.Drivers.PANATERM7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.Logs;
 using SampleProject.Types;
 using SampleProject.Types.Enums;

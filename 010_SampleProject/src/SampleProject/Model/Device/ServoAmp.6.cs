@@ -11,7 +11,7 @@ using SampleProject.Types.Enums;
 using SampleProject.UserControls.Pt7DeviceTree;
 using static SampleProject.Model.WaveGraphic.WaveGraphicData;
 using static System.ValueTuple;
-using SampleProject.Drivers.PANATERM7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.ViewModel;
 using System.Security.Cryptography;
 using SampleProject.ViewModel.WaveGraphic;

@@ -5,7 +5,7 @@ using SampleProject.Drivers.PANATERM.PanaTermGenericObjectCommand;
 using SampleProject.Drivers.PANATERM.PanaTermSystemCommand;
 using SampleProject.Drivers.PANATERM.PanaTermUserCommand;
 using SampleProject.Drivers.PANATERM7.A6Command;
-using SampleProject.Drivers.PANATERM7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Drivers.Serial;
 using SampleProject.Model.Alarm;
 using SampleProject.Model.ElectronicGear;

@@ -6,7 +6,7 @@ using SampleProject.Drivers.PANATERM7.A6022LCommand;
 using SampleProject.Drivers.PANATERM7.A6Command;
 using SampleProject.Drivers.PANATERM7.A6CommandEx;
 using SampleProject.Drivers.PANATERM7.AMKSCommand;
-using SampleProject.Drivers.PANATERM7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Drivers.PANATERM7.PDC01Command;
 using SampleProject.Model.Alarm;
 using SampleProject.Model.AmpConnect;
@@ -91,7 +91,6 @@ namespace SampleProject.Model.Device
         /// ピン割付に絡んだパラ群や極性値を変更するイベントを定義
         /// </summary>
         /// <param name="servoAmp"></param>
-        public delegate void UpdatePinAssignEventHandler(ServoAmp servoAmp);
 
         /// <summary>
         /// 多回転データ

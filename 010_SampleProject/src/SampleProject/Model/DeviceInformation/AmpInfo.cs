@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using SampleProject.Drivers;
 using SampleProject.Drivers.PANATERM7.A6Command;
-using SampleProject.Drivers.PANATERM7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.Logs;
 
 namespace SampleProject.Model.DeviceInformation

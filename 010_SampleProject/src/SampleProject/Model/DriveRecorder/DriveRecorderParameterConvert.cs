@@ -101,7 +101,7 @@ namespace SampleProject.Model.DriveRecorder
         {
             // The database list supplies the stored values for reserved entries and for entries
             // that the simple all-trigger mode does not take from the screen.
-            var dbParams = Managers.WelvarexManager.Instance.GetParameterDB(productNo);
+            var dbParams = Managers.PanatermManager.Instance.GetParameterDB(productNo);
             // When no database is found for the product number, the result is an empty dictionary
             // rather than a partial one, so callers must treat an empty result as "nothing to
             // write".

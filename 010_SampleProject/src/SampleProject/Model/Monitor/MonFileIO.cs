@@ -13,7 +13,7 @@ using SampleProject.Types.Enums;
 using SampleProject.Utility;
 using SampleProject.ViewModel.Monitor;
 using SampleProject.Common;
-using SampleProject.Model.Device.Motor;
+using static SampleProject.Model.Device.Motor;
 using SampleProject.Model.ParameterSettings;
 using System.Text.RegularExpressions;
 using SampleProject.Model.IOSetting;

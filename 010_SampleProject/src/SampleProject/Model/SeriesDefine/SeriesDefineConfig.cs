@@ -294,7 +294,7 @@ namespace SampleProject.Model.SeriesDefine
         /// <returns></returns>
         public List<string> GetDisableSeriesPath()
         {
-            List<Device.ServoAmp> devices = Managers.WelvarexManager.Instance.EditDevices;
+            List<Device.ServoAmp> devices = Managers.PanatermManager.Instance.EditDevices;
 
             return devices.Select(s => Device.SeriesInfo.Instance.GetSeriesDBFilePath(Device.SeriesInfo.Instance.GetDBName(s.ProductNo))).ToList();
         }

@@ -1,7 +1,7 @@
 using SampleProject.Drivers;
 using SampleProject.Drivers.PANATERM7.CommandDatas;
 using SampleProject.Drivers.PANATERM7.A6Command;
-using SampleProject.Drivers.PANATERM7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Types.Enums;
 
 namespace SampleProject.Model.TrialRun

@@ -6,7 +6,7 @@ using System.Diagnostics;
 using System;
 using SampleProject.Model.Logs;
 using SampleProject.Drivers.PANATERM7.A6Command;
-using SampleProject.Drivers.PANATERM7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Types.Enums;
 
 #endregion

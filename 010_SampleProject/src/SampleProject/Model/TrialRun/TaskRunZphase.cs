@@ -1,7 +1,8 @@
 using System;
 using SampleProject.Drivers;
 using SampleProject.Drivers.WELVAREX7.A6Command;
-using SampleProject.Drivers.WELVAREX7.Enums;
+using SampleProject.Drivers.PANATERM7.A6Command;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 
 namespace SampleProject.Model.TrialRun
 {

@@ -10,7 +10,7 @@ using System.Text.RegularExpressions;
 using System.Windows.Media;
 using OxyPlot.Axes;
 using SampleProject.Model.Device;
-using SampleProject.Model.Device.Motor;
+using static SampleProject.Model.Device.Motor;
 using SampleProject.Model.DriveRecorder;
 using SampleProject.Model.Linear;
 using SampleProject.Model.Logs;

@@ -1,8 +1,6 @@
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Navigation;
-using SampleProject.Config;
-using SampleProject.Presenter.A7PostAutoTuning;
 using SampleProject.Properties;
 
 namespace SampleProject.View.A7PostAutoTuning

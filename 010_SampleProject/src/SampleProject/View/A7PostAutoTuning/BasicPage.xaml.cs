@@ -1,7 +1,6 @@
 using System.Windows;
 using System.Windows.Controls;
 using Newtonsoft.Json.Linq;
-using SampleProject.Presenter.A7PostAutoTuning;
 using SampleProject.ViewModel.A7PostAutoTuning;
 
 namespace SampleProject.View.A7PostAutoTuning

@@ -1,6 +1,3 @@
-using WELVAREX.ViewModel.A7PostAutoTuning;
-using SampleProject.Common;
-using SampleProject.Common.Input;
 using SampleProject.Model.ParameterSettings;
 using System.Windows;
 using System.Windows.Controls;

@@ -1,7 +1,5 @@
 using System.Windows;
 using System.Windows.Controls;
-using SampleProject.Config;
-using SampleProject.Presenter.A7StandardTuning;
 using SampleProject.ViewModel;
 using SampleProject.ViewModel.A7StandardTuning;
 

@@ -1,6 +1,4 @@
 using System.Windows.Controls;
-using SampleProject.Presenter;
-using SampleProject.Presenter.A7StandardTuning;
 
 namespace SampleProject.View.A7StandardTuning
 {

@@ -3,8 +3,6 @@ using System.Windows.Controls;
 using System.Windows.Input;
 using System.Windows.Navigation;
 using SampleProject.ViewModel.AITuning;
-using SolveRex.Foundation;
-using SampleProject.Foundation;
 using SampleProject.Utility;
 using SolveRex.Utilities.Helpers;
 

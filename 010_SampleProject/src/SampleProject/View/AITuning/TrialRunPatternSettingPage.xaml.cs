@@ -1,10 +1,6 @@
 using System.Windows;
 using System.Windows.Controls;
-using SolveRex.DragDrop.Models;
-using SolveRex.DragDrop.Managers;
 using SampleProject.ViewModel.AITuning;
-using SolveRex.Foundation;
-using SampleProject.Foundation;
 
 namespace SampleProject.View.AITuning
 {

@@ -1,6 +1,4 @@
 using SolveRex.Utilities.Helpers;
-using WELVAREX;
-using SampleProject.Function;
 using SampleProject.ViewModel.BlockPatternSetting;
 using System.Windows;
 using System.Windows.Controls;

@@ -1,5 +1,4 @@
 using SolveRex.Utilities.Helpers;
-using SampleProject.Resources.Localize;
 using System.Windows;
 using System.Windows.Controls;
 

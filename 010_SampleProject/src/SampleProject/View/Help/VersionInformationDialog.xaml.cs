@@ -1,8 +1,4 @@
 using SolveRex.Utilities.Helpers;
-using SampleProject.Common.Settings;
-using SampleProject.Common.Update;
-using SampleProject.Facades;
-using SampleProject.Resources.Localize;
 using System.Windows;
 using System.Windows.Controls;
 

@@ -1,4 +1,3 @@
-using SampleProject.Common;
 using SampleProject.ViewModel.LoadFluctuationSuppression;
 using System.Windows;
 using System.Windows.Controls;

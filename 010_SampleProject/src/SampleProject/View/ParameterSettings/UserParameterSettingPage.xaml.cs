@@ -170,7 +170,7 @@ namespace SampleProject.View.ParameterSettings
 
                     // The selector is built with one template per cell kind, and every template
                     // binds to Parameters[columnNo] of the row.
-                    var numericTemplateSelector = new ParameterDataGridCellEditTemplateSelector(columnNo: 7)
+                    var numericTemplateSelector = new ParameterDataGridCellEditTemplateSelector(7)
                     {
                         NumericTemplate = CreateNumericEditTemplate(columnNo, isFileData, viewModel.IsHexInputMode),
                         EnumTemplate = CreateEnumEditTemplate(columnNo, isFileData),
@@ -183,7 +183,7 @@ namespace SampleProject.View.ParameterSettings
                     // edited as plain numbers, and numeric cells lose the model's Min/Max.
                     if (viewModel.EnableOutOfRange)
                     {
-                        numericTemplateSelector = new ParameterDataGridCellEditTemplateSelector(columnNo: 7)
+                        numericTemplateSelector = new ParameterDataGridCellEditTemplateSelector(7)
                         {
                             UseDoubleTemplate = true,
                             NumericTemplate = CreateOutOfRangeNumericEditTemplate(columnNo, isFileData, viewModel.IsHexInputMode),

@@ -1,5 +1,4 @@
 using SolveRex.CustomControls;
-using SampleProject.Language.StringResources;
 using SampleProject.Model;
 using SampleProject.Model.Managers;
 using SampleProject.Model.ParameterSettings;

@@ -1,4 +1,3 @@
-using SampleProject.ViewModel.RTEXMonitor;
 using System.Windows;
 using System.Windows.Controls;
 using SolveRex.Utilities.Helpers;

@@ -1,6 +1,6 @@
 using SolveRex.MessageDialog;
 using SolveRex.ViewModel;
-using SampleProject.Drivers.WELVAREX7.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model;
 using SampleProject.Model.AITuning;
 using SampleProject.Model.Device;

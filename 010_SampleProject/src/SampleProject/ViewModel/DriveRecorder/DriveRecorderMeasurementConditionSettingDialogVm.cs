@@ -5,7 +5,7 @@ using System.Linq;
 using SolveRex;
 using SolveRex.ViewModel;
 using SampleProject.Model.Device;
-using SampleProject.Model.Device.Motor;
+using static SampleProject.Model.Device.Motor;
 using SampleProject.Model.Managers;
 using SampleProject.Model.WaveGraphic;
 using SampleProject.Properties;

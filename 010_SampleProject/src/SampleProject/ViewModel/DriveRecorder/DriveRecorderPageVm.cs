@@ -25,7 +25,7 @@ using SampleProject.Utility.WaveGraphic;
 using SampleProject.ViewModel.WaveGraphic;
 using GraphTargetMeasureData = SampleProject.ViewModel.WaveGraphic.GraphTargetMeasureData;
 using SampleProject.Model.Device;
-using SampleProject.Model.Device.Motor;
+using static SampleProject.Model.Device.Motor;
 using SampleProject.Model.FileConverter;
 using SampleProject.ViewModel.Pages;
 using SampleProject.Properties;

@@ -1,7 +1,7 @@
 using SolveRex;
 using SolveRex.ViewModel;
 using SampleProject.Model.Device;
-using SampleProject.Model.Device.Motor;
+using static SampleProject.Model.Device.Motor;
 using SampleProject.Model.FrequencyCharacteristic;
 using SampleProject.Model.Linear;
 using SampleProject.Model.Managers;

@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Linq;
-using SampleProject.Model.Device.Motor;
+using static SampleProject.Model.Device.Motor;
 using SampleProject.Model.IOSetting;
 using SampleProject.Model.Managers;
 using SampleProject.Model.Monitor;

@@ -1784,7 +1784,7 @@ namespace SampleProject.ViewModel.TrialRun {
                 return false;
             }
 
-            ServoAmp amp = SampleProject.Model.Managers.WelvarexManager.Instance.GetParent(TargetDevice);
+            ServoAmp amp = SampleProject.Model.Managers.PanatermManager.Instance.GetParent(TargetDevice);
 
             if (amp == null) {
                 return false;

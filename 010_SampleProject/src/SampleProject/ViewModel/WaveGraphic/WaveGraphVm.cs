@@ -1,4 +1,4 @@
-using SampleProject.Model.Device.Motor;
+using static SampleProject.Model.Device.Motor;
 using SampleProject.Model.Managers;
 using SampleProject.Model.WaveGraphic;
 

@@ -1,3 +1,4 @@
+using SampleProject.Drivers.WELVAREX7;
 using System;
 
 namespace SampleProject.Drivers.PANATERM7.A6Command

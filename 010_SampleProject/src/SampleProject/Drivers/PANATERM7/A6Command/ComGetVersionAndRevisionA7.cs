@@ -1,5 +1,6 @@
 namespace SampleProject.Drivers.PANATERM7.A6Command
 {
+    using SampleProject.Drivers.WELVAREX7;
     using System;
 
     /// <summary>

@@ -1,5 +1,7 @@
 namespace SampleProject.Drivers.PANATERM7.A7Command
 {
+    using SampleProject.Drivers.WELVAREX7.A7Command;
+    using SampleProject.Drivers.WELVAREX7;
     using System;
     using System.Linq;
     using EncryptionLib;

@@ -1,5 +1,6 @@
 namespace SampleProject.Drivers.PANATERM7.A7Command
 {
+    using SampleProject.Drivers.WELVAREX7.A7Command;
     using System;
     using System.Collections.Generic;
     using CyleVik;

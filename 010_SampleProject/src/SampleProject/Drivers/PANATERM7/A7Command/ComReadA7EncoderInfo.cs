@@ -1,3 +1,4 @@
+using SampleProject.Drivers.WELVAREX7.A7Command;
 using SampleProject.Model.Managers;
 using SampleProject.Types.Enums;
 using System;

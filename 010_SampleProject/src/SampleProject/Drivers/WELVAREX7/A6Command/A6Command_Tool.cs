@@ -1,3 +1,4 @@
+using SampleProject.Drivers.PANATERM7.A6Command;
 using System;
 using System.Collections.Generic;
 using System.Linq;

@@ -1,3 +1,4 @@
+using SampleProject.Drivers.WELVAREX7.A7Command;
 using SampleProject.Model.ParameterSettings;
 using System;
 using System.Collections.Generic;

@@ -1,0 +1,438 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+using System.IO;
+using System.Linq;
+using SampleProject.Drivers;
+using SampleProject.Model.CommunicationSetting;
+using SampleProject.Model.Device;
+using SampleProject.Model.DriveRecorder;
+using SampleProject.Model.Entity;
+using SampleProject.Model.Entity.AmpConnect;
+using SampleProject.Model.Entity.BlockEditor;
+using SampleProject.Model.Entity.DeviceInformation;
+using SampleProject.Model.Entity.TroubleShooting;
+using SampleProject.Model.FrequencyCharacteristic;
+using SampleProject.Model.IOSetting;
+using SampleProject.Model.Linear;
+using SampleProject.Model.Monitor;
+using SampleProject.Model.ParameterSettings;
+using SampleProject.Model.SafetySettings;
+using SampleProject.Model.TrialRun;
+using SampleProject.Model.TroubleShooting;
+using SampleProject.Model.WaveGraphic;
+using SampleProject.Types.Enums;
+
+namespace SampleProject.Model.Managers
+{
+    /// <summary>
+    /// アプリケーション全体で共有するデータ（編集中のデバイス、ポート、データベースの定義、測定データ）を保持するシングルトン
+    /// </summary>
+    public class PanatermManager
+    {
+        private static readonly Lazy<PanatermManager> instance = new Lazy<PanatermManager>(() => new PanatermManager());
+
+        private readonly object executionLock = new object();
+
+        private PanatermManager()
+        {
+        }
+
+        /// <summary>インスタンス</summary>
+        public static PanatermManager Instance => instance.Value;
+
+        #region デバイス
+        /// <summary>編集中のデバイス</summary>
+        public ObservableCollection<ServoAmp> EditDevices { get; } = new ObservableCollection<ServoAmp>();
+
+        /// <summary>検索で見つかったデバイス</summary>
+        public List<ServoAmp> FoundDevices { get; } = new List<ServoAmp>();
+
+        /// <summary>実行権を取得しているアンプ</summary>
+        public List<ServoAmp> ExecutionAmps { get; } = new List<ServoAmp>();
+
+        /// <summary>ポート名ごとの通信コネクタ</summary>
+        public Dictionary<string, CdcConnector> PortList { get; } = new Dictionary<string, CdcConnector>();
+
+        /// <summary>メーカーモードか</summary>
+        public bool IsMakerMode { get; set; }
+
+        /// <summary>ログを出力するか</summary>
+        public bool IsLogOutput { get; set; } = true;
+
+        /// <summary>オフラインモードか</summary>
+        public bool IsOfflineMode { get; set; }
+
+        /// <summary>アラーム・ワーニングの排他用</summary>
+        public object LockAlarmAndWarnings { get; } = new object();
+
+        /// <summary>モータオートセットアップの制御</summary>
+        public MotorAutoSetupControl.MotorAutoSetupControl MotorAutoSetupControl { get; } = new MotorAutoSetupControl.MotorAutoSetupControl();
+
+        /// <summary>デバイスの親（アンプ）を取得する</summary>
+        public ServoAmp GetParent(object device)
+        {
+            if (device is ServoAmp amp)
+            {
+                return amp;
+            }
+
+            return this.EditDevices.FirstOrDefault(d => d.Childs.Contains(device as Motor));
+        }
+
+        /// <summary>モータの親アンプの品番を取得する</summary>
+        public string GetParentProductNo(object motor)
+        {
+            return this.GetParent(motor)?.ProductNo ?? string.Empty;
+        }
+
+        /// <summary>接続ポーリングを切り替える</summary>
+        public void ChangeConnectionPolling(ServoAmp amp, bool isEnable)
+        {
+            if (amp != null)
+            {
+                amp.IsPolling = isEnable;
+            }
+        }
+
+        /// <summary>デバイスの一覧を更新する</summary>
+        public void UpdateDevices(ProtocolTypes protocolType, AppSettings appSettings)
+        {
+            this.FoundDevices.Clear();
+            if (protocolType == ProtocolTypes.Mock)
+            {
+                foreach (var mock in MockManager.Instance.GetMockDevices())
+                {
+                    var amp = this.ConnectMockModule(mock.SerialNo, mock.ProductNo);
+                    if (amp != null)
+                    {
+                        this.FoundDevices.Add(amp);
+                    }
+                }
+            }
+            else
+            {
+                foreach (var port in this.PortList)
+                {
+                    var com = new A7SerialCom(new AmpConnect.SerialOptions { Port = port.Key });
+                    if (com.Connect())
+                    {
+                        var amp = new A7ServoAmp(com) { PIN = port.Key };
+                        amp.UpdateForOnline();
+                        this.FoundDevices.Add(amp);
+                    }
+                }
+            }
+        }
+
+        /// <summary>シリアル番号と品番で見つかったデバイスに接続する</summary>
+        public ServoAmp ConnectModule(string serialNo, string productNo, bool isAdd)
+        {
+            var device = this.FoundDevices.FirstOrDefault(d => d.SerialNo == serialNo && d.ProductNo == productNo && !d.IsMock);
+            if (device != null && isAdd && !this.EditDevices.Contains(device))
+            {
+                this.EditDevices.Add(device);
+            }
+
+            return device;
+        }
+
+        /// <summary>モックデバイスに接続する</summary>
+        public ServoAmp ConnectMockModule(string serialNo, string productNo)
+        {
+            var mock = MockManager.Instance.GetMockDevice(productNo, serialNo);
+            if (mock == null)
+            {
+                return null;
+            }
+
+            var com = new MockCom(productNo, serialNo);
+            ServoAmp amp = SeriesInfo.Instance.GetSeriesInfo(productNo)?.IsA6 == true ? new A6ServoAmp(com) : new A7ServoAmp(com);
+            amp.ProductNo = productNo;
+            amp.SerialNo = serialNo;
+            amp.ProtocolType = ProtocolTypes.Mock;
+            amp.UpdateForOnline();
+            return amp;
+        }
+
+        /// <summary>他のアンプを切断する</summary>
+        public void DisconnectOtherAmps()
+        {
+            foreach (var amp in this.ExecutionAmps.Where(a => !this.EditDevices.Contains(a)).ToList())
+            {
+                amp.DisConnected();
+                this.ExecutionAmps.Remove(amp);
+            }
+        }
+
+        /// <summary>A6系の他のアンプを切断する</summary>
+        public void DisconnectOtherAmpsForA6(List<ServoAmp> amps)
+        {
+            foreach (var amp in amps)
+            {
+                amp.DisConnected();
+                this.ExecutionAmps.Remove(amp);
+            }
+        }
+
+        /// <summary>実行権を取得する</summary>
+        public bool GetExecutionRight(ServoAmp amp)
+        {
+            lock (this.executionLock)
+            {
+                if (!this.ExecutionAmps.Contains(amp))
+                {
+                    this.ExecutionAmps.Add(amp);
+                }
+
+                return true;
+            }
+        }
+
+        /// <summary>実行権を解放する</summary>
+        public void ReleaseExecutionRight(ServoAmp amp)
+        {
+            lock (this.executionLock)
+            {
+                this.ExecutionAmps.Remove(amp);
+            }
+        }
+
+        /// <summary>使っていないアンプの実行権を解放する</summary>
+        public void ReleaseUnusedAmpExecution(AppSettings appSettings, List<ServoAmp> usedAmps)
+        {
+            lock (this.executionLock)
+            {
+                this.ExecutionAmps.RemoveAll(a => !usedAmps.Contains(a) && !this.EditDevices.Contains(a));
+            }
+        }
+
+        /// <summary>存在しないアンプの実行権を解放する</summary>
+        public void ReleaseAmpExecutionByNonExistPId(AppSettings appSettings)
+        {
+            lock (this.executionLock)
+            {
+                this.ExecutionAmps.RemoveAll(a => !this.FoundDevices.Contains(a) && !this.EditDevices.Contains(a));
+            }
+        }
+
+        /// <summary>全てのアンプの実行権を解放する</summary>
+        public void ReleaseAllAmpExecution(AppSettings appSettings)
+        {
+            lock (this.executionLock)
+            {
+                this.ExecutionAmps.Clear();
+            }
+        }
+
+        /// <summary>強制出力中のデバイスがあるか</summary>
+        public bool IsExistForceOutputingDevice()
+        {
+            return this.EditDevices.Any(d => d.IsOnline && d.Childs.Any(m => m.IsForceOutput));
+        }
+        #endregion
+
+        #region 編集データ
+        /// <summary>パラメータのデータ（名前ごと）</summary>
+        public Dictionary<string, List<Parameter>> ParameterDatas { get; } = new Dictionary<string, List<Parameter>>();
+        /// <summary>ファイルから読んだパラメータのデータ</summary>
+        public Dictionary<string, List<Parameter>> ParameterFileDatas { get; } = new Dictionary<string, List<Parameter>>();
+        /// <summary>オブジェクトのデータ</summary>
+        public Dictionary<string, ObjectData> ObjectDatas { get; } = new Dictionary<string, ObjectData>();
+        /// <summary>ファイルから読んだオブジェクトのデータ</summary>
+        public Dictionary<string, ObjectData> ObjectFileDatas { get; } = new Dictionary<string, ObjectData>();
+        /// <summary>安全パラメータのデータ</summary>
+        public Dictionary<string, List<Parameter>> SafetyParameterDatas { get; } = new Dictionary<string, List<Parameter>>();
+        /// <summary>FSoE設定のデータ</summary>
+        public Dictionary<string, List<Parameter>> FsoeSettingDatas { get; } = new Dictionary<string, List<Parameter>>();
+        /// <summary>プリセットパラメータのデータ</summary>
+        public Dictionary<string, List<Parameter>> PresetParameterDatas { get; } = new Dictionary<string, List<Parameter>>();
+        /// <summary>プリセットパラメータの既定データ</summary>
+        public Dictionary<string, List<Parameter>> PresetParameterDefaultDatas { get; } = new Dictionary<string, List<Parameter>>();
+        /// <summary>お気に入りのプリセットパラメータ</summary>
+        public Dictionary<string, List<Parameter>> PresetParameterFavariteDatas { get; } = new Dictionary<string, List<Parameter>>();
+        /// <summary>ファイルのプリセットパラメータ</summary>
+        public Dictionary<string, List<Parameter>> PresetParameterFileDatas { get; } = new Dictionary<string, List<Parameter>>();
+        /// <summary>ゲイン調整ページで選んだプリセット名</summary>
+        public string SelectedPresetParameterNameOnGainTuningPage { get; set; } = string.Empty;
+        /// <summary>お気に入りのユーザーパラメータID</summary>
+        public List<int> FavoriteUserParameterIds { get; } = new List<int>();
+        /// <summary>お気に入りのシステムパラメータID</summary>
+        public List<int> FavoriteSystemParameterIds { get; } = new List<int>();
+        /// <summary>お気に入りのオブジェクトID</summary>
+        public List<int> FavoriteObjectIds { get; } = new List<int>();
+
+        /// <summary>波形グラフの測定条件</summary>
+        public List<WaveGraphicParameter> WaveGraphicParameters { get; set; } = new List<WaveGraphicParameter>();
+        /// <summary>波形グラフの測定データ</summary>
+        public List<WaveGraphicData> WaveGraphicDatas { get; } = new List<WaveGraphicData>();
+        /// <summary>ファイルの波形グラフデータ</summary>
+        public List<WaveGraphicData> WaveGraphicFileDatas { get; } = new List<WaveGraphicData>();
+        /// <summary>アンプの波形グラフデータ</summary>
+        public List<WaveGraphicData> WaveGraphicAmpDatas { get; } = new List<WaveGraphicData>();
+        /// <summary>周波数特性の測定データ</summary>
+        public List<FrequencyData> FFTDatas { get; } = new List<FrequencyData>();
+        /// <summary>アンプの周波数特性データ</summary>
+        public List<FrequencyData> FFTAmpDatas { get; } = new List<FrequencyData>();
+        /// <summary>シミュレーションの周波数特性データ</summary>
+        public List<FrequencyData> SimulationFFTDatas { get; } = new List<FrequencyData>();
+        /// <summary>ドライブレコーダーの履歴</summary>
+        public List<DriveRecorderHistoryInfo> DriveRecorderHistoryInfos { get; } = new List<DriveRecorderHistoryInfo>();
+
+        /// <summary>トリガの組み合わせ（表示名）</summary>
+        public List<string> TriggerCombinationList { get; } = Enum.GetNames(typeof(TriggerCombination)).ToList();
+        /// <summary>トリガのフィルタ（表示名）</summary>
+        public List<string> TriggerFilterList { get; } = new List<string>();
+        /// <summary>サンプリング周期</summary>
+        public List<SamplingCycleInfo> SamplingCycles { get; } = new List<SamplingCycleInfo>();
+        /// <summary>倍率の一覧</summary>
+        public List<double> RateListItems { get; } = new List<double> { 1, 2, 2.5, 2 };
+
+        /// <summary>安全機能のユーザー</summary>
+        public List<UserInfo> SafetyUserInfos { get; } = new List<UserInfo>();
+        /// <summary>安全機能にログイン中のユーザー</summary>
+        public LoginUserInfo SafetyLoginUserInfo { get; set; } = new LoginUserInfo();
+
+        /// <summary>安全パラメータの行を作る</summary>
+        public void InitSafetyParameterDataGridRows(IList rows, Action<object> parameterChanged, Func<Parameter, bool> filter)
+        {
+            this.InitParameterDataGridRows(this.SafetyParameterDatas, rows, parameterChanged, filter);
+        }
+
+        /// <summary>FSoE設定パラメータの行を作る</summary>
+        public void InitFsoeSettingParameterDataGridRows(IList rows, Action<object> parameterChanged, Func<Parameter, bool> filter)
+        {
+            this.InitParameterDataGridRows(this.FsoeSettingDatas, rows, parameterChanged, filter);
+        }
+
+        private void InitParameterDataGridRows(Dictionary<string, List<Parameter>> datas, IList rows, Action<object> parameterChanged, Func<Parameter, bool> filter)
+        {
+            rows.Clear();
+            foreach (var param in datas.Values.FirstOrDefault()?.Where(filter) ?? Enumerable.Empty<Parameter>())
+            {
+                rows.Add(new ParameterDataGridRowItem(param, datas, parameterChanged));
+            }
+        }
+        #endregion
+
+        #region データベース
+        /// <summary>品番のシリーズDBから表を読む</summary>
+        private List<T> Select<T>(string productNo, string table, string where = null, params object[] args)
+        {
+            var dbName = SeriesInfo.Instance.GetDBName(productNo ?? string.Empty);
+            var path = SeriesInfo.Instance.GetSeriesDBFilePath(dbName);
+            if (string.IsNullOrEmpty(path) || !File.Exists(path))
+            {
+                return null;
+            }
+
+            return new SQLiteWrapper().Select<T>(path, table, where, args);
+        }
+
+        private List<T> SelectByMotorType<T>(string productNo, string table, long motorType)
+        {
+            return this.Select<T>(productNo, table, "MotorType = @p0", motorType);
+        }
+
+        /// <summary>パラメータ定義</summary>
+        public List<Parameter> GetParameterDB(string productNo) => this.Select<Parameter>(productNo, "Parameters");
+        /// <summary>オブジェクト定義</summary>
+        public List<EtherCATObject> GetObjects(string productNo) => this.Select<EtherCATObject>(productNo, "Objects");
+        /// <summary>波形グラフの測定項目</summary>
+        public List<WaveGraphItem> GetWaveGraphItemDB(string productNo, Motor.MotorType motorType) =>
+            motorType == Motor.MotorType.Basic
+                ? this.Select<WaveGraphItem>(productNo, "WaveGraphItems")
+                : this.SelectByMotorType<WaveGraphItem>(productNo, "MotorTypeWaveGraphItems", (long)motorType);
+
+        /// <summary>波形グラフの測定項目名</summary>
+        public string GetWaveGraphicMeasurementItemName(string productNo, int id, IEnumerable settingParameters, Motor.MotorType motorType)
+        {
+            return this.GetWaveGraphItemDB(productNo, motorType)?.FirstOrDefault(x => x.Id == id)?.Name ?? string.Empty;
+        }
+
+        /// <summary>波形グラフの測定項目がデジタルか</summary>
+        public bool GetWaveGraphicMeasurementItemIsDegital(string productNo, int id)
+        {
+            return this.GetWaveGraphItemDB(productNo, Motor.MotorType.Basic)?.FirstOrDefault(x => x.Id == id)?.IsDigital ?? false;
+        }
+
+        /// <summary>プリセットデータ</summary>
+        public List<PresetDataInfo> GetPresetDataInfoDB(string productNo) => this.Select<PresetDataInfo>(productNo, "PresetDatas");
+        /// <summary>モータ種別のパラメータ</summary>
+        public List<MotorTypeParameter> GetMotorTypeParameterDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeParameter>(productNo, "MotorTypeParameters", motorType);
+        /// <summary>モータ種別のアラーム</summary>
+        public List<MotorTypeAlarms> GetMotorTypeAlarmsDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeAlarms>(productNo, "MotorTypeAlarms", motorType);
+        /// <summary>モータ種別のワーニング</summary>
+        public List<MotorTypeWarnings> GetMotorTypeWarningsDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeWarnings>(productNo, "MotorTypeWarnings", motorType);
+        /// <summary>モータ種別の対処法</summary>
+        public List<MotorTypeSolutions> GetMotorTypeSolutionsDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeSolutions>(productNo, "MotorTypeSolutions", motorType);
+        /// <summary>モータ種別のRTEXコード</summary>
+        public List<MotorTypeRtexCodes> GetMotorTypeRtexCodesDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeRtexCodes>(productNo, "MotorTypeRtexCodes", motorType);
+        /// <summary>モータ種別の回転しない要因</summary>
+        public List<MotorTypeNotRotationFactor> GetMotorTypeNotRotationFactorDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeNotRotationFactor>(productNo, "MotorTypeNotRotationFactor", motorType);
+        /// <summary>モータ種別のモニタ</summary>
+        public List<MotorTypeMonitor> GetMotorTypeMonitorDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeMonitor>(productNo, "MotorTypeMonitor", motorType);
+        /// <summary>モータ種別のエラー付加情報</summary>
+        public List<MotorTypeErrorAdditionalInfomation> GetMotorTypeErrorAdditionalInfomationDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeErrorAdditionalInfomation>(productNo, "MotorTypeErrorAdditionalInfomation", motorType);
+        /// <summary>モータ種別で変わるパラメータのID</summary>
+        public List<int> GetMotorTypeParameterUpdateIdList(string productNo) =>
+            this.Select<MotorTypeParameter>(productNo, "MotorTypeParameters")?.Select(x => x.Id).Distinct().ToList() ?? new List<int>();
+        /// <summary>モータ種別で変わるエラー付加情報のID</summary>
+        public List<int> GetMotorTypeErrorAdditionalInfomationUpdateIdList(string productNo) =>
+            this.Select<MotorTypeErrorAdditionalInfomation>(productNo, "MotorTypeErrorAdditionalInfomation")?.Select(x => x.Id).Distinct().ToList() ?? new List<int>();
+
+        /// <summary>アラーム</summary>
+        public List<DeviceNotificationItem> GetAlarmsFromDbByProductNo(string productNo) => this.Select<DeviceNotificationItem>(productNo, "Alarms");
+        /// <summary>ワーニング</summary>
+        public List<DeviceNotificationItem> GetWarningsFromDbByProductNo(string productNo) => this.Select<DeviceNotificationItem>(productNo, "Warnings");
+        /// <summary>エラー付加情報</summary>
+        public List<ErrorAdditionalInformationItem> GetErrorAdditionalInformationDB(string productNo) => this.Select<ErrorAdditionalInformationItem>(productNo, "ErrorAdditionalInformation");
+        /// <summary>ピン</summary>
+        public List<PinParamInfo> GetPinsFromDbByProductNo(string productNo) => this.Select<PinParamInfo>(productNo, "Pins");
+        /// <summary>信号</summary>
+        public List<PinSignalInfo> GetSignalFromDbByProductNo(string productNo, Motor.MotorType motorType) =>
+            motorType == Motor.MotorType.Basic
+                ? this.Select<PinSignalInfo>(productNo, "Signals")
+                : this.SelectByMotorType<PinSignalInfo>(productNo, "MotorTypeSignals", (long)motorType);
+        /// <summary>モニタのピン情報</summary>
+        public List<MonitorPinInfo> GetMonitorPinInfoDB(string productNo) => this.Select<MonitorPinInfo>(productNo, "X3Pins");
+        /// <summary>安全信号</summary>
+        public List<SafetySignal> GetSafetySignalsDB(string productNo) => this.Select<SafetySignal>(productNo, "SafetySignals") ?? new List<SafetySignal>();
+        /// <summary>エンコーダ</summary>
+        public List<EncoderEntity> GetEncoderDB() => this.SelectCommon<EncoderEntity>("Encoder");
+        /// <summary>製品情報</summary>
+        public List<ProductInfoEntity> GetProductInfoDB() => this.SelectCommon<ProductInfoEntity>("ProductInfo");
+        /// <summary>ゲインテーブル</summary>
+        public List<GainTableEntity> GetGainTable(string productNo) => this.Select<GainTableEntity>(productNo, "GainTable");
+        /// <summary>ブロック動作のパラメータ</summary>
+        public List<BlockParamEntity> GetBlockParamsDB(string productNo) => this.Select<BlockParamEntity>(productNo, "BlockParams");
+        /// <summary>試運転のパラメータ</summary>
+        public List<TrialParameter> GetTrialParameterDB(string productNo) => this.Select<TrialParameter>(productNo, "TrialRuns");
+        /// <summary>周波数の一覧（サンプリングレートの番号の列 Rate0～、Index 順）</summary>
+        public IEnumerable<double> GetFrequencyDataDB(string productNo, long samplingRate) =>
+            this.Select<FrequencyDataEntity>(productNo, "FrequencyData")?.OrderBy(x => x.Index)
+                .Select(x => (double)(typeof(FrequencyDataEntity).GetProperty("Rate" + samplingRate)?.GetValue(x) ?? 0d)) ?? Enumerable.Empty<double>();
+        /// <summary>AIチューニングのパラメータ設定</summary>
+        public List<AiParameterSettingsEntity> GetAiParameterSettings(string productNo) => this.Select<AiParameterSettingsEntity>(productNo, "AiParameterSettings");
+        /// <summary>RTEXコード</summary>
+        public List<RtexCode> GetRtexCodesDB(string productNo) => this.Select<RtexCode>(productNo, "RtexCodes");
+        /// <summary>RTEX通信エラー</summary>
+        public List<RtexComErrorEntity> GetRtexComErrorDB() => this.SelectCommon<RtexComErrorEntity>("RtexComError");
+        /// <summary>寿命診断</summary>
+        public List<LifeAssessmentEntity> GetLifeAssessmentDB(string productNo) => this.Select<LifeAssessmentEntity>(productNo, "LifeAssessment");
+        /// <summary>回転しない要因</summary>
+        public List<NoRotationCauseInfoEntity> GetNotRotationCauseInfo(string productNo) => this.Select<NoRotationCauseInfoEntity>(productNo, "NoRotationCauseInfo");
+        /// <summary>安全チェックエラー</summary>
+        public List<SafetyCheckErrorInfo> GetSafetyCheckErrorInfo(string productNo) => this.Select<SafetyCheckErrorInfo>(productNo, "SafetyCheckError");
+        /// <summary>1分チューニングのエラー</summary>
+        public List<OneMinuteTuningErrorsEntity> GetOneMinuteTuningErrors() => this.SelectCommon<OneMinuteTuningErrorsEntity>("OneMinuteTuningErrors");
+
+        private List<T> SelectCommon<T>(string table)
+        {
+            var path = AppPath.CommonDBFilePath;
+            return File.Exists(path) ? new SQLiteWrapper().Select<T>(path, table, null) : new List<T>();
+        }
+        #endregion
+    }
+}

@@ -1,0 +1,36 @@
+// Stand-in for the maker's EncryptionLib: the authentication crypto that A7 drives ask for. The real keys and
+// algorithm are the maker's and are not here, so this class keeps the key ID it is given and answers every
+// crypto call with the error code "not available": authentication stays in force and fails, as it does where
+// the library is missing.
+namespace EncryptionLib
+{
+    public class EncryptDllClass
+    {
+        /// <summary>The return code of a call that this stand-in cannot carry out.</summary>
+        public const uint ErrorNotAvailable = 0xFFFFFFFF;
+
+        /// <summary>The key ID (product number) last set.</summary>
+        public string KeyId { get; private set; }
+
+        public uint CRYPT_SetID(string keyId)
+        {
+            this.KeyId = keyId;
+            return 0;
+        }
+
+        public uint CRYPT_CharengeReqCmd(ref byte[] challenge, ref byte[] response)
+        {
+            return ErrorNotAvailable;
+        }
+
+        public uint CRYPT_EncryptionCmdCrypt(ref byte[] data, ref byte[] encrypted)
+        {
+            return ErrorNotAvailable;
+        }
+
+        public uint CRYPT_EncryptionCmdDecrypt(ref byte[] data, ref byte[] decrypted)
+        {
+            return ErrorNotAvailable;
+        }
+    }
+}

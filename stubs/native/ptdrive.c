@@ -1,0 +1,322 @@
+/* Stand-in for the servo drive and the drive maker's communication DLLs PTUsbDrvIF.dll (USB),
+ * PTM.dll (RS-232) and PTWifiDrvIF.dll (Wi-Fi): one plain simulated drive, connected on USB
+ * amp number 0, on RS-232 port 1 at 9600 baud, and on Wi-Fi at this machine's 127.0.0.1.
+ * It is not the drive's firmware: it answers every command with a well-formed reply of the
+ * requested length and an OK status, with values from its own state:
+ *   identification (model, serial, motor, versions), parameters (user classes 0-15 and system
+ *   classes 16-255, 256 numbers each) that read back what was written, an EEPROM copy that an
+ *   EEPROM write keeps (saved to $PTDRIVE_EEPROM, default ~/.ptdrive-eeprom.bin, loaded at
+ *   power-on), the current alarm and alarm history, the execution-right lock.
+ * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
+ * it with that alarm; PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
+ * USB request [N, axis, mode<<4|cmd, data(N)...], reply [len, axis, mode<<4|cmd, payload(len)...]
+ * whose last payload byte is the status. */
+#include <stdint.h>
+#include <stdio.h>
+#include <stdlib.h>
+#include <string.h>
+
+#define ER_OK 0u
+#define ER_BAD_PARAM 0xE0000001u
+#define ER_AXIS_NOT_FOUND 0xE0000002u
+#define ER_INVALID_AMPHDL 0xE0000005u
+#define ER_RCV_SIZE 0xE0000006u
+#define ER_TIMEOUT 0xE0000007u
+
+#define NCLASS 256
+#define NNO 256
+
+/* ---- identification ---- */
+static const char AMP_MODEL[] = "LV1A05SD****";     /* 12 characters, '*' pads */
+static const char MOT_MODEL[] = "LM040A1*****";
+static const uint8_t AMP_SERIAL[4] = { 24, 1, 0xD2, 0x04 };  /* year, month, number 1234 LE */
+static const uint8_t MOT_SERIAL[4] = { 24, 2, 0x64, 0x00 };
+static const uint8_t VER[3][2] = { { 0x10, 0x10 }, { 0x10, 0x00 }, { 0x10, 0x00 } };  /* 1.10, 1.00, 1.00 */
+static const char EXT_VER[] = "1.10";
+
+/* ---- state ---- */
+typedef struct { int32_t ram[NCLASS][NNO], eep[NCLASS][NNO]; } Mem;
+static Mem *mem;
+static int lock_held, powered;
+static uint8_t alarm_main, alarm_sub, history[14];
+static const int32_t PMIN = -2147483647, PMAX = 2147483647;
+
+static const char *eep_path(void)
+{
+    static char p[1024];
+    const char *e = getenv("PTDRIVE_EEPROM"), *h = getenv("HOME");
+    if (e && *e) return e;
+    snprintf(p, sizeof p, "%s/.ptdrive-eeprom.bin", h ? h : "/tmp");
+    return p;
+}
+
+static void eep_save(void)
+{
+    FILE *f = fopen(eep_path(), "wb");
+    if (!f) return;
+    fwrite(mem->eep, sizeof mem->eep, 1, f);
+    fclose(f);
+}
+
+/* Power-on: parameters come from the EEPROM. */
+static void power_on(void)
+{
+    FILE *f;
+    const char *a = getenv("PTDRIVE_ALARM");
+    if (powered) return;
+    powered = 1;
+    mem = calloc(1, sizeof *mem);
+    f = fopen(eep_path(), "rb");
+    if (f) { if (fread(mem->eep, sizeof mem->eep, 1, f) != 1) memset(mem->eep, 0, sizeof mem->eep); fclose(f); }
+    memcpy(mem->ram, mem->eep, sizeof mem->ram);
+    if (a && *a) {
+        char *end;
+        alarm_main = (uint8_t)strtol(a, &end, 10);
+        alarm_sub = *end == '.' ? (uint8_t)strtol(end + 1, NULL, 10) : 0;
+        history[0] = alarm_main;
+    }
+}
+
+static void put32(uint8_t *p, int32_t v) { p[0] = (uint8_t)v; p[1] = (uint8_t)(v >> 8); p[2] = (uint8_t)(v >> 16); p[3] = (uint8_t)(v >> 24); }
+static int32_t get32(const uint8_t *p) { return (int32_t)((uint32_t)p[0] | (uint32_t)p[1] << 8 | (uint32_t)p[2] << 16 | (uint32_t)p[3] << 24); }
+static void put16(uint8_t *p, int v) { p[0] = (uint8_t)v; p[1] = (uint8_t)(v >> 8); }
+
+/* [class, no, value, min, max, attribute] = 16 bytes; 0xFF 0xFF is an empty slot */
+static void put_attr(uint8_t *p, uint8_t c, uint8_t n)
+{
+    p[0] = c; p[1] = n;
+    if (c == 0xFF && n == 0xFF) { memset(p + 2, 0, 14); put16(p + 14, 0x80); return; }
+    put32(p + 2, mem->ram[c][n]);
+    put32(p + 6, PMIN);
+    put32(p + 10, PMAX);
+    put16(p + 14, 0);
+}
+
+static void set_para(uint8_t c, uint8_t n, int32_t v) { if (!(c == 0xFF && n == 0xFF)) mem->ram[c][n] = v; }
+
+/* One command: req has n bytes, out gets len bytes (len >= 1, status last). */
+static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t *out, int len)
+{
+    uint8_t st = 0;
+    int i, room = len - 1;          /* payload bytes before the status */
+    uint8_t r[64] = {0};
+    memset(out, 0, (size_t)len);
+#define REQ(i) ((i) < n ? req[i] : 0)
+    switch (cmd) {
+    case 0:                                  /* identification */
+        switch (mode) {
+        case 1: case 2: case 3: memcpy(out, VER[mode - 1], room < 2 ? room : 2); break;
+        case 5: memcpy(out, AMP_MODEL, room < 12 ? room : 12); break;
+        case 6: memcpy(out, MOT_MODEL, room < 12 ? room : 12); break;
+        case 10: memcpy(out, AMP_SERIAL, room < 4 ? room : 4); break;
+        case 11: memcpy(out, MOT_SERIAL, room < 4 ? room : 4); break;
+        case 12: r[0] = REQ(0); r[1] = REQ(1); memcpy(r + 2, EXT_VER, strlen(EXT_VER)); memcpy(out, r, room < 8 ? room : 8); break;
+        }
+        break;
+    case 1:
+        if (mode == 7) lock_held = REQ(0) != 0;           /* execution right: this program holds it */
+        break;
+    case 7:                                  /* parameters */
+        switch (mode) {
+        case 0: case 3: case 12:                           /* one value (12: the value at power-on) */
+            if (room >= 4) put32(out, mode == 12 ? mem->eep[REQ(0)][REQ(1)] : mem->ram[REQ(0)][REQ(1)]);
+            break;
+        case 1: case 4: set_para(REQ(0), REQ(1), get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) })); break;
+        case 6: case 9: if (room >= 16) put_attr(out, REQ(0), REQ(1)); break;
+        case 7: case 10:                                   /* up to 8 attributes */
+            for (i = 0; i < 8 && 16 * (i + 1) <= room; i++) put_attr(out + 16 * i, REQ(2 * i), REQ(2 * i + 1));
+            break;
+        case 8: case 11:                                   /* up to 8 values */
+            for (i = 0; i < 8 && 6 * i + 5 < n; i++) set_para(req[6 * i], req[6 * i + 1], get32(req + 6 * i + 2));
+            break;
+        case 13:                                           /* up to 8 power-on values */
+            for (i = 0; i < 8 && 6 * (i + 1) <= room; i++) {
+                uint8_t c = REQ(2 * i), no = REQ(2 * i + 1);
+                out[6 * i] = c; out[6 * i + 1] = no;
+                if (!(c == 0xFF && no == 0xFF)) put32(out + 6 * i + 2, mem->eep[c][no]);
+            }
+            break;
+        case 2: memcpy(mem->eep, mem->ram, 16 * sizeof mem->ram[0]); eep_save(); break;        /* user classes */
+        case 5: memcpy(mem->eep[16], mem->ram[16], (NCLASS - 16) * sizeof mem->ram[0]); eep_save(); break;
+        case 15: mem->eep[REQ(0)][REQ(1)] = mem->ram[REQ(0)][REQ(1)]; eep_save(); break;
+        }
+        break;
+    case 8:
+        if (mode == 11) { mem->eep[REQ(0)][REQ(1)] = mem->ram[REQ(0)][REQ(1)]; eep_save(); }
+        break;
+    case 9:                                  /* alarms */
+        switch (mode) {
+        case 0: if (room >= 1) out[0] = alarm_main; if (room >= 2) out[1] = alarm_sub; break;
+        case 2: memcpy(out, history, room < 14 ? room : 14); break;
+        case 3: memset(history, 0, sizeof history); break;
+        case 4: case 6: alarm_main = alarm_sub = 0; break;
+        case 13: if (room >= 2) out[1] = alarm_main; if (room >= 3) out[2] = alarm_sub; break;
+        }
+        break;
+    }
+#undef REQ
+    out[len - 1] = st;
+}
+
+/* ============ USB: PTUsbDrvIF.dll ============ */
+#define USB_HANDLE ((intptr_t)0x5501)
+static int usb_open;
+
+uint32_t PTUDL_Connect(uint8_t ampNo, intptr_t *hAmp)
+{
+    if (!hAmp) return ER_BAD_PARAM;
+    if (ampNo != 0) return ER_AXIS_NOT_FOUND;          /* one drive, on amp number 0 */
+    power_on();
+    usb_open = 1;
+    *hAmp = USB_HANDLE;
+    return ER_OK;
+}
+
+uint32_t PTUDL_Disconnect(intptr_t h)
+{
+    if (h != USB_HANDLE || !usb_open) return ER_INVALID_AMPHDL;
+    usb_open = 0;
+    return ER_OK;
+}
+
+uint32_t PTUDL_SetTimeout(intptr_t h, uint32_t t) { (void)t; return h == USB_HANDLE && usb_open ? ER_OK : ER_INVALID_AMPHDL; }
+
+static uint32_t packet(const uint8_t *snd, uint16_t sndSize, uint8_t *rcv, uint16_t rcvSize)
+{
+    if (!snd || !rcv || sndSize < 3 || rcvSize < 4 || snd[0] + 3 > sndSize) return ER_BAD_PARAM;
+    if (snd[1] != 0) return ER_TIMEOUT;                  /* only axis 0 answers */
+    memset(rcv, 0, rcvSize);
+    rcv[0] = (uint8_t)(rcvSize - 3);
+    rcv[1] = snd[1];
+    rcv[2] = snd[2];
+    drive_command(snd[2] >> 4, snd[2] & 15, snd + 3, snd[0], rcv + 3, rcvSize - 3);
+    return ER_OK;
+}
+
+uint32_t PTUDL_SndCmdAndRcvRsp(intptr_t h, uint16_t sndSize, const uint8_t *snd, uint16_t rcvSize, uint8_t *rcv)
+{
+    if (h != USB_HANDLE || !usb_open) return ER_INVALID_AMPHDL;
+    return packet(snd, sndSize, rcv, rcvSize);
+}
+
+/* ============ Wi-Fi: PTWifiDrvIF.dll ============ */
+#define WIFI_HANDLE ((intptr_t)0x5502)
+static int wifi_open;
+
+static const char *wifi_ip(void) { const char *e = getenv("PTDRIVE_WIFI_IP"); return e && *e ? e : "127.0.0.1"; }
+
+uint32_t PTWDL_BroadCast(int32_t *ampSum) { if (!ampSum) return ER_BAD_PARAM; *ampSum = 1; return ER_OK; }
+
+/* "ip,nickname,model,serial bytes,motor model,motor serial bytes,time-out,version##" */
+uint32_t PTWDL_GetBroadData(char *info)
+{
+    if (!info) return ER_BAD_PARAM;
+    snprintf(info, 100, "%s,%s,%s,%d:%d:%d:%d,%s,%d:%d:%d:%d,%d,%s##", wifi_ip(), "", AMP_MODEL,
+             AMP_SERIAL[0], AMP_SERIAL[1], AMP_SERIAL[2], AMP_SERIAL[3], MOT_MODEL,
+             MOT_SERIAL[0], MOT_SERIAL[1], MOT_SERIAL[2], MOT_SERIAL[3], 60, EXT_VER);
+    return ER_OK;
+}
+
+uint32_t PTWDL_Connect(char **ip, uint16_t port, intptr_t *hAmp)
+{
+    (void)port;
+    if (!ip || !*ip || !hAmp) return ER_BAD_PARAM;
+    if (strcmp(*ip, wifi_ip()) != 0) return 0xE0000009u;   /* IP address not found */
+    power_on();
+    wifi_open = 1;
+    *hAmp = WIFI_HANDLE;
+    return ER_OK;
+}
+
+uint32_t PTWDL_Disconnect(intptr_t h) { if (h != WIFI_HANDLE || !wifi_open) return ER_INVALID_AMPHDL; wifi_open = 0; return ER_OK; }
+uint32_t PTWDL_SetTimeout(intptr_t h, uint32_t t) { (void)t; return h == WIFI_HANDLE && wifi_open ? ER_OK : ER_INVALID_AMPHDL; }
+
+uint32_t PTWDL_SndCmdAndRcvRsp(intptr_t h, uint16_t sndSize, const uint8_t *snd, uint16_t rcvSize, uint8_t *rcv)
+{
+    if (h != WIFI_HANDLE || !wifi_open) return ER_INVALID_AMPHDL;
+    return packet(snd, sndSize, rcv, rcvSize);
+}
+
+/* User data (PIN code, password) go to the drive as they are: this link has nothing to hide. */
+uint32_t PTWDL_EncryUserdata(char **plain, uint16_t len, uint16_t flag, uint8_t *cipher)
+{
+    (void)flag;
+    if (!plain || !*plain || !cipher) return ER_BAD_PARAM;
+    memcpy(cipher, *plain, len);
+    return ER_OK;
+}
+
+uint32_t PTWDL_DecryUserdata(const uint8_t *cipher, uint16_t len, uint8_t *plain)
+{
+    if (!cipher || !plain) return ER_BAD_PARAM;
+    memcpy(plain, cipher, len);
+    return ER_OK;
+}
+
+/* ============ RS-232: PTM.dll ============ */
+#define PTM_VERSION 199        /* the version default.DEF5 expects ("DLL VERSION") */
+#define PTM_OK 1
+#define PTM_NG 0
+static int ptm_port, ptm_baud, ptm_open;
+static uint8_t ptm_block[300];   /* the block sent, until its reply is read */
+static int ptm_reply_len = -1, ptm_axis, ptm_cmd, ptm_mode;
+
+int32_t PTM_Version(char *v, char *r)
+{
+    if (v) snprintf(v, 256, "%d.%02d", PTM_VERSION / 100, PTM_VERSION % 100);
+    if (r) snprintf(r, 256, "stand-in");
+    return PTM_VERSION;
+}
+int16_t PTM_LogOn(int16_t on) { (void)on; return PTM_OK; }
+int16_t PTM_Ping(int16_t i) { return i; }
+int16_t PTM_Cnt(void) { return (int16_t)ptm_open; }
+
+static int drive_port(void) { const char *e = getenv("PTDRIVE_COM_PORT"); return e && *e ? atoi(e) : 1; }
+static int drive_baud(void) { const char *e = getenv("PTDRIVE_BAUD"); return e && *e ? atoi(e) : 9600; }
+
+/* Ports 1 to 4 exist and open; the drive listens on one of them at one baud rate. */
+int32_t PTM_Open(int16_t port, int32_t baud)
+{
+    if (port < 1 || port > 4) return 0;
+    power_on();
+    ptm_port = port; ptm_baud = baud; ptm_open = 1; ptm_reply_len = -1;
+    return 0x5503;
+}
+int16_t PTM_Close(int32_t *h) { if (!h || *h != 0x5503 || !ptm_open) return PTM_NG; ptm_open = 0; return PTM_OK; }
+int16_t PTM_CloseAll(void) { ptm_open = 0; return PTM_OK; }
+int32_t PTM_SetT1(int32_t h, int32_t t) { (void)h; (void)t; return PTM_OK; }
+int32_t PTM_SetT2(int32_t h, int32_t t) { (void)h; (void)t; return PTM_OK; }
+int16_t PTM_SetRty(int32_t h, int16_t t) { (void)h; (void)t; return PTM_OK; }
+int16_t PTM_SetMaster(int32_t h, int16_t m) { (void)h; (void)m; return PTM_OK; }
+int16_t PTM_Clr(int32_t h) { (void)h; ptm_reply_len = -1; return PTM_OK; }
+
+/* A block goes to the drive; the drive answers when it sits on this port at this baud rate.
+ * It works on the block when its reply is read, at the length the reader asks. */
+int16_t PTM_SndCmd2(int32_t h, int16_t axis, int16_t cmd, int16_t mode, const uint8_t *data, int16_t size)
+{
+    if (h != 0x5503 || !ptm_open || size < 0 || size > (int16_t)sizeof ptm_block || (size > 0 && !data)) return PTM_NG;
+    ptm_reply_len = -1;
+    if (ptm_port != drive_port() || ptm_baud != drive_baud() || axis != 0) return PTM_OK;   /* sent, no one answers */
+    ptm_axis = axis; ptm_cmd = cmd; ptm_mode = mode;
+    if (size > 0) memcpy(ptm_block, data, (size_t)size);
+    ptm_reply_len = size;
+    return PTM_OK;
+}
+
+/* The reply block: size is the length the reader expects (in) and gets (out). */
+int16_t PTM_RcvCmd2(int32_t h, int16_t *axis, int16_t *cmd, int16_t *mode, uint8_t *data, int16_t *size)
+{
+    int len;
+    if (h != 0x5503 || !ptm_open || !data || !size) return PTM_NG;
+    if (ptm_reply_len < 0) return PTM_NG;                 /* time-out */
+    len = *size > 0 ? *size : 1;
+    if (len > 256) len = 256;
+    if (axis) *axis = (int16_t)ptm_axis;
+    if (cmd) *cmd = (int16_t)ptm_cmd;
+    if (mode) *mode = (int16_t)ptm_mode;
+    /* read-only commands give the same reply again, so they are answered at the asked length */
+    drive_command(ptm_mode, ptm_cmd, ptm_block, ptm_reply_len, data, len);
+    *size = (int16_t)len;
+    ptm_reply_len = -1;
+    return PTM_OK;
+}
