@@ -22,6 +22,8 @@ Module StartUp
         ' Must run before any form or control is created, or those windows keep the old visual
         ' style.
         Application.EnableVisualStyles()
+        ' Mono's System.Data lacks the ODBC metadata GetSchema reads; this exe carries it.
+        AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", GetType(StartUp).Assembly, Nothing)
 
         ' temp ファイルの削除 2008/08/22
         Call DelSetupFiles()
