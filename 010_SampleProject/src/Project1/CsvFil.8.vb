@@ -62,7 +62,7 @@ Partial Module CsvFil
                 FName = "ini\def\" + Glb0.GLB_GetDefFilePath(g_PRM, True)
 
                 Chk = uty.UTY_AppDataFullPath(FName)
-                If FIL_CSVLoadNameParaMessage(Chk, True, True) = True Then
+                If FIL_CSVLoadName(Chk, True, True) = True Then
 
                     ' Resources that are not UTF-16 also need the English names. The UI culture is
                     ' switched to en-US only for that load and then restored. The Catch below

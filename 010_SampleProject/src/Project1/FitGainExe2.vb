@@ -765,7 +765,7 @@ Public Class FitGainExe2
                     frqidx = i
                 Next
                 If frqidx >= 0 Then
-                    Dim inertia As Double = Me.o_data.data.dataNotch.get_latest_data(Const_Data0.Motor_LoadConvertOnlineInertia)
+                    Dim inertia As Double = Me.o_data.data.dataNotch.latest_data(Glb0.Gainchk_list.gc_LoadInertia)
                     Dim speedFrequency As Integer
                     ' Takes the first inertia column whose bound covers the measured inertia.
                     ' Because speedFrequency is assigned before the test, an inertia above every

@@ -50,7 +50,7 @@ Partial Friend Class FrmFitGain
     ''' <summary>
     ''' Any failure, such as an index outside the table, yields -1 instead of an exception.
     ''' </summary>
-    Private ReadOnly Property FGValue(ByVal kind As Step1) As Integer
+    Default Friend ReadOnly Property FGValue(ByVal kind As Step1) As Integer
         Get
             Try
                 Return GLB_user_data(GLB_FitGainStep1(kind).assortment, GLB_FitGainStep1(kind).no)

@@ -60,13 +60,13 @@ Partial Friend Class FrmFitGain
                 If f Then
                     ClrChartSeriesData(ChartNo.Rigidity) '剛性評価レベルチャート領域の消去
                     ClrChartSeriesData(ChartNo.Mode) 'モード感度チャート領域の消去
-                    SetRigidityAndMode(at_rigidity, at_mode) '退避していた剛性とモードをセット
+                    SetRigidityAndMode(move_pattern.at_rigidity, move_pattern.at_mode) '退避していた剛性とモードをセット
                     SetFitGainMap_Step1() '前に作ったフィットゲインマップを再配置
                     ' A fresh runner starts from the saved rigidity and the initial level and
                     ' mode, replacing the paused one.
                     fg_result = New FitGainExe(nudStep1_INP.Value,
                                                nudStep1_Count.Value,
-                                               at_rigidity, InitLevel, InitMode)
+                                               move_pattern.at_rigidity, InitLevel, InitMode)
                     fg_choice = New List(Of fgdata) 'フィットゲイン選択のコレクション再構築
                     ClrFitGainMapRank() 'フィットゲイン選択の背景をクリア
                     ' Tags are reset so a later Start resumes this run and Retry All asks for
@@ -510,8 +510,8 @@ Partial Friend Class FrmFitGain
                             Mode = CInt(.Rows(e.RowIndex).Cells("dgvCMode").Value)
                             ' Send is offered only when the chosen pair differs from the current
                             ' drive settings; EEPROM writing only when they match.
-                            selectFlg = (SelectConditionStep1(FG.Step1.Rigidity) = Rigidity And _
-                                         SelectConditionStep1(FG.Step1.Mode) = Mode)
+                            selectFlg = (FGValue(FG.Step1.Rigidity) = Rigidity And _
+                                         FGValue(FG.Step1.Mode) = Mode)
                             BtnStep4_EEP.Enabled = selectFlg
                             BtnStep4_Send.Enabled = Not selectFlg
                         End If
@@ -582,8 +582,8 @@ Partial Friend Class FrmFitGain
             End If
         End If
         ' Runs whether or not anything was sent, so the buttons follow the current drive settings.
-        yn = (SelectConditionStep1(FG.Step1.Rigidity) = Rigidity And _
-              SelectConditionStep1(FG.Step1.Mode) = Mode)
+        yn = (FGValue(FG.Step1.Rigidity) = Rigidity And _
+              FGValue(FG.Step1.Mode) = Mode)
         BtnStep4_EEP.Enabled = yn
         BtnStep4_Send.Enabled = Not yn
     End Sub
@@ -629,8 +629,8 @@ Partial Friend Class FrmFitGain
         End With
         ' False when no row is checked.
         If Not (Rigidity < 0 Or Mode < 0) AndAlso _
-           (SelectConditionStep1(FG.Step1.Rigidity) = Rigidity And _
-           SelectConditionStep1(FG.Step1.Mode) = Mode) Then
+           (FGValue(FG.Step1.Rigidity) = Rigidity And _
+           FGValue(FG.Step1.Mode) = Mode) Then
             ret = True
         End If
         Return ret

@@ -35,6 +35,7 @@ Partial Friend Class FrmFitGain
         Step3                                           ' ステップ3（MAP全体の二巡目解析結果）
         Step4                                           ' ステップ4（選択中解析結果）
         StepMax                                         ' ステータスなし
+        Step5                                           ' ステップ5（このフォームには無い：StepMax の後）
     End Enum
 
 #End Region
@@ -535,7 +536,7 @@ Partial Friend Class FrmFitGain
 
             End If
 
-            SetRigidityAndMode(Step1Rigidity, Step1Mode)                                 ' 剛性情報
+            SetRigidityAndMode(fg_result.at_rigidity, fg_result.at_mode)                                 ' 剛性情報
         End If
 
     End Sub

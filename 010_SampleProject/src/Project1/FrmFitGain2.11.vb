@@ -57,7 +57,7 @@ Partial Friend Class FrmFitGain2
                         MeasuringTime_Log(MeasuringTimeMode.Finish)
                         fg_result_md.StartResponse(mdList, txtGousei_Value)
 
-                        If Step4ActSelect = STEP4_JOGSELECT.TYPE2 Then
+                        If Step4ActSelect = Step4ActSelectType.Inside Then
                             If ret = FG.Status.DOWN Then
                                 Step4Select = Step4Measure.FricWait
                                 ' In TYPE2, a DOWN result parks the sequence in FricWait for 3000
@@ -80,7 +80,7 @@ Partial Friend Class FrmFitGain2
                         If CheckRangeOk(False) = True Then
                             SetRigidityAndMode(fg_result_md.at_rigidity, fg_result_md.at_mode, fg_result_md.at_response)
                             fg_result_md.Execute(ret)
-                            If Step4ActSelect = STEP4_JOGSELECT.TYPE2 Then
+                            If Step4ActSelect = Step4ActSelectType.Inside Then
                                 m_ReverseWaitCount = NowInput.T_ALL
                                 trd_InReserveCommand = trdReserveCommand.MesInertia
                                 Exit Sub
@@ -95,7 +95,7 @@ Partial Friend Class FrmFitGain2
                             Exit Sub
                         End If
                     Else
-                        If Step4ActSelect = STEP4_JOGSELECT.TYPE2 Then
+                        If Step4ActSelect = Step4ActSelectType.Inside Then
                             If ret = FG.Status.DOWN Then
                                 m_ReverseWaitCount = 3000
                                 m_ReserveCommand = ReserveCommand.Wait
@@ -141,7 +141,7 @@ Partial Friend Class FrmFitGain2
                         RealtimeRecvFlg = True
                         Exit Sub
 
-                    ElseIf Step4EndCondition = STEP4_ENDCONDITION.Condition1 AndAlso _
+                    ElseIf Step4EndCondition = Glb0.Step4EndMode.HasChoice AndAlso _
                         Step4EndFlg = False AndAlso fg_choice_md.Count > 0 Then
                         ' Under Condition1, Step 4 ends as soon as one candidate exists, without
                         ' waiting for Execute to report completion. Step4EndFlg keeps this from
@@ -154,7 +154,7 @@ Partial Friend Class FrmFitGain2
                         Exit Sub
                     End If
 
-                    If Step4ActSelect = STEP4_JOGSELECT.TYPE2 Then
+                    If Step4ActSelect = Step4ActSelectType.Inside Then
                         If ret = FG.Status.DOWN Then
                             m_ReverseWaitCount = 3000
                             m_ReserveCommand = ReserveCommand.Wait
@@ -321,7 +321,7 @@ Partial Friend Class FrmFitGain2
             Else
                 ' Same TYPE2 rule as Step 4: the next check step's duration sets T_ALL and the
                 ' wait before MesInertia.
-                If Step4ActSelect = STEP4_JOGSELECT.TYPE2 Then
+                If Step4ActSelect = Step4ActSelectType.Inside Then
                     NowInput.T_ALL = fg_result_chk.next_mestime
                     m_ReverseWaitCount = NowInput.T_ALL
                     trd_InReserveCommand = trdReserveCommand.MesInertia

@@ -307,7 +307,7 @@ Partial Friend Class FrmFitGain2
 
         ' The start checkboxes below are enabled only once the status has reached Safety_StartUp,
         ' or when step 4 acts from outside.
-        If m_StatusSenni >= StatusSenni.Safety_StartUp OrElse Step4ActSelect = Step4ActSelectType.Outside Then
+        If m_StatusSenni >= StatusSenni.Step2_SrvLock OrElse Step4ActSelect = Step4ActSelectType.Outside Then
             f = True
         End If
 
@@ -371,7 +371,7 @@ Partial Friend Class FrmFitGain2
 
                     ' Returning here from a later status at or below Level1_Filter resets the
                     ' button state to Step1_SrvOff.
-                    If m_StatusSenni <= StatusSenni.Level1_Filter Then
+                    If m_StatusSenni <= StatusSenni.Step1_SrvOff Then
                         Disp_ButtonStep(StatusSenni.Step1_SrvOff)
                     End If
                 Else

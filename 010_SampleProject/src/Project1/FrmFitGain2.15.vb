@@ -304,7 +304,7 @@ Partial Friend Class FrmFitGain2
 
 		cpt.Copy(NowInput)
 
-		With GLB_FitGain2Step1(Step1_SettingType.At_Rigid)
+		With GLB_FitGain2Step1(FG.Step1.Rigidity)
 			mmt = GetScale(.assortment, .no)
 		End With
 
@@ -347,7 +347,7 @@ Partial Friend Class FrmFitGain2
 		Step4Move = Step2Move
 
 		Dim mmt As Double
-		With GLB_FitGain2Step1(Step1_SettingType.At_Rigid)
+		With GLB_FitGain2Step1(FG.Step1.Rigidity)
 			mmt = GetScale(.assortment, .no)
 		End With
 		With NowInput
@@ -363,7 +363,7 @@ Partial Friend Class FrmFitGain2
 			.V_max = CInt(Fix(.Acc * .T_Acc / 1000))
 
 			Dim idx As Integer
-			idx = SetComboData(GLB_FitGain2Step2(Step2_SettingType.Dir).input, Step4Move)
+			idx = SetComboData(GLB_FitGain2Step2(0).input, Step4Move)
 			cobStep4_Move.SelectedIndex = idx
 
 			Step4Rotary = .M_Val

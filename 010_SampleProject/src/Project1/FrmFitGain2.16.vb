@@ -173,7 +173,7 @@ Partial Friend Class FrmFitGain2
                 '------------------------------------------------------------
                 Step3Select = Step3SelectResult
                 ' Step3SelectResult decides which of the two result sets becomes fg_result.
-                If Step3Select = FrictionDataSelectType.Static Then
+                If Step3Select = Step3Measure.First Then
                     fg_result = fg_result_1st
                 Else
                     fg_result = fg_result_2nd
@@ -490,7 +490,7 @@ Partial Friend Class FrmFitGain2
             '------------------------------------------------------------
             '   開始 -> 無し or 停止中の場合
             '------------------------------------------------------------
-            If Step4Select = FrictionDataSelectType.Static Then
+            If Step4Select = Step4Measure.Friction Then
                 ' The result object paused matches Step4Select, the same choice chkStep4_Start_Sub
                 ' resumes.
                 fg_result_fric.Suspend()
@@ -556,7 +556,7 @@ Partial Friend Class FrmFitGain2
         ' Resume and restart act on the static friction result or the md result according to
         ' Step4Select.
         Dim FriResult As FitGainExe2
-        If Step4Select = FrictionDataSelectType.Static Then
+        If Step4Select = Step4Measure.Friction Then
             FriResult = fg_result_fric
         Else
             FriResult = fg_result_md

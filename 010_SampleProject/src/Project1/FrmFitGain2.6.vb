@@ -766,26 +766,26 @@ Partial Friend Class FrmFitGain2
         no = 4
         ' The stored limits move only while m_StatusPause is Low; otherwise earlier values are
         ' kept.
-        If m_StatusPause = MotorAutoSetup.Glb0.SetUp_Status.Low Then
+        If m_StatusPause = StatusSenni.None Then
             m_kioku(no) = g_TesMotor + g_MaxMoveValue
         End If
 
 
         '下限
         no = 5
-        If m_StatusPause = MotorAutoSetup.Glb0.SetUp_Status.Low Then
+        If m_StatusPause = StatusSenni.None Then
             m_kioku(no) = g_TesMotor - g_MaxMoveValue
         End If
 
 
         no = 6
-        If m_StatusPause = MotorAutoSetup.Glb0.SetUp_Status.Low Then
+        If m_StatusPause = StatusSenni.None Then
             m_kioku(no) = g_TesMotor + 10000
         End If
 
 
         no = 7
-        If m_StatusPause = MotorAutoSetup.Glb0.SetUp_Status.Low Then
+        If m_StatusPause = StatusSenni.None Then
             m_kioku(no) = g_TesMotor - 10000
         End If
 

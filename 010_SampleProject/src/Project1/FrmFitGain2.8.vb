@@ -416,7 +416,7 @@ Partial Friend Class FrmFitGain2
         sb.Append("FITG COMMENT")
         For i = 0 To 19
             sb.Append(",")
-            sb.Append(GLB_Comment(Comment.FitGain2CommentChar, i))
+            sb.Append(GLB_Comment(5, i))
         Next
         ' The comment row already has 21 fields: the label plus 20 comment characters. Padding is
         ' added only when p_ItemCount exceeds 21, and it is clamped to zero otherwise.

@@ -127,7 +127,7 @@ Partial Public Class FrmFitGain2Result
 #Region "メイン"
 
     ''' <summary>第１ステップ用FitGain値</summary>
-    Private ReadOnly Property FGValue(ByVal kind As FG.Step1) As Integer
+    Default Friend ReadOnly Property FGValue(ByVal kind As FG.Step1) As Integer
         Get
             Try
                 ' Returns -1 when the lookup or conversion throws, so -1 must be read as "no

@@ -50,5 +50,40 @@ Partial Friend Class FrmGraph
         End Select
     End Sub
 
+    '参照波形へ転送する前に、現在のスライダ位置（Y オフセット）とレンジ（Y スケール）を WGDAT に反映する
+    Private Sub SaveRange()
+        GetYOff()
+        SetScaleY()
+    End Sub
+
+    '測定項目グリッド：選択中の表示対象の測定項目を並べ直す（列 0 は FrmGraph.5 の working が書式を変える）
+    Private Sub DispGrid()
+        Dim i As Integer
+        Dim cnt As Integer = 0
+
+        With Measuring_Select
+            .ClearSelection()
+            .Enabled = False
+            .RowCount = 0
+            If .ColumnCount = 0 Then
+                .ColumnCount = 1
+                .Columns.Item(0).Name = rm.GetString("FrmGraphSelect_FrmGraphSelect_SokuteiKoumoku").ToString '測定項目
+                .Columns.Item(0).SortMode = DataGridViewColumnSortMode.NotSortable
+            End If
+            For i = LBound(GLB_GrpMsrItm) To UBound(GLB_GrpMsrItm)
+                If GLB_GrpMsrItm(i).Visible And GLB_GrpMsrItm(i).Selected Then cnt += 1
+            Next
+            .RowCount = cnt
+            cnt = 0
+            For i = LBound(GLB_GrpMsrItm) To UBound(GLB_GrpMsrItm)
+                If GLB_GrpMsrItm(i).Visible And GLB_GrpMsrItm(i).Selected Then
+                    .Rows(cnt).Cells(0).Value = GLB_GrpMsrItm(i).ShortName
+                    cnt += 1
+                End If
+            Next
+            .Enabled = True
+        End With
+    End Sub
+
 End Class
 End Namespace

@@ -117,17 +117,15 @@ Partial Friend Class FrmGraph
     Dim i, bCnt As Short
 
     bCnt = 0
-    With Glb0
       For i = 1 To 6
         ' Only visible items 1 to 6 are counted, so a checked box on a hidden item does not count
         ' toward the limit.
-        If .GLB_GrpMsrItm(i).Visible Then
+        If Glb0.GLB_GrpMsrItm(i).Visible Then
           If ChkItem(i).CheckState = System.Windows.Forms.CheckState.Checked Then
             bCnt = bCnt + 1
           End If
         End If
       Next i
-    End With
 
     ' Once the limit is reached, only the checked boxes stay enabled, so no further item can be
     ' picked until one is unchecked.

@@ -3740,6 +3740,7 @@ Module Glb0
         Public SignMonitor As Boolean
         Public RtexMonitor As Boolean
         Public MotorAutoSetup As Boolean
+        Public PinAssign As Boolean
         Public Sub Initialize()
             FRTuning = False
             TrialRun = False
@@ -3755,6 +3756,7 @@ Module Glb0
             SignMonitor = False
             RtexMonitor = False
             MotorAutoSetup = False
+            PinAssign = False
         End Sub
     End Structure
     Public LoadF As DefLoadF

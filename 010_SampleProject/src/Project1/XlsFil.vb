@@ -10,7 +10,7 @@ Module XlsFil
         FIL_XLSOpen = False
         '
         Select Case DriverType
-            Case XlsFieldParser.EnumExcelDriverType.noset, XlsFieldParser.EnumExcelDriverType.for2003
+            Case XlsFieldParser.EnumExcelDriverType.no_read, XlsFieldParser.EnumExcelDriverType.for2003
                 rc = FIL_XLSOpen_for2003(FName, objConnection)
                 If (rc = True) Then
                     DriverType = XlsFieldParser.EnumExcelDriverType.for2003

@@ -148,6 +148,15 @@ Module define
     Function UTY_LtoB(ByVal L As Integer, ByRef a As Byte, ByRef B As Byte, ByRef c As Byte, ByRef D As Byte) As Short
         Return FFT2.FFT_Methods.UTY_LtoB(L, a, B, c, D)
     End Function
+    ''' <summary>The 64-bit value in the 8 bytes from Buf on, least significant first, as the drive sends it.</summary>
+    Function I64_BufToDecimal(ByRef Buf As Byte) As Long
+        Return System.Runtime.CompilerServices.Unsafe.ReadUnaligned(Of Long)(Buf)
+    End Function
+    ''' <summary>Puts Value into the 8 bytes from Buf on, least significant first.</summary>
+    Function I64_DecimalToBuf(ByRef Buf As Byte, ByVal Value As Long) As Short
+        System.Runtime.CompilerServices.Unsafe.WriteUnaligned(Buf, Value)
+        Return 1
+    End Function
     ''' <summary>
     ''' Sleep blocks the calling thread for the given number of milliseconds.
     ''' </summary>

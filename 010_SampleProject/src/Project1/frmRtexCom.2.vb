@@ -302,14 +302,14 @@ Partial Friend Class FrmRtexCom
 
         ' The assortment and number of the default, rate and extension parameters are cached from
         ' the rate item table.
-        pAssortDef = GLB_RtexRateItem(RateItem.Default).Assort
-        pNoDef = GLB_RtexRateItem(RateItem.Default).No
+        pAssortDef = GLB_RtexRateItem(CycleRate.Def).Assort
+        pNoDef = GLB_RtexRateItem(CycleRate.Def).No
 
-        pAssortRate = GLB_RtexRateItem(RateItem.Rate).Assort
-        pNoRate = GLB_RtexRateItem(RateItem.Rate).No
+        pAssortRate = GLB_RtexRateItem(CycleRate.Rate).Assort
+        pNoRate = GLB_RtexRateItem(CycleRate.Rate).No
 
-        pAssortExt = GLB_RtexRateItem(RateItem.Extension).Assort
-        pNoExt = GLB_RtexRateItem(RateItem.Extension).No
+        pAssortExt = GLB_RtexRateItem(CycleRate.Ext).Assort
+        pNoExt = GLB_RtexRateItem(CycleRate.Ext).No
 
     End Sub
 

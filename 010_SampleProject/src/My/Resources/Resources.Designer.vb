@@ -309,6 +309,16 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
+        Friend ReadOnly Property PANATERM() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("PANATERM", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized resource of type System.Drawing.Bitmap.
+        '''</summary>
         Friend ReadOnly Property Monitor256() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Monitor256", resourceCulture)
