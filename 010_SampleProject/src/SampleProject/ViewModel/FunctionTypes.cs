@@ -8,6 +8,12 @@ namespace SampleProject.ViewModel
         /// <summary> パラメータ設定</summary>
         ParamererSetting = 0,
 
+        /// <summary> パラメータ設定(MainWindowVmでの名前)</summary>
+        ParameterSetting = ParamererSetting,
+
+        /// <summary> ユーザーパラメータ設定(MainWindowVmでの名前)</summary>
+        UserParameterSetting = ParamererSetting,
+
         /// <summary> モニタ</summary>
         Monitor,
 

@@ -119,7 +119,7 @@ namespace SampleProject.ViewModel
             // if no device ends up being added.
             this.selectedFilePath = filePath;
 
-            this.ShowSplash(Properties.Resources.MsgProjectFileReading);
+            this.ShowSplash(Properties.Resources.MsgProjectFileReading, null);
 
             var noDbAmps = new List<ServoAmp>();
 

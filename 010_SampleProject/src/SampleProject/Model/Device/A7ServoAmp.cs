@@ -16,6 +16,7 @@ using CyleVik.Models;
 using SampleProject.Drivers;
 using SampleProject.Drivers.WELVAREX7;
 using SampleProject.Drivers.WELVAREX7.A6Command;
+using SampleProject.Drivers.PANATERM7.A6Command;
 using SampleProject.Drivers.WELVAREX7.A7Command;
 using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.A7StandardTuning;

@@ -9,6 +9,7 @@ using SampleProject.Drivers;
 using CyleVik.Models;
 using SampleProject.UserControls.GraphControl;
 using SampleProject.Drivers.WELVAREX7.A6Command;
+using SampleProject.Drivers.PANATERM7.A6Command;
 using SampleProject.Model.WaveGraphic;
 using SampleProject.Model.DriveRecorder;
 using SampleProject.UserControls.MessageBoxes;

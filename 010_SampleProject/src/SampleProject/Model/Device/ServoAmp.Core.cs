@@ -5,6 +5,7 @@ using System.Linq;
 using System.Windows;
 using System.Windows.Media;
 using SampleProject.Drivers;
+using SampleProject.Model.Alarm;
 using SampleProject.Model.DeviceInformation;
 using SampleProject.Model.DeviceInformation.EncoderInfo;
 using SampleProject.Model.DeviceInformation.FirmwareVersionInfo;

@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Runtime.Serialization;
 using SampleProject.Model.Alarm;
 using SampleProject.Types.Enums;
-using SampleProject.Model.Alarm.AlarmAndWarningsInfo;
+using static SampleProject.Model.Alarm.AlarmAndWarningsInfo;
 using SampleProject.Model.WaveGraphic;
 
 namespace SampleProject.Model.DeviceInformation

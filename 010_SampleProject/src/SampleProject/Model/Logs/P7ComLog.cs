@@ -17,7 +17,7 @@ namespace SampleProject.Model.Logs
         /// ■ログタイプ: 公開通信送信 ■使用ポート: pd1 ■通信ボーレート: 1.5M
         /// ■コード: 40 ■data: 2c
         /// </summary>
-        public static void Print(string port, ComBounds bound, byte[] datas, int index, int length, bool isCompulsion = false, int stackLevel = 4)
+        public static void Print(string port, ComBounds bound, byte[] datas, int index, int length, bool isAbnormal = false, int detailMode = 4)
         {
             // Dictionary.Add throws on a duplicate key, so each key is added once only.
             var items = new Dictionary<string, string>();
@@ -36,7 +36,7 @@ namespace SampleProject.Model.Logs
                 return;
             }
 
-            if (!isCompulsion)
+            if (!isAbnormal)
             {
                 // ログ対象かどうかチェックし、対象でなければ出力しない
                 if (!P7LogSettings.Instance.CheckLogTargetCommand(datas)) return;
@@ -56,7 +56,7 @@ namespace SampleProject.Model.Logs
                 if (datas.Length < 7)
                 {
                     P7Log.Print(P7LogTypes.Abnormal, "A7コマンドのコマンドコードが存在しない（Length不足）", 1);
-                    P7Log.Print(P7LogTypes.Compulsion, items, stackLevel);
+                    P7Log.Print(P7LogTypes.Compulsion, items, detailMode);
                     code = "non";
                 }
                 else
@@ -87,7 +87,7 @@ namespace SampleProject.Model.Logs
             items.Add("data", dataString);
 
             // ログを通信ログファイルに出力
-            P7Log.Print(P7LogTypes.Compulsion, items, stackLevel);
+            P7Log.Print(P7LogTypes.Compulsion, items, detailMode);
         }
     }
 }

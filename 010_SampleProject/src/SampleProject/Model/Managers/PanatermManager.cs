@@ -6,6 +6,14 @@ using System.IO;
 using System.Linq;
 using SampleProject.Drivers;
 using SampleProject.Model.CommunicationSetting;
+using SampleProject.Model.Entity.ParameterSettings;
+using SampleProject.Model.Entity.Monitor;
+using SampleProject.Model.Entity.Linear;
+using SampleProject.Model.Entity.IOSetting;
+using SampleProject.Model.Entity.CommunicationSetting;
+using SampleProject.Model.Entity.Alarm;
+using SampleProject.Model.AITuning;
+using SampleProject.Model.Alarm;
 using SampleProject.Model.Device;
 using SampleProject.Model.DriveRecorder;
 using SampleProject.Model.Entity;
@@ -317,8 +325,8 @@ namespace SampleProject.Model.Managers
         #endregion
 
         #region データベース
-        /// <summary>品番のシリーズDBから表を読む</summary>
-        private List<T> Select<T>(string productNo, string table, string where = null, params object[] args)
+        /// <summary>品番のシリーズDBから、エンティティの名前（Entity を除く）の表を読む（DBが無ければ null）</summary>
+        private List<T> Select<T>(string productNo, string where = null, params object[] args)
         {
             var dbName = SeriesInfo.Instance.GetDBName(productNo ?? string.Empty);
             var path = SeriesInfo.Instance.GetSeriesDBFilePath(dbName);
@@ -327,23 +335,73 @@ namespace SampleProject.Model.Managers
                 return null;
             }
 
-            return new SQLiteWrapper().Select<T>(path, table, where, args);
+            return new SQLiteWrapper().Select<T>(path, TableName<T>(), where, args);
         }
 
-        private List<T> SelectByMotorType<T>(string productNo, string table, long motorType)
+        /// <summary>品番のシリーズDBから名前を指定して表を読む</summary>
+        private List<T> SelectTable<T>(string productNo, string table)
         {
-            return this.Select<T>(productNo, table, "MotorType = @p0", motorType);
+            var path = SeriesInfo.Instance.GetSeriesDBFilePath(SeriesInfo.Instance.GetDBName(productNo ?? string.Empty));
+            return string.IsNullOrEmpty(path) || !File.Exists(path) ? null : new SQLiteWrapper().Select<T>(path, table, null);
+        }
+
+        /// <summary>モータ種別の表を読む</summary>
+        private List<T> SelectByMotorType<T>(string productNo, long motorType) => this.Select<T>(productNo, "MotorType = @p0", motorType);
+
+        /// <summary>機種によらない共通DBの表を読む</summary>
+        private List<T> SelectCommon<T>()
+        {
+            var path = AppPath.CommonDBFilePath;
+            return File.Exists(path) ? new SQLiteWrapper().Select<T>(path, TableName<T>(), null) : null;
+        }
+
+        private static string TableName<T>() => typeof(T).Name.EndsWith("Entity") ? typeof(T).Name.Substring(0, typeof(T).Name.Length - "Entity".Length) : typeof(T).Name;
+
+        private static int ParseIndex(string text)
+        {
+            if (string.IsNullOrEmpty(text))
+            {
+                return 0;
+            }
+
+            text = text.Trim().TrimEnd('h', 'H');
+            return text.StartsWith("0x", StringComparison.OrdinalIgnoreCase)
+                ? Convert.ToInt32(text.Substring(2), 16)
+                : int.TryParse(text, System.Globalization.NumberStyles.HexNumber, null, out var value) ? value : 0;
         }
 
         /// <summary>パラメータ定義</summary>
-        public List<Parameter> GetParameterDB(string productNo) => this.Select<Parameter>(productNo, "Parameters");
+        public List<Parameter> GetParameterDB(string productNo) =>
+            this.Select<ParametersEntity>(productNo)?.Select(e => new Parameter(e.ParameterId, e.ParentId, e.FromBit, (short)e.BitLength, (byte)e.IsRtex,
+                e.Name, e.ObjectCode, e.ObjectName, e.Unit, e.Min, e.Max, e.Value, (ushort)e.Attribute, e.Type, e.Message, e.Items, e.IncreaseValue,
+                e.IsPosition, e.IsSpeed, e.IsTorque, e.IsFullClose, e.IsAlermAndWarning, e.IsAmpParam, e.IsFitGainRelation, e.IsEnable,
+                e.IsFitGain2InitParameter, e.IsFitGain2UpdateParameter, e.IsFitGain2BackupParameter, e.IsObjectEEP, e.AnalogAdjustmentType,
+                e.IsModbus, e.FrequencyCharacteristicParameterType, ParseIndex(e.ObjectIndex), ParseIndex(e.ObjectSubIndex), e.ObjectDataType, e.ObjectReadOnly, e.AITuningType)).ToList();
+
         /// <summary>オブジェクト定義</summary>
-        public List<EtherCATObject> GetObjects(string productNo) => this.Select<EtherCATObject>(productNo, "Objects");
-        /// <summary>波形グラフの測定項目</summary>
-        public List<WaveGraphItem> GetWaveGraphItemDB(string productNo, Motor.MotorType motorType) =>
-            motorType == Motor.MotorType.Basic
-                ? this.Select<WaveGraphItem>(productNo, "WaveGraphItems")
-                : this.SelectByMotorType<WaveGraphItem>(productNo, "MotorTypeWaveGraphItems", (long)motorType);
+        public List<EtherCATObject> GetObjects(string productNo) => this.Select<ObjectsEntity>(productNo)?.Select(e => new EtherCATObject(e)).ToList();
+
+        /// <summary>波形グラフの測定項目（モータ種別があれば名前と単位をその種別のものにする）</summary>
+        public List<WaveGraphItem> GetWaveGraphItemDB(string productNo, Motor.MotorType motorType)
+        {
+            var items = this.Select<WaveGraphItemEntity>(productNo)?.Select(e => new WaveGraphItem(e)).ToList();
+            if (items == null || motorType == Motor.MotorType.Basic)
+            {
+                return items;
+            }
+
+            foreach (var typed in this.SelectByMotorType<MotorTypeWaveGraphItemsEntity>(productNo, (long)motorType) ?? new List<MotorTypeWaveGraphItemsEntity>())
+            {
+                var item = items.FirstOrDefault(x => x.Id == typed.WaveGraphItemsId);
+                if (item != null)
+                {
+                    item.Name = typed.Name;
+                    item.Unit = typed.Unit;
+                }
+            }
+
+            return items;
+        }
 
         /// <summary>波形グラフの測定項目名</summary>
         public string GetWaveGraphicMeasurementItemName(string productNo, int id, IEnumerable settingParameters, Motor.MotorType motorType)
@@ -357,82 +415,125 @@ namespace SampleProject.Model.Managers
             return this.GetWaveGraphItemDB(productNo, Motor.MotorType.Basic)?.FirstOrDefault(x => x.Id == id)?.IsDigital ?? false;
         }
 
-        /// <summary>プリセットデータ</summary>
-        public List<PresetDataInfo> GetPresetDataInfoDB(string productNo) => this.Select<PresetDataInfo>(productNo, "PresetDatas");
+        /// <summary>プリセットデータ（トリガ条件つき）</summary>
+        public List<PresetDataInfo> GetPresetDataInfoDB(string productNo)
+        {
+            var presets = this.Select<PresetDatasEntity>(productNo);
+            if (presets == null || presets.Count == 0)
+            {
+                return null;
+            }
+
+            var triggers = this.Select<PresetTriggerParametersEntity>(productNo) ?? new List<PresetTriggerParametersEntity>();
+            return presets.Select(e => new PresetDataInfo(e, triggers)).ToList();
+        }
+
         /// <summary>モータ種別のパラメータ</summary>
-        public List<MotorTypeParameter> GetMotorTypeParameterDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeParameter>(productNo, "MotorTypeParameters", motorType);
+        public List<MotorTypeParameter> GetMotorTypeParameterDB(string productNo, long motorType) =>
+            this.SelectByMotorType<MotorTypeParametersEntity>(productNo, motorType)?.Select(e => new MotorTypeParameter(e.ParameterId, e.MotorType, e.Name, e.Message, e.Items, e.Unit, e.IncreaseValue)).ToList();
         /// <summary>モータ種別のアラーム</summary>
-        public List<MotorTypeAlarms> GetMotorTypeAlarmsDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeAlarms>(productNo, "MotorTypeAlarms", motorType);
+        public List<MotorTypeAlarms> GetMotorTypeAlarmsDB(string productNo, long motorType) =>
+            this.SelectByMotorType<MotorTypeAlarmsEntity>(productNo, motorType)?.Select(e => new MotorTypeAlarms(e.Id, e.AlarmId, e.MotorType, e.Name, e.Detail)).ToList();
         /// <summary>モータ種別のワーニング</summary>
-        public List<MotorTypeWarnings> GetMotorTypeWarningsDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeWarnings>(productNo, "MotorTypeWarnings", motorType);
+        public List<MotorTypeWarnings> GetMotorTypeWarningsDB(string productNo, long motorType) =>
+            this.SelectByMotorType<MotorTypeWarningEntity>(productNo, motorType)?.Select(e => new MotorTypeWarnings(e.Id, e.WarningNo, e.MotorType, e.Name, e.Detail)).ToList();
         /// <summary>モータ種別の対処法</summary>
-        public List<MotorTypeSolutions> GetMotorTypeSolutionsDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeSolutions>(productNo, "MotorTypeSolutions", motorType);
+        public List<MotorTypeSolutions> GetMotorTypeSolutionsDB(string productNo, long motorType) =>
+            this.SelectByMotorType<MotorTypeSolutionsEntity>(productNo, motorType)?.Select(e => new MotorTypeSolutions(e.Id, e.SolutionId, e.MotorType, e.SolutionDetail)).ToList();
         /// <summary>モータ種別のRTEXコード</summary>
-        public List<MotorTypeRtexCodes> GetMotorTypeRtexCodesDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeRtexCodes>(productNo, "MotorTypeRtexCodes", motorType);
+        public List<MotorTypeRtexCodes> GetMotorTypeRtexCodesDB(string productNo, long motorType) =>
+            this.SelectByMotorType<MotorTypeRtexCodesEntity>(productNo, motorType)?.Select(e => new MotorTypeRtexCodes(e.Id, e.RtexCodesId, e.MotorType, e.Name, e.Unit)).ToList();
         /// <summary>モータ種別の回転しない要因</summary>
-        public List<MotorTypeNotRotationFactor> GetMotorTypeNotRotationFactorDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeNotRotationFactor>(productNo, "MotorTypeNotRotationFactor", motorType);
+        public List<MotorTypeNotRotationFactor> GetMotorTypeNotRotationFactorDB(string productNo, long motorType) =>
+            this.SelectByMotorType<MotorTypeNotRotationFactorEntity>(productNo, motorType)?.Select(e => new MotorTypeNotRotationFactor(e.Id, e.FactorId, e.MotorType, e.Name, e.Detail)).ToList();
         /// <summary>モータ種別のモニタ</summary>
-        public List<MotorTypeMonitor> GetMotorTypeMonitorDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeMonitor>(productNo, "MotorTypeMonitor", motorType);
+        public List<MotorTypeMonitor> GetMotorTypeMonitorDB(string productNo, long motorType) =>
+            this.SelectByMotorType<MotorTypeMonitorEntity>(productNo, motorType)?.Select(e => new MotorTypeMonitor(e.Id, e.MonitorId, e.MotorType, e.Name, e.Unit)).ToList();
         /// <summary>モータ種別のエラー付加情報</summary>
-        public List<MotorTypeErrorAdditionalInfomation> GetMotorTypeErrorAdditionalInfomationDB(string productNo, long motorType) => this.SelectByMotorType<MotorTypeErrorAdditionalInfomation>(productNo, "MotorTypeErrorAdditionalInfomation", motorType);
+        public List<MotorTypeErrorAdditionalInfomation> GetMotorTypeErrorAdditionalInfomationDB(string productNo, long motorType) =>
+            this.SelectByMotorType<MotorTypeErrorAdditionalInfomationEntity>(productNo, motorType)?.Select(e => new MotorTypeErrorAdditionalInfomation(e.Id, e.ErrorAdditionalInfomationId, e.MotorType, e.Name, e.Unit)).ToList();
         /// <summary>モータ種別で変わるパラメータのID</summary>
         public List<int> GetMotorTypeParameterUpdateIdList(string productNo) =>
-            this.Select<MotorTypeParameter>(productNo, "MotorTypeParameters")?.Select(x => x.Id).Distinct().ToList() ?? new List<int>();
+            this.Select<MotorTypeParametersEntity>(productNo)?.Select(x => x.ParameterId).Distinct().ToList();
         /// <summary>モータ種別で変わるエラー付加情報のID</summary>
         public List<int> GetMotorTypeErrorAdditionalInfomationUpdateIdList(string productNo) =>
-            this.Select<MotorTypeErrorAdditionalInfomation>(productNo, "MotorTypeErrorAdditionalInfomation")?.Select(x => x.Id).Distinct().ToList() ?? new List<int>();
+            this.Select<MotorTypeErrorAdditionalInfomationEntity>(productNo)?.Select(x => x.ErrorAdditionalInfomationId).Distinct().ToList();
 
-        /// <summary>アラーム</summary>
-        public List<DeviceNotificationItem> GetAlarmsFromDbByProductNo(string productNo) => this.Select<DeviceNotificationItem>(productNo, "Alarms");
-        /// <summary>ワーニング</summary>
-        public List<DeviceNotificationItem> GetWarningsFromDbByProductNo(string productNo) => this.Select<DeviceNotificationItem>(productNo, "Warnings");
+        /// <summary>アラーム（対処法つき）</summary>
+        public List<DeviceNotificationItem> GetAlarmsFromDbByProductNo(string productNo) => this.SelectNotifications(productNo, "Alarms");
+
+        /// <summary>ワーニング（対処法つき）</summary>
+        public List<DeviceNotificationItem> GetWarningsFromDbByProductNo(string productNo) => this.SelectNotifications(productNo, "Warnings");
+
+        private List<DeviceNotificationItem> SelectNotifications(string productNo, string table)
+        {
+            var items = this.SelectTable<DeviceNotificationItem>(productNo, table);
+            var solutions = this.Select<SolutionsEntity>(productNo) ?? new List<SolutionsEntity>();
+            items?.ForEach(item => item.Solutions = solutions.Where(x => x.AlarmId == item.AlarmId).Select(x => new SolutionInfo(x)).ToList());
+            return items;
+        }
+
         /// <summary>エラー付加情報</summary>
-        public List<ErrorAdditionalInformationItem> GetErrorAdditionalInformationDB(string productNo) => this.Select<ErrorAdditionalInformationItem>(productNo, "ErrorAdditionalInformation");
-        /// <summary>ピン</summary>
-        public List<PinParamInfo> GetPinsFromDbByProductNo(string productNo) => this.Select<PinParamInfo>(productNo, "Pins");
-        /// <summary>信号</summary>
-        public List<PinSignalInfo> GetSignalFromDbByProductNo(string productNo, Motor.MotorType motorType) =>
-            motorType == Motor.MotorType.Basic
-                ? this.Select<PinSignalInfo>(productNo, "Signals")
-                : this.SelectByMotorType<PinSignalInfo>(productNo, "MotorTypeSignals", (long)motorType);
+        public List<ErrorAdditionalInformationItem> GetErrorAdditionalInformationDB(string productNo) => this.Select<ErrorAdditionalInformationItem>(productNo, null);
+
+        /// <summary>ピン（パラメータごとにピンをまとめる）</summary>
+        public List<PinParamInfo> GetPinsFromDbByProductNo(string productNo) =>
+            this.Select<PinsEntity>(productNo)?.GroupBy(e => e.ParameterID)
+                .Select(g => new PinParamInfo(g.Select(e => e.Pin).ToList(), g.Key, g.First().ParameterName, g.First().IsInput)).ToList();
+
+        /// <summary>信号（モータ種別があれば名前をその種別のものにする）</summary>
+        public List<PinSignalInfo> GetSignalFromDbByProductNo(string productNo, Motor.MotorType motorType)
+        {
+            var signals = this.Select<SignalsEntity>(productNo)?.Select(e => new PinSignalInfo(e.SignalCode, e.SignalName, e.SettingValue_A, e.IsAOutput,
+                e.IsEnablePosition, e.IsEnableSpeed, e.IsEnableTorque, e.IsX4Connection, e.LogicalSignNo) { IsInput = e.IsInput }).ToList();
+            if (signals == null || motorType == Motor.MotorType.Basic)
+            {
+                return signals;
+            }
+
+            foreach (var typed in this.SelectByMotorType<MotorTypeSignalsEntity>(productNo, (long)motorType) ?? new List<MotorTypeSignalsEntity>())
+            {
+                signals.Where(x => x.SignalCode == typed.SignalCode).ToList().ForEach(x => x.SignalName = typed.SignalName);
+            }
+
+            return signals;
+        }
+
         /// <summary>モニタのピン情報</summary>
-        public List<MonitorPinInfo> GetMonitorPinInfoDB(string productNo) => this.Select<MonitorPinInfo>(productNo, "X3Pins");
-        /// <summary>安全信号</summary>
-        public List<SafetySignal> GetSafetySignalsDB(string productNo) => this.Select<SafetySignal>(productNo, "SafetySignals") ?? new List<SafetySignal>();
+        public List<MonitorPinInfo> GetMonitorPinInfoDB(string productNo) => this.Select<MonitorEntity>(productNo)?.Select(e => new MonitorPinInfo(e)).ToList();
+        /// <summary>安全信号（信号ごとにピンをまとめる）</summary>
+        public List<SafetySignal> GetSafetySignalsDB(string productNo) =>
+            (this.Select<X3PinsEntity>(productNo) ?? new List<X3PinsEntity>()).GroupBy(e => e.SignalCode)
+                .Select(g => { var signal = new SafetySignal(g.First().PinNo, g.Key); signal.PinNoList.AddRange(g.Skip(1).Select(e => e.PinNo)); return signal; }).ToList();
         /// <summary>エンコーダ</summary>
-        public List<EncoderEntity> GetEncoderDB() => this.SelectCommon<EncoderEntity>("Encoder");
+        public List<EncoderEntity> GetEncoderDB() => this.SelectCommon<EncoderEntity>() ?? new List<EncoderEntity>();
         /// <summary>製品情報</summary>
-        public List<ProductInfoEntity> GetProductInfoDB() => this.SelectCommon<ProductInfoEntity>("ProductInfo");
+        public List<ProductInfoEntity> GetProductInfoDB() => this.SelectCommon<ProductInfoEntity>() ?? new List<ProductInfoEntity>();
         /// <summary>ゲインテーブル</summary>
-        public List<GainTableEntity> GetGainTable(string productNo) => this.Select<GainTableEntity>(productNo, "GainTable");
+        public List<GainTable> GetGainTable(string productNo) => this.Select<GainTableEntity>(productNo)?.Select(e => new GainTable(e)).ToList();
         /// <summary>ブロック動作のパラメータ</summary>
-        public List<BlockParamEntity> GetBlockParamsDB(string productNo) => this.Select<BlockParamEntity>(productNo, "BlockParams");
+        public List<BlockParamEntity> GetBlockParamsDB(string productNo) => this.Select<BlockParamEntity>(productNo);
         /// <summary>試運転のパラメータ</summary>
-        public List<TrialParameter> GetTrialParameterDB(string productNo) => this.Select<TrialParameter>(productNo, "TrialRuns");
+        public List<TrialParameter> GetTrialParameterDB(string productNo) => this.Select<TrialRunsEntity>(productNo)?.Select(e => new TrialParameter(e)).ToList();
         /// <summary>周波数の一覧（サンプリングレートの番号の列 Rate0～、Index 順）</summary>
         public IEnumerable<double> GetFrequencyDataDB(string productNo, long samplingRate) =>
-            this.Select<FrequencyDataEntity>(productNo, "FrequencyData")?.OrderBy(x => x.Index)
+            this.Select<FrequencyDataEntity>(productNo)?.OrderBy(x => x.Index)
                 .Select(x => (double)(typeof(FrequencyDataEntity).GetProperty("Rate" + samplingRate)?.GetValue(x) ?? 0d)) ?? Enumerable.Empty<double>();
         /// <summary>AIチューニングのパラメータ設定</summary>
-        public List<AiParameterSettingsEntity> GetAiParameterSettings(string productNo) => this.Select<AiParameterSettingsEntity>(productNo, "AiParameterSettings");
+        public List<AiParameterSettingsEntity> GetAiParameterSettings(string productNo) => this.Select<AiParameterSettingsEntity>(productNo);
         /// <summary>RTEXコード</summary>
-        public List<RtexCode> GetRtexCodesDB(string productNo) => this.Select<RtexCode>(productNo, "RtexCodes");
+        public List<RtexCode> GetRtexCodesDB(string productNo) => this.Select<RtexCodesEntity>(productNo)?.Select(e => new RtexCode(e)).ToList();
         /// <summary>RTEX通信エラー</summary>
-        public List<RtexComErrorEntity> GetRtexComErrorDB() => this.SelectCommon<RtexComErrorEntity>("RtexComError");
+        public List<RtexComErrorEntity> GetRtexComErrorDB() => this.SelectCommon<RtexComErrorEntity>();
         /// <summary>寿命診断</summary>
-        public List<LifeAssessmentEntity> GetLifeAssessmentDB(string productNo) => this.Select<LifeAssessmentEntity>(productNo, "LifeAssessment");
+        public List<LifeAssessmentEntity> GetLifeAssessmentDB(string productNo) => this.Select<LifeAssessmentEntity>(productNo);
         /// <summary>回転しない要因</summary>
-        public List<NoRotationCauseInfoEntity> GetNotRotationCauseInfo(string productNo) => this.Select<NoRotationCauseInfoEntity>(productNo, "NoRotationCauseInfo");
-        /// <summary>安全チェックエラー</summary>
-        public List<SafetyCheckErrorInfo> GetSafetyCheckErrorInfo(string productNo) => this.Select<SafetyCheckErrorInfo>(productNo, "SafetyCheckError");
+        public List<NoRotationCauseInfo> GetNotRotationCauseInfo(string productNo) => this.Select<NoRotationCauseInfoEntity>(productNo)?.Select(e => new NoRotationCauseInfo(e)).ToList();
+        /// <summary>安全チェックエラー（サブCPUのエラー情報）</summary>
+        public List<SafetyCheckErrorInfo> GetSafetyCheckErrorInfo(string productNo) =>
+            this.Select<SubCpuErrInfoEntity>(productNo)?.Select(e => new SafetyCheckErrorInfo { No = e.Id, Item = e.Name }).ToList();
         /// <summary>1分チューニングのエラー</summary>
-        public List<OneMinuteTuningErrorsEntity> GetOneMinuteTuningErrors() => this.SelectCommon<OneMinuteTuningErrorsEntity>("OneMinuteTuningErrors");
-
-        private List<T> SelectCommon<T>(string table)
-        {
-            var path = AppPath.CommonDBFilePath;
-            return File.Exists(path) ? new SQLiteWrapper().Select<T>(path, table, null) : new List<T>();
-        }
+        public List<OneMinuteTuningErrorsEntity> GetOneMinuteTuningErrors() => this.SelectCommon<OneMinuteTuningErrorsEntity>();
         #endregion
     }
 }

@@ -42,6 +42,16 @@ namespace SampleProject.Model.Monitor
 		/// ピン番号
 		/// </summary>
 		public int PinNo { get; set; }
+
+		/// <summary>
+		/// ピン番号(モニタページでの名前)
+		/// </summary>
+		public int MonitorPin => this.PinNo;
+
+		/// <summary>
+		/// コマンド2F 変数番号のサブ番号(この版のデータには無く、0)
+		/// </summary>
+		public int Command2FVarNoSubNo { get; set; }
 		
 		/// <summary>
 		/// 位置表示設定

@@ -557,4 +557,11 @@ namespace SampleProject.Types.Enums
     {
         OverSpeedLevel,
     }
+
+    /// <summary>単体試験の応答の種類</summary>
+    public enum UnitTestCommandResponseCase
+    {
+        Case0,
+        Case1,
+    }
 }

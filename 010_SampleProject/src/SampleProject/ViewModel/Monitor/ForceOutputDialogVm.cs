@@ -29,7 +29,29 @@ namespace SampleProject.ViewModel.Monitor
         /// <summary>
         /// 対象アンプ
         /// </summary>
-        public ServoAmp SelectedAmp { get; }
+        public ServoAmp SelectedAmp { get; private set; }
+
+        /// <summary>
+        /// 対象アンプ(呼出し元がデバイス変更時に付け替える)
+        /// </summary>
+        public ServoAmp Amp
+        {
+            get { return this.SelectedAmp; }
+            set { this.SelectedAmp = value; this.OnPropertyChanged(() => this.SelectedAmp); }
+        }
+
+        /// <summary>
+        /// 閉じる時の確認メッセージを出さないか
+        /// </summary>
+        public bool IsSkipConfimMsg { get; set; }
+
+        /// <summary>
+        /// 対象アンプの出力信号を表示し直す
+        /// </summary>
+        public void InitOutputSignals()
+        {
+            this.OnPropertyChanged(() => this.SelectedAmp);
+        }
 
         /// <summary>
         /// 閉じる時に呼出し元へ通知する

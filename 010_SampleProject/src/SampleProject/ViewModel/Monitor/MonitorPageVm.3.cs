@@ -468,7 +468,7 @@ namespace SampleProject.ViewModel.Monitor
                      foreach (ServoAmp amp in PanatermManager.Instance.EditDevices)
                      {
                          if (amp.IsMeasuringTarget &&
-                             !amp.ReadParameters())
+                             !amp.ReadParameters(true))
                          {
                              ngAmpNames.Add(amp.DisplayName);
                              isNg = true;

@@ -7,5 +7,11 @@ namespace SampleProject.ViewModel.Monitor
         RealTimeMonitor,
         /// <summary>ファイルプレイヤー</summary>
         FilePlayer,
+        /// <summary>リアルタイムモニター(モニタページでの名前)</summary>
+        Monitoring = RealTimeMonitor,
+        /// <summary>リアルタイムモニター(モニタページでの名前)</summary>
+        OnlineMonitor = RealTimeMonitor,
+        /// <summary>リアルタイムモニター(セーフティモニタページでの名前)</summary>
+        Realtime = RealTimeMonitor,
     }
 }

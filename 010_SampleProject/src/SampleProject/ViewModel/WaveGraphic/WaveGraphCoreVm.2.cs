@@ -286,7 +286,7 @@ namespace SampleProject.ViewModel.WaveGraphic
                     }
                     else
                     {
-                        AddGraphTargetMeasureData(GraphTabIndex, item, ref before_visible_count, ref before_visible_digital_count, ref beforeLineColor, updateGraphFlg: false, item.IsLastest);
+                        AddGraphTargetMeasureData(GraphTabIndex, item, ref before_visible_count, ref before_visible_digital_count, ref beforeLineColor, isVisibleUpdate: false, item.IsLastest);
                     }
                 }
             }
@@ -429,7 +429,7 @@ namespace SampleProject.ViewModel.WaveGraphic
                     }
                     else
                     {
-                        AddGraphTargetMeasureData(GraphTabIndex, data, ref before_visible_count, ref before_visible_digital_count, ref beforeLineColor, updateGraphFlg: false, data.IsLastest);
+                        AddGraphTargetMeasureData(GraphTabIndex, data, ref before_visible_count, ref before_visible_digital_count, ref beforeLineColor, isVisibleUpdate: false, data.IsLastest);
                     }
                 }
             }

@@ -508,7 +508,7 @@ namespace SampleProject.ViewModel.WaveGraphic
         {
             List<WaveGraphicData> currentWaveGraphicDatas = new List<WaveGraphicData>();
             // Manager data is taken in reverse order.
-            foreach (WaveGraphicData waveData in WelvarexManager.Instance.WaveGraphicDatas.Reverse())
+            foreach (WaveGraphicData waveData in Enumerable.Reverse(WelvarexManager.Instance.WaveGraphicDatas))
             {
                 currentWaveGraphicDatas.Add(waveData);
             }

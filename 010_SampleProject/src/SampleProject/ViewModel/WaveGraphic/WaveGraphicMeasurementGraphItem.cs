@@ -39,6 +39,9 @@ namespace SampleProject.ViewModel.WaveGraphic
         {
             ElapsedTime = 0,
             TriggerTime = 1,
+            // 経過時間(波形グラフVMでの名前)
+            CycleTime = ElapsedTime,
+            Time = ElapsedTime,
         }
 
         /// <summary>Y軸表示マージン率</summary>

@@ -57,8 +57,8 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             byte[] wholeResponse = this.DummyResponse(string.Empty, string.Empty);
             // Removes HeaderSize bytes from the front so SetDataSection sees the same body layout
             // it gets from the drive.
-            byte[] sectionResponse = new byte[wholeResponse.Length - CommandBase.HeaderSize];
-            Buffer.BlockCopy(wholeResponse, (int)CommandBase.HeaderSize, sectionResponse, 0, sectionResponse.Length);
+            byte[] sectionResponse = new byte[wholeResponse.Length - this.HeaderSize];
+            Buffer.BlockCopy(wholeResponse, (int)this.HeaderSize, sectionResponse, 0, sectionResponse.Length);
 
             this.SetDataSection(sectionResponse);
 

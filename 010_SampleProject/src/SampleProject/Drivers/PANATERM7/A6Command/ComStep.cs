@@ -45,6 +45,8 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
         public bool ResultIsExternalServoOn { get; private set; }
         /// <summary>状態：指令の異常</summary>
         public bool ResultIsCommandError { get; private set; }
+        /// <summary>状態：RS485通信の異常</summary>
+        public bool ResultIsRS485Error { get; private set; }
 
         public override byte[] GetDataSection()
         {
@@ -64,7 +66,7 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
                 return false;
             }
 
-            // 状態のビット：0 動作中、1 使用中、2 サーボレディでない、3 モード異常、4 外部サーボオン、5 指令異常
+            // 状態のビット：0 動作中、1 使用中、2 サーボレディでない、3 モード異常、4 外部サーボオン、5 指令異常、6 RS485異常
             byte state = data[0];
             this.ResultIsMoving = (state & 0x01) != 0;
             this.ResultIsUsed = (state & 0x02) != 0;
@@ -72,6 +74,7 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             this.ResultIsModeError = (state & 0x08) != 0;
             this.ResultIsExternalServoOn = (state & 0x10) != 0;
             this.ResultIsCommandError = (state & 0x20) != 0;
+            this.ResultIsRS485Error = (state & 0x40) != 0;
             this.ErrorResultCode = data[1];
             this.CurrentPosition = BitConverter.ToInt32(data, 2);
             return true;
