@@ -438,7 +438,7 @@ Friend Class FrmAuto
         Dim pg As System.Drawing.Graphics
         pg = Picture1.CreateGraphics
 	    Dim Font1 As System.Drawing.Font
-        Font1 = New System.Drawing.Font(rm.GetObject("MiddleFont").name, CType(rm.GetObject("MiddleFont").size, Single), FontStyle.Regular)
+        Font1 = New System.Drawing.Font(CStr(rm.GetObject("MiddleFont").name), CType(rm.GetObject("MiddleFont").size, Single), FontStyle.Regular)
         Dim size As System.Drawing.SizeF
         size = pg.MeasureString("W", Font1)
         x_axis = Image1.Location.X + Image1.Size.Width + size.Width * 0.6

@@ -436,7 +436,7 @@ Partial Friend Class FrmDtrDiag
             'スライダー部分描画.
             If fActiveFunc = True Then
                 Flg = True
-                Call DispDiagSliderFrm(PicSliderBitmap(i), FRM_KIND_DIAG.MONI_GENE, i, Flg)
+                Call DrawSlider(PicSliderBitmap(i), i)
             End If
             ' Invalidate leads to PicSlider_Paint, which copies this bitmap onto the panel.
             pnlSliderList(i).Invalidate()

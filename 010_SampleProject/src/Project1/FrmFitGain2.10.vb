@@ -286,7 +286,7 @@ Partial Friend Class FrmFitGain2
                     End If
                 End If
             Case FG.Status.DOWN
-                AtOn()
+                btnStep3_ON.PerformClick()
                 ' On DOWN the rigidity reverts to the last value move_pattern reported and is
                 ' written back with the initial mode.
                 InitRigidity = move_pattern.at_rigidity_last

@@ -456,8 +456,8 @@ Friend Class FrmMoni
     '//Alart
     Private Sub DispAlart()
         Dim g As Graphics = Graphics.FromImage(PicAlartBitmap)
-        Dim normalFont As New Font(rm.GetObject("SmallFont").name, _
-                                     rm.GetObject("SmallFont").size, _
+        Dim normalFont As New Font(CStr(rm.GetObject("SmallFont").name), _
+                                     CSng(rm.GetObject("SmallFont").size), _
                                      FontStyle.Regular, _
                                      GraphicsUnit.Point, 128)
         Dim i, j As Short
@@ -481,8 +481,8 @@ Friend Class FrmMoni
     Private Sub DispPort()
         Dim g As Graphics = Graphics.FromImage(Picture1Bitmap)
         Dim g2 As Graphics = Graphics.FromImage(Picture2Bitmap)
-        Dim normalFont As New Font(rm.GetObject("SmallFont").name, _
-                                     rm.GetObject("SmallFont").size, _
+        Dim normalFont As New Font(CStr(rm.GetObject("SmallFont").name), _
+                                     CSng(rm.GetObject("SmallFont").size), _
                                      FontStyle.Regular, _
                                      GraphicsUnit.Point, 128)
         Dim GroupPage As Short
@@ -530,8 +530,8 @@ Friend Class FrmMoni
     '//Absolute encoder status
     Private Sub DispAbsoStat(ByRef Stat As Object)
         Dim g As Graphics = Graphics.FromImage(PicAbsoStatBitmap)
-        Dim normalFont As New Font(rm.GetObject("SmallFont").name, _
-                                     rm.GetObject("SmallFont").size, _
+        Dim normalFont As New Font(CStr(rm.GetObject("SmallFont").name), _
+                                     CSng(rm.GetObject("SmallFont").size), _
                                      FontStyle.Regular, _
                                      GraphicsUnit.Point, 128)
 

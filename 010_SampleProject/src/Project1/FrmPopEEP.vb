@@ -34,11 +34,11 @@ Friend Class FrmPopEEP
         ListView1.Columns.Clear()
         ' Widths are in 32nds of the list width: 3+11+2+6+6 = 28. For a width of 640 this gives
         ' 60, 220, 40, 120 and 120.
-        ListView1.Columns.Add(rm.GetString("Type").ToString(), ListView1.Width / 32 * 3, Windows.Forms.HorizontalAlignment.Left)
-        ListView1.Columns.Add(rm.GetString("Title").ToString(), ListView1.Width / 32 * 11, Windows.Forms.HorizontalAlignment.Left)
-        ListView1.Columns.Add(rm.GetString("Number").ToString(), ListView1.Width / 32 * 2, Windows.Forms.HorizontalAlignment.Center)
-        ListView1.Columns.Add(rm.GetString("ChangeBefore").ToString(), ListView1.Width / 32 * 6, Windows.Forms.HorizontalAlignment.Left)
-        ListView1.Columns.Add(rm.GetString("ChangeAfter").ToString(), ListView1.Width / 32 * 6, Windows.Forms.HorizontalAlignment.Left)
+        ListView1.Columns.Add(rm.GetString("Type").ToString(), CInt(ListView1.Width / 32 * 3), Windows.Forms.HorizontalAlignment.Left)
+        ListView1.Columns.Add(rm.GetString("Title").ToString(), CInt(ListView1.Width / 32 * 11), Windows.Forms.HorizontalAlignment.Left)
+        ListView1.Columns.Add(rm.GetString("Number").ToString(), CInt(ListView1.Width / 32 * 2), Windows.Forms.HorizontalAlignment.Center)
+        ListView1.Columns.Add(rm.GetString("ChangeBefore").ToString(), CInt(ListView1.Width / 32 * 6), Windows.Forms.HorizontalAlignment.Left)
+        ListView1.Columns.Add(rm.GetString("ChangeAfter").ToString(), CInt(ListView1.Width / 32 * 6), Windows.Forms.HorizontalAlignment.Left)
 
         ListView1.View = Windows.Forms.View.Details
         ListView1.Items.Clear()

@@ -495,8 +495,8 @@ End Function
             ' "".
             For i = 0 To CShort(GLB_ComSeriesCnt - 1)
                 If System.Text.RegularExpressions.Regex.IsMatch(checkKishumei, "^" & _
-                                                       GLB_ComType(i, 1) & "$") Then
-                    GetSeriesName = GLB_ComType(i, 0)
+                                                       GLB_ComType(i).regexp & "$") Then
+                    GetSeriesName = GLB_ComType(i).name
                     Exit For
                 End If
             Next i

@@ -2668,6 +2668,39 @@ Friend Class FrmWizard
     End Sub
 
     ''' <summary>
+    ''' use_para(0) is the velocity command selection and use_para(1) to (8) the internal speeds 1
+    ''' to 8: speeds 1 to 4 fill dgvSetting1 and 5 to 8 dgvSetting2. Speed 4 is given by the analog
+    ''' input while the selection is the third VelComSel entry. Rows are set up on first load; the
+    ''' values shown are the stored counts times the row's increment (column 7).
+    ''' </summary>
+    Private Sub UscVelIntCom_DetermineChanged(ByRef usc As UscVelIntCom, ByRef panel_no As Integer, ByRef initf As Boolean)
+        Dim dgvr As System.Windows.Forms.DataGridViewRow
+        Dim kind As String
+
+        With GLB_WizardSetting(panel_no)
+            usc.LoadFlg = False
+            usc.VelComType = GLB_user_data(.use_para(0).assortment, .use_para(0).no)
+            For i As Integer = 0 To 7
+                If i < 4 Then
+                    dgvr = usc.dgvSetting1.Rows(i)
+                Else
+                    dgvr = usc.dgvSetting2.Rows(i - 4)
+                End If
+                kind = ""
+                If i = 3 AndAlso usc.VelComType = m_ParaValues_VelComSel(2) Then kind = "Analog"
+                If initf OrElse (kind = "") <> (TypeOf dgvr.Cells(3) Is DataGridViewNumericUpDownCell) Then
+                    UscVelIntCom_dgvSetting_Initialize(dgvr, kind, GLB_ParaMenu(.use_para(i + 1).assortment, .use_para(i + 1).no))
+                End If
+                If kind = "" Then
+                    dgvr.Cells(3).Value = CDec(GLB_user_data(.use_para(i + 1).assortment, .use_para(i + 1).no) * CDec(dgvr.Cells(7).Value))
+                End If
+            Next
+            usc.LoadFlg = True
+        End With
+
+    End Sub
+
+    ''' <summary>
     ''' Sets up one grid row: column 2 is the name, 3 the value cell, 4 the unit, and 5 to 7 hold
     ''' the category, number and increment.
     ''' </summary>

@@ -155,5 +155,41 @@ Module ModGantry
         Return Integer.TryParse(text.Trim().TrimEnd("h"c, "H"c), Globalization.NumberStyles.HexNumber, Nothing, value)
     End Function
 
+    ''' <summary>
+    ''' True while a window of the gantry (007_Gantry) is shown, as the main form asks of its other
+    ''' tool windows before hiding or closing them all.
+    ''' </summary>
+    Public Function IsGantryVisible() As Boolean
+        If _app Is Nothing Then Return False
+        For Each w As Object In GantryWindows()
+            If w.IsVisible Then Return True
+        Next
+        Return False
+    End Function
+
+    Public Sub HideGantry()
+        If _app Is Nothing Then Exit Sub
+        For Each w As Object In GantryWindows()
+            w.Hide()
+        Next
+    End Sub
+
+    Public Sub CloseGantry()
+        If _app Is Nothing Then Exit Sub
+        For Each w As Object In GantryWindows()
+            w.Close()
+        Next
+    End Sub
+
+    ''' <summary>The open WPF windows whose class belongs to the gantry assembly.</summary>
+    <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Private Function GantryWindows() As List(Of Object)
+        Dim list As New List(Of Object)
+        For Each w As System.Windows.Window In System.Windows.Application.Current.Windows
+            If w.GetType().Assembly Is GetType(Global.Gantry.Model.GantryManager).Assembly Then list.Add(w)
+        Next
+        Return list
+    End Function
+
 End Module
 End Namespace

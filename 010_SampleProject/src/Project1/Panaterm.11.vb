@@ -395,9 +395,9 @@ EventExitSub:
             FrmMppeCopy.Hide()
         End If
 
-        If UTY_IsLoad("FrmGantry") = True Then
+        If ModGantry.IsGantryVisible() = True Then
             AllHide = True
-            FrmGantry.Hide()
+            ModGantry.HideGantry()
         End If
 
         If ModMotorAutoSetup.IsWindowVisible Then
@@ -537,7 +537,7 @@ EventExitSub:
         Activate()
         System.Windows.Forms.Application.DoEvents()
 
-        FrmGantry.Close()
+        ModGantry.CloseGantry()
         Activate()
         System.Windows.Forms.Application.DoEvents()
 

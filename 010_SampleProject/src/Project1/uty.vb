@@ -244,7 +244,7 @@ Module uty
 
     ''' <summary>Len bytes of Buf from Off as text, up to the first zero byte.</summary>
     Public Function UTY_BufToStr(ByVal Buf() As Byte, ByVal Off As Integer, ByVal Len As Integer) As String
-        Dim s As String = UTY_BufToStrEx(Buf, Off, Len)
+        Dim s As String = System.Text.Encoding.Default.GetString(Buf, Off, Len)
         Dim z As Integer = s.IndexOf(ChrW(0))
         Return If(z < 0, s, s.Substring(0, z))
     End Function
