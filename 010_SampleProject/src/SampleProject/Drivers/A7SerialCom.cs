@@ -5,8 +5,6 @@ using System.Linq;
 using System.Security.Cryptography;
 using System.Threading;
 using EncryptionLib;
-using SampleProject.Drivers.HP300;
-using SampleProject.Drivers.HP300.HP300_1;
 using SampleProject.Drivers.PANATERM7;
 using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.AmpConnect;

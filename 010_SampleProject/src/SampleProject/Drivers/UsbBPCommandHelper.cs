@@ -1,5 +1,4 @@
 using SampleProject.Drivers.PANATERM7.A6Command;
-using SampleProject.Common;
 using SampleProject.Drivers.WELVAREX7;
 using SampleProject.Drivers.WELVAREX7.A6Command;
 using SampleProject.Drivers.WELVAREX7.A7Command;

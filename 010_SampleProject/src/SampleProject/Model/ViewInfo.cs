@@ -1,7 +1,5 @@
-using CommonUtility;
 using SampleProject.Model.Entity;
 using SampleProject.Types.Enums;
-using ServoUtility;
 using System;
 using System.Collections.Generic;
 

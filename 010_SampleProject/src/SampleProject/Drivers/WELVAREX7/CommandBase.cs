@@ -1,6 +1,5 @@
 using System;
 
-using PTCommon.Types;
 
 namespace SampleProject.Drivers.WELVAREX7
 {

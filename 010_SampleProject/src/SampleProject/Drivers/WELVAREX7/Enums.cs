@@ -47,6 +47,7 @@ namespace SampleProject.Drivers.WELVAREX7
         public enum CommandResultTypes
         {
             OkResponse,                 // 正常応答
+            OK = OkResponse,            // 正常応答（別名）
             ErrorResponse,              // エラー応答
             Timeout,                    // タイムアウト
             Exception,                  // 例外発生

@@ -1,5 +1,4 @@
 using SampleProject.Model.WaveGraphic;
-using SampleProject.Common.Conet;
 using SampleProject.Model.Device;
 using SampleProject.Types.Enums;
 

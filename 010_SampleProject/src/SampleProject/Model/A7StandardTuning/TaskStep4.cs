@@ -1,4 +1,3 @@
-using SampleProject.Common.Conet;
 using SampleProject.Model.Device;
 using SampleProject.Model.WaveGraphic;
 using SampleProject.Types.Enums;

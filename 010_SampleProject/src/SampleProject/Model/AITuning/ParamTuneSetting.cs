@@ -1,4 +1,3 @@
-using SampleProject.Model.AITuning.Selector;
 using SampleProject.Model.Device;
 using SampleProject.Model.Logs;
 using SampleProject.Model.ParameterSettings;
@@ -246,7 +245,7 @@ namespace SampleProject.Model.AITuning
                 foreach ( var param in writeParams)
                 {
                     // Each write goes to both RAM and ROM, so the change survives a power cycle.
-                    if (target.WriteParameterToRAMAndROMSingle(param.Assrotment, param.No, param.Value) != PTComLibrary.PTCommon.ErrorCodeInfo.NOERR)
+                    if (target.WriteParameterToRAMAndROMSingle(param.Assrotment, param.No, param.Value) != Types.Enums.ParameterWriteResult.Ok)
                     {
                         return false;
                     }

@@ -450,7 +450,7 @@ namespace SampleProject.Model.AITuning
             var result = Com.SendCommandForGetMotorError(comStep);
 
             // アラーム発生状態 => エラー終了
-            if ((comStep.Result != ErrorCodeInfo.NOERR) && (comStep.ErrorResultCode == 0))
+            if ((comStep.Result != CommandResultTypes.OkResponse) && (comStep.ErrorResultCode == 0))
             {
                 result = false;
             }

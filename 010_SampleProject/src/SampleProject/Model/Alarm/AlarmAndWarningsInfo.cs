@@ -50,6 +50,8 @@ namespace SampleProject.Model.Alarm
             public int AlarmNoFactor { get; set; }
             /// <summary>発生時刻（タイムスタンプ）</summary>
             public ulong AlarmOccurTime { get; set; }
+            /// <summary>発生時のタイムスタンプ（A7）</summary>
+            public ulong TimeStamp { get; set; }
             /// <summary>発生時の通電時間</summary>
             public uint Time { get; set; }
             public uint PowerOnAccrualDetailTime { get; set; }

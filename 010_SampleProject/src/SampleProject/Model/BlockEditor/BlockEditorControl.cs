@@ -1,7 +1,4 @@
 using BlockEditor2.Model;
-using SampleProject.Common;
-using SampleProject.Common.Parameter;
-using SampleProject.Common.Parameter.RealtimeMonitor;
 using SampleProject.Model.Device;
 using static SampleProject.Model.Device.Motor;
 using SampleProject.Model.Entity.BlockEditor;
@@ -10,6 +7,7 @@ using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
 using SampleProject.Model.Monitor;
 using SampleProject.Model.ParameterSettings;
+using Parameter = SampleProject.Model.ParameterSettings.Parameter;
 using SampleProject.Properties;
 using SampleProject.Types.Enums;
 using SampleProject.ViewModel.ParameterSettings;

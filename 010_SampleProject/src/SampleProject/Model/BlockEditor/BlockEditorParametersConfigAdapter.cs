@@ -3,6 +3,7 @@ using System.Text.RegularExpressions;
 using BlockEditor2.Model;
 using SampleProject.Model.Entity.BlockEditor;
 using SampleProject.Model.ParameterSettings;
+using Parameter = SampleProject.Model.ParameterSettings.Parameter;
 using SampleProject.Utility;
 
 namespace SampleProject.Model.BlockEditor

@@ -1,6 +1,7 @@
 using BlockEditor2.Model;
 using SampleProject.Model.Entity.BlockEditor;
 using SampleProject.Model.ParameterSettings;
+using Parameter = SampleProject.Model.ParameterSettings.Parameter;
 using System.Collections.Generic;
 using System.Linq;
 

@@ -4,6 +4,7 @@ using BlockEditor2.Model;
 using SampleProject.Model.IOSetting;
 using SampleProject.Model.Monitor;
 using SampleProject.Model.ParameterSettings;
+using Parameter = SampleProject.Model.ParameterSettings.Parameter;
 using SampleProject.Utility;
 using System;
 

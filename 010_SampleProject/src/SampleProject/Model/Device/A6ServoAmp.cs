@@ -16,6 +16,7 @@ using SampleProject.Model.ParameterSettings;
 using SampleProject.Properties;
 using SampleProject.Types;
 using SampleProject.Types.Enums;
+using SampleProject.Drivers.WELVAREX7.A6Command;
 
 namespace SampleProject.Model.Device
 {

@@ -18,27 +18,21 @@ using SampleProject.Drivers.WELVAREX7;
 using SampleProject.Drivers.WELVAREX7.A6Command;
 using SampleProject.Drivers.PANATERM7.A6Command;
 using SampleProject.Drivers.WELVAREX7.A7Command;
+using ComApplyWhiteNoise = SampleProject.Drivers.WELVAREX7.A7Command.ComApplyWhiteNoise;
+using ComBulkReadArray = SampleProject.Drivers.WELVAREX7.A7Command.ComBulkReadArray;
 using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.A7StandardTuning;
-using SampleProject.Model.ABSManager;
 using SampleProject.Model.Alarm;
-using SampleProject.Model.Analysis;
-using SampleProject.Model.ChargeCurrentWarning;
 using SampleProject.Model.DeviceInformation;
 using SampleProject.Model.DeviceInformation.EncoderInfo;
 using SampleProject.Model.DeviceInformation.FirmwareVersionInfo;
 using SampleProject.Model.DriveRecorder;
-using SampleProject.Model.EepromIO;
-using SampleProject.Model.EtherCat;
 using SampleProject.Model.FrequencyCharacteristic;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
 using SampleProject.Model.ParameterSettings;
 using SampleProject.Model.ProjectFile;
-using SampleProject.Model.RegenerativeResistor;
-using SampleProject.Model.TactileTuning;
 using SampleProject.Model.WaveGraphic;
-using SampleProject.PageSwitcher;
 using SampleProject.Properties;
 using SampleProject.Types.Enums;
 using SampleProject.UserControls.Pt7DeviceTree;
@@ -46,6 +40,7 @@ using SampleProject.Utility;
 using SampleProject.ViewModel;
 using SampleProject.ViewModel.WaveGraphic;
 using Settings = SampleProject.Properties.Settings;
+using SampleProject.Drivers.PANATERM7.A7Command;
 
 namespace SampleProject.Model.Device
 {

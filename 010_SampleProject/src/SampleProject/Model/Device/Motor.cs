@@ -219,6 +219,40 @@ namespace SampleProject.Model.Device
             this.DisplayParameters.RemoveAll(p => targets.Any(t => t.Id == p.Id));
         }
 
+        /// <summary>アンプの定義にないパラメータを足す</summary>
+        public void AddInherentParameters(List<Parameter> undefParameters)
+        {
+            foreach (var list in new[] { this.SettingParameters, this.DisplayParameters, this.ROMParameters })
+            {
+                list.AddRange(undefParameters.Where(u => list.All(p => p.Id != u.Id)).Select(u => new Parameter(u, false, false) { AddUndefParam = true }));
+                list.Sort((p1, p2) => p1.Sorter.CompareTo(p2.Sorter));
+            }
+        }
+
+        /// <summary>プロジェクトファイルのモータ情報で更新する</summary>
+        public bool UpdateByProjectFile(ProjectFile.ProjectFileDeviceInfo deviceInfo)
+        {
+            if (deviceInfo == null)
+            {
+                return false;
+            }
+
+            this.ProductNo = deviceInfo.ProductNo;
+            this.SerialNo = deviceInfo.SerialNo;
+            this.NickName = deviceInfo.NickName;
+            foreach (var setting in deviceInfo.Parameters ?? new List<DeviceInformation.ParameterSetting>())
+            {
+                var parameter = this.SettingParameters.FirstOrDefault(p => p.Id == setting.Id);
+                if (parameter != null)
+                {
+                    parameter.Value = setting.Value;
+                }
+            }
+
+            this.CopySettingToDisplay();
+            return true;
+        }
+
         /// <summary>サーボオフのステップコマンドを送る</summary>
         public bool SendServoOFFCommand()
         {

@@ -1,5 +1,4 @@
 using SampleProject.Drivers;
-using SampleProject.Extensions;
 using SampleProject.Model.DeviceInformation.FirmwareVersionInfo;
 using SampleProject.Model.Entity.Device;
 using SampleProject.Model.Logs;

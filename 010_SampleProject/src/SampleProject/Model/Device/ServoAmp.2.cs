@@ -8,19 +8,13 @@ using System.Windows;
 using System.Windows.Input;
 using CyleVik;
 using CyleVik.Models;
-using SampleProject.CommunicationAPI;
 using SampleProject.Drivers;
 using SampleProject.Drivers.PANATERM7;
 using SampleProject.Drivers.PANATERM7.A6Command;
-using SampleProject.Drivers.CyleVik;
 using static SampleProject.Drivers.WELVAREX7.Enums;
-using SampleProject.Model.Adjustor;
 using SampleProject.Model.Alarm;
-using SampleProject.Model.Command;
 using SampleProject.Model.Common;
 using SampleProject.Model.DeviceInformation;
-using SampleProject.Model.History;
-using SampleProject.Model.ItemManager;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
 using SampleProject.Model.MotorAutoSetupControl;
@@ -31,7 +25,7 @@ using SampleProject.Model.WaveGraphic;
 using SampleProject.Types.Enums;
 using SampleProject.UserControls;
 using SampleProject.UserControls.Pt7DeviceTree;
-using SampleProject.Common;
+using SampleProject.Drivers.WELVAREX7.A6Command;
 
 namespace SampleProject.Model.Device
 {

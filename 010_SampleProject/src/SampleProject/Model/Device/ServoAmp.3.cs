@@ -7,9 +7,7 @@ using SampleProject.Drivers.PANATERM7.A7Command.C7Model;
 using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.A7StandardTuning;
 using SampleProject.Model.Common;
-using SampleProject.Model.Communication;
 using SampleProject.Model.CommunicationSetting;
-using SampleProject.Model.Device.Option;
 using SampleProject.Model.Linear;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
@@ -20,6 +18,7 @@ using SampleProject.ViewModel;
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using SampleProject.Drivers.WELVAREX7.A6Command;
 
 namespace SampleProject.Model.Device
 {

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using SampleProject.Model.Alarm;
-using SampleProject.Model.GainTuning;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
 using SampleProject.Model.WaveGraphic;
@@ -10,23 +9,14 @@ using SampleProject.UserControls.Pt7DeviceTree;
 using SampleProject.Utility;
 using SampleProject.ViewModel;
 
-using CyleVik.Communication;
-using CyleVik.Converter;
 using CyleVik.Models;
 using CyleVik.Types.Enums;
-using CyleVik.Utility;
-using CyleVik.ViewModel;
 
-using SampleProject.Model.Device.Common;
-using SampleProject.Communication;
-using SampleProject.Model.IO;
 using SampleProject.Model.Monitor;
-using SampleProject.Model.PartsDefinition;
 using SampleProject.Model.ParameterSettings;
 using SampleProject.Types.Enums;
 using SampleProject.ViewModel.Monitor;
 using SampleProject.Model.FrequencyCharacteristic;
-using SampleProject.Types.Constants;
 
 namespace SampleProject.Model.Device
 {

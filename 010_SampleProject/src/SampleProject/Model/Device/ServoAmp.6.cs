@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using SampleProject.Common;
 using SampleProject.Drivers.PANATERM7.A6Command;
 using SampleProject.Model.Logs;
 using SampleProject.Model.ParameterSettings;
@@ -20,7 +19,6 @@ using static SampleProject.Model.A7StandardTuning.A7TuningResult;
 using static SampleProject.Model.A7StandardTuning.A7TuningParameter;
 using static SampleProject.Types.Enums.MotorTypeHeader;
 using SampleProject.Drivers.PANATERM7;
-using SampleProject.UserControls.Pt7DeviceTree.Command;
 using System.ComponentModel;
 
 namespace SampleProject.Model.Device

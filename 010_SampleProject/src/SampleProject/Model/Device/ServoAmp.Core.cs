@@ -60,6 +60,7 @@ namespace SampleProject.Model.Device
         private int fftProgress;
         private readonly object pollingLock = new object();
         private readonly object fftPollinglock = new object();
+        private readonly MotorAutoSetupControl.MotorAutoSetupControl motorAutoSetupControl = Managers.PanatermManager.Instance.MotorAutoSetupControl;
         private readonly List<(int Id, long Value)> modifiedList = new List<(int Id, long Value)>();
         #endregion
 
@@ -174,7 +175,7 @@ namespace SampleProject.Model.Device
 
         #region 機種・状態
         /// <summary>A6系のアンプか</summary>
-        public bool IsA6 => this is A6ServoAmp;
+        public bool IsA6 { get; protected set; }
 
         /// <summary>モック通信のアンプか</summary>
         public bool IsMock => this.Comm is MockCom;
@@ -200,6 +201,9 @@ namespace SampleProject.Model.Device
 
         /// <summary>モータの最大数</summary>
         public virtual int MaxMotorCount => 1;
+
+        /// <summary>EEPROM初期化領域の状態</summary>
+        public EepromInitRegionState EepromInitRegionState { get; set; } = EepromInitRegionState.Uncheck;
 
         /// <summary>ポーリング中か</summary>
         public bool IsPolling { get; set; }
@@ -366,7 +370,7 @@ namespace SampleProject.Model.Device
         }
 
         /// <summary>アイコン</summary>
-        public ImageSource Icon => null;
+        public virtual ImageSource Icon => null;
 
         /// <summary>有効状態</summary>
         public bool IsEnabled

@@ -1,8 +1,6 @@
-using SampleProject.Model.DeviceSetting;
 using SampleProject.Model.WaveGraphic;
 using System.Windows.Media;
 using System.Windows;
-using SampleProject.ViewModel.DeviceSetting;
 using SampleProject.ViewModel.WaveGraphic;
 using System.Linq.Expressions;
 

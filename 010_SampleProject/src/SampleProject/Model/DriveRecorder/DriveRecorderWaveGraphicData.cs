@@ -13,7 +13,7 @@ namespace SampleProject.Model.DriveRecorder
             : base(type, index, ampOrFileName, time, timeStamp, productId, sequenceNo)
         {
             // Only graph data keeps its given index; any other type is fixed at 1.
-            Index = type == DataType.Graph ? index : 1;
+            Index = type == DataType.Measurement ? index : 1;
             Type = type;
             if (Type == DataType.File)
             {

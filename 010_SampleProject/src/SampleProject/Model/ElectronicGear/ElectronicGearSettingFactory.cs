@@ -1,5 +1,6 @@
 using SampleProject.Model.Device;
 using SampleProject.Model.Logs;
+using SampleProject.Types.Enums;
 
 namespace SampleProject.Model.ElectronicGear
 {

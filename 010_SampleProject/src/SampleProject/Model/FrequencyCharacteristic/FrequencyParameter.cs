@@ -453,7 +453,7 @@ namespace SampleProject.Model.FrequencyCharacteristic
         /// </summary>
         /// <param name="ampProductNo">アンプ型番</param>
         /// <param name="isA6">A6か</param>
-        public FrequencyParameter(string ampProductNo, bool isA6)
+        public FrequencyParameter(string ampProductNo, bool isA6 = false)
         {
             AmpProductNo = ampProductNo;
 

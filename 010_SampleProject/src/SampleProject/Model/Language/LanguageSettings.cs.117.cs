@@ -1,7 +1,6 @@
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
 using SampleProject.Model.ParameterSettings;
-using SampleProject.ViewModel.ModelessDialogViewModel;
 using System.Globalization;
 using System.Reflection;
 

@@ -6,11 +6,7 @@ using System.Reflection;
 using System.Text;
 using System.Diagnostics;
 using SampleProject.Model.Logs;
-using SampleProject.Model.Logs.Utils;
 using SampleProject.Model.ParameterSettings;
-using SampleProject.Model.EvaluationModels;
-using SampleProject.Model.Driver;
-using SampleProject.Model.View;
 using SampleProject.Model.Managers;
 
 namespace SampleProject.Model.Logs

@@ -370,13 +370,17 @@ namespace SampleProject.Model.Managers
                 : int.TryParse(text, System.Globalization.NumberStyles.HexNumber, null, out var value) ? value : 0;
         }
 
-        /// <summary>パラメータ定義</summary>
-        public List<Parameter> GetParameterDB(string productNo) =>
-            this.Select<ParametersEntity>(productNo)?.Select(e => new Parameter(e.ParameterId, e.ParentId, e.FromBit, (short)e.BitLength, (byte)e.IsRtex,
+        /// <summary>パラメータ定義（入出力設定の表にあるパラメータは IsIo）</summary>
+        public List<Parameter> GetParameterDB(string productNo)
+        {
+            var ioIds = new HashSet<int>((this.Select<IOSettingParamsEntity>(productNo) ?? new List<IOSettingParamsEntity>()).Select(e => e.ParameterId));
+            return this.Select<ParametersEntity>(productNo)?.Select(e => new Parameter(e.ParameterId, e.ParentId, e.FromBit, (short)e.BitLength, (byte)e.IsRtex,
                 e.Name, e.ObjectCode, e.ObjectName, e.Unit, e.Min, e.Max, e.Value, (ushort)e.Attribute, e.Type, e.Message, e.Items, e.IncreaseValue,
                 e.IsPosition, e.IsSpeed, e.IsTorque, e.IsFullClose, e.IsAlermAndWarning, e.IsAmpParam, e.IsFitGainRelation, e.IsEnable,
                 e.IsFitGain2InitParameter, e.IsFitGain2UpdateParameter, e.IsFitGain2BackupParameter, e.IsObjectEEP, e.AnalogAdjustmentType,
-                e.IsModbus, e.FrequencyCharacteristicParameterType, ParseIndex(e.ObjectIndex), ParseIndex(e.ObjectSubIndex), e.ObjectDataType, e.ObjectReadOnly, e.AITuningType)).ToList();
+                e.IsModbus, e.FrequencyCharacteristicParameterType, ParseIndex(e.ObjectIndex), ParseIndex(e.ObjectSubIndex), e.ObjectDataType, e.ObjectReadOnly, e.AITuningType)
+            { IsIo = ioIds.Contains(e.ParameterId) }).ToList();
+        }
 
         /// <summary>オブジェクト定義</summary>
         public List<EtherCATObject> GetObjects(string productNo) => this.Select<ObjectsEntity>(productNo)?.Select(e => new EtherCATObject(e)).ToList();
@@ -508,7 +512,7 @@ namespace SampleProject.Model.Managers
         /// <summary>エンコーダ</summary>
         public List<EncoderEntity> GetEncoderDB() => this.SelectCommon<EncoderEntity>() ?? new List<EncoderEntity>();
         /// <summary>製品情報</summary>
-        public List<ProductInfoEntity> GetProductInfoDB() => this.SelectCommon<ProductInfoEntity>() ?? new List<ProductInfoEntity>();
+        public List<ViewModel.AmpConnect.AmpProductInfo> GetProductInfoDB() => (this.SelectCommon<ProductInfoEntity>() ?? new List<ProductInfoEntity>()).Select(e => new ViewModel.AmpConnect.AmpProductInfo(e)).ToList();
         /// <summary>ゲインテーブル</summary>
         public List<GainTable> GetGainTable(string productNo) => this.Select<GainTableEntity>(productNo)?.Select(e => new GainTable(e)).ToList();
         /// <summary>ブロック動作のパラメータ</summary>
@@ -520,7 +524,7 @@ namespace SampleProject.Model.Managers
             this.Select<FrequencyDataEntity>(productNo)?.OrderBy(x => x.Index)
                 .Select(x => (double)(typeof(FrequencyDataEntity).GetProperty("Rate" + samplingRate)?.GetValue(x) ?? 0d)) ?? Enumerable.Empty<double>();
         /// <summary>AIチューニングのパラメータ設定</summary>
-        public List<AiParameterSettingsEntity> GetAiParameterSettings(string productNo) => this.Select<AiParameterSettingsEntity>(productNo);
+        public List<AiParameterSettings> GetAiParameterSettings(string productNo) => this.Select<AiParameterSettingsEntity>(productNo)?.Select(e => new AiParameterSettings(e)).ToList();
         /// <summary>RTEXコード</summary>
         public List<RtexCode> GetRtexCodesDB(string productNo) => this.Select<RtexCodesEntity>(productNo)?.Select(e => new RtexCode(e)).ToList();
         /// <summary>RTEX通信エラー</summary>

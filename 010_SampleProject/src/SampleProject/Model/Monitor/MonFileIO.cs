@@ -12,7 +12,6 @@ using SampleProject.Model.Managers;
 using SampleProject.Types.Enums;
 using SampleProject.Utility;
 using SampleProject.ViewModel.Monitor;
-using SampleProject.Common;
 using static SampleProject.Model.Device.Motor;
 using SampleProject.Model.ParameterSettings;
 using System.Text.RegularExpressions;
@@ -1194,7 +1193,7 @@ namespace SampleProject.Model.Monitor
                         }
 
                         //モニタ機能ではアンプ側のパラメータ情報は見る必要がないので製品RevもBlankで問題ない
-                        amp.UpdateForOffline(productNoArray[i], serialNoArray[i], string.Empty, isParamDefSupport: true, null, id);
+                        amp.UpdateForOffline(productNoArray[i], serialNoArray[i], string.Empty, isLoadParameter: true, null, id);
                         amp.Childs[0].LinearAmpType = type;
 
                         // A display name is split at the first "_". Digits before it give the
@@ -1239,7 +1238,7 @@ namespace SampleProject.Model.Monitor
                 if (SeriesInfo.Instance.IsA6(productNoArray[0]))
                 {
                     var dev = new A6ServoAmp(null) { IsReplayDummy = true };
-                    dev.UpdateForOffline(productNoArray[0], amp[1], string.Empty, isParamDefSupport: true, null, "");
+                    dev.UpdateForOffline(productNoArray[0], amp[1], string.Empty, isLoadParameter: true, null, "");
                     InitAmpMonitorArray(dev, singlLabelType, monitorDisplayTypes);
                     ampList.Add(dev);
 

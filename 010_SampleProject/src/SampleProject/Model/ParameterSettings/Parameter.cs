@@ -11,6 +11,13 @@ namespace SampleProject.Model.ParameterSettings
         /// <summary>ユーザーパラメータの最後の分類番号</summary>
         public const int UserParameterFinalAssortment = 15;
 
+        // 属性のビット（本体プログラムの ATR_* と同じ値）
+        private const int AttributeValidReboot = 0x0010;
+        private const int AttributeNotUse = 0x0080;
+        private const int AttributeReadOnly = 0x0100;
+        private const int AttributeConfig = 0x1000;
+        private const int AttributePara32 = 0x8000;
+
         private long value;
 
         /// <summary>値の変更を通知するデリゲート</summary>
@@ -37,6 +44,16 @@ namespace SampleProject.Model.ParameterSettings
             {
                 this.ReadWorkBuffer = null;
             }
+        }
+
+        /// <summary>ファイルにだけあるパラメータ（定義なし）を、IDと値から作る</summary>
+        public Parameter(DeviceInformation.ParameterSetting setting)
+        {
+            this.Id = setting.Id;
+            this.value = setting.Value;
+            this.Name = Properties.Resources.ForManufacturerUse;
+            this.Attribute = AttributePara32;
+            this.AddUndefParam = true;
         }
 
         /// <summary>定義を指定して作る（データベースの列順）</summary>
@@ -134,20 +151,61 @@ namespace SampleProject.Model.ParameterSettings
         public long Max { get; set; }
         /// <summary>属性</summary>
         public int Attribute { get; set; }
-        /// <summary>データサイズ（属性の下位ビット、バイト数）</summary>
-        public int Size => (this.Attribute & 0x0F) == 0 ? 4 : this.Attribute & 0x0F;
+        /// <summary>データサイズ（バイト数：32ビットの属性なら4、ほかは2）</summary>
+        public int Size => (this.Attribute & AttributePara32) != 0 ? 4 : 2;
+        /// <summary>読み取り専用か</summary>
+        public bool IsReadOnly => (this.Attribute & AttributeReadOnly) != 0;
+        /// <summary>使わないパラメータか</summary>
+        public bool IsUnuse => (this.Attribute & AttributeNotUse) != 0;
+        /// <summary>編集できるか</summary>
+        public bool CanEdit => !this.IsReadOnly && !this.IsUnuse;
+        /// <summary>ファイルに保存するか</summary>
+        public bool IsEnableSave => !this.IsUnuse;
+        /// <summary>オブジェクトとして読み取り専用か</summary>
+        public bool IsObjectReadOnlyAttrib => this.ObjectReadOnly != 0;
+        /// <summary>EtherCATのオブジェクトか</summary>
+        public bool IsEtherCATObject => this.ParameterType == ParameterType.OBJECT;
+        /// <summary>入出力（ピン割付）のパラメータか</summary>
+        public bool IsIo { get; set; }
+        /// <summary>定義のないIDのために足したパラメータか</summary>
+        public bool AddUndefParam { get; set; }
+        /// <summary>コンフィグ時だけ登録するパラメータか</summary>
+        public bool SetRegistOnlyConfigParam { get; set; }
+        /// <summary>プリセットのお気に入りか</summary>
+        public bool IsPresetFavorite { get; set; }
+        /// <summary>並べ替えの順（ID順）</summary>
+        public int Sorter => this.Id;
         /// <summary>型</summary>
         public int Type { get; set; }
         /// <summary>入力の型</summary>
         public InputTypes InputType => string.IsNullOrEmpty(this.Items) ? InputTypes.INT : InputTypes.ENUM;
-        /// <summary>再起動の要否</summary>
-        public RebootAttribute RebootAttribute { get; set; } = RebootAttribute.None;
+        /// <summary>再起動の要否（属性のコンフィグ・電源再投入のビット）</summary>
+        public RebootAttribute RebootAttribute =>
+            (this.Attribute & AttributeConfig) != 0 ? RebootAttribute.Config : (this.Attribute & AttributeValidReboot) != 0 ? RebootAttribute.Reset : RebootAttribute.None;
         /// <summary>説明</summary>
         public string Message { get; set; } = string.Empty;
         /// <summary>選択肢（改行区切り）</summary>
         public string Items { get; set; } = string.Empty;
         /// <summary>選択肢</summary>
-        public string[] SelectItems => string.IsNullOrEmpty(this.Items) ? new string[0] : this.Items.Split(new[] { "\r\n", "\n", "," }, StringSplitOptions.None);
+        public string[] SelectItems => string.IsNullOrEmpty(this.Items) ? new string[0] : this.Items.Replace("\r\n", "\n").Split('\n', '\r');
+        /// <summary>説明（改行をそろえたもの）</summary>
+        public string ParameterMessage => (this.Message ?? string.Empty).Replace("\r\n", "\n").Replace("\r", "\n");
+        /// <summary>表示するパラメータ番号（ユーザー・システムは Pr分類.番号、オブジェクトはオブジェクトのコード）</summary>
+        public string ParameterDisplayCode => this.ParameterType == ParameterType.OBJECT ? this.ObjectCode : $"Pr{this.Assrotment}.{this.No:00}";
+        /// <summary>表示名（パラメータ番号を含まない）</summary>
+        public string DisplayNameWithoutObjectCode => this.Name;
+        /// <summary>単位つきの名前</summary>
+        public string NameWithUnit => string.IsNullOrEmpty(this.Unit) || this.Unit == "-" ? this.Name : $"{this.Name}[{this.Unit}]";
+        /// <summary>小数点以下の桁数（増分から）</summary>
+        public int? DecimalPlaces
+        {
+            get
+            {
+                var text = this.IncreaseValue.ToString(System.Globalization.CultureInfo.InvariantCulture);
+                var point = text.IndexOf('.');
+                return point < 0 ? 0 : text.Length - point - 1;
+            }
+        }
         /// <summary>増分</summary>
         public double IncreaseValue { get; set; } = 1;
         public int IsPosition { get; set; }
@@ -224,6 +282,53 @@ namespace SampleProject.Model.ParameterSettings
             }
         }
 
+        /// <summary>単位つきの数値（値×増分）</summary>
+        public double NumericValue
+        {
+            get { return this.Value * this.IncreaseValue; }
+            set { this.Value = (long)Math.Round(value / (this.IncreaseValue == 0 ? 1 : this.IncreaseValue)); }
+        }
+
+        /// <summary>名前・説明・選択肢・単位を置き換える（モータ種別の定義など）</summary>
+        public void ConvertParameter(string name, string message, string[] selectItems, string unit)
+        {
+            this.Name = name;
+            this.Message = message;
+            this.Items = selectItems == null ? string.Empty : string.Join("\n", selectItems);
+            this.Unit = unit;
+        }
+
+        /// <summary>最大値と最小値を置き換える</summary>
+        public void UpdateMaxAndMin(long max, long min)
+        {
+            this.Max = max;
+            this.Min = min;
+        }
+
+        /// <summary>属性を置き換える</summary>
+        public void UpdateAttribute(int attribute)
+        {
+            this.Attribute = attribute;
+        }
+
+        /// <summary>コンフィグの属性を外す</summary>
+        public void RemoveConfigAttribute()
+        {
+            this.Attribute &= ~AttributeConfig;
+        }
+
+        /// <summary>値が変わっていなくても変更を通知する</summary>
+        public void ForceOnPropertyChanged()
+        {
+            this.ParameterValueChangeEventHandler?.Invoke(this);
+        }
+
+        /// <summary>メーカー使用のパラメータか</summary>
+        public bool CheckManufacturerUse()
+        {
+            return this.Name == Properties.Resources.ForManufacturerUse;
+        }
+
         /// <summary>値が範囲内か</summary>
         public bool IsInRange(long v) => v >= this.Min && v <= this.Max;
 
@@ -231,7 +336,7 @@ namespace SampleProject.Model.ParameterSettings
         {
             foreach (var property in typeof(Parameter).GetProperties())
             {
-                if (property.CanWrite && property.GetIndexParameters().Length == 0 && property.Name != nameof(this.ParameterId) && property.Name != nameof(this.IsEnable) && property.Name != nameof(this.DisplayValue))
+                if (property.CanWrite && property.GetIndexParameters().Length == 0 && property.Name != nameof(this.ParameterId) && property.Name != nameof(this.IsEnable) && property.Name != nameof(this.DisplayValue) && property.Name != nameof(this.NumericValue))
                 {
                     property.SetValue(this, property.GetValue(source));
                 }

@@ -1,5 +1,5 @@
 using SampleProject.Drivers;
-using SampleProject.Drivers.PANATERM7.CommandDatas;
+using SampleProject.Drivers.WELVAREX7;
 using SampleProject.Drivers.PANATERM7.A6Command;
 using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Types.Enums;

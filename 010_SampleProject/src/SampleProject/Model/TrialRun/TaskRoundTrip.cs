@@ -1,7 +1,7 @@
 #region
 
 using SampleProject.Drivers;
-using SampleProject.Drivers.PANATERM7.CommandDatas;
+using SampleProject.Drivers.WELVAREX7;
 using System.Diagnostics;
 using System;
 using SampleProject.Model.Logs;

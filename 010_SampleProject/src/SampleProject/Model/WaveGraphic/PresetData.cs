@@ -10,7 +10,6 @@ using SampleProject.Model.Managers;
 using SampleProject.Model.Entity;
 using SampleProject.Model.Device;
 using SampleProject.Model.ParameterSettings;
-using SampleProject.Model.SettingsFile;
 using SampleProject.Utility;
 
 namespace SampleProject.Model.WaveGraphic

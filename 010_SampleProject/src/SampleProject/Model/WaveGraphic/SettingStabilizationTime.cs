@@ -2,17 +2,13 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using ConetCommon;
-using ConetCommon.ConetCommon;
 using SolveRex;
-using SolveRex.Commands;
 using SolveRex.ViewModel;
 using SampleProject.Model;
 using SampleProject.Model.Logs;
 using SampleProject.Utility;
 using SampleProject.ViewModel.Alarm;
 using SampleProject.ViewModel.WaveGraphic;
-using SampleProject.Views.Dialog;
-using SampleProject.Views.FullMonitor;
 
 namespace SampleProject.Model.WaveGraphic
 {

@@ -1,6 +1,5 @@
 using System.Runtime.Serialization;
 using SampleProject.ViewModel.WaveGraphic;
-using PTCommon;
 using SampleProject.Types.Enums;
 
 namespace SampleProject.Model.WaveGraphic

@@ -8,7 +8,7 @@ namespace SampleProject.Model.WaveGraphic
     {
         public ViewParameterInfo() { }
 
-        public ViewParameterInfo(WaveGraphicData.LightParameter lightParameter, System.Collections.Generic.List<ParameterSettings.Parameter> dbParams, System.Collections.Generic.List<ParameterSettings.EtherCATObject> dbObjects, bool isDisplayObjectMode)
+        public ViewParameterInfo(WaveGraphicData.LightParameter lightParameter, System.Collections.Generic.List<ParameterSettings.Parameter> dbParams, System.Collections.Generic.List<ParameterSettings.EtherCATObject> dbObjects, bool isDisplayObjectIndex)
         {
             // If any argument is null, all four properties keep their empty strings.
             if (lightParameter == null || dbParams == null || dbObjects == null) { return; }
@@ -26,7 +26,7 @@ namespace SampleProject.Model.WaveGraphic
                 var param = dbParams.FirstOrDefault(x => x.Id == lightParameter.Id);
                 // The object name replaces the parameter name only in object display mode and only
                 // when the parameter is found in dbParams.
-                this.Name = param != null && isDisplayObjectMode ? param.ObjectName : lightParameter.Name;
+                this.Name = param != null && isDisplayObjectIndex ? param.ObjectName : lightParameter.Name;
                 this.ObjectIndex = param != null ? param.ObjectCode : Properties.FontIcon.Minus;
             }
             else

@@ -2,13 +2,13 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
-using SolveRex.Properties;
 using SolveRex.ViewModel;
 using SampleProject.Model.Logs;
 using SampleProject.Utility;
 using SampleProject.ViewModel.Alarm;
 using SampleProject.ViewModel.WaveGraphic;
 using _E = SampleProject.Properties.Resources;
+using SampleProject.Types.Enums;
 
 namespace SampleProject.Model.WaveGraphic
 {
@@ -41,6 +41,14 @@ namespace SampleProject.Model.WaveGraphic
             /// 解析シミュレーションを行った結果データ
             /// </summary>
             Simulation,
+
+            FrequencyChara,
+
+            FREQUENCY_CHARACTERISTICS_AXIS,
+
+            GainSynthesisByA7Tuning,
+
+            MonitorSignal,
         }
 
         /// <summary>

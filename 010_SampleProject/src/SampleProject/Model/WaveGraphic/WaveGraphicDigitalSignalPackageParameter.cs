@@ -1,7 +1,6 @@
 using System;
 using System.Linq;
 using Newtonsoft.Json;
-using SampleProject.Types.Constants;
 using SampleProject.Types.Enums;
 
 namespace SampleProject.Model.WaveGraphic

@@ -1,9 +1,7 @@
 using System;
 using System.Linq;
-using SolveRex.Properties;
 using Newtonsoft.Json;
 using SampleProject.Model.Logs;
-using SampleProject.Types.Constants;
 using SampleProject.Types.Enums;
 
 namespace SampleProject.Model.WaveGraphic

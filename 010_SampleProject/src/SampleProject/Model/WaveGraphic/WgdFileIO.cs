@@ -989,7 +989,7 @@ namespace SampleProject.Model.WaveGraphic
       }
       byte result4;
       if (byte.TryParse(strArray4[1], out result4))
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = (int) result4;
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = result4;
       else
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1ターゲットにParseできない " + strArray4[1]));
@@ -998,7 +998,7 @@ namespace SampleProject.Model.WaveGraphic
       byte result5;
       // The filter is an index into TriggerFilterList and must be smaller than its count.
       if (byte.TryParse(strArray4[2], out result5) && (int) result5 < WelvarexManager.Instance.TriggerFilterList.Count)
-        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = (int) result5;
+        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = result5;
       else
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1FilterにParseできない " + strArray4[2]));
@@ -1044,7 +1044,7 @@ namespace SampleProject.Model.WaveGraphic
       }
       byte result8;
       if (byte.TryParse(strArray5[1], out result8))
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = (int) result8;
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = result8;
       else
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2ターゲットにParseできない " + strArray5[1]));
@@ -1052,7 +1052,7 @@ namespace SampleProject.Model.WaveGraphic
       }
       byte result9;
       if (byte.TryParse(strArray5[2], out result9) && (int) result9 < WelvarexManager.Instance.TriggerFilterList.Count)
-        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = (int) result9;
+        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = result9;
       else
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2FilterにParseできない " + strArray5[2]));
@@ -2035,7 +2035,7 @@ namespace SampleProject.Model.WaveGraphic
       }
       byte result8;
       if (byte.TryParse(strArray5[1], out result8))
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = (int) result8;
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = result8;
       else
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1ターゲットにParseできない " + strArray5[1]));
@@ -2053,7 +2053,7 @@ namespace SampleProject.Model.WaveGraphic
         waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = 0;
       }
       else
-        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = (int) result9;
+        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = result9;
       int result10;
       if (int.TryParse(strArray5[3], out result10))
         waveGraphicParameter.BootParameter.TriggerParameters[0].TrgLevels = result10;
@@ -2078,7 +2078,7 @@ namespace SampleProject.Model.WaveGraphic
       }
       byte result12;
       if (byte.TryParse(strArray6[1], out result12))
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = (int) result12;
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = result12;
       else
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2ターゲットにParseできない " + strArray6[1]));
@@ -2095,7 +2095,7 @@ namespace SampleProject.Model.WaveGraphic
         waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = 0;
       }
       else
-        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = (int) result13;
+        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = result13;
       int result14;
       if (int.TryParse(strArray6[3], out result14))
         waveGraphicParameter.BootParameter.TriggerParameters[1].TrgLevels = result14;

@@ -482,15 +482,16 @@ namespace SampleProject.Types.Enums
         Standard,
     }
 
+    /// <summary>トリガの組み合わせ（値はアンプへ送る値：1 Aのみ、2 Bのみ、3・4 両方）</summary>
     public enum TriggerCombination
     {
-        NONE,
-        No,
-        A_B_TRIGGER,
-        A_TRIGGER,
-        A_TRIGGER_AND_B_TRIGGER,
-        A_TRIGGER_OR_B_TRIGGER,
-        B_TRIGGER,
+        NONE = 0,
+        No = NONE,
+        A_TRIGGER = 1,
+        B_TRIGGER = 2,
+        A_TRIGGER_AND_B_TRIGGER = 3,
+        A_TRIGGER_OR_B_TRIGGER = 4,
+        A_B_TRIGGER = 5,
     }
 
 }
@@ -563,5 +564,20 @@ namespace SampleProject.Types.Enums
     {
         Case0,
         Case1,
+    }
+
+    /// <summary>ネットワーク経由のサーボオンを実行できるかの結果</summary>
+    public enum FftServoOnOffErrorType
+    {
+        Success,
+        NetworkTypeCheckError,
+        AnotherError,
+    }
+
+    /// <summary>トリガの平均化</summary>
+    public enum TriggerAveraging
+    {
+        Disable,
+        Enable,
     }
 }

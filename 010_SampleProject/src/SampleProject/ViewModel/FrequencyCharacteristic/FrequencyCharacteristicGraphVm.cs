@@ -3,9 +3,12 @@ using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.IO;
 using System.Linq;
+using OxyPlot;
+using OxyPlot.Series;
 using SampleProject.Model.Device;
 using SampleProject.Model.FrequencyCharacteristic;
 using SampleProject.Model.Managers;
+using SampleProject.Model.WaveGraphic;
 using SampleProject.Properties;
 using SampleProject.Types.Enums;
 using SampleProject.ViewModel.Pages;
@@ -20,6 +23,10 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
     public class FrequencyCharacteristicGraphVm : PageVmBase, IDeviceConnectionChanged
     {
         #region Field
+
+        // ゲイン・位相のY軸のタグ
+        private const string GainAxisTag = "Gain";
+        private const string PhaseAxisTag = "Phase";
 
         // 掃引値をバインドするか
         private readonly bool isBindingSweepValues;
@@ -55,6 +62,10 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
         {
             this.isBindingSweepValues = isBindingSweepValues;
             this.isLoadFluctuationSuppression = isLoadFluctuationSuppression;
+            this.GainData.Init();
+            this.GainData.AddAxisY(GainAxisTag);
+            this.PhaseData.Init();
+            this.PhaseData.AddAxisY(PhaseAxisTag);
         }
 
         #endregion
@@ -105,6 +116,16 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
             PanatermManager.Instance.FFTDatas
                 .Concat(PanatermManager.Instance.FFTAmpDatas)
                 .Concat(PanatermManager.Instance.SimulationFFTDatas);
+
+        /// <summary>
+        /// ゲインのグラフ
+        /// </summary>
+        public FrequencyCharacteristicPlot GainData { get; } = new FrequencyCharacteristicPlot(false, false);
+
+        /// <summary>
+        /// 位相のグラフ
+        /// </summary>
+        public FrequencyCharacteristicPlot PhaseData { get; } = new FrequencyCharacteristicPlot(false, false);
 
         /// <summary>
         /// 測定中か
@@ -276,6 +297,7 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
         {
             this.OnPropertyChanged(() => this.SelectedAmp);
             this.OnPropertyChanged(() => this.FrequencyDatas);
+            this.DrawFrequencyDatas();
         }
 
         /// <summary>
@@ -327,7 +349,7 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
         public void SetNotchSimulationWaveViewState(bool isView)
         {
             this.IsViewNotchSimulationWave = isView;
-            this.OnPropertyChanged(() => this.FrequencyDatas);
+            this.UpdateProperty();
         }
 
         /// <summary>
@@ -367,6 +389,46 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
             }
 
             this.UpdateProperty();
+        }
+
+        /// <summary>
+        /// 表示するデータのゲインと位相を周波数ごとに描く(シミュレーション波形は表示する時だけ)
+        /// </summary>
+        private void DrawFrequencyDatas()
+        {
+            List<FrequencyData> datas = this.FrequencyDatas
+                .Where(x => this.IsViewNotchSimulationWave || x.Type != WaveGraphicData.DataType.Simulation)
+                .ToList();
+            foreach (var (plot, axisTag) in new[] { (this.GainData, GainAxisTag), (this.PhaseData, PhaseAxisTag) })
+            {
+                foreach (string lineTag in plot.PlotModel.Series.Select(x => (string)x.Tag).Where(x => !datas.Any(d => d.LineTag == x)).ToList())
+                {
+                    plot.DeleteLine(axisTag, lineTag);
+                }
+            }
+
+            foreach (FrequencyData data in datas)
+            {
+                OxyColor color = OxyColor.FromArgb(data.LineColor.A, data.LineColor.R, data.LineColor.G, data.LineColor.B);
+                DrawLine(this.GainData, GainAxisTag, data, data.Gain1List, color);
+                DrawLine(this.PhaseData, PhaseAxisTag, data, data.Phase1List, color);
+            }
+
+            this.GainData.PlotModel.InvalidatePlot(true);
+            this.PhaseData.PlotModel.InvalidatePlot(true);
+        }
+
+        /// <summary>
+        /// 1つのデータの値を周波数ごとに描く
+        /// </summary>
+        private static void DrawLine(FrequencyCharacteristicPlot plot, string axisTag, FrequencyData data, List<double> values, OxyColor color)
+        {
+            LineSeries line = plot.AddLine(axisTag, data.LineTag, color, data.IsBold);
+            line.Points.Clear();
+            for (int i = 0; i < Math.Min(data.FreqList.Count, values.Count); i++)
+            {
+                line.Points.Add(new DataPoint(data.FreqList[i], values[i]));
+            }
         }
 
         #endregion

@@ -4,14 +4,12 @@ using System.Windows;
 
 using SolveRex;
 
-using SampleProject.Common;
 using SampleProject.Model.Device;
 using SampleProject.Model.Managers;
 using SampleProject.Properties;
 using SampleProject.Types.Enums;
 using SampleProject.ViewModel.Pages;
 
-using SerialCommunication;
 
 namespace SampleProject.ViewModel.FrequencyCharacteristic
 {

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using Conet.MotorLibrary;
 using SolveRex.ViewModel;
 using SampleProject.ViewModel.Dialogs;
 using System.Linq;

@@ -2,6 +2,8 @@ using SolveRex.ViewModel;
 using OxyPlot.Axes;
 using OxyPlot.Series;
 using SampleProject.Model.Managers;
+using SampleProject.Model.WaveGraphic;
+using static SampleProject.Model.Device.Motor;
 using SampleProject.ViewModel.Dialogs;
 using System;
 using System.Collections.Generic;

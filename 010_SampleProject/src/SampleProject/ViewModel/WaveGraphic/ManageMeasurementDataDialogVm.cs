@@ -6,7 +6,6 @@ using System.Windows;
 
 using SolveRex;
 using SolveRex.ViewModel;
-using SampleProject.Model.Connections;
 using SampleProject.Model.Managers;
 using SampleProject.Model.WaveGraphic;
 using SampleProject.Properties;

@@ -1,11 +1,10 @@
 using SolveRex;
-using SolveRex.MessageDialog;
+using static SolveRex.MessageDialog;
 using SolveRex.ViewModel;
 using SampleProject.Model.Device;
 using SampleProject.Model.Managers;
 using SampleProject.Model.WaveGraphic;
 using SampleProject.Properties;
-using SampleProject.View.Common;
 using SampleProject.ViewModel.Dialogs;
 using System.Collections.Generic;
 using System.Text.RegularExpressions;

@@ -10,24 +10,15 @@ using SampleProject.Model;
 using SampleProject.Model.Device;
 using SampleProject.Model.Managers;
 using SampleProject.Model.WaveGraphic;
-using SampleProject.Common;
-using SampleProject.Common.Settings;
-using SampleProject.Common.Errors;
-using SampleProject.Common.Packet;
-using SampleProject.Common.BackupRestore;
 using SampleProject.ViewModel.Pages;
-using SampleProject.ViewModel.Dialog.AutoGainAdjust;
-using SampleProject.ViewModel.Dialog.BackAndForth;
 using System.Windows.Controls;
 using System.Windows.Input;
 
 using SolveRex;
-using PTCommon.Common;
 
 using OxyPlot;
 using OxyPlot.Axes;
 using OxyPlot.Series;
-using SolveRex.Control.SignalCursolLabel;
 
 namespace SampleProject.ViewModel.WaveGraphic
 {

@@ -4,7 +4,6 @@ using Microsoft.Win32;
 using OxyPlot;
 using OxyPlot.Axes;
 using OxyPlot.Series;
-using OxyPlot.Wpf;
 using SampleProject.Model.Device;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;

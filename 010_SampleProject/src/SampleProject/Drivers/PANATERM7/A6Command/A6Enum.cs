@@ -287,6 +287,8 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
         /// <summary>
         /// Executing software reset between CPUs and FPGA
         /// </summary>
-        SoftReset = 0x01
+        SoftReset = 0x01,
+
+        None = 0xFF
     }
 }

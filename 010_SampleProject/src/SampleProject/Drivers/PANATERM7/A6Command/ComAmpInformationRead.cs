@@ -27,10 +27,10 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
         {
             // The first and third constructors pick user or maker error information from the
             // current maker-mode flag.
-            this.SystemMode = PanatermManager.Instance.IsMakerMode ? Types.Enums.System9FCommandStatus.ErrorIncidentalInformation_Manufacturer : Types.Enums.System9FCommandStatus.ErrorIncidentalInformation_User;
+            this.SystemMode = PanatermManager.Instance.IsMakerMode ? WELVAREX7.Enums.System9FCommandStatus.ErrorIncidentalInformation_Manufacturer : WELVAREX7.Enums.System9FCommandStatus.ErrorIncidentalInformation_User;
         }
 
-        public ComAmpInformationRead(Types.Enums.System9FCommandStatus systemMode)
+        public ComAmpInformationRead(WELVAREX7.Enums.System9FCommandStatus systemMode)
             : base(9, 15, 2, 82)
         {
             this.SystemMode = systemMode;
@@ -39,7 +39,7 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
         public ComAmpInformationRead(int historyNumber)
             : base(9, 15, 2, 82)
         {
-            this.SystemMode = PanatermManager.Instance.IsMakerMode ? Types.Enums.System9FCommandStatus.ErrorIncidentalInformation_Manufacturer : Types.Enums.System9FCommandStatus.ErrorIncidentalInformation_User;
+            this.SystemMode = PanatermManager.Instance.IsMakerMode ? WELVAREX7.Enums.System9FCommandStatus.ErrorIncidentalInformation_Manufacturer : WELVAREX7.Enums.System9FCommandStatus.ErrorIncidentalInformation_User;
             this.HistoryNumber = historyNumber;
         }
 
@@ -51,7 +51,7 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
         /// <summary>
         /// SytemMode
         /// </summary>
-        public Types.Enums.System9FCommandStatus SystemMode { get; private set; }
+        public WELVAREX7.Enums.System9FCommandStatus SystemMode { get; private set; }
 
         /// <summary>
         /// 履歴番号
@@ -87,27 +87,27 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             switch (this.SystemMode)
             {
                 // 異常発生時情報
-                case Types.Enums.System9FCommandStatus.ErrorIncidentalInformation_User:
-                case Types.Enums.System9FCommandStatus.ErrorIncidentalInformation_Manufacturer:
+                case WELVAREX7.Enums.System9FCommandStatus.ErrorIncidentalInformation_User:
+                case WELVAREX7.Enums.System9FCommandStatus.ErrorIncidentalInformation_Manufacturer:
                     // Field widths in bytes for the error-information layout. They total 80, so
                     // the fields span data[1] to data[80] and data[81] holds the result code.
                     sizeList = new int[] { 2, 2, 2, 2, 2, 4, 4, 4, 4, 4, 2, 2, 2, 2, 2, 2, 2, 2, 2, 2, 2, 2, 2, 2, 2, 2, 2, 2, 2, 2, 4, 2, 2, 2 };
                     break;
 
                 // 使用時間情報
-                case Types.Enums.System9FCommandStatus.LifeInformation:
+                case WELVAREX7.Enums.System9FCommandStatus.LifeInformation:
                     // Widths above 8 are decoded by ToInt64 from only their first 8 bytes; the
                     // rest of a 28- or 12-byte block is skipped.
                     sizeList = new int[] { 4, 2, 4, 4, 4, 2, 2, 4, 2, 4, 4, 2, 2, 28, 12 };
                     break;
 
                 // RTEX通信エラー情報
-                case Types.Enums.System9FCommandStatus.RTEXCommunicationError:
+                case WELVAREX7.Enums.System9FCommandStatus.RTEXCommunicationError:
                     sizeList = new int[] { 4, 4, 4, 4, 4, 60 };
                     break;
 
                 // 安全ユニット情報
-                case Types.Enums.System9FCommandStatus.SafetyUnitInformation:
+                case WELVAREX7.Enums.System9FCommandStatus.SafetyUnitInformation:
                     sizeList = new int[] { 4, 2, 4, 4, 66 };
                     break;
             }

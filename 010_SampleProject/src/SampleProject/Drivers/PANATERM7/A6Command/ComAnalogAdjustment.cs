@@ -1,6 +1,7 @@
 using System;
 using System.Text;
 using SampleProject.Types.Enums;
+using static SampleProject.Drivers.WELVAREX7.Enums;
 
 namespace SampleProject.Drivers.PANATERM7.A6Command
 {

@@ -4,7 +4,6 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
     using System.Collections.Generic;
     using System.Linq;
     using SampleProject.Drivers.PANATERM7.A6Command;
-    using SampleProject.Model.Generic;
 
     /// <summary>
     /// RTEX無通信監視リード.

@@ -31,7 +31,7 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
         public int SpeedTime { get; set; }
 
         /// <summary>現在位置</summary>
-        public int CurrentPosition { get; private set; }
+        public int CurrentPosition { get; set; }
 
         /// <summary>状態：動作中</summary>
         public bool ResultIsMoving { get; private set; }

@@ -2,6 +2,7 @@ namespace SampleProject.Drivers.PANATERM7.A7Command
 {
     using SampleProject.Drivers.WELVAREX7.A7Command;
     using System;
+    using SampleProject.Drivers.WELVAREX7;
 
     /// <summary>
     /// チャレンジレスポンス要求を行うコマンド (0xFF 0x01) を生成する。

@@ -2,6 +2,7 @@ namespace SampleProject.Drivers.PANATERM7.A7Command
 {
     using SampleProject.Drivers.WELVAREX7.A7Command;
     using System;
+    using SampleProject.Drivers.WELVAREX7;
 
     /// <summary>
     /// 認証ON要求を行うコマンド (0xFE 0x00) を生成する。

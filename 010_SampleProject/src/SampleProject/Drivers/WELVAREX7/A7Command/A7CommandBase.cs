@@ -1,6 +1,5 @@
 using System;
 
-using PTCommon.Types;
 
 namespace SampleProject.Drivers.WELVAREX7.A7Command
 {
@@ -22,7 +21,7 @@ namespace SampleProject.Drivers.WELVAREX7.A7Command
         /// <param name="parameterSize"></param>
         /// <param name="responseSizeLow"></param>
         /// <param name="responseSizeHigh"></param>
-        public A7CommandBase(byte commandCom, byte commandMode, ushort parameterSize, ushort responseSizeLow, ushort responseSizeHigh) : base(commandMode, commandCom, 9, 0)
+        public A7CommandBase(byte commandCom, byte commandMode, ushort parameterSize, ushort responseSizeLow = 0, ushort responseSizeHigh = 0) : base(commandMode, commandCom, 9, 0)
         {
             this.ParameterSize = parameterSize;
             this.SendSizeHigh = responseSizeHigh;

@@ -1,4 +1,3 @@
-using PTCommon.Types;
 using SampleProject.Model.Device;
 using SampleProject.Model.Managers;
 using SampleProject.Model.WaveGraphic;

@@ -1,12 +1,10 @@
 #region Using Directives
 
 using SampleProject.Model;
-using SampleProject.Model.Definition;
 using SampleProject.Model.Logs;
 using SampleProject.Model.ParameterSettings;
 using SampleProject.Model.Device;
 using SampleProject.Model.Managers;
-using SampleProject.Drivers.WELVAREX7.Definition;
 
 using System;
 using System.Collections.Generic;

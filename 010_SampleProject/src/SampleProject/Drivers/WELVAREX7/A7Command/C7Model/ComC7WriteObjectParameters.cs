@@ -4,7 +4,6 @@ using SampleProject.Model;
 using SampleProject.Model.Device;
 using SampleProject.Model.Logs;
 using SampleProject.Model.ParameterSettings;
-using SampleProject.Drivers.WELVAREX7.Definition;
 using System;
 using System.Collections.Generic;
 using System.Linq;

@@ -1,0 +1,11 @@
+using System.Windows;
+
+namespace SampleProject
+{
+    /// <summary>
+    /// アプリケーション（MainWindow を開く）
+    /// </summary>
+    public partial class App : Application
+    {
+    }
+}
