@@ -10,6 +10,7 @@ using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.AmpConnect;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
+using A7Command = SampleProject.Drivers.PANATERM7.A7Command;
 
 namespace SampleProject.Drivers
 {
@@ -345,7 +346,7 @@ namespace SampleProject.Drivers
                             // ComUnauthReq, and processing carries on with the reply.
                             switch (comCrypto.SecurityExtendedErrorCode)
                             {
-                                case SecurityExtendedErrorCode.None:
+                                case SecurityExtendedErrorCode.OK:
                                     // 何もしない
                                     break;
                                 case SecurityExtendedErrorCode.DataValidationFailed:
@@ -437,7 +438,7 @@ namespace SampleProject.Drivers
 
                         // Add data_validation_failed check of Authenticate and ChallengeRequest.
                         bool dataValidationFailed = false;
-                        if ((command is A7Command.ComAuthReq authCmd && authCmd.SecurityExtendedErrorCode == SecurityExtendedErrorCode.DataValidationFailed) ||
+                        if ((command is WELVAREX7.A7Command.ComAuthReq authCmd && authCmd.SecurityExtendedErrorCode == SecurityExtendedErrorCode.DataValidationFailed) ||
                             (command is A7Command.ComChallengeRequest challengeRequest && challengeRequest.SecurityExtendedErrorCode == SecurityExtendedErrorCode.DataValidationFailed))
                         {
                            dataValidationFailed = true;
@@ -572,7 +573,7 @@ namespace SampleProject.Drivers
                 return false;
             }
 
-            if (command is A7Command.A7CommandBase)
+            if (command is WELVAREX7.A7Command.A7CommandBase)
             {
                 // A7 commands pass only when byte 5 is 0x00 or 0xFF. Other commands pass only when
                 // the low nibble of byte 2 is 0. A buffer too short to hold that byte is blocked.

@@ -10,7 +10,7 @@ namespace SampleProject.Drivers
     /// </summary>
     public class CdcConnector : IDisposable
     {
-        private readonly int retryCount;
+        private readonly uint retryCount;
         private readonly int readIntervalTimeout;
         private readonly int readTotalTimeout;
         private SerialPort port;
@@ -18,7 +18,7 @@ namespace SampleProject.Drivers
         /// <summary>
         /// リトライ回数、読込み間隔のタイムアウト(ms)、読込み全体のタイムアウト(ms)を指定して作成する
         /// </summary>
-        public CdcConnector(int retryCount, int readIntervalTimeout, int readTotalTimeout)
+        public CdcConnector(uint retryCount, int readIntervalTimeout, int readTotalTimeout)
         {
             this.retryCount = retryCount;
             this.readIntervalTimeout = readIntervalTimeout;

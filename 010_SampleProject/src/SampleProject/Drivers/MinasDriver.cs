@@ -126,7 +126,7 @@ namespace SampleProject.Drivers
         }
 
 
-        public byte[] SendAndReceive(PANATERM7.CommandBase command, byte[] sendData)
+        public byte[] SendAndReceive(WELVAREX7.CommandBase command, byte[] sendData)
         {
             // The receive buffer covers both the header and the payload.
             byte[] recvData = new byte[command.RecieveDataSize + command.HeaderSize];
@@ -141,16 +141,16 @@ namespace SampleProject.Drivers
                     sendHandle.AddrOfPinnedObject(), (ushort)(command.RecieveDataSize + command.HeaderSize), recvHandle.AddrOfPinnedObject());
                 if (result == (uint)ComUsbResult.PTUDL_ER_OK)
                 {
-                    command.Result = PANATERM7.Enums.CommandResultTypes.OkResponse;
+                    command.Result = WELVAREX7.Enums.CommandResultTypes.OkResponse;
                 }
                 else
                 {
-                    command.Result = PANATERM7.Enums.CommandResultTypes.ErrorResponse;
+                    command.Result = WELVAREX7.Enums.CommandResultTypes.ErrorResponse;
                 }
             }
             catch (Exception ex)
             {
-                command.Result = PANATERM7.Enums.CommandResultTypes.Exception;
+                command.Result = WELVAREX7.Enums.CommandResultTypes.Exception;
                 P7Log.Print(P7LogTypes.Exception, ex.Message ?? "", 1);
             }
             finally

@@ -1713,5 +1713,17 @@ namespace SampleProject.Properties {
                 return ResourceManager.GetString("WriteModeUserParameter", resourceCulture);
             }
         }
+        
+        public static string MsgSetGearRatioForHighSpeedComm {
+            get {
+                return ResourceManager.GetString("MsgSetGearRatioForHighSpeedComm", resourceCulture);
+            }
+        }
+        
+        public static string MsgSetElectronicGearRatioRange {
+            get {
+                return ResourceManager.GetString("MsgSetElectronicGearRatioRange", resourceCulture);
+            }
+        }
     }
 }

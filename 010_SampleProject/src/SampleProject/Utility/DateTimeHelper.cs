@@ -17,7 +17,7 @@ namespace SampleProject.Utility
         /// DateTimeから取得した時刻情報をA7形式に変換
         /// </summary>
         /// <param name="dateTime">DateTime</param>
-        public static ulong ConvertDateTimeToTimeStampA7Format(DateTime dateTime)
+        public static ulong ConvertDateTimeToTimeStampA7Format(this DateTime dateTime)
         {
             // Converts to nanoseconds since 2000-01-01. One second after the base gives
             // 1,000,000,000. A date earlier than the base produces a negative value, which this

@@ -278,7 +278,7 @@ namespace SampleProject.Model.AITuning
                 case Types.Enums.AiTuningAdjustRangeLimitationType.MultiRange:
                     // With no condition the result is passed through, but the break still reaches
                     // the final clip, which overwrites these outputs.
-                    if (conditionFlag == RangeConditions.None)
+                    if (conditionFlag == RangeConditions.NoConditional)
                     {
                         resultLow = rangeLow;
                         resultHigh = rangeHigh;

@@ -82,7 +82,7 @@ namespace SampleProject.Model.AITuning
                 return MotorStatus.Stop;
             }
 
-            if (status == STEPStatus.ExecStop || status == STEPStatus.Initialize || status == STEPStatus.Pause
+            if (status == STEPStatus.ExecStop || status == STEPStatus.Prepare || status == STEPStatus.Pause
                 || status == STEPStatus.Moving || status == STEPStatus.Order || status == STEPStatus.Waiting)
             {
                 return MotorStatus.Stop;

@@ -34,11 +34,11 @@ namespace SampleProject.Model.Alarm
         /// <summary>現在のワーニング番号（0 はなし）</summary>
         public byte CurrentWarning { get; set; }
 
-        /// <summary>ワーニングのビット</summary>
-        public int WarningFlg { get; set; }
+        /// <summary>ワーニングのビット（32ビットずつ）</summary>
+        public int[] WarningFlg { get; set; } = new int[1];
 
-        /// <summary>ワーニングのビット（拡張）</summary>
-        public int WarningFlg2 { get; set; }
+        /// <summary>ワーニングのビット（拡張、32ビットずつ）</summary>
+        public int[] WarningFlg2 { get; set; } = new int[1];
 
         /// <summary>
         /// アラーム1件

@@ -94,7 +94,7 @@ namespace SampleProject.Model.BlockEditor
 
             // モータID取得
             BlockEditorManager.Instance.MotorType = TargetAmp.Childs[0].LinearAmpType ==
-                LinearAmplifierType.Disable ?
+                MotorType.Basic ?
                 MotorTypes.Rotary : MotorTypes.Linear;
 
             // パラメータ情報
@@ -234,7 +234,7 @@ namespace SampleProject.Model.BlockEditor
                     = type == WriteTypes.RAM ? WriteMode.RamOnly : WriteMode.RamAndRom;
                 // WriteTypes.RAM writes RAM only; every other type also writes ROM.
                 if (TargetAmp.WriteParameters(usedParams, writeMode)
-                    != ParameterCommandResult.Success)
+                    != ParameterWriteResult.Ok)
                 {
                     return false;
                 }

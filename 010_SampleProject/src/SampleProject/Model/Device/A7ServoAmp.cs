@@ -53,7 +53,7 @@ namespace SampleProject.Model.Device
 			this.EncoderInfo = new A7EncoderInfo(new Func<ICom>(base.GetCom));
 			this.AlarmAndWarnings = new AlarmAndWarningsInfo(this.alarmListLength, this.simultaneousAlarmListLength);
 			this.AmpInfo = new A7AmpInfo(new Func<ICom>(base.GetCom), new Func<string>(this.GetProductNo));
-			this.DriveRecorder = new DriveRecorder(new Func<ICom>(base.GetCom), new Func<string>(this.GetProductNo), new Func<int>(this.GetSequenceNo), new Func<string>(this.GetProductNo), new Func<Parameter, long, ParameterWriteResult>(this.WriteParameterToRAMAndROMSingle));
+			this.DriveRecorder = new DriveRecorder.DriveRecorder(new Func<ICom>(base.GetCom), new Func<string>(this.GetProductNo), new Func<int>(this.GetSequenceNo), new Func<string>(this.GetProductNo), new Func<Parameter, long, ParameterWriteResult>(this.WriteParameterToRAMAndROMSingle));
 			ICom com2 = base.Comm;
 			if (com2 != null)
 			{

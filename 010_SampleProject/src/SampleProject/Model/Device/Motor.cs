@@ -11,7 +11,7 @@ namespace SampleProject.Model.Device
     /// <summary>
     /// アンプに接続したモータのモデル（A6Motor/A7Motor の基底）
     /// </summary>
-    public class Motor : IDevice
+    public partial class Motor : IDevice
     {
         /// <summary>モータ種別</summary>
         public enum MotorType
@@ -38,6 +38,7 @@ namespace SampleProject.Model.Device
             ModeError,
             NotServoReady,
             RS,
+            RS485Error = RS,
             Used,
         }
 
@@ -81,7 +82,7 @@ namespace SampleProject.Model.Device
         public List<IDevice> Childs { get; set; } = new List<IDevice>();
 
         /// <summary>軸番号</summary>
-        public int AxisNo { get; set; }
+        public byte AxisNo { get; set; }
 
         /// <summary>モータ種別</summary>
         public MotorType Type { get; set; } = MotorType.Basic;
@@ -162,6 +163,22 @@ namespace SampleProject.Model.Device
             return true;
         }
 
+        /// <summary>オフラインにする（モータ種別の名前があればその種別にし、isLoadParameter なら設定を表示用に写す）</summary>
+        public bool UpdateForOffline(string productNo, string serialNo, string nickName, ProjectFile.ServoAmpVersionInfo versionInfo, string motorType, bool isLoadParameter)
+        {
+            if (!string.IsNullOrEmpty(motorType) && Enum.TryParse(motorType, out MotorType type))
+            {
+                this.LinearAmpType = type;
+            }
+
+            if (isLoadParameter)
+            {
+                this.CopySettingToDisplay();
+            }
+
+            return this.UpdateForOffline(productNo, serialNo, nickName);
+        }
+
         /// <summary>接続された</summary>
         public bool Connected()
         {
@@ -189,13 +206,26 @@ namespace SampleProject.Model.Device
             this.IsReadParamCompleted = true;
         }
 
-        /// <summary>設定中のパラメータを表示用に写す</summary>
-        public void CopySettingToDisplay(bool readDone = true)
+        /// <summary>設定中のパラメータを表示用に写す（IDを指定したときはそのパラメータだけ）</summary>
+        public void CopySettingToDisplay(List<int> readDone = null)
         {
-            this.DisplayParameters = this.SettingParameters.Select(p => new Parameter(p, false, false)).ToList();
-            if (readDone)
+            if (readDone == null)
             {
-                this.SetReadParamCompleted();
+                this.DisplayParameters = this.SettingParameters.Select(p => new Parameter(p, false, false)).ToList();
+                return;
+            }
+
+            foreach (var setting in this.SettingParameters.Where(p => readDone.Contains(p.Id)))
+            {
+                var index = this.DisplayParameters.FindIndex(p => p.Id == setting.Id);
+                if (index >= 0)
+                {
+                    this.DisplayParameters[index] = new Parameter(setting, false, false);
+                }
+                else
+                {
+                    this.DisplayParameters.Add(new Parameter(setting, false, false));
+                }
             }
         }
 

@@ -25,7 +25,6 @@ using SampleProject.ViewModel;
 using SampleProject.ViewModel.Alarm;
 using SampleProject.ViewModel.Monitor;
 using SampleProject.ViewModel.ParameterSettings;
-using NewGatherType = SampleProject.Common.NewGatherType;
 
 namespace SampleProject.Model.Device
 {

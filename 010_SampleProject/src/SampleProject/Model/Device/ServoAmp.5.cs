@@ -10,7 +10,6 @@ using SampleProject.Utility;
 using SampleProject.ViewModel;
 
 using CyleVik.Models;
-using CyleVik.Types.Enums;
 
 using SampleProject.Model.Monitor;
 using SampleProject.Model.ParameterSettings;

@@ -16,8 +16,6 @@ using System.Security.Cryptography;
 using SampleProject.ViewModel.WaveGraphic;
 using SampleProject.Model.FrequencyCharacteristic;
 using static SampleProject.Model.A7StandardTuning.A7TuningResult;
-using static SampleProject.Model.A7StandardTuning.A7TuningParameter;
-using static SampleProject.Types.Enums.MotorTypeHeader;
 using SampleProject.Drivers.PANATERM7;
 using System.ComponentModel;
 
@@ -298,7 +296,7 @@ namespace SampleProject.Model.Device
             errCode = step.ErrorResultCode;
             // The call counts as failed only when the result is not Success and no error code was
             // returned. A non-zero error code is passed out through errCode instead.
-            if (step.Result != DriverResult.Success && step.ErrorResultCode == 0)
+            if (step.Result != CommandResultTypes.OkResponse && step.ErrorResultCode == 0)
             {
                 sendResult = false;
             }
@@ -486,7 +484,7 @@ namespace SampleProject.Model.Device
                 if (dip.Value != setting.Value)
                 {
                     modifiedList.Add((dip.Id, dip.Value));
-                    if (dip.RebootAttribute != RebootType.NONE)
+                    if (dip.RebootAttribute != RebootAttribute.None)
                     {
                         // The flag is only ever set to true here, never reset. The caller must
                         // pass it in as false.
@@ -598,7 +596,7 @@ namespace SampleProject.Model.Device
             // This walks the list from the newest entry and shifts Index by one while each entry's
             // Index is below its position from the end (1, 2, …). It stops at the first entry that
             // is not, making room for the entry added below.
-            foreach (var d in WaveGraphicDataList.Reverse())
+            foreach (var d in WaveGraphicDataList.Reverse<WaveGraphicData>())
             {
                 if (d.Index >= index++)
                 {

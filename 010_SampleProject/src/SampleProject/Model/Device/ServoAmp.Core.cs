@@ -26,6 +26,21 @@ namespace SampleProject.Model.Device
     /// </summary>
     public partial class ServoAmp : IDevice
     {
+        /// <summary>
+        /// ステータスワード（6041h）のマスク、マスクした値、状態（CiA402 の状態の表し方。先に一致したものを採る）
+        /// </summary>
+        private static readonly List<(long Mask, long Value, PDSState State)> servoAmpStateMasks = new List<(long, long, PDSState)>
+        {
+            (0x004F, 0x0000, PDSState.NotReadyToSwitchOn),
+            (0x004F, 0x0040, PDSState.SwitchOnDisabled),
+            (0x006F, 0x0021, PDSState.ReadyToSwitchOn),
+            (0x006F, 0x0023, PDSState.SwitchedOn),
+            (0x006F, 0x0027, PDSState.OperationEnabled),
+            (0x006F, 0x0007, PDSState.QuickStopActive),
+            (0x004F, 0x000F, PDSState.FaultReactionActive),
+            (0x004F, 0x0008, PDSState.Fault),
+        };
+
         /// <summary>ユーザーパラメータの最後の番号</summary>
         protected const int USERPARAMFINALNUMBER = Parameter.UserParameterFinalAssortment;
 
@@ -75,7 +90,7 @@ namespace SampleProject.Model.Device
 
         #region 型定義
         /// <summary>接続状態変化のイベント</summary>
-        public event Action<object, int> ConnectionChanged;
+        public event ConnectionChangedEvent ConnectionChanged;
         /// <summary>サーボ状態変化のイベント</summary>
         public event ServoChengedEvent ServoChenged;
         /// <summary>リニアモータのアンプ種別更新イベント</summary>
@@ -107,7 +122,7 @@ namespace SampleProject.Model.Device
                     this.isOnline = value;
                     this.ConnectionState = value ? ConnectionStatus.Online : ConnectionStatus.Offline;
                     OnPropertyChanged(() => this.IsOnline);
-                    this.ConnectionChanged?.Invoke(this, value ? 1 : 0);
+                    this.ConnectionChanged?.Invoke(this, this);
                 }
             }
         }
@@ -273,6 +288,9 @@ namespace SampleProject.Model.Device
             get { return this.waveMeasurementStatus; }
             set { this.waveMeasurementStatus = value; OnPropertyChanged(() => this.WaveMeasurementStatus); }
         }
+
+        /// <summary>波形測定の状態の表示文字列</summary>
+        public string WaveMeasurementStatusText => this.WaveMeasurementStatus == WaveMeasurementStatus.Non ? string.Empty : this.WaveMeasurementStatus.ToString();
 
         /// <summary>波形測定の対象か</summary>
         public bool IsWaveGraphMeasurementTarget { get; set; }

@@ -37,10 +37,10 @@ namespace SampleProject.Model.FrequencyCharacteristic
             double[] inputData, double[] outputData1, double[] outputData2, double[] outputData3, string ampSerialNo, string motorSerialNo, int sequenceNo)
             : this(type, index, ampOrFileName, time, ampProductId, motorProductId, ampSerialNo, motorSerialNo, sequenceNo)
         {
-            this.InputDataList = inputData?.ToList() ?? new List<double>();
-            this.OutputData1List = outputData1?.ToList() ?? new List<double>();
-            this.OutputData2List = outputData2?.ToList() ?? new List<double>();
-            this.OutputData3List = outputData3?.ToList() ?? new List<double>();
+            this.InputDataList = inputData?.Select(v => (int)v).ToList() ?? new List<int>();
+            this.OutputData1List = outputData1?.Select(v => (int)v).ToList() ?? new List<int>();
+            this.OutputData2List = outputData2?.Select(v => (int)v).ToList() ?? new List<int>();
+            this.OutputData3List = outputData3?.Select(v => (int)v).ToList() ?? new List<int>();
         }
 
         /// <summary>モータの品番</summary>
@@ -54,13 +54,13 @@ namespace SampleProject.Model.FrequencyCharacteristic
         public FrequencyParameter FrequencyParameter { get; set; }
 
         /// <summary>入力の時刻歴波形</summary>
-        public List<double> InputDataList { get; set; } = new List<double>();
+        public List<int> InputDataList { get; set; } = new List<int>();
         /// <summary>出力1の時刻歴波形</summary>
-        public List<double> OutputData1List { get; set; } = new List<double>();
+        public List<int> OutputData1List { get; set; } = new List<int>();
         /// <summary>出力2の時刻歴波形</summary>
-        public List<double> OutputData2List { get; set; } = new List<double>();
+        public List<int> OutputData2List { get; set; } = new List<int>();
         /// <summary>出力3の時刻歴波形</summary>
-        public List<double> OutputData3List { get; set; } = new List<double>();
+        public List<int> OutputData3List { get; set; } = new List<int>();
 
         /// <summary>周波数</summary>
         public List<double> FreqList { get; set; } = new List<double>();

@@ -52,7 +52,7 @@ namespace SampleProject.Model.Managers
 
         #region デバイス
         /// <summary>編集中のデバイス</summary>
-        public ObservableCollection<ServoAmp> EditDevices { get; } = new ObservableCollection<ServoAmp>();
+        public List<ServoAmp> EditDevices { get; } = new List<ServoAmp>();
 
         /// <summary>検索で見つかったデバイス</summary>
         public List<ServoAmp> FoundDevices { get; } = new List<ServoAmp>();
@@ -294,8 +294,8 @@ namespace SampleProject.Model.Managers
         public List<string> TriggerFilterList { get; } = new List<string>();
         /// <summary>サンプリング周期</summary>
         public List<SamplingCycleInfo> SamplingCycles { get; } = new List<SamplingCycleInfo>();
-        /// <summary>倍率の一覧</summary>
-        public List<double> RateListItems { get; } = new List<double> { 1, 2, 2.5, 2 };
+        /// <summary>倍率の一覧（共通DBの RateListItems、なければ空）</summary>
+        public List<decimal> RateListItems => this.SelectCommon<RateListItemsEntity>()?.Select(e => new RateListItemInfo(e).Value).ToList() ?? new List<decimal>();
 
         /// <summary>安全機能のユーザー</summary>
         public List<UserInfo> SafetyUserInfos { get; } = new List<UserInfo>();
@@ -337,6 +337,9 @@ namespace SampleProject.Model.Managers
 
             return new SQLiteWrapper().Select<T>(path, TableName<T>(), where, args);
         }
+
+        /// <summary>品番のシリーズDBから、エンティティの名前の表を読む（DBが無ければ null）</summary>
+        public List<T> GetTableDB<T>(string productNo) => this.Select<T>(productNo);
 
         /// <summary>品番のシリーズDBから名前を指定して表を読む</summary>
         private List<T> SelectTable<T>(string productNo, string table)
@@ -478,7 +481,7 @@ namespace SampleProject.Model.Managers
         }
 
         /// <summary>エラー付加情報</summary>
-        public List<ErrorAdditionalInformationItem> GetErrorAdditionalInformationDB(string productNo) => this.Select<ErrorAdditionalInformationItem>(productNo, null);
+        public List<ErrorAdditionalInformationItem> GetErrorAdditionalInformationDB(string productNo) => this.Select<ErrorAdditionalInformationEntity>(productNo)?.Select(e => new ErrorAdditionalInformationItem(e)).ToList();
 
         /// <summary>ピン（パラメータごとにピンをまとめる）</summary>
         public List<PinParamInfo> GetPinsFromDbByProductNo(string productNo) =>

@@ -78,7 +78,7 @@ namespace SampleProject.Model.SafetySettings
         /// 実際のログイン情報に入れる処理
         /// </summary>
         /// <param name="loginUser"></param>
-        public bool ApplyLogin(Device.UserInfo loginUser)
+        public bool ApplyLogin(UserInfo loginUser)
         {
             // An empty role name means the role is not recognized; the login is refused and the
             // current state is left unchanged.
@@ -97,6 +97,6 @@ namespace SampleProject.Model.SafetySettings
             return true;
         }
 
-        private Device.UserInfo userInfo = new Device.UserInfo();
+        private UserInfo userInfo = new UserInfo();
     }
 }

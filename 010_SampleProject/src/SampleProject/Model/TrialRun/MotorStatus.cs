@@ -24,6 +24,14 @@ namespace SampleProject.Model.TrialRun
         /// <summary>AIステップ動作状態</summary>
         AIStep,
         /// <summary>モータがエラー状態</summary>
-        Error
+        Error,
+
+        // Names the trial-run view models use for the same states (another version of this enum).
+        /// <summary>停止状態（Stop と同じ）</summary>
+        IDLE = Stop,
+        /// <summary>ジョグ動作状態（Jog と同じ）</summary>
+        JOG = Jog,
+        /// <summary>ステップ一時停止状態（Pause と同じ）</summary>
+        StepPause = Pause,
     }
 }

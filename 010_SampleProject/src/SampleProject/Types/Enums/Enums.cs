@@ -270,11 +270,12 @@ namespace SampleProject.Types.Enums
         UserMonitor,
     }
 
+    /// <summary>信号の接点の制限（値はDBの値）</summary>
     public enum ContactLimitTypes
     {
-        None,
-        OnlyA,
-        OnlyB,
+        None = 0,
+        OnlyA = 1,
+        OnlyB = 2,
     }
 
     public enum SafetyRole
@@ -548,10 +549,19 @@ namespace SampleProject.Types.Enums
         Two = 2,
     }
 
+    /// <summary>ドライブの状態（CiA402 の状態遷移）</summary>
     public enum PDSState
     {
         Undefined,
         Unknown,
+        NotReadyToSwitchOn,
+        SwitchOnDisabled,
+        ReadyToSwitchOn,
+        SwitchedOn,
+        OperationEnabled,
+        QuickStopActive,
+        FaultReactionActive,
+        Fault,
     }
 
     public enum TrialParameterType
@@ -579,5 +589,17 @@ namespace SampleProject.Types.Enums
     {
         Disable,
         Enable,
+    }
+
+    /// <summary>ドライブレコーダーの履歴の消去（0以外は消去する）</summary>
+    public enum DriveRecorderHistoryClearMode
+    {
+        None = 0,
+        Clear = 1,
+    }
+
+    /// <summary>パラメータの表示分類（値はデータベースの分類ID）</summary>
+    public enum ParameterDisplayCategory
+    {
     }
 }

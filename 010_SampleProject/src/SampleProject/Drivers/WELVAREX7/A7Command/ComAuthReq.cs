@@ -1,6 +1,5 @@
 using System;
 using System.Linq;
-using static SampleProject.Types.Enums.Security;
 using static SampleProject.Drivers.WELVAREX7.Enums;
 
 namespace SampleProject.Drivers.WELVAREX7.A7Command

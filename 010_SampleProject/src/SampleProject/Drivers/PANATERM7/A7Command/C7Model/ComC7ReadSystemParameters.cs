@@ -72,7 +72,7 @@ namespace SampleProject.Drivers.PANATERM7.A7Command.C7Model
         public override bool SetDataSection(byte[] data)
         {
             // On a failed result, ResultParameterList keeps whatever it held before this call.
-            if (Result != Results.A7_COM_E_SUCCESS)
+            if (Result != WELVAREX7.Enums.CommandResultTypes.OkResponse)
             {
                 return false;
             }
@@ -266,7 +266,7 @@ namespace SampleProject.Drivers.PANATERM7.A7Command.C7Model
         /// <returns>正常処理ならtrue、異常ならfalse</returns>
         public override bool SetDataSection(byte[] data)
         {
-            if (Result != Results.A7_COM_E_SUCCESS)
+            if (Result != WELVAREX7.Enums.CommandResultTypes.OkResponse)
             {
                 return false;
             }

@@ -1,0 +1,87 @@
+namespace SampleProject.Drivers.PANATERM7.A6Command
+{
+    using System;
+    using SampleProject.Model.ParameterSettings;
+
+    /// <summary>
+    /// パラメータ一括読込（8個まで）。送信 [分類, 番号]×8（空きは 0xFF, 0xFF）、
+    /// 受信 1個16バイト [分類, 番号, 値(4), 最小値(4), 最大値(4), 属性(2)]×8（リトルエンディアン）。
+    /// ユーザーパラメータは種別7・モード7、システムパラメータは種別7・モード10。
+    /// </summary>
+    public abstract class ComReadParametersBase : A6CommandBase
+    {
+        public const int Parameters = 8;
+
+        private const int EntrySize = 16;
+
+        private static readonly int BlankId = Parameter.GetId(0xFF, 0xFF);
+
+        protected ComReadParametersBase(byte commandMode)
+            : base(commandKind: 7, commandMode: commandMode, parameterSize: Parameters * 2, responseSize: Parameters * EntrySize + 1)
+        {
+        }
+
+        /// <summary>読むパラメータのID（8個まで。空きは GetId(255, 255)）</summary>
+        public int[] TargetParameterIdList { get; set; } = new int[0];
+
+        /// <summary>読んだパラメータ（空きの位置は null）</summary>
+        public Parameter[] ResultParameterList { get; private set; } = new Parameter[Parameters];
+
+        public override byte[] GetDataSection()
+        {
+            var data = new byte[this.ParameterSize];
+            for (int i = 0; i < Parameters; i++)
+            {
+                var id = i < this.TargetParameterIdList.Length ? this.TargetParameterIdList[i] : BlankId;
+                data[i * 2] = (byte)Parameter.GetAnssrotment(id);
+                data[i * 2 + 1] = (byte)Parameter.GetNo(id);
+            }
+
+            return data;
+        }
+
+        public override bool SetDataSection(byte[] data)
+        {
+            if (data == null || data.Length < Parameters * EntrySize)
+            {
+                return false;
+            }
+
+            for (int i = 0; i < Parameters; i++)
+            {
+                var offset = i * EntrySize;
+                var id = Parameter.GetId(data[offset], data[offset + 1]);
+                if (id == BlankId)
+                {
+                    this.ResultParameterList[i] = null;
+                    continue;
+                }
+
+                this.ResultParameterList[i] = new Parameter(id, -1, -1, -1, 0, Properties.Resources.ForManufacturerUse,
+                    "-", string.Empty, "-", BitConverter.ToInt32(data, offset + 6), BitConverter.ToInt32(data, offset + 10), BitConverter.ToInt32(data, offset + 2), BitConverter.ToUInt16(data, offset + 14),
+                    0, Properties.Resources.ForManufacturerUse, string.Empty, 1.0, 0, 0, 0, 0, 0, 0, 0,
+                    1, 0, 1, 0, 0, 0, 0, 0, 0, 0, string.Empty, 0, 0);
+            }
+
+            return true;
+        }
+    }
+
+    /// <summary>ユーザーパラメータ一括読込（種別7・モード7）</summary>
+    public class ComReadUserParameters : ComReadParametersBase
+    {
+        public ComReadUserParameters()
+            : base(7)
+        {
+        }
+    }
+
+    /// <summary>システムパラメータ一括読込（種別7・モード10）</summary>
+    public class ComReadSystemParameters : ComReadParametersBase
+    {
+        public ComReadSystemParameters()
+            : base(10)
+        {
+        }
+    }
+}
