@@ -346,6 +346,12 @@ namespace SampleProject.Properties {
             }
         }
         
+        public static string MultiAxisMeasureSetup {
+            get {
+                return ResourceManager.GetString("MultiAxisMeasureSetup", resourceCulture);
+            }
+        }
+        
         public static string AxisValue {
             get {
                 return ResourceManager.GetString("AxisValue", resourceCulture);

@@ -11,31 +11,19 @@ namespace SampleProject.ViewModel
     using ConetCommon;
     using SolveRex;
     using SolveRex.ViewModel;
-    using SolveRex.Windows;
     using MotorAutoSetup.ViewModel;
     using SampleProject.Model;
     using SampleProject.Model.Alarm;
     using SampleProject.Model.Device;
     using SampleProject.Model.Logs;
     using SampleProject.Model.Managers;
-    using SampleProject.Model.System.Util;
     using SampleProject.Properties;
     using SampleProject.Types.Enums;
     using SampleProject.UserControls.Pt7DeviceTree;
-    using SampleProject.ViewModel.A5Compatible;
-    using SampleProject.ViewModel.Adjustment;
-    using SampleProject.ViewModel.AnalogPattern;
-    using SampleProject.ViewModel.AutoGainTuning;
-    using SampleProject.ViewModel.EtherCAT;
     using SampleProject.ViewModel.FrequencyCharacteristic;
-    using SampleProject.ViewModel.FrictionTorqueCharacteristic;
-    using SampleProject.ViewModel.Interlock;
-    using SampleProject.ViewModel.LinearMotor;
     using SampleProject.ViewModel.Monitor;
     using SampleProject.ViewModel.SettingCommon;
     using SampleProject.ViewModel.TroubleShooting;
-    using SampleProject.ViewModel.TuningAssist;
-    using SampleProject.ViewModel.VrationAdjustment;
 
     public partial class MainWindowVm : WindowVmBase
     {

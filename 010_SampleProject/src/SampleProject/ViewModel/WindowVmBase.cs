@@ -10,14 +10,12 @@ using SolveRex;
 using SolveRex.TitleBar;
 using Microsoft.Win32;
 using SampleProject.Model.Logs;
-using SampleProject.Util;
 using SampleProject.View;
 using SampleProject.ViewModel.A7PostAutoTuning;
 using SampleProject.ViewModel.A7StandardTuning;
 using SampleProject.ViewModel.Dialogs;
 using SampleProject.ViewModel.FrequencyCharacteristic;
 using SampleProject.ViewModel.LoadFluctuationSuppression;
-using SampleProject.ViewModel.Monitoring;
 using SampleProject.ViewModel.Pages;
 using SampleProject.ViewModel.WaveGraphic;
 using static SolveRex.MessageDialog;
@@ -200,7 +198,7 @@ namespace SampleProject.ViewModel
         /// </summary>
         /// <param name="message">メッセージ</param>
         /// <param name="cancelAction">キャンセル時に実行するAction</param>
-        public virtual void ShowSplash(string message, Action cancelAction)
+        public virtual void ShowSplash(string message, Action cancelAction = null)
         {
             this.SplashMessage = message;
             this.SplashCancelAction = cancelAction;

@@ -81,6 +81,12 @@ namespace SampleProject.Model.Device
         /// <summary>子（モータには無い）</summary>
         public List<IDevice> Childs { get; set; } = new List<IDevice>();
 
+        /// <summary>シリーズ名</summary>
+        public string SeriesName { get; set; } = string.Empty;
+
+        /// <summary>アンプ内の並び順</summary>
+        public int SequenceNo { get; set; }
+
         /// <summary>軸番号</summary>
         public byte AxisNo { get; set; }
 
@@ -109,10 +115,10 @@ namespace SampleProject.Model.Device
         public double PulsePerRotate { get; set; }
 
         /// <summary>現在位置</summary>
-        public long CurrentPosition { get; set; }
+        public int CurrentPosition { get; set; }
 
         /// <summary>前回の現在位置</summary>
-        public long CurrentPositionBefore { get; set; }
+        public int CurrentPositionBefore { get; set; }
 
         /// <summary>次に送るステップコマンド</summary>
         public ComStepMode NextStepCommand { get; set; } = ComStepMode.SERVO_OFF;
@@ -191,6 +197,7 @@ namespace SampleProject.Model.Device
         {
             this.IsOnline = false;
             this.IsServoOn = false;
+            this.StopTrialRunCycle();
             return true;
         }
 
@@ -204,6 +211,7 @@ namespace SampleProject.Model.Device
         public void SetReadParamCompleted()
         {
             this.IsReadParamCompleted = true;
+            this.ReadParamCompleted?.Invoke(this, new ParameterArgs { Parameters = this.SettingParameters });
         }
 
         /// <summary>設定中のパラメータを表示用に写す（IDを指定したときはそのパラメータだけ）</summary>

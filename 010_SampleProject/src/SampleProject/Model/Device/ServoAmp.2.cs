@@ -876,7 +876,7 @@ namespace SampleProject.Model.Device
         /// </summary>
         /// <param name="axisNo">制御対象軸番</param>
         /// <returns></returns>
-        public ExtendLogicalSignals GetLogicalSignals(byte axisNo)
+        public ExtendLogicalSignals GetLogicalSignals(byte axisNo = 0)
         {
             ComGetLogicalSignals command = new ComGetLogicalSignals(axisNo);
             if (Comm != null && Comm.SendCommand(command))

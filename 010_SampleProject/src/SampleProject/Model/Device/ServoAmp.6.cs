@@ -441,7 +441,7 @@ namespace SampleProject.Model.Device
         /// </summary>
         /// <param name="isNeedReboot">isNeedReboot属性が必要な場合は引数を用いなければならない。falseで初期化される。表示値と設定値に相違があればtrue。</param>
         /// <returns>表示値とハードの間で変更があったパラメータを表示値で更新したリスト </returns>
-        public List<ValueTuple<int, long>> GetModifiedParameters(ref bool isNeedReboot)
+        public List<(int no, long value)> GetModifiedParameters(ref bool isNeedReboot)
         {
             bool isEtherCATOpSatate = false;
             if (SeriesInfo.Instance.IsEtherCATTypeServoAmp(ProductNo))

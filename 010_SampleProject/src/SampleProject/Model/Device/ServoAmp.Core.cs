@@ -211,6 +211,9 @@ namespace SampleProject.Model.Device
         /// <summary>ネットワーク上の局番（PIN）</summary>
         public string PIN { get; set; } = string.Empty;
 
+        /// <summary>他のアプリケーションが使っていて選べないアンプか</summary>
+        public bool IsCompetition { get; set; }
+
         /// <summary>表示用のPIN</summary>
         public string DisplayPIN => string.IsNullOrEmpty(this.NickName) ? this.PIN : $"{this.PIN}({this.NickName})";
 

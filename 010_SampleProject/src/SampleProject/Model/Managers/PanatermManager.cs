@@ -278,11 +278,11 @@ namespace SampleProject.Model.Managers
         /// <summary>ファイルの波形グラフデータ</summary>
         public List<WaveGraphicData> WaveGraphicFileDatas { get; } = new List<WaveGraphicData>();
         /// <summary>アンプの波形グラフデータ</summary>
-        public List<WaveGraphicData> WaveGraphicAmpDatas { get; } = new List<WaveGraphicData>();
+        public System.Collections.ObjectModel.ObservableCollection<WaveGraphicData> WaveGraphicAmpDatas { get; } = new System.Collections.ObjectModel.ObservableCollection<WaveGraphicData>();
         /// <summary>周波数特性の測定データ</summary>
         public List<FrequencyData> FFTDatas { get; } = new List<FrequencyData>();
         /// <summary>アンプの周波数特性データ</summary>
-        public List<FrequencyData> FFTAmpDatas { get; } = new List<FrequencyData>();
+        public System.Collections.ObjectModel.ObservableCollection<FrequencyData> FFTAmpDatas { get; } = new System.Collections.ObjectModel.ObservableCollection<FrequencyData>();
         /// <summary>シミュレーションの周波数特性データ</summary>
         public List<FrequencyData> SimulationFFTDatas { get; } = new List<FrequencyData>();
         /// <summary>ドライブレコーダーの履歴</summary>
@@ -302,24 +302,24 @@ namespace SampleProject.Model.Managers
         /// <summary>安全機能にログイン中のユーザー</summary>
         public LoginUserInfo SafetyLoginUserInfo { get; set; } = new LoginUserInfo();
 
-        /// <summary>安全パラメータの行を作る</summary>
-        public void InitSafetyParameterDataGridRows(IList rows, Action<object> parameterChanged, Func<Parameter, bool> filter)
+        /// <summary>安全パラメータの行を作る（filter に当たるパラメータは除く）</summary>
+        public void InitSafetyParameterDataGridRows(IList rows, System.ComponentModel.PropertyChangedEventHandler parameterChanged, Func<Parameter, bool> filter)
         {
             this.InitParameterDataGridRows(this.SafetyParameterDatas, rows, parameterChanged, filter);
         }
 
-        /// <summary>FSoE設定パラメータの行を作る</summary>
-        public void InitFsoeSettingParameterDataGridRows(IList rows, Action<object> parameterChanged, Func<Parameter, bool> filter)
+        /// <summary>FSoE設定パラメータの行を作る（filter に当たるパラメータは除く）</summary>
+        public void InitFsoeSettingParameterDataGridRows(IList rows, System.ComponentModel.PropertyChangedEventHandler parameterChanged, Func<Parameter, bool> filter)
         {
             this.InitParameterDataGridRows(this.FsoeSettingDatas, rows, parameterChanged, filter);
         }
 
-        private void InitParameterDataGridRows(Dictionary<string, List<Parameter>> datas, IList rows, Action<object> parameterChanged, Func<Parameter, bool> filter)
+        private void InitParameterDataGridRows(Dictionary<string, List<Parameter>> datas, IList rows, System.ComponentModel.PropertyChangedEventHandler parameterChanged, Func<Parameter, bool> filter)
         {
             rows.Clear();
-            foreach (var param in datas.Values.FirstOrDefault()?.Where(filter) ?? Enumerable.Empty<Parameter>())
+            foreach (var param in datas.Values.FirstOrDefault()?.Where(p => !filter(p)) ?? Enumerable.Empty<Parameter>())
             {
-                rows.Add(new ParameterDataGridRowItem(param, datas, parameterChanged));
+                rows.Add(new ViewModel.ParameterSettings.ParameterDataGridRowItem(param, datas, parameterChanged));
             }
         }
         #endregion

@@ -197,7 +197,7 @@ namespace SampleProject.Model.ParameterSettings
         /// <summary>単位つきの名前</summary>
         public string NameWithUnit => string.IsNullOrEmpty(this.Unit) || this.Unit == "-" ? this.Name : $"{this.Name}[{this.Unit}]";
         /// <summary>小数点以下の桁数（増分から）</summary>
-        public int? DecimalPlaces
+        public int DecimalPlaces
         {
             get
             {

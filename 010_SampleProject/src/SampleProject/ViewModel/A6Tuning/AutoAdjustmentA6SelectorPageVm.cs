@@ -1,4 +1,5 @@
-using SolveRex.MessageDialog;
+using SolveRex;
+using static SolveRex.MessageDialog;
 using SolveRex.ViewModel;
 using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model;

@@ -1,9 +1,7 @@
 using SolveRex;
-using SolveRex.Controls;
 using SolveRex.ViewModel;
 using SampleProject.Model.A7StandardTuning;
-using SampleProject.Model.A7StandardTuning.A7AutoTuning;
-using SampleProject.Model.A7StandardTuning.A7TuningResult;
+using static SampleProject.Model.A7StandardTuning.A7TuningResult;
 using SampleProject.Model.Device;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;

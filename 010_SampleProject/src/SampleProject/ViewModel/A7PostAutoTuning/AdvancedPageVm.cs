@@ -5,7 +5,6 @@ using SampleProject.Model.A7PostAutoTuning;
 using SampleProject.Model.Device;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
-using SampleProject.Model.Operations;
 using SampleProject.Model.ParameterSettings;
 using SampleProject.Properties;
 using SampleProject.Types.Enums;

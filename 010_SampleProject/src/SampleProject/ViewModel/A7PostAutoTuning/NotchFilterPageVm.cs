@@ -13,15 +13,12 @@ using SampleProject.Model.ParameterSettings;
 using SampleProject.Model.WaveGraphic;
 using SampleProject.ViewModel.LoadFluctuationSuppression;
 using SampleProject.ViewModel.Pages;
-using SampleProject.ViewModel.Popup;
 using static SampleProject.Model.A7PostAutoTuning.FilterSimulation;
 using SampleProject.Model.FrequencyCharacteristic;
 using SampleProject.Model.Managers;
-using SampleProject.Popups;
 using SampleProject.Properties;
 using SampleProject.Types.Enums;
 using SampleProject.Utility;
-using SampleProject.Common;
 using System.Threading.Tasks;
 using System.Threading;
 

@@ -409,7 +409,7 @@ public class AutoAdjustmentA7Step2PageVm : A7StepPageVmBase
                     }
                     else
                     {
-                        P7Log.Print(P7LogTypes.Abnormal, $"ID:{alert}がDBに未定義", lineCount: 1);
+                        P7Log.Print(P7LogTypes.Abnormal, $"ID:{alert}がDBに未定義", stackLevel: 1);
                     }
                 }
             }

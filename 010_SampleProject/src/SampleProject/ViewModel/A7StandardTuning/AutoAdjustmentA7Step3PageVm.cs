@@ -316,7 +316,7 @@ public class AutoAdjustmentA7Step3PageVm : A7StepPageVmBase
 
         if (filepath.Equals(string.Empty))
         {
-            P7Log.Print(P7LogTypes.Normal, "ファイルメニュー:名前を付けて保存終了(ファイル名未指定・キャンセル)", lineCount: 1);
+            P7Log.Print(P7LogTypes.Normal, "ファイルメニュー:名前を付けて保存終了(ファイル名未指定・キャンセル)", stackLevel: 1);
             return;
         }
 
@@ -390,7 +390,7 @@ public class AutoAdjustmentA7Step3PageVm : A7StepPageVmBase
         var amp = A7TuningModel.Instance.Target;
 
         // ログ
-        P7Log.Print(P7LogTypes.Normal, "EEPROM書き込み開始", lineCount: 1);
+        P7Log.Print(P7LogTypes.Normal, "EEPROM書き込み開始", stackLevel: 1);
 
         //ローディングスプラッシュ表示
         this.ShowSplash(Properties.Resources.MsgWritingEeprom, null);
@@ -451,7 +451,7 @@ public class AutoAdjustmentA7Step3PageVm : A7StepPageVmBase
         }
 
         // ログ
-        P7Log.Print(P7LogTypes.Normal, "EEPROM書き込み終了", lineCount: 1);
+        P7Log.Print(P7LogTypes.Normal, "EEPROM書き込み終了", stackLevel: 1);
     }
 
     /// <summary>

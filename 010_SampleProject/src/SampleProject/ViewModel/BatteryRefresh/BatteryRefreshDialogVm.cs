@@ -1,4 +1,4 @@
-using SolveRex.MessageDialog;
+using static SolveRex.MessageDialog;
 using SolveRex.ViewModel;
 using SampleProject.Model;
 using SampleProject.Model.Device;
@@ -8,7 +8,6 @@ using SampleProject.Model.ParameterSettings;
 using SampleProject.Properties;
 using SampleProject.Types.Enums;
 using SampleProject.ViewModel.Dialogs;
-using SampleProject.ViewModel.Monitors;
 using System.Diagnostics;
 using System.Linq;
 using System.Windows;

@@ -9,7 +9,6 @@ using SampleProject.Model.Device;
 using SampleProject.Model.IOSetting;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
-using SampleProject.Model.RTScope;
 using SampleProject.Properties;
 using SampleProject.Types.Enums;
 using SampleProject.View.BlockPatternSetting;

@@ -1,12 +1,10 @@
 using SolveRex;
 using SolveRex.ViewModel;
 using SampleProject.Model.Device;
-using SampleProject.Model.ExceptionHandling;
 using SampleProject.Model.Managers;
 using SampleProject.Model.ParameterSettings;
 using SampleProject.Properties;
 using SampleProject.Types.Enums;
-using SampleProject.ViewModel.Managers;
 using SampleProject.ViewModel.Pages;
 using System;
 using System.Collections.Generic;

@@ -12,7 +12,6 @@ using SampleProject.Properties;
 using SampleProject.ViewModel.A7PostAutoTuning;
 using SampleProject.ViewModel.FrequencyCharacteristic;
 using SampleProject.ViewModel.Monitor;
-using SampleProject.ViewModel.One;
 using SampleProject.ViewModel.Pages;
 using SampleProject.ViewModel.WaveGraphic;
 

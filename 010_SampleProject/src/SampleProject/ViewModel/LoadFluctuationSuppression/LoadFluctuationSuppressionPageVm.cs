@@ -6,7 +6,6 @@ using SampleProject.Model.Device;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
 using SampleProject.Model.ParameterSettings;
-using SampleProject.Model.ParameterSettings.Validator;
 using SampleProject.Properties;
 using SampleProject.Types.Enums;
 using SampleProject.Utility;

@@ -12,27 +12,16 @@ using OxyPlot.Axes;
 using OxyPlot.Series;
 using OxyPlot.Annotations;
 
-using SampleProject.ViewModel.Edit;
 using SampleProject.ViewModel.Pages;
 using SampleProject.ViewModel.Common;
 using SampleProject.Model.Device;
 using SampleProject.Model.Managers;
-using SampleProject.Helper;
 using SampleProject.Types.Enums;
-using SampleProject.Types.Extentions;
-using SampleProject.Utility.Conversion;
-using MKR = Resources.UIResources.DialogsMessagesResources;
+using SampleProject.Model;
 using SampleProject.Model.Monitor;
 using SampleProject.ViewModel.Dialogs;
-using SampleProject.Views.Common;
-using SampleProject.ViewModel.Dialogs.Common;
 
 using System.Windows.Controls.Primitives;
-using SampleProject.Model.Device.Driver;
-using SampleProject.Communication.CommunicationModels;
-using SampleProject.Model.Edit;
-using SampleProject.Common;
-using Common.Core;
 using SampleProject.Model.Common;
 
 namespace SampleProject.ViewModel.Monitor

@@ -9,7 +9,6 @@ using SampleProject.Types.Enums;
 using SampleProject.UserControls;
 using SolveRex;
 using SolveRex.ViewModel;
-using SampleProject.Model.Tools;
 using SampleProject.UserControls.Pt7DeviceTree;
 using System.ComponentModel;
 using System.Windows;

@@ -13,7 +13,7 @@ using SampleProject.Model.Device;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
 using SampleProject.Model.ParameterSettings;
-using SampleProject.Model.WaveGraphic.WaveGraphicData;
+using static SampleProject.Model.WaveGraphic.WaveGraphicData;
 using SampleProject.Properties;
 using SampleProject.Types.Enums;
 using SampleProject.ViewModel.A7PostAutoTuning;

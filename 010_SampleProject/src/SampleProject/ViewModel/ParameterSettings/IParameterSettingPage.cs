@@ -1,5 +1,4 @@
 using SampleProject.Model.ParameterSettings;
-using SampleProject.Model.ParameterSettings.Group;
 
 namespace SampleProject.ViewModel.ParameterSettings
 {

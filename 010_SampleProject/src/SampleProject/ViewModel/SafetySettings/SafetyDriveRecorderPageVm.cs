@@ -8,7 +8,6 @@ using SampleProject.Model.ParameterSettings;
 using SampleProject.ViewModel.ParameterSettings;
 using SampleProject.Types.Enums;
 using SampleProject.Model.Device;
-using SampleProject.Views.Pages.SafetySettings;
 
 namespace SampleProject.ViewModel.SafetySettings
 {

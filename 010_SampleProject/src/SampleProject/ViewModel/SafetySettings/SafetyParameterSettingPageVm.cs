@@ -10,21 +10,11 @@ using SolveRex.View;
 using SampleProject.Model;
 using SampleProject.Model.Managers;
 using SampleProject.Model.ParameterSettings;
-using SampleProject.Model.SessionSettings;
 using SampleProject.Model.SafetySettings;
 
 using SampleProject.Types.Enums;
 using SampleProject.ViewModel.Common;
-using SampleProject.ViewModel.Dialog;
-using SampleProject.ViewModel.Dialog.UtilityManager;
-using SampleProject.ViewModel.Graph;
 using SampleProject.ViewModel.ParameterSettings;
-using SampleProject.ViewModel.SettingGroup2;
-using SampleProject.ViewModel.SessionSettings;
-using SampleProject.Model.ConptProtocols.AccessCommands;
-using SampleProject.Model.ConptProtocols.AccessCommands.Parameter;
-using static SampleProject.ViewModel.Dialog.CommonMessageWindowVM;
-using SampleProject.Model.ConptProtocols;
 using SampleProject.ViewModel.Pages;
 
 namespace SampleProject.ViewModel.SafetySettings

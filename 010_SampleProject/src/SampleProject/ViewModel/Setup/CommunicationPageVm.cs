@@ -1,6 +1,4 @@
 using SolveRex.ViewModel;
-using SampleProject.Model.SettingCommon;
-using SampleProject.Resources;
 using SampleProject.Types.Enums;
 using SampleProject.ViewModel.Pages;
 using SampleProject.ViewModel.SettingCommon;

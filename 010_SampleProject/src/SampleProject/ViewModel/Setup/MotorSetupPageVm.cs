@@ -1,6 +1,5 @@
 using SolveRex.Utilities;
 using SolveRex.ViewModel;
-using MotorAutoSetup.Models.Store;
 using SampleProject.Model.Device;
 using SampleProject.Model.Managers;
 using SampleProject.Types.Enums;

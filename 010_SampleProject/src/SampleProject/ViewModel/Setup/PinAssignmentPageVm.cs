@@ -1,7 +1,5 @@
 using SolveRex.ViewModel;
-using SolveRex.ViewModel.Dialogs;
 using SampleProject.Model.Device;
-using SampleProject.Model.IOMonitor;
 using SampleProject.Model.Managers;
 using SampleProject.Types.Enums;
 using SampleProject.ViewModel.Monitor;

@@ -2,20 +2,16 @@ using SolveRex;
 using SolveRex.ViewModel;
 using SampleProject.Drivers.PANATERM7;
 using SampleProject.Model;
-using SampleProject.Model.CommandTool;
 using SampleProject.Model.Device;
 using SampleProject.Model.ElectronicGear;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
 using SampleProject.Model.ParameterSettings;
-using SampleProject.Model.SafetyHazard;
 using SampleProject.Model.TrialRun;
 using SampleProject.Properties;
-using SampleProject.Types.Const;
 using SampleProject.Types.Enums;
 using SampleProject.UserControls;
 using SampleProject.UserControls.Pt7DeviceTree;
-using SampleProject.UserControls.UsbErrorDialog;
 using SampleProject.Utility;
 using SampleProject.ViewModel.Dialogs;
 using SampleProject.ViewModel.Pages;
@@ -143,7 +139,7 @@ namespace SampleProject.ViewModel.TrialRun
 
                     // Write completions are also taken from the parent amplifier; the same handler
                     // is attached to both the motor and the amplifier.
-                    var amp = PanatermManager.Instance.EditDevices.FirstOrDefault(x => x != null && x.Children.Contains(this.targetDevice));
+                    var amp = PanatermManager.Instance.EditDevices.FirstOrDefault(x => x != null && x.Childs.Contains(this.targetDevice));
                     if (amp != null)
                     {
                         amp.WriteParamCompleted -= this.TargetDevice_WriteParamCompleted;
@@ -2474,7 +2470,7 @@ namespace SampleProject.ViewModel.TrialRun
             // アンプを探す
             var amp = PanatermManager.Instance.EditDevices.Where(x =>
                         x != null &&
-                        x.Children.Contains(this.TargetDevice))
+                        x.Childs.Contains(this.TargetDevice))
                         .FirstOrDefault();
 
             return amp;

@@ -10,12 +10,10 @@ using System.Windows;
 using System.Windows.Threading;
 using SolveRex;
 using SolveRex.ViewModel;
-using PTCommon.Extensions;
 using SampleProject.Model;
 using SampleProject.Model.AITuning;
 using SampleProject.Model.Device;
 using SampleProject.Model.ElectronicGear;
-using SampleProject.Model.Extensions;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
 using SampleProject.Model.ParameterSettings;
@@ -175,7 +173,7 @@ namespace SampleProject.ViewModel.TrialRun {
                     }
                     // The parent amplifier's parameter writes are also routed to the write handler
                     // so protection values refresh when the amp writes them.
-                    ServoAmp amp = WelvarexManager.Instance.EditDevices.Where(x => x != null && x.Children.Contains(targetDevice)).FirstOrDefault();
+                    ServoAmp amp = WelvarexManager.Instance.EditDevices.Where(x => x != null && x.Childs.Contains(targetDevice)).FirstOrDefault();
                     if (amp != null)
                     {
                         amp.WriteParamCompleted -= TargetDevice_WriteParamCompleted;
@@ -1945,7 +1943,7 @@ namespace SampleProject.ViewModel.TrialRun {
 
             // Looks up the amplifier among edited devices by child membership; other members use
             // WelvarexManager.GetParent instead.
-            return WelvarexManager.Instance.EditDevices.Where(x => x != null && x.Children.Contains(TargetDevice)).FirstOrDefault();
+            return WelvarexManager.Instance.EditDevices.Where(x => x != null && x.Childs.Contains(TargetDevice)).FirstOrDefault();
         }
 
         /// <summary>
