@@ -236,17 +236,17 @@ namespace SampleProject.ViewModel
 
                 if (projectFileInfo.FavoriteUserParameterIds != null)
                 {
-                    PanatermManager.Instance.FavoriteUserParameterIds.AddRange(projectFileInfo.FavoriteUserParameterIds);
+                    PanatermManager.Instance.FavoriteUserParameterIds.AddRange(projectFileInfo.FavoriteUserParameterIds.Select(x => x.Id));
                 }
 
                 if (projectFileInfo.FavoriteSystemParameterIds != null)
                 {
 
-                    PanatermManager.Instance.FavoriteSystemParameterIds.AddRange(projectFileInfo.FavoriteSystemParameterIds);
+                    PanatermManager.Instance.FavoriteSystemParameterIds.AddRange(projectFileInfo.FavoriteSystemParameterIds.Select(x => x.Id));
                 }
                 if (projectFileInfo.FavoriteObjectIds != null)
                 {
-                    PanatermManager.Instance.FavoriteObjectIds.AddRange(projectFileInfo.FavoriteObjectIds);
+                    PanatermManager.Instance.FavoriteObjectIds.AddRange(projectFileInfo.FavoriteObjectIds.Select(x => x.Id));
                 }
 
                 this.ExecuteTabClickCommand(this.CurrentTabType);

@@ -9,6 +9,6 @@ namespace SampleProject.Model.CommunicationSetting
     public class RtexSettingInfo
     {
         public string Label { get; set; }      
-        public ObservableCollection<RtexSettingData> RtexSettingDataList { get; set; }
+        public ObservableCollection<RtexSettingItem> RtexSettingDataList { get; set; }
     }
 }

@@ -468,7 +468,7 @@ namespace SampleProject.Model.Device
             if (Comm != null && Comm.SendCommand(data))
             {
                 //バンド数データ書き込み成功
-                fftParameter.NowStatus = Status.MEASURING;
+                fftParameter.NowStatus = Status.DataGet;
 
                 short fft = 0;
                 for (int i = 0; i < data.ResultData.Length; i++)
@@ -485,18 +485,18 @@ namespace SampleProject.Model.Device
                 // 実行許可状態チェック　処理中
                 if ((data.ErrorResultCode & 0x01) != 0)
                 {
-                    fftParameter.NowStatus = Status.OPERATIONAL;
+                    fftParameter.NowStatus = Status.Sampling;
                 }
                 // モータに関するエラー
                 else if ((data.ErrorResultCode & 0x80) != 0)
                 {
-                    fftParameter.NowStatus = Status.ERROR;
+                    fftParameter.NowStatus = Status.Error;
                     //エラーコード
                     fftParameter.ErrorCode = data.ErrorResultCode;
                 }
                 else
                 {
-                    fftParameter.NowStatus = Status.ERROR;
+                    fftParameter.NowStatus = Status.Error;
                     fftParameter.ErrorCode = 0xFF;
                 }
                 return false;
@@ -519,11 +519,11 @@ namespace SampleProject.Model.Device
                 if ((data.ErrorResultCode & 0x80) == 0x80)
                 {
                     //サーボオブジェクト　モータエラー
-                    fftParameter.NowStatus = Status.ERROR;
+                    fftParameter.NowStatus = Status.Error;
                     fftParameter.ErrorCode = data.ErrorResultCode;
                     return false;
                 }
-                fftParameter.NowStatus = Status.OPERATIONAL;
+                fftParameter.NowStatus = Status.Sampling;
                 return true;
             }
             else
@@ -568,7 +568,7 @@ namespace SampleProject.Model.Device
         {
             var parameter = new WaveGraphicBootParameter()
             {
-                SamplingCycle = wg.SamplingCycle,
+                SamplingCycle = (long)wg.SamplingCycle,
                 Mode = WaveGraphicMode.Write,
                 TrgCombination = TriggerCombination.A_TRIGGER_OR_B_TRIGGER,
                 TrgPosition = TriggerPosition.ONE_EIGHTH
@@ -614,7 +614,7 @@ namespace SampleProject.Model.Device
             ComWaveGraphicSplitReading data;
             // Channel 1 is read only while the status is Ack_Ch1; otherwise channel 0 is
             // requested.
-            if (wg.NowStatus == WaveGraphics.Status.WaveGraphicAck_Ch1)
+            if (wg.NowStatus == WaveGraphics.Status.Requesting)
             {
                 data = new ComWaveGraphicSplitReading(blockNum, 1, false);
             }
@@ -629,31 +629,31 @@ namespace SampleProject.Model.Device
                 // pending. Data is only appended in Complete and only merged into existing points
                 // in Ack_Ch1.
                 if (data.Channel == 0
-                    && wg.NowStatus != WaveGraphics.Status.WaveGraphicAck_Complete
-                    && wg.NowStatus != WaveGraphics.Status.WaveGraphicAck_Ch1)
+                    && wg.NowStatus != WaveGraphics.Status.Waiting
+                    && wg.NowStatus != WaveGraphics.Status.Requesting)
                 {
-                    wg.NowStatus = WaveGraphics.Status.WaveGraphicAck_Complete;
+                    wg.NowStatus = WaveGraphics.Status.Waiting;
                 }
 
                 int no = 0;
-                if (wg.NowStatus == WaveGraphics.Status.WaveGraphicAck_Complete)
+                if (wg.NowStatus == WaveGraphics.Status.Waiting)
                 {
                     for (int i = 0; i < 32; i++)
                     {
                         // 32 points per block, numbered from 1: block 3, index 31 gives 128.
                         // ResultData must hold at least 32 values.
                         no = blockNum * 32 + i + 1;
-                        wg.MeasurementDataList.Add(new MeasurementData(no, Convert.ToDouble(data.ResultData[i])));
+                        wg.MeasurementDataList.Add(new MeasurementData(no, Convert.ToInt32(data.ResultData[i])));
                     }
                 }
                 else
                 {
-                    if (wg.NowStatus == WaveGraphics.Status.WaveGraphicAck_Ch1)
+                    if (wg.NowStatus == WaveGraphics.Status.Requesting)
                     {
                         for (int i = 0; i < 32; i++)
                         {
                             no = blockNum * 32 + i + 1;
-                            wg.SetMeasurementValue(no, 1, Convert.ToDouble(data.ResultData[i]));
+                            wg.SetMeasurementValue(no, 1, Convert.ToInt32(data.ResultData[i]));
                         }
                     }
                 }
@@ -668,22 +668,22 @@ namespace SampleProject.Model.Device
                 // (busy), then 0x80 (device error). Anything else is recorded as 0xFF.
                 if ((data.ErrorResultCode & 0x04) != 0)
                 {
-                    wg.NowStatus = WaveGraphics.Status.START_WAIT;
+                    wg.NowStatus = WaveGraphics.Status.Measuring;
 
                 }
                 else if ((data.ErrorResultCode & 0x01) != 0)
                 {
-                    wg.NowStatus = WaveGraphics.Status.OPERATIONAL;
+                    wg.NowStatus = WaveGraphics.Status.Measuring;
 
                 }
                 else if ((data.ErrorResultCode & 0x80) != 0)
                 {
-                    wg.NowStatus = WaveGraphics.Status.ERROR;
+                    wg.NowStatus = WaveGraphics.Status.Error_Invalid_parameter;
                     wg.ErrorCode = data.ErrorResultCode;
                 }
                 else
                 {
-                    wg.NowStatus = WaveGraphics.Status.ERROR;
+                    wg.NowStatus = WaveGraphics.Status.Error_Invalid_parameter;
                     wg.ErrorCode = 0xFF;
 
                 }

@@ -823,7 +823,7 @@ namespace SampleProject.Model.Monitor
                             ampNo++;
                         }
                     }
-                    foreach (var line in FileIOHelper.CreateSystemInfoDataList(isReplaySystemInfo: true))
+                    foreach (var line in FileIOHelper.CreateSystemInfoDataList(true))
                     {
                         writer.WriteLine(line);
                     }

@@ -14,7 +14,7 @@ using ControlUnit = System.Int32;
 using System.Globalization;
 using SampleProject.Model.Managers;
 using SampleProject.Model.Linear;
-using Sample = SampleProject.Common.Properties.Resources;
+using Sample = SampleProject.Properties.Resources;
 using ServoAmp = SampleProject.Model.Device.ServoAmp;
 using AmpConnectionState = MotorAutoSetup.Model.ServoAmp.ConnectionState;
 
@@ -172,11 +172,11 @@ namespace SampleProject.Model.MotorAutoSetupControl
                     // オンライン状態を通知
                     if (TargetAmp.IsOnline)
                     {
-                        MotorAutoSetupManager.Instance.ServoAmp.SetAmpStatus(AmpConnectionState.Connecting);
+                        MotorAutoSetupManager.Instance.ServoAmp.SetAmpStatus(AmpConnectionState.Connect);
                     }
                     else
                     {
-                        MotorAutoSetupManager.Instance.ServoAmp.SetAmpStatus(AmpConnectionState.Disconnection);
+                        MotorAutoSetupManager.Instance.ServoAmp.SetAmpStatus(AmpConnectionState.DisConnect);
                     }
                 }
             }
@@ -208,7 +208,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
             }
             else
             {
-                MotorAutoSetupManager.Instance.ServoAmp.SetAmpStatus(AmpConnectionState.Disconnection);
+                MotorAutoSetupManager.Instance.ServoAmp.SetAmpStatus(AmpConnectionState.DisConnect);
             }
         }
 
@@ -224,7 +224,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
             lock (connectResumeLock)
             {
                 MotorAutoSetupManager.Instance.ConnectResume();
-                MotorAutoSetupManager.Instance.ServoAmp.SetAmpStatus(AmpConnectionState.Connecting);
+                MotorAutoSetupManager.Instance.ServoAmp.SetAmpStatus(AmpConnectionState.Connect);
                 // The reload flag is cleared only after the resume call returns.
                 TargetAmp.IsReConnectParameterLoad = false;
             }
@@ -470,7 +470,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
             ParameterType dummy;
             // Results are compared as bytes because WriteParametersToRAM and ProtocolState are
             // different types.
-            if ((byte)TargetAmp.WriteParametersToRAM(parameterList, out dummy) == (byte)ProtocolState.Normal)
+            if ((byte)TargetAmp.WriteParametersToRAM(parameterList, out dummy) == (byte)ParameterWriteResult.Ok)
             {
                 foreach (ParametersConfig parametersConfig in parametersConfigs)
                 {
@@ -600,14 +600,14 @@ namespace SampleProject.Model.MotorAutoSetupControl
             // counter keeps growing past 32.
             if (wgBlockNum == 32)
             {
-                if (waveGraphics.NowStatus == WaveGraphics.Status.Executing)
+                if (waveGraphics.NowStatus == WaveGraphics.Status.Waiting)
                 {
                     wgBlockNum = 0;
-                    waveGraphics.NowStatus = WaveGraphics.Status.GetEndStepOne;
+                    waveGraphics.NowStatus = WaveGraphics.Status.Requesting;
                 }
-                else if (waveGraphics.NowStatus == WaveGraphics.Status.GetEndStepOne)
+                else if (waveGraphics.NowStatus == WaveGraphics.Status.Requesting)
                 {
-                    waveGraphics.NowStatus = WaveGraphics.Status.GetEndStepTwo;
+                    waveGraphics.NowStatus = WaveGraphics.Status.Compleated;
                 }
             }
 
@@ -660,7 +660,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
             // A code is written only when the failing call still reported Normal. It then stores a
             // 17-byte reply whose last byte is 0xFF, so the setup data does not look successful.
             // Other error codes leave the data as it is.
-            if (errcode == (byte)ProtocolState.Normal)
+            if (errcode == 0)
             {
                 byte[] result = new byte[17];
                 result[16] = 0xFF;
@@ -727,7 +727,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
             // while the status is Setup.
             if (TargetAmp.ReadFFTData(fftParameter, ref blockNum))
             {
-                if (fftParameter.NowStatus == FFTParameter.Status.Setup)
+                if (fftParameter.NowStatus == FFTParameter.Status.DataGet)
                 {
                     blockNum++;
                 }
@@ -742,7 +742,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
             // switches to Executing on the first successful read.
             if (blockNum >= fftParameter.DataNum / 64)
             {
-                fftParameter.NowStatus = FFTParameter.Status.Executing;
+                fftParameter.NowStatus = FFTParameter.Status.Success;
             }
 
             return true;
@@ -918,7 +918,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
                     if (ramPara.Value != roomPara.Value && !roomPara.IsReadOnly && !roomPara.IsUnuse && roomPara.BitLength == -1)
                     {
                         // EEP書き込み対象パラメータを通知クラスに通知
-                        ParametersConfig.InputTypes inputTypes = roomPara.InputType == InputTypes.ENUM ? ParametersConfig.InputTypes.ENUM : ParametersConfig.InputTypes.INT;
+                        ParametersConfig.InputTypes inputTypes = roomPara.InputType == InputTypes.ENUM ? ParametersConfig.InputTypes.Combo : ParametersConfig.InputTypes.None;
                         string[] enumItems = roomPara.InputType == InputTypes.ENUM ? roomPara.SelectItems : null;
                         string paramName = roomPara.Name;
                         string paramUnit = roomPara.Unit;
@@ -928,7 +928,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
                         int paramNo = roomPara.No;
                         // The ROM value goes in as the setting value and the RAM value as the
                         // display value, so the notice shows both sides of the difference.
-                        ParametersConfig paramInfo = new ParametersConfig(paramAssort, paramNo, paramName, inputTypes, paramUnit, roomPara.Value, ramPara.Value, roomPara.Max, roomPara.Min, enumItems, paramIncreaseValue, paramDecimalPlaces, (long)roomPara.Attribute);
+                        ParametersConfig paramInfo = new ParametersConfig(paramAssort, paramNo, paramName, inputTypes, paramUnit, roomPara.Value, roomPara.Max, roomPara.Min, enumItems, paramIncreaseValue, paramDecimalPlaces ?? 0, (long)roomPara.Attribute) { DisplayValue = ramPara.Value };
                         diffParams.SetParameters(paramInfo);
                         // The reboot flag is only ever set here, never cleared. One differing
                         // reset-type parameter is enough to request a reboot.
@@ -1026,17 +1026,17 @@ namespace SampleProject.Model.MotorAutoSetupControl
                 string[] enumItems;
                 if (displayParam.InputType == InputTypes.ENUM)
                 {
-                    inputType = ParametersConfig.InputTypes.ENUM;
+                    inputType = ParametersConfig.InputTypes.Combo;
                     enumItems = displayParam.SelectItems;
                 }
                 else
                 {
-                    inputType = ParametersConfig.InputTypes.INT;
+                    inputType = ParametersConfig.InputTypes.None;
                     enumItems = null;
                 }
 
                 // 通常のパラメータの情報を生成する
-                ParametersConfig param = new ParametersConfig(displayParam.Assrotment, displayParam.No, displayParam.Name, inputType, displayParam.Unit == "-" ? string.Empty : displayParam.Unit, settingParam.Value, displayParam.Value, displayParam.Max, displayParam.Min, enumItems, displayParam.IncreaseValue, displayParam.DecimalPlaces, (long)displayParam.Attribute);
+                ParametersConfig param = new ParametersConfig(displayParam.Assrotment, displayParam.No, displayParam.Name, inputType, displayParam.Unit == "-" ? string.Empty : displayParam.Unit, settingParam.Value, displayParam.Max, displayParam.Min, enumItems, displayParam.IncreaseValue, displayParam.DecimalPlaces, (long)displayParam.Attribute) { DisplayValue = displayParam.Value };
 
                 // 変換可能パラメータの情報を生成する
                 // A6Familiy以前のパラメータDBのデータを使用して先に設定されたパラメータ(通常のパラメータ)の参照を使用する
@@ -1058,7 +1058,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
 
                 // 変換可能パラメータの情報を生成する
                 List<ConvertibleParameterParts> convertibleParameterParts = new List<ConvertibleParameterParts>();
-                ConvertibleParameter.ConvertibleType convertibleType = ConvertibleParameter.ConvertibleType.FccFs;
+                ConvertibleParameter.ConvertibleType convertibleType = ConvertibleParameter.ConvertibleType.AllDifferent;
                 // The parts are always in the order base, FCC, FS. A missing FCC or FS entry
                 // repeats the base name. A unit of "-" is shown as an empty string.
                 convertibleParameterParts.Add(new ConvertibleParameterParts() { Name = result.Name, Unit = result.Unit == "-" ? string.Empty : result.Unit, IncreaseValue = result.IncreaseValue });
@@ -1085,17 +1085,17 @@ namespace SampleProject.Model.MotorAutoSetupControl
                 // 設定情報から切り替え情報を判定する
                 if (fccName == null)
                 {
-                    convertibleType = ConvertibleParameter.ConvertibleType.Fs;
+                    convertibleType = ConvertibleParameter.ConvertibleType.LinearEqualRotary;
                 }
                 else if (fsName == null)
                 {
-                    convertibleType = ConvertibleParameter.ConvertibleType.Fcc;
+                    convertibleType = ConvertibleParameter.ConvertibleType.LinearEqualVCM;
                 }
                 else if (fccName.Name == fsName.Name && fccName.Unit == fsName.Unit && fccName.IncreaseValue == fsName.IncreaseValue)
                 {
                     // When both entries exist but differ in name, unit or step, the type stays
                     // FccFs.
-                    convertibleType = ConvertibleParameter.ConvertibleType.All;
+                    convertibleType = ConvertibleParameter.ConvertibleType.RotaryEqualVCM;
                 }
 
                 // パラメータを登録する

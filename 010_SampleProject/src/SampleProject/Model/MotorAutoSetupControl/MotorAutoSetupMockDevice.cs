@@ -215,18 +215,17 @@ namespace SampleProject.Model.MotorAutoSetupControl
                 // rows.
                 if (count < 1024)
                 {
-                    waveGraphics.NowStatus = WaveGraphics.Status.FailedMeasuring;
+                    waveGraphics.NowStatus = WaveGraphics.Status.Error_Invalid_parameter;
                     return false;
                 }
 
                 // 計算データ値 設定
                 waveGraphics.SamplingCycle = 125000;
-                waveGraphics.MeasurementTime = DateTime.Now;
 
                 // サンプリングデータ内部変数保管
                 waveGraphics.MeasurementDataList = this.measurementDataList;
 
-                waveGraphics.NowStatus = WaveGraphics.Status.FinishMeasuring; // 測定完了                
+                waveGraphics.NowStatus = WaveGraphics.Status.Compleated; // 測定完了                
                 return true;            
             }
             catch (Exception ex)
@@ -261,10 +260,8 @@ namespace SampleProject.Model.MotorAutoSetupControl
                             {
                                 double.TryParse(items[2], out dataA);
                                 double.TryParse(items[3], out dataB);
-                                var mdata = new MeasurementData();
-                                mdata.Index = index;
-                                mdata.Ch0Value = dataA;
-                                mdata.Ch1Value = dataB;
+                                var mdata = new MeasurementData(index, (int)dataA);
+                                mdata.Values[1] = (int)dataB;
                                 this.measurementDataList.Add(mdata);
                             }
                         }
@@ -327,7 +324,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
         /// </summary >
         public bool StartFFT(FFTParameter fftParameter)
         {
-            fftParameter.NowStatus = FFTParameter.Status.StartRequest;
+            fftParameter.NowStatus = FFTParameter.Status.PrevFFT;
             return true;
         }
         
@@ -341,7 +338,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
                 // 周波数特性データ用内部配列が4096個ほど保有しているか確認
                 if (fftDataList.Count < 4096)
                 {
-                    fftParameter.NowStatus = FFTParameter.Status.NotCompleteState;
+                    fftParameter.NowStatus = FFTParameter.Status.Sampling;
                     return false;
                 }
 
@@ -349,18 +346,18 @@ namespace SampleProject.Model.MotorAutoSetupControl
                 if (MotorAutoSetupManager.Instance.ServoAmp.FFTParameter.DiffAmplitude.Length < 4096 ||
                     MotorAutoSetupManager.Instance.ServoAmp.FFTParameter.DiffPhase.Length < 4096)
                 {
-                    fftParameter.NowStatus = FFTParameter.Status.NotCompleteState;
+                    fftParameter.NowStatus = FFTParameter.Status.Sampling;
                     return false;
                 }
                 // The internal list is handed over as is, not copied.
                 fftParameter.FFTdatas = this.fftDataList;
                 
-                fftParameter.NowStatus = FFTParameter.Status.GetCompleteState;
+                fftParameter.NowStatus = FFTParameter.Status.Success;
                 return true;
             }
             catch (Exception ex)
             {
-                fftParameter.NowStatus = FFTParameter.Status.NotCompleteState;
+                fftParameter.NowStatus = FFTParameter.Status.Sampling;
                 return false;
             }
         }
@@ -397,7 +394,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
                                     // Only the last four characters of field 4 are read, as hex; a
                                     // field of four characters or fewer makes the row be skipped.
                                     lsw = int.Parse(data10.Substring(data10.Length - 4, 4), System.Globalization.NumberStyles.HexNumber);                                    
-                                    var data = new FFTData(index, data1, data2, lsw);
+                                    var data = new FFTData(index, lsw) { Input = data1, Output = data2 };
                                     this.fftDataList.Add(data);
                                     // Index is one-based here; index 0 or one past the buffer
                                     // throws.
@@ -458,8 +455,8 @@ namespace SampleProject.Model.MotorAutoSetupControl
                             // Builds the entry from the manager's parameter definition, with the
                             // saved value and the live value; parameters with no definition are
                             // left out.
-                            var ep = new ParametersConfig(p.Assort, p.No, p.Name, p.InputType, p.Unit, e.Value, v.Value,
-                                p.Max, p.Min, p.SelectItems, p.IncreaseValue, p.DecimalPlaces, p.Attrib);
+                            var ep = new ParametersConfig(p.Assort, p.No, p.Name, p.InputType == ParameterInputType.SelectInput ? ParametersConfig.InputTypes.Combo : ParametersConfig.InputTypes.None, p.Unit, e.Value,
+                                p.Max, p.Min, p.SelectionItems.ToArray(), p.IncreaseValue, p.DecimalPlaces, p.Attribute) { DisplayValue = v.Value };
                             diffParams.SetParameters(ep);                            
                         }
                     }

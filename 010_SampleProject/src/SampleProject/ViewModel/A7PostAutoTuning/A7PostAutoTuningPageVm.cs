@@ -659,7 +659,7 @@ namespace SampleProject.ViewModel.A7PostAutoTuning
             {
                 // Maker mode writes every parameter to EEPROM, and otherwise only the basic scope
                 // is written.
-                var ewvm = new ParameterSettings.WriteEepromDialogVm(this.SelectedAmp, WelvarexManager.Instance.IsMakerMode ? ParameterSettings.ParameterWriteDialogVm.ParameterScope.All : ParameterSettings.ParameterWriteDialogVm.ParameterScope.Basic);
+                var ewvm = new ParameterSettings.WriteEepromDialogVm(this.SelectedAmp, WelvarexManager.Instance.IsMakerMode ? ParameterSettings.ParameterWriteDialogVm.ParameterScope.All : ParameterSettings.ParameterWriteDialogVm.ParameterScope.User);
                 var mainWindowVm = d.DataContext as WindowVmBase;
                 mainWindowVm?.ShowDialogWindow(ewvm);
             }

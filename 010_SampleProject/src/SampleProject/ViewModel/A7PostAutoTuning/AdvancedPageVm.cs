@@ -25,7 +25,7 @@ namespace SampleProject.ViewModel.A7PostAutoTuning
     /// built from the selected amp's display parameters. Editing one writes it to the drive, and
     /// every registered parameter is re-read once per second.
     /// </summary>
-    public class AdvancedPageVm : PageVmBase, Interface.IDeviceConnectionChanged
+    public class AdvancedPageVm : PageVmBase, IDeviceConnectionChanged
     {
 
         #region const/readonly

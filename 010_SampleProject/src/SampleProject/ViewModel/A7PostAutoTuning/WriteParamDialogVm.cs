@@ -177,7 +177,7 @@ namespace SampleProject.ViewModel.A7PostAutoTuning
             // The active window is captured before work starts, so messages and child dialogs stay
             // parented to it after awaits.
             Window window = Application.Current.Windows.OfType<Window>().SingleOrDefault(w => w.IsActive);
-            ShowSplash(Resources.MsgParameterWriting);
+            ShowSplash(Resources.MsgParameterWriting, null);
 
             string abortMessage = string.Empty;
             //パラメータ書き込み
@@ -235,7 +235,7 @@ namespace SampleProject.ViewModel.A7PostAutoTuning
                             //Eepromへの書き込みを行う
                             var writeDialogVm = new WriteEepromDialogVm(amp,
                                 PanatermManager.Instance.IsMakerMode
-                                    ? ParameterWriteDialogVm.ParameterScope.Product
+                                    ? ParameterWriteDialogVm.ParameterScope.All
                                     : ParameterWriteDialogVm.ParameterScope.User);
 
                             dialog.ShowDialogWindow(writeDialogVm);
@@ -642,7 +642,7 @@ namespace SampleProject.ViewModel.A7PostAutoTuning
         /// <returns>処理結果(true:成功 false:失敗)</returns>
         private async Task<bool> RunReboot(ServoAmp targetAmp)
         {
-            ShowSplash(Resources.MsgRunningConfigCommand);
+            ShowSplash(Resources.MsgRunningConfigCommand, null);
 
             RebootErrorType errorType = RebootErrorType.Success;
 

@@ -15,6 +15,11 @@ namespace SampleProject.ViewModel.A7StandardTuning
         public bool IsAlarm { get; protected set; }
 
         /// <summary>
+        /// 標準チューニングが動いているか (ステップ1で初期化、ステップ2の開始でオン)
+        /// </summary>
+        public static bool IsTuningStarted { get; set; }
+
+        /// <summary>
         /// 次のステップに移行可能か
         /// </summary>
         public virtual bool CanNextStep()

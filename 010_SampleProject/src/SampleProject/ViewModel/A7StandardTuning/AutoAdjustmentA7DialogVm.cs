@@ -194,7 +194,7 @@ namespace SampleProject.ViewModel.A7StandardTuning
             foreach (var param in A7TuningModel.Instance.Target.Childs[0].SettingParameters.Where(x => x.ParameterType == Model.ParameterSettings.ParameterType.USER))
             {
                 // Only USER parameters of the first child are backed up.
-                var cloneParameter = new Model.ParameterSettings.Parameter(param, isClone:false, isBackup:true);
+                var cloneParameter = new Model.ParameterSettings.Parameter(param, false, true);
 
                 A7TuningModel.Instance.BkParams.Add(cloneParameter);
             }

@@ -10,6 +10,12 @@ namespace SampleProject.ViewModel.A7StandardTuning
         Stability,
 
         /// <summary>最高応答</summary>
-        HighResponse
+        HighResponse,
+
+        /// <summary>バランス</summary>
+        Balance,
+
+        /// <summary>応答 (最高応答)</summary>
+        Response = HighResponse
     }
 }

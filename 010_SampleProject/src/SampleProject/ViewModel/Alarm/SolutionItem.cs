@@ -21,7 +21,7 @@ namespace SampleProject.ViewModel.Alarm
         public SolutionItem(string productNo, SolutionInfo solutionInfo)
         {
             Solution = solutionInfo.Solution;
-            DeteriorationDiagnosisLinkVisibility = DeteriorationDiagnosis.GetLinkVisibility(solutionInfo.AlarmId);
+            DeteriorationDiagnosisLinkVisibility = Model.DeteriorationDiagnosis.DeteriorationDiagnosis.GetLinkVisibility(solutionInfo.AlarmId);
 
             if (!string.IsNullOrWhiteSpace((solutionInfo.ImageFileName)))
             {

@@ -14,6 +14,7 @@ using SampleProject.ViewModel.FrequencyCharacteristic;
 using SampleProject.ViewModel.Monitor;
 using SampleProject.ViewModel.Pages;
 using SampleProject.ViewModel.WaveGraphic;
+using SampleProject.Types.Enums;
 
 namespace SampleProject.ViewModel.LoadFluctuationSuppression
 {

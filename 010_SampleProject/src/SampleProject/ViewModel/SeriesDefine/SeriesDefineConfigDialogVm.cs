@@ -319,7 +319,7 @@ namespace SampleProject.ViewModel.SeriesDefine
             this.DbPath = tDbPath;
 
             // ファイルの有効確認
-            if (seriesDefineConfig.IsLoadErrorUserSeries(tDbPath) != SeriesDefineConfig.LoadErrorResult.NoError)
+            if (seriesDefineConfig.IsLoadErrorUserSeries(tDbPath) != SeriesDefineConfig.LoadErrorDBStatus.Valid)
             {
                 // DbPath already shows the rejected file at this point, but nothing is loaded and
                 // no pending change is recorded.

@@ -1,0 +1,10 @@
+namespace SampleProject.ViewModel
+{
+    /// <summary>
+    /// 画面コマンドの対象ウィンドウ (最後に作られた、またはモーダルダイアログから戻ったウィンドウのVM)
+    /// </summary>
+    public static class ViewCommand
+    {
+        public static WindowVmBase ShowWindowVm { get; set; }
+    }
+}
