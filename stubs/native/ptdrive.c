@@ -3,12 +3,15 @@
  * amp number 0, on RS-232 port 1 at 9600 baud, and on Wi-Fi at this machine's 127.0.0.1.
  * It is not the drive's firmware: it answers every command with a well-formed reply of the
  * requested length and an OK status, with values from its own state:
- *   identification (model, serial, motor, versions), parameters (user classes 0-15 and system
- *   classes 16-255, 256 numbers each) that read back what was written, an EEPROM copy that an
- *   EEPROM write keeps (saved to $PTDRIVE_EEPROM, default ~/.ptdrive-eeprom.bin, loaded at
- *   power-on), the current alarm and alarm history, the execution-right lock.
+ *   identification (model, serial, motor, versions, motor constants), parameters (user classes
+ *   0-15 and system classes 16-255, 256 numbers each; the series' own ones, in FACTORY, have their
+ *   range and are counted per class, the others are flagged absent) that read back what was
+ *   written, an EEPROM copy that an EEPROM write keeps (saved to $PTDRIVE_EEPROM, default
+ *   ~/.ptdrive-eeprom.bin, loaded at power-on; factory values when there is none), the current
+ *   alarm and alarm history, the execution-right lock, the extended status items, the I/O state,
+ *   the graph settings and trigger, and the positioning tables (steps, 16- and 32-bit values).
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
- * it with that alarm; PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
+ * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
  * USB request [N, axis, mode<<4|cmd, data(N)...], reply [len, axis, mode<<4|cmd, payload(len)...]
  * whose last payload byte is the status. */
 #include <stdint.h>
@@ -33,6 +36,15 @@ static const uint8_t AMP_SERIAL[4] = { 24, 1, 0xD2, 0x04 };  /* year, month, num
 static const uint8_t MOT_SERIAL[4] = { 24, 2, 0x64, 0x00 };
 static const uint8_t VER[3][2] = { { 0x10, 0x10 }, { 0x10, 0x00 }, { 0x10, 0x00 } };  /* 1.10, 1.00, 1.00 */
 static const char EXT_VER[] = "1.10";
+static const float MOT_CONST[2] = { 0.14f, 0.19f };   /* rotor inertia (x10^-4 kg m2), torque constant (N m/A) */
+
+/* The series' parameters with their factory value and range: class, number, value, min, max. */
+static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
+    { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 1 }, { 0, 3, 13, 0, 31 },
+    { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 },
+    { 5, 31, 0, 0, 127 },
+};
+#define NFACTORY ((int)(sizeof FACTORY / sizeof FACTORY[0]))
 
 /* ---- state ---- */
 typedef struct { int32_t ram[NCLASS][NNO], eep[NCLASS][NNO]; } Mem;
@@ -40,6 +52,17 @@ static Mem *mem;
 static int lock_held, powered;
 static uint8_t alarm_main, alarm_sub, history[14];
 static const int32_t PMIN = -2147483647, PMAX = 2147483647;
+/* extended status items (command 3 mode 13) by kind: a flag and a value. 0: extended commands
+ * supported, 1: load mode, 2: block operation (flag: refused), 3: block program, 5: motor type
+ * (flag: no motor answer; 0 rotary), 6: axis kind (flag: single axis) */
+static struct { uint8_t flag; int32_t value; } ext_status[8] = { { 1, 1 }, { 0, 0 }, { 0, 1 }, { 0, 1 }, { 0, 0 }, { 0, 0 }, { 1, 0 }, { 0, 0 } };
+static uint32_t io_in, io_out;
+static uint8_t graph_set[16][24];          /* graph settings by mode: trigger (3), items (7), digital items (8) */
+static uint8_t trigger[8];
+#define NPOP 520
+static uint8_t pop_step[NPOP][11];         /* position (8), packed speed, packed mode, pad */
+static int16_t pop16[NPOP];
+static int32_t pop32[NPOP];
 
 static const char *eep_path(void)
 {
@@ -68,6 +91,7 @@ static void power_on(void)
     mem = calloc(1, sizeof *mem);
     f = fopen(eep_path(), "rb");
     if (f) { if (fread(mem->eep, sizeof mem->eep, 1, f) != 1) memset(mem->eep, 0, sizeof mem->eep); fclose(f); }
+    else { int i; for (i = 0; i < NFACTORY; i++) mem->eep[FACTORY[i].c][FACTORY[i].n] = FACTORY[i].def; }
     memcpy(mem->ram, mem->eep, sizeof mem->ram);
     if (a && *a) {
         char *end;
@@ -81,16 +105,33 @@ static void put32(uint8_t *p, int32_t v) { p[0] = (uint8_t)v; p[1] = (uint8_t)(v
 static int32_t get32(const uint8_t *p) { return (int32_t)((uint32_t)p[0] | (uint32_t)p[1] << 8 | (uint32_t)p[2] << 16 | (uint32_t)p[3] << 24); }
 static void put16(uint8_t *p, int v) { p[0] = (uint8_t)v; p[1] = (uint8_t)(v >> 8); }
 
-/* [class, no, value, min, max, attribute] = 16 bytes; 0xFF 0xFF is an empty slot */
+static int factory(uint8_t c, uint8_t n) { int i; for (i = 0; i < NFACTORY; i++) if (FACTORY[i].c == c && FACTORY[i].n == n) return i; return -1; }
+
+/* The parameters of a class: one past its highest number. */
+static int para_count(uint8_t c) { int i, m = 0; for (i = 0; i < NFACTORY; i++) if (FACTORY[i].c == c && FACTORY[i].n + 1 > m) m = FACTORY[i].n + 1; return m; }
+
+/* [class, no, value, min, max, attribute] = 16 bytes; 0xFF 0xFF is an empty slot, and a number
+ * the series does not have is flagged absent (0x80) */
 static void put_attr(uint8_t *p, uint8_t c, uint8_t n)
 {
+    int f = factory(c, n);
     p[0] = c; p[1] = n;
     if (c == 0xFF && n == 0xFF) { memset(p + 2, 0, 14); put16(p + 14, 0x80); return; }
     put32(p + 2, mem->ram[c][n]);
-    put32(p + 6, PMIN);
-    put32(p + 10, PMAX);
-    put16(p + 14, 0);
+    put32(p + 6, f < 0 ? PMIN : FACTORY[f].min);
+    put32(p + 10, f < 0 ? PMAX : FACTORY[f].max);
+    put16(p + 14, f < 0 ? 0x80 : 0);
 }
+
+/* Graph settings: request byte 0 is 0 to store the rest, 1 to read them back after it. */
+static void settings(uint8_t *set, int size, const uint8_t *req, int n, uint8_t *out, int room)
+{
+    if (n > 0 && req[0] == 0) memcpy(set, req + 1, (size_t)(n - 1 < size ? n - 1 : size));
+    if (room > 0) { out[0] = n > 0 ? req[0] : 0; memcpy(out + 1, set, (size_t)(room - 1 < size ? room - 1 : size)); }
+}
+
+static void put_pop16(uint8_t *p, int i) { put16(p, pop16[i]); put16(p + 2, -32768); put16(p + 4, 32767); put16(p + 6, 0); }
+static void put_pop32(uint8_t *p, int i) { put32(p, pop32[i]); put32(p + 4, PMIN); put32(p + 8, PMAX); put16(p + 12, 0); }
 
 static void set_para(uint8_t c, uint8_t n, int32_t v) { if (!(c == 0xFF && n == 0xFF)) mem->ram[c][n] = v; }
 
@@ -111,10 +152,26 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 10: memcpy(out, AMP_SERIAL, room < 4 ? room : 4); break;
         case 11: memcpy(out, MOT_SERIAL, room < 4 ? room : 4); break;
         case 12: r[0] = REQ(0); r[1] = REQ(1); memcpy(r + 2, EXT_VER, strlen(EXT_VER)); memcpy(out, r, room < 8 ? room : 8); break;
+        case 13: if (room >= 4 && REQ(0) < 2) memcpy(out, &MOT_CONST[REQ(0)], 4); break;
         }
         break;
     case 1:
         if (mode == 7) lock_held = REQ(0) != 0;           /* execution right: this program holds it */
+        /* mode 13, I/O separation: byte 0 answers the servo state, off */
+        break;
+    case 2:                                  /* monitors: the drive stands still, servo off */
+        switch (mode) {
+        case 4: if (room >= 26) { put32(out + 10, (int32_t)io_in); put32(out + 22, (int32_t)io_out); } break;
+        case 5: st = 0x80; break;                          /* no pin conversion */
+        case 7: if (room >= 5) { put32(out, (int32_t)io_in); out[4] = (uint8_t)mem->ram[0][1]; } break;
+        case 8: if (room >= 7) { put32(out, (int32_t)io_out); out[5] = alarm_main; } break;
+        }
+        break;
+    case 3:
+        if (mode == 13 && REQ(0) < 8) {                    /* extended status: index 1 reads, 2 stores */
+            if (REQ(1) == 2) ext_status[REQ(0)].value = get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) });
+            if (room >= 5) { out[0] = ext_status[REQ(0)].flag; put32(out + 1, ext_status[REQ(0)].value); }
+        }
         break;
     case 7:                                  /* parameters */
         switch (mode) {
@@ -153,6 +210,33 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 13: if (room >= 2) out[1] = alarm_main; if (room >= 3) out[2] = alarm_sub; break;
         }
         break;
+    case 10:                                 /* auto tuning and graph */
+        switch (mode) {
+        case 0: break;                                     /* auto tuning: state 0, finished */
+        case 2: memcpy(trigger, req, (size_t)(n < 8 ? n : 8)); break;
+        case 3: case 7: case 8: settings(graph_set[mode], sizeof graph_set[0], req, n, out, room); break;
+        case 4: case 5: if (room >= 2) { out[0] = REQ(0); out[1] = REQ(1); } break;   /* the samples of a drive at rest */
+        }
+        break;
+    case 14:                                 /* positioning tables */
+        switch (mode) {
+        case 0: i = REQ(0) | REQ(1) << 8; if (i < NPOP) memcpy(out, pop_step[i], room < 11 ? room : 11); break;
+        case 1: i = REQ(0) | REQ(1) << 8; if (i < NPOP) memcpy(pop_step[i], req + 2, n - 2 < 11 ? (n > 2 ? n - 2 : 0) : 11); break;
+        case 2: out[0] = REQ(0); for (i = 0; i < 8 && 1 + 11 * (i + 1) <= room && REQ(0) * 8 + i < NPOP; i++) memcpy(out + 1 + 11 * i, pop_step[REQ(0) * 8 + i], 11); break;
+        case 3: for (i = 0; i < 8 && 1 + 11 * (i + 1) <= n && REQ(0) * 8 + i < NPOP; i++) memcpy(pop_step[REQ(0) * 8 + i], req + 1 + 11 * i, 11); break;
+        case 4: if (REQ(0) < NPOP && room >= 8) put_pop16(out, REQ(0)); break;
+        case 5: if (REQ(0) < NPOP) pop16[REQ(0)] = (int16_t)(REQ(1) | REQ(2) << 8); break;
+        case 6: out[0] = REQ(0); for (i = 0; i < 8 && 1 + 8 * (i + 1) <= room && REQ(0) * 8 + i < NPOP; i++) put_pop16(out + 1 + 8 * i, REQ(0) * 8 + i); break;
+        case 7: for (i = 0; i < 8 && 1 + 2 * (i + 1) <= n && REQ(0) * 8 + i < NPOP; i++) pop16[REQ(0) * 8 + i] = (int16_t)(req[1 + 2 * i] | req[2 + 2 * i] << 8); break;
+        case 8: if (REQ(0) < NPOP && room >= 14) put_pop32(out, REQ(0)); break;
+        case 9: if (REQ(0) < NPOP) pop32[REQ(0)] = get32((const uint8_t[]){ REQ(1), REQ(2), REQ(3), REQ(4) }); break;
+        case 10: out[0] = REQ(0); for (i = 0; i < 8 && 1 + 14 * (i + 1) <= room && REQ(0) * 8 + i < NPOP; i++) put_pop32(out + 1 + 14 * i, REQ(0) * 8 + i); break;
+        case 11: for (i = 0; i < 8 && 1 + 4 * (i + 1) <= n && REQ(0) * 8 + i < NPOP; i++) pop32[REQ(0) * 8 + i] = get32(req + 1 + 4 * i); break;
+        }
+        break;
+    case 15:
+        if (mode == 12 && room >= 1) out[0] = (uint8_t)para_count(REQ(0));   /* parameters in a class */
+        break;
     }
 #undef REQ
     out[len - 1] = st;
@@ -162,10 +246,13 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
 #define USB_HANDLE ((intptr_t)0x5501)
 static int usb_open;
 
+/* The amp number the drive answers on: 0, or $PTDRIVE_USB_AMP (a value outside 0-255 puts no drive on USB). */
+static int usb_amp(void) { const char *e = getenv("PTDRIVE_USB_AMP"); return e && *e ? atoi(e) : 0; }
+
 uint32_t PTUDL_Connect(uint8_t ampNo, intptr_t *hAmp)
 {
     if (!hAmp) return ER_BAD_PARAM;
-    if (ampNo != 0) return ER_AXIS_NOT_FOUND;          /* one drive, on amp number 0 */
+    if (ampNo != usb_amp()) return ER_AXIS_NOT_FOUND;  /* one drive, on one amp number */
     power_on();
     usb_open = 1;
     *hAmp = USB_HANDLE;

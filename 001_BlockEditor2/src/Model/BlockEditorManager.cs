@@ -57,11 +57,13 @@ namespace BlockEditor2.Model
         }
         public static BlockEditorManager Instance { get; } = new BlockEditorManager();
 
-        private BlockEditorWindowVm vm;
+        private object? vmObject; // WPF types stay out of the field layout, so the class loads where WPF is missing
+        private BlockEditorWindowVm vm { get => (BlockEditorWindowVm)vmObject!; set => vmObject = value; }
         /// <summary>ブロックホーミングのバージョン</summary>
         private int blockVersion = 0; // ブロックバージョン
         /// <summary>ブロックエディターのウィンドウ</summary>
-        private BlockEditorWindow? blockEditorWindow = null;
+        private object? windowObject;
+        private BlockEditorWindow? blockEditorWindow { get => (BlockEditorWindow?)windowObject; set => windowObject = value; }
 
         /// <summary>モーター種別を取得/設定</summary>
         public MotorTypes MotorType { get; set; } = MotorTypes.Rotary;
@@ -128,7 +130,7 @@ namespace BlockEditor2.Model
         /// <summary>単位文字列を取得</summary>
         public string VelocityUnit => MotorType == MotorTypes.Rotary ? "r/min" : "mm/s";
         /// <summary>ウィンドウが表示されているかどうかを取得</summary>
-        public bool IsWindowVisible => blockEditorWindow != null;
+        public bool IsWindowVisible => windowObject != null;
         /// <summary>ファイルの保存を促すメッセージダイアログが表示されているか</summary>
         /// <remarks>false:表示されている</remarks>
         public bool IsShowFileSaveMessageDialogCancel { get; set; }

@@ -211,6 +211,7 @@ Friend Class FrmCom
             If Ret_Renamed = False Then
                 Me.Enabled = True
             Else
+                Me.Enabled = True ' a disabled form ignores Close under Mono
                 Me.Close()
             End If
         End Try

@@ -331,6 +331,7 @@ Partial Friend Class FrmGraph
 	End Sub
 
 	Private Sub SldSmp_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles SldSmp.ValueChanged
+		If HScr(0) Is Nothing Then Exit Sub ' Mono raises ValueChanged while InitializeComponent sets Minimum, before the scroll bars exist
     ' ValueChanged also fires when the value is set in code, so the labels are refreshed for both
     ' user and code changes.
     SldSmp_Scroll(SldSmp, New EventArgs)

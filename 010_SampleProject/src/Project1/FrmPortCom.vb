@@ -237,7 +237,7 @@ Partial Friend Class FrmPortCom
         iColUMax = System.Enum.GetNames(GetType(PVT_ColUsb)).Length
         iColWMax = System.Enum.GetNames(GetType(PVT_ColWlan)).Length
 
-        Dim c As New DataGridViewCellStyle()
+        Dim c As New DataGridViewCellStyle(dvgSelectAmp.ColumnHeadersDefaultCellStyle)
         c.BackColor = System.Drawing.SystemColors.Control
         c.ForeColor = System.Drawing.SystemColors.ControlText
         c.SelectionBackColor = System.Drawing.SystemColors.Control
@@ -358,7 +358,7 @@ Partial Friend Class FrmPortCom
             .ColumnCount = pIdxMax  'カラム数の定義は必須
             '文字列の折り返し。これ設定しないで.Visible=Falseでも列を移動するとそこにGridが描かれてしまう
 
-            Dim a As New DataGridViewCellStyle()
+            Dim a As New DataGridViewCellStyle(.DefaultCellStyle)
             a.Alignment = DataGridViewContentAlignment.TopLeft
             a.WrapMode = DataGridViewTriState.True
             .DefaultCellStyle = a
@@ -850,6 +850,7 @@ Partial Friend Class FrmPortCom
                     GLB_OK = True
                     Panaterm.UpdCaption()
                     fClose = True
+                    Me.Enabled = True ' a disabled form ignores Close under Mono
                     Me.Close()
                 End If
 
@@ -858,6 +859,7 @@ Partial Friend Class FrmPortCom
         Catch ex As Exception
             COM_Close()
             fClose = True
+            Me.Enabled = True ' a disabled form ignores Close under Mono
             Me.Close()
         End Try
     End Sub
@@ -981,6 +983,7 @@ Partial Friend Class FrmPortCom
                     End If
                     Me.Cursor = Cursors.Default
                     fClose = True
+                    Me.Enabled = True ' a disabled form ignores Close under Mono
                     Me.Close()
                 End If
 
@@ -990,6 +993,7 @@ Partial Friend Class FrmPortCom
             Me.Cursor = Cursors.Default
             COM_Close()
             fClose = True
+            Me.Enabled = True ' a disabled form ignores Close under Mono
             Me.Close()
         End Try
     End Sub
@@ -1049,6 +1053,7 @@ Partial Friend Class FrmPortCom
             End If
             GLB_OK = True
             fClose = True
+            Me.Enabled = True ' a disabled form ignores Close under Mono
             Me.Close()
         End If
 

@@ -164,7 +164,7 @@ Partial Friend Class Panaterm
         LblStat.Width = PicStat.Width - LblStat.Left - LblStat.Margin.Right
         LblStat.Anchor = System.Windows.Forms.AnchorStyles.Left + System.Windows.Forms.AnchorStyles.Right
 
-        FrmWelvarexActive = True
+        FrmPanatermActive = True
 
         _MnuWin_1.Dispose()
         _MnuWin_2.Dispose()

@@ -6,6 +6,8 @@ using System.Threading;
 using System.Threading.Tasks;
 using Newtonsoft.Json;
 using SampleProject.Model.Device;
+using SampleProject.Model.Entity;
+using SampleProject.Model.Managers;
 using SampleProject.Model.ParameterSettings;
 using SampleProject.Types.Enums;
 using SampleProject.ViewModel.FrequencyCharacteristic;
@@ -160,6 +162,28 @@ namespace SampleProject.Model.A7StandardTuning
                 {
                     result &= this.Target.WriteParameterToRAM(backup.Assrotment, backup.No, backup.Value, true);
                 }
+            }
+
+            return result;
+        }
+
+        /// <summary>
+        /// 調整を始める前に、シリーズDBの OneMinuteTuningLimits 表（パラメータ番号と値）の固定値をアンプへ書く（RAMへ書く）。
+        /// 呼び出し元（ステップ2の開始ボタン）は false のときパラメータ書込みエラーを出して調整を始めない。
+        /// </summary>
+        public static bool SendFixedValue(ServoAmp target)
+        {
+            if (target == null)
+            {
+                return false;
+            }
+
+            var limits = (PanatermManager.Instance.GetTableDB<OneMinuteTuningLimitsEntity>(target.ProductNo) ?? new List<OneMinuteTuningLimitsEntity>())
+                .Select(e => new OneMinuteTuningLimit(e));
+            bool result = true;
+            foreach (var limit in limits)
+            {
+                result &= target.WriteParameterToRAM(Parameter.GetAnssrotment(limit.Id), Parameter.GetNo(limit.Id), limit.Value, true);
             }
 
             return result;

@@ -185,6 +185,15 @@ namespace SampleProject.Model.Device
             return this.UpdateForOffline(productNo, serialNo, nickName);
         }
 
+        /// <summary>
+        /// リニアアンプのモータ種別パラメータ（Pr9.00）の値で種別を合わせる（0 はリニア、他はその値の種別）。
+        /// 呼び出し元（ServoAmp.UpdateLinearAmpMotorType）が同じパラメータを読んだあとに呼ぶ。
+        /// </summary>
+        public void ChangeLinearProperty(long value)
+        {
+            this.LinearAmpType = value == 0 ? MotorType.Liner : (MotorType)(byte)value;
+        }
+
         /// <summary>接続された</summary>
         public bool Connected()
         {

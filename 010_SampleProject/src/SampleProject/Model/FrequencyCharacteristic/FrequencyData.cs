@@ -88,6 +88,88 @@ namespace SampleProject.Model.FrequencyCharacteristic
         public double Cursol1Frequency { get; set; }
 
         /// <summary>
+        /// A6：アンプから読むときのトルク→回転数換算率。
+        /// 呼び出し元（A6ServoAmp.GetTotalFftData、FcdFileIO の A6 レイアウト読込）はエンコーダ分解能(0x90 05)と
+        /// 0x20 40/41 を渡すが、それらから入力の尺度を決める式はどの呼び出し元にも無いため、入力は換算せずに使う(1)。
+        /// </summary>
+        public static double CalcA6TorqueToRpmCoefficient(bool isLinear, long encoderResolution, long inductanceResolution, long inductance)
+        {
+            return 1.0;
+        }
+
+        /// <summary>
+        /// A6：FFTファイル(.fcd)のトルク→回転数換算率。
+        /// 呼び出し元（FcdFileIO）は Pr0.04、Pr1.01、Pr16.12 を渡す。メインプログラムの FFT 画面(FrmFft の ExecFFT)は
+        /// 同じ3つのパラメータでトルク指令の振幅・オフセットを 10000000 / (0.657973626 × Pr1.01 × (100 + Pr0.04) × Pr16.12) 倍し、
+        /// Pr16.12 が 0 以下なら 20 を使う。.fcd5 は3つとも 0 を渡す（使わない）ので、そのときは換算しない(1)。
+        /// </summary>
+        public static double CalcA6FileTorqueToRpmCoefficient(double inertiaRatio, long torqueSetting, long kt)
+        {
+            double ktValue = kt <= 0 ? 20 : kt;
+            double divisor = 0.657973626 * torqueSetting * (100 + inertiaRatio) * ktValue;
+            return divisor == 0 ? 1.0 : 10000000 / divisor;
+        }
+
+        /// <summary>
+        /// A6：出力の単位変換係数。
+        /// 呼び出し元はファイル読込で (true, false, 0)、アンプからの読込で (false, 直動か, 単位系選択 0x90) を渡す。
+        /// メインプログラムの FFT 画面は出力を換算せずにゲイン・位相を求めるため、係数は 1 とする。
+        /// </summary>
+        public static double CalcA6UnitConvertCoefficient(bool isFile, bool isLinear, long unitSetting)
+        {
+            return 1.0;
+        }
+
+        /// <summary>
+        /// A6：バッファから読んだ測定値(ResultDatas)を入出力波形に分け、周波数・ゲイン・位相を求める。
+        /// 各値のビット0が入力の向き（0:オフセット－振幅、1:オフセット＋振幅）、残りのビットが出力（FFT2.FFT_BunRi と同じ）。
+        /// 速度閉ループ(測定モード0)以外はトルク指令なので、振幅とオフセットに torqueToRpmCoefficient を掛ける（メインプログラムの ExecFFT と同じ）。
+        /// 周波数は 1 / (A6ServoAmp.FrequencySpan × (サンプリングレート番号 + 1) × 点数) 刻み。
+        /// ファイルから周波数ごとの測定値(Datas)を読んであればそれを使い、無ければここで求めた値を入れる(0.1Hz 未満は除く)。
+        /// </summary>
+        public void BuildA6IOBuffer(FrequencyParameter parameter, double torqueToRpmCoefficient, double unitConvertCoefficient, int samplingRate)
+        {
+            short n = (short)this.ResultDatas.Count;
+            if (n < 2)
+            {
+                return;
+            }
+
+            double scale = parameter.MeasurementMode == 0 ? 1.0 : torqueToRpmCoefficient;
+            var input = new double[n];
+            var output = new double[n];
+            FFT2.FFT_Methods.FFT_BunRi(input, output, this.ResultDatas.ToArray(), parameter.Amplitude * scale, parameter.Offset * scale, n);
+            this.InputDataList = input.Select(v => (int)v).ToList();
+            this.OutputData1List = output.Select(v => (int)(v * unitConvertCoefficient)).ToList();
+
+            if (this.Datas.Count == 0)
+            {
+                var ix = new double[n];
+                var iy = new double[n];
+                var ox = new double[n];
+                var oy = new double[n];
+                var gain = new double[n];
+                var phase = new double[n];
+                FFT2.FFT_Methods.FFT_EnZan(ix, iy, input, n);
+                FFT2.FFT_Methods.FFT_EnZan(ox, oy, output.Select(v => v * unitConvertCoefficient).ToArray(), n);
+                FFT2.FFT_Methods.FFT_ShinPuku(gain, ix, iy, ox, oy, 1, n);
+                FFT2.FFT_Methods.FFT_ISou(phase, ix, iy, ox, oy, 1, n);
+                double step = 1.0 / (Device.A6ServoAmp.FrequencySpan * (samplingRate + 1) * n);
+                for (int i = 0; i < n / 2; i++)
+                {
+                    if (!(i * step < 0.1))
+                    {
+                        this.Datas.Add(new MeasurementData(i * step, gain[i], phase[i]));
+                    }
+                }
+            }
+
+            this.FreqList = this.Datas.Select(d => d.Frequency).ToList();
+            this.Gain1List = this.Datas.Select(d => d.Gain).ToList();
+            this.Phase1List = this.Datas.Select(d => d.Phase).ToList();
+        }
+
+        /// <summary>
         /// 周波数ごとの測定値
         /// </summary>
         public class MeasurementData
