@@ -42,7 +42,17 @@ static const float MOT_CONST[2] = { 0.14f, 0.19f };   /* rotor inertia (x10^-4 k
 static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 1 }, { 0, 3, 13, 0, 31 },
     { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 },
-    { 5, 31, 0, 0, 127 },
+    { 0, 13, 500, 0, 500 }, { 5, 13, 0, 0, 20000 }, { 5, 31, 0, 0, 127 }, { 6, 28, 0, 0, 1 },   /* 0.13, 5.13: limits the trial run protects; 6.28: block operation */
+    /* 4.00-4.07 inputs SI1-SI8, 4.10-4.13 outputs SO1-SO4: function codes for torque, velocity, position, one byte each */
+    { 4, 0, 0x030303, 0, 0xFFFFFF }, { 4, 1, 0x818181, 0, 0xFFFFFF }, { 4, 2, 0x828282, 0, 0xFFFFFF }, { 4, 3, 0x040404, 0, 0xFFFFFF },
+    { 4, 4, 0x060606, 0, 0xFFFFFF }, { 4, 5, 0x11110D, 0, 0xFFFFFF }, { 4, 6, 0x09090A, 0, 0xFFFFFF }, { 4, 7, 0, 0, 0xFFFFFF },
+    { 4, 10, 0x010101, 0, 0xFFFFFF }, { 4, 11, 0x020202, 0, 0xFFFFFF }, { 4, 12, 0x030303, 0, 0xFFFFFF }, { 4, 13, 0x050504, 0, 0xFFFFFF },
+    /* analog inputs 1-3: velocity command gain and reversal, offsets, filters, over-voltage level */
+    { 3, 2, 500, 10, 2000 }, { 3, 3, 1, 0, 1 }, { 4, 22, 0, -5578, 5578 }, { 4, 23, 0, 0, 6400 }, { 4, 24, 0, 0, 100 },
+    { 4, 25, 0, -342, 342 }, { 4, 26, 0, 0, 6400 }, { 4, 28, 0, -342, 342 }, { 4, 29, 0, 0, 6400 },
+    /* 60.00-60.07 block table: command and data word of blocks 0-3 (objects 4100h-4107h of ObjectMonitor.XLS) */
+    { 60, 0, 0, -2147483647, 2147483647 }, { 60, 1, 0, -2147483647, 2147483647 }, { 60, 2, 0, -2147483647, 2147483647 }, { 60, 3, 0, -2147483647, 2147483647 },
+    { 60, 4, 0, -2147483647, 2147483647 }, { 60, 5, 0, -2147483647, 2147483647 }, { 60, 6, 0, -2147483647, 2147483647 }, { 60, 7, 0, -2147483647, 2147483647 },
 };
 #define NFACTORY ((int)(sizeof FACTORY / sizeof FACTORY[0]))
 
@@ -53,9 +63,9 @@ static int lock_held, powered;
 static uint8_t alarm_main, alarm_sub, history[14];
 static const int32_t PMIN = -2147483647, PMAX = 2147483647;
 /* extended status items (command 3 mode 13) by kind: a flag and a value. 0: extended commands
- * supported, 1: load mode, 2: block operation (flag: refused), 3: block program, 5: motor type
+ * supported, 1: load mode, 2: block operation (flag: refused; 0: not selected), 3: block program, 5: motor type
  * (flag: no motor answer; 0 rotary), 6: axis kind (flag: single axis) */
-static struct { uint8_t flag; int32_t value; } ext_status[8] = { { 1, 1 }, { 0, 0 }, { 0, 1 }, { 0, 1 }, { 0, 0 }, { 0, 0 }, { 1, 0 }, { 0, 0 } };
+static struct { uint8_t flag; int32_t value; } ext_status[8] = { { 1, 1 }, { 0, 0 }, { 0, 0 }, { 0, 1 }, { 0, 0 }, { 0, 0 }, { 1, 0 }, { 0, 0 } };
 static uint32_t io_in, io_out;
 static uint8_t graph_set[16][24];          /* graph settings by mode: trigger (3), items (7), digital items (8) */
 static uint8_t trigger[8];
@@ -135,6 +145,23 @@ static void put_pop32(uint8_t *p, int i) { put32(p, pop32[i]); put32(p + 4, PMIN
 
 static void set_para(uint8_t c, uint8_t n, int32_t v) { if (!(c == 0xFF && n == 0xFF)) mem->ram[c][n] = v; }
 
+/* Sample k (1 ms apart) of the graph signal sig while the drive follows a 1000 r/min speed command
+ * from sample 100 to 600: the speed settles with the position loop's time constant 1/Pr1.00 (0.1/s),
+ * the torque command (0.1 %) follows the acceleration, the position deviation (pulses, 2^17 a turn)
+ * is the speed over the loop gain. Signals 0 speed, 1 torque, 2 deviation; others stay 0. */
+static int32_t wave_sample(int sig, int k)
+{
+    double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a = 0;
+    int j;
+    for (j = 100; j <= k; j++) { a = ((j < 600 ? 1000.0 : 0.0) - v) * kp / 1000.0; v += a; }
+    switch (sig) {
+    case 0: return (int32_t)v;
+    case 1: return (int32_t)(a * 20.0);
+    case 2: return (int32_t)(v / 60.0 * 131072.0 / kp);
+    }
+    return 0;
+}
+
 /* One command: req has n bytes, out gets len bytes (len >= 1, status last). */
 static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t *out, int len)
 {
@@ -169,6 +196,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         break;
     case 3:
         if (mode == 13 && REQ(0) < 8) {                    /* extended status: index 1 reads, 2 stores */
+            if (REQ(0) == 2) ext_status[2].value = mem->ram[6][28];   /* block operation: Pr6.28, off from the factory */
             if (REQ(1) == 2) ext_status[REQ(0)].value = get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) });
             if (room >= 5) { out[0] = ext_status[REQ(0)].flag; put32(out + 1, ext_status[REQ(0)].value); }
         }
@@ -215,7 +243,13 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 0: break;                                     /* auto tuning: state 0, finished */
         case 2: memcpy(trigger, req, (size_t)(n < 8 ? n : 8)); break;
         case 3: case 7: case 8: settings(graph_set[mode], sizeof graph_set[0], req, n, out, room); break;
-        case 4: case 5: if (room >= 2) { out[0] = REQ(0); out[1] = REQ(1); } break;   /* the samples of a drive at rest */
+        case 4: case 5:                                    /* 1024 samples of channel REQ(1), block REQ(0) */
+            if (room >= 2) { out[0] = REQ(0); out[1] = REQ(1); }
+            for (i = 0; i < (mode == 4 ? 64 : 32) && 2 + (mode == 4 ? 2 : 4) * (i + 1) <= room; i++) {
+                int32_t v = wave_sample(graph_set[7][REQ(1) & 3], REQ(0) * (mode == 4 ? 64 : 32) + i);
+                if (mode == 4) put16(out + 2 + 2 * i, v); else put32(out + 2 + 4 * i, v);
+            }
+            break;
         }
         break;
     case 14:                                 /* positioning tables */
@@ -236,6 +270,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         break;
     case 15:
         if (mode == 12 && room >= 1) out[0] = (uint8_t)para_count(REQ(0));   /* parameters in a class */
+        if (mode == 10 && room >= 33) out[32] = 2;                          /* RTEX command data: byte 32 the phase, INIT (no master) */
         break;
     }
 #undef REQ

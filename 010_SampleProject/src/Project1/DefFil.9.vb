@@ -269,7 +269,7 @@ ResumeRead:
                     Case "IPADDRESS"
                         GetIoTIPAddress(ReadStr, DataNum, False)
                     Case "SERIES CODE"
-                        GetSeriesType(ReadStr, DataNum, False)
+                        GetSeriesType(ReadStr, DataNum, True)
                     Case "FRAME CODE"
                         GetFrameType(ReadStr, DataNum, True)
                     Case "FFTTUNING DEFAULT"

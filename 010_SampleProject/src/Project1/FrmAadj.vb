@@ -123,7 +123,7 @@ Friend Class FrmAadj
         'set backcolor of panel
         For Each fm As Panel In Frame4
             With fm
-                .BackColor = ColorTranslator.FromOle(&H8000000F)
+                .BackColor = SystemColors.Control   ' OLE system colour 15 (button face); Mono's FromOle reads it as plain RGB
                 .Left = 15
                 .Top = 82
             End With

@@ -289,12 +289,12 @@ Friend Class FrmAlm
             fOnline = True
         End If
 
-        Dim DefaultStyle As DataGridViewCellStyle = New DataGridViewCellStyle()
+        Dim DefaultStyle As DataGridViewCellStyle = New DataGridViewCellStyle(dgvErrorCasus.DefaultCellStyle)
         With DefaultStyle
             .WrapMode = DataGridViewTriState.True
         End With
 
-        Dim HeaderDefaultStyle As DataGridViewCellStyle = New DataGridViewCellStyle()
+        Dim HeaderDefaultStyle As DataGridViewCellStyle = New DataGridViewCellStyle(dgvErrorCasus.ColumnHeadersDefaultCellStyle)
         With HeaderDefaultStyle
             .BackColor = SystemColors.Control
             .ForeColor = SystemColors.ControlText

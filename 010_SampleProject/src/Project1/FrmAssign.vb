@@ -2393,7 +2393,7 @@ Partial Public Class FrmAssign
                         ' before trimming the rows it did not use.
                         .RowCount = GridDataIN.Length   'v1.2.1.6Add
                         .ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-                        Dim CellStyle1 As New DataGridViewCellStyle()
+                        Dim CellStyle1 As New DataGridViewCellStyle(.DefaultCellStyle)
                         CellStyle1.Alignment = DataGridViewContentAlignment.MiddleLeft
                         CellStyle1.Font = m_ItemFont
                         .DefaultCellStyle = CellStyle1
@@ -2607,7 +2607,7 @@ Partial Public Class FrmAssign
                         ' Sized to the data before GetGridOUTData2 fills the rows and trims them.
                         .RowCount = GridDataOUT.Length  'v1.2.1.6Add
                         .ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-                        Dim CellStyle2 As New DataGridViewCellStyle()
+                        Dim CellStyle2 As New DataGridViewCellStyle(.DefaultCellStyle)
                         CellStyle2.Alignment = DataGridViewContentAlignment.MiddleLeft
                         CellStyle2.Font = m_ItemFont
                         .DefaultCellStyle = CellStyle2

@@ -710,7 +710,7 @@ Public Class FrmAssignIN
                     '行列のタイトル作成
                     .ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
 
-                    .DefaultCellStyle = New DataGridViewCellStyle With {.Alignment = DataGridViewContentAlignment.MiddleLeft, .Font = m_ItemFont}
+                    .DefaultCellStyle = New DataGridViewCellStyle(.DefaultCellStyle) With {.Alignment = DataGridViewContentAlignment.MiddleLeft, .Font = m_ItemFont}
 
                     '位置
                     With dvgCIPosition

@@ -707,7 +707,7 @@ Partial Public Class FrmAssignOUT
                 With dvgInpData
                     .ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
 
-                    Dim ds As New DataGridViewCellStyle
+                    Dim ds As New DataGridViewCellStyle(.DefaultCellStyle)
                     ds.Alignment = DataGridViewContentAlignment.MiddleLeft
                     ds.Font = m_ItemFont
                     .DefaultCellStyle = ds

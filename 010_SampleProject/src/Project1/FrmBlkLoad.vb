@@ -109,6 +109,7 @@ Partial Friend Class FrmBlkLoad
 				LoadOk = False
 			End If
 			Rtn = True
+			Me.Enabled = True ' a disabled form ignores Close under Mono
 			Me.Close()
 
 		  Catch ex As Exception

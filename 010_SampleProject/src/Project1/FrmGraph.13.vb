@@ -17,10 +17,57 @@ Partial Friend Class FrmGraph
             AddHandler VScr(idx).ValueChanged, AddressOf VScr_Change
         Next
 
+        OmakaseButton = {OmakaseButton0, OmakaseButton1, OmakaseButton2, OmakaseButton3}
+        Dim mag() As Short = {1, 2, 4, 5, 8, 10, 20}     'X軸の拡大倍率（HScr(1) の段階 0..6、最大 20 倍）
+        For idx As Integer = 0 To UBound(WGD_MultX)
+            WGD_MultX(idx).MagnificationNo = CShort(idx)
+            WGD_MultX(idx).Magnification = mag(idx)
+        Next
+        For idx As Integer = 0 To SldYOff.Length - 1     '信号番号ごとのＹ表示補正
+            SldYOff(idx) = New Cls_SldYOff
+            VScrValue(idx) = New Cls_VScrValue
+        Next
+        If GLB_WaveMC.MesReq Is Nothing Then      '初回: 測定条件の配列を確保
+            GLB_WaveMC.Initialize()
+            For idx As Integer = 0 To 9
+                GLB_WaveMCRef(idx).Initialize()
+                For ch As Integer = 0 To UBound(WGDATRef, 2)
+                    WGD_Init(WGDATRef(idx, ch))
+                Next
+            Next
+            For ch As Integer = 0 To UBound(WGDAT)
+                WGD_Init(WGDAT(ch))
+            Next
+        End If
+        AddGridColumns(Trg_Setting, "Item", "Setting")
+        AddGridColumns(Sub_Setting, "SubCondition", "triggerObject", "Setting", "Value", "Unit", "Slope", "Delay", "ms")
+        AddGridColumns(Result_Dsp, "Item", "Unit", "Cursor1", "Cursor2", "Cursor12", "Value", "Min", "Max", "Time")
+        AddGridColumns(Style_Setting, "Item", "Display", "Setting", "Value")
         InitNumericUpDown()
         GetSamplingSettings()
         LoadOmakaseButton(0)        'BUTTON_SETTING_0
         SetDefaultMesItem()
+        If IO.File.Exists(m_UserCondFile) AndAlso LoadOmakaseFile(m_UserCondFile) Then    '前回終了時の条件
+            BanNouHanEi("cond", m_UserCondFile)
+        Else
+            UpdZyouKen("cond")                      '既定の条件（GetSamplingSettings の値）を表示
+        End If
+        Picture1Bitmap = New Bitmap(Picture1.Width, Picture1.Height)      '描画バッファ（TimReSize で作り直す）
+        Picture1Bitmap_back = New Bitmap(Picture1.Width, Picture1.Height)
+        Picture1Bitmap_boxback = New Bitmap(Picture1.Width, Picture1.Height)
+        FrmGraphActive = True
+        TimReDraw.Enabled = False                 '描画は TimReSize の配置の後
+        TimReSize.Enabled = True
+    End Sub
+
+    'グリッドの列（名前は列を名前で引く箇所のリソース文字列、列番号は各表示処理のセル番号）
+    Private Sub AddGridColumns(ByVal grid As DataGridView, ByVal ParamArray keys() As String)
+        If grid.ColumnCount > 0 Then Exit Sub
+        grid.ColumnCount = keys.Length
+        For i As Integer = 0 To keys.Length - 1
+            grid.Columns(i).Name = rm.GetString("FrmGraphSelect_FrmGraph_" & keys(i)).ToString
+            grid.Columns(i).SortMode = DataGridViewColumnSortMode.NotSortable
+        Next
     End Sub
 
     'ドラッグした枠で X 方向を拡大（右下へ）／縮小（左上へ）

@@ -37,10 +37,10 @@ Partial Friend Class FrmGraph
 
         ' A cell still being edited has not written its text to Value yet. Copying
         ' EditedFormattedValue first makes the reads below see what is typed on screen.
-        If Trg_Setting.CurrentCell.IsInEditMode Then
+        If Trg_Setting.CurrentCell IsNot Nothing AndAlso Trg_Setting.CurrentCell.IsInEditMode Then    'Mono では行を足しても CurrentCell が空のことがある
             Trg_Setting.CurrentCell.Value = Trg_Setting.CurrentCell.EditedFormattedValue
         End If
-        If Sub_Setting.CurrentCell.IsInEditMode Then
+        If Sub_Setting.CurrentCell IsNot Nothing AndAlso Sub_Setting.CurrentCell.IsInEditMode Then    'Mono では行を足しても CurrentCell が空のことがある
             Sub_Setting.CurrentCell.Value = Sub_Setting.CurrentCell.EditedFormattedValue
         End If
 

@@ -175,6 +175,9 @@ Partial Class FrmMonitor
         Me.TLPanelDown.Controls.Add(Me.dvgPinData, 0, 0)
         Me.TLPanelDown.Controls.Add(Me.TLPanelDownRight, 1, 0)
         Me.TLPanelDown.Name = "TLPanelDown"
+        ' Mono applies no LayoutSettings from a .resx, so the column styles the code sizes are made here.
+        Me.TLPanelDown.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 530.0!))
+        Me.TLPanelDown.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.HelpProvider1.SetShowHelp(Me.TLPanelDown, CType(resources.GetObject("TLPanelDown.ShowHelp"), Boolean))
         '
         'dvgPinData

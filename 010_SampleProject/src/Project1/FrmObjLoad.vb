@@ -61,6 +61,7 @@ Friend Class FrmObjLoad
             End If
 
             ret = True
+            Me.Enabled = True ' a disabled form ignores Close under Mono
             Me.Close()
 
         Catch ex As Exception

@@ -263,7 +263,7 @@ Partial Friend Class FrmPara
         gr.RowHeadersVisible = False
         gr.ColumnCount = 3
         gr.RowCount = 2
-        cstyle = New DataGridViewCellStyle
+        cstyle = New DataGridViewCellStyle(gr.DefaultCellStyle)
         cstyle.Alignment = DataGridViewContentAlignment.TopLeft
         cstyle.ForeColor = Drawing.Color.Black
         gr.DefaultCellStyle = cstyle

@@ -413,7 +413,7 @@ Partial Friend Class FrmPara
         GridStartFlg = 1
 
         '---▽コントロールの幅の取得▽-----------------------------
-        Dim wStyle As New DataGridViewCellStyle
+        Dim wStyle As New DataGridViewCellStyle(dvgData.ColumnHeadersDefaultCellStyle)
 
         wStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         wStyle.BackColor = SystemColors.Control

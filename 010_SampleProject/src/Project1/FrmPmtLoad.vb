@@ -48,6 +48,7 @@ Friend Class FrmPmtLoad
 
             b_ModalOk = True
 
+            Me.Enabled = True ' a disabled form ignores Close under Mono
             Me.Close()
         Catch ex As Exception
             ' An exception leaves the dialog open, because Close was not reached.

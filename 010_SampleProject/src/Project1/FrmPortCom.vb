@@ -849,6 +849,7 @@ Partial Friend Class FrmPortCom
                     GLB_ExecutionRight = MSDA_ExecutionRight(True)
                     GLB_OK = True
                     Panaterm.UpdCaption()
+                    Panaterm.SetHeartBeat(True)  ' the link is up: its heartbeat writes the status
                     fClose = True
                     Me.Enabled = True ' a disabled form ignores Close under Mono
                     Me.Close()
@@ -957,6 +958,7 @@ Partial Friend Class FrmPortCom
                     GLB_ExecutionRight = MSDA_ExecutionRight(True)
                     GLB_OK = True
                     Panaterm.UpdCaption()
+                    Panaterm.SetHeartBeat(True)  ' the link is up: its heartbeat writes the status
 
 
                     Me.Cursor = Cursors.WaitCursor

@@ -166,7 +166,7 @@ Friend Class FrmTrbl
             With Frame4(j)
                 ' FromOle turns a value with the high bit set into a system colour, so the panels
                 ' follow the Windows colour scheme.
-                .BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+                .BackColor = System.Drawing.SystemColors.Control   ' OLE system colour 15 (button face); Mono's FromOle reads it as plain RGB
                 .Left = 8
                 .Top = 82
             End With

@@ -214,20 +214,23 @@ Partial Module MSDA_cmd
         Return -1
     End Function
 
-    ''' <summary>Starts a measurement with the trigger already sent. -1 on success; on failure the lock is released.</summary>
+    ''' <summary>
+    ''' Polls the measurement that the trigger started: ErrByt gets the reply's status byte (2: failed,
+    ''' 32: data error, 4: waiting for the trigger, 1: measuring). -1 on a failure or no reply, 0
+    ''' while measuring, 1 once the data are ready.
+    ''' </summary>
     Public Function MSDA_measure(ByRef ErrByt As Short) As Short
         d_axis = GLB_axis_no
         d_cmd = 10
         d_mode = 1
         d_N = 0
         d_RN = 1
-        If COM_DriverAccess(d_axis, d_cmd, d_mode, d_N, d_RN, -1, 0, 0) = -1 Then
-            ErrByt = COM_GetErr(0)
-            MSDA_measure = -1
-        Else
-            MSDA_measure = 0
-            Void = MSDA_Lock(False)
-        End If
+        ErrByt = 0
+        If COM_DriverAccess(d_axis, d_cmd, d_mode, d_N, d_RN, -1, 0, 0) <> -1 Then Return -1
+        ErrByt = COM_GetErr(0)
+        If (ErrByt And &H22) <> 0 Then Return -1
+        If (ErrByt And &H5) <> 0 Then Return 0
+        Return 1
     End Function
 
     ''' <summary>

@@ -54,7 +54,7 @@ Partial Friend Class Panaterm
 #Region "メニュー表示変数(メニュー追加や削除がある場合、配列の長さ変更のこと）"
     ' メニュー用表示変数
     ' 一般用メニュー配列
-    Dim MnuHyouji(28) As ToolStripMenuItem
+    Public MnuHyouji(28) As ToolStripMenuItem
 
     '設定メニュー配列
     Public MnuSeTtei(7 - 1) As ToolStripMenuItem

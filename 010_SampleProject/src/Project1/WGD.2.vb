@@ -173,6 +173,9 @@ Partial Module WGD
                 Exit For
             End If
         Next
+        ' Mono's MeasureString reports at least 2 px of height even for the smallest sizes, so a
+        ' small graph may find no fit: the smallest size tried is used then.
+        If GetFontSize = 0 Then GetFontSize = 0.1
     End Function
     ''' <summary>
     ''' アナログのメモリの最長値を文字列で返す
