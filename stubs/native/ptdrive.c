@@ -53,6 +53,8 @@ static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     /* 60.00-60.07 block table: command and data word of blocks 0-3 (objects 4100h-4107h of ObjectMonitor.XLS) */
     { 60, 0, 0, -2147483647, 2147483647 }, { 60, 1, 0, -2147483647, 2147483647 }, { 60, 2, 0, -2147483647, 2147483647 }, { 60, 3, 0, -2147483647, 2147483647 },
     { 60, 4, 0, -2147483647, 2147483647 }, { 60, 5, 0, -2147483647, 2147483647 }, { 60, 6, 0, -2147483647, 2147483647 }, { 60, 7, 0, -2147483647, 2147483647 },
+    /* 7.20-7.22 RTEX communication cycle, command update ratio, function extension; 7.24 monitor command code (RtexMonitor.XLS) */
+    { 7, 20, 0, 0, 1 }, { 7, 21, 1, 1, 2 }, { 7, 22, 0, 0, 32767 }, { 7, 24, 0, 0, 255 },
 };
 #define NFACTORY ((int)(sizeof FACTORY / sizeof FACTORY[0]))
 

@@ -288,7 +288,7 @@ Partial Friend Class FrmMonitor
     '''フォームがクローズした際に
     '''エラーフラグがあった場合エラーフラグを消すのとユーザーファイルに割付データを保存する
     '''</summary>
-    Private Sub FrmMonitor_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub FrmMonitor_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.Closed
 
         Dim muAps As System.Threading.Mutex
         ' This is the first step when the form closes, before the timers are stopped and the data

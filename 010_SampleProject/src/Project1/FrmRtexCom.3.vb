@@ -612,6 +612,7 @@ Partial Friend Class FrmRtexCom
                                             ' is set, the row gets the ValStyle_Init style;
                                             ' otherwise it gets ValStyle_Normal.
                                             .Cells(ColItem.Value) = HexDataCell
+                                            If .Cells.Count > .DataGridView.ColumnCount Then .Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
 
                                             If .Cells(ColItem.Attrib).Value And 16S Then
                                                 .Cells(ColItem.Value).Style = ValStyle_Init

@@ -95,9 +95,12 @@ Partial Friend Class FrmRtexCom
                         End If
                     Else
                         .Cells(2) = tTempCode
+                        If .Cells.Count > .DataGridView.ColumnCount Then .Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
                         .Cells(2).Style = ValStyle_Button
                         .Cells(2).Value = tTextTemp
                         .Cells(2).Tag = "Button"
+                        ' Mono keeps the replaced cell as current and would take the next click for a row change
+                        StopFlg = True : dgvSetting.CurrentCell = .Cells(2) : StopFlg = False
                     End If
                     '更新ボタンは使用禁止　DropDown選択確定で実行
                     CmdUpdVal.Enabled = False
@@ -436,11 +439,13 @@ Partial Friend Class FrmRtexCom
                                 Dim DispText As String = ""
                                 Call ValueToCmbItem(DispText, name, setVal)
                                 .Cells(2) = comcell
+                                If .Cells.Count > .DataGridView.ColumnCount Then .Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
                                 .Cells(2).Value = DispText
                                 .Cells(14).Value = setValIndex
 
                             ElseIf Kind = KIND_SPIN Then
                                 .Cells(2) = numUpDownCell
+                                If .Cells.Count > .DataGridView.ColumnCount Then .Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
                                 .Cells(2).Style.Alignment = DataGridViewContentAlignment.MiddleRight
                                 .Cells(12).Value = increase
                                 .Cells(13).Value = numUpDownCell.DecimalPlaces
