@@ -16,8 +16,6 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
 
         private const int EntrySize = 6;
 
-        private static readonly int BlankId = Parameter.GetId(0xFF, 0xFF);
-
         public ComReadInitParameters()
             : base(commandKind: 7, commandMode: 13, parameterSize: Parameters * 2, responseSize: Parameters * EntrySize + 1)
         {
@@ -31,15 +29,7 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
 
         public override byte[] GetDataSection()
         {
-            var data = new byte[this.ParameterSize];
-            for (int i = 0; i < Parameters; i++)
-            {
-                var id = i < this.TargetParameterIdList.Length ? this.TargetParameterIdList[i] : BlankId;
-                data[i * 2] = (byte)Parameter.GetAnssrotment(id);
-                data[i * 2 + 1] = (byte)Parameter.GetNo(id);
-            }
-
-            return data;
+            return ComReadParametersBase.IdListSection(this.TargetParameterIdList);
         }
 
         public override bool SetDataSection(byte[] data)
@@ -53,7 +43,7 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             {
                 var offset = i * EntrySize;
                 var id = Parameter.GetId(data[offset], data[offset + 1]);
-                this.ReadPatameterList[i] = id == BlankId ? null
+                this.ReadPatameterList[i] = id == ComReadParametersBase.BlankId ? null
                     : new Parameter(new ParameterSetting { Id = id, Value = BitConverter.ToInt32(data, offset + 2) });
             }
 

@@ -14,7 +14,7 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
 
         private const int EntrySize = 16;
 
-        private static readonly int BlankId = Parameter.GetId(0xFF, 0xFF);
+        internal static readonly int BlankId = Parameter.GetId(0xFF, 0xFF);
 
         protected ComReadParametersBase(byte commandMode)
             : base(commandKind: 7, commandMode: commandMode, parameterSize: Parameters * 2, responseSize: Parameters * EntrySize + 1)
@@ -29,10 +29,16 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
 
         public override byte[] GetDataSection()
         {
-            var data = new byte[this.ParameterSize];
+            return IdListSection(this.TargetParameterIdList);
+        }
+
+        /// <summary>[分類, 番号]×8 の送信データ（足りない分は空き 0xFF, 0xFF）。初期値一括読込も同じ形で送る。</summary>
+        internal static byte[] IdListSection(int[] ids)
+        {
+            var data = new byte[Parameters * 2];
             for (int i = 0; i < Parameters; i++)
             {
-                var id = i < this.TargetParameterIdList.Length ? this.TargetParameterIdList[i] : BlankId;
+                var id = i < ids.Length ? ids[i] : BlankId;
                 data[i * 2] = (byte)Parameter.GetAnssrotment(id);
                 data[i * 2 + 1] = (byte)Parameter.GetNo(id);
             }
