@@ -247,17 +247,8 @@ Module com
     ''' </summary>
     Public Function COM_DriverAccess(ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByVal N As Short, ByVal RN As Short,
                                      Optional ByVal Retry As Short = -1, Optional ByRef Rsts As Short = 0, Optional ByVal ErrMask As Short = &HFF) As Short
-        Dim tries As Integer = If(Retry <> 0, Math.Max(1, GLB_NumOfRetry), 1)
-        Dim ok As Boolean
-        For i As Integer = 1 To tries
-            ok = Exchange(False, Axis, cmd, mode, N, RN, m_Err)
-            If ok Then Exit For
-        Next
+        Dim ok As Boolean = Access(False, Axis, cmd, mode, N, RN, Retry, ErrMask, m_Err)
         Rsts = m_Err
-        If ok AndAlso (m_Err And ErrMask) <> 0 Then
-            FrmLog.log(rm.GetString("com_com_COM_DriverAccess_CommCmd").ToString & Hex(cmd) & rm.GetString("com_com_COM_DriverAccess_Mode").ToString & Hex(mode) & " : " & Hex(m_Err), 1)
-            ok = False
-        End If
         Return If(ok, -1S, 0S)
     End Function
 
@@ -269,17 +260,8 @@ Module com
     ''' <summary>COM_DriverAccess on t_send_buf / t_rcv_buf. Returns 1 on a good reply and 0 otherwise.</summary>
     Public Function t_COM_DriverAccess(ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByVal N As Short, ByVal RN As Short,
                                        Optional ByVal Retry As Short = -1, Optional ByRef Rsts As Short = 0, Optional ByVal ErrMask As Short = &HFF) As Short
-        Dim tries As Integer = If(Retry <> 0, Math.Max(1, GLB_NumOfRetry), 1)
-        Dim ok As Boolean
-        For i As Integer = 1 To tries
-            ok = Exchange(True, Axis, cmd, mode, N, RN, m_tErr)
-            If ok Then Exit For
-        Next
+        Dim ok As Boolean = Access(True, Axis, cmd, mode, N, RN, Retry, ErrMask, m_tErr)
         Rsts = m_tErr
-        If ok AndAlso (m_tErr And ErrMask) <> 0 Then
-            FrmLog.log(rm.GetString("com_com_COM_DriverAccess_CommCmd").ToString & Hex(cmd) & rm.GetString("com_com_COM_DriverAccess_Mode").ToString & Hex(mode) & " : " & Hex(m_tErr), 1)
-            ok = False
-        End If
         Return If(ok, 1S, 0S)
     End Function
 
@@ -289,6 +271,22 @@ Module com
         Array.Copy(b_send_buf, send_buf, send_buf.Length)
         b_COM_DriverAccess = COM_DriverAccess(Axis, cmd, mode, N, RN, Retry, Rsts, ErrMask)
         Array.Copy(rcv_buf, b_rcv_buf, rcv_buf.Length)
+    End Function
+
+    ''' <summary>The retry and status check of COM_DriverAccess and t_COM_DriverAccess.</summary>
+    Private Function Access(ByVal t As Boolean, ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByVal N As Short, ByVal RN As Short,
+                            ByVal Retry As Short, ByVal ErrMask As Short, ByRef Err As Byte) As Boolean
+        Dim tries As Integer = If(Retry <> 0, Math.Max(1, GLB_NumOfRetry), 1)
+        Dim ok As Boolean
+        For i As Integer = 1 To tries
+            ok = Exchange(t, Axis, cmd, mode, N, RN, Err)
+            If ok Then Exit For
+        Next
+        If ok AndAlso (Err And ErrMask) <> 0 Then
+            FrmLog.log(rm.GetString("com_com_COM_DriverAccess_CommCmd").ToString & Hex(cmd) & rm.GetString("com_com_COM_DriverAccess_Mode").ToString & Hex(mode) & " : " & Hex(Err), 1)
+            ok = False
+        End If
+        Return ok
     End Function
 
     ''' <summary>
