@@ -205,42 +205,7 @@ namespace SampleProject.ViewModel.DriveRecorder
         /// </summary>
         private void DrawLineToAnalogGraph(int graphNo, ushort code, string itemName, WaveGraphicData data, OxyColor color, bool isBold, bool isVisible, ulong firstMaxTime, bool isDigital)
         {
-            WaveGraphicPlot plot = WaveGraphList[graphNo].PlotData;
-            string axisTag = WaveGraphItem.GetYAxisTag(code, itemName);
-            if (!isVisible || isDigital)
-            {
-                plot.DeleteLine(axisTag, data.LineTag);
-                return;
-            }
-
-            if (plot.AddAxisY(axisTag, color) == null)
-            {
-                return;
-            }
-
-            LineSeries line = plot.AddLine(axisTag, data.LineTag, color, isBold);
-            if (line == null)
-            {
-                return;
-            }
-
-            line.Points.Clear();
-            if (!data.DataList.ContainsKey(code))
-            {
-                return;
-            }
-
-            double offset = firstMaxTime == 0 ? 0 : (double)(data.AmpMeasurementTime - firstMaxTime);
-            List<WaveGraphicMeasurementGraphItem.MeasurementData> points = data.DataList[code];
-
-            // Smoothing is a moving average over that many samples; 1 or less draws the raw data.
-            int smoothing = Math.Max(1, WaveGraphList[graphNo].Smoothing);
-            for (int i = 0; i < points.Count; i++)
-            {
-                int first = Math.Max(0, i - smoothing + 1);
-                double value = smoothing == 1 ? points[i].Value : points.Skip(first).Take(i - first + 1).Average(p => p.Value);
-                line.Points.Add(new DataPoint(points[i].Time + offset, value));
-            }
+            WaveGraphCoreVm.DrawLineToAnalogGraph(WaveGraphList[graphNo], code, itemName, data, color, isBold, isVisible, firstMaxTime, isDigital);
         }
     }
 }

@@ -545,7 +545,16 @@ namespace SampleProject.ViewModel.WaveGraphic
         /// </summary>
         private void DrawLineToAnalogGraph(int graphNo, ushort code, string itemName, WaveGraphicData data, OxyColor color, bool isBold, bool isVisible, ulong timeStep, bool isDigital)
         {
-            WaveGraphicPlot plot = this.WaveGraphList[graphNo].PlotData;
+            DrawLineToAnalogGraph(this.WaveGraphList[graphNo], code, itemName, data, color, isBold, isVisible, timeStep, isDigital);
+        }
+
+        /// <summary>
+        /// アナログのラインを描く(非表示ならラインを消す)。firstMaxTime が 0 でなければ最初の測定時刻からの時間にする
+        /// (ドライブレコーダーのグラフもこれで描く)
+        /// </summary>
+        internal static void DrawLineToAnalogGraph(WaveGraphicMeasurementGraphItem graph, ushort code, string itemName, WaveGraphicData data, OxyColor color, bool isBold, bool isVisible, ulong firstMaxTime, bool isDigital)
+        {
+            WaveGraphicPlot plot = graph.PlotData;
             string axisTag = WaveGraphItem.GetYAxisTag(code, itemName);
             if (!isVisible || isDigital)
             {
@@ -570,11 +579,11 @@ namespace SampleProject.ViewModel.WaveGraphic
                 return;
             }
 
-            double offset = timeStep == 0 ? 0 : (double)(data.AmpMeasurementTime - timeStep);
+            double offset = firstMaxTime == 0 ? 0 : (double)(data.AmpMeasurementTime - firstMaxTime);
             List<WaveGraphicMeasurementGraphItem.MeasurementData> points = data.DataList[code];
 
             // Smoothing is a moving average over that many samples; 1 or less draws the raw data.
-            int smoothing = Math.Max(1, this.WaveGraphList[graphNo].Smoothing);
+            int smoothing = Math.Max(1, graph.Smoothing);
             for (int i = 0; i < points.Count; i++)
             {
                 int first = Math.Max(0, i - smoothing + 1);
