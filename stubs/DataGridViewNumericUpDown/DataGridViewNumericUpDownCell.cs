@@ -31,7 +31,7 @@ namespace DataGridViewNumericUpDownElements
 
         public override void InitializeEditingControl(int rowIndex, object initialFormattedValue, DataGridViewCellStyle dataGridViewCellStyle)
         {
-            base.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle);
+            // The grid has already made the EditType control; the text-box base would put its own there.
             var control = (DataGridViewNumericUpDownEditingControl)DataGridView.EditingControl;
             control.DecimalPlaces = DecimalPlaces;
             control.Increment = Increment;

@@ -221,6 +221,7 @@ Public Class FrmBlockTaskIN
                         DataGridViewTaskComboCll.ValueMember = "Value"
                         DataGridViewTaskComboCll.DisplayMember = "Display"
                         rw.Cells(ColItemP.TaskNo) = DataGridViewTaskComboCll
+                        If rw.Cells.Count > rw.DataGridView.ColumnCount Then rw.Cells.RemoveAt(ColItemP.TaskNo + 1) ' Mono inserts the cell rather than replacing it
                         rw.Cells(ColItemP.TaskNo).Style = m_CombStyle
 
                         If (f_EnSet = False) Then
@@ -251,6 +252,7 @@ Public Class FrmBlockTaskIN
                         nud.Maximum = CInt(wmax)
 
                         rw.Cells(ColItemP.TaskNo) = nud
+                        If rw.Cells.Count > rw.DataGridView.ColumnCount Then rw.Cells.RemoveAt(ColItemP.TaskNo + 1) ' Mono inserts the cell rather than replacing it
                         If (f_EnSet = False) Then
                             rw.Cells.Item(ColItemP.TaskNo).Value = GLB_TaskOpeCommand(j).init
                         Else

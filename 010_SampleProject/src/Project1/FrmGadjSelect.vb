@@ -191,6 +191,7 @@ Friend Class FrmGadjSelect
             combocell.FlatStyle = FlatStyle.Flat
             Me.LoadCmb(combocell, GLB_RealtimeAutoTuningCustomBitDef(i).ComboItems)
             Me.Custom_List.Rows(i).Cells(2) = combocell
+            If Me.Custom_List.Rows(i).Cells.Count > Me.Custom_List.ColumnCount Then Me.Custom_List.Rows(i).Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
             Me.Custom_List.Rows(i).Cells(2).ReadOnly = False
             Dim idx As Integer = cal_data_sub(GLB_RealtimeAutoTuningCustomBitDef(i).BitNo, GLB_RealtimeAutoTuningCustomBitDef(i).BitNumber)
             ' The field value is used directly as the index of its choice.

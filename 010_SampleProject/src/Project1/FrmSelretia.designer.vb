@@ -425,7 +425,6 @@ Partial Class FrmSelretia
         Me.dvgProtectSetting.MultiSelect = False
         Me.dvgProtectSetting.Name = "dvgProtectSetting"
         Me.dvgProtectSetting.RowTemplate.Height = 20
-        Me.dvgProtectSetting.RowTemplate.ReadOnly = True
         Me.dvgProtectSetting.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.dvgProtectSetting.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
         Me.dvgProtectSetting.ShowEditingIcon = False
@@ -446,7 +445,6 @@ Partial Class FrmSelretia
         Me.dvgSetting.MultiSelect = False
         Me.dvgSetting.Name = "dvgSetting"
         Me.dvgSetting.RowTemplate.Height = 20
-        Me.dvgSetting.RowTemplate.ReadOnly = True
         Me.dvgSetting.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.dvgSetting.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
         Me.dvgSetting.ShowEditingIcon = False

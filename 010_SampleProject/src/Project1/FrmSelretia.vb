@@ -1291,10 +1291,12 @@ out_send_command:   '上で表示されているエラーダイアログがで�
                 If IsNumeric(GLB_TeuSetting(i).JogValue) = True Then
 
                     .Rows(i).Cells(2) = Cell_Edited
+                    If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
                     .Rows(i).Cells(2).ReadOnly = False
                     .Rows(i).Cells(2).Value = GetScalingValue(CDbl(GLB_TeuSetting(i).JogValue), Scaling)
                 Else
                     .Rows(i).Cells(2) = Cell_NotEdited
+                    If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
                     .Rows(i).Cells(2).ReadOnly = True
                     .Rows(i).Cells(2).Value = GLB_TeuSetting(i).JogValue
                 End If
@@ -1302,10 +1304,12 @@ out_send_command:   '上で表示されているエラーダイアログがで�
                 If IsNumeric(GLB_TeuSetting(i).StepValue) = True Then
 
                     .Rows(i).Cells(3) = Cell_Edited_Step
+                    If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
                     .Rows(i).Cells(3).ReadOnly = False
                     .Rows(i).Cells(3).Value = GetScalingValue(CDbl(GLB_TeuSetting(i).StepValue), Scaling)
                 Else
                     .Rows(i).Cells(3) = Cell_StepValue
+                    If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
                     .Rows(i).Cells(3).ReadOnly = True
                     .Rows(i).Cells(3).Value = GLB_TeuSetting(i).StepValue
                 End If
@@ -1313,10 +1317,12 @@ out_send_command:   '上で表示されているエラーダイアログがで�
                 If IsNumeric(GLB_TeuSetting(i).ZeroValue) = True Then
 
                     .Rows(i).Cells(4) = Cell_Edited_Zero
+                    If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(5) ' Mono inserts the cell rather than replacing it
                     .Rows(i).Cells(4).ReadOnly = False
                     .Rows(i).Cells(4).Value = GetScalingValue(CDbl(GLB_TeuSetting(i).ZeroValue), Scaling)
                 Else
                     .Rows(i).Cells(4) = Cell_ZeroValue
+                    If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(5) ' Mono inserts the cell rather than replacing it
                     .Rows(i).Cells(4).ReadOnly = True
                     .Rows(i).Cells(4).Value = GLB_TeuSetting(i).ZeroValue
                 End If
@@ -1390,6 +1396,7 @@ out_send_command:   '上で表示されているエラーダイアログがで�
                 .Rows(i).Cells(0).Value = GLB_TeuProtectSetting(i).ItemName '項目名
                 .Rows(i).Cells(1).Value = Format(GetScalingValue(GLB_TeuProtectSetting(i).AreaFrom, Scaling), strFormat) + rm.GetString("frmSelretia_FrmSelretia_Nami").ToString + Format(GetScalingValue(GLB_TeuProtectSetting(i).AreaTo, Scaling), strFormat)
                 .Rows(i).Cells(2) = Cell_Edited 'This value can be changed
+                If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
                 .Rows(i).Cells(2).ReadOnly = False
                 .Rows(i).Cells(2).Value = GetScalingValue(GLB_TeuProtectSetting(i).Value, Scaling)
                 .Rows(i).Cells(3).Value = GLB_TeuProtectSetting(i).Unit

@@ -360,7 +360,6 @@ Partial Class FrmSelretiaSetting
         Me.dvgProtectSetting.MultiSelect = False
         Me.dvgProtectSetting.Name = "dvgProtectSetting"
         Me.dvgProtectSetting.RowTemplate.Height = 20
-        Me.dvgProtectSetting.RowTemplate.ReadOnly = True
         Me.dvgProtectSetting.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.dvgProtectSetting.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
         Me.dvgProtectSetting.ShowEditingIcon = False
@@ -381,7 +380,6 @@ Partial Class FrmSelretiaSetting
         Me.dvgJogSetting.MultiSelect = False
         Me.dvgJogSetting.Name = "dvgJogSetting"
         Me.dvgJogSetting.RowTemplate.Height = 20
-        Me.dvgJogSetting.RowTemplate.ReadOnly = True
         Me.dvgJogSetting.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.dvgJogSetting.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
         Me.dvgJogSetting.ShowEditingIcon = False

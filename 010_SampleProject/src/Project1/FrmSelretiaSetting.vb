@@ -1702,6 +1702,7 @@ Public Class FrmSelretiaSetting
                                 rm.GetString("frmSelretia_FrmSelretia_Nami").ToString & _
                                 Format(GetScalingValue(GLB_TesJogSetting(i).AreaTo, Scaling), NumScale)
                 .Rows(i).Cells(2) = NumUpDnUD
+                If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
                 .Rows(i).Cells(2).ReadOnly = False
 
                 .Rows(i).Cells(2).Value = GetScalingValue(GLB_TesJogSetting(i).Value, Scaling)
@@ -1779,6 +1780,7 @@ Public Class FrmSelretiaSetting
                                 rm.GetString("frmSelretia_FrmSelretia_Nami").ToString & _
                                 Format(GetScalingValue(GLB_TesProtectSetting(i).AreaTo, Scaling), NumScale)
                 .Rows(i).Cells(2) = NumUpDnUD
+                If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
                 .Rows(i).Cells(2).ReadOnly = False
 
                 .Rows(i).Cells(2).Value = GetScalingValue(GLB_TesProtectSetting(i).Value, Scaling)

@@ -2716,6 +2716,7 @@ Friend Class FrmWizard
             dc.Value = rm.GetString("FrmWizard_AfterSet_Text")
             dgvr.Cells(2).Value = rm.GetString("FrmWizard_UscVelIntCom_AnaCom")
             dgvr.Cells(3) = dc
+            If dgvr.Cells.Count > dgvr.DataGridView.ColumnCount Then dgvr.Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
             dgvr.Cells(3).ReadOnly = True
 
         Else
@@ -2730,6 +2731,7 @@ Friend Class FrmWizard
             dgvr.Cells(2).Value = ParaMenu.Name
             dgvr.Cells(3).ReadOnly = False
             dgvr.Cells(3) = dc
+            If dgvr.Cells.Count > dgvr.DataGridView.ColumnCount Then dgvr.Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
 
         End If
 
