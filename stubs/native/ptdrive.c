@@ -9,9 +9,11 @@
  *   written, an EEPROM copy that an EEPROM write keeps (saved to $PTDRIVE_EEPROM, default
  *   ~/.ptdrive-eeprom.bin, loaded at power-on; factory values when there is none), the current
  *   alarm and alarm history, the execution-right lock, the extended status items, the I/O state,
- *   the graph settings and trigger, and the positioning tables (steps, 16- and 32-bit values).
+ *   the graph settings and trigger, the positioning tables (steps, 16- and 32-bit values), and the
+ *   real-time auto tuning's trials (a counter and the measures of one cycle of its motor model).
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
- * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
+ * it with that alarm, PTDRIVE_CONTROL_MODE=<Pr0.01> in that control mode (0 position, 1 velocity,
+ * 2 torque); PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
  * USB request [N, axis, mode<<4|cmd, data(N)...], reply [len, axis, mode<<4|cmd, payload(len)...]
  * whose last payload byte is the status. */
 #include <stdint.h>
@@ -40,8 +42,8 @@ static const float MOT_CONST[2] = { 0.14f, 0.19f };   /* rotor inertia (x10^-4 k
 
 /* The series' parameters with their factory value and range: class, number, value, min, max. */
 static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
-    { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 1 }, { 0, 3, 13, 0, 31 },
-    { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 },
+    { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 2 }, { 0, 3, 13, 0, 31 },
+    { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 }, { 6, 32, 0, -32768, 32767 },   /* 6.32: auto tuning custom bits */
     { 0, 13, 500, 0, 500 }, { 5, 13, 0, 0, 20000 }, { 5, 31, 0, 0, 127 }, { 6, 28, 0, 0, 1 },   /* 0.13, 5.13: limits the trial run protects; 6.28: block operation */
     /* 4.00-4.07 inputs SI1-SI8, 4.10-4.13 outputs SO1-SO4: function codes for torque, velocity, position, one byte each */
     { 4, 0, 0x030303, 0, 0xFFFFFF }, { 4, 1, 0x818181, 0, 0xFFFFFF }, { 4, 2, 0x828282, 0, 0xFFFFFF }, { 4, 3, 0x040404, 0, 0xFFFFFF },
@@ -71,6 +73,7 @@ static struct { uint8_t flag; int32_t value; } ext_status[8] = { { 1, 1 }, { 0, 
 static uint32_t io_in, io_out;
 static uint8_t graph_set[16][24];          /* graph settings by mode: trigger (3), items (7), digital items (8) */
 static uint8_t trigger[8];
+static int trials;                         /* auto tuning: trials run since the measurement started */
 #define NPOP 520
 static uint8_t pop_step[NPOP][11];         /* position (8), packed speed, packed mode, pad */
 static int16_t pop16[NPOP];
@@ -111,6 +114,7 @@ static void power_on(void)
         alarm_sub = *end == '.' ? (uint8_t)strtol(end + 1, NULL, 10) : 0;
         history[0] = alarm_main;
     }
+    if ((a = getenv("PTDRIVE_CONTROL_MODE")) && *a) mem->ram[0][1] = atoi(a);
 }
 
 static void put32(uint8_t *p, int32_t v) { p[0] = (uint8_t)v; p[1] = (uint8_t)(v >> 8); p[2] = (uint8_t)(v >> 16); p[3] = (uint8_t)(v >> 24); }
@@ -164,11 +168,33 @@ static int32_t wave_sample(int sig, int k)
     return 0;
 }
 
+/* The auto tuning's trial record, 16-bit fields: 0 trial number, 1 settling time (ms, three time
+ * constants 1/Pr1.00), 4 load factor (% mean torque), 5 cycle (ms), 6 positioning time (ms), 8-9
+ * command speed max/min, 10-11 motor speed max/min (r/min), 12-13 torque max/min (%), from one
+ * 2000 ms cycle of the wave_sample profile; 2, 3, 7, 14 the estimated gains: those it runs with. */
+static void trial_result(uint8_t *out)
+{
+    double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a, t, vmax = 0, vmin = 0, tmax = 0, tmin = 0, sq = 0;
+    int j;
+    for (j = 100; j < 2000; j++) {
+        a = ((j < 600 ? 1000.0 : 0.0) - v) * kp / 1000.0; v += a; t = a * 2.0;
+        if (v > vmax) vmax = v;
+        if (v < vmin) vmin = v;
+        if (t > tmax) tmax = t;
+        if (t < tmin) tmin = t;
+        sq += t < 0 ? -t : t;
+    }
+    put16(out, trials); put16(out + 2, (int)(3000.0 / kp));
+    put16(out + 4, mem->ram[1][0]); put16(out + 6, mem->ram[1][1]); put16(out + 14, mem->ram[1][2]); put16(out + 28, mem->ram[1][4]);
+    put16(out + 8, (int)(sq / 2000.0)); put16(out + 10, 2000); put16(out + 12, 500);
+    put16(out + 16, 1000); put16(out + 18, 0); put16(out + 20, (int)vmax); put16(out + 22, (int)vmin); put16(out + 24, (int)tmax); put16(out + 26, (int)tmin);
+}
+
 /* One command: req has n bytes, out gets len bytes (len >= 1, status last). */
 static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t *out, int len)
 {
     uint8_t st = 0;
-    int i, room = len - 1;          /* payload bytes before the status */
+    int i, k, room = len - 1;       /* payload bytes before the status */
     uint8_t r[64] = {0};
     memset(out, 0, (size_t)len);
 #define REQ(i) ((i) < n ? req[i] : 0)
@@ -237,13 +263,20 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 2: memcpy(out, history, room < 14 ? room : 14); break;
         case 3: memset(history, 0, sizeof history); break;
         case 4: case 6: alarm_main = alarm_sub = 0; break;
-        case 13: if (room >= 2) out[1] = alarm_main; if (room >= 3) out[2] = alarm_sub; break;
+        case 13: if (room >= 1) out[0] = (uint8_t)mem->ram[0][1]; if (room >= 2) out[1] = alarm_main; if (room >= 3) out[2] = alarm_sub; break;   /* control mode Pr0.01, alarm */
         }
         break;
     case 10:                                 /* auto tuning and graph */
         switch (mode) {
         case 0: break;                                     /* auto tuning: state 0, finished */
         case 2: memcpy(trigger, req, (size_t)(n < 8 ? n : 8)); break;
+        case 9:                                            /* real-time auto tuning: request [measure mode, count, time (2), detection, level (2), 8 x (class, no)] */
+            if (REQ(0) == 0) trials = 0; else if (trials < REQ(1)) trials++;   /* mode 0 restarts; measuring runs one more trial, up to the count */
+            if (room < 96) break;
+            trial_result(out);
+            for (i = 0, k = 64; i < 8; i++)                                      /* 64: the values of the requested parameters */
+                if (!(REQ(7 + 2 * i) == 0xFF && REQ(8 + 2 * i) == 0xFF)) { put32(out + k, mem->ram[REQ(7 + 2 * i)][REQ(8 + 2 * i)]); k += 4; }
+            break;
         case 3: case 7: case 8: settings(graph_set[mode], sizeof graph_set[0], req, n, out, room); break;
         case 4: case 5:                                    /* 1024 samples of channel REQ(1), block REQ(0) */
             if (room >= 2) { out[0] = REQ(0); out[1] = REQ(1); }

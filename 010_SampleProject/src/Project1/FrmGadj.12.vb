@@ -25,6 +25,11 @@ Partial Friend Class FrmGadj
     End Sub
 
     Private Sub cbxExtract_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxExtract.CheckedChanged
+        ' The rebuild takes its extract flags from m_Extract_Para: the ticked rows go there first.
+        m_Extract_Para = New List(Of Extract_Para)
+        For Each d As GridPara In GridData
+            If d.Extract Then m_Extract_Para.Add(New Extract_Para(d.assortment, d.no))
+        Next
         GetGridData(-1)
     End Sub
 
@@ -248,7 +253,7 @@ Partial Friend Class FrmGadj
             If pmt_Renamed.PMT_ChkAtr(P1, P2, 384) = True Then
             ElseIf pmt_Renamed.PMT_ChkAtr(P1, P2, 8) = True Then
             Else
-                GLB_user_data(P1, P2) = V
+                pmt_Renamed.PMT_SetValue(P1, P2, V)
                 If com.GLB_Port Then
                     working(GLB15.rm.GetString("FrmPara_FrmPara_CngPmtVal_InWriting").ToString, True)
                     If msd_cmd.MSD_check(True, GLB15.rm.GetString("FrmPara_FrmPara_CngPmtVal_Writing").ToString) AndAlso MSDA_cmd.MSDA_SendOnePara(P1, P2) Then

@@ -12,6 +12,8 @@ Partial Friend Class FrmGadj
     ''' </summary>
     Private Function GetGridData(Optional ByVal p_SelectRow As Integer = -1) As Boolean
         Dim RowsStartIndex As Integer = -1
+        ' The fill writes the extract cells: the handler that takes the user's ticks is off meanwhile.
+        RemoveHandler dvgData.CellValueChanged, AddressOf dvgData_CellValueChanged
         '
         dvgData.EditMode = DataGridViewEditMode.EditOnEnter
         ' The grid stays disabled if the parameter list is empty or the check on the first entry
@@ -500,6 +502,7 @@ Partial Friend Class FrmGadj
         End If
 
         ' Every path ends here, so callers always get False.
+        AddHandler dvgData.CellValueChanged, AddressOf dvgData_CellValueChanged
         Return False
         '
     End Function

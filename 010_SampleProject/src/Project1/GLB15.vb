@@ -120,7 +120,7 @@ Module GLB15
                             End If
                             pngflg = 2                      'PNG
                     End Select
-                    Saveas = Panaterm.ComDlgSave.FileName.Remove(Panaterm.ComDlgSave.FileName.LastIndexOf("\"))
+                    Saveas = Path.GetDirectoryName(Panaterm.ComDlgSave.FileName)
                     Fil.FIL_SetDirForFilter("BMP", Saveas)
                 End If
             End If
