@@ -44,6 +44,7 @@ static const float MOT_CONST[2] = { 0.14f, 0.19f };   /* rotor inertia (x10^-4 k
 static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 2 }, { 0, 3, 13, 0, 31 },
     { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 }, { 6, 32, 0, -32768, 32767 },   /* 6.32: auto tuning custom bits */
+    { 0, 4, 250, 0, 10000 }, { 2, 22, 0, 0, 10000 }, { 6, 7, 0, -100, 100 }, { 6, 47, 0, 0, 32767 },   /* fit gain: inertia ratio, command smoothing, friction compensation, 2DOF bits */
     { 0, 13, 500, 0, 500 }, { 5, 13, 0, 0, 20000 }, { 5, 31, 0, 0, 127 }, { 6, 28, 0, 0, 1 },   /* 0.13, 5.13: limits the trial run protects; 6.28: block operation */
     /* 4.00-4.07 inputs SI1-SI8, 4.10-4.13 outputs SO1-SO4: function codes for torque, velocity, position, one byte each */
     { 4, 0, 0x030303, 0, 0xFFFFFF }, { 4, 1, 0x818181, 0, 0xFFFFFF }, { 4, 2, 0x828282, 0, 0xFFFFFF }, { 4, 3, 0x040404, 0, 0xFFFFFF },
@@ -168,10 +169,11 @@ static int32_t wave_sample(int sig, int k)
     return 0;
 }
 
-/* The auto tuning's trial record, 16-bit fields: 0 trial number, 1 settling time (ms, three time
+/* The auto tuning's trial record, 16-bit fields: 0 trial number, 1-3 settling time (ms, three time
  * constants 1/Pr1.00), 4 load factor (% mean torque), 5 cycle (ms), 6 positioning time (ms), 8-9
  * command speed max/min, 10-11 motor speed max/min (r/min), 12-13 torque max/min (%), from one
- * 2000 ms cycle of the wave_sample profile; 2, 3, 7, 14 the estimated gains: those it runs with. */
+ * 2000 ms cycle of the wave_sample profile (no friction, vibration or overshoot: those fields stay
+ * 0); 26-29 the estimated gains: those it runs with. */
 static void trial_result(uint8_t *out)
 {
     double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a, t, vmax = 0, vmin = 0, tmax = 0, tmin = 0, sq = 0;
@@ -184,8 +186,8 @@ static void trial_result(uint8_t *out)
         if (t < tmin) tmin = t;
         sq += t < 0 ? -t : t;
     }
-    put16(out, trials); put16(out + 2, (int)(3000.0 / kp));
-    put16(out + 4, mem->ram[1][0]); put16(out + 6, mem->ram[1][1]); put16(out + 14, mem->ram[1][2]); put16(out + 28, mem->ram[1][4]);
+    put16(out, trials); put16(out + 2, (int)(3000.0 / kp)); put16(out + 4, (int)(3000.0 / kp)); put16(out + 6, (int)(3000.0 / kp));
+    put16(out + 52, mem->ram[1][0]); put16(out + 54, mem->ram[1][1]); put16(out + 56, mem->ram[1][2]); put16(out + 58, mem->ram[1][4]);
     put16(out + 8, (int)(sq / 2000.0)); put16(out + 10, 2000); put16(out + 12, 500);
     put16(out + 16, 1000); put16(out + 18, 0); put16(out + 20, (int)vmax); put16(out + 22, (int)vmin); put16(out + 24, (int)tmax); put16(out + 26, (int)tmin);
 }

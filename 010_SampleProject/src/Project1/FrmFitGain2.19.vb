@@ -201,60 +201,7 @@ Partial Friend Class FrmFitGain2
         Next nno
 
         '---プリセットごとの判定条件（4 件ずつ）-------------------------------------------
-        fg_choice_ExtCond = New List(Of Glb0.Load_FG_EXTCOND_PACK)
-        Dim setextcond_pack As Glb0.Load_FG_EXTCOND_PACK = Nothing
-        Dim setextcond As Glb0.Load_FG_EXTCOND = Nothing
-        Dim in_ary_key As Integer
-        For i_S5 As Integer = 0 To GLB_FitGain2Step5Count - 1
-            setextcond_pack.Initialize()
-            setextcond_pack.Header = GLB_FitGain2Step5(i_S5).Name
-            For ln_no As Integer = 0 To 3
-                setextcond.Initialize()
-                setextcond.No = ln_no
-                If ln_no < GLB_FitGain2Step5(i_S5).Condition.Length Then
-                    With GLB_FitGain2Step5(i_S5).Condition(ln_no)
-                        For nhead As Integer = 0 To dgvStep5_Index_Header.Count - 1
-                            If dgvStep5_Index_Header(nhead).Value.IndexOf(.Name) >= 0 Then
-                                setextcond.Index = nhead
-                                Exit For
-                            End If
-                        Next nhead
-                        For next_key As Integer = 0 To GLB_FitGainCombo1Count - 1
-                            If GLB_FitGainCombo1(next_key) = .Ext Then
-                                setextcond.Ext = next_key
-                                Exit For
-                            End If
-                        Next next_key
-                        For next_key As Integer = 0 To GLB_FitGainCombo2Count - 1
-                            If GLB_FitGainCombo2(next_key) = .Sort Then
-                                setextcond.Sort = next_key
-                                Exit For
-                            End If
-                        Next next_key
-                        If Integer.TryParse(.LimVal, in_ary_key) Then
-                            setextcond.RestVal = in_ary_key
-                        Else
-                            in_ary_key = dgvStep5_Index_Header(setextcond.Index).Key
-                            If in_ary_key = 1 Then
-                                setextcond.RestVal = GLB_FitGain2Step1(6).def
-                            ElseIf in_ary_key = 23 Then
-                                setextcond.RestVal = GLB_FitGain2Step1(10).def
-                            ElseIf in_ary_key = GLB_RealtimeAutoTuningCommandFormatCount Then
-                                setextcond.RestVal = GLB_FitGain2Step1(2).def
-                            End If
-                        End If
-                        For next_key As Integer = 0 To GLB_FitGainCombo3Count - 1
-                            If GLB_FitGainCombo3(next_key) = .LimCond Then
-                                setextcond.RestCond = next_key
-                                Exit For
-                            End If
-                        Next
-                    End With
-                End If
-                setextcond_pack.Datalist.Add(setextcond)
-            Next ln_no
-            fg_choice_ExtCond.Add(setextcond_pack)
-        Next i_S5
+        fg_choice_ExtCond = FrmFitGain2Result.ExtCondPacks(dgvStep5_Index_Header.ConvertAll(Function(h) New KeyValuePair(Of Integer, String)(h.Key, h.Value)))
 
         cobStep5_Condition_SelectedIndexChanged(0)
 

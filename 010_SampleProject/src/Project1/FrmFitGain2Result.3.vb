@@ -90,7 +90,33 @@ Partial Public Class FrmFitGain2Result
         Next nno
         '---------------------------------------------------------------
 
-        fg_choice_ExtCond = New List(Of Glb0.Load_FG_EXTCOND_PACK)
+        fg_choice_ExtCond = ExtCondPacks(dgv_Index_Header.ConvertAll(Function(h) New KeyValuePair(Of Integer, String)(h.Key, h.Value)))
+
+
+        'select item=0
+        cobCondition_SelectedIndexChanged(0)
+
+        If GLB_FitGain2Step5DisplayCount >= 0 Then
+            cobManual_Index.SelectedValue = GLB_FitGain2Step5Display(0).NameNo
+            cobManual_Ext.SelectedIndex = GLB_FitGain2Step5Display(0).ExtNo
+        End If
+        InitIndexFormat()
+        InitManual()
+
+        ' Users below level 2 do not get the settings tab.
+        If GLB_UserLevel < 2 Then
+            tabRecommend.TabPages.Remove(tpSetting)
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' One pack of four extraction conditions per Step5 preset, each found by name in the index
+    ''' headers (key, text). FrmFitGain2's step 5 builds its list with it too.
+    ''' </summary>
+    Friend Shared Function ExtCondPacks(ByVal dgv_Index_Header As List(Of KeyValuePair(Of Integer, String))) As List(Of Glb0.Load_FG_EXTCOND_PACK)
+        Dim fg_choice_ExtCond As New List(Of Glb0.Load_FG_EXTCOND_PACK)
+        Dim in_loop_len, in_ary_len, in_ary_key As Integer
         Dim setextcond_pack As Glb0.Load_FG_EXTCOND_PACK = Nothing
 
         Dim setextcond As Glb0.Load_FG_EXTCOND = Nothing
@@ -177,24 +203,8 @@ Partial Public Class FrmFitGain2Result
             Next ln_no
             fg_choice_ExtCond.Add(setextcond_pack)
         Next i_S5
-
-
-        'select item=0
-        cobCondition_SelectedIndexChanged(0)
-
-        If GLB_FitGain2Step5DisplayCount >= 0 Then
-            cobManual_Index.SelectedValue = GLB_FitGain2Step5Display(0).NameNo
-            cobManual_Ext.SelectedIndex = GLB_FitGain2Step5Display(0).ExtNo
-        End If
-        InitIndexFormat()
-        InitManual()
-
-        ' Users below level 2 do not get the settings tab.
-        If GLB_UserLevel < 2 Then
-            tabRecommend.TabPages.Remove(tpSetting)
-        End If
-
-    End Sub
+        Return fg_choice_ExtCond
+    End Function
 
 
     ''' <summary>
