@@ -1,0 +1,98 @@
+Imports System
+Imports System.IO
+Imports Xunit
+
+' Auto gain tuning (display item 5) and fit gain (item 15) through the program's own code, with
+' the shipped definition data, against the drive stand-in on USB as the connect dialog opens it.
+<Collection("drive")>
+Public Class TuningJobTests
+    Implements IDisposable
+
+    Public Sub New()
+        LoadStrings()
+        Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin"))
+        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(root, "stubs", "native", "bin"))
+            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Environment.SetEnvironmentVariable("ODBCSYSINI", Path.Combine(root, "stubs", "native", "bin"))   ' the .XLS driver, as start.sh sets it
+        AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", Reflection.Assembly.Load("Project1"), Nothing)   ' as StartUp.Main
+        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
+        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
+        App.Set("Glb0", "GLB_axis_no", 0)
+        App.Set("com", "GLB_NumOfRetry", 2)
+        App.Set("Glb0", "GLB_Model", 25)        ' the series the stand-in answers as
+        Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        App.Call("com", "COM_Close")
+    End Sub
+
+    Private Function UserData() As Double(,)
+        Return DirectCast(App.Get("Glb0", "GLB_user_data"), Double(,))
+    End Function
+
+    ' A definition file as shipped beside the program.
+    Private Function DefFile(name As String) As String
+        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ini", "def", "LV1", "en", name)
+    End Function
+
+    Private Function NewOf(typeName As String, ParamArray args() As Object) As Object
+        Return Activator.CreateInstance(Reflection.Assembly.Load("Project1").GetType("Project1." & typeName, True), args)
+    End Function
+
+    <Fact>
+    Public Sub AutoGainTuningReadsTheDrivesGainsAndEstimates()
+        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadAutoGainTuningData", DefFile("AutoGainTuning.XLS"))))
+        UserData()(1, 0) = 520
+        Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_SendOnePara", &H100)))
+        UserData()(1, 0) = 0
+        Dim p As ValueType = DirectCast(NewOf("Glb0+Para"), ValueType)   ' the polled gain, as RealtimeRecvGadj lists it
+        p.GetType().GetField("assortment").SetValue(p, "1") : p.GetType().GetField("no").SetValue(p, "0")
+        Dim paras = Array.CreateInstance(p.GetType(), 1)
+        paras.SetValue(p, 0)
+        Dim args() As Object = {NewOf("Glb0+AutoTuningParam"), paras}
+        Assert.Equal(-1S, CShort(App.Call("MSDA_cmd", "MSDA_AutoTuning", args)))
+        Assert.Equal(520.0, UserData()(1, 0))
+        Dim format = DirectCast(App.Get("Glb0", "GLB_RealtimeAutoTuningCommandFormat"), Array)
+        Dim est As Integer = -1
+        For i As Integer = 0 To format.Length - 1
+            If CStr(format.GetValue(i).GetType().GetField("Name").GetValue(format.GetValue(i))) = "EstPositionGain" Then est = i
+        Next
+        Assert.Equal(520, DirectCast(App.Get("Glb0", "GLB_autotune_data"), Integer())(est))
+    End Sub
+
+    <Fact>
+    Public Sub AGainTypedOutOfRangeIsClampedToItsRange()
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_RecvOneParaAtr", 1S, 1S, True)))    ' Pr1.01, 1-32767
+        ' The gain window's value entry, offline; its constructor would open the main window.
+        Dim gadj As Object = Runtime.Serialization.FormatterServices.GetUninitializedObject(Reflection.Assembly.Load("Project1").GetType("Project1.FrmGadj", True))
+        Dim port As Object = App.Get("com", "GLB_Port")
+        Try
+            App.Set("com", "GLB_Port", 0)
+            Assert.True(CBool(gadj.GetType().GetMethod("CngPmtVal", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(gadj, {1, 1, 99999.0, 270.0})))
+        Finally
+            App.Set("com", "GLB_Port", port)
+        End Try
+        Assert.Equal(32767.0, UserData()(1, 1))
+    End Sub
+
+    <Fact>
+    Public Sub FitGainRunsItsTrialsToTheResult()
+        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadAutoGainTuningData", DefFile("AutoGainTuning.XLS"))))
+        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadFitGain2Data", DefFile("FitGain2.XLS"))))
+        ' position 10, 3 trials, stiffness 13, level 1, mode 1, no adaptive filter, 2000 ms, no detection
+        Dim chk As Object = NewOf("FitGainChk2", 10, 3, 13, 1, 1, 0, 2000, CByte(0), False)
+        Dim status As Integer = 0
+        For i As Integer = 1 To 20
+            status = CInt(chk.GetType().GetMethod("Execute").Invoke(chk, Nothing))
+            If status = 2 Then Exit For              ' FG.Status.OK
+        Next
+        Assert.Equal(2, status)
+        Dim boxes() As Object = {"", "", ""}
+        chk.GetType().GetMethod("GetStatus", New Type() {GetType(String).MakeByRefType(), GetType(String).MakeByRefType(), GetType(String).MakeByRefType()}).Invoke(chk, boxes)
+        Assert.Equal("3", CStr(boxes(0)))            ' trials run
+        Assert.Equal("3", CStr(boxes(2)))            ' of the count asked
+    End Sub
+End Class
