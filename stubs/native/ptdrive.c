@@ -44,7 +44,7 @@ static const float MOT_CONST[2] = { 0.14f, 0.19f };   /* rotor inertia (x10^-4 k
 static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 2 }, { 0, 3, 13, 0, 31 },
     { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 }, { 6, 32, 0, -32768, 32767 },   /* 6.32: auto tuning custom bits */
-    { 0, 4, 250, 0, 10000 }, { 2, 22, 0, 0, 10000 }, { 6, 7, 0, -100, 100 }, { 6, 47, 0, 0, 32767 },   /* fit gain: inertia ratio, command smoothing, friction compensation, 2DOF bits */
+    { 0, 4, 250, 0, 10000 }, { 2, 22, 0, 0, 10000 }, { 6, 7, 0, -100, 100 }, { 6, 47, 1, 0, 32767 },   /* fit gain: inertia ratio, command smoothing, friction compensation, 2DOF bits (on) */
     { 0, 13, 500, 0, 500 }, { 5, 13, 0, 0, 20000 }, { 5, 31, 0, 0, 127 }, { 6, 28, 0, 0, 1 },   /* 0.13, 5.13: limits the trial run protects; 6.28: block operation */
     /* 4.00-4.07 inputs SI1-SI8, 4.10-4.13 outputs SO1-SO4: function codes for torque, velocity, position, one byte each */
     { 4, 0, 0x030303, 0, 0xFFFFFF }, { 4, 1, 0x818181, 0, 0xFFFFFF }, { 4, 2, 0x828282, 0, 0xFFFFFF }, { 4, 3, 0x040404, 0, 0xFFFFFF },
@@ -227,6 +227,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
     case 3:
         if (mode == 13 && REQ(0) < 8) {                    /* extended status: index 1 reads, 2 stores */
             if (REQ(0) == 2) ext_status[2].value = mem->ram[6][28];   /* block operation: Pr6.28, off from the factory */
+            if (REQ(0) == 1) ext_status[1].value = mem->ram[6][47] & 1;   /* load mode: 2DOF control, bit 0 of Pr6.47 */
             if (REQ(1) == 2) ext_status[REQ(0)].value = get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) });
             if (room >= 5) { out[0] = ext_status[REQ(0)].flag; put32(out + 1, ext_status[REQ(0)].value); }
         }

@@ -78,6 +78,9 @@ Partial Friend Class FrmFitGain2
         Dim ColorDw As Color = Color.Red
 
         m_DefStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        ' Mono measures grid cells and headers with their style's font and has none to inherit
+        m_DefStyle.Font = Font
+        m_HeaderFont = Font
         m_DefStyle.BackColor = m_BackColor
         m_DefStyle.ForeColor = m_ForeColor
         m_DefStyle.SelectionBackColor = m_BackColor
