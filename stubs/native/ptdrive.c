@@ -245,7 +245,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 0: break;                                     /* auto tuning: state 0, finished */
         case 2: memcpy(trigger, req, (size_t)(n < 8 ? n : 8)); break;
         case 3: case 7: case 8: settings(graph_set[mode], sizeof graph_set[0], req, n, out, room); break;
-        case 4: case 5:                                    /* 1024 samples of channel REQ(1), block REQ(0) */
+        case 4: case 5: case 6:                            /* 1024 samples of channel REQ(1), block REQ(0) */
             if (room >= 2) { out[0] = REQ(0); out[1] = REQ(1); }
             for (i = 0; i < (mode == 4 ? 64 : 32) && 2 + (mode == 4 ? 2 : 4) * (i + 1) <= room; i++) {
                 int32_t v = wave_sample(graph_set[7][REQ(1) & 3], REQ(0) * (mode == 4 ? 64 : 32) + i);
