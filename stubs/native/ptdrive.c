@@ -9,7 +9,8 @@
  *   written, an EEPROM copy that an EEPROM write keeps (saved to $PTDRIVE_EEPROM, default
  *   ~/.ptdrive-eeprom.bin, loaded at power-on; factory values when there is none), the current
  *   alarm and alarm history, the execution-right lock, the extended status items, the I/O state,
- *   the graph settings and trigger, and the positioning tables (steps, 16- and 32-bit values).
+ *   the graph settings and trigger, the positioning tables (steps, 16- and 32-bit values), the
+ *   motor's position under step, jog and Z-phase search, a restart, and the analog input offsets.
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
  * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
  * USB request [N, axis, mode<<4|cmd, data(N)...], reply [len, axis, mode<<4|cmd, payload(len)...]
@@ -18,6 +19,7 @@
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
+#include <time.h>
 
 #define ER_OK 0u
 #define ER_BAD_PARAM 0xE0000001u
@@ -164,6 +166,61 @@ static int32_t wave_sample(int sig, int k)
     return 0;
 }
 
+/* Step, jog and Z-phase search (command 6 mode 4). Request byte 0 is the action: 0 end (servo
+ * off), 1 and 2 servo on, 3 CW and 5 CCW by the distance in bytes 2-5, 7 search the next Z-phase
+ * (one every ZPHASE command units), 8 stop, 9 read; bytes 6-7 the speed (r/min). A move goes on
+ * by 100 ms at its speed with each later request, which reports it busy (status bit 8) until it
+ * ends. Reply bytes 2-13: the position, its highest and its lowest since power-on. */
+#define ZPHASE 10000
+static int32_t step_pos, step_max, step_min, step_left, step_speed;
+static int step_servo;
+
+static void step_command(const uint8_t *req, int n, uint8_t *out, int room, uint8_t *st)
+{
+    int act = n > 0 ? req[0] : 0, move = act == 3 || act == 5 || act == 7;
+    int32_t d = (int32_t)((int64_t)step_speed * ZPHASE / 600);
+    if (move && step_servo && n >= 8) {
+        step_speed = req[6] | req[7] << 8;
+        step_left = act == 7 ? ZPHASE - (step_pos % ZPHASE + ZPHASE) % ZPHASE : act == 3 ? -get32(req + 2) : get32(req + 2);
+    }
+    if (act == 0) step_servo = 0;
+    if (act == 1 || act == 2) step_servo = 1;
+    if (act == 0 || act == 8) step_left = 0;
+    if (!move && step_left != 0) {
+        if (d < 1) d = 1;
+        d = step_left < 0 ? (step_left < -d ? -d : step_left) : (step_left > d ? d : step_left);
+        step_pos += d; step_left -= d;
+        if (step_pos > step_max) step_max = step_pos;
+        if (step_pos < step_min) step_min = step_pos;
+        if (step_left != 0) *st = 8;
+    }
+    if (room >= 14) { put32(out + 2, step_pos); put32(out + 6, step_max); put32(out + 10, step_min); }
+}
+
+/* Restart (command 1 mode 11, asked of the drive's CPUs 0 to 2): the user parameters go to the
+ * EEPROM ("write to flash"), the drive goes away 1.5 s later for 3 s and comes back with its RAM
+ * loaded from the EEPROM, servo off and no execution right held. */
+static double reboot_at;
+static double now_s(void) { struct timespec t; clock_gettime(CLOCK_MONOTONIC, &t); return (double)t.tv_sec + t.tv_nsec / 1e9; }
+static int away(void)
+{
+    if (reboot_at == 0 || now_s() < reboot_at) return 0;
+    if (now_s() < reboot_at + 3) return 1;
+    reboot_at = 0;
+    memcpy(mem->ram, mem->eep, sizeof mem->ram);
+    lock_held = step_servo = 0; step_left = 0;
+    return 0;
+}
+
+/* Analog input auto-adjust (command 1 mode 12, byte 1 the input; command 3 mode 0, byte 0 the
+ * input): the input's offset parameter is set so that its idle voltage reads 0. Inputs 1-3 hold
+ * these idle voltages; their offsets are Pr4.22 (0.359 mV a unit), Pr4.25 and Pr4.28 (5.86 mV). */
+static const double AI_IDLE_V[3] = { 0.0251, -0.0123, 0.0176 }, AI_UNIT_V[3] = { 0.000359, 0.00586, 0.00586 };
+static void ai_adjust(int ch)
+{
+    if (ch >= 0 && ch < 3) mem->ram[4][22 + 3 * ch] = (int32_t)(-AI_IDLE_V[ch] / AI_UNIT_V[ch] + (AI_IDLE_V[ch] > 0 ? -0.5 : 0.5));
+}
+
 /* One command: req has n bytes, out gets len bytes (len >= 1, status last). */
 static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t *out, int len)
 {
@@ -186,6 +243,8 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         break;
     case 1:
         if (mode == 7) lock_held = REQ(0) != 0;           /* execution right: this program holds it */
+        if (mode == 11 && REQ(0) == 2) { memcpy(mem->eep, mem->ram, 16 * sizeof mem->ram[0]); eep_save(); reboot_at = now_s() + 1.5; }
+        if (mode == 12) ai_adjust(REQ(1));
         /* mode 13, I/O separation: byte 0 answers the servo state, off */
         break;
     case 2:                                  /* monitors: the drive stands still, servo off */
@@ -197,11 +256,15 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         }
         break;
     case 3:
+        if (mode == 0) ai_adjust(REQ(0));
         if (mode == 13 && REQ(0) < 8) {                    /* extended status: index 1 reads, 2 stores */
             if (REQ(0) == 2) ext_status[2].value = mem->ram[6][28];   /* block operation: Pr6.28, off from the factory */
             if (REQ(1) == 2) ext_status[REQ(0)].value = get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) });
             if (room >= 5) { out[0] = ext_status[REQ(0)].flag; put32(out + 1, ext_status[REQ(0)].value); }
         }
+        break;
+    case 6:
+        if (mode == 4) step_command(req, n, out, room, &st);
         break;
     case 7:                                  /* parameters */
         switch (mode) {
@@ -291,6 +354,7 @@ uint32_t PTUDL_Connect(uint8_t ampNo, intptr_t *hAmp)
     if (!hAmp) return ER_BAD_PARAM;
     if (ampNo != usb_amp()) return ER_AXIS_NOT_FOUND;  /* one drive, on one amp number */
     power_on();
+    if (away()) return ER_AXIS_NOT_FOUND;
     usb_open = 1;
     *hAmp = USB_HANDLE;
     return ER_OK;
@@ -308,7 +372,7 @@ uint32_t PTUDL_SetTimeout(intptr_t h, uint32_t t) { (void)t; return h == USB_HAN
 static uint32_t packet(const uint8_t *snd, uint16_t sndSize, uint8_t *rcv, uint16_t rcvSize)
 {
     if (!snd || !rcv || sndSize < 3 || rcvSize < 4 || snd[0] + 3 > sndSize) return ER_BAD_PARAM;
-    if (snd[1] != 0) return ER_TIMEOUT;                  /* only axis 0 answers */
+    if (snd[1] != 0 || away()) return ER_TIMEOUT;       /* only axis 0 answers, when it is there */
     memset(rcv, 0, rcvSize);
     rcv[0] = (uint8_t)(rcvSize - 3);
     rcv[1] = snd[1];
@@ -432,7 +496,7 @@ int16_t PTM_RcvCmd2(int32_t h, int16_t *axis, int16_t *cmd, int16_t *mode, uint8
 {
     int len;
     if (h != 0x5503 || !ptm_open || !data || !size) return PTM_NG;
-    if (ptm_reply_len < 0) return PTM_NG;                 /* time-out */
+    if (ptm_reply_len < 0 || away()) return PTM_NG;       /* time-out */
     len = *size > 0 ? *size : 1;
     if (len > 256) len = 256;
     if (axis) *axis = (int16_t)ptm_axis;
