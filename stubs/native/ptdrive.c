@@ -42,6 +42,7 @@ static const float MOT_CONST[2] = { 0.14f, 0.19f };   /* rotor inertia (x10^-4 k
 
 /* The series' parameters with their factory value and range: class, number, value, min, max. */
 static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
+    { 16, 0, 7, 0, 255 }, { 18, 9, 0, -2147483647, 2147483647 },   /* an MPPE drive's only (PTDRIVE_MPPE=1): 16.00 the option (7: MPPE), 18.09 its data */
     { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 1 }, { 0, 3, 13, 0, 31 },
     { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 },
     { 0, 13, 500, 0, 500 }, { 5, 13, 0, 0, 20000 }, { 5, 31, 0, 0, 127 }, { 6, 28, 0, 0, 1 },   /* 0.13, 5.13: limits the trial run protects; 6.28: block operation */
@@ -59,6 +60,8 @@ static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 7, 20, 0, 0, 1 }, { 7, 21, 1, 1, 2 }, { 7, 22, 0, 0, 32767 }, { 7, 24, 0, 0, 255 },
 };
 #define NFACTORY ((int)(sizeof FACTORY / sizeof FACTORY[0]))
+static int mppe(void) { const char *e = getenv("PTDRIVE_MPPE"); return e && atoi(e) == 1; }
+#define FIRST (mppe() ? 0 : 2)
 
 /* ---- state ---- */
 typedef struct { int32_t ram[NCLASS][NNO], eep[NCLASS][NNO]; } Mem;
@@ -67,7 +70,7 @@ static int lock_held, powered;
 static uint8_t alarm_main, alarm_sub, history[14];
 static const int32_t PMIN = -2147483647, PMAX = 2147483647;
 /* extended status items (command 3 mode 13) by kind: a flag and a value. 0: extended commands
- * supported, 1: load mode, 2: block operation (flag: refused; 0: not selected), 3: block program, 5: motor type
+ * supported, 1: load mode, 2: block operation (flag: refused; 0: not selected), 3: block program (0: none), 5: motor type
  * (flag: no motor answer; 0 rotary), 6: axis kind (flag: single axis) */
 static struct { uint8_t flag; int32_t value; } ext_status[8] = { { 1, 1 }, { 0, 0 }, { 0, 0 }, { 0, 1 }, { 0, 0 }, { 0, 0 }, { 1, 0 }, { 0, 0 } };
 static uint32_t io_in, io_out;
@@ -105,7 +108,7 @@ static void power_on(void)
     mem = calloc(1, sizeof *mem);
     f = fopen(eep_path(), "rb");
     if (f) { if (fread(mem->eep, sizeof mem->eep, 1, f) != 1) memset(mem->eep, 0, sizeof mem->eep); fclose(f); }
-    else { int i; for (i = 0; i < NFACTORY; i++) mem->eep[FACTORY[i].c][FACTORY[i].n] = FACTORY[i].def; }
+    else { int i; for (i = FIRST; i < NFACTORY; i++) mem->eep[FACTORY[i].c][FACTORY[i].n] = FACTORY[i].def; }
     memcpy(mem->ram, mem->eep, sizeof mem->ram);
     if (a && *a) {
         char *end;
@@ -119,13 +122,14 @@ static void put32(uint8_t *p, int32_t v) { p[0] = (uint8_t)v; p[1] = (uint8_t)(v
 static int32_t get32(const uint8_t *p) { return (int32_t)((uint32_t)p[0] | (uint32_t)p[1] << 8 | (uint32_t)p[2] << 16 | (uint32_t)p[3] << 24); }
 static void put16(uint8_t *p, int v) { p[0] = (uint8_t)v; p[1] = (uint8_t)(v >> 8); }
 
-static int factory(uint8_t c, uint8_t n) { int i; for (i = 0; i < NFACTORY; i++) if (FACTORY[i].c == c && FACTORY[i].n == n) return i; return -1; }
+static int factory(uint8_t c, uint8_t n) { int i; for (i = FIRST; i < NFACTORY; i++) if (FACTORY[i].c == c && FACTORY[i].n == n) return i; return -1; }
 
 /* The parameters of a class: one past its highest number. */
-static int para_count(uint8_t c) { int i, m = 0; for (i = 0; i < NFACTORY; i++) if (FACTORY[i].c == c && FACTORY[i].n + 1 > m) m = FACTORY[i].n + 1; return m; }
+static int para_count(uint8_t c) { int i, m = 0; for (i = FIRST; i < NFACTORY; i++) if (FACTORY[i].c == c && FACTORY[i].n + 1 > m) m = FACTORY[i].n + 1; return m; }
 
 /* [class, no, value, min, max, attribute] = 16 bytes; 0xFF 0xFF is an empty slot, and a number
- * the series does not have is flagged absent (0x80) */
+ * the series does not have is flagged absent (0x80); an MPPE drive flags its system classes
+ * (16 and up) 0x08, written to EEPROM one at a time with their value (command 8 mode 11) */
 static void put_attr(uint8_t *p, uint8_t c, uint8_t n)
 {
     int f = factory(c, n);
@@ -134,7 +138,7 @@ static void put_attr(uint8_t *p, uint8_t c, uint8_t n)
     put32(p + 2, mem->ram[c][n]);
     put32(p + 6, f < 0 ? PMIN : FACTORY[f].min);
     put32(p + 10, f < 0 ? PMAX : FACTORY[f].max);
-    put16(p + 14, f < 0 ? 0x80 : 0);
+    put16(p + 14, f < 0 ? 0x80 : c >= 16 && mppe() ? 0x08 : 0);
 }
 
 /* Graph settings: request byte 0 is 0 to store the rest, 1 to read them back after it. */
@@ -221,6 +225,16 @@ static void ai_adjust(int ch)
     if (ch >= 0 && ch < 3) mem->ram[4][22 + 3 * ch] = (int32_t)(-AI_IDLE_V[ch] / AI_UNIT_V[ch] + (AI_IDLE_V[ch] > 0 ? -0.5 : 0.5));
 }
 
+/* The running block (command 3 mode 4, register 4416h): under block operation (Pr6.28) the drive
+ * runs the blocks of its table (60.00-60.07, a command and a data word each) whose command is set,
+ * one a second in turn; block 0 otherwise. */
+static int running_block(void)
+{
+    int b[4], k = 0, i;
+    for (i = 0; i < 4; i++) if (mem->ram[60][2 * i] != 0) b[k++] = i;
+    return mem->ram[6][28] && k ? b[(int)now_s() % k] : 0;
+}
+
 /* One command: req has n bytes, out gets len bytes (len >= 1, status last). */
 static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t *out, int len)
 {
@@ -257,8 +271,9 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         break;
     case 3:
         if (mode == 0) ai_adjust(REQ(0));
+        if (mode == 4 && REQ(1) == 6 && (REQ(2) | REQ(3) << 8) == 0x4416 && room >= 3) put16(out + 1, running_block());
         if (mode == 13 && REQ(0) < 8) {                    /* extended status: index 1 reads, 2 stores */
-            if (REQ(0) == 2) ext_status[2].value = mem->ram[6][28];   /* block operation: Pr6.28, off from the factory */
+            if (REQ(0) == 2 || REQ(0) == 3) ext_status[REQ(0)].value = mem->ram[6][28];   /* block operation and its program: Pr6.28, off (no block program) from the factory */
             if (REQ(1) == 2) ext_status[REQ(0)].value = get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) });
             if (room >= 5) { out[0] = ext_status[REQ(0)].flag; put32(out + 1, ext_status[REQ(0)].value); }
         }
@@ -292,7 +307,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         }
         break;
     case 8:
-        if (mode == 11) { mem->eep[REQ(0)][REQ(1)] = mem->ram[REQ(0)][REQ(1)]; eep_save(); }
+        if (mode == 11) { set_para(REQ(0), REQ(1), get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) })); mem->eep[REQ(0)][REQ(1)] = mem->ram[REQ(0)][REQ(1)]; eep_save(); }
         break;
     case 9:                                  /* alarms */
         switch (mode) {
