@@ -12,7 +12,8 @@
  *   the graph settings and trigger, the positioning tables (steps, 16- and 32-bit values), the
  *   motor's position under step, jog and Z-phase search, a restart, and the analog input offsets.
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
- * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
+ * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it;
+ * PTDRIVE_MPPE=1 makes it a drive with the MPPE option.
  * USB request [N, axis, mode<<4|cmd, data(N)...], reply [len, axis, mode<<4|cmd, payload(len)...]
  * whose last payload byte is the status. */
 #include <stdint.h>
@@ -73,7 +74,8 @@ static int lock_held, powered;
 static uint8_t alarm_main, alarm_sub, history[14];
 static const int32_t PMIN = -2147483647, PMAX = 2147483647;
 /* extended status items (command 3 mode 13) by kind: a flag and a value. 0: extended commands
- * supported, 1: load mode, 2: block operation (flag: refused; 0: not selected), 3: block program (0: none), 5: motor type
+ * supported, 1: load mode (a store writes the general-purpose parameters, classes 32 and up, to
+ * EEPROM), 2: block operation (flag: refused; 0: not selected), 3: block program (0: none), 5: motor type
  * (flag: no motor answer; 0 rotary), 6: axis kind (flag: single axis) */
 static struct { uint8_t flag; int32_t value; } ext_status[8] = { { 1, 1 }, { 0, 0 }, { 0, 0 }, { 0, 1 }, { 0, 0 }, { 0, 0 }, { 1, 0 }, { 0, 0 } };
 static uint32_t io_in, io_out;
@@ -278,6 +280,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         if (mode == 13 && REQ(0) < 8) {                    /* extended status: index 1 reads, 2 stores */
             if (REQ(0) == 2 || REQ(0) == 3) ext_status[REQ(0)].value = mem->ram[6][28];   /* block operation and its program: Pr6.28, off (no block program) from the factory */
             if (REQ(1) == 2) ext_status[REQ(0)].value = get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) });
+            if (REQ(0) == 1 && REQ(1) == 2) { memcpy(mem->eep[32], mem->ram[32], (NCLASS - 32) * sizeof mem->ram[0]); eep_save(); }
             if (room >= 5) { out[0] = ext_status[REQ(0)].flag; put32(out + 1, ext_status[REQ(0)].value); }
         }
         break;

@@ -221,6 +221,7 @@ Public Class FrmBlockCParaIN
                         CmbRow.DisplayMember = "Display"  ' プルダウンに表示される値
 
                         DgvCustom.Rows(IdxCl).Cells(ColCstm.Value) = CmbRow
+                        If DgvCustom.Rows(IdxCl).Cells.Count > DgvCustom.Rows(IdxCl).DataGridView.ColumnCount Then DgvCustom.Rows(IdxCl).Cells.RemoveAt(ColCstm.Value + 1) ' Mono inserts the cell rather than replacing it
                         DgvCustom.Rows(IdxCl).Cells(ColCstm.Value).Style = m_CombStyle
                         If f_EnSet = False Then
                             DgvCustom.Rows(IdxCl).Cells(ColCstm.Value).Value = Long.Parse(GLB_OperationCombo(.Index).init)
@@ -260,6 +261,7 @@ Public Class FrmBlockCParaIN
                         spinrow.Maximum = NoMax
 
                         DgvCustom.Rows(IdxCl).Cells(ColCstm.Value) = spinrow
+                        If DgvCustom.Rows(IdxCl).Cells.Count > DgvCustom.Rows(IdxCl).DataGridView.ColumnCount Then DgvCustom.Rows(IdxCl).Cells.RemoveAt(ColCstm.Value + 1) ' Mono inserts the cell rather than replacing it
                         DgvCustom.Rows(IdxCl).Cells(ColCstm.Value).Style = m_SpinStyle
                         If f_EnSet = False Then
                             DgvCustom.Rows(IdxCl).Cells(ColCstm.Value).Value = Long.Parse(GLB_OperationCombo(.Index).init)

@@ -146,6 +146,7 @@ Public Class FrmBlockCSetIN
             comboBoxCell.ValueMember = "Value"
             comboBoxCell.DisplayMember = "Display"
             dgv.Rows(i).Cells(ColCstm.Value) = comboBoxCell
+            If dgv.Rows(i).Cells.Count > dgv.Rows(i).DataGridView.ColumnCount Then dgv.Rows(i).Cells.RemoveAt(ColCstm.Value + 1) ' Mono inserts the cell rather than replacing it
             If f_EnSet = False Then
                 dgv.Rows(i).Cells(ColCstm.Value).Value = 0
             Else
