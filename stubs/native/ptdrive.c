@@ -36,7 +36,7 @@ static const uint8_t AMP_SERIAL[4] = { 24, 1, 0xD2, 0x04 };  /* year, month, num
 static const uint8_t MOT_SERIAL[4] = { 24, 2, 0x64, 0x00 };
 static const uint8_t VER[3][2] = { { 0x10, 0x10 }, { 0x10, 0x00 }, { 0x10, 0x00 } };  /* 1.10, 1.00, 1.00 */
 static const char EXT_VER[] = "1.10";
-static const float MOT_CONST[2] = { 0.14f, 0.19f };   /* rotor inertia (x10^-4 kg m2), torque constant (N m/A) */
+static const float MOT_CONST[2] = { 0.14e-4f, 0.19f };   /* rotor inertia (kg m2), rated torque (N m) */
 
 /* The series' parameters with their factory value and range: class, number, value, min, max. */
 static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
@@ -75,6 +75,8 @@ static uint8_t trigger[8];
 static uint8_t pop_step[NPOP][11];         /* position (8), packed speed, packed mode, pad */
 static int16_t pop16[NPOP];
 static int32_t pop32[NPOP];
+#define NFFT 8192
+static int16_t fft_buf[NFFT];              /* the frequency response measurement's samples */
 
 static const char *eep_path(void)
 {
@@ -164,6 +166,29 @@ static int32_t wave_sample(int sig, int k)
     return 0;
 }
 
+/* A frequency response measurement (command 10 mode 4, 7 bytes: kind << 4 | sampling, amplitude, offset,
+ * points). The excitation steps between offset - amplitude and offset + amplitude by a 15-bit pseudo-random
+ * sequence, one step a sample (servo period 125 us x (sampling + 1)). Kind 0 (velocity, r/min) answers the
+ * motor speed of the velocity loop, a first-order lag at Pr1.01 (0.1 Hz); the torque kinds (0.05 % of the
+ * rated torque) the speed of the motor driving a load of its own inertia with viscous friction (0.1 s).
+ * Each sample is the speed (r/min) << 1 | the excitation's bit. Requests without amplitude keep the last. */
+static void fft_start(const uint8_t *req)
+{
+    int k, kind = req[0] >> 4, lfsr = 0x7FFF, bit, pts = req[5] | req[6] << 8;
+    double T = 0.000125 * ((req[0] & 15) + 1), amp = (int16_t)(req[1] | req[2] << 8), off = (int16_t)(req[3] | req[4] << 8);
+    double u, w = 0, wc = 6.2831853 * (mem->ram[1][1] > 0 ? mem->ram[1][1] : 1) / 10.0;
+    if (amp == 0) return;
+    for (k = 0; k < pts && k < NFFT; k++) {
+        bit = ((lfsr >> 14) ^ (lfsr >> 13)) & 1;
+        lfsr = (lfsr << 1 | bit) & 0x7FFF;
+        u = off + (bit ? amp : -amp);
+        if (kind == 0) w += (u * 6.2831853 / 60 - w) * wc * T;                  /* w in rad/s */
+        else w += (u / 2000 * MOT_CONST[1] / (2 * MOT_CONST[0]) - w / 0.1) * T;
+        u = w * 60 / 6.2831853;
+        fft_buf[k] = (int16_t)((int)(u > 16383 ? 16383 : u < -16383 ? -16383 : u) * 2 | bit);
+    }
+}
+
 /* One command: req has n bytes, out gets len bytes (len >= 1, status last). */
 static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t *out, int len)
 {
@@ -238,6 +263,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 3: memset(history, 0, sizeof history); break;
         case 4: case 6: alarm_main = alarm_sub = 0; break;
         case 13: if (room >= 2) out[1] = alarm_main; if (room >= 3) out[2] = alarm_sub; break;
+        case 12: if (room >= 1 && !io_in) out[0] = 2; break;   /* why the motor doesn't turn: bit 1, no servo-on input, while no input is on */
         }
         break;
     case 10:                                 /* auto tuning and graph */
@@ -246,6 +272,8 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 2: memcpy(trigger, req, (size_t)(n < 8 ? n : 8)); break;
         case 3: case 7: case 8: settings(graph_set[mode], sizeof graph_set[0], req, n, out, room); break;
         case 4: case 5:                                    /* 1024 samples of channel REQ(1), block REQ(0) */
+            if (mode == 4 && n == 7) { fft_start(req); break; }
+            if (mode == 5 && n == 1) { out[0] = REQ(0); for (i = 0; i < 64 && 3 + 2 * i <= room && REQ(0) * 64 + i < NFFT; i++) put16(out + 1 + 2 * i, fft_buf[REQ(0) * 64 + i]); break; }   /* its page REQ(0) */
             if (room >= 2) { out[0] = REQ(0); out[1] = REQ(1); }
             for (i = 0; i < (mode == 4 ? 64 : 32) && 2 + (mode == 4 ? 2 : 4) * (i + 1) <= room; i++) {
                 int32_t v = wave_sample(graph_set[7][REQ(1) & 3], REQ(0) * (mode == 4 ? 64 : 32) + i);

@@ -195,7 +195,7 @@ Module Fil
 				If Panaterm.ComDlgOpen.FileName <> "" Then
 					IsChanged = True
 					' Keeps the folder without its trailing backslash.
-					Path = Panaterm.ComDlgOpen.FileName.Remove(Panaterm.ComDlgOpen.FileName.LastIndexOf("\"))
+					Path = System.IO.Path.GetDirectoryName(Panaterm.ComDlgOpen.FileName)
 				End If
 
 			Case "write" 'Select the file which will be wriiten. -Can make a new file.
@@ -221,7 +221,7 @@ Module Fil
 				'Save the folder for each filter in necessary.
 				If Panaterm.ComDlgSave.FileName <> "" Then
 					IsChanged = True
-					Path = Panaterm.ComDlgSave.FileName.Remove(Panaterm.ComDlgSave.FileName.LastIndexOf("\"))
+					Path = System.IO.Path.GetDirectoryName(Panaterm.ComDlgSave.FileName)
 				End If
 		End Select
 		' The error is captured before Err.Clear. Any error while handling the dialog makes the

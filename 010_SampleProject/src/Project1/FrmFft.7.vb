@@ -270,8 +270,8 @@ Partial Friend Class FrmFft
         CSV_GetGainData = False
         If Not Glb0.LoadF.FRTuning Then
             Dim FullPath As String
-            ' e.g. FName "GainData" reads ini\def\GainData.xls under the application data path.
-            FullPath = UTY_AppDataFullPath("ini\def\" + FName + ".xls").ToString
+            ' e.g. FName "GainData" reads ini\def\GainData.XLS under the application data path.
+            FullPath = UTY_AppDataFullPath("ini\def\" + FName + ".XLS").ToString
             If False = CSV_GetGainParamData(FullPath) Then
                 Exit Function
             End If

@@ -164,8 +164,9 @@ Module Grp
         Next
     End Sub
 
-    '波形（参照波形を先に描く）
+    '枠・目盛と波形（参照波形を先に描く）
     Public Sub GRP_Plot(ByRef pic As Object, ByRef GD As GrpDat, ByRef RefGD As GrpDat)
+        GRP_Grid(pic, GD)
         Dim g As Graphics = GetGraphics(pic)
         Dim clip As Region = g.Clip
         g.SetClip(AreaRect(GD))

@@ -103,6 +103,7 @@ Partial Module MSDA_cmd
         InData = UTY_BtoL(rcv_buf(3), rcv_buf(2), rcv_buf(1), rcv_buf(0))
         CtrlMode = rcv_buf(4)
         d_mode = CMD_2_8_IO_MON_OT
+        d_N = 0
         d_RN = 8
         If COM_DriverAccess(d_axis, d_cmd, d_mode, d_N, d_RN, -1, 0, &H38) <> -1 Then Exit Function
         OutData = UTY_BtoL(rcv_buf(3), rcv_buf(2), rcv_buf(1), rcv_buf(0))

@@ -243,9 +243,9 @@ Module com
     ''' Sends one block (send_buf, N bytes) and receives RN bytes into rcv_buf, the last of them the
     ''' drive's status; RN &lt; 0 takes a reply of any length. Retry &lt;&gt; 0 repeats an unanswered
     ''' block up to GLB_NumOfRetry times. Status bits in ErrMask count as a failure and are logged.
-    ''' Returns -1 on a good reply and 0 otherwise; Rsts gets the status.
+    ''' Returns -1 on a good reply and 0 otherwise; Rsts gets the status, N the received length.
     ''' </summary>
-    Public Function COM_DriverAccess(ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByVal N As Short, ByVal RN As Short,
+    Public Function COM_DriverAccess(ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByRef N As Short, ByVal RN As Short,
                                      Optional ByVal Retry As Short = -1, Optional ByRef Rsts As Short = 0, Optional ByVal ErrMask As Short = &HFF) As Short
         Dim ok As Boolean = Access(False, Axis, cmd, mode, N, RN, Retry, ErrMask, m_Err)
         Rsts = m_Err
@@ -253,12 +253,12 @@ Module com
     End Function
 
     ''' <summary>One exchange with no retry and no status check. -1 when a reply came.</summary>
-    Public Function COM_DriverAccessRaw_Com(ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByVal N As Short, ByVal RN As Short) As Short
+    Public Function COM_DriverAccessRaw_Com(ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByRef N As Short, ByVal RN As Short) As Short
         Return If(Exchange(False, Axis, cmd, mode, N, RN, m_Err), -1S, 0S)
     End Function
 
     ''' <summary>COM_DriverAccess on t_send_buf / t_rcv_buf. Returns 1 on a good reply and 0 otherwise.</summary>
-    Public Function t_COM_DriverAccess(ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByVal N As Short, ByVal RN As Short,
+    Public Function t_COM_DriverAccess(ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByRef N As Short, ByVal RN As Short,
                                        Optional ByVal Retry As Short = -1, Optional ByRef Rsts As Short = 0, Optional ByVal ErrMask As Short = &HFF) As Short
         Dim ok As Boolean = Access(True, Axis, cmd, mode, N, RN, Retry, ErrMask, m_tErr)
         Rsts = m_tErr
@@ -266,7 +266,7 @@ Module com
     End Function
 
     ''' <summary>COM_DriverAccess on b_send_buf / b_rcv_buf.</summary>
-    Public Function b_COM_DriverAccess(ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByVal N As Short, ByVal RN As Short,
+    Public Function b_COM_DriverAccess(ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByRef N As Short, ByVal RN As Short,
                                        Optional ByVal Retry As Short = -1, Optional ByRef Rsts As Short = 0, Optional ByVal ErrMask As Short = &HFF) As Short
         Array.Copy(b_send_buf, send_buf, send_buf.Length)
         b_COM_DriverAccess = COM_DriverAccess(Axis, cmd, mode, N, RN, Retry, Rsts, ErrMask)
@@ -274,7 +274,7 @@ Module com
     End Function
 
     ''' <summary>The retry and status check of COM_DriverAccess and t_COM_DriverAccess.</summary>
-    Private Function Access(ByVal t As Boolean, ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByVal N As Short, ByVal RN As Short,
+    Private Function Access(ByVal t As Boolean, ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByRef N As Short, ByVal RN As Short,
                             ByVal Retry As Short, ByVal ErrMask As Short, ByRef Err As Byte) As Boolean
         Dim tries As Integer = If(Retry <> 0, Math.Max(1, GLB_NumOfRetry), 1)
         Dim ok As Boolean
@@ -291,9 +291,9 @@ Module com
 
     ''' <summary>
     ''' One exchange over the open link through RsDmy. True when a reply came; Err gets its status
-    ''' byte, or ERR_NO_REPLY / ERR_PORT when none came.
+    ''' byte and N its length, or ERR_NO_REPLY / ERR_PORT when none came.
     ''' </summary>
-    Private Function Exchange(ByVal t As Boolean, ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByVal N As Short, ByVal RN As Short, ByRef Err As Byte) As Boolean
+    Private Function Exchange(ByVal t As Boolean, ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByRef N As Short, ByVal RN As Short, ByRef Err As Byte) As Boolean
         Dim rbuf() As Byte = If(t, t_rcv_buf, rcv_buf)
         Dim sbuf() As Byte = If(t, t_send_buf, send_buf)
         Dim size As Short = If(RN < 0, MAX_RCV, RN)
@@ -302,6 +302,7 @@ Module com
             Err = ERR_PORT
             Return False
         End If
+        If size > 0 Then rbuf(size - 1) = 0
         Select Case If(PTM = 0, GLB_ComEnable, m_Link)
             Case EnumComEnable.UseRs232C
                 Dim ra, rc, rmd As Short
@@ -324,7 +325,7 @@ Module com
                 End If
         End Select
         Err = If(size > 0, rbuf(size - 1), CByte(0))
-        If kk = PTM_OK Then Return True
+        If kk = PTM_OK Then N = size : Return True
         If Err = 0 Then Err = ERR_NO_REPLY
         Return False
     End Function
