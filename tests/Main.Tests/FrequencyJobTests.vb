@@ -1,0 +1,83 @@
+Imports System
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+
+' Frequency response (item 6), troubleshooting (item 11) and the link's status rule, against the drive stand-in.
+<Collection("drive")>
+Public Class FrequencyJobTests
+    Implements IDisposable
+
+    Public Sub New()
+        LoadStrings()
+        Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin"))
+        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
+        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
+        App.Set("Glb0", "GLB_axis_no", 0)
+        App.Set("com", "GLB_NumOfRetry", 2)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        App.Call("com", "COM_Close")
+    End Sub
+
+    ' FrmSokuTei's calls: the request (cmd 10 mode 4: sampling 1, amplitude 200 r/min, offset 0, 2048 points), then
+    ' 32 pages (cmd 10 mode 5) read with length 1 in and the received length out, 64 samples a page.
+    <Fact>
+    Public Sub FrequencyMeasurementReturnsTheDrivesSamplesForTheExcitation()
+        Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
+        Dim send = DirectCast(App.Get("com", "send_buf"), Byte())
+        Dim rcv = DirectCast(App.Get("com", "rcv_buf"), Byte())
+        send(0) = 1 : send(1) = 200 : send(2) = 0 : send(3) = 0 : send(4) = 0 : send(5) = 0 : send(6) = 8
+        Assert.Equal(-1S, CShort(App.Call("com", "COM_DriverAccess", 0S, 10S, 4S, 7S, 8S, -1S, 0S, 0S)))
+        Dim r(2047) As Short
+        For page As Integer = 0 To 31
+            send(0) = CByte(page)
+            Dim args() As Object = {0S, 10S, 5S, 1S, 130S, -1S, 0S, 0S}
+            Assert.Equal(-1S, CShort(App.Call("com", "COM_DriverAccess", args)))
+            Dim len As Short = CShort(args(3))
+            Assert.Equal(130S, len)
+            For i As Integer = 0 To (len - 2) \ 2 - 1
+                r(page * 64 + i) = CShort(App.Call("define", "UTY_BtoS", rcv(i * 2 + 2), rcv(i * 2 + 1)))
+            Next
+        Next
+        Dim inp(2047), outp(2047) As Double
+        FFT2.FFT_Methods.FFT_BunRi(inp, outp, r, 200, 0, 2048)
+        Dim corr As Double, peak As Double
+        For i As Integer = 0 To 2047
+            corr += inp(i) * outp(i)
+            peak = Math.Max(peak, Math.Abs(outp(i)))
+        Next
+        Assert.True(corr > 0)
+        Assert.InRange(peak, 100.0, 200.0)
+    End Sub
+
+    ' FrmTrbl's poll: the drive's servo-on input is off, so only factor 2 (no servo-on input) is shown.
+    <Fact>
+    Public Sub TroubleshootingShowsTheNoServoOnInputFactor()
+        Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
+        Dim t As Type = Assembly.Load("Project1").GetType("Project1.Glb0+TroubleFactor", True)
+        Dim factors As Array = Array.CreateInstance(t, 14)
+        For i As Integer = 0 To 13
+            Dim f As ValueType = CType(factors.GetValue(i), ValueType)
+            t.GetField("Bangou").SetValue(f, CShort(i + 1))
+            factors.SetValue(f, i)
+        Next
+        App.Set("Glb0", "GLB_NotRotationFactor", factors)
+        Assert.NotEqual(0S, CShort(App.Call("MSDA_cmd", "MSDA_GetNotRotation")))
+        factors = DirectCast(App.Get("Glb0", "GLB_NotRotationFactor"), Array)
+        For i As Integer = 0 To 13
+            Assert.Equal(i = 1, CBool(t.GetField("Disp").GetValue(factors.GetValue(i))))
+        Next
+    End Sub
+
+    ' Over RS-232 a failed exchange leaves rcv_buf as it was: its status is no reply, not a byte of the last reply.
+    <Fact>
+    Public Sub AFailedExchangeReportsNoReplyNotTheLastReplysByte()
+        App.Set("Glb0", "GLB_ComEnable", 0)      ' UseRs232C
+        Assert.True(CBool(App.Call("com", "COM_Open", 1, 9600, False)))
+        Assert.Equal(-1S, CShort(App.Call("com", "COM_DriverAccess", 0S, 0S, 5S, 0S, 13S, -1S, 0S, CShort(&HFF))))
+        Assert.Equal(0S, CShort(App.Call("com", "COM_DriverAccess", 3S, 0S, 5S, 0S, 5S, -1S, 0S, CShort(&HFF))))
+        Assert.Equal(CByte(&H80), CByte(App.Call("com", "COM_GetErr", CByte(0))))
+    End Sub
+End Class
