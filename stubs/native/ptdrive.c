@@ -9,7 +9,8 @@
  *   written, an EEPROM copy that an EEPROM write keeps (saved to $PTDRIVE_EEPROM, default
  *   ~/.ptdrive-eeprom.bin, loaded at power-on; factory values when there is none), the current
  *   alarm and alarm history, the execution-right lock, the extended status items, the I/O state,
- *   the graph settings and trigger, and the positioning tables (steps, 16- and 32-bit values).
+ *   the graph settings and trigger, the positioning tables (steps, 16- and 32-bit values), the
+ *   frequency response measurement and the factors that keep the motor from turning.
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
  * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
  * USB request [N, axis, mode<<4|cmd, data(N)...], reply [len, axis, mode<<4|cmd, payload(len)...]
