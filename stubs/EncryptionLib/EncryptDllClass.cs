@@ -1,6 +1,6 @@
 // Stand-in for the maker's EncryptionLib: the authentication crypto that A7 drives ask for. The real keys and
 // algorithm are the maker's and are not here, so this class keeps the key ID it is given and answers every
-// crypto call with the error code "not available": authentication stays in force and fails, as it does where
+// crypto call with the error code "not available" and an empty out-buffer: authentication stays in force and fails, as it does where
 // the library is missing.
 namespace EncryptionLib
 {
@@ -20,16 +20,19 @@ namespace EncryptionLib
 
         public uint CRYPT_CharengeReqCmd(ref byte[] challenge, ref byte[] response)
         {
+            response = new byte[0];
             return ErrorNotAvailable;
         }
 
         public uint CRYPT_EncryptionCmdCrypt(ref byte[] data, ref byte[] encrypted)
         {
+            encrypted = new byte[0];
             return ErrorNotAvailable;
         }
 
         public uint CRYPT_EncryptionCmdDecrypt(ref byte[] data, ref byte[] decrypted)
         {
+            decrypted = new byte[0];
             return ErrorNotAvailable;
         }
     }

@@ -86,6 +86,7 @@ namespace SampleProject.Model.Device
         {
             this.Comm = com;
             this.isOnline = com != null;
+            this.CanGetExecutionRight = new AmpConnect.CanGetExecutionRight.AmpCanGetExecutionRight(this.GetCom);
         }
 
         #region 型定義

@@ -18,6 +18,7 @@ namespace SampleProject.Model.Managers
         private MockManager()
         {
             this.mockApi.RegistEventListener(this.OnMockEvent);
+            MockProcess.Start(this.mockApi);
         }
 
         public static MockManager Instance => instance.Value;

@@ -184,16 +184,25 @@ namespace SampleProject.Model.Managers
             }
         }
 
-        /// <summary>実行権を取得する</summary>
+        /// <summary>実行権を取得する(他のツールが使っているアンプでは取得できない)</summary>
         public bool GetExecutionRight(ServoAmp amp)
         {
             lock (this.executionLock)
             {
+                if (amp.IsUsingGetExecutionRight())
+                {
+                    return false;
+                }
+
                 if (!this.ExecutionAmps.Contains(amp))
                 {
                     this.ExecutionAmps.Add(amp);
                 }
 
+                AppSettings appSettings = AppSettings.Instance;
+                appSettings.AmpExecutionInfos.RemoveAll(i => i.Serial == amp.SerialNo);
+                appSettings.AmpExecutionInfos.Add(new AppSettings.AmpExecutionInfo(amp.SerialNo, System.Diagnostics.Process.GetCurrentProcess().Id));
+                appSettings.Save();
                 return true;
             }
         }
@@ -204,6 +213,7 @@ namespace SampleProject.Model.Managers
             lock (this.executionLock)
             {
                 this.ExecutionAmps.Remove(amp);
+                this.RemoveExecutionInfos(AppSettings.Instance, i => i.Serial == amp.SerialNo);
             }
         }
 
@@ -213,24 +223,38 @@ namespace SampleProject.Model.Managers
             lock (this.executionLock)
             {
                 this.ExecutionAmps.RemoveAll(a => !usedAmps.Contains(a) && !this.EditDevices.Contains(a));
+                int pId = System.Diagnostics.Process.GetCurrentProcess().Id;
+                this.RemoveExecutionInfos(appSettings, i => i.PId == pId && !usedAmps.Concat(this.EditDevices).Any(a => a.SerialNo == i.Serial));
             }
         }
 
-        /// <summary>存在しないアンプの実行権を解放する</summary>
+        /// <summary>存在しないアンプの実行権を解放する(実行したプロセスが終わっているもの)</summary>
         public void ReleaseAmpExecutionByNonExistPId(AppSettings appSettings)
         {
             lock (this.executionLock)
             {
                 this.ExecutionAmps.RemoveAll(a => !this.FoundDevices.Contains(a) && !this.EditDevices.Contains(a));
+                var pIds = System.Diagnostics.Process.GetProcesses().Select(p => p.Id).ToList();
+                this.RemoveExecutionInfos(appSettings, i => !pIds.Contains(i.PId));
             }
         }
 
-        /// <summary>全てのアンプの実行権を解放する</summary>
+        /// <summary>全てのアンプの実行権を解放する(このプロセスのもの)</summary>
         public void ReleaseAllAmpExecution(AppSettings appSettings)
         {
             lock (this.executionLock)
             {
                 this.ExecutionAmps.Clear();
+                int pId = System.Diagnostics.Process.GetCurrentProcess().Id;
+                this.RemoveExecutionInfos(appSettings, i => i.PId == pId);
+            }
+        }
+
+        private void RemoveExecutionInfos(AppSettings appSettings, Predicate<AppSettings.AmpExecutionInfo> match)
+        {
+            if (appSettings?.AmpExecutionInfos != null && appSettings.AmpExecutionInfos.RemoveAll(match) > 0)
+            {
+                appSettings.Save();
             }
         }
 
