@@ -1,4 +1,8 @@
+using System.Linq;
 using System.Windows;
+using System.Windows.Controls;
+using SampleProject.UserControls.Pt7DeviceTree;
+using SampleProject.ViewModel;
 
 namespace SampleProject.View
 {
@@ -10,6 +14,14 @@ namespace SampleProject.View
         public MainWindow()
         {
             this.InitializeComponent();
+        }
+
+        /// <summary>
+        /// デバイスツリーで選んだ項目をViewModelに渡す
+        /// </summary>
+        private void DeviceTree_SelectionChanged(object sender, SelectionChangedEventArgs e)
+        {
+            ((MainWindowVm)this.DataContext).SelectedDeviceItems = this.deviceTree.SelectedItems.OfType<IDeviceTreeItem>().ToList();
         }
     }
 }

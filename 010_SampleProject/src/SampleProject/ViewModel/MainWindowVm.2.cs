@@ -674,6 +674,15 @@ namespace SampleProject.ViewModel
 
             this.IsOpenTrialRunPanel = !this.IsOpenTrialRunPanel;
             this.OnPropertyChanged("IsOpenTrialRunPanel");
+            if (this.IsOpenTrialRunPanel)
+            {
+                this.TrialRunPanelVm.TargetDevice = this.TargetMotor;
+                this.TrialRunPanelVm.Shown();
+            }
+            else
+            {
+                this.TrialRunPanelVm.Closing();
+            }
 
             P7Log.Print(P7LogTypes.Normal, "機能一覧リボン:機器情報終了");
         }
@@ -688,6 +697,7 @@ namespace SampleProject.ViewModel
             }
 
             var vm = new AlarmAndWarningDialogVm();
+            vm.SelectedDevice = parameter as ServoAmp ?? vm.SelectedDevice;
 
             // Removing each handler before adding it keeps every handler subscribed exactly once.
             vm.NavigateToParameterPageEvent -= this.CallScrollRelatedParameter;

@@ -329,6 +329,11 @@ namespace SampleProject.ViewModel
         }
 
         /// <summary>
+        /// Gets 試運転パネルのページ
+        /// </summary>
+        public TrialRun.TrialRunPageVm TrialRunPanelVm { get; } = new TrialRun.TrialRunPageVm();
+
+        /// <summary>
         /// Gets デバイスツリーで選択しているアンプ
         /// </summary>
         private ServoAmp SelectedAmp

@@ -1,6 +1,9 @@
+using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
 using SolveRex.Utilities.Helpers;
+using SampleProject.ViewModel.AmpConnect;
+using SampleProject.ViewModel.Dialogs;
 
 namespace SampleProject.View.AmpConnect {
     /// <summary>
@@ -24,6 +27,15 @@ namespace SampleProject.View.AmpConnect {
             // it. This assumes the page is hosted inside a Window; otherwise the lookup gives no
             // window to adjust.
             window.SizeToContent = SizeToContent.Height;
+        }
+
+        /// <summary>
+        /// 選んだアンプをViewModelに渡す
+        /// </summary>
+        void Items_SelectionChanged(object sender, SelectionChangedEventArgs e) {
+            var vm = (WakeupDialogVm)DataContext;
+            vm.SelectedItems = items.SelectedItems.OfType<DeviceSelectorItem>().ToList();
+            vm.SelectedItemChangedCommand.Execute(null);
         }
     }
 }
