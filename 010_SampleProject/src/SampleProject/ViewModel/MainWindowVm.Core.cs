@@ -397,6 +397,17 @@ namespace SampleProject.ViewModel
         /// <param name="type">タブ</param>
         private void ExecuteTabClickCommand(PageTypes type)
         {
+            if (type == PageTypes.BlockEditor)
+            {
+                if (this.IsBlockEditorEnable && this.ShowFunctionPage(new BlockEditor.BlockEditorPageVm()))
+                {
+                    this.FunctionType = FunctionTypes.ParameterSetting;
+                    this.CurrentTabType = type;
+                }
+
+                return;
+            }
+
             if (this.settingPageVm == null)
             {
                 this.settingPageVm = new SettingPageVm();

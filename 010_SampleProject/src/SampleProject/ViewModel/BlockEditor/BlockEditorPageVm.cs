@@ -1,3 +1,5 @@
+using SolveRex.ViewModel;
+using SampleProject.Model.BlockEditor;
 using SampleProject.ViewModel.Pages;
 
 namespace SampleProject.ViewModel.BlockEditor
@@ -7,5 +9,16 @@ namespace SampleProject.ViewModel.BlockEditor
     /// </summary>
     public class BlockEditorPageVm : SelectedAmpPageVmBase
     {
+        private readonly BlockEditorControl blockEditorControl = new BlockEditorControl();
+
+        public BlockEditorPageVm()
+        {
+            this.StartBlockEditorCommand = new DelegateCommand(() => this.blockEditorControl.Start());
+        }
+
+        /// <summary>
+        /// 選択中のアンプでブロックエディタを開く
+        /// </summary>
+        public DelegateCommand StartBlockEditorCommand { get; }
     }
 }
