@@ -81,6 +81,7 @@ namespace SampleProject.ViewModel
             this.ContextClearMultiTurnCommand = new DelegateCommand(this.ExecuteContextClearMultiTurnCommand);
             this.ConnectAmpSelectDialogCommand = new DelegateCommand(this.ExecuteConnectAmpSelectDialogCommand);
             this.ShowAlarmAndWarningDialogCommand = new DelegateCommand(this.ExecuteShowAlarmAndWarningDialogCommand);
+            this.TrialRunPanelVm.ShowAlarmAndWarningDialogCommand = this.ShowAlarmAndWarningDialogCommand;
             this.TabClickCommand = new DelegateCommand(parameter =>
             {
                 if (parameter is PageTypes type)
