@@ -225,7 +225,7 @@ namespace SampleProject.Model.Device
         public EepromInitRegionState EepromInitRegionState { get; set; } = EepromInitRegionState.Uncheck;
 
         /// <summary>ポーリング中か</summary>
-        public bool IsPolling { get; set; }
+        public bool IsPolling { get; set; } = true;
 
         /// <summary>実行権取得のメッセージを表示したか</summary>
         public bool IsViewedEnableGetExecutionRightMsg { get; set; }

@@ -45,6 +45,8 @@ namespace SampleProject.Model.Managers
 
         private PanatermManager()
         {
+            // 接続処理(IFタスク): 編集中のアンプの接続状態を毎秒更新する
+            PollingManager.Instance.Event_Every1sec += (sender, e) => this.EditDevices.ToList().ForEach(amp => amp.ConnectionPolling());
         }
 
         /// <summary>インスタンス</summary>
