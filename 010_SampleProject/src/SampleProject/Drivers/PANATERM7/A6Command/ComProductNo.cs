@@ -25,5 +25,12 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             this.ProductNo = Encoding.ASCII.GetString(data, 0, 12).TrimEnd(' ', '\0');
             return true;
         }
+
+        /// <summary>モックデバイスは自身の値をそのまま答える(応答データは作らない)</summary>
+        public override byte[] DummyResponse(string productNo, string serialNo)
+        {
+            this.ProductNo = productNo;
+            return null;
+        }
     }
 }

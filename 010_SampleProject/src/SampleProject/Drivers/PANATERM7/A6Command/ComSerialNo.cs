@@ -35,5 +35,12 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             this.SerialNo = $"{data[0]:00}{data[1]:00}{ThousandsLetters[thousands]}{value % 1000:000}";
             return true;
         }
+
+        /// <summary>モックデバイスは自身の値をそのまま答える(応答データは作らない)</summary>
+        public override byte[] DummyResponse(string productNo, string serialNo)
+        {
+            this.SerialNo = serialNo;
+            return null;
+        }
     }
 }
