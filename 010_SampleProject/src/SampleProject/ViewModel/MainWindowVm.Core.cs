@@ -81,6 +81,7 @@ namespace SampleProject.ViewModel
             this.ContextClearMultiTurnCommand = new DelegateCommand(this.ExecuteContextClearMultiTurnCommand);
             this.ConnectAmpSelectDialogCommand = new DelegateCommand(this.ExecuteConnectAmpSelectDialogCommand);
             this.ShowAlarmAndWarningDialogCommand = new DelegateCommand(this.ExecuteShowAlarmAndWarningDialogCommand);
+            this.TrialRunPanelVm.ShowAlarmAndWarningDialogCommand = this.ShowAlarmAndWarningDialogCommand;
             this.TabClickCommand = new DelegateCommand(parameter =>
             {
                 if (parameter is PageTypes type)
@@ -329,6 +330,11 @@ namespace SampleProject.ViewModel
         }
 
         /// <summary>
+        /// Gets 試運転パネルのページ
+        /// </summary>
+        public TrialRun.TrialRunPageVm TrialRunPanelVm { get; } = new TrialRun.TrialRunPageVm();
+
+        /// <summary>
         /// Gets デバイスツリーで選択しているアンプ
         /// </summary>
         private ServoAmp SelectedAmp
@@ -392,6 +398,17 @@ namespace SampleProject.ViewModel
         /// <param name="type">タブ</param>
         private void ExecuteTabClickCommand(PageTypes type)
         {
+            if (type == PageTypes.BlockEditor)
+            {
+                if (this.IsBlockEditorEnable && this.ShowFunctionPage(new BlockEditor.BlockEditorPageVm()))
+                {
+                    this.FunctionType = FunctionTypes.ParameterSetting;
+                    this.CurrentTabType = type;
+                }
+
+                return;
+            }
+
             if (this.settingPageVm == null)
             {
                 this.settingPageVm = new SettingPageVm();
