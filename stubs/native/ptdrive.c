@@ -12,6 +12,8 @@
  *   the graph settings and trigger, and the positioning tables (steps, 16- and 32-bit values).
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
  * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
+ * PTDRIVE_USB_AMP2=<amp number> puts a second drive of the same model on USB (a gantry's other
+ * axis): serial number one higher, its own parameter memory and EEPROM file ($PTDRIVE_EEPROM.2).
  * USB request [N, axis, mode<<4|cmd, data(N)...], reply [len, axis, mode<<4|cmd, payload(len)...]
  * whose last payload byte is the status. */
 #include <stdint.h>
@@ -55,6 +57,17 @@ static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 60, 4, 0, -2147483647, 2147483647 }, { 60, 5, 0, -2147483647, 2147483647 }, { 60, 6, 0, -2147483647, 2147483647 }, { 60, 7, 0, -2147483647, 2147483647 },
     /* 7.20-7.22 RTEX communication cycle, command update ratio, function extension; 7.24 monitor command code (RtexMonitor.XLS) */
     { 7, 20, 0, 0, 1 }, { 7, 21, 1, 1, 2 }, { 7, 22, 0, 0, 32767 }, { 7, 24, 0, 0, 255 },
+    /* 3.23, 3.26, 6.15, 9.00-9.49, 16.03: the motor data motor auto setup reads (MotorAutoSetup.XLS [Parameters]) */
+    { 3, 23, 0, 0, 1 }, { 3, 26, 0, 0, 3 }, { 6, 15, 10000, 1, 2147483647 }, { 9, 0, 0, 0, 3 }, { 9, 1, 0, 0, 32767 },
+    { 9, 2, 0, 0, 1 }, { 9, 3, 0, 0, 32767 }, { 9, 4, 0, 0, 32767 }, { 9, 5, 0, 0, 32767 }, { 9, 6, 0, 0, 32767 },
+    { 9, 7, 0, 0, 32767 }, { 9, 8, 0, 0, 32767 }, { 9, 9, 0, 0, 32767 }, { 9, 10, 0, 0, 32767 }, { 9, 11, 0, 0, 32767 },
+    { 9, 12, 0, 0, 32767 }, { 9, 13, 0, 0, 32767 }, { 9, 14, 0, 0, 32767 }, { 9, 20, 0, 0, 32767 }, { 9, 21, 0, 0, 32767 },
+    { 9, 30, 0, 0, 32767 }, { 9, 48, 0, 0, 32767 }, { 9, 49, 0, 0, 32767 }, { 16, 3, 0, 0, 32767 },
+    /* objects of the gantry pages (ObjectMonitor.XLS): 607Ch home offset, 6081h/6083h/6084h profile velocity,
+     * acceleration, deceleration, 6098h homing method, 6099h:01/02, 609Ah homing speeds and acceleration, 5350h-5352h */
+    { 34, 39, 0, -2147483647, 2147483647 }, { 34, 46, 10000, 0, 2147483647 }, { 34, 48, 100000, 0, 2147483647 }, { 34, 49, 100000, 0, 2147483647 },
+    { 34, 69, 35, -128, 127 }, { 34, 71, 5000, 0, 2147483647 }, { 34, 72, 1000, 0, 2147483647 }, { 34, 73, 100000, 0, 2147483647 },
+    { 35, 80, 100, 0, 500 }, { 35, 81, 100, 0, 1000 }, { 35, 82, 50, 0, 20000 },
 };
 #define NFACTORY ((int)(sizeof FACTORY / sizeof FACTORY[0]))
 
@@ -76,12 +89,14 @@ static uint8_t pop_step[NPOP][11];         /* position (8), packed speed, packed
 static int16_t pop16[NPOP];
 static int32_t pop32[NPOP];
 
+static int second;                         /* the second drive is the one addressed */
 static const char *eep_path(void)
 {
     static char p[1024];
     const char *e = getenv("PTDRIVE_EEPROM"), *h = getenv("HOME");
-    if (e && *e) return e;
-    snprintf(p, sizeof p, "%s/.ptdrive-eeprom.bin", h ? h : "/tmp");
+    if (e && *e && !second) return e;
+    if (e && *e) snprintf(p, sizeof p, "%s.2", e);
+    else snprintf(p, sizeof p, "%s/.ptdrive-eeprom%s.bin", h ? h : "/tmp", second ? "2" : "");
     return p;
 }
 
@@ -178,7 +193,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 1: case 2: case 3: memcpy(out, VER[mode - 1], room < 2 ? room : 2); break;
         case 5: memcpy(out, AMP_MODEL, room < 12 ? room : 12); break;
         case 6: memcpy(out, MOT_MODEL, room < 12 ? room : 12); break;
-        case 10: memcpy(out, AMP_SERIAL, room < 4 ? room : 4); break;
+        case 10: memcpy(out, AMP_SERIAL, room < 4 ? room : 4); if (second && room > 2) out[2]++; break;
         case 11: memcpy(out, MOT_SERIAL, room < 4 ? room : 4); break;
         case 12: r[0] = REQ(0); r[1] = REQ(1); memcpy(r + 2, EXT_VER, strlen(EXT_VER)); memcpy(out, r, room < 8 ? room : 8); break;
         case 13: if (room >= 4 && REQ(0) < 2) memcpy(out, &MOT_CONST[REQ(0)], 4); break;
@@ -286,9 +301,22 @@ static int usb_open;
 /* The amp number the drive answers on: 0, or $PTDRIVE_USB_AMP (a value outside 0-255 puts no drive on USB). */
 static int usb_amp(void) { const char *e = getenv("PTDRIVE_USB_AMP"); return e && *e ? atoi(e) : 0; }
 
+/* The second drive: its own parameter memory, made at its first connect. */
+#define USB_HANDLE2 ((intptr_t)0x5504)
+static Mem *mem2;
+static int usb_open2;
+static int usb_amp2(void) { const char *e = getenv("PTDRIVE_USB_AMP2"); return e && *e ? atoi(e) : -1; }
+
 uint32_t PTUDL_Connect(uint8_t ampNo, intptr_t *hAmp)
 {
     if (!hAmp) return ER_BAD_PARAM;
+    if (ampNo == usb_amp2() && ampNo != usb_amp()) {
+        power_on();
+        if (!mem2) { Mem *m = mem; second = 1; mem = NULL; powered = 0; power_on(); mem2 = mem; mem = m; second = 0; }
+        usb_open2 = 1;
+        *hAmp = USB_HANDLE2;
+        return ER_OK;
+    }
     if (ampNo != usb_amp()) return ER_AXIS_NOT_FOUND;  /* one drive, on one amp number */
     power_on();
     usb_open = 1;
@@ -298,12 +326,13 @@ uint32_t PTUDL_Connect(uint8_t ampNo, intptr_t *hAmp)
 
 uint32_t PTUDL_Disconnect(intptr_t h)
 {
+    if (h == USB_HANDLE2 && usb_open2) { usb_open2 = 0; return ER_OK; }
     if (h != USB_HANDLE || !usb_open) return ER_INVALID_AMPHDL;
     usb_open = 0;
     return ER_OK;
 }
 
-uint32_t PTUDL_SetTimeout(intptr_t h, uint32_t t) { (void)t; return h == USB_HANDLE && usb_open ? ER_OK : ER_INVALID_AMPHDL; }
+uint32_t PTUDL_SetTimeout(intptr_t h, uint32_t t) { (void)t; return (h == USB_HANDLE && usb_open) || (h == USB_HANDLE2 && usb_open2) ? ER_OK : ER_INVALID_AMPHDL; }
 
 static uint32_t packet(const uint8_t *snd, uint16_t sndSize, uint8_t *rcv, uint16_t rcvSize)
 {
@@ -319,6 +348,14 @@ static uint32_t packet(const uint8_t *snd, uint16_t sndSize, uint8_t *rcv, uint1
 
 uint32_t PTUDL_SndCmdAndRcvRsp(intptr_t h, uint16_t sndSize, const uint8_t *snd, uint16_t rcvSize, uint8_t *rcv)
 {
+    if (h == USB_HANDLE2 && usb_open2) {
+        Mem *m = mem;
+        uint32_t r;
+        mem = mem2; second = 1;
+        r = packet(snd, sndSize, rcv, rcvSize);
+        mem = m; second = 0;
+        return r;
+    }
     if (h != USB_HANDLE || !usb_open) return ER_INVALID_AMPHDL;
     return packet(snd, sndSize, rcv, rcvSize);
 }

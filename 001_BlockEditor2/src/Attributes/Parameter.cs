@@ -194,7 +194,9 @@ namespace BlockEditor2.ViewModel
         /// <summary>＞</summary>
         [BlockEditor2.Attributes.EnumDisplayName("CompareOperatorGreater")] ActualPosition = 0xB,
         /// <summary>＜</summary>
-        [BlockEditor2.Attributes.EnumDisplayName("CompareOperatorSmaller")] PositionFollowingError = 0xC
+        [BlockEditor2.Attributes.EnumDisplayName("CompareOperatorSmaller")] PositionFollowingError = 0xC,
+        /// <summary>≠</summary>
+        [BlockEditor2.Attributes.EnumDisplayName("CompareOperatorNotEqual")] NotEqualTo = 0xD
     }
 
 	/// <summary>

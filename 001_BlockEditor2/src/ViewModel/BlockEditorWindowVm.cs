@@ -488,6 +488,7 @@ namespace BlockEditor2.ViewModel
                     case BlockItem.BlockFunctionTypes.Block0Ah:
                     case BlockItem.BlockFunctionTypes.Block0Bh:
                     case BlockItem.BlockFunctionTypes.Block0Ch:
+                    case BlockItem.BlockFunctionTypes.Block0Dh:
                         CurrentPageVm = PageBlockSetting0Ah;
                         PageBlockSetting0Ah.UpdateBlockItem(SelectedBlockItem);
                         break;

@@ -29,6 +29,7 @@ namespace BlockEditor2.ViewModel
             Block0Ah = 0x0A,
             Block0Bh = 0x0B,
             Block0Ch = 0x0C,
+            Block0Dh = 0x0D,
             Block60h = 0x60,
             Block61h = 0x61,
             Block62h = 0x62,
@@ -41,23 +42,15 @@ namespace BlockEditor2.ViewModel
             Block76h = 0x76,
             BlockUnsupported = 0xFF,
 
-            // Names under which the pages' checks refer to the same codes: the conditional jump
-            // (0Ah-0Ch, one code per compare operator) both branches and waits (WAIT TRUE), 07h
-            // waits a time, 09h jumps; an empty block can't be a jump target.
-            TeachingModeStart = Empty,
-            WaitT = Block07h,
-            WaitS = Block0Bh,
-            WaitH = Block0Ch,
-            If = Block0Ah,
-            Else = Block0Bh,
-            End = Block0Ch,
-            NextBlockNo = Block09h,
-            ConditionalJump = Block0Ah,
-            SelectJump = Block0Bh,
-            NextBlockNoWithPassPoint = Block0Ch,
+            // Names under which the pages' checks refer to codes: 72h, 73h and 76h are fixed by the
+            // checks' own code comparisons; the others name no code the editor defines, so they
+            // match no block.
             CompareTo2 = Block72h,
             OnOffControlEx = Block73h,
             CompareTo3 = Block76h,
+            TeachingModeStart = 0xF0,
+            WaitT, WaitS, WaitH, If, Else, End,
+            NextBlockNo, ConditionalJump, SelectJump, NextBlockNoWithPassPoint,
         }
 
         /// <summary>関連パラメータの種別</summary>
@@ -78,7 +71,7 @@ namespace BlockEditor2.ViewModel
             BlockFunctionTypes.Block01h, BlockFunctionTypes.Block02h, BlockFunctionTypes.Block03h,
             BlockFunctionTypes.Block04h, BlockFunctionTypes.Block05h, BlockFunctionTypes.Block06h,
             BlockFunctionTypes.Block07h, BlockFunctionTypes.Block08h, BlockFunctionTypes.Block09h,
-            BlockFunctionTypes.Block0Ah, BlockFunctionTypes.Block0Bh, BlockFunctionTypes.Block0Ch,
+            BlockFunctionTypes.Block0Ah, BlockFunctionTypes.Block0Bh, BlockFunctionTypes.Block0Ch, BlockFunctionTypes.Block0Dh,
         };
 
         /// <summary>
@@ -158,7 +151,8 @@ namespace BlockEditor2.ViewModel
                     case BlockFunctionTypes.Block09h: return Resources.BlockItemName09h;
                     case BlockFunctionTypes.Block0Ah:
                     case BlockFunctionTypes.Block0Bh:
-                    case BlockFunctionTypes.Block0Ch: return Resources.BlockItemName0Ah;
+                    case BlockFunctionTypes.Block0Ch:
+                    case BlockFunctionTypes.Block0Dh: return Resources.BlockItemName0Ah;
                     case BlockFunctionTypes.Block60h: return Resources.BlockItemName60h;
                     case BlockFunctionTypes.Block61h: return Resources.BlockItemName61h;
                     case BlockFunctionTypes.Block62h: return Resources.BlockItemName62h;
@@ -196,7 +190,8 @@ namespace BlockEditor2.ViewModel
                 {
                     case BlockFunctionTypes.Block0Ah:
                     case BlockFunctionTypes.Block0Bh:
-                    case BlockFunctionTypes.Block0Ch: return Pages.BlockSetting0Ah.GetConditionString(this);
+                    case BlockFunctionTypes.Block0Ch:
+                    case BlockFunctionTypes.Block0Dh: return Pages.BlockSetting0Ah.GetConditionString(this);
                     case BlockFunctionTypes.Block71h: return Pages.BlockSetting71h.GetConditionString(this);
                     case BlockFunctionTypes.Block72h: return Pages.BlockSetting72h.GetConditionString(this);
                     case BlockFunctionTypes.Block73h: return Pages.BlockSetting73h.GetConditionString(this);
@@ -232,6 +227,7 @@ namespace BlockEditor2.ViewModel
                     case BlockFunctionTypes.Block0Ah:
                     case BlockFunctionTypes.Block0Bh:
                     case BlockFunctionTypes.Block0Ch:
+                    case BlockFunctionTypes.Block0Dh:
                         return Pages.BlockSetting0Ah.CanGoNext(this) ? BlockItemsSelections.Instance.NextBlocks(No) : string.Empty;
                     default: return string.Empty;
                 }
@@ -253,7 +249,8 @@ namespace BlockEditor2.ViewModel
                     case BlockFunctionTypes.Block09h: return Pages.BlockSetting09h.GetWarning(this);
                     case BlockFunctionTypes.Block0Ah:
                     case BlockFunctionTypes.Block0Bh:
-                    case BlockFunctionTypes.Block0Ch: return Pages.BlockSetting0Ah.GetWarning(this);
+                    case BlockFunctionTypes.Block0Ch:
+                    case BlockFunctionTypes.Block0Dh: return Pages.BlockSetting0Ah.GetWarning(this);
                     case BlockFunctionTypes.Block70h: return Pages.BlockSetting70h.GetWarning(this);
                     case BlockFunctionTypes.Block71h: return Pages.BlockSetting71h.GetWarning(this);
                     case BlockFunctionTypes.Block72h: return Pages.BlockSetting72h.GetWarning(this);
@@ -343,6 +340,7 @@ namespace BlockEditor2.ViewModel
                 case BlockFunctionTypes.Block0Ah:
                 case BlockFunctionTypes.Block0Bh:
                 case BlockFunctionTypes.Block0Ch:
+                case BlockFunctionTypes.Block0Dh:
                     Block.Arg2_4 = (ushort)Shift(Block.Arg2_4, index, count);
                     break;
                 case BlockFunctionTypes.Block70h:

@@ -115,7 +115,7 @@ Partial Module CsvFil
         ' The load runs only once; later calls return True without rereading. The flag is set only
         ' on success, so a failed load is tried again on the next call.
         If Glb0.LoadF.MotorAutoSetup = False Then
-            Dim D_Name As String = Uty.UTY_AppDataFullPath("ini\def\" & FName & ".xls").ToString
+            Dim D_Name As String = Uty.UTY_AppDataFullPath("ini\def\" & FName & ".XLS").ToString
             If CSV_GetMotorAutoSetupParamData(D_Name) = False Then Exit Function
             Glb0.LoadF.MotorAutoSetup = True
         End If

@@ -108,8 +108,8 @@ Partial Module CsvFil
         CSV_GetGainData = False
 
         If LoadF.FRTuning = False Then
-            ' FName "X" becomes "ini\def\X.xls", resolved under the application data folder.
-            Dim strName As String = "ini\def\" & FName & ".xls"
+            ' FName "X" becomes "ini\def\X.XLS", resolved under the application data folder.
+            Dim strName As String = "ini\def\" & FName & ".XLS"
             Dim strPath As String = UTY_AppDataFullPath(strName).ToString
 
             If CSV_GetGainParamData(strPath) = False Then

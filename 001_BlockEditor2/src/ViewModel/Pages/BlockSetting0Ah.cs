@@ -147,7 +147,7 @@ namespace BlockEditor2.ViewModel.Pages
 
                             // Signal comparisons are fixed to NotEqualTo and the operator combo is
                             // disabled, so Code must be forced here to match.
-                            currentItem.Block.Code =(byte)CompareOperators.CommandPosition;
+                            currentItem.Block.Code =(byte)CompareOperators.NotEqualTo;
                             // Each signal property maps to a pair of Arg7 bits. All ten input
                             // pairs are reset to NoCompere so that no stale condition remains.
                             currentItem.Block.Arg7_Byte0_Bit0_and_Byte2_Bit0 = Convert.ToUInt32(SignalSettings.NoCompere);
@@ -186,7 +186,7 @@ namespace BlockEditor2.ViewModel.Pages
                             CompareTargetOutputHeight = 30;
                             CompareTargetOtherHeight = 0;
 
-                            currentItem.Block.Code = (byte)CompareOperators.CommandPosition;
+                            currentItem.Block.Code = (byte)CompareOperators.NotEqualTo;
                             // The output signals occupy a different set of Arg7 bit pairs than the
                             // inputs, including pairs in byte 1 and byte 3, and only those pairs
                             // are reset.
@@ -931,9 +931,9 @@ namespace BlockEditor2.ViewModel.Pages
             {
                 case (byte)CompareTargets.InputSignal:
                     {
-                        // Forces Code to the equal operator for signal targets even on load, without an
+                        // Forces Code to NotEqualTo for signal targets even on load, without an
                         // undo snapshot, so stored blocks match the disabled operator combo.
-                        currentItem.Block.Code = (byte)CompareOperators.CommandPosition;
+                        currentItem.Block.Code = (byte)CompareOperators.NotEqualTo;
                         CompareOperatorComboEnabled = false;
                         CompareTargetInputEnabled = true;
                         CompareTargetInputHeight = 30;
@@ -944,7 +944,7 @@ namespace BlockEditor2.ViewModel.Pages
 
                 case (byte)CompareTargets.OutputSignal:
                     {
-                        currentItem.Block.Code = (byte)CompareOperators.CommandPosition;
+                        currentItem.Block.Code = (byte)CompareOperators.NotEqualTo;
                         CompareOperatorComboEnabled = false;
                         CompareTargetOutputEnabled = true;
                         CompareTargetInputHeight = 0;

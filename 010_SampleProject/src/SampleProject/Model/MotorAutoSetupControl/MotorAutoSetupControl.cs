@@ -1094,7 +1094,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
                 else if (fccName.Name == fsName.Name && fccName.Unit == fsName.Unit && fccName.IncreaseValue == fsName.IncreaseValue)
                 {
                     // When both entries exist but differ in name, unit or step, the type stays
-                    // FccFs.
+                    // AllDifferent.
                     convertibleType = ConvertibleParameter.ConvertibleType.RotaryEqualVCM;
                 }
 
