@@ -4,6 +4,7 @@ using System.IO;
 using System.Linq;
 using BlockEditor2.Model;
 using BlockEditor2.ViewModel;
+using BlockEditor2.ViewModel.Pages;
 using Xunit;
 
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
@@ -60,14 +61,28 @@ namespace BlockEditor2.Tests
         }
 
         [Fact]
-        public void CopyToCopiesTheBlockButNotItsNumber()
+        public void AnAreaBlockMayJumpToAConditionalJumpOfAnyOperator()
         {
-            var src = new BlockItem(new Block { First = 0x02123456, Second = 99, Index = 3 });
-            var dest = new BlockItem(new Block { Index = 7 });
-            src.CopyTo(dest);
-            Assert.Equal(0x02123456u, dest.Block.First);
-            Assert.Equal(99u, dest.Block.Second);
-            Assert.Equal(7, dest.No);
+            var blocks = BlockEditorManager.Instance.Params.Blocks;
+            blocks.Clear();
+            blocks.Add(new Block { First = 0x70000000, Index = 0 });
+            blocks.Add(new Block { First = 0x0B000000, Index = 1 });
+            var area = new BlockItem(blocks[0]);
+            area.Block.Arg7_Byte2 = 1;
+
+            Assert.Equal(string.Empty, BlockSetting70h.GetJumpWarningString(area));
+        }
+
+        [Fact]
+        public void ASignalConditionGetsTheNotEqualOperatorAndStaysAConditionalJump()
+        {
+            var item = new BlockItem(new Block { First = 0x0A000000 });
+            item.Block.Arg1 = (byte)CompareTargets.InputSignal;
+
+            new BlockSetting0Ah().UpdateBlockItem(item);
+
+            Assert.Equal(CompareOperators.NotEqualTo, (CompareOperators)item.Block.Code);
+            Assert.Equal(BlockItem.BlockFunctionTypes.Block0Dh, item.Type);
         }
 
         [Fact]

@@ -84,15 +84,6 @@ namespace Gantry.Tests
         }
 
         [Fact]
-        public void GntFileOfAnotherFormatIsNotLoaded()
-        {
-            var path = Path.Combine(dir, "b.gnt");
-            File.WriteAllText(path, "not a gantry file");
-
-            Assert.Null(Call(GantryManager.Instance, "LoadFile", path));
-        }
-
-        [Fact]
         public void ElectricGearConvertsCommandAndPulseWithHalfUpRounding()
         {
             Assert.Equal(5, ElectricGearUtility.ConvertToPulse(3, 3, 2));

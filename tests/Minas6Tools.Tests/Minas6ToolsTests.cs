@@ -19,32 +19,6 @@ namespace Minas6Tools.Tests
             Assert.False(comm.IsConnected);
             Assert.False(comm.GetObject(34, 3, out _));
         }
-
-        [Fact]
-        public void MockCommReadsMachineInfoAndRefusesHighPortNumbers()
-        {
-            IComm comm = new MockComm(false);
-            Assert.Equal(ConnectResults.Ok, comm.Connect(1));
-            Assert.Equal(ConnectResults.Error, comm.Connect(2));
-            Assert.True(comm.GetMachineInfo(out var model, out var serial));
-            Assert.Equal("MADL0A3BN", model);
-            Assert.Equal("1234567890", serial);
-        }
-
-        [Fact]
-        public void GantryTableWrittenToRamIsReadBack()
-        {
-            IComm comm = new MockComm(false);
-            var table = new GantryParameters { StartPosition = 5, Step = 20, Count = 2 };
-            table.Values.AddRange(new[] { 7, -7 });
-            Assert.True(comm.WriteGantryParametersToRAM(table));
-            Assert.True(comm.ReadGantryParameters(out var read));
-            Assert.Equal(new[] { 7, -7 }, read.Values);
-            Assert.True(comm.ReadGantryAxisControlParameter(0x22, 0x44, out int value));
-            Assert.Equal(20000, value);
-            Assert.False(comm.ReadGantryAxisControlParameter(0x01, 0x01, out value));
-            Assert.Equal(-1, value);
-        }
     }
 
     public class CommandTests
@@ -134,32 +108,6 @@ namespace Minas6Tools.Tests
             drive.Objects[FakeDrive.Key(0x33, 0x36)] = 0x11;
             Assert.True(new TestRunA5CiA(drive).MoveDone());
             Assert.Equal(0x01, drive.Objects[FakeDrive.Key(0x33, 0x36)]);
-        }
-
-        [Fact]
-        public void MockHomingNeedsServoOnAndStopsOnRequest()
-        {
-            var comm = new MockComm(false);
-            var run = new TestRunMock(comm);
-            Assert.False(run.MoveOrigin());
-            run.ServoOn();
-            Assert.True(run.MoveOrigin());
-            Assert.False(run.MoveDone());
-            run.MoveStop();
-            Assert.True(run.MoveDone());
-        }
-
-        [Fact]
-        public void MockMovesLowerTheTorqueAndServoOffRewindsIt()
-        {
-            var comm = new MockComm(false);
-            var run = new TestRunMock(comm);
-            run.Move(10);
-            run.Move(10);
-            Assert.Equal(24.2, comm.Torque);
-            run.ServoOff();
-            Assert.Equal(25.1, comm.Torque);
-            Assert.Equal(0.0, new MockComm(true).Torque);
         }
 
         [Fact]

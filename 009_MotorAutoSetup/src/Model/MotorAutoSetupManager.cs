@@ -186,19 +186,25 @@ namespace MotorAutoSetup.Model
         /// <summary>
         /// MotorAutoSetup作業用ウィンドウ
         /// </summary>
-        private MotorAutoSetupWindow motorAutoSetupWindow;
+        /// <remarks>The windows are held as object, so the manager loads where WPF is missing.</remarks>
+        private object motorAutoSetupWindowObject;
+        private MotorAutoSetupWindow motorAutoSetupWindow { get => (MotorAutoSetupWindow)motorAutoSetupWindowObject; set => motorAutoSetupWindowObject = value; }
 
         /// <summary>
         /// 解析データコピーダイアログ
         /// </summary>
-        private CopyMASDataDialog copyMASDataDialog;
+        private object copyMASDataDialogObject;
+        private CopyMASDataDialog copyMASDataDialog { get => (CopyMASDataDialog)copyMASDataDialogObject; set => copyMASDataDialogObject = value; }
 
         /// <summary>
         /// 編集列ダイアログ
         /// </summary>
-        private EditMASDataColumnDialog editMASDataColumnDialog;
-        private ParameterWriteDialog parameterWriteDialog;
-        private WriteEepromDialog writeEepromDialog;
+        private object editMASDataColumnDialogObject;
+        private EditMASDataColumnDialog editMASDataColumnDialog { get => (EditMASDataColumnDialog)editMASDataColumnDialogObject; set => editMASDataColumnDialogObject = value; }
+        private object parameterWriteDialogObject;
+        private ParameterWriteDialog parameterWriteDialog { get => (ParameterWriteDialog)parameterWriteDialogObject; set => parameterWriteDialogObject = value; }
+        private object writeEepromDialogObject;
+        private WriteEepromDialog writeEepromDialog { get => (WriteEepromDialog)writeEepromDialogObject; set => writeEepromDialogObject = value; }
         #endregion フィールド
         /// <summary>
         /// インスタンス

@@ -1,0 +1,59 @@
+Imports System
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+
+' Display items 26-28 (block editor 2, gantry, motor auto setup): the WPF windows don't run on
+' Mono, so each test runs the main program's part of the job on the shipped definition data, up to
+' the point where the WPF window is made.
+<Collection("drive")>
+Public Class WpfWindowJobsTests
+    Implements IDisposable
+
+    Public Sub New()
+        LoadStrings()
+        Dim bin As String = AppContext.BaseDirectory
+        App.Set("Glb0", "GLB_CopyAppDataPath", bin)
+        App.Set("Glb0", "GLB_SeriesMei", "LV1")
+        ' As StartUp and start.sh: the .XLS driver stand-in, and the ODBC metadata the program carries.
+        Environment.SetEnvironmentVariable("ODBCSYSINI", Path.GetFullPath(Path.Combine(bin, "../../../../stubs/native/bin")))
+        AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", Assembly.Load("Project1"), Nothing)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        App.Call("com", "COM_Close")
+        Environment.SetEnvironmentVariable("PTDRIVE_USB_AMP2", Nothing)
+    End Sub
+
+    ' Item 26, "open from defaults": the editor's open callback fills its parameters from the
+    ' series' DefaultObjectData.obj5 over the object list that the menu's check loads.
+    <Fact>
+    Public Sub BlockEditor2OpensTheSeriesDefaultObjectData()
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetBlockEditorData", "")))
+        Dim main As Object = Activator.CreateInstance(Assembly.Load("Project1").GetType("Project1.Panaterm", True), True)
+        Dim p As New BlockEditor2.Model.Params()
+        Assert.Equal(0, CInt(main.OpenBlockParams_Sub(p, "DefaultPath")))
+        Assert.Equal(480, p.ParamsDic(1 * 256 + 0))
+        Assert.Equal(10000, p.ParamsDic(34 * 256 + 46))
+    End Sub
+
+    ' Item 27: the start dialog's search finds both drives on USB, and the series' gantry
+    ' information marks them as gantry drives.
+    <Fact>
+    Public Sub GantrySearchFindsTwoDrivesOfAGantrySeries()
+        Environment.SetEnvironmentVariable("PTDRIVE_USB_AMP2", "1")
+        Dim search = Minas6Tools.Drivers.Search.Instance
+        search.PANATERMReadGantryInformation = Function(series) CInt(App.Call("ModGantry", "ReadGantryInformation", series))
+        search.UpdateDevices()
+        Assert.Equal(2, search.Devices.Count)
+        Assert.Equal(search.Devices(0).Model, search.Devices(1).Model)
+        Assert.Equal(3, CInt(App.Call("ModGantry", "ReadGantryInformation", "LV1")))
+    End Sub
+
+    ' Item 28: the setup file names every parameter that the manager requires.
+    <Fact>
+    Public Sub MotorAutoSetupDataHoldsEveryParameterTheManagerRequires()
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetMotorAutoSetupData", "LV1\en\MotorAutoSetup")))
+        Assert.True(CBool(App.Call("ModMotorAutoSetup", "IsRequiredParameter")))
+    End Sub
+End Class
