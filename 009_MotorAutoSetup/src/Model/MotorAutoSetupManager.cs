@@ -128,7 +128,7 @@ namespace MotorAutoSetup.Model
         /// <summary>
         /// ウィンドウ状態
         /// </summary>
-        public bool IsWindowVisible { get { return motorAutoSetupWindow != null; } }
+        public bool IsWindowVisible { get { return motorAutoSetupWindowObject != null; } }
         /// <summary>
         /// ウィンドウアクティブ状態
         /// </summary>

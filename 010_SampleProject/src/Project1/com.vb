@@ -257,12 +257,12 @@ Module com
         Return If(Exchange(False, Axis, cmd, mode, N, RN, m_Err), -1S, 0S)
     End Function
 
-    ''' <summary>COM_DriverAccess on t_send_buf / t_rcv_buf. Returns 1 on a good reply and 0 otherwise.</summary>
+    ''' <summary>COM_DriverAccess on t_send_buf / t_rcv_buf. True on a good reply: its callers take it as Boolean, Short (Not) and Byte.</summary>
     Public Function t_COM_DriverAccess(ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByVal N As Short, ByVal RN As Short,
-                                       Optional ByVal Retry As Short = -1, Optional ByRef Rsts As Short = 0, Optional ByVal ErrMask As Short = &HFF) As Short
+                                       Optional ByVal Retry As Short = -1, Optional ByRef Rsts As Short = 0, Optional ByVal ErrMask As Short = &HFF) As Boolean
         Dim ok As Boolean = Access(True, Axis, cmd, mode, N, RN, Retry, ErrMask, m_tErr)
         Rsts = m_tErr
-        Return If(ok, 1S, 0S)
+        Return ok
     End Function
 
     ''' <summary>COM_DriverAccess on b_send_buf / b_rcv_buf.</summary>
