@@ -50,10 +50,18 @@ Public Class WpfWindowJobsTests
         Assert.Equal(3, CInt(App.Call("ModGantry", "ReadGantryInformation", "LV1")))
     End Sub
 
-    ' Item 28: the setup file names every parameter that the manager requires.
+    ' Item 28, online: the setup file names every parameter that the manager requires, and the
+    ' drive answers each of them (no attribute marks one absent).
     <Fact>
     Public Sub MotorAutoSetupDataHoldsEveryParameterTheManagerRequires()
+        App.Set("Glb0", "GLB_Model", 25)         ' LV1.DEF5's protocol family
+        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
+        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
+        App.Set("Glb0", "GLB_axis_no", 0)
+        Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
         Assert.True(CBool(App.Call("CsvFil", "CSV_GetMotorAutoSetupData", "LV1\en\MotorAutoSetup")))
+        Assert.True(CBool(App.Call("ModMotorAutoSetup", "RcvMoasData")))
+        Assert.False(CBool(App.Call("pmt_Renamed", "PMT_ChkAtr", 16S, 3S, 128S)))
         Assert.True(CBool(App.Call("ModMotorAutoSetup", "IsRequiredParameter")))
     End Sub
 End Class
