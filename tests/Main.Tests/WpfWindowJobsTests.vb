@@ -1,4 +1,6 @@
 Imports System
+Imports System.Collections
+Imports System.Collections.Generic
 Imports System.IO
 Imports System.Reflection
 Imports Xunit
@@ -37,8 +39,8 @@ Public Class WpfWindowJobsTests
         Assert.Equal(10000, p.ParamsDic(34 * 256 + 46))
     End Sub
 
-    ' Item 27: the start dialog's search finds both drives on USB, and the series' gantry
-    ' information marks them as gantry drives.
+    ' Item 27: the start dialog's search finds both drives on USB, the series' gantry information
+    ' marks them as gantry drives, and the objects the gantry pages read are in the series' list.
     <Fact>
     Public Sub GantrySearchFindsTwoDrivesOfAGantrySeries()
         Environment.SetEnvironmentVariable("PTDRIVE_USB_AMP2", "1")
@@ -48,6 +50,14 @@ Public Class WpfWindowJobsTests
         Assert.Equal(2, search.Devices.Count)
         Assert.Equal(search.Devices(0).Model, search.Devices(1).Model)
         Assert.Equal(3, CInt(App.Call("ModGantry", "ReadGantryInformation", "LV1")))
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetObjectMonitor")))
+        Dim keys As New List(Of Integer)
+        For Each c As Gantry.Model.ObjectsConfig In DirectCast(App.Call("ModGantry", "CreateObjectsConfigs"), IEnumerable)
+            keys.Add(c.ObjectMainNo * 256 + c.ObjectSubNo)
+        Next
+        For Each key In {&H535000, &H535100, &H535200, &H607700, &H607A00, &H607C00, &H608100, &H608300, &H608400, &H609800, &H609901, &H609902, &H609A00}
+            Assert.Contains(key, keys)
+        Next
     End Sub
 
     ' Item 28, online: the setup file names every parameter that the manager requires, and the
