@@ -169,8 +169,8 @@ static int32_t wave_sample(int sig, int k)
 /* Step, jog and Z-phase search (command 6 mode 4). Request byte 0 is the action: 0 end (servo
  * off), 1 and 2 servo on, 3 CW and 5 CCW by the distance in bytes 2-5, 7 search the next Z-phase
  * (one every ZPHASE command units), 8 stop, 9 read; bytes 6-7 the speed (r/min). A move goes on
- * by 100 ms at its speed with each later request, which reports it busy (status bit 8) until it
- * ends. Reply bytes 2-13: the position, its highest and its lowest since power-on. */
+ * by 100 ms at its speed with each read, which reports it busy (status bit 8) until it ends; any
+ * other action ends it. Reply bytes 2-13: the position, its highest and its lowest since power-on. */
 #define ZPHASE 10000
 static int32_t step_pos, step_max, step_min, step_left, step_speed;
 static int step_servo;
@@ -185,8 +185,8 @@ static void step_command(const uint8_t *req, int n, uint8_t *out, int room, uint
     }
     if (act == 0) step_servo = 0;
     if (act == 1 || act == 2) step_servo = 1;
-    if (act == 0 || act == 8) step_left = 0;
-    if (!move && step_left != 0) {
+    if (!move && act != 9) step_left = 0;
+    if (act == 9 && step_left != 0) {
         if (d < 1) d = 1;
         d = step_left < 0 ? (step_left < -d ? -d : step_left) : (step_left > d ? d : step_left);
         step_pos += d; step_left -= d;
