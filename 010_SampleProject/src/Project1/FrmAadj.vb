@@ -154,8 +154,9 @@ Friend Class FrmAadj
         Tabstrip1.TabPages(Tabstrip1.TabCount - 1).Name = "CwtlInput"
         Tabstrip1.TabPages(Tabstrip1.TabCount - 1).ToolTipText = rm.GetString("FrmAadj_FrmAadj_FrmAadj_Load_DispCwtl").ToString
 
-        ' Fills the grid of the first tab. -1 means the first row sets GridPoolData.
-        Call GetGridData(-1)
+        ' Fills the grid of the first tab (GetGridData -1: the first row sets GridPoolData) and sets its
+        ' buttons, as a tab switch does.
+        Tabstrip1_SelectedIndexChanged(Tabstrip1, EventArgs.Empty)
 
         StopFlg = False
         ' Timer2 is one-shot and runs the first resize after Load returns.

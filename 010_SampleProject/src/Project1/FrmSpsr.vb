@@ -59,9 +59,8 @@ Public Class FrmSpsr
     End Enum
     Private m_StatusSenni As StatusSenni
     Private Enum Form_Size
-        ' The designed client area (542 x 456, with the search and close buttons at its foot) plus the frame.
-        Width = 558
-        Height = 495
+        Width = 452
+        Height = 313
     End Enum
     Const ParseNumDef As Double = 10000.0
     Private ParseNum As Double
