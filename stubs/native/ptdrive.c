@@ -197,14 +197,14 @@ static void step_command(const uint8_t *req, int n, uint8_t *out, int room, uint
     if (room >= 14) { put32(out + 2, step_pos); put32(out + 6, step_max); put32(out + 10, step_min); }
 }
 
-/* Restart (command 1 mode 11, asked of the drive's CPUs 0 to 2): the user parameters go to the
- * EEPROM ("write to flash"), the drive goes away 1.5 s later for 3 s and comes back with its RAM
- * loaded from the EEPROM, servo off and no execution right held. */
-static double reboot_at;
+/* Restart (command 1 mode 11, asked of the drive's CPUs 0 to 2): it waits for the parameters to
+ * reach the EEPROM; 0.5 s after the next EEPROM write the drive goes away for 3 s and comes back
+ * with its RAM loaded from the EEPROM, servo off and no execution right held. */
+static double reboot_at;                  /* -1: asked, waiting for an EEPROM write */
 static double now_s(void) { struct timespec t; clock_gettime(CLOCK_MONOTONIC, &t); return (double)t.tv_sec + t.tv_nsec / 1e9; }
 static int away(void)
 {
-    if (reboot_at == 0 || now_s() < reboot_at) return 0;
+    if (reboot_at <= 0 || now_s() < reboot_at) return 0;
     if (now_s() < reboot_at + 3) return 1;
     reboot_at = 0;
     memcpy(mem->ram, mem->eep, sizeof mem->ram);
@@ -243,7 +243,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         break;
     case 1:
         if (mode == 7) lock_held = REQ(0) != 0;           /* execution right: this program holds it */
-        if (mode == 11 && REQ(0) == 2) { memcpy(mem->eep, mem->ram, 16 * sizeof mem->ram[0]); eep_save(); reboot_at = now_s() + 1.5; }
+        if (mode == 11 && REQ(0) == 2) reboot_at = -1;
         if (mode == 12) ai_adjust(REQ(1));
         /* mode 13, I/O separation: byte 0 answers the servo state, off */
         break;
@@ -338,6 +338,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         if (mode == 10 && room >= 33) out[32] = 2;                          /* RTEX command data: byte 32 the phase, INIT (no master) */
         break;
     }
+    if (reboot_at < 0 && ((cmd == 7 && (mode == 2 || mode == 5 || mode == 15)) || (cmd == 8 && mode == 11))) reboot_at = now_s() + 0.5;
 #undef REQ
     out[len - 1] = st;
 }

@@ -369,21 +369,23 @@ Module com
         Return m_Lock <> 0
     End Function
 
-    ''' <summary>The heartbeat got no answer: close the link and let the main window retry.</summary>
+    ''' <summary>The heartbeat got no answer: close the link and let the main window retry; the setup wizard goes offline.</summary>
     Public Sub CommunicationFail()
         Panaterm.SetHeartBeat(False)
         COM_Close()
         Panaterm.SetComRetry(True)
         Panaterm.PicComWaiting.Visible = True
         Panaterm.lblComStatus.Text = rm.GetString("Panaterm_lblComStatus_WAIT")
+        If UTY_IsLoad("FrmWizard") Then FrmWizard.ConnectError()
     End Sub
 
-    ''' <summary>A retry found the drive again: the link is back and its heartbeat runs.</summary>
+    ''' <summary>A retry found the drive again: the link is back, its heartbeat runs and the setup wizard goes online.</summary>
     Public Sub CommunicationResume()
         ComResume = True
         Panaterm.SetComRetry(False)
         Panaterm.SetHeartBeat(True)
         Panaterm.PicComConnect.Visible = True
+        If UTY_IsLoad("FrmWizard") Then FrmWizard.ConnectResume()
     End Sub
 
     ''' <summary>The user chose to stay offline: the link is closed and forgotten.</summary>
@@ -393,6 +395,7 @@ Module com
         GLB_Port = 0
         GLB_Baud = 0
         GLB_OK = 0
+        If UTY_IsLoad("FrmWizard") Then FrmWizard.ConnectEnd()
     End Sub
 
     ''' <summary>The gantry window takes the device: the heartbeat stops and the link is released.</summary>

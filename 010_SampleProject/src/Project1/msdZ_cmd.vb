@@ -329,6 +329,8 @@ Module msdZ_cmd
             Else
                 GLB_MonitorCmdMode = MonitorCmdMode.Monitor
             End If
+        Else
+            CommunicationFail()
         End If
 
     End Function
