@@ -14,7 +14,7 @@ Public Class TrialRunJobTests
         App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
         App.Set("Glb0", "GLB_CommType", 4)       ' useusb
         App.Set("Glb0", "GLB_axis_no", 0)
-        App.Set("Glb0", "GLB_Model", 25)         ' the series' model (LV1.DEF5)
+        App.Set("Glb0", "GLB_Model", 26)         ' protocol family 26: the step commands of 25 and 26, analog input adjust of 26
         App.Set("Glb0", "GLB_Protocol", 0)
         App.Set("Glb0", "GLB_UseDriverLock", 1)
         App.Set("Glb0", "GLB_ExecutionRight", 0)
