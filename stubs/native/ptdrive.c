@@ -10,10 +10,12 @@
  *   ~/.ptdrive-eeprom.bin, loaded at power-on; factory values when there is none), the current
  *   alarm and alarm history, the execution-right lock, the extended status items, the I/O state,
  *   the graph settings and trigger, the positioning tables (steps, 16- and 32-bit values), the
- *   motor's position under step, jog and Z-phase search, a restart, the analog input offsets, the
+ *   motor's position under step, jog and Z-phase search, a restart, the analog input offsets,
  *   frequency response measurement and the factors that keep the motor from turning.
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
- * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it;
+ * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
+ * PTDRIVE_USB_AMP2=<amp number> puts a second drive of the same model on USB (a gantry's other
+ * axis): serial number one higher, its own parameter memory and EEPROM file ($PTDRIVE_EEPROM.2).
  * PTDRIVE_MPPE=1 makes it a drive with the MPPE option.
  * USB request [N, axis, mode<<4|cmd, data(N)...], reply [len, axis, mode<<4|cmd, payload(len)...]
  * whose last payload byte is the status. */
@@ -63,6 +65,17 @@ static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 60, 12, 0, -2147483647, 2147483647 }, { 60, 13, 0, -2147483647, 2147483647 }, { 60, 14, 0, -2147483647, 2147483647 }, { 60, 15, 0, -2147483647, 2147483647 },
     /* 7.20-7.22 RTEX communication cycle, command update ratio, function extension; 7.24 monitor command code (RtexMonitor.XLS) */
     { 7, 20, 0, 0, 1 }, { 7, 21, 1, 1, 2 }, { 7, 22, 0, 0, 32767 }, { 7, 24, 0, 0, 255 },
+    /* 3.23, 3.26, 6.15, 9.00-9.49, 16.03: the motor data motor auto setup reads (MotorAutoSetup.XLS [Parameters]) */
+    { 3, 23, 0, 0, 1 }, { 3, 26, 0, 0, 3 }, { 6, 15, 10000, 1, 2147483647 }, { 9, 0, 0, 0, 3 }, { 9, 1, 0, 0, 32767 },
+    { 9, 2, 0, 0, 1 }, { 9, 3, 0, 0, 32767 }, { 9, 4, 0, 0, 32767 }, { 9, 5, 0, 0, 32767 }, { 9, 6, 0, 0, 32767 },
+    { 9, 7, 0, 0, 32767 }, { 9, 8, 0, 0, 32767 }, { 9, 9, 0, 0, 32767 }, { 9, 10, 0, 0, 32767 }, { 9, 11, 0, 0, 32767 },
+    { 9, 12, 0, 0, 32767 }, { 9, 13, 0, 0, 32767 }, { 9, 14, 0, 0, 32767 }, { 9, 20, 0, 0, 32767 }, { 9, 21, 0, 0, 32767 },
+    { 9, 30, 0, 0, 32767 }, { 9, 48, 0, 0, 32767 }, { 9, 49, 0, 0, 32767 }, { 16, 3, 0, 0, 32767 },
+    /* objects of the gantry pages (ObjectMonitor.XLS): 607Ch home offset, 6081h/6083h/6084h profile velocity,
+     * acceleration, deceleration, 6098h homing method, 6099h:01/02, 609Ah homing speeds and acceleration, 5350h-5352h */
+    { 34, 39, 0, -2147483647, 2147483647 }, { 34, 46, 10000, 0, 2147483647 }, { 34, 48, 100000, 0, 2147483647 }, { 34, 49, 100000, 0, 2147483647 },
+    { 34, 69, 35, -128, 127 }, { 34, 71, 5000, 0, 2147483647 }, { 34, 72, 1000, 0, 2147483647 }, { 34, 73, 100000, 0, 2147483647 },
+    { 35, 80, 100, 0, 500 }, { 35, 81, 100, 0, 1000 }, { 35, 82, 50, 0, 20000 },
 };
 #define NFACTORY ((int)(sizeof FACTORY / sizeof FACTORY[0]))
 static int mppe(void) { const char *e = getenv("PTDRIVE_MPPE"); return e && atoi(e) == 1; }
@@ -89,12 +102,14 @@ static int32_t pop32[NPOP];
 #define NFFT 8192
 static int16_t fft_buf[NFFT];              /* the frequency response measurement's samples */
 
+static int second;                         /* the second drive is the one addressed */
 static const char *eep_path(void)
 {
     static char p[1024];
     const char *e = getenv("PTDRIVE_EEPROM"), *h = getenv("HOME");
-    if (e && *e) return e;
-    snprintf(p, sizeof p, "%s/.ptdrive-eeprom.bin", h ? h : "/tmp");
+    if (e && *e && !second) return e;
+    if (e && *e) snprintf(p, sizeof p, "%s.2", e);
+    else snprintf(p, sizeof p, "%s/.ptdrive-eeprom%s.bin", h ? h : "/tmp", second ? "2" : "");
     return p;
 }
 
@@ -181,8 +196,8 @@ static int32_t wave_sample(int sig, int k)
 /* Step, jog and Z-phase search (command 6 mode 4). Request byte 0 is the action: 0 end (servo
  * off), 1 and 2 servo on, 3 CW and 5 CCW by the distance in bytes 2-5, 7 search the next Z-phase
  * (one every ZPHASE command units), 8 stop, 9 read; bytes 6-7 the speed (r/min). A move goes on
- * by 100 ms at its speed with each later request, which reports it busy (status bit 8) until it
- * ends. Reply bytes 2-13: the position, its highest and its lowest since power-on. */
+ * by 100 ms at its speed with each read, which reports it busy (status bit 8) until it ends; any
+ * other action ends it. Reply bytes 2-13: the position, its highest and its lowest since power-on. */
 #define ZPHASE 10000
 static int32_t step_pos, step_max, step_min, step_left, step_speed;
 static int step_servo;
@@ -197,8 +212,8 @@ static void step_command(const uint8_t *req, int n, uint8_t *out, int room, uint
     }
     if (act == 0) step_servo = 0;
     if (act == 1 || act == 2) step_servo = 1;
-    if (act == 0 || act == 8) step_left = 0;
-    if (!move && step_left != 0) {
+    if (!move && act != 9) step_left = 0;
+    if (act == 9 && step_left != 0) {
         if (d < 1) d = 1;
         d = step_left < 0 ? (step_left < -d ? -d : step_left) : (step_left > d ? d : step_left);
         step_pos += d; step_left -= d;
@@ -209,14 +224,14 @@ static void step_command(const uint8_t *req, int n, uint8_t *out, int room, uint
     if (room >= 14) { put32(out + 2, step_pos); put32(out + 6, step_max); put32(out + 10, step_min); }
 }
 
-/* Restart (command 1 mode 11, asked of the drive's CPUs 0 to 2): the user parameters go to the
- * EEPROM ("write to flash"), the drive goes away 1.5 s later for 3 s and comes back with its RAM
- * loaded from the EEPROM, servo off and no execution right held. */
-static double reboot_at;
+/* Restart (command 1 mode 11, asked of the drive's CPUs 0 to 2): it waits for the parameters to
+ * reach the EEPROM; 0.5 s after the next EEPROM write the drive goes away for 3 s and comes back
+ * with its RAM loaded from the EEPROM, servo off and no execution right held. */
+static double reboot_at;                  /* -1: asked, waiting for an EEPROM write */
 static double now_s(void) { struct timespec t; clock_gettime(CLOCK_MONOTONIC, &t); return (double)t.tv_sec + t.tv_nsec / 1e9; }
 static int away(void)
 {
-    if (reboot_at == 0 || now_s() < reboot_at) return 0;
+    if (reboot_at <= 0 || now_s() < reboot_at) return 0;
     if (now_s() < reboot_at + 3) return 1;
     reboot_at = 0;
     memcpy(mem->ram, mem->eep, sizeof mem->ram);
@@ -280,7 +295,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 1: case 2: case 3: memcpy(out, VER[mode - 1], room < 2 ? room : 2); break;
         case 5: memcpy(out, AMP_MODEL, room < 12 ? room : 12); break;
         case 6: memcpy(out, MOT_MODEL, room < 12 ? room : 12); break;
-        case 10: memcpy(out, AMP_SERIAL, room < 4 ? room : 4); break;
+        case 10: memcpy(out, AMP_SERIAL, room < 4 ? room : 4); if (second && room > 2) out[2]++; break;
         case 11: memcpy(out, MOT_SERIAL, room < 4 ? room : 4); break;
         case 12: r[0] = REQ(0); r[1] = REQ(1); memcpy(r + 2, EXT_VER, strlen(EXT_VER)); memcpy(out, r, room < 8 ? room : 8); break;
         case 13: if (room >= 4 && REQ(0) < 2) memcpy(out, &MOT_CONST[REQ(0)], 4); break;
@@ -288,7 +303,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         break;
     case 1:
         if (mode == 7) lock_held = REQ(0) != 0;           /* execution right: this program holds it */
-        if (mode == 11 && REQ(0) == 2) { memcpy(mem->eep, mem->ram, 16 * sizeof mem->ram[0]); eep_save(); reboot_at = now_s() + 1.5; }
+        if (mode == 11 && REQ(0) == 2) reboot_at = -1;
         if (mode == 12) ai_adjust(REQ(1));
         /* mode 13, I/O separation: byte 0 answers the servo state, off */
         break;
@@ -388,6 +403,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         if (mode == 10 && room >= 33) out[32] = 2;                          /* RTEX command data: byte 32 the phase, INIT (no master) */
         break;
     }
+    if (reboot_at < 0 && ((cmd == 7 && (mode == 2 || mode == 5 || mode == 15)) || (cmd == 8 && mode == 11))) reboot_at = now_s() + 0.5;
 #undef REQ
     out[len - 1] = st;
 }
@@ -399,9 +415,22 @@ static int usb_open;
 /* The amp number the drive answers on: 0, or $PTDRIVE_USB_AMP (a value outside 0-255 puts no drive on USB). */
 static int usb_amp(void) { const char *e = getenv("PTDRIVE_USB_AMP"); return e && *e ? atoi(e) : 0; }
 
+/* The second drive: its own parameter memory, made at its first connect. */
+#define USB_HANDLE2 ((intptr_t)0x5504)
+static Mem *mem2;
+static int usb_open2;
+static int usb_amp2(void) { const char *e = getenv("PTDRIVE_USB_AMP2"); return e && *e ? atoi(e) : -1; }
+
 uint32_t PTUDL_Connect(uint8_t ampNo, intptr_t *hAmp)
 {
     if (!hAmp) return ER_BAD_PARAM;
+    if (ampNo == usb_amp2() && ampNo != usb_amp()) {
+        power_on();
+        if (!mem2) { Mem *m = mem; second = 1; mem = NULL; powered = 0; power_on(); mem2 = mem; mem = m; second = 0; }
+        usb_open2 = 1;
+        *hAmp = USB_HANDLE2;
+        return ER_OK;
+    }
     if (ampNo != usb_amp()) return ER_AXIS_NOT_FOUND;  /* one drive, on one amp number */
     power_on();
     if (away()) return ER_AXIS_NOT_FOUND;
@@ -412,12 +441,13 @@ uint32_t PTUDL_Connect(uint8_t ampNo, intptr_t *hAmp)
 
 uint32_t PTUDL_Disconnect(intptr_t h)
 {
+    if (h == USB_HANDLE2 && usb_open2) { usb_open2 = 0; return ER_OK; }
     if (h != USB_HANDLE || !usb_open) return ER_INVALID_AMPHDL;
     usb_open = 0;
     return ER_OK;
 }
 
-uint32_t PTUDL_SetTimeout(intptr_t h, uint32_t t) { (void)t; return h == USB_HANDLE && usb_open ? ER_OK : ER_INVALID_AMPHDL; }
+uint32_t PTUDL_SetTimeout(intptr_t h, uint32_t t) { (void)t; return (h == USB_HANDLE && usb_open) || (h == USB_HANDLE2 && usb_open2) ? ER_OK : ER_INVALID_AMPHDL; }
 
 static uint32_t packet(const uint8_t *snd, uint16_t sndSize, uint8_t *rcv, uint16_t rcvSize)
 {
@@ -433,6 +463,14 @@ static uint32_t packet(const uint8_t *snd, uint16_t sndSize, uint8_t *rcv, uint1
 
 uint32_t PTUDL_SndCmdAndRcvRsp(intptr_t h, uint16_t sndSize, const uint8_t *snd, uint16_t rcvSize, uint8_t *rcv)
 {
+    if (h == USB_HANDLE2 && usb_open2) {
+        Mem *m = mem;
+        uint32_t r;
+        mem = mem2; second = 1;
+        r = packet(snd, sndSize, rcv, rcvSize);
+        mem = m; second = 0;
+        return r;
+    }
     if (h != USB_HANDLE || !usb_open) return ER_INVALID_AMPHDL;
     return packet(snd, sndSize, rcv, rcvSize);
 }

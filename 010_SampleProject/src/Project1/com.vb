@@ -257,12 +257,12 @@ Module com
         Return If(Exchange(False, Axis, cmd, mode, N, RN, m_Err), -1S, 0S)
     End Function
 
-    ''' <summary>COM_DriverAccess on t_send_buf / t_rcv_buf. Returns 1 on a good reply and 0 otherwise.</summary>
+    ''' <summary>COM_DriverAccess on t_send_buf / t_rcv_buf. True on a good reply: its callers take it as Boolean, Short (Not) and Byte.</summary>
     Public Function t_COM_DriverAccess(ByVal Axis As Short, ByVal cmd As Short, ByVal mode As Short, ByRef N As Short, ByVal RN As Short,
-                                       Optional ByVal Retry As Short = -1, Optional ByRef Rsts As Short = 0, Optional ByVal ErrMask As Short = &HFF) As Short
+                                       Optional ByVal Retry As Short = -1, Optional ByRef Rsts As Short = 0, Optional ByVal ErrMask As Short = &HFF) As Boolean
         Dim ok As Boolean = Access(True, Axis, cmd, mode, N, RN, Retry, ErrMask, m_tErr)
         Rsts = m_tErr
-        Return If(ok, 1S, 0S)
+        Return ok
     End Function
 
     ''' <summary>COM_DriverAccess on b_send_buf / b_rcv_buf.</summary>
@@ -370,21 +370,23 @@ Module com
         Return m_Lock <> 0
     End Function
 
-    ''' <summary>The heartbeat got no answer: close the link and let the main window retry.</summary>
+    ''' <summary>The heartbeat got no answer: close the link and let the main window retry; the setup wizard goes offline.</summary>
     Public Sub CommunicationFail()
         Panaterm.SetHeartBeat(False)
         COM_Close()
         Panaterm.SetComRetry(True)
         Panaterm.PicComWaiting.Visible = True
         Panaterm.lblComStatus.Text = rm.GetString("Panaterm_lblComStatus_WAIT")
+        If UTY_IsLoad("FrmWizard") Then FrmWizard.ConnectError()
     End Sub
 
-    ''' <summary>A retry found the drive again: the link is back and its heartbeat runs.</summary>
+    ''' <summary>A retry found the drive again: the link is back, its heartbeat runs and the setup wizard goes online.</summary>
     Public Sub CommunicationResume()
         ComResume = True
         Panaterm.SetComRetry(False)
         Panaterm.SetHeartBeat(True)
         Panaterm.PicComConnect.Visible = True
+        If UTY_IsLoad("FrmWizard") Then FrmWizard.ConnectResume()
     End Sub
 
     ''' <summary>The user chose to stay offline: the link is closed and forgotten.</summary>
@@ -394,6 +396,7 @@ Module com
         GLB_Port = 0
         GLB_Baud = 0
         GLB_OK = 0
+        If UTY_IsLoad("FrmWizard") Then FrmWizard.ConnectEnd()
     End Sub
 
     ''' <summary>The gantry window takes the device: the heartbeat stops and the link is released.</summary>
