@@ -57,6 +57,8 @@ Partial Friend Class FrmBlockEditor
         For i As Integer = 0 To GLB_GP_ParaCount - 1
             Dim d As GridPara
             With GLB_GP_Para(i)
+                ' Objects of no grid here (the gantry's 32-bit unsigned ones) are not taken into GridPara's Integer range.
+                If .kind <> m_BlockKind AndAlso .kind <> m_BlockParaKind AndAlso .kind <> m_TaskKind AndAlso .kind <> m_GPKind AndAlso .kind <> m_CustomKind AndAlso Not IsCustomPara(.Assort, .No) Then Continue For
                 d.main_index = .MainIndex
                 d.sub_index = .SubIndex
                 d.assortment = CStr(.Assort)
