@@ -1,5 +1,6 @@
 Imports System
 Imports System.IO
+Imports System.Reflection
 Imports Xunit
 
 ' Block editor (item 19), block monitor (item 21) and MPPE copy (item 25) against the drive stand-in, through the calls their forms make.
@@ -44,6 +45,24 @@ Public Class BlockJobTests
         Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_SendOneGpPara", 60S, 2S, True)))
         Assert.True(CBool(App.Call("msd_cmd", "MSD_eeprom", 3)))
         Assert.Equal(v, InEeprom(60, 2))
+    End Sub
+
+    ' The block editor's menu check (Panaterm.CheckBlkeData) online: with block operation off the drive has no block
+    ' program, so the block check dialog opens; with it on, the editor opens on the series' block data.
+    <Fact>
+    Public Sub TheBlockEditorOpensOnlyOnTheDrivesBlockProgram()
+        Dim bin As String = AppContext.BaseDirectory
+        App.Set("Glb0", "GLB_CopyAppDataPath", bin)
+        App.Set("Glb0", "GLB_SeriesMei", "LV1")
+        Environment.SetEnvironmentVariable("ODBCSYSINI", Path.GetFullPath(Path.Combine(bin, "../../../../stubs/native/bin")))
+        AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", Assembly.Load("Project1"), Nothing)
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetBlockEditorData", "")))
+        Dim main As Object = Activator.CreateInstance(Assembly.Load("Project1").GetType("Project1.Panaterm", True), True)
+        For Each op As Integer In {0, 1}
+            UserData(6, 28) = op
+            Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_SendOnePara", 6S, 28S)))
+            Assert.Equal(op = 1, CBool(main.CheckBlkeData()))
+        Next
     End Sub
 
     ' FrmBlockMonitor.GetBlockActData: under block operation (Pr6.28) the running block is one whose command is set.
