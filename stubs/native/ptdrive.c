@@ -18,6 +18,7 @@
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
+#include <time.h>
 
 #define ER_OK 0u
 #define ER_BAD_PARAM 0xE0000001u
@@ -150,16 +151,20 @@ static void set_para(uint8_t c, uint8_t n, int32_t v) { if (!(c == 0xFF && n == 
 /* Sample k (1 ms apart) of the graph signal sig while the drive follows a 1000 r/min speed command
  * from sample 100 to 600: the speed settles with the position loop's time constant 1/Pr1.00 (0.1/s),
  * the torque command (0.1 %) follows the acceleration, the position deviation (pulses, 2^17 a turn)
- * is the speed over the loop gain. Signals 0 speed, 1 torque, 2 deviation; others stay 0. */
+ * is the speed over the loop gain. Signals 0 speed, 1 torque, 2 deviation, 3 position (pulses
+ * from sample 100); others stay 0.
+ * The monitor (command 2 mode 3) shows the sample of this cycle that the clock has reached,
+ * repeated every 1024 ms. */
 static int32_t wave_sample(int sig, int k)
 {
-    double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a = 0;
+    double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a = 0, p = 0;
     int j;
-    for (j = 100; j <= k; j++) { a = ((j < 600 ? 1000.0 : 0.0) - v) * kp / 1000.0; v += a; }
+    for (j = 100; j <= k; j++) { a = ((j < 600 ? 1000.0 : 0.0) - v) * kp / 1000.0; v += a; p += v / 60000.0 * 131072.0; }
     switch (sig) {
     case 0: return (int32_t)v;
     case 1: return (int32_t)(a * 20.0);
     case 2: return (int32_t)(v / 60.0 * 131072.0 / kp);
+    case 3: return (int32_t)p;
     }
     return 0;
 }
@@ -188,8 +193,19 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         if (mode == 7) lock_held = REQ(0) != 0;           /* execution right: this program holds it */
         /* mode 13, I/O separation: byte 0 answers the servo state, off */
         break;
-    case 2:                                  /* monitors: the drive stands still, servo off */
+    case 2:                                  /* monitors: the drive runs the speed cycle of wave_sample */
         switch (mode) {
+        case 3:                                            /* 26 four-byte values, then the I/O bytes at 104 (inputs) and 112 (outputs) */
+            if (room >= 134) {
+                struct timespec t;
+                clock_gettime(CLOCK_MONOTONIC, &t);
+                i = (int)((t.tv_sec * 1000 + t.tv_nsec / 1000000) % 1024);
+                put32(out, mem->ram[0][1]);                     /* 0 control mode, 1 speed command, 2 speed, 3 torque, 4 deviation, 5 position */
+                put32(out + 4, i >= 100 && i < 600 ? 1000 : 0);
+                put32(out + 8, wave_sample(0, i)); put32(out + 12, wave_sample(1, i)); put32(out + 16, wave_sample(2, i)); put32(out + 20, wave_sample(3, i));
+                put32(out + 104, (int32_t)io_in); put32(out + 112, (int32_t)io_out);
+            }
+            break;
         case 4: if (room >= 26) { put32(out + 10, (int32_t)io_in); put32(out + 22, (int32_t)io_out); } break;
         case 5: st = 0x80; break;                          /* no pin conversion */
         case 7: if (room >= 5) { put32(out, (int32_t)io_in); out[4] = (uint8_t)mem->ram[0][1]; } break;
@@ -238,6 +254,9 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 3: memset(history, 0, sizeof history); break;
         case 4: case 6: alarm_main = alarm_sub = 0; break;
         case 13: if (room >= 2) out[1] = alarm_main; if (room >= 3) out[2] = alarm_sub; break;
+        case 14:                                           /* alarm block: current alarm, bits, warning, 14 history records of 6 bytes from 39 */
+            if (room >= 123) { out[0] = alarm_main; out[1] = alarm_sub; for (i = 0; i < 14; i++) out[39 + 6 * i] = history[i]; }
+            break;
         }
         break;
     case 10:                                 /* auto tuning and graph */

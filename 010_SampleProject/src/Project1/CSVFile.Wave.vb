@@ -37,6 +37,12 @@ Partial Module CsvFil
                         End If
                     Next
                 End If
+                If no = 0 Then
+                    ' As the older reader does: only the signals the file names stay selected.
+                    For j As Integer = LBound(GLB_GrpMsrItm) To UBound(GLB_GrpMsrItm)
+                        GLB_GrpMsrItm(j).Selected = Array.IndexOf(MC.MesNo, GLB_GrpMsrItm(j).ShingouNo, 0, mj - 1) >= 0
+                    Next
+                End If
                 If no = 0 Then GLB_WaveMC = MC Else GLB_WaveMCRef(no - 1) = MC
             End If
             k = mLast

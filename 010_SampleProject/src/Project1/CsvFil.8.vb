@@ -365,18 +365,18 @@ ABORT_LOAD:
             Dim fil As String
             Dim once As Boolean
             Dim msg As Boolean
-            fil = FName & ".PRM5"
+            fil = FName & ".prm5"
             once = False
             msg = True
-            ' The result is True as soon as the base .PRM5 file loads. The numbered files that
+            ' The result is True as soon as the base .prm5 file loads. The numbered files that
             ' follow do not change it.
             If FIL_CSVLoadName(fil, once, msg, 4) Then
                 LoadGetTreeModelParallel = True
                 For idx = 0 To 255
-                    ' Numbered files follow the base file: FName00.PRM5 up to FNameFF.PRM5. Hex is
+                    ' Numbered files follow the base file: FName00.prm5 up to FNameFF.prm5. Hex is
                     ' padded to two digits, so 10 gives "0A". Loading stops at the first file that
                     ' fails.
-                    fil = FName & Right("00" & Hex(idx), 2) & ".PRM5"
+                    fil = FName & Right("00" & Hex(idx), 2) & ".prm5"
                     msg = False
                     once = True
                     If Not FIL_CSVLoadName(fil, msg, once, 4) Then
@@ -387,14 +387,14 @@ ABORT_LOAD:
 
             If GLB15.rm.GetString("EncordName").ToString <> "UTF-16" Then
                 System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en-US", False)
-                fil = FName & ".PRM5"
+                fil = FName & ".prm5"
                 once = False
                 ' The English pass can also set the result to True, even when the first pass
                 ' failed.
                 If FIL_CSVLoadName_EN(fil, once) Then
                     LoadGetTreeModelParallel = True
                     For idx = 0 To 255
-                        fil = FName & Right("00" & Hex(idx), 2) & ".PRM5"
+                        fil = FName & Right("00" & Hex(idx), 2) & ".prm5"
                         once = False
                         If Not FIL_CSVLoadName_EN(fil, once) Then
                             Exit For
@@ -561,6 +561,8 @@ ABORT_LOAD:
 
             If GLB15.rm.GetString("EncordName").ToString <> "UTF-16" Then
                 System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en-US", False)
+                Glb0.GLB_DefMsrItmCount = 0
+                Glb0.GLB_CngMsrItmCount = 0
                 fil = uty.UTY_AppDataFullPath("ini\def\" + FName)
                 If FIL_CSVLoadNameGrpMsrItm_EN(fil, True) = True Then
                     LoadGetGrpMsrItm = True

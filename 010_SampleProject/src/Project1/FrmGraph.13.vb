@@ -45,6 +45,9 @@ Partial Friend Class FrmGraph
         AddGridColumns(Style_Setting, "Item", "Display", "Setting", "Value")
         InitNumericUpDown()
         GetSamplingSettings()
+        For idx As Integer = 0 To UBound(OmakaseButton)     'ボタンのファイル名（LoadOmakaseButton が Text から取る）
+            OmakaseButton(idx).Text = m_OmakaseCondFile(idx)
+        Next
         LoadOmakaseButton(0)        'BUTTON_SETTING_0
         SetDefaultMesItem()
         If IO.File.Exists(m_UserCondFile) AndAlso LoadOmakaseFile(m_UserCondFile) Then    '前回終了時の条件

@@ -194,11 +194,15 @@ Partial Class FrmMonitor
         m_DefaultCellStyle.Font = m_ItemFont
         m_DefaultCellStyle.SelectionBackColor = w_BackGroundColor3
         m_DefaultCellStyle.SelectionForeColor = w_ForeColor2
+        m_DefaultCellStyle.ForeColor = Me.ForeColor
+        m_DefaultCellStyle.BackColor = Me.BackColor
 
         m_DefaultCellStyle2 = New DataGridViewCellStyle()
         m_DefaultCellStyle2.Font = m_ItemFont2
         m_DefaultCellStyle2.SelectionBackColor = w_BackGroundColor3
         m_DefaultCellStyle2.SelectionForeColor = w_ForeColor2
+        m_DefaultCellStyle2.ForeColor = Me.ForeColor
+        m_DefaultCellStyle2.BackColor = Me.BackColor
 
         m_ColumnHeadersStyle = New DataGridViewCellStyle()
         m_ColumnHeadersStyle.Font = m_ItemFont

@@ -65,6 +65,8 @@ Partial Friend Class FrmGraph
         crCmbCell.FlatStyle = FlatStyle.Flat
         LoadCmb(crCmbCell, 0)
         Trg_Setting.Rows(0).Cells(1) = crCmbCell
+        ' Mono inserts the new cell before the old one instead of replacing it: the old one goes.
+        If Trg_Setting.Rows(0).Cells.Count > Trg_Setting.ColumnCount Then Trg_Setting.Rows(0).Cells.RemoveAt(2)
         Trg_Setting.Rows(0).Cells(1).ReadOnly = False
 
         '電源投入時のみ初期値を設定
@@ -84,6 +86,7 @@ Partial Friend Class FrmGraph
         crCmb.FlatStyle = FlatStyle.Flat
         LoadCmb(crCmb, 1)
         Trg_Setting.Rows(1).Cells(1) = crCmb
+        If Trg_Setting.Rows(1).Cells.Count > Trg_Setting.ColumnCount Then Trg_Setting.Rows(1).Cells.RemoveAt(2)
         Trg_Setting.Rows(1).Cells(1).ReadOnly = False
 
         '電源投入時のみ初期値を設定
@@ -100,6 +103,7 @@ Partial Friend Class FrmGraph
         crCmb.FlatStyle = FlatStyle.Flat
         LoadCmb(crCmb, 2)
         Trg_Setting.Rows(2).Cells(1) = crCmb
+        If Trg_Setting.Rows(2).Cells.Count > Trg_Setting.ColumnCount Then Trg_Setting.Rows(2).Cells.RemoveAt(2)
         Trg_Setting.Rows(2).Cells(1).ReadOnly = False
 
         '電源投入時のみ初期値を設定
@@ -117,6 +121,7 @@ Partial Friend Class FrmGraph
             crCmb.FlatStyle = FlatStyle.Flat
             LoadCmb(crCmb, 6)
             Trg_Setting.Rows(3).Cells(1) = crCmb
+            If Trg_Setting.Rows(3).Cells.Count > Trg_Setting.ColumnCount Then Trg_Setting.Rows(3).Cells.RemoveAt(2)
             Trg_Setting.Rows(3).Cells(1).ReadOnly = False
 
             '電源投入時のみ初期値を設定
@@ -303,6 +308,7 @@ Partial Friend Class FrmGraph
                 Dim TextCell As New DataGridViewTextBoxCell
                 TextCell.Value = rm.GetString("FrmGraphSelect_FrmGraph_Hifn3")
                 Sub_Setting.Rows(RowIndex).Cells(2) = TextCell
+                If Sub_Setting.Rows(RowIndex).Cells.Count > Sub_Setting.ColumnCount Then Sub_Setting.Rows(RowIndex).Cells.RemoveAt(3)
                 Sub_Setting.Rows(RowIndex).Cells(2).ReadOnly = True
 
                 Dim TextCell2 As New DataGridViewTextBoxCell
@@ -312,6 +318,7 @@ Partial Friend Class FrmGraph
                     TextCell2.Value = GLB_WaveMC.triger_level_B
                 End If
                 Sub_Setting.Rows(RowIndex).Cells(3) = TextCell2
+                If Sub_Setting.Rows(RowIndex).Cells.Count > Sub_Setting.ColumnCount Then Sub_Setting.Rows(RowIndex).Cells.RemoveAt(4)
                 Sub_Setting.Rows(RowIndex).Cells(3).ReadOnly = True
                 Sub_Setting.Rows(RowIndex).Cells(4).Value = rm.GetString("FrmGraphSelect_FrmGraph_Hifn3")
             End If
