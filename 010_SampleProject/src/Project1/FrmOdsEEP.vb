@@ -4,14 +4,14 @@ Imports VB = Microsoft.VisualBasic
 Namespace Project1
 Friend Class FrmOdsEEP
     Inherits System.Windows.Forms.Form
-    Dim PVT_ExecOption As String
+    Protected PVT_ExecOption As String
     Private pPara() As Glb0.Para
     Private pParaValid As Boolean
     Dim numBefore As Integer = 0
-    Dim numAfter As Integer = 0
-    Dim PVT_GPwriteFlg As Boolean = True
-    Dim numMain As Integer = 3
-    Dim numSub As Integer = 4
+    Protected numAfter As Integer = 0
+    Protected PVT_GPwriteFlg As Boolean = True
+    Protected numMain As Integer = 3
+    Protected numSub As Integer = 4
     ''' <summary>
     ''' One object entry found for a key; Index is its position in GLB_GP_Para.
     ''' </summary>
@@ -283,7 +283,7 @@ Friend Class FrmOdsEEP
         End If
     End Sub
 
-    Private Function Get_GLB_PrevUserData(ByVal axis_no As Integer, ByVal ParaX As Integer, ByVal ParaY As Integer, Optional ByVal ExecOption As String = "") As Integer
+    Protected Function Get_GLB_PrevUserData(ByVal axis_no As Integer, ByVal ParaX As Integer, ByVal ParaY As Integer, Optional ByVal ExecOption As String = "") As Integer
         ' In "/初期化" mode the value comes from GLB_UserDataParallel, which has no axis dimension,
         ' so axis_no is not used.
         If VB.InStr(ExecOption, "/初期化") <> 0 Then
@@ -332,7 +332,7 @@ Friend Class FrmOdsEEP
     ''' A key may be listed always outside "/初期化", always for "/初期化" without "/選択分のみ", and otherwise
     ''' only if MakePara found it; when pParaValid is False nothing is listed.
     ''' </summary>
-    Private Function Get_GLB_PrevUserData_Disp(ByVal axis_no As Integer, ByVal ParaX As Integer, ByVal ParaY As Integer, Optional ByVal ExecOption As String = "") As Boolean
+    Protected Function Get_GLB_PrevUserData_Disp(ByVal axis_no As Integer, ByVal ParaX As Integer, ByVal ParaY As Integer, Optional ByVal ExecOption As String = "") As Boolean
         Dim bRv As Boolean = False      'セット済みの戻り値
         If VB.InStr(ExecOption, "/初期化") <> 0 Then    '初期化時(ELCH006_0026)は変更の有りだけを初期化
             If VB.InStr(ExecOption, "/選択分のみ") <> 0 Then
@@ -362,7 +362,7 @@ Friend Class FrmOdsEEP
     ''' Collects into pPara the keys of the data rows under the node selected in FrmPara;
     ''' FrmPara.trvFile must have a selected node or SelectedNode.Level fails.
     ''' </summary>
-    Private Sub MakePara()
+    Protected Sub MakePara()
         Dim CurrentNode As New TreeNode()  ' リストタグの全てのノード
         Dim nKind As Integer               ' FrmParaのツリービューのインデックス
         Dim w_name As String               ' 選択されているノードのテキスト
@@ -435,7 +435,7 @@ Friend Class FrmOdsEEP
         Panaterm.TimFrmEEPDisable.Enabled = True
     End Sub
 
-    Private Sub CmdOk_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdOK.Click
+    Protected Sub CmdOk_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdOK.Click
         Dim uflg As Boolean
         Dim ax As Integer
         Dim pr As Integer
