@@ -191,6 +191,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         break;
     case 1:
         if (mode == 7) lock_held = REQ(0) != 0;           /* execution right: this program holds it */
+        if (mode == 11 && REQ(0) == 2) { powered = 0; free(mem); power_on(); }   /* reboot (targets 0-2, the last one restarts): power-on from the EEPROM */
         /* mode 13, I/O separation: byte 0 answers the servo state, off */
         break;
     case 2:                                  /* monitors: the drive runs the speed cycle of wave_sample */

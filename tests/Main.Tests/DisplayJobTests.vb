@@ -1,0 +1,98 @@
+Imports System
+Imports System.IO
+Imports Xunit
+
+' The display menu's jobs (parameters, monitor, alarm, waveform) through the program's drive
+' commands, against the drive stand-in on USB as the connect dialog opens it.
+<Collection("drive")>
+Public Class DisplayJobTests
+    Implements IDisposable
+
+    Public Sub New()
+        LoadStrings()
+        Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin"))
+        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
+        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
+        App.Set("Glb0", "GLB_axis_no", 0)
+        App.Set("com", "GLB_NumOfRetry", 2)
+        App.Set("Glb0", "GLB_Model", 25)        ' the series the stand-in answers as
+        Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        App.Call("com", "COM_Close")
+    End Sub
+
+    Private Function UserData() As Double(,)
+        Return DirectCast(App.Get("Glb0", "GLB_user_data"), Double(,))
+    End Function
+
+    ' The drive restarts and takes its parameters from the EEPROM.
+    Private Sub PowerCycle()
+        Dim args() As Object = {0S, 0S}
+        Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_Reboot", args)))
+    End Sub
+
+    <Fact>
+    Public Sub AParameterWrittenToEepromIsReadBackAfterAPowerCycle()
+        Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_RecvOnePara", &H100)))
+        UserData()(1, 0) = 650
+        Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_SendOnePara", &H100)))
+        Assert.True(CBool(App.Call("msd_cmd", "MSD_eeprom", 0)))
+        UserData()(1, 0) = 700                   ' sent, but not written to the EEPROM
+        Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_SendOnePara", &H100)))
+        PowerCycle()
+        Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_RecvOnePara", &H100)))
+        Assert.Equal(650.0, UserData()(1, 0))
+    End Sub
+
+    <Fact>
+    Public Sub AValueOutOfTheDrivesRangeIsClampedToIt()
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_RecvOneParaAtr", 1S, 0S, True)))
+        Assert.Equal(30000, CInt(App.Call("pmt_Renamed", "PMT_SetValue", 1, 0, 99999.0)))
+        Assert.Equal(0, CInt(App.Call("pmt_Renamed", "PMT_SetValue", 1, 0, -5.0)))
+    End Sub
+
+    <Fact>
+    Public Sub TheMonitorShowsTheDrivesSpeedAsItChanges()
+        Dim speeds As New Collections.Generic.HashSet(Of Double)
+        Dim amp = DirectCast(App.Get("Glb0", "GLB_Amplifier"), Array)
+        For i As Integer = 1 To 60
+            Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_Monitor", New Short() {0, 0, 0}, True)))
+            Dim a As Object = amp.GetValue(2)
+            speeds.Add(CDbl(a.GetType().GetField("Value").GetValue(a)))
+            Threading.Thread.Sleep(37)
+        Next
+        Assert.True(speeds.Count > 2)
+        Assert.InRange(Linq.Enumerable.Max(speeds), 990.0, 1000.0)
+    End Sub
+
+    <Fact>
+    Public Sub TheCurrentAlarmAndItsHistoryAreRead()
+        Environment.SetEnvironmentVariable("PTDRIVE_ALARM", "16")
+        Try
+            PowerCycle()
+            Dim init As ValueType = DirectCast(App.Get("Glb0", "GLB_ErrInfo"), ValueType)   ' as the alarm window's load
+            init.GetType().GetMethod("Initialize").Invoke(init, Nothing)
+            App.Set("Glb0", "GLB_ErrInfo", init)
+            Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_RecvAlmInfo", 0S)))
+            Dim info As Object = App.Get("Glb0", "GLB_ErrInfo")
+            Dim main = DirectCast(info.GetType().GetField("AlmMain").GetValue(info), Array)
+            Assert.Equal(16, CInt(main.GetValue(0)))
+            Assert.Equal(16, CInt(main.GetValue(1)))
+        Finally
+            Environment.SetEnvironmentVariable("PTDRIVE_ALARM", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AWaveformMeasurementReturnsTheDrivesSamples()
+        Dim dat(1023) As Double, raw(1023) As Double
+        Dim args() As Object = {dat, raw, 0S, 16S, 1.0}
+        Assert.Equal(-1S, CShort(App.Call("msd_cmd", "MSD_trans_graph", args)))
+        dat = DirectCast(args(0), Double())
+        Assert.Equal(0.0, dat(50))               ' the speed command starts at sample 100
+        Assert.InRange(dat(590), 990.0, 1000.0)  ' settled at 1000 r/min
+        Assert.Equal(0.0, dat(1000))             ' and back to a standstill
+    End Sub
+End Class
