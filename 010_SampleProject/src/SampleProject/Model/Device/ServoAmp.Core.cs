@@ -86,6 +86,7 @@ namespace SampleProject.Model.Device
         {
             this.Comm = com;
             this.isOnline = com != null;
+            this.CanGetExecutionRight = new AmpConnect.CanGetExecutionRight.AmpCanGetExecutionRight(this.GetCom);
         }
 
         #region 型定義
@@ -224,7 +225,7 @@ namespace SampleProject.Model.Device
         public EepromInitRegionState EepromInitRegionState { get; set; } = EepromInitRegionState.Uncheck;
 
         /// <summary>ポーリング中か</summary>
-        public bool IsPolling { get; set; }
+        public bool IsPolling { get; set; } = true;
 
         /// <summary>実行権取得のメッセージを表示したか</summary>
         public bool IsViewedEnableGetExecutionRightMsg { get; set; }
