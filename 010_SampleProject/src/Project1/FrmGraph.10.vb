@@ -389,6 +389,8 @@ Partial Friend Class FrmGraph
             LoadCmb(Cell, ComboCount)
             Combo = DirectCast(Cell, DataGridViewComboBoxCell)
             Sub_Setting.Rows.Item(Row).Cells(2) = Combo
+            ' Mono inserts the new cell before the old one instead of replacing it: the old one goes.
+            If Sub_Setting.Rows.Item(Row).Cells.Count > Sub_Setting.ColumnCount Then Sub_Setting.Rows.Item(Row).Cells.RemoveAt(3)
             Sub_Setting.Rows.Item(Row).Cells(2).ReadOnly = False
             ComboCount = 3
             Style = GetCmbIndex2Value(ComboCount, GLB_GrpMsrItm(Index).AverageNum)
@@ -398,6 +400,7 @@ Partial Friend Class FrmGraph
             txt_cont = New DataGridViewTextBoxCell
             txt_cont.Value = rm.GetString("FrmGraphSelect_FrmGraph_Hifn3").ToString
             Sub_Setting.Rows.Item(Row).Cells(2) = txt_cont
+            If Sub_Setting.Rows.Item(Row).Cells.Count > Sub_Setting.ColumnCount Then Sub_Setting.Rows.Item(Row).Cells.RemoveAt(3)
             Sub_Setting.Rows.Item(Row).Cells(2).ReadOnly = True
         End If
 
@@ -411,6 +414,7 @@ Partial Friend Class FrmGraph
                 Combo = DirectCast(Cell, DataGridViewComboBoxCell)
                 Combo.Value = GetCmbErrNo2Value(0)
                 Sub_Setting.Rows.Item(Row).Cells(3) = Combo
+                If Sub_Setting.Rows.Item(Row).Cells.Count > Sub_Setting.ColumnCount Then Sub_Setting.Rows.Item(Row).Cells.RemoveAt(4)
                 Sub_Setting.Rows.Item(Row).Cells(3).ReadOnly = False
             Case "WARNING DATA"
                 Combo = New DataGridViewComboBoxCell
@@ -420,6 +424,7 @@ Partial Friend Class FrmGraph
                 Combo = DirectCast(Cell, DataGridViewComboBoxCell)
                 Combo.Value = GetCmbWarningNo2Value(0)
                 Sub_Setting.Rows.Item(Row).Cells(3) = Combo
+                If Sub_Setting.Rows.Item(Row).Cells.Count > Sub_Setting.ColumnCount Then Sub_Setting.Rows.Item(Row).Cells.RemoveAt(4)
                 Sub_Setting.Rows.Item(Row).Cells(3).ReadOnly = False
             Case Else
                 If (GLB_GrpMsrItm(Index).ShingouSize = 1) Then
@@ -431,6 +436,7 @@ Partial Friend Class FrmGraph
                     Combo = DirectCast(Cell, DataGridViewComboBoxCell)
                     Combo.Value = GLB_HakeiCmb(1, 0).Cmnt
                     Sub_Setting.Rows.Item(Row).Cells(3) = Combo
+                    If Sub_Setting.Rows.Item(Row).Cells.Count > Sub_Setting.ColumnCount Then Sub_Setting.Rows.Item(Row).Cells.RemoveAt(4)
                     Sub_Setting.Rows.Item(Row).Cells(3).ReadOnly = False
 
                 Else
@@ -463,6 +469,7 @@ Partial Friend Class FrmGraph
                     nud.Maximum = GetScalingValue(Max, keta)
                     nud.Value = 0
                     Sub_Setting.Rows.Item(Row).Cells(3) = nud
+                    If Sub_Setting.Rows.Item(Row).Cells.Count > Sub_Setting.ColumnCount Then Sub_Setting.Rows.Item(Row).Cells.RemoveAt(4)
                     Sub_Setting.Rows.Item(Row).Cells(3).ReadOnly = False
 
                 End If

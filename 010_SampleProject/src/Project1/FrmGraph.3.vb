@@ -228,7 +228,8 @@ Partial Friend Class FrmGraph
         m_ConditionSave_bol = False
     End Sub
 
-    Private Sub FrmGraph_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    ' Saved while closing: Mono has already destroyed an MDI child's controls (and emptied its grids) when FormClosed comes.
+    Private Sub FrmGraph_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ConditionSaveFunc()
     End Sub
 
