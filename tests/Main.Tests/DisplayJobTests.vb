@@ -54,6 +54,17 @@ Public Class DisplayJobTests
     End Sub
 
     <Fact>
+    Public Sub AParameterFileIsReadForTheComparison()
+        Dim name As String = Path.Combine(Path.GetTempPath(), "display-jobs-compare")
+        File.WriteAllLines(name & ".prm5", {"Data,,,", "0,3,13        ,#Auto tuning stiffness", "1,0,600       ,#Position loop gain"})
+        App.Set("GLB15", "culture", Threading.Thread.CurrentThread.CurrentUICulture)    ' as the start sets it
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetMasterDataParallel", name, True)))
+        Dim par = DirectCast(App.Get("Glb0", "GLB_UserDataParallel"), Integer(,))
+        Assert.Equal(13, par(0, 3))
+        Assert.Equal(600, par(1, 0))
+    End Sub
+
+    <Fact>
     Public Sub TheMonitorShowsTheDrivesSpeedAsItChanges()
         Dim speeds As New Collections.Generic.HashSet(Of Double)
         Dim amp = DirectCast(App.Get("Glb0", "GLB_Amplifier"), Array)
