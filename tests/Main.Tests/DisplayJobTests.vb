@@ -27,8 +27,9 @@ Public Class DisplayJobTests
         Return DirectCast(App.Get("Glb0", "GLB_user_data"), Double(,))
     End Function
 
-    ' The drive restarts and takes its parameters from the EEPROM.
-    Private Sub PowerCycle()
+    ' A restart, as the program asks for one: the drive goes away after the next EEPROM write and
+    ' comes back 3 s later with its parameters from the EEPROM.
+    Private Sub AskForARestart()
         Dim args() As Object = {0S, 0S}
         Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_Reboot", args)))
     End Sub
@@ -36,12 +37,13 @@ Public Class DisplayJobTests
     <Fact>
     Public Sub AParameterWrittenToEepromIsReadBackAfterAPowerCycle()
         Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_RecvOnePara", &H100)))
+        AskForARestart()
         UserData()(1, 0) = 650
         Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_SendOnePara", &H100)))
         Assert.True(CBool(App.Call("msd_cmd", "MSD_eeprom", 0)))
         UserData()(1, 0) = 700                   ' sent, but not written to the EEPROM
         Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_SendOnePara", &H100)))
-        PowerCycle()
+        Threading.Thread.Sleep(4000)
         Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_RecvOnePara", &H100)))
         Assert.Equal(650.0, UserData()(1, 0))
     End Sub
@@ -82,7 +84,9 @@ Public Class DisplayJobTests
     Public Sub TheCurrentAlarmAndItsHistoryAreRead()
         Environment.SetEnvironmentVariable("PTDRIVE_ALARM", "16")
         Try
-            PowerCycle()
+            AskForARestart()
+            Assert.True(CBool(App.Call("msd_cmd", "MSD_eeprom", 0)))
+            Threading.Thread.Sleep(4000)
             Dim init As ValueType = DirectCast(App.Get("Glb0", "GLB_ErrInfo"), ValueType)   ' as the alarm window's load
             init.GetType().GetMethod("Initialize").Invoke(init, Nothing)
             App.Set("Glb0", "GLB_ErrInfo", init)
