@@ -11,7 +11,8 @@
  *   alarm and alarm history, the execution-right lock, the extended status items, the I/O state,
  *   the graph settings and trigger, the positioning tables (steps, 16- and 32-bit values), the
  *   motor's position under step, jog and Z-phase search, a restart, the analog input offsets,
- *   frequency response measurement and the factors that keep the motor from turning.
+ *   frequency response measurement, the factors that keep the motor from turning and the monitor
+ *   values of the speed cycle that the graph samples.
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
  * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
  * PTDRIVE_USB_AMP2=<amp number> puts a second drive of the same model on USB (a gantry's other
