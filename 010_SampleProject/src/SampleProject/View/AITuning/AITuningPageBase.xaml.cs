@@ -1,0 +1,12 @@
+using System.Windows.Controls;
+
+namespace SampleProject.View.AITuning
+{
+    public partial class AITuningPageBase : Page
+    {
+        public AITuningPageBase()
+        {
+            InitializeComponent();
+        }
+    }
+}

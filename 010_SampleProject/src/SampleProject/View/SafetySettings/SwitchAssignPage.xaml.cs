@@ -1,0 +1,12 @@
+using System.Windows.Controls;
+
+namespace SampleProject.View.SafetySettings
+{
+    public partial class SwitchAssignPage : Page
+    {
+        public SwitchAssignPage()
+        {
+            InitializeComponent();
+        }
+    }
+}

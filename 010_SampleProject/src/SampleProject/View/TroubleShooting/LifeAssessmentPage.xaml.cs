@@ -1,0 +1,12 @@
+using System.Windows.Controls;
+
+namespace SampleProject.View.TroubleShooting
+{
+    public partial class LifeAssessmentPage : Page
+    {
+        public LifeAssessmentPage()
+        {
+            InitializeComponent();
+        }
+    }
+}
