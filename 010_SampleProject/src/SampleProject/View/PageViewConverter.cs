@@ -27,7 +27,9 @@ namespace SampleProject.View
 
             var name = value.GetType().Name;
             name = name.EndsWith("Vm") ? name.Substring(0, name.Length - 2) : name;
-            if (!viewTypes.Value.TryGetValue(name, out var viewType))
+            // A view of the view model's own folder first: two folders hold views of one name
+            var viewType = typeof(PageViewConverter).Assembly.GetType(value.GetType().Namespace?.Replace(".ViewModel", ".View") + "." + name);
+            if (viewType == null && !viewTypes.Value.TryGetValue(name, out viewType))
             {
                 return null;
             }
