@@ -11,7 +11,8 @@
  *   alarm and alarm history, the execution-right lock, the extended status items, the I/O state,
  *   the graph settings and trigger, the positioning tables (steps, 16- and 32-bit values), the
  *   motor's position under step, jog and Z-phase search, a restart, the analog input offsets,
- *   frequency response measurement and the factors that keep the motor from turning.
+ *   frequency response measurement, the factors that keep the motor from turning and the monitor
+ *   values of the speed cycle that the graph samples.
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
  * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
  * PTDRIVE_USB_AMP2=<amp number> puts a second drive of the same model on USB (a gantry's other
@@ -121,11 +122,22 @@ static void eep_save(void)
     fclose(f);
 }
 
+/* The alarm the drive starts with, at power-on and after a restart: $PTDRIVE_ALARM. */
+static void start_alarm(void)
+{
+    const char *a = getenv("PTDRIVE_ALARM");
+    if (a && *a) {
+        char *end;
+        alarm_main = (uint8_t)strtol(a, &end, 10);
+        alarm_sub = *end == '.' ? (uint8_t)strtol(end + 1, NULL, 10) : 0;
+        history[0] = alarm_main;
+    }
+}
+
 /* Power-on: parameters come from the EEPROM. */
 static void power_on(void)
 {
     FILE *f;
-    const char *a = getenv("PTDRIVE_ALARM");
     if (powered) return;
     powered = 1;
     mem = calloc(1, sizeof *mem);
@@ -133,12 +145,7 @@ static void power_on(void)
     if (f) { if (fread(mem->eep, sizeof mem->eep, 1, f) != 1) memset(mem->eep, 0, sizeof mem->eep); fclose(f); }
     else { int i; for (i = FIRST; i < NFACTORY; i++) mem->eep[FACTORY[i].c][FACTORY[i].n] = FACTORY[i].def; }
     memcpy(mem->ram, mem->eep, sizeof mem->ram);
-    if (a && *a) {
-        char *end;
-        alarm_main = (uint8_t)strtol(a, &end, 10);
-        alarm_sub = *end == '.' ? (uint8_t)strtol(end + 1, NULL, 10) : 0;
-        history[0] = alarm_main;
-    }
+    start_alarm();
 }
 
 static void put32(uint8_t *p, int32_t v) { p[0] = (uint8_t)v; p[1] = (uint8_t)(v >> 8); p[2] = (uint8_t)(v >> 16); p[3] = (uint8_t)(v >> 24); }
@@ -179,16 +186,20 @@ static void set_para(uint8_t c, uint8_t n, int32_t v) { if (!(c == 0xFF && n == 
 /* Sample k (1 ms apart) of the graph signal sig while the drive follows a 1000 r/min speed command
  * from sample 100 to 600: the speed settles with the position loop's time constant 1/Pr1.00 (0.1/s),
  * the torque command (0.1 %) follows the acceleration, the position deviation (pulses, 2^17 a turn)
- * is the speed over the loop gain. Signals 0 speed, 1 torque, 2 deviation; others stay 0. */
+ * is the speed over the loop gain. Signals 0 speed, 1 torque, 2 deviation, 3 position (pulses
+ * from sample 100); others stay 0.
+ * The monitor (command 2 mode 3) shows the sample of this cycle that the clock has reached,
+ * repeated every 1024 ms. */
 static int32_t wave_sample(int sig, int k)
 {
-    double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a = 0;
+    double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a = 0, p = 0;
     int j;
-    for (j = 100; j <= k; j++) { a = ((j < 600 ? 1000.0 : 0.0) - v) * kp / 1000.0; v += a; }
+    for (j = 100; j <= k; j++) { a = ((j < 600 ? 1000.0 : 0.0) - v) * kp / 1000.0; v += a; p += v / 60000.0 * 131072.0; }
     switch (sig) {
     case 0: return (int32_t)v;
     case 1: return (int32_t)(a * 20.0);
     case 2: return (int32_t)(v / 60.0 * 131072.0 / kp);
+    case 3: return (int32_t)p;
     }
     return 0;
 }
@@ -226,7 +237,7 @@ static void step_command(const uint8_t *req, int n, uint8_t *out, int room, uint
 
 /* Restart (command 1 mode 11, asked of the drive's CPUs 0 to 2): it waits for the parameters to
  * reach the EEPROM; 0.5 s after the next EEPROM write the drive goes away for 3 s and comes back
- * with its RAM loaded from the EEPROM, servo off and no execution right held. */
+ * with its RAM loaded from the EEPROM, servo off, no execution right held and its start alarm. */
 static double reboot_at;                  /* -1: asked, waiting for an EEPROM write */
 static double now_s(void) { struct timespec t; clock_gettime(CLOCK_MONOTONIC, &t); return (double)t.tv_sec + t.tv_nsec / 1e9; }
 static int away(void)
@@ -236,6 +247,7 @@ static int away(void)
     reboot_at = 0;
     memcpy(mem->ram, mem->eep, sizeof mem->ram);
     lock_held = step_servo = 0; step_left = 0;
+    start_alarm();
     return 0;
 }
 
@@ -307,8 +319,19 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         if (mode == 12) ai_adjust(REQ(1));
         /* mode 13, I/O separation: byte 0 answers the servo state, off */
         break;
-    case 2:                                  /* monitors: the drive stands still, servo off */
+    case 2:                                  /* monitors: the drive runs the speed cycle of wave_sample */
         switch (mode) {
+        case 3:                                            /* 26 four-byte values, then the I/O bytes at 104 (inputs) and 112 (outputs) */
+            if (room >= 134) {
+                struct timespec t;
+                clock_gettime(CLOCK_MONOTONIC, &t);
+                i = (int)((t.tv_sec * 1000 + t.tv_nsec / 1000000) % 1024);
+                put32(out, mem->ram[0][1]);                     /* 0 control mode, 1 speed command, 2 speed, 3 torque, 4 deviation, 5 position */
+                put32(out + 4, i >= 100 && i < 600 ? 1000 : 0);
+                put32(out + 8, wave_sample(0, i)); put32(out + 12, wave_sample(1, i)); put32(out + 16, wave_sample(2, i)); put32(out + 20, wave_sample(3, i));
+                put32(out + 104, (int32_t)io_in); put32(out + 112, (int32_t)io_out);
+            }
+            break;
         case 4: if (room >= 26) { put32(out + 10, (int32_t)io_in); put32(out + 22, (int32_t)io_out); } break;
         case 5: st = 0x80; break;                          /* no pin conversion */
         case 7: if (room >= 5) { put32(out, (int32_t)io_in); out[4] = (uint8_t)mem->ram[0][1]; } break;
@@ -364,6 +387,9 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 4: case 6: alarm_main = alarm_sub = 0; break;
         case 13: if (room >= 2) out[1] = alarm_main; if (room >= 3) out[2] = alarm_sub; break;
         case 12: if (room >= 1 && !io_in) out[0] = 2; break;   /* why the motor doesn't turn: bit 1, no servo-on input, while no input is on */
+        case 14:                                           /* alarm block: current alarm, bits, warning, 14 history records of 6 bytes from 39 */
+            if (room >= 123) { out[0] = alarm_main; out[1] = alarm_sub; for (i = 0; i < 14; i++) out[39 + 6 * i] = history[i]; }
+            break;
         }
         break;
     case 10:                                 /* auto tuning and graph */
