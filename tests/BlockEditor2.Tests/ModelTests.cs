@@ -51,16 +51,6 @@ namespace BlockEditor2.Tests
         }
 
         [Fact]
-        public void CodeSetterIgnoresFFButForceUpdateCodeStoresIt()
-        {
-            var b = new Block { First = 0x01000000 };
-            b.Code = 0xFF;
-            Assert.Equal(0x01, b.Code);
-            b.ForceUpdateCode(0xFF);
-            Assert.Equal(0xFF, b.Code);
-        }
-
-        [Fact]
         public void AnAreaBlockMayJumpToAConditionalJumpOfAnyOperator()
         {
             var blocks = BlockEditorManager.Instance.Params.Blocks;

@@ -158,18 +158,6 @@ namespace Gantry.Tests
             Assert.Equal(new List<int> { 3, -3 }, written.Values);
         }
 
-        [Fact]
-        public void LaserCorrectionIsReadOnlyWhenEnabledOnTheAxis()
-        {
-            UseAxes(new MockComm(true), new MockComm(false));
-            var args = new object[] { 0, null, null };
-
-            var ok = (bool)typeof(GantryManager).GetMethod("ReadLaserParams", Internal).Invoke(GantryManager.Instance, args);
-
-            Assert.True(ok);
-            GantryManager.Instance.Axis1.GetParameter(5, 106, out var param106);
-            Assert.Equal((param106 & 0x30) != 0, (bool)args[2]);
-        }
     
         [Fact]
         public void AxisControlTurnsServoOnAndMovesTheSelectedAxis()

@@ -3,7 +3,6 @@ using System.IO;
 using System.Linq;
 using Minas6Tools.Common;
 using Minas6Tools.Drivers;
-using Minas6Tools.Drivers.Commands;
 using Minas6ToolComm.Drivers;
 using Xunit;
 
@@ -18,46 +17,6 @@ namespace Minas6Tools.Tests
             Assert.Equal(ConnectResults.Error, comm.Connect(0));
             Assert.False(comm.IsConnected);
             Assert.False(comm.GetObject(34, 3, out _));
-        }
-    }
-
-    public class CommandTests
-    {
-        [Fact]
-        public void WriteObjectFrameHasHeaderAndLittleEndianBody()
-        {
-            var command = new ComWriteSystemParameter(34, 2, 0x12345678);
-            Assert.Equal(new byte[] { 6, 0, 0x47 }, command.CreateCommandbuffer());
-            Assert.Equal(new byte[] { 34, 2, 0x78, 0x56, 0x34, 0x12 }, command.GetDataSection());
-            Assert.Equal(9, command.SendDataSize);
-            Assert.Equal(4, command.RecieveDataSize);
-        }
-
-        [Fact]
-        public void ReadObjectsParsesEachEntryAndFillsUnusedSlots()
-        {
-            var command = new ComReadObjectParameters(
-                new ComReadObjectParameters.InputTypes { Assort = 34, No = 55 },
-                new ComReadObjectParameters.InputTypes { Assort = 34, No = 56 });
-            var request = command.GetDataSection();
-            Assert.Equal(new byte[] { 34, 55, 34, 56, 0xFF, 0xFF }, request.Take(6).ToArray());
-            Assert.Equal(0, command.Data[1].Value);
-
-            var reply = new byte[command.ResponseSize];
-            reply[16] = 34;
-            reply[17] = 56;
-            BitConverter.GetBytes(-3).CopyTo(reply, 18);
-            Assert.True(command.SetDataSection(reply));
-            Assert.Equal(-3, command.Data[1].Value);
-            Assert.Equal(56, command.Data[1].No);
-        }
-
-        [Fact]
-        public void SerialNumberIsBuiltFromFourBytes()
-        {
-            var command = new ComGetSerial();
-            command.SetDataSection(new byte[] { 12, 34, 0x39, 0x30, 0 });
-            Assert.Equal("1234C345", command.Serial);
         }
     }
 

@@ -11,6 +11,7 @@ namespace MotorAutoSetup.Tests
     {
         public readonly List<ParametersConfig> SentOne = new List<ParametersConfig>();
         public readonly List<long> SentOneValues = new List<long>();
+        public readonly List<LinearAutoSetupData.Modes> Modes = new List<LinearAutoSetupData.Modes>();
         public bool SendAllResult = true;
         public LinearAutoSetupData.Status LinearResult = LinearAutoSetupData.Status.Success;
         private int linearCalls;
@@ -62,6 +63,7 @@ namespace MotorAutoSetup.Tests
             if (data.SendMode != LinearAutoSetupData.Modes.Check)
             {
                 // The first poll of a command reports it running, the next one its result.
+                this.Modes.Add(data.SendMode);
                 this.linearCalls++;
                 recv[0] = (byte)(this.linearCalls % 2 == 1 ? LinearAutoSetupData.Status.Execute : this.LinearResult);
                 recv[1] = (byte)LinearAutoSetupData.TwoPhaseLockInfo.StopZero;

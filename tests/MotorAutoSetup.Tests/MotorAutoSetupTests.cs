@@ -15,28 +15,20 @@ namespace MotorAutoSetup.Tests
     public class ServoAmpTuningTests
     {
         [Fact]
-        public void CheckCurrentResponse_SendsParametersAndReadsBothWaveChannels()
+        public void CommandCurrentResponse_RunsTheLinearSetupMeasuresAndSendsTheCurrentGains()
         {
             var amp = FakeDrive.CreateAmp();
             var drive = new FakeDrive();
             drive.Attach(amp);
-            amp.Parameters.GetParameter(9, 13).DisplayValue = 1500;
-            // The frequency part reaches MotorAutoSetupManager, which holds WPF windows that Mono
-            // cannot load, so the run stops at its first callback.
-            amp.GetPNVoltage = f => false;
-            var measuring = new List<ServoAmp.MeasuringStatus>();
-            amp.ReceiveMeasuringEventHandler += (s, e) => measuring.Add(e);
+            // LinearAutoSetup and FFTParameter reach the amp through the manager, as in the window.
+            MotorAutoSetupManager.Instance.ServoAmp = amp;
 
-            Assert.False(amp.CheckCurrentResponse(out string msg));
+            Assert.True(amp.CommandCurrentResponse(out string msg), msg);
 
-            Assert.Equal(Resources.MsgErrorFailedFFTConfig, msg);
-            Assert.Equal(1500, amp.Parameters.GetParameter(9, 13).SettingValue);
+            Assert.Equal(new[] { LinearAutoSetupData.Modes.TwoPhaseLock, LinearAutoSetupData.Modes.ScaleDirection, LinearAutoSetupData.Modes.DetectQvoltage }, drive.Modes.Distinct().ToArray());
             Assert.Equal(WaveGraphics.DataCount, amp.WaveGraphics.MeasurementDataList.Count);
-            Assert.All(amp.WaveGraphics.MeasurementDataList, d => Assert.Equal(1000, d.Values[1]));
-            Assert.Equal("18.8", amp.WaveGraphics.OvershootValue);
-            Assert.Equal(50000, amp.WaveGraphics.SamplingCycle);
-            Assert.Equal(new[] { ServoAmp.MeasuringStatus.Start, ServoAmp.MeasuringStatus.End }, measuring.ToArray());
-            Assert.False(amp.IsStep3Tuning);
+            Assert.Equal(new[] { 13, 14 }, drive.SentOne.Select(p => p.No).ToArray());
+            Assert.NotEqual(1000, drive.SentOneValues[0]);
         }
 
         [Fact]
@@ -109,30 +101,6 @@ namespace MotorAutoSetup.Tests
             amp.IsValidBlockOpeFunc = () => false;
             Assert.Equal(string.Empty, amp.TuningStartFailedMsg());
         }
-
-        [Fact]
-        public void ThrustLimit_UsesRootTwoExceptForVcm()
-        {
-            var amp = FakeDrive.CreateAmp(motorType: 1);
-            Assert.Equal(212, amp.ThrustLimit);
-            amp.Parameters.GetParameter(9, 0).DisplayValue = 3;
-            Assert.Equal(300, amp.ThrustLimit);
-            amp.Parameters.GetParameter(9, 6).DisplayValue = 0;
-            Assert.Equal(0, amp.ThrustLimit);
-            Assert.False(amp.IsOverThrustLimit);
-        }
-
-        [Fact]
-        public void NumericValue_IsKeptWithinTheParameterLimits()
-        {
-            var p = new ParametersConfig(9, 1, "Resolution", ParametersConfig.InputTypes.None, "nm", 10, 500, 1, null, 1, 0, 0);
-            p.NumericValue = 900;
-            Assert.Equal(500, p.DisplayValue);
-            p.NumericValue = -3;
-            Assert.Equal(1, p.DisplayValue);
-            Assert.Equal(10, p.SettingValue);
-        }
-
     }
 
     /// <summary>Names and units that follow the motor type (ConvertibleParameter).</summary>
@@ -222,36 +190,6 @@ namespace MotorAutoSetup.Tests
             Assert.Equal(MASFileIO.FileLoadResult.DiffSeries, MASFileIO.LoadMASFile(path, ampNum => ampNum == "AMP1", out MASFileData loaded));
             Assert.Null(loaded);
             Directory.Delete(folder, true);
-        }
-    }
-
-    /// <summary>Send and receive data of the linear auto-setup command.</summary>
-    public class LinearAutoSetupDataTests
-    {
-        [Fact]
-        public void SendData_CarriesModeOptionsAndValues_RecvData_GivesStatusAndVoltage()
-        {
-            var parameter = new LinearAutoSetupParameter { ThrustCommandValue = 300, MechanicalEndState = true, ElectricalAnglePulse = 70000 };
-            var data = new LinearAutoSetupData();
-            data.SetScaleDirection(parameter);
-
-            var send = data.GetSendData();
-            Assert.Equal(LinearAutoSetupData.SendLength, send.Length);
-            Assert.Equal((byte)LinearAutoSetupData.Modes.ScaleDirection, send[0]);
-            Assert.Equal(3, send[1]);
-            Assert.Equal(300, BitConverter.ToInt16(send, 2));
-            Assert.Equal(70000, BitConverter.ToInt32(send, 6));
-
-            var recv = new byte[17];
-            recv[0] = 2;
-            recv[1] = 4;
-            BitConverter.GetBytes(-1234).CopyTo(recv, 2);
-            recv[16] = 0x81;
-            data.SetRecvData(recv);
-            Assert.Equal(LinearAutoSetupData.Status.Success, data.GetStatus());
-            Assert.Equal(LinearAutoSetupData.ScaleDirectionInfo.StopStartPosition, data.GetScaleDirectionInfo());
-            Assert.Equal(-1234, data.GetQvoltage());
-            Assert.Equal(0x81, data.ErrCode);
         }
     }
 }

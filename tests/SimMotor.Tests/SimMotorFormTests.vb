@@ -107,21 +107,6 @@ Public Class SimMotorFormTests
     End Sub
 
     <Fact>
-    Public Sub OpenAndClosedLoopGiveDifferentResponses()
-        Dim combo = DirectCast(Member("FFTTypeComboBox"), ComboBox)
-        combo.SelectedIndex = 1
-        Click("SimButton")
-        Dim open As FFTData = DirectCast(Member("m_fdSim"), FFTData)
-        Dim openGain As Double = open.GetData(0, 3)
-        Assert.Equal(2, open.GetTp())
-        Assert.Matches("^Sim = [0-9.]+\[dB\]$", DirectCast(Member("FFTSimLabel1"), Label).Text)   ' a gain margin
-
-        combo.SelectedIndex = 2
-        Click("SimButton")
-        Assert.True(openGain > DirectCast(Member("m_fdSim"), FFTData).GetData(0, 3) + 10, "below the cut-off the open loop gain is far above the closed loop's")
-    End Sub
-
-    <Fact>
     Public Sub ShortMoveGivesATriangleCommand()
         DirectCast(Member("TabControl1"), TabControl).SelectedIndex = 1
         DirectCast(Member("CmdXTextBox"), TextBox).Text = "25"

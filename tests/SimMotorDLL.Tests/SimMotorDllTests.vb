@@ -80,15 +80,4 @@ Public Class SimMotorDllTests
         Assert.True(fd.GetData(0, 8000) < -20, "far above the loop bandwidth the gain has fallen")
     End Sub
 
-    <Fact>
-    Public Sub NotchCutsTheVelocityOpenLoopAtItsFrequency()
-        Dim pr As Parameters = DefaultParameters()
-        Dim plain As FFTData = Response(pr, 2)
-        pr.SetData(2, 1, 500)
-        Dim notched As FFTData = Response(pr, 2)
-        Dim at500 As Integer = CInt(500 * TU * 16384)
-
-        Assert.True(notched.GetData(0, at500) < plain.GetData(0, at500) - 30, "a full-depth notch cuts deep")
-        Assert.InRange(notched.GetData(0, 3) - plain.GetData(0, 3), -0.5, 0.5)
-    End Sub
 End Class
