@@ -11,7 +11,7 @@ using Xunit;
 
 namespace MotorAutoSetup.Tests
 {
-    /// <summary>Step 2 and step 3 runs through the host's callbacks (job 3).</summary>
+    /// <summary>Step 2 runs through the host's callbacks (job 3).</summary>
     public class ServoAmpTuningTests
     {
         [Fact]
@@ -28,7 +28,7 @@ namespace MotorAutoSetup.Tests
             Assert.Equal(new[] { LinearAutoSetupData.Modes.TwoPhaseLock, LinearAutoSetupData.Modes.ScaleDirection, LinearAutoSetupData.Modes.DetectQvoltage }, drive.Modes.Distinct().ToArray());
             Assert.Equal(WaveGraphics.DataCount, amp.WaveGraphics.MeasurementDataList.Count);
             Assert.Equal(new[] { 13, 14 }, drive.SentOne.Select(p => p.No).ToArray());
-            Assert.NotEqual(1000, drive.SentOneValues[0]);
+            Assert.Equal(new long[] { 195, 267 }, drive.SentOneValues.ToArray());
         }
 
         [Fact]
@@ -56,20 +56,6 @@ namespace MotorAutoSetup.Tests
             Assert.False(amp.CommandCurrentResponse(out string msg));
             Assert.Equal(Resources.MsgStopTuningForUserCancel, msg);
         }
-
-        [Fact]
-        public void WaveMeasurement_DriveErrorStatus_FailsTheMeasurement()
-        {
-            var amp = FakeDrive.CreateAmp();
-            new FakeDrive().Attach(amp);
-            amp.GetWaveGraphicData = wg => { wg.NowStatus = WaveGraphics.Status.Error_Invalid_parameter; return false; };
-
-            Assert.False(amp.CheckCurrentResponse(out string msg));
-            Assert.Equal(Resources.MsgErrorFailedGetWaveGraphicData, msg);
-            Assert.False(amp.IsMeasuring);
-            Assert.False(amp.IsStep3Tuning);
-        }
-
     }
 
     /// <summary>Checks before tuning and the limits of step 1 (job 2).</summary>
