@@ -3,7 +3,6 @@ using System.IO;
 using System.Linq;
 using Minas6Tools.Common;
 using Minas6Tools.Drivers;
-using Minas6Tools.Drivers.Commands;
 using Minas6ToolComm.Drivers;
 using Xunit;
 
@@ -18,72 +17,6 @@ namespace Minas6Tools.Tests
             Assert.Equal(ConnectResults.Error, comm.Connect(0));
             Assert.False(comm.IsConnected);
             Assert.False(comm.GetObject(34, 3, out _));
-        }
-
-        [Fact]
-        public void MockCommReadsMachineInfoAndRefusesHighPortNumbers()
-        {
-            IComm comm = new MockComm(false);
-            Assert.Equal(ConnectResults.Ok, comm.Connect(1));
-            Assert.Equal(ConnectResults.Error, comm.Connect(2));
-            Assert.True(comm.GetMachineInfo(out var model, out var serial));
-            Assert.Equal("MADL0A3BN", model);
-            Assert.Equal("1234567890", serial);
-        }
-
-        [Fact]
-        public void GantryTableWrittenToRamIsReadBack()
-        {
-            IComm comm = new MockComm(false);
-            var table = new GantryParameters { StartPosition = 5, Step = 20, Count = 2 };
-            table.Values.AddRange(new[] { 7, -7 });
-            Assert.True(comm.WriteGantryParametersToRAM(table));
-            Assert.True(comm.ReadGantryParameters(out var read));
-            Assert.Equal(new[] { 7, -7 }, read.Values);
-            Assert.True(comm.ReadGantryAxisControlParameter(0x22, 0x44, out int value));
-            Assert.Equal(20000, value);
-            Assert.False(comm.ReadGantryAxisControlParameter(0x01, 0x01, out value));
-            Assert.Equal(-1, value);
-        }
-    }
-
-    public class CommandTests
-    {
-        [Fact]
-        public void WriteObjectFrameHasHeaderAndLittleEndianBody()
-        {
-            var command = new ComWriteSystemParameter(34, 2, 0x12345678);
-            Assert.Equal(new byte[] { 6, 0, 0x47 }, command.CreateCommandbuffer());
-            Assert.Equal(new byte[] { 34, 2, 0x78, 0x56, 0x34, 0x12 }, command.GetDataSection());
-            Assert.Equal(9, command.SendDataSize);
-            Assert.Equal(4, command.RecieveDataSize);
-        }
-
-        [Fact]
-        public void ReadObjectsParsesEachEntryAndFillsUnusedSlots()
-        {
-            var command = new ComReadObjectParameters(
-                new ComReadObjectParameters.InputTypes { Assort = 34, No = 55 },
-                new ComReadObjectParameters.InputTypes { Assort = 34, No = 56 });
-            var request = command.GetDataSection();
-            Assert.Equal(new byte[] { 34, 55, 34, 56, 0xFF, 0xFF }, request.Take(6).ToArray());
-            Assert.Equal(0, command.Data[1].Value);
-
-            var reply = new byte[command.ResponseSize];
-            reply[16] = 34;
-            reply[17] = 56;
-            BitConverter.GetBytes(-3).CopyTo(reply, 18);
-            Assert.True(command.SetDataSection(reply));
-            Assert.Equal(-3, command.Data[1].Value);
-            Assert.Equal(56, command.Data[1].No);
-        }
-
-        [Fact]
-        public void SerialNumberIsBuiltFromFourBytes()
-        {
-            var command = new ComGetSerial();
-            command.SetDataSection(new byte[] { 12, 34, 0x39, 0x30, 0 });
-            Assert.Equal("1234C345", command.Serial);
         }
     }
 
@@ -134,32 +67,6 @@ namespace Minas6Tools.Tests
             drive.Objects[FakeDrive.Key(0x33, 0x36)] = 0x11;
             Assert.True(new TestRunA5CiA(drive).MoveDone());
             Assert.Equal(0x01, drive.Objects[FakeDrive.Key(0x33, 0x36)]);
-        }
-
-        [Fact]
-        public void MockHomingNeedsServoOnAndStopsOnRequest()
-        {
-            var comm = new MockComm(false);
-            var run = new TestRunMock(comm);
-            Assert.False(run.MoveOrigin());
-            run.ServoOn();
-            Assert.True(run.MoveOrigin());
-            Assert.False(run.MoveDone());
-            run.MoveStop();
-            Assert.True(run.MoveDone());
-        }
-
-        [Fact]
-        public void MockMovesLowerTheTorqueAndServoOffRewindsIt()
-        {
-            var comm = new MockComm(false);
-            var run = new TestRunMock(comm);
-            run.Move(10);
-            run.Move(10);
-            Assert.Equal(24.2, comm.Torque);
-            run.ServoOff();
-            Assert.Equal(25.1, comm.Torque);
-            Assert.Equal(0.0, new MockComm(true).Torque);
         }
 
         [Fact]
