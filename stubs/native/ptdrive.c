@@ -231,6 +231,8 @@ static void trial_result(uint8_t *out)
     put16(out + 52, mem->ram[1][0]); put16(out + 54, mem->ram[1][1]); put16(out + 56, mem->ram[1][2]); put16(out + 58, mem->ram[1][4]);
     put16(out + 8, (int)(sq / 2000.0)); put16(out + 10, 2000); put16(out + 12, 500);
     put16(out + 16, 1000); put16(out + 18, 0); put16(out + 20, (int)vmax); put16(out + 22, (int)vmin); put16(out + 24, (int)tmax); put16(out + 26, (int)tmin);
+}
+
 /* Step, jog and Z-phase search (command 6 mode 4). Request byte 0 is the action: 0 end (servo
  * off), 1 and 2 servo on, 3 CW and 5 CCW by the distance in bytes 2-5, 7 search the next Z-phase
  * (one every ZPHASE command units), 8 stop, 9 read; bytes 6-7 the speed (r/min). A move goes on
