@@ -52,7 +52,7 @@ static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 16, 0, 7, 0, 255 }, { 18, 9, 0, -2147483647, 2147483647 },   /* an MPPE drive's only (PTDRIVE_MPPE=1): 16.00 the option (7: MPPE), 18.09 its data */
     { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 2 }, { 0, 3, 13, 0, 31 },
     { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 }, { 6, 32, 0, -32768, 32767 },   /* 6.32: auto tuning custom bits */
-    { 0, 4, 250, 0, 10000 }, { 2, 22, 0, 0, 10000 }, { 6, 7, 0, -100, 100 }, { 6, 47, 1, 0, 32767 },   /* fit gain: inertia ratio, command smoothing, friction compensation, 2DOF bits (on) */
+    { 0, 4, 250, 0, 10000 }, { 2, 22, 0, 0, 10000 }, { 6, 7, 0, -100, 100 }, { 6, 47, 1, 0, 32767 }, { 4, 31, 10, 0, 2097152 },   /* fit gain: inertia ratio, command smoothing, friction compensation, 2DOF bits (on), in-position range */
     { 0, 13, 500, 0, 500 }, { 5, 13, 0, 0, 20000 }, { 5, 31, 0, 0, 127 }, { 6, 28, 0, 0, 1 },   /* 0.13, 5.13: limits the trial run protects; 6.28: block operation */
     /* 4.00-4.07 inputs SI1-SI8, 4.10-4.13 outputs SO1-SO4: function codes for torque, velocity, position, one byte each */
     { 4, 0, 0x030303, 0, 0xFFFFFF }, { 4, 1, 0x818181, 0, 0xFFFFFF }, { 4, 2, 0x828282, 0, 0xFFFFFF }, { 4, 3, 0x040404, 0, 0xFFFFFF },

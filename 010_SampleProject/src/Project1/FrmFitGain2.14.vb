@@ -110,6 +110,8 @@ Partial Friend Class FrmFitGain2
         ' Step 2 lists only the command formats of kind m_CmdFormatKindHukaSuitei. If none exist,
         ' the table has no rows.
         Dim StepIndexTbl As New List(Of Integer)
+        ' The designer gives these three grids no columns: name, value, unit, key, format (and scale)
+        dgvStep2_Index.ColumnCount = 5 : dgvStep4_Index.ColumnCount = 6 : dgvStep5_Index.ColumnCount = 7
         For i As Integer = 0 To GLB_RealtimeAutoTuningCommandFormatCount - 1
             If GLB_RealtimeAutoTuningCommandFormat(i).Kind = m_CmdFormatKindHukaSuitei Then
                 StepIndexTbl.Add(i)
