@@ -598,6 +598,7 @@ Public Class StreamWriterEx
 
     Public Sub New(ByVal path As String, ByVal append As Boolean, encoding As System.Text.Encoding)
         MyBase.New(path, append, encoding)
+        NewLine = ControlChars.CrLf ' the line end StreamReaderEx takes (Mono's default is LF)
     End Sub
 
     ''' <summary>

@@ -384,6 +384,7 @@ Friend Class FrmAxis
             End If
             GLB_OK = -1
             KeepCh = True
+            Me.Enabled = True ' a disabled form ignores Close under Mono
             Me.Close()
 
             Exit Sub

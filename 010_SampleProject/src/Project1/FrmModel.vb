@@ -154,6 +154,7 @@ Friend Class FrmModel
             com.GLB_Port = 0
             com.GLB_Baud = 0    '2009.02
             com.COM_Close()
+            Panaterm.SetHeartBeat(False) ' the port is closed: no heartbeat writes "Connected"
 
             'メニューの初期化
             If UTY_IsLoad("FrmMenu") Then FrmMenu.SetEnable()

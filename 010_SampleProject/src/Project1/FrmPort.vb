@@ -153,6 +153,7 @@ Private Sub Ok232(ByRef fClose As Boolean) '(Ok:ui)
 		GLB_OK = -1
         Panaterm.UpdCaption()
 		fClose = True
+		Me.Enabled = True ' a disabled form ignores Close under Mono
 		Me.Close()
         Exit Sub
 
@@ -204,6 +205,7 @@ Private Sub Ok485(ByRef fClose As Boolean) '(Ok:ui)
 		If GLB_OK Then
 			GLB_OK = -1
 			fClose = True
+			Me.Enabled = True ' a disabled form ignores Close under Mono
 			Me.Close()
 		Else
 			Call COM_Close()
@@ -229,6 +231,7 @@ Private Sub OkFile(ByRef fClose As Boolean) '(Ok:ui)
         GLB_OK = -1
         Call COM_Close()
         fClose = True
+        Me.Enabled = True ' a disabled form ignores Close under Mono
         Me.Close()
     End If
 End Sub

@@ -53,6 +53,7 @@ Partial Friend Class Panaterm
             End If
             '新しいcountにメニューとパスを格納
             GLB_ToolMenu(GLB_ToolMenuCount).Menu = strMnu
+            MnuTool(GLB_ToolMenuCount).Text = strMnu
 
             If strPath <> "" Then
                 If InStr(strPath, "%") > 0 Then
@@ -91,10 +92,10 @@ Partial Friend Class Panaterm
                     End If
                 End If
 
-                ' A path with no drive colon is taken as relative to the application folder. This
-                ' runs after expansion, so a variable that yields an absolute path is kept as it
-                ' is.
-                If InStr(strPath, ":") <= 0 Then
+                ' A path with no drive colon and no root is taken as relative to the application
+                ' folder. This runs after expansion, so a variable that yields an absolute path is
+                ' kept as it is.
+                If InStr(strPath, ":") <= 0 And Not System.IO.Path.IsPathRooted(strPath) Then
                     strPath = UTY_AppFullPath(strPath).ToString
                 End If
 
@@ -115,6 +116,9 @@ Partial Friend Class Panaterm
 
         Next
         ComHeartBeat.Enabled = False
+        ' Mono undoes a child's merged menus only when no MDI child at all is left, and the hidden
+        ' function launcher (FrmMenu) stays one: undo them when no shown child is left.
+        AddHandler Controls.OfType(Of MdiClient)().First().ControlRemoved, Sub() If ActiveMdiChild Is Nothing Then ToolStripManager.RevertMerge(MainMenu1)
 
         GLB_PopStepInEEP.Initialize()
 
@@ -471,6 +475,9 @@ Partial Friend Class Panaterm
             Case "MenuHyouji"
                 _MnuHyouji_Oya_0.DropDownItems.AddRange(New ToolStripItem() {item})
             Case "MenuHelp"
+                ' An open form's help item is still held by that form's own Help menu: Mono's Add
+                ' leaves it there (drawn there, hidden) unless it is taken out first.
+                If item.GetCurrentParent() IsNot Nothing AndAlso item.GetCurrentParent() IsNot MnuHelp.DropDown Then item.GetCurrentParent().Items.Remove(item)
                 MnuHelp.DropDownItems.AddRange(New ToolStripItem() {item})
             Case "MenuTool"
                 MnuTool_Oya.DropDownItems.AddRange(New ToolStripItem() {item})

@@ -116,6 +116,7 @@ Partial Friend Class Panaterm
             Me._MnuCulture_0.Text = OwnerFormResource.GetString("_MnuCulture_0.Text", GLB15.culture)
             Me._MnuCulture_1.Text = OwnerFormResource.GetString("_MnuCulture_1.Text", GLB15.culture)
             Me._MnuCulture_2.Text = OwnerFormResource.GetString("_MnuCulture_2.Text", GLB15.culture)
+            Me._MnuCulture_3.Text = OwnerFormResource.GetString("_MnuCulture_3.Text", GLB15.culture)
 
             Me._MnuHyouji_Oya_0.Text = OwnerFormResource.GetString("_MnuHyouji_Oya_0.Text", GLB15.culture)
             Me._MnuHyouji_0.Text = OwnerFormResource.GetString("_MnuHyouji_0.Text", GLB15.culture)
