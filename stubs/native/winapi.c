@@ -1,7 +1,8 @@
 /* Stand-in for the few kernel32, user32, gdi32 and shell32 functions that the main program
  * declares (Windows DLLs that Mono has not). Mapped by <dllmap> in the program's .exe.config.
  * Each does the same work on Linux: Sleep sleeps, GlobalMemoryStatus reads /proc/meminfo,
- * GetDeviceCaps answers from the X display, FindExecutable looks up the file's handler. */
+ * GetDeviceCaps answers the screen size from the X display and Windows' standard 96 DPI,
+ * FindExecutable looks up the file's handler. */
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>

@@ -582,7 +582,7 @@ Partial Friend Class FrmRtexCom
                                     '表示形態で処理を除ける
                                     Select Case .Cells(ColItem.Kind).Value
                                         Case KIND_COMBO
-                                            ' Rebuilds the shown text from TypeValue, so an
+                                            ' Rebuilds the shown text from oValue, so an
                                             ' unconfirmed edit in the Value cell is dropped when
                                             ' the row is left.
                                             Dim VisiVal As Integer = 0                      'データ格納位置のデータを一時格納
@@ -597,7 +597,7 @@ Partial Friend Class FrmRtexCom
                                             ' its end with Ai = Bi + 1 and Finally writes nothing.
                                             Exit Try
                                         Case KIND_SPIN
-                                            ' A spin row gets its Value reset to TypeValue, so
+                                            ' A spin row gets its Value reset to oValue, so
                                             ' leaving the row drops an unconfirmed edit.
                                             .Cells(ColItem.Value).Value = .Cells(ColItem.oValue).Value
                                             Updated = True
@@ -608,7 +608,7 @@ Partial Friend Class FrmRtexCom
                                             '入力された値を戻す
                                             Dim HexDataCell As New DataGridViewTextBoxCell
                                             ' A new text cell replaces the old one, and the typed
-                                            ' text is put back into it. When bit 16 of RegIndexNo
+                                            ' text is put back into it. When bit 16 of Attrib
                                             ' is set, the row gets the ValStyle_Init style;
                                             ' otherwise it gets ValStyle_Normal.
                                             .Cells(ColItem.Value) = HexDataCell
@@ -654,10 +654,10 @@ Partial Friend Class FrmRtexCom
                             If .Cells(ColItem.Enable).Value = pEditEnable Then
                                 Select Case .Cells(ColItem.Kind).Value
                                     Case KIND_COMBO
-                                        ' Bit-type combo rows change only bit SrcBitNo of the
+                                        ' Bit-type combo rows change only the Bit column's bit of the
                                         ' parameter through SetParaBit. The other bits of the
                                         ' stored value are kept. Other combo rows replace the
-                                        ' whole value with TypeValue.
+                                        ' whole value with oValue.
                                         If .Cells(ColItem.Type).Value = TYPE_BIT Then
                                             If .Cells(ColItem.oValue).Value = BitSet.bitON Then
                                                 GLB_user_data(ControlAssort, ControlNo) = SetParaBit(ControlAssort, ControlNo, CType(.Cells(ColItem.Bit).Value, Integer), BitSet.bitON)
@@ -669,7 +669,7 @@ Partial Friend Class FrmRtexCom
                                         End If
                                     Case Else
                                         ' Spin and code rows store the shown Value, converted with
-                                        ' RealValue through GetTruthValue.
+                                        ' Scale through GetTruthValue.
                                         GLB_user_data(ControlAssort, ControlNo) = GetTruthValue(CType(.Cells(ColItem.Value).Value, Double), CType(.Cells(ColItem.Scale).Value, Double))
                                 End Select
                             End If

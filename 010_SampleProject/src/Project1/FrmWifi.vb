@@ -7,7 +7,6 @@ Namespace Project1
 ''' each item in the parameter menu.
 ''' </summary>
 Friend Class FrmWifi
-    Inherits System.Windows.Forms.Form
 
     '項目：種類、送信するパラメータ番号（GLB_WifiParaX 内）
     Private ReadOnly m_Items As com.WifiParaIndex() = {com.WifiParaIndex.idxSSID, com.WifiParaIndex.idxSpec, com.WifiParaIndex.idxCountryCode,
@@ -17,27 +16,13 @@ Friend Class FrmWifi
 
     Private txtValue() As TextBox
     Private m_OldValue() As String
-    Private WithEvents CmdOk As Button
-    Private WithEvents CmdCancel As Button
 
     Public Sub New()
         MyBase.New()
-        Dim tlp As New TableLayoutPanel
+        InitializeComponent()
         Dim n As Integer = m_Items.Length
-
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.AutoSize = True
-        Me.AutoSizeMode = AutoSizeMode.GrowAndShrink
         Me.Text = Panaterm._MnuSeTtei_6.Text
-
-        tlp.AutoSize = True
-        tlp.ColumnCount = 2
         tlp.RowCount = n + 1
-        tlp.Dock = DockStyle.Fill
         ReDim txtValue(n - 1)
         ReDim m_OldValue(n - 1)
         For i As Integer = 0 To n - 1
@@ -50,18 +35,7 @@ Friend Class FrmWifi
             tlp.Controls.Add(lbl, 0, i)
             tlp.Controls.Add(txtValue(i), 1, i)
         Next
-        CmdOk = New Button
-        CmdOk.Text = "OK"
-        CmdCancel = New Button
-        CmdCancel.Text = rm.GetString("Cancel")
-        Dim pnl As New FlowLayoutPanel
-        pnl.AutoSize = True
-        pnl.Controls.Add(CmdOk)
-        pnl.Controls.Add(CmdCancel)
         tlp.Controls.Add(pnl, 1, n)
-        Me.Controls.Add(tlp)
-        Me.AcceptButton = CmdOk
-        Me.CancelButton = CmdCancel
     End Sub
 
     Private Sub FrmWifi_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
@@ -84,7 +58,7 @@ Friend Class FrmWifi
                 If txtValue(i).Text <> m_OldValue(i) Then
                     For Each no As Short In m_ParaNo(i)
                         If Not MSDA_cmd.MSDA_SendWifiPara(m_Items(i), no, txtValue(i).Text) Then
-                            MsgBox(rm.GetString("FrmNickNameSetting_FrmNickNameSetting_CmdOk_Click_NG_Msg"), vbOKOnly, Me.Text)
+                            MsgBox(rm.GetString("FrmWifi_FrmWifi_AmpInfo_Write_error"), vbOKOnly, Me.Text)
                             Exit Sub
                         End If
                     Next
@@ -93,7 +67,7 @@ Friend Class FrmWifi
             Next
         Catch ex As Exception
             '入力の形式が違う（IP アドレスの区切り等）
-            MsgBox(rm.GetString("FrmNickNameSetting_FrmNickNameSetting_CmdOk_Click_NG_Msg"), vbOKOnly, Me.Text)
+            MsgBox(rm.GetString("FrmWifi_FrmWifi_AmpInfo_Write_error"), vbOKOnly, Me.Text)
             Exit Sub
         End Try
         Me.DialogResult = DialogResult.OK

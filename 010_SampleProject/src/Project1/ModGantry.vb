@@ -43,7 +43,6 @@ Module ModGantry
     ''' (the object monitor definitions, which MnuHyouji_Click_Gantry_DispChk has loaded).
     ''' </summary>
     Public Sub InitGantry()
-        Dim wpfApplication As Object = App
         Dim manager As Global.Gantry.Model.GantryManager = Global.Gantry.Model.GantryManager.Instance
         manager.PANATERMReadGantryInformation = AddressOf ReadGantryInformation
         manager.ObjectsConfigs = CreateObjectsConfigs()

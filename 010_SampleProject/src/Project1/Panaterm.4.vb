@@ -11,6 +11,10 @@ Partial Friend Class Panaterm
     Public WithEvents _MnuHyouji_Oya_0 As System.Windows.Forms.ToolStripMenuItem
 
     Private Const ExtInputSignal_Limit As Integer = 32
+    ''' <summary>
+    ''' The single-turn and multi-turn indices are neighbours, 9 and 10.
+    ''' </summary>
+    Private Const MonitorIndex_SingleTurn As Integer = 9
     Private Const MonitorIndex_MultiTurn As Integer = 10
     '------------------------------------------------------------------
     '   Menu表示 不許可設定

@@ -19,11 +19,6 @@ Namespace Project1
     Public CDHelpFont As System.Windows.Forms.FontDialog
     Public CDHelpColor As System.Windows.Forms.ColorDialog
     Public CDHelpPrint As System.Windows.Forms.PrintDialog
-    ''' <summary>
-    ''' A Windows Forms Timer raises Tick on the UI thread, and only while that thread pumps
-    ''' messages. A long blocking call in any handler delays the heartbeat and every other timer on
-    ''' this form.
-    ''' </summary>
     Friend WithEvents MnuMelbetecHelp As System.Windows.Forms.ToolStripMenuItem
 
 #End Region
@@ -31,10 +26,6 @@ Namespace Project1
     Private FrmWelvarexActive As Boolean
     Private PVT_WelcomeProc As System.Diagnostics.Process
     Private PVT_InfoProc As System.Diagnostics.Process
-    ''' <summary>
-    ''' The single-turn and multi-turn indices are neighbours, 9 and 10.
-    ''' </summary>
-    Private Const MonitorIndex_SingleTurn As Integer = 9
 
     ''' <summary>
     ''' Without a CharSet, the marshaller uses ANSI strings and binds FindExecutableA. The API takes

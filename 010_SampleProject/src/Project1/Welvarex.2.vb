@@ -53,7 +53,7 @@ Partial Friend Class Panaterm
             End If
             '新しいcountにメニューとパスを格納
             GLB_ToolMenu(GLB_ToolMenuCount).Menu = strMnu
-            MnuTool(GLB_ToolMenuCount).Text = strMnu
+            If strMnu <> "" Then MnuTool(GLB_ToolMenuCount).Text = strMnu
 
             If strPath <> "" Then
                 If InStr(strPath, "%") > 0 Then
@@ -116,9 +116,7 @@ Partial Friend Class Panaterm
 
         Next
         ComHeartBeat.Enabled = False
-        ' Mono undoes a child's merged menus only when no MDI child at all is left, and the hidden
-        ' function launcher (FrmMenu) stays one: undo them when no shown child is left.
-        AddHandler Controls.OfType(Of MdiClient)().First().ControlRemoved, Sub() If ActiveMdiChild Is Nothing Then ToolStripManager.RevertMerge(MainMenu1)
+        AddHandler Controls.OfType(Of MdiClient)().First().ControlRemoved, AddressOf MdiChildRemoved
 
         GLB_PopStepInEEP.Initialize()
 
@@ -457,6 +455,17 @@ Partial Friend Class Panaterm
         Call FrmMenu.SetVisibleRS232(ret)
 
     End Sub
+    ''' <summary>
+    ''' Mono undoes a child's merged menus only when no MDI child at all is left, and the hidden
+    ''' function launcher (FrmMenu) stays one: they are undone here when no shown child is left.
+    ''' </summary>
+    Private Sub MdiChildRemoved(ByVal sender As Object, ByVal e As ControlEventArgs)
+        Try
+            If ActiveMdiChild Is Nothing Then ToolStripManager.RevertMerge(MainMenu1)
+        Catch ex As ArgumentNullException ' Mono throws where nothing is merged
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Hidden items are simply not added and nothing is removed here, so the caller empties the
     ''' parent first. An unknown key adds nothing.

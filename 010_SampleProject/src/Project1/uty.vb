@@ -204,27 +204,41 @@ Module uty
         End Try
     End Function
 
-    ''' <summary>A value shown in decimal, hex ("h") or binary ("b") read back as a number.</summary>
-    Private Function ParseValue(ByVal Text As String) As Long
+    ''' <summary>The bit pattern of the object type of row Index of GLB_GP_Para ("I32": 32 bits); a type with no width keeps 64.</summary>
+    Private Function TypeMask(ByVal Index As Integer) As Long
+        Dim Bits As Integer = CInt(Val(Mid(GLB_GP_Para(Index).Type, 2)))
+        Return If(Bits > 0 AndAlso Bits < 64, (1L << Bits) - 1, -1L)
+    End Function
+
+    ''' <summary>A value shown in decimal, hex ("h") or binary ("b") read back as a number of the type of row Index.</summary>
+    Private Function ParseValue(ByVal Text As String, ByVal Index As Integer) As Long
+        Dim Value As Long
         Text = Trim(Text)
-        If Text.EndsWith("h", StringComparison.OrdinalIgnoreCase) Then Return Convert.ToInt64(Text.TrimEnd("h"c, "H"c), 16)
-        If Text.EndsWith("b", StringComparison.OrdinalIgnoreCase) Then Return Convert.ToInt64(Text.TrimEnd("b"c, "B"c), 2)
-        Return CLng(Val(Text))
+        If Text.EndsWith("h", StringComparison.OrdinalIgnoreCase) Then
+            Value = Convert.ToInt64(Text.TrimEnd("h"c, "H"c), 16)
+        ElseIf Text.EndsWith("b", StringComparison.OrdinalIgnoreCase) Then
+            Value = Convert.ToInt64(Text.TrimEnd("b"c, "B"c), 2)
+        Else
+            Return CLng(Val(Text))
+        End If
+        ' Hex and binary text is the type's bit pattern: a signed type (I..) takes its top bit as the sign.
+        If Left(GLB_GP_Para(Index).Type, 1) = "I" AndAlso (Value And Not (TypeMask(Index) >> 1)) <> 0 Then Value = Value Or Not TypeMask(Index)
+        Return Value
     End Function
 
     ''' <summary>Object value Text (row Index of GLB_GP_Para) shown in decimal.</summary>
     Public Function UTY_ExchgDec(ByVal Text As String, ByVal Index As Integer) As String
-        Return CStr(ParseValue(Text))
+        Return CStr(ParseValue(Text, Index))
     End Function
 
-    ''' <summary>Object value Text shown in hex, with the suffix "h" when Suffix.</summary>
+    ''' <summary>Object value Text shown in hex, as wide as its type, with the suffix "h" when Suffix.</summary>
     Public Function UTY_ExchgHex(ByVal Text As String, ByVal Index As Integer, Optional ByVal Suffix As Boolean = False) As String
-        Return Hex(ParseValue(Text)) & If(Suffix, "h", "")
+        Return Hex(ParseValue(Text, Index) And TypeMask(Index)) & If(Suffix, "h", "")
     End Function
 
-    ''' <summary>Object value Text shown in binary, with the suffix "b" when Suffix.</summary>
+    ''' <summary>Object value Text shown in binary, as wide as its type, with the suffix "b" when Suffix.</summary>
     Public Function UTY_ExchgBit(ByVal Text As String, ByVal Index As Integer, Optional ByVal Suffix As Boolean = False) As String
-        Return Convert.ToString(ParseValue(Text), 2) & If(Suffix, "b", "")
+        Return Convert.ToString(ParseValue(Text, Index) And TypeMask(Index), 2) & If(Suffix, "b", "")
     End Function
 
     ''' <summary>The text that the drive pads with "*": the padding removed.</summary>
