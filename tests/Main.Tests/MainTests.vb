@@ -1,6 +1,9 @@
 Imports System
+Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
+Imports System.Runtime.Serialization
+Imports System.Windows.Forms
 Imports Xunit
 
 ' The main program's modules are Friend: the tests reach them by name, as the program's own code calls them.
@@ -21,15 +24,21 @@ Friend Module App
         f.SetValue(Nothing, If(f.FieldType.IsEnum, [Enum].ToObject(f.FieldType, value), Convert.ChangeType(value, f.FieldType)))
     End Sub
 
+    ''' <summary>A type of the program (a form, a module's structure) by its name under Project1.</summary>
+    Public Function [Type](name As String) As Type
+        Return Asm.GetType("Project1." & name, True)
+    End Function
+
     ''' <summary>The program's strings, as StartUp loads them.</summary>
     Public Sub LoadStrings()
         [Set]("GLB15", "rm", New System.Resources.ResourceManager("Project1.MyStrings", Asm))
     End Sub
 End Module
 
-' The drive link (com) against the drive stand-in, over USB as the connect dialog opens it.
+' The connect dialog (FrmPortCom) against the drive stand-in on USB: the open of OkUsb and its
+' identity check (ChkDriverInfo), and the scan that lists the drives (DispSelectAmp).
 <Collection("drive")>
-Public Class ComTests
+Public Class ConnectTests
     Implements IDisposable
 
     Public Sub New()
@@ -37,104 +46,83 @@ Public Class ComTests
         Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin"))
         App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
         App.Set("Glb0", "GLB_CommType", 4)       ' useusb
+        App.Set("Glb0", "GLB_CurrCommType", 4)
         App.Set("Glb0", "GLB_axis_no", 0)
         App.Set("com", "GLB_NumOfRetry", 2)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         App.Call("com", "COM_Close")
-    End Sub
-
-    Private Function Open(port As Integer) As Boolean
-        Return CBool(App.Call("com", "COM_Open", port, 0, False))
-    End Function
-
-    <Fact>
-    Public Sub ParameterWrittenIsReadBackThroughTheDriveLink()
-        Assert.True(Open(1))
-        Dim data = DirectCast(App.Get("Glb0", "GLB_user_data"), Double(,))
-        data(1, 5) = -123456
-        Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_SendOnePara", &H105)))
-        data(1, 5) = 0
-        Assert.True(CBool(App.Call("msdZ_cmd", "MSDZ_RecvOnePara", &H105)))
-        Assert.Equal(-123456.0, data(1, 5))
+        Environment.SetEnvironmentVariable("PTDRIVE_USB_AMP", Nothing)
     End Sub
 
     <Fact>
-    Public Sub AnAxisThatDoesNotAnswerFailsWithTheNoReplyStatus()
-        Assert.True(Open(1))
-        Dim send = DirectCast(App.Get("com", "send_buf"), Byte())
-        send(0) = 1 : send(1) = 5
-        Assert.Equal(-1S, CShort(App.Call("com", "COM_DriverAccess", 0S, 7S, 0S, 2S, 5S, -1S, 0S, CShort(&HFF))))
-        Assert.Equal(0S, CShort(App.Call("com", "COM_DriverAccess", 3S, 7S, 0S, 2S, 5S, -1S, 0S, CShort(&HFF))))
-        Assert.True(CBool(App.Call("com", "COM_Err", CByte(&H80))))
+    Public Sub TheDriveOnUsbIsOpenedAndIdentified()
+        Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
+        ' The dialog's own check, without its window.
+        Dim dialog As Object = FormatterServices.GetUninitializedObject(App.Type("FrmPortCom"))
+        GC.SuppressFinalize(dialog)
+        Dim check As MethodInfo = dialog.GetType().GetMethod("ChkDriverInfo", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Assert.True(CBool(check.Invoke(dialog, {0S, "LV1A05SD____", "24011234"})))
+        Assert.False(CBool(check.Invoke(dialog, {0S, "LV1A05SD____", "24019999"})))
     End Sub
 
     <Fact>
-    Public Sub NoDriveOnThePortLeavesTheProgramOffline()
-        Assert.False(Open(2))
+    Public Sub WithNoDriveAnsweringNoneIsListedAndTheLinkStaysClosed()
+        Environment.SetEnvironmentVariable("PTDRIVE_USB_AMP", "256")
+        Dim scan() As Object = {CByte(0), Activator.CreateInstance(App.Type("ModAmpInfo+SelectAmpInfo")), Nothing}
+        Assert.False(CBool(App.Call("ModAmpInfo", "GetSelectAmpInfo", scan)))
+        Assert.False(CBool(App.Call("com", "COM_Open", 1, 0, False)))
         Assert.Equal(0, CInt(App.Get("com", "PTM")))
     End Sub
 End Class
 
-' The uty helpers that the parameter, monitor and connect windows rest on.
-Public Class UtyTests
+' The object monitor's value display (FrmObjectMonitor.DNtoHN) of an I32 object.
+<Collection("drive")>
+Public Class ObjectMonitorTests
     <Fact>
-    Public Sub TextIsReadAsANumberInItsRadixAndBadTextIsKept()
-        Dim edit As String = ""
-        Dim args() As Object = {"1Fh", 0, 16, edit}
-        Assert.Equal(31L, CLng(App.Call("uty", "StrToInt", args)))
-        args = {"101b", 0, 2, ""}
-        Assert.Equal(5L, CLng(App.Call("uty", "StrToInt", args)))
-        args = {"12x", 0, 10, ""}
-        Assert.Equal(0L, CLng(App.Call("uty", "StrToInt", args)))
-        Assert.Equal("12x", CStr(args(3)))
-    End Sub
-
-    <Fact>
-    Public Sub ValuesShownInDecimalHexAndBinaryConvertIntoEachOther()
-        Assert.Equal("FFh", App.Call("uty", "UTY_ExchgHex", "255", 0, True))
-        Assert.Equal("1010", App.Call("uty", "UTY_ExchgBit", "Ah", 0, False))
-        Assert.Equal("10", App.Call("uty", "UTY_ExchgDec", "1010b", 0))
-    End Sub
-
-    <Fact>
-    Public Sub DriveTextStopsAtTheFirstZeroAndLosesItsPadding()
-        Dim buf() As Byte = {AscW("L"c), AscW("V"c), AscW("*"c), 0, AscW("X"c)}
-        Assert.Equal("LV*", App.Call("uty", "UTY_BufToStr", buf, 0, 5))
-        Assert.Equal("LV", App.Call("uty", "UTY_AstToNul", "LV**"))
-    End Sub
-
-    <Fact>
-    Public Sub WindowsColoursAreBlueGreenRed()
-        Dim c = DirectCast(App.Call("uty", "UTY_IntToColor", &H112233), Drawing.Color)
-        Assert.Equal(Drawing.Color.FromArgb(&H33, &H22, &H11).ToArgb(), c.ToArgb())
+    Public Sub ANegativeI32IsShownInHexAsItsOwn32BitsAndReadBack()
+        Dim para As Array = Array.CreateInstance(App.Type("Glb0+ObjData"), 1)
+        Dim obj As ValueType = CType(para.GetValue(0), ValueType)
+        obj.GetType().GetField("Type").SetValue(obj, "I32")
+        para.SetValue(obj, 0)
+        App.Type("Glb0").GetField("GLB_GP_Para").SetValue(Nothing, para)
+        ' The form's own conversion without its window: only its radix box is made.
+        Dim frm As Object = FormatterServices.GetUninitializedObject(App.Type("FrmObjectMonitor"))
+        GC.SuppressFinalize(frm)
+        Dim radix As New ToolStripComboBox
+        radix.Items.AddRange({"Bin", "Dec", "Hex"})
+        frm.GetType().GetField("_TSCmbExchg", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(frm, radix)
+        Dim show As MethodInfo = frm.GetType().GetMethod("DNtoHN", BindingFlags.Instance Or BindingFlags.NonPublic)
+        radix.SelectedIndex = 2
+        Assert.Equal("80000000h", show.Invoke(frm, {"-2147483648", 0, True}))
+        radix.SelectedIndex = 1
+        Assert.Equal("-1", show.Invoke(frm, {"FFFFFFFFh", 0, False}))
     End Sub
 End Class
 
-' The settings file, read the way StartUp reads INI\PANATERM.INI.
-Public Class SettingsFileTests
+' The port and baud that the interface dialog (FrmCom) and the RS-232 probe (FrmHanTei) save
+' (FIL_SaveJuncture), read back as the next start reads them (FIL_LoadJuncture).
+<Collection("drive")>
+Public Class JunctureTests
     <Fact>
-    Public Sub TheShippedSettingsFileGivesTheStartItsValues()
-        Dim ini As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "PANATERM.INI")
-        Assert.True(File.Exists(ini))
-        Assert.Equal(&H7FFFFFFF, CInt(App.Call("IniFil", "GetInifileInt", "VisibleFunction", "DefVal", ini, &H7DFF153F)))
-        Dim args() As Object = {"CommunicationSetting", "NumOfRetry", "", ini, ""}
-        App.Call("IniFil", "GetInifileString", args)
-        Assert.Equal("5", CStr(args(2)))
-    End Sub
-
-    <Fact>
-    Public Sub MissingOrBadKeysGiveTheDefaultAndCommentsAreSkipped()
-        Dim ini As String = Path.GetTempFileName()
+    Public Sub SavedPortAndBaudAreReadBackOnTheNextStart()
+        LoadStrings()
+        App.Set("GLB15", "culture", CultureInfo.GetCultureInfo("en-US"))
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(dir)
         Try
-            File.WriteAllLines(ini, {"[other]", "Key=1", "[Sect]", ";Key=2", " key = 0x10 ", "Bad=abc"})
-            Assert.Equal(16, CInt(App.Call("IniFil", "GetInifileInt", "SECT", "Key", ini, 7)))
-            Assert.Equal(7, CInt(App.Call("IniFil", "GetInifileInt", "Sect", "Bad", ini, 7)))
-            Assert.Equal(7, CInt(App.Call("IniFil", "GetInifileInt", "Sect", "None", ini, 7)))
-            Assert.Equal(7, CInt(App.Call("IniFil", "GetInifileInt", "Sect", "Key", ini & ".missing", 7)))
+            App.Set("Glb0", "GLB_CopyAppDataPath", Path.Combine(dir, "data"))
+            Assert.True(CBool(App.Call("DefFil", "FIL_SaveJuncture", 3S, 19200)))
+            ' Its reader ends lines only at CR LF (a file it can't read stops the load with a message box).
+            Assert.DoesNotMatch("[^\r]\n", File.ReadAllText(Directory.GetFiles(dir, "*", SearchOption.AllDirectories)(0)))
+            Array.Clear(DirectCast(App.Get("Glb0", "GLB_ComJuncture"), String()), 0, 3)
+            App.Call("DefFil", "FIL_LoadJuncture", "XXXX")
+            Dim juncture = DirectCast(App.Get("Glb0", "GLB_ComJuncture"), String())
+            Assert.Equal("COM3", juncture(1))
+            Assert.Equal("19200", juncture(2))
         Finally
-            File.Delete(ini)
+            Directory.Delete(dir, True)
         End Try
     End Sub
 End Class

@@ -265,7 +265,7 @@ ResumeRead:
                     Case "FULL CLOSE ENABLE MODE"
                         GetFCE_MODE(ReadStr, DataNum, False)
                     Case "JUNCTURE"
-                        GetJuncture(ReadStr, DataNum, False)
+                        GetJuncture(ReadStr, DataNum, True) ' with False it would empty the port and baud just read
                     Case "IPADDRESS"
                         GetIoTIPAddress(ReadStr, DataNum, False)
                     Case "SERIES CODE"

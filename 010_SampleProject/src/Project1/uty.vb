@@ -193,11 +193,11 @@ Module uty
         Return Math.Max(Min, Math.Min(Max, Math.Round(Value)))
     End Function
 
-    ''' <summary>Text read as a number in Radix (2, 16, else 10); text that is no number gives 0 and is put in EditBuf.</summary>
+    ''' <summary>Text read as a number in Radix (2, 16, else 10) of the type of row Index of GLB_GP_Para; text that is no number gives 0 and is put in EditBuf.</summary>
     Public Function StrToInt(ByVal Text As String, ByVal Index As Integer, ByVal Radix As Integer, ByRef EditBuf As String) As Long
         Text = Trim(Text).TrimEnd("h"c, "H"c, "b"c, "B"c)
         Try
-            Return If(Radix = 2 OrElse Radix = 16, Convert.ToInt64(Text, Radix), CLng(Text))
+            Return If(Radix = 2 OrElse Radix = 16, Signed(Convert.ToInt64(Text, Radix), Index), CLng(Text))
         Catch ex As Exception When TypeOf ex Is FormatException OrElse TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
             EditBuf = Text
             Return 0
@@ -221,8 +221,12 @@ Module uty
         Else
             Return CLng(Val(Text))
         End If
-        ' Hex and binary text is the type's bit pattern: a signed type (I..) takes its top bit as the sign.
-        If Left(GLB_GP_Para(Index).Type, 1) = "I" AndAlso (Value And Not (TypeMask(Index) >> 1)) <> 0 Then Value = Value Or Not TypeMask(Index)
+        Return Signed(Value, Index)
+    End Function
+
+    ''' <summary>A bit pattern (hex or binary text) as a number of the type of row Index: a signed type (I..) takes its top bit as the sign.</summary>
+    Private Function Signed(ByVal Value As Long, ByVal Index As Integer) As Long
+        If Left(GLB_GP_Para(Index).Type, 1) = "I" AndAlso (Value And Not (TypeMask(Index) >> 1)) <> 0 Then Return Value Or Not TypeMask(Index)
         Return Value
     End Function
 
