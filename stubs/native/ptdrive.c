@@ -9,15 +9,21 @@
  *   written, an EEPROM copy that an EEPROM write keeps (saved to $PTDRIVE_EEPROM, default
  *   ~/.ptdrive-eeprom.bin, loaded at power-on; factory values when there is none), the current
  *   alarm and alarm history, the execution-right lock, the extended status items, the I/O state,
- *   the graph settings and trigger, and the positioning tables (steps, 16- and 32-bit values).
+ *   the graph settings and trigger, the positioning tables (steps, 16- and 32-bit values), the
+ *   motor's position under step, jog and Z-phase search, a restart, the analog input offsets,
+ *   frequency response measurement, the factors that keep the motor from turning and the monitor
+ *   values of the speed cycle that the graph samples.
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
  * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
+ * PTDRIVE_USB_AMP2=<amp number> puts a second drive of the same model on USB (a gantry's other
+ * axis): serial number one higher, its own parameter memory and EEPROM file ($PTDRIVE_EEPROM.2).
  * USB request [N, axis, mode<<4|cmd, data(N)...], reply [len, axis, mode<<4|cmd, payload(len)...]
  * whose last payload byte is the status. */
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
+#include <time.h>
 
 #define ER_OK 0u
 #define ER_BAD_PARAM 0xE0000001u
@@ -36,7 +42,7 @@ static const uint8_t AMP_SERIAL[4] = { 24, 1, 0xD2, 0x04 };  /* year, month, num
 static const uint8_t MOT_SERIAL[4] = { 24, 2, 0x64, 0x00 };
 static const uint8_t VER[3][2] = { { 0x10, 0x10 }, { 0x10, 0x00 }, { 0x10, 0x00 } };  /* 1.10, 1.00, 1.00 */
 static const char EXT_VER[] = "1.10";
-static const float MOT_CONST[2] = { 0.14f, 0.19f };   /* rotor inertia (x10^-4 kg m2), torque constant (N m/A) */
+static const float MOT_CONST[2] = { 0.14e-4f, 0.19f };   /* rotor inertia (kg m2), rated torque (N m) */
 
 /* The series' parameters with their factory value and range: class, number, value, min, max. */
 static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
@@ -55,6 +61,17 @@ static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 60, 4, 0, -2147483647, 2147483647 }, { 60, 5, 0, -2147483647, 2147483647 }, { 60, 6, 0, -2147483647, 2147483647 }, { 60, 7, 0, -2147483647, 2147483647 },
     /* 7.20-7.22 RTEX communication cycle, command update ratio, function extension; 7.24 monitor command code (RtexMonitor.XLS) */
     { 7, 20, 0, 0, 1 }, { 7, 21, 1, 1, 2 }, { 7, 22, 0, 0, 32767 }, { 7, 24, 0, 0, 255 },
+    /* 3.23, 3.26, 6.15, 9.00-9.49, 16.03: the motor data motor auto setup reads (MotorAutoSetup.XLS [Parameters]) */
+    { 3, 23, 0, 0, 1 }, { 3, 26, 0, 0, 3 }, { 6, 15, 10000, 1, 2147483647 }, { 9, 0, 0, 0, 3 }, { 9, 1, 0, 0, 32767 },
+    { 9, 2, 0, 0, 1 }, { 9, 3, 0, 0, 32767 }, { 9, 4, 0, 0, 32767 }, { 9, 5, 0, 0, 32767 }, { 9, 6, 0, 0, 32767 },
+    { 9, 7, 0, 0, 32767 }, { 9, 8, 0, 0, 32767 }, { 9, 9, 0, 0, 32767 }, { 9, 10, 0, 0, 32767 }, { 9, 11, 0, 0, 32767 },
+    { 9, 12, 0, 0, 32767 }, { 9, 13, 0, 0, 32767 }, { 9, 14, 0, 0, 32767 }, { 9, 20, 0, 0, 32767 }, { 9, 21, 0, 0, 32767 },
+    { 9, 30, 0, 0, 32767 }, { 9, 48, 0, 0, 32767 }, { 9, 49, 0, 0, 32767 }, { 16, 3, 0, 0, 32767 },
+    /* objects of the gantry pages (ObjectMonitor.XLS): 607Ch home offset, 6081h/6083h/6084h profile velocity,
+     * acceleration, deceleration, 6098h homing method, 6099h:01/02, 609Ah homing speeds and acceleration, 5350h-5352h */
+    { 34, 39, 0, -2147483647, 2147483647 }, { 34, 46, 10000, 0, 2147483647 }, { 34, 48, 100000, 0, 2147483647 }, { 34, 49, 100000, 0, 2147483647 },
+    { 34, 69, 35, -128, 127 }, { 34, 71, 5000, 0, 2147483647 }, { 34, 72, 1000, 0, 2147483647 }, { 34, 73, 100000, 0, 2147483647 },
+    { 35, 80, 100, 0, 500 }, { 35, 81, 100, 0, 1000 }, { 35, 82, 50, 0, 20000 },
 };
 #define NFACTORY ((int)(sizeof FACTORY / sizeof FACTORY[0]))
 
@@ -75,13 +92,17 @@ static uint8_t trigger[8];
 static uint8_t pop_step[NPOP][11];         /* position (8), packed speed, packed mode, pad */
 static int16_t pop16[NPOP];
 static int32_t pop32[NPOP];
+#define NFFT 8192
+static int16_t fft_buf[NFFT];              /* the frequency response measurement's samples */
 
+static int second;                         /* the second drive is the one addressed */
 static const char *eep_path(void)
 {
     static char p[1024];
     const char *e = getenv("PTDRIVE_EEPROM"), *h = getenv("HOME");
-    if (e && *e) return e;
-    snprintf(p, sizeof p, "%s/.ptdrive-eeprom.bin", h ? h : "/tmp");
+    if (e && *e && !second) return e;
+    if (e && *e) snprintf(p, sizeof p, "%s.2", e);
+    else snprintf(p, sizeof p, "%s/.ptdrive-eeprom%s.bin", h ? h : "/tmp", second ? "2" : "");
     return p;
 }
 
@@ -93,11 +114,22 @@ static void eep_save(void)
     fclose(f);
 }
 
+/* The alarm the drive starts with, at power-on and after a restart: $PTDRIVE_ALARM. */
+static void start_alarm(void)
+{
+    const char *a = getenv("PTDRIVE_ALARM");
+    if (a && *a) {
+        char *end;
+        alarm_main = (uint8_t)strtol(a, &end, 10);
+        alarm_sub = *end == '.' ? (uint8_t)strtol(end + 1, NULL, 10) : 0;
+        history[0] = alarm_main;
+    }
+}
+
 /* Power-on: parameters come from the EEPROM. */
 static void power_on(void)
 {
     FILE *f;
-    const char *a = getenv("PTDRIVE_ALARM");
     if (powered) return;
     powered = 1;
     mem = calloc(1, sizeof *mem);
@@ -105,12 +137,7 @@ static void power_on(void)
     if (f) { if (fread(mem->eep, sizeof mem->eep, 1, f) != 1) memset(mem->eep, 0, sizeof mem->eep); fclose(f); }
     else { int i; for (i = 0; i < NFACTORY; i++) mem->eep[FACTORY[i].c][FACTORY[i].n] = FACTORY[i].def; }
     memcpy(mem->ram, mem->eep, sizeof mem->ram);
-    if (a && *a) {
-        char *end;
-        alarm_main = (uint8_t)strtol(a, &end, 10);
-        alarm_sub = *end == '.' ? (uint8_t)strtol(end + 1, NULL, 10) : 0;
-        history[0] = alarm_main;
-    }
+    start_alarm();
 }
 
 static void put32(uint8_t *p, int32_t v) { p[0] = (uint8_t)v; p[1] = (uint8_t)(v >> 8); p[2] = (uint8_t)(v >> 16); p[3] = (uint8_t)(v >> 24); }
@@ -150,18 +177,101 @@ static void set_para(uint8_t c, uint8_t n, int32_t v) { if (!(c == 0xFF && n == 
 /* Sample k (1 ms apart) of the graph signal sig while the drive follows a 1000 r/min speed command
  * from sample 100 to 600: the speed settles with the position loop's time constant 1/Pr1.00 (0.1/s),
  * the torque command (0.1 %) follows the acceleration, the position deviation (pulses, 2^17 a turn)
- * is the speed over the loop gain. Signals 0 speed, 1 torque, 2 deviation; others stay 0. */
+ * is the speed over the loop gain. Signals 0 speed, 1 torque, 2 deviation, 3 position (pulses
+ * from sample 100); others stay 0.
+ * The monitor (command 2 mode 3) shows the sample of this cycle that the clock has reached,
+ * repeated every 1024 ms. */
 static int32_t wave_sample(int sig, int k)
 {
-    double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a = 0;
+    double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a = 0, p = 0;
     int j;
-    for (j = 100; j <= k; j++) { a = ((j < 600 ? 1000.0 : 0.0) - v) * kp / 1000.0; v += a; }
+    for (j = 100; j <= k; j++) { a = ((j < 600 ? 1000.0 : 0.0) - v) * kp / 1000.0; v += a; p += v / 60000.0 * 131072.0; }
     switch (sig) {
     case 0: return (int32_t)v;
     case 1: return (int32_t)(a * 20.0);
     case 2: return (int32_t)(v / 60.0 * 131072.0 / kp);
+    case 3: return (int32_t)p;
     }
     return 0;
+}
+
+/* Step, jog and Z-phase search (command 6 mode 4). Request byte 0 is the action: 0 end (servo
+ * off), 1 and 2 servo on, 3 CW and 5 CCW by the distance in bytes 2-5, 7 search the next Z-phase
+ * (one every ZPHASE command units), 8 stop, 9 read; bytes 6-7 the speed (r/min). A move goes on
+ * by 100 ms at its speed with each read, which reports it busy (status bit 8) until it ends; any
+ * other action ends it. Reply bytes 2-13: the position, its highest and its lowest since power-on. */
+#define ZPHASE 10000
+static int32_t step_pos, step_max, step_min, step_left, step_speed;
+static int step_servo;
+
+static void step_command(const uint8_t *req, int n, uint8_t *out, int room, uint8_t *st)
+{
+    int act = n > 0 ? req[0] : 0, move = act == 3 || act == 5 || act == 7;
+    int32_t d = (int32_t)((int64_t)step_speed * ZPHASE / 600);
+    if (move && step_servo && n >= 8) {
+        step_speed = req[6] | req[7] << 8;
+        step_left = act == 7 ? ZPHASE - (step_pos % ZPHASE + ZPHASE) % ZPHASE : act == 3 ? -get32(req + 2) : get32(req + 2);
+    }
+    if (act == 0) step_servo = 0;
+    if (act == 1 || act == 2) step_servo = 1;
+    if (!move && act != 9) step_left = 0;
+    if (act == 9 && step_left != 0) {
+        if (d < 1) d = 1;
+        d = step_left < 0 ? (step_left < -d ? -d : step_left) : (step_left > d ? d : step_left);
+        step_pos += d; step_left -= d;
+        if (step_pos > step_max) step_max = step_pos;
+        if (step_pos < step_min) step_min = step_pos;
+        if (step_left != 0) *st = 8;
+    }
+    if (room >= 14) { put32(out + 2, step_pos); put32(out + 6, step_max); put32(out + 10, step_min); }
+}
+
+/* Restart (command 1 mode 11, asked of the drive's CPUs 0 to 2): it waits for the parameters to
+ * reach the EEPROM; 0.5 s after the next EEPROM write the drive goes away for 3 s and comes back
+ * with its RAM loaded from the EEPROM, servo off, no execution right held and its start alarm. */
+static double reboot_at;                  /* -1: asked, waiting for an EEPROM write */
+static double now_s(void) { struct timespec t; clock_gettime(CLOCK_MONOTONIC, &t); return (double)t.tv_sec + t.tv_nsec / 1e9; }
+static int away(void)
+{
+    if (reboot_at <= 0 || now_s() < reboot_at) return 0;
+    if (now_s() < reboot_at + 3) return 1;
+    reboot_at = 0;
+    memcpy(mem->ram, mem->eep, sizeof mem->ram);
+    lock_held = step_servo = 0; step_left = 0;
+    start_alarm();
+    return 0;
+}
+
+/* Analog input auto-adjust (command 1 mode 12, byte 1 the input; command 3 mode 0, byte 0 the
+ * input): the input's offset parameter is set so that its idle voltage reads 0. Inputs 1-3 hold
+ * these idle voltages; their offsets are Pr4.22 (0.359 mV a unit), Pr4.25 and Pr4.28 (5.86 mV). */
+static const double AI_IDLE_V[3] = { 0.0251, -0.0123, 0.0176 }, AI_UNIT_V[3] = { 0.000359, 0.00586, 0.00586 };
+static void ai_adjust(int ch)
+{
+    if (ch >= 0 && ch < 3) mem->ram[4][22 + 3 * ch] = (int32_t)(-AI_IDLE_V[ch] / AI_UNIT_V[ch] + (AI_IDLE_V[ch] > 0 ? -0.5 : 0.5));
+}
+
+/* A frequency response measurement (command 10 mode 4, 7 bytes: kind << 4 | sampling, amplitude, offset,
+ * points). The excitation steps between offset - amplitude and offset + amplitude by a 15-bit pseudo-random
+ * sequence, one step a sample (servo period 125 us x (sampling + 1)). Kind 0 (velocity, r/min) answers the
+ * motor speed of the velocity loop, a first-order lag at Pr1.01 (0.1 Hz); the torque kinds (0.05 % of the
+ * rated torque) the speed of the motor driving a load of its own inertia with viscous friction (0.1 s).
+ * Each sample is the speed (r/min) << 1 | the excitation's bit. Requests without amplitude keep the last. */
+static void fft_start(const uint8_t *req)
+{
+    int k, kind = req[0] >> 4, lfsr = 0x7FFF, bit, pts = req[5] | req[6] << 8;
+    double T = 0.000125 * ((req[0] & 15) + 1), amp = (int16_t)(req[1] | req[2] << 8), off = (int16_t)(req[3] | req[4] << 8);
+    double u, w = 0, wc = 6.2831853 * (mem->ram[1][1] > 0 ? mem->ram[1][1] : 1) / 10.0;
+    if (amp == 0) return;
+    for (k = 0; k < pts && k < NFFT; k++) {
+        bit = ((lfsr >> 14) ^ (lfsr >> 13)) & 1;
+        lfsr = (lfsr << 1 | bit) & 0x7FFF;
+        u = off + (bit ? amp : -amp);
+        if (kind == 0) w += (u * 6.2831853 / 60 - w) * wc * T;                  /* w in rad/s */
+        else w += (u / 2000 * MOT_CONST[1] / (2 * MOT_CONST[0]) - w / 0.1) * T;
+        u = w * 60 / 6.2831853;
+        fft_buf[k] = (int16_t)((int)(u > 16383 ? 16383 : u < -16383 ? -16383 : u) * 2 | bit);
+    }
 }
 
 /* One command: req has n bytes, out gets len bytes (len >= 1, status last). */
@@ -178,7 +288,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 1: case 2: case 3: memcpy(out, VER[mode - 1], room < 2 ? room : 2); break;
         case 5: memcpy(out, AMP_MODEL, room < 12 ? room : 12); break;
         case 6: memcpy(out, MOT_MODEL, room < 12 ? room : 12); break;
-        case 10: memcpy(out, AMP_SERIAL, room < 4 ? room : 4); break;
+        case 10: memcpy(out, AMP_SERIAL, room < 4 ? room : 4); if (second && room > 2) out[2]++; break;
         case 11: memcpy(out, MOT_SERIAL, room < 4 ? room : 4); break;
         case 12: r[0] = REQ(0); r[1] = REQ(1); memcpy(r + 2, EXT_VER, strlen(EXT_VER)); memcpy(out, r, room < 8 ? room : 8); break;
         case 13: if (room >= 4 && REQ(0) < 2) memcpy(out, &MOT_CONST[REQ(0)], 4); break;
@@ -186,10 +296,23 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         break;
     case 1:
         if (mode == 7) lock_held = REQ(0) != 0;           /* execution right: this program holds it */
+        if (mode == 11 && REQ(0) == 2) reboot_at = -1;
+        if (mode == 12) ai_adjust(REQ(1));
         /* mode 13, I/O separation: byte 0 answers the servo state, off */
         break;
-    case 2:                                  /* monitors: the drive stands still, servo off */
+    case 2:                                  /* monitors: the drive runs the speed cycle of wave_sample */
         switch (mode) {
+        case 3:                                            /* 26 four-byte values, then the I/O bytes at 104 (inputs) and 112 (outputs) */
+            if (room >= 134) {
+                struct timespec t;
+                clock_gettime(CLOCK_MONOTONIC, &t);
+                i = (int)((t.tv_sec * 1000 + t.tv_nsec / 1000000) % 1024);
+                put32(out, mem->ram[0][1]);                     /* 0 control mode, 1 speed command, 2 speed, 3 torque, 4 deviation, 5 position */
+                put32(out + 4, i >= 100 && i < 600 ? 1000 : 0);
+                put32(out + 8, wave_sample(0, i)); put32(out + 12, wave_sample(1, i)); put32(out + 16, wave_sample(2, i)); put32(out + 20, wave_sample(3, i));
+                put32(out + 104, (int32_t)io_in); put32(out + 112, (int32_t)io_out);
+            }
+            break;
         case 4: if (room >= 26) { put32(out + 10, (int32_t)io_in); put32(out + 22, (int32_t)io_out); } break;
         case 5: st = 0x80; break;                          /* no pin conversion */
         case 7: if (room >= 5) { put32(out, (int32_t)io_in); out[4] = (uint8_t)mem->ram[0][1]; } break;
@@ -197,11 +320,15 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         }
         break;
     case 3:
+        if (mode == 0) ai_adjust(REQ(0));
         if (mode == 13 && REQ(0) < 8) {                    /* extended status: index 1 reads, 2 stores */
             if (REQ(0) == 2) ext_status[2].value = mem->ram[6][28];   /* block operation: Pr6.28, off from the factory */
             if (REQ(1) == 2) ext_status[REQ(0)].value = get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) });
             if (room >= 5) { out[0] = ext_status[REQ(0)].flag; put32(out + 1, ext_status[REQ(0)].value); }
         }
+        break;
+    case 6:
+        if (mode == 4) step_command(req, n, out, room, &st);
         break;
     case 7:                                  /* parameters */
         switch (mode) {
@@ -238,6 +365,10 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 3: memset(history, 0, sizeof history); break;
         case 4: case 6: alarm_main = alarm_sub = 0; break;
         case 13: if (room >= 2) out[1] = alarm_main; if (room >= 3) out[2] = alarm_sub; break;
+        case 12: if (room >= 1 && !io_in) out[0] = 2; break;   /* why the motor doesn't turn: bit 1, no servo-on input, while no input is on */
+        case 14:                                           /* alarm block: current alarm, bits, warning, 14 history records of 6 bytes from 39 */
+            if (room >= 123) { out[0] = alarm_main; out[1] = alarm_sub; for (i = 0; i < 14; i++) out[39 + 6 * i] = history[i]; }
+            break;
         }
         break;
     case 10:                                 /* auto tuning and graph */
@@ -246,6 +377,8 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 2: memcpy(trigger, req, (size_t)(n < 8 ? n : 8)); break;
         case 3: case 7: case 8: settings(graph_set[mode], sizeof graph_set[0], req, n, out, room); break;
         case 4: case 5:                                    /* 1024 samples of channel REQ(1), block REQ(0) */
+            if (mode == 4 && n == 7) { fft_start(req); break; }
+            if (mode == 5 && n == 1) { out[0] = REQ(0); for (i = 0; i < 64 && 3 + 2 * i <= room && REQ(0) * 64 + i < NFFT; i++) put16(out + 1 + 2 * i, fft_buf[REQ(0) * 64 + i]); break; }   /* its page REQ(0) */
             if (room >= 2) { out[0] = REQ(0); out[1] = REQ(1); }
             for (i = 0; i < (mode == 4 ? 64 : 32) && 2 + (mode == 4 ? 2 : 4) * (i + 1) <= room; i++) {
                 int32_t v = wave_sample(graph_set[7][REQ(1) & 3], REQ(0) * (mode == 4 ? 64 : 32) + i);
@@ -275,6 +408,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         if (mode == 10 && room >= 33) out[32] = 2;                          /* RTEX command data: byte 32 the phase, INIT (no master) */
         break;
     }
+    if (reboot_at < 0 && ((cmd == 7 && (mode == 2 || mode == 5 || mode == 15)) || (cmd == 8 && mode == 11))) reboot_at = now_s() + 0.5;
 #undef REQ
     out[len - 1] = st;
 }
@@ -286,11 +420,25 @@ static int usb_open;
 /* The amp number the drive answers on: 0, or $PTDRIVE_USB_AMP (a value outside 0-255 puts no drive on USB). */
 static int usb_amp(void) { const char *e = getenv("PTDRIVE_USB_AMP"); return e && *e ? atoi(e) : 0; }
 
+/* The second drive: its own parameter memory, made at its first connect. */
+#define USB_HANDLE2 ((intptr_t)0x5504)
+static Mem *mem2;
+static int usb_open2;
+static int usb_amp2(void) { const char *e = getenv("PTDRIVE_USB_AMP2"); return e && *e ? atoi(e) : -1; }
+
 uint32_t PTUDL_Connect(uint8_t ampNo, intptr_t *hAmp)
 {
     if (!hAmp) return ER_BAD_PARAM;
+    if (ampNo == usb_amp2() && ampNo != usb_amp()) {
+        power_on();
+        if (!mem2) { Mem *m = mem; second = 1; mem = NULL; powered = 0; power_on(); mem2 = mem; mem = m; second = 0; }
+        usb_open2 = 1;
+        *hAmp = USB_HANDLE2;
+        return ER_OK;
+    }
     if (ampNo != usb_amp()) return ER_AXIS_NOT_FOUND;  /* one drive, on one amp number */
     power_on();
+    if (away()) return ER_AXIS_NOT_FOUND;
     usb_open = 1;
     *hAmp = USB_HANDLE;
     return ER_OK;
@@ -298,17 +446,18 @@ uint32_t PTUDL_Connect(uint8_t ampNo, intptr_t *hAmp)
 
 uint32_t PTUDL_Disconnect(intptr_t h)
 {
+    if (h == USB_HANDLE2 && usb_open2) { usb_open2 = 0; return ER_OK; }
     if (h != USB_HANDLE || !usb_open) return ER_INVALID_AMPHDL;
     usb_open = 0;
     return ER_OK;
 }
 
-uint32_t PTUDL_SetTimeout(intptr_t h, uint32_t t) { (void)t; return h == USB_HANDLE && usb_open ? ER_OK : ER_INVALID_AMPHDL; }
+uint32_t PTUDL_SetTimeout(intptr_t h, uint32_t t) { (void)t; return (h == USB_HANDLE && usb_open) || (h == USB_HANDLE2 && usb_open2) ? ER_OK : ER_INVALID_AMPHDL; }
 
 static uint32_t packet(const uint8_t *snd, uint16_t sndSize, uint8_t *rcv, uint16_t rcvSize)
 {
     if (!snd || !rcv || sndSize < 3 || rcvSize < 4 || snd[0] + 3 > sndSize) return ER_BAD_PARAM;
-    if (snd[1] != 0) return ER_TIMEOUT;                  /* only axis 0 answers */
+    if (snd[1] != 0 || away()) return ER_TIMEOUT;       /* only axis 0 answers, when it is there */
     memset(rcv, 0, rcvSize);
     rcv[0] = (uint8_t)(rcvSize - 3);
     rcv[1] = snd[1];
@@ -319,6 +468,14 @@ static uint32_t packet(const uint8_t *snd, uint16_t sndSize, uint8_t *rcv, uint1
 
 uint32_t PTUDL_SndCmdAndRcvRsp(intptr_t h, uint16_t sndSize, const uint8_t *snd, uint16_t rcvSize, uint8_t *rcv)
 {
+    if (h == USB_HANDLE2 && usb_open2) {
+        Mem *m = mem;
+        uint32_t r;
+        mem = mem2; second = 1;
+        r = packet(snd, sndSize, rcv, rcvSize);
+        mem = m; second = 0;
+        return r;
+    }
     if (h != USB_HANDLE || !usb_open) return ER_INVALID_AMPHDL;
     return packet(snd, sndSize, rcv, rcvSize);
 }
@@ -432,7 +589,7 @@ int16_t PTM_RcvCmd2(int32_t h, int16_t *axis, int16_t *cmd, int16_t *mode, uint8
 {
     int len;
     if (h != 0x5503 || !ptm_open || !data || !size) return PTM_NG;
-    if (ptm_reply_len < 0) return PTM_NG;                 /* time-out */
+    if (ptm_reply_len < 0 || away()) return PTM_NG;       /* time-out */
     len = *size > 0 ? *size : 1;
     if (len > 256) len = 256;
     if (axis) *axis = (int16_t)ptm_axis;
