@@ -110,7 +110,7 @@ Public Class JunctureTests
         LoadStrings()
         App.Set("GLB15", "culture", CultureInfo.GetCultureInfo("en-US"))
         Dim dir As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(dir)
+        Directory.CreateDirectory(Path.Combine(dir, "data", "ini", "def"))
         Try
             App.Set("Glb0", "GLB_CopyAppDataPath", Path.Combine(dir, "data"))
             Assert.True(CBool(App.Call("DefFil", "FIL_SaveJuncture", 3S, 19200)))
