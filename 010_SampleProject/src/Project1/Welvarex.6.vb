@@ -167,6 +167,10 @@ Partial Friend Class Panaterm
             Me.MnuTool_7.Text = OwnerFormResource.GetString("MnuTool_7.Text", GLB15.culture)
             Me.MnuTool_8.Text = OwnerFormResource.GetString("MnuTool_8.Text", GLB15.culture)
             Me.MnuTool_9.Text = OwnerFormResource.GetString("MnuTool_9.Text", GLB15.culture)
+            ' The INI's [ToolSetting] captions stand over the resource captions, as at the start.
+            For i As Integer = 0 To GLB_ToolMenuCount
+                If GLB_ToolMenu(i).Menu <> "" Then MnuTool(i).Text = GLB_ToolMenu(i).Menu
+            Next
             Me.MnuHelp.Text = OwnerFormResource.GetString("MnuHelp.Text", GLB15.culture)
             Me.MnuDspWelcome.Text = OwnerFormResource.GetString("MnuDspWelcome.Text", GLB15.culture)
             Me.MnuToClipBoard.Text = OwnerFormResource.GetString("MnuToClipBoard.Text", GLB15.culture)
