@@ -11,13 +11,8 @@ Public Class BlockJobTests
     Private ReadOnly Eeprom As String = Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin")
 
     Public Sub New()
-        LoadStrings()
-        Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Eeprom)
-        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
-        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
-        App.Set("Glb0", "GLB_axis_no", 0)
+        UseDriveOnUsb()
         App.Set("Glb0", "GLB_ExtCmdSupported", True)
-        App.Set("com", "GLB_NumOfRetry", 2)
         Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
     End Sub
 
@@ -54,8 +49,7 @@ Public Class BlockJobTests
         Dim bin As String = AppContext.BaseDirectory
         App.Set("Glb0", "GLB_CopyAppDataPath", bin)
         App.Set("Glb0", "GLB_SeriesMei", "LV1")
-        Environment.SetEnvironmentVariable("ODBCSYSINI", Path.GetFullPath(Path.Combine(bin, "../../../../stubs/native/bin")))
-        AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", Assembly.Load("Project1"), Nothing)
+        UseXlsDriver()
         Assert.True(CBool(App.Call("CsvFil", "CSV_GetBlockEditorData", "")))
         Dim main As Object = Activator.CreateInstance(Assembly.Load("Project1").GetType("Project1.Panaterm", True), True)
         For Each op As Integer In {0, 1}

@@ -9,13 +9,8 @@ Public Class DisplayJobTests
     Implements IDisposable
 
     Public Sub New()
-        LoadStrings()
-        Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin"))
-        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
-        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
-        App.Set("Glb0", "GLB_axis_no", 0)
-        App.Set("com", "GLB_NumOfRetry", 2)
-        App.Set("Glb0", "GLB_Model", 25)        ' the series the stand-in answers as
+        UseDriveOnUsb()
+        App.Set("Glb0", "GLB_Model", 26)        ' the series the stand-in answers as (LV1.DEF5)
         Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
     End Sub
 

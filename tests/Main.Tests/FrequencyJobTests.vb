@@ -9,12 +9,7 @@ Public Class FrequencyJobTests
     Implements IDisposable
 
     Public Sub New()
-        LoadStrings()
-        Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin"))
-        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
-        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
-        App.Set("Glb0", "GLB_axis_no", 0)
-        App.Set("com", "GLB_NumOfRetry", 2)
+        UseDriveOnUsb()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

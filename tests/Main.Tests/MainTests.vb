@@ -33,6 +33,31 @@ Friend Module App
     Public Sub LoadStrings()
         [Set]("GLB15", "rm", New System.Resources.ResourceManager("Project1.MyStrings", Asm))
     End Sub
+
+    ''' <summary>The drive stand-in on USB, as the connect dialog opens it (its EEPROM in a file of the tests).</summary>
+    Public Sub UseDriveOnUsb()
+        LoadStrings()
+        Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin"))
+        [Set]("Glb0", "GLB_ComEnable", 1)      ' UseUsb
+        [Set]("Glb0", "GLB_CommType", 4)       ' useusb
+        [Set]("Glb0", "GLB_axis_no", 0)
+        [Set]("com", "GLB_NumOfRetry", 2)
+    End Sub
+
+    Private Root As String
+
+    ''' <summary>The .XLS definition files' ODBC driver, as start.sh sets it, and the ODBC metadata, as StartUp.Main
+    ''' hands it on. Returns the checkout's folder.</summary>
+    Public Function UseXlsDriver() As String
+        If Root IsNot Nothing Then Return Root
+        Root = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(Root, "stubs", "native", "bin"))
+            Root = Path.GetDirectoryName(Root.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Environment.SetEnvironmentVariable("ODBCSYSINI", Path.Combine(Root, "stubs", "native", "bin"))
+        AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", Asm, Nothing)
+        Return Root
+    End Function
 End Module
 
 ' The connect dialog (FrmPortCom) against the drive stand-in on USB: the open of OkUsb and its
@@ -42,13 +67,8 @@ Public Class ConnectTests
     Implements IDisposable
 
     Public Sub New()
-        LoadStrings()
-        Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin"))
-        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
-        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
+        UseDriveOnUsb()
         App.Set("Glb0", "GLB_CurrCommType", 4)
-        App.Set("Glb0", "GLB_axis_no", 0)
-        App.Set("com", "GLB_NumOfRetry", 2)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

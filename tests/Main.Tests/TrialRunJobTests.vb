@@ -9,16 +9,11 @@ Public Class TrialRunJobTests
     Implements IDisposable
 
     Public Sub New()
-        LoadStrings()
-        Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin"))
-        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
-        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
-        App.Set("Glb0", "GLB_axis_no", 0)
+        UseDriveOnUsb()
         App.Set("Glb0", "GLB_Model", 26)         ' protocol family 26: the step commands of 25 and 26, analog input adjust of 26
         App.Set("Glb0", "GLB_Protocol", 0)
         App.Set("Glb0", "GLB_UseDriverLock", 1)
         App.Set("Glb0", "GLB_ExecutionRight", 0)
-        App.Set("com", "GLB_NumOfRetry", 2)
         Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
     End Sub
 
@@ -83,13 +78,7 @@ Public Class TrialRunJobTests
 
     <Fact>
     Public Sub TrialRunAutoSetKeepsTheOverSpeedLevelInItsRange()
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(root, "stubs", "native", "bin", "odbcinst.ini"))
-            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        Environment.SetEnvironmentVariable("ODBCSYSINI", Path.Combine(root, "stubs", "native", "bin"))
-        ' As StartUp does: the program carries the ODBC metadata that Mono's System.Data lacks.
-        AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", Reflection.Assembly.Load("Project1"), Nothing)
+        Dim root As String = UseXlsDriver()
         Dim args() As Object = {Path.Combine(root, "010_SampleProject", "src", "AppFiles", "ini", "def", "LV1", "en", "TrialRun.XLS")}
         Assert.True(CBool(App.Call("CsvFil", "FIL_LoadTrialRunData", args)))
         ' FrmSelretiaSetting's auto set writes twice the jog velocity into protect row 0.

@@ -9,19 +9,9 @@ Public Class TuningJobTests
     Implements IDisposable
 
     Public Sub New()
-        LoadStrings()
-        Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin"))
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until Directory.Exists(Path.Combine(root, "stubs", "native", "bin"))
-            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        Environment.SetEnvironmentVariable("ODBCSYSINI", Path.Combine(root, "stubs", "native", "bin"))   ' the .XLS driver, as start.sh sets it
-        AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", Reflection.Assembly.Load("Project1"), Nothing)   ' as StartUp.Main
-        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
-        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
-        App.Set("Glb0", "GLB_axis_no", 0)
-        App.Set("com", "GLB_NumOfRetry", 2)
-        App.Set("Glb0", "GLB_Model", 25)        ' the series the stand-in answers as
+        UseXlsDriver()
+        UseDriveOnUsb()
+        App.Set("Glb0", "GLB_Model", 26)        ' the series the stand-in answers as (LV1.DEF5)
         Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
     End Sub
 

@@ -17,9 +17,7 @@ Public Class WpfWindowJobsTests
         Dim bin As String = AppContext.BaseDirectory
         App.Set("Glb0", "GLB_CopyAppDataPath", bin)
         App.Set("Glb0", "GLB_SeriesMei", "LV1")
-        ' As StartUp and start.sh: the .XLS driver stand-in, and the ODBC metadata the program carries.
-        Environment.SetEnvironmentVariable("ODBCSYSINI", Path.GetFullPath(Path.Combine(bin, "../../../../stubs/native/bin")))
-        AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", Assembly.Load("Project1"), Nothing)
+        UseXlsDriver()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -64,7 +62,7 @@ Public Class WpfWindowJobsTests
     ' drive answers each of them (no attribute marks one absent).
     <Fact>
     Public Sub MotorAutoSetupDataHoldsEveryParameterTheManagerRequires()
-        App.Set("Glb0", "GLB_Model", 25)         ' LV1.DEF5's protocol family
+        App.Set("Glb0", "GLB_Model", 26)         ' LV1.DEF5's protocol family
         App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
         App.Set("Glb0", "GLB_CommType", 4)       ' useusb
         App.Set("Glb0", "GLB_axis_no", 0)
