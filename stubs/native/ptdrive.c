@@ -11,8 +11,9 @@
  *   alarm and alarm history, the execution-right lock, the extended status items, the I/O state,
  *   the graph settings and trigger, the positioning tables (steps, 16- and 32-bit values), the
  *   motor's position under step, jog and Z-phase search, a restart, the analog input offsets,
- *   frequency response measurement, the factors that keep the motor from turning and the monitor
- *   values of the speed cycle that the graph samples.
+ *   frequency response measurement, the factors that keep the motor from turning, the monitor
+ *   values of the speed cycle that the graph samples, the programmable monitor's memory and the
+ *   deterioration diagnosis values.
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
  * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
  * PTDRIVE_USB_AMP2=<amp number> puts a second drive of the same model on USB (a gantry's other
@@ -51,6 +52,7 @@ static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 1 }, { 0, 3, 13, 0, 31 },
     { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 },
     { 0, 13, 500, 0, 500 }, { 5, 13, 0, 0, 20000 }, { 5, 31, 0, 0, 127 }, { 6, 28, 0, 0, 1 },   /* 0.13, 5.13: limits the trial run protects; 6.28: block operation */
+    { 6, 97, 0, 0, 0xFFFF },                                                                   /* 6.97 function extension: bit 1 deterioration diagnosis */
     /* 4.00-4.07 inputs SI1-SI8, 4.10-4.13 outputs SO1-SO4: function codes for torque, velocity, position, one byte each */
     { 4, 0, 0x030303, 0, 0xFFFFFF }, { 4, 1, 0x818181, 0, 0xFFFFFF }, { 4, 2, 0x828282, 0, 0xFFFFFF }, { 4, 3, 0x040404, 0, 0xFFFFFF },
     { 4, 4, 0x060606, 0, 0xFFFFFF }, { 4, 5, 0x11110D, 0, 0xFFFFFF }, { 4, 6, 0x09090A, 0, 0xFFFFFF }, { 4, 7, 0, 0, 0xFFFFFF },
@@ -270,6 +272,47 @@ static int running_block(void)
     return mem->ram[6][28] && k ? b[(int)now_s() % k] : 0;
 }
 
+/* The programmable monitor's memory (command 3 mode 4, kind 5, byte 0 its index): 0 the general
+ * memory 0 (Pr60.15), 1-4 the program monitors 0-3: the running block, the motor's position and the
+ * speed and torque of the monitor's speed cycle at the clock. */
+static int32_t gp_memory(int i)
+{
+    int k = (int)(now_s() * 1000) % 1024;
+    switch (i) {
+    case 0: return mem->ram[60][15];
+    case 1: return running_block();
+    case 2: return step_pos;
+    case 3: return wave_sample(0, k);
+    case 4: return wave_sample(1, k);
+    }
+    return 0;
+}
+
+/* Deterioration diagnosis (command 3 mode 4, kind 9, byte 0 the address): 2-6 the inertia ratio (%, a
+ * load of the motor's own inertia), torque command, speed, deviation of the speed cycle at the clock and
+ * analog input 1 (mV, after its offset); 1 the condition: bit 0 the function on (Pr6.97 bit 1), bit k
+ * a value 1+k outside the window of its upper and lower threshold parameters while it is on. */
+static const uint8_t DIAG_LIMIT[5][4] = { { 1, 0, 1, 1 }, { 1, 2, 1, 4 }, { 3, 2, 0, 13 }, { 5, 13, 4, 23 }, { 4, 26, 4, 29 } };
+static int32_t diagnosis(int a)
+{
+    int k = (int)(now_s() * 1000) % 1024, i;
+    int32_t w = (mem->ram[6][97] >> 1) & 1, v, up, low;
+    switch (a) {
+    case 2: return 100;
+    case 3: return wave_sample(1, k);
+    case 4: return wave_sample(0, k);
+    case 5: return wave_sample(2, k);
+    case 6: return (int32_t)((AI_IDLE_V[0] + mem->ram[4][22] * AI_UNIT_V[0]) * 1000);
+    case 1:
+        for (i = 0; w && i < 5; i++) {
+            v = diagnosis(i + 2); up = mem->ram[DIAG_LIMIT[i][0]][DIAG_LIMIT[i][1]]; low = mem->ram[DIAG_LIMIT[i][2]][DIAG_LIMIT[i][3]];
+            if (up > low && (v > up || v < low)) w |= 2 << i;
+        }
+        return w;
+    }
+    return 0;
+}
+
 /* A frequency response measurement (command 10 mode 4, 7 bytes: kind << 4 | sampling, amplitude, offset,
  * points). The excitation steps between offset - amplitude and offset + amplitude by a 15-bit pseudo-random
  * sequence, one step a sample (servo period 125 us x (sampling + 1)). Kind 0 (velocity, r/min) answers the
@@ -341,6 +384,8 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
     case 3:
         if (mode == 0) ai_adjust(REQ(0));
         if (mode == 4 && REQ(1) == 6 && (REQ(2) | REQ(3) << 8) == 0x4416 && room >= 3) put16(out + 1, running_block());
+        if (mode == 4 && REQ(1) == 5 && room >= 5) put32(out + 1, gp_memory(REQ(0)));
+        if (mode == 4 && REQ(1) == 9 && room >= 5) put32(out + 1, diagnosis(REQ(0)));
         if (mode == 13 && REQ(0) < 8) {                    /* extended status: index 1 reads, 2 stores */
             if (REQ(0) == 2 || REQ(0) == 3) ext_status[REQ(0)].value = mem->ram[6][28];   /* block operation and its program: Pr6.28, off (no block program) from the factory */
             if (REQ(1) == 2) ext_status[REQ(0)].value = get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) });

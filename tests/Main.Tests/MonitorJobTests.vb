@@ -1,0 +1,61 @@
+Imports System
+Imports System.IO
+Imports Xunit
+
+' Programmable monitor (item 20) and deterioration diagnosis (item 23) against the drive stand-in, through the calls their forms make.
+<Collection("drive")>
+Public Class MonitorJobTests
+    Implements IDisposable
+
+    Public Sub New()
+        LoadStrings()
+        Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin"))
+        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
+        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
+        App.Set("Glb0", "GLB_axis_no", 0)
+        App.Set("Glb0", "GLB_Model", 26)         ' LV1.DEF5's protocol family
+        App.Set("Glb0", "GLB_ExtCmdSupported", True)
+        App.Set("com", "GLB_NumOfRetry", 2)
+        Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        App.Call("com", "COM_Close")
+    End Sub
+
+    Private Shared ReadOnly Property UserData As Double(,)
+        Get
+            Return DirectCast(App.Get("Glb0", "GLB_user_data"), Double(,))
+        End Get
+    End Property
+
+    Private Shared Sub Send(assort As Short, no As Short, v As Integer)
+        UserData(assort, no) = v
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_SendOnePara", assort, no)))
+    End Sub
+
+    ' FrmProgMonitor.GPMemoryRecve: row 0 shows the drive's general memory 0 (object 410Fh, Pr60.15) as written.
+    <Fact>
+    Public Sub TheProgrammableMonitorShowsTheGeneralMemoryWritten()
+        Dim v As Integer = Environment.TickCount And &HFFFFFF
+        UserData(60, 15) = v
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_SendOneGpPara", 60S, 15S, True)))
+        Dim args() As Object = {New Integer() {0}, New Integer() {-1}}
+        Assert.NotEqual(0S, CShort(App.Call("msd_cmd", "MSD_Get_GPMemoryData", args)))
+        Assert.Equal(v, DirectCast(args(1), Integer())(0))
+    End Sub
+
+    ' FrmDtrDiag.CheckActiveFunc and RcvDiagnosisData: the condition word follows Pr6.97 bit 1, and while the function is
+    ' on it warns of the inertia ratio (100 %) below its window Pr1.01..Pr1.00.
+    <Fact>
+    Public Sub TheDiagnosisConditionFollowsTheFunctionSwitch()
+        Send(1, 0, 480)
+        Send(1, 1, 270)
+        For Each op As Integer In {1, 0}
+            Send(6, 97, op * 2)
+            Dim args() As Object = {CByte(1), 0}
+            Assert.NotEqual(0S, CShort(App.Call("msd_cmd", "MSDA_GetDiagnosisData", args)))
+            Assert.Equal(op * 3, CInt(args(1)) And 3)
+        Next
+    End Sub
+End Class
