@@ -1,0 +1,30 @@
+Imports System
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+' Block editor (item 19): the custom enable dialog's choice from its bound list, as the user picks it.
+<Collection("drive")>
+Public Class BlockDialogJobTests
+    <Fact>
+    Public Sub TheCustomEnableChoiceCommitsItsValue()
+        LoadStrings()
+        Dim bin As String = AppContext.BaseDirectory
+        App.Set("Glb0", "GLB_CopyAppDataPath", bin)
+        App.Set("Glb0", "GLB_SeriesMei", "LV1")
+        Environment.SetEnvironmentVariable("ODBCSYSINI", Path.GetFullPath(Path.Combine(bin, "../../../../stubs/native/bin")))
+        AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", Assembly.Load("Project1"), Nothing)
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetBlockEditorData", "")))
+        Using f As Form = CType(Activator.CreateInstance(Assembly.Load("Project1").GetType("Project1.FrmBlockCSetIN", True)), Form)
+            f.Show()
+            Dim g As DataGridView = CType(f.Controls.Find("dgvCustom", True)(0), DataGridView)
+            g.CurrentCell = g(2, 0)
+            g.BeginEdit(True)
+            CType(g.EditingControl, ComboBox).SelectedIndex = 1
+            g.EndEdit()
+            Assert.Equal(1, CInt(g(2, 0).Value))
+            Assert.Equal("Enable", CStr(g(2, 0).FormattedValue))
+        End Using
+    End Sub
+End Class
