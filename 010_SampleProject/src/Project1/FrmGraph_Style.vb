@@ -88,6 +88,7 @@ Partial Friend Class FrmGraph
                             Style_Setting.Rows(m_num + m * k).Cells(2).Style.BackColor = Color.White
                             Dim dataGridViewCell2 As DataGridViewCell = New DataGridViewTextBoxCell()
                             Style_Setting.Rows(m_num + m * k).Cells(3) = dataGridViewCell2
+                            If Style_Setting.Rows(m_num + m * k).Cells.Count > Style_Setting.ColumnCount Then Style_Setting.Rows(m_num + m * k).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
 
                             Style_Setting.Rows(m_num + m * k).Cells(1).ReadOnly = True
 
@@ -113,6 +114,7 @@ Partial Friend Class FrmGraph
                                         Dim dataGridViewCell As DataGridViewCell = New DataGridViewImageCell
 
                                         Style_Setting.Rows(m_num + m * k).Cells(3) = dataGridViewCell
+                                        If Style_Setting.Rows(m_num + m * k).Cells.Count > Style_Setting.ColumnCount Then Style_Setting.Rows(m_num + m * k).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
 
                                         ' A Thick of 0 shows ImgSenHoSo, and any other value shows
                                         ' ImgSenFuTo.
@@ -126,6 +128,7 @@ Partial Friend Class FrmGraph
                                     Else
                                         Dim dataGridViewCell As DataGridViewCell = New DataGridViewTextBoxCell
                                         Style_Setting.Rows(m_num + m * k).Cells(3) = dataGridViewCell
+                                        If Style_Setting.Rows(m_num + m * k).Cells.Count > Style_Setting.ColumnCount Then Style_Setting.Rows(m_num + m * k).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
                                     End If
 
                                     StyleGridWgdInfo(m_num + m * k).fKansoku = True
@@ -147,6 +150,7 @@ Partial Friend Class FrmGraph
                             Style_Setting.Rows(m_num + m * k).Cells(2).Style.BackColor = Color.White
                             Dim dataGridViewCell2 As DataGridViewCell = New DataGridViewTextBoxCell()
                             Style_Setting.Rows(m_num + m * k).Cells(3) = dataGridViewCell2
+                            If Style_Setting.Rows(m_num + m * k).Cells.Count > Style_Setting.ColumnCount Then Style_Setting.Rows(m_num + m * k).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
 
                             Style_Setting.Rows(m_num + m * k).Cells(1).ReadOnly = True
 
@@ -172,6 +176,7 @@ Partial Friend Class FrmGraph
                                         Dim dataGridViewCell As DataGridViewCell = New DataGridViewImageCell
 
                                         Style_Setting.Rows(m_num + m * k).Cells(3) = dataGridViewCell
+                                        If Style_Setting.Rows(m_num + m * k).Cells.Count > Style_Setting.ColumnCount Then Style_Setting.Rows(m_num + m * k).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
 
                                         If WGD.WGDATRef(num(k), j).Thick = 0 Then
                                             Style_Setting.Item(3, m_num + m * k).Value = ImgSenHoSo.Image
@@ -182,6 +187,7 @@ Partial Friend Class FrmGraph
                                     Else
                                         Dim dataGridViewCell As DataGridViewCell = New DataGridViewTextBoxCell
                                         Style_Setting.Rows(m_num + m * k).Cells(3) = dataGridViewCell
+                                        If Style_Setting.Rows(m_num + m * k).Cells.Count > Style_Setting.ColumnCount Then Style_Setting.Rows(m_num + m * k).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
                                     End If
 
                                     StyleGridWgdInfo(m_num + m * k).fKansoku = False
