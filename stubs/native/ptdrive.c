@@ -12,10 +12,12 @@
  *   the graph settings and trigger, the positioning tables (steps, 16- and 32-bit values), the
  *   motor's position under step, jog and Z-phase search, a restart, the analog input offsets,
  *   frequency response measurement, the factors that keep the motor from turning, the monitor
- *   values of the speed cycle that the graph samples, the programmable monitor's memory and the
- *   deterioration diagnosis values.
+ *   values of the speed cycle that the graph samples, the real-time auto tuning's trials (a
+ *   counter and the measures of one cycle of its motor model), the programmable monitor's memory
+ *   and the deterioration diagnosis values.
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
- * it with that alarm; PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
+ * it with that alarm, PTDRIVE_CONTROL_MODE=<Pr0.01> in that control mode (0 position, 1 velocity,
+ * 2 torque); PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
  * PTDRIVE_USB_AMP2=<amp number> puts a second drive of the same model on USB (a gantry's other
  * axis): serial number one higher, its own parameter memory and EEPROM file ($PTDRIVE_EEPROM.2).
  * PTDRIVE_MPPE=1 makes it a drive with the MPPE option.
@@ -49,8 +51,9 @@ static const float MOT_CONST[2] = { 0.14e-4f, 0.19f };   /* rotor inertia (kg m2
 /* The series' parameters with their factory value and range: class, number, value, min, max. */
 static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 16, 0, 7, 0, 255 }, { 18, 9, 0, -2147483647, 2147483647 },   /* an MPPE drive's only (PTDRIVE_MPPE=1): 16.00 the option (7: MPPE), 18.09 its data */
-    { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 1 }, { 0, 3, 13, 0, 31 },
-    { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 },
+    { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 2 }, { 0, 3, 13, 0, 31 },
+    { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 }, { 6, 32, 0, -32768, 32767 },   /* 6.32: auto tuning custom bits */
+    { 0, 4, 250, 0, 10000 }, { 2, 22, 0, 0, 10000 }, { 6, 7, 0, -100, 100 }, { 6, 47, 1, 0, 32767 }, { 4, 31, 10, 0, 2097152 },   /* fit gain: inertia ratio, command smoothing, friction compensation, 2DOF bits (on), in-position range */
     { 0, 13, 500, 0, 500 }, { 5, 13, 0, 0, 20000 }, { 5, 31, 0, 0, 127 }, { 6, 28, 0, 0, 1 },   /* 0.13, 5.13: limits the trial run protects; 6.28: block operation */
     { 6, 97, 0, 0, 0xFFFF },                                                                   /* 6.97 function extension: bit 1 deterioration diagnosis */
     /* 4.00-4.07 inputs SI1-SI8, 4.10-4.13 outputs SO1-SO4: function codes for torque, velocity, position, one byte each */
@@ -98,6 +101,7 @@ static struct { uint8_t flag; int32_t value; } ext_status[8] = { { 1, 1 }, { 0, 
 static uint32_t io_in, io_out;
 static uint8_t graph_set[16][24];          /* graph settings by mode: trigger (3), items (7), digital items (8) */
 static uint8_t trigger[8];
+static int trials;                         /* auto tuning: trials run since the measurement started */
 #define NPOP 520
 static uint8_t pop_step[NPOP][11];         /* position (8), packed speed, packed mode, pad */
 static int16_t pop16[NPOP];
@@ -124,7 +128,8 @@ static void eep_save(void)
     fclose(f);
 }
 
-/* The alarm the drive starts with, at power-on and after a restart: $PTDRIVE_ALARM. */
+/* The alarm and control mode the drive starts with, at power-on and after a restart: $PTDRIVE_ALARM,
+ * $PTDRIVE_CONTROL_MODE. */
 static void start_alarm(void)
 {
     const char *a = getenv("PTDRIVE_ALARM");
@@ -134,6 +139,7 @@ static void start_alarm(void)
         alarm_sub = *end == '.' ? (uint8_t)strtol(end + 1, NULL, 10) : 0;
         history[0] = alarm_main;
     }
+    if ((a = getenv("PTDRIVE_CONTROL_MODE")) && *a) mem->ram[0][1] = atoi(a);
 }
 
 /* Power-on: parameters come from the EEPROM. */
@@ -204,6 +210,29 @@ static int32_t wave_sample(int sig, int k)
     case 3: return (int32_t)p;
     }
     return 0;
+}
+
+/* The auto tuning's trial record, 16-bit fields: 0 trial number, 1-3 settling time (ms, three time
+ * constants 1/Pr1.00), 4 load factor (% mean torque), 5 cycle (ms), 6 positioning time (ms), 8-9
+ * command speed max/min, 10-11 motor speed max/min (r/min), 12-13 torque max/min (%), from one
+ * 2000 ms cycle of the wave_sample profile (no friction, vibration or overshoot: those fields stay
+ * 0); 26-29 the estimated gains: those it runs with. */
+static void trial_result(uint8_t *out)
+{
+    double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a, t, vmax = 0, vmin = 0, tmax = 0, tmin = 0, sq = 0;
+    int j;
+    for (j = 100; j < 2000; j++) {
+        a = ((j < 600 ? 1000.0 : 0.0) - v) * kp / 1000.0; v += a; t = a * 2.0;
+        if (v > vmax) vmax = v;
+        if (v < vmin) vmin = v;
+        if (t > tmax) tmax = t;
+        if (t < tmin) tmin = t;
+        sq += t < 0 ? -t : t;
+    }
+    put16(out, trials); put16(out + 2, (int)(3000.0 / kp)); put16(out + 4, (int)(3000.0 / kp)); put16(out + 6, (int)(3000.0 / kp));
+    put16(out + 52, mem->ram[1][0]); put16(out + 54, mem->ram[1][1]); put16(out + 56, mem->ram[1][2]); put16(out + 58, mem->ram[1][4]);
+    put16(out + 8, (int)(sq / 2000.0)); put16(out + 10, 2000); put16(out + 12, 500);
+    put16(out + 16, 1000); put16(out + 18, 0); put16(out + 20, (int)vmax); put16(out + 22, (int)vmin); put16(out + 24, (int)tmax); put16(out + 26, (int)tmin);
 }
 
 /* Step, jog and Z-phase search (command 6 mode 4). Request byte 0 is the action: 0 end (servo
@@ -340,7 +369,7 @@ static void fft_start(const uint8_t *req)
 static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t *out, int len)
 {
     uint8_t st = 0;
-    int i, room = len - 1;          /* payload bytes before the status */
+    int i, k, room = len - 1;       /* payload bytes before the status */
     uint8_t r[64] = {0};
     memset(out, 0, (size_t)len);
 #define REQ(i) ((i) < n ? req[i] : 0)
@@ -387,6 +416,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         if (mode == 4 && REQ(1) == 5 && room >= 5) put32(out + 1, gp_memory(REQ(0)));
         if (mode == 4 && REQ(1) == 9 && room >= 5) put32(out + 1, diagnosis(REQ(0)));
         if (mode == 13 && REQ(0) < 8) {                    /* extended status: index 1 reads, 2 stores */
+            if (REQ(0) == 1) ext_status[1].value = mem->ram[6][47] & 1;   /* load mode: 2DOF control, bit 0 of Pr6.47 */
             if (REQ(0) == 2 || REQ(0) == 3) ext_status[REQ(0)].value = mem->ram[6][28];   /* block operation and its program: Pr6.28, off (no block program) from the factory */
             if (REQ(1) == 2) ext_status[REQ(0)].value = get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) });
             if (REQ(0) == 1 && REQ(1) == 2) { memcpy(mem->eep[32], mem->ram[32], (NCLASS - 32) * sizeof mem->ram[0]); eep_save(); }
@@ -430,7 +460,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 2: memcpy(out, history, room < 14 ? room : 14); break;
         case 3: memset(history, 0, sizeof history); break;
         case 4: case 6: alarm_main = alarm_sub = 0; break;
-        case 13: if (room >= 2) out[1] = alarm_main; if (room >= 3) out[2] = alarm_sub; break;
+        case 13: if (room >= 1) out[0] = (uint8_t)mem->ram[0][1]; if (room >= 2) out[1] = alarm_main; if (room >= 3) out[2] = alarm_sub; break;   /* control mode Pr0.01, alarm */
         case 12: if (room >= 1 && !io_in) out[0] = 2; break;   /* why the motor doesn't turn: bit 1, no servo-on input, while no input is on */
         case 14:                                           /* alarm block: current alarm, bits, warning, 14 history records of 6 bytes from 39 */
             if (room >= 123) { out[0] = alarm_main; out[1] = alarm_sub; for (i = 0; i < 14; i++) out[39 + 6 * i] = history[i]; }
@@ -441,6 +471,13 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         switch (mode) {
         case 0: break;                                     /* auto tuning: state 0, finished */
         case 2: memcpy(trigger, req, (size_t)(n < 8 ? n : 8)); break;
+        case 9:                                            /* real-time auto tuning: request [measure mode, count, time (2), detection, level (2), 8 x (class, no)] */
+            if (REQ(0) == 0) trials = 0; else if (trials < REQ(1)) trials++;   /* mode 0 restarts; measuring runs one more trial, up to the count */
+            if (room < 96) break;
+            trial_result(out);
+            for (i = 0, k = 64; i < 8; i++)                                      /* 64: the values of the requested parameters */
+                if (!(REQ(7 + 2 * i) == 0xFF && REQ(8 + 2 * i) == 0xFF)) { put32(out + k, mem->ram[REQ(7 + 2 * i)][REQ(8 + 2 * i)]); k += 4; }
+            break;
         case 3: case 7: case 8: settings(graph_set[mode], sizeof graph_set[0], req, n, out, room); break;
         case 4: case 5: case 6:                            /* 1024 samples of channel REQ(1), block REQ(0) */
             if (mode == 4 && n == 7) { fft_start(req); break; }

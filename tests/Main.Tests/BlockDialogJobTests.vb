@@ -1,6 +1,4 @@
 Imports System
-Imports System.IO
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -10,13 +8,11 @@ Public Class BlockDialogJobTests
     <Fact>
     Public Sub TheCustomEnableChoiceCommitsItsValue()
         LoadStrings()
-        Dim bin As String = AppContext.BaseDirectory
-        App.Set("Glb0", "GLB_CopyAppDataPath", bin)
+        App.Set("Glb0", "GLB_CopyAppDataPath", AppContext.BaseDirectory)
         App.Set("Glb0", "GLB_SeriesMei", "LV1")
-        Environment.SetEnvironmentVariable("ODBCSYSINI", Path.GetFullPath(Path.Combine(bin, "../../../../stubs/native/bin")))
-        AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", Assembly.Load("Project1"), Nothing)
+        UseXlsDriver()
         Assert.True(CBool(App.Call("CsvFil", "CSV_GetBlockEditorData", "")))
-        Using f As Form = CType(Activator.CreateInstance(Assembly.Load("Project1").GetType("Project1.FrmBlockCSetIN", True)), Form)
+        Using f As Form = CType(Activator.CreateInstance(App.Type("FrmBlockCSetIN")), Form)
             f.Show()
             Dim g As DataGridView = CType(f.Controls.Find("dgvCustom", True)(0), DataGridView)
             g.CurrentCell = g(2, 0)

@@ -1,5 +1,4 @@
 Imports System
-Imports System.IO
 Imports Xunit
 
 ' Programmable monitor (item 20) and deterioration diagnosis (item 23) against the drive stand-in, through the calls their forms make.
@@ -8,14 +7,9 @@ Public Class MonitorJobTests
     Implements IDisposable
 
     Public Sub New()
-        LoadStrings()
-        Environment.SetEnvironmentVariable("PTDRIVE_EEPROM", Path.Combine(Path.GetTempPath(), "main-tests-eeprom.bin"))
-        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
-        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
-        App.Set("Glb0", "GLB_axis_no", 0)
+        UseDriveOnUsb()
         App.Set("Glb0", "GLB_Model", 26)         ' LV1.DEF5's protocol family
         App.Set("Glb0", "GLB_ExtCmdSupported", True)
-        App.Set("com", "GLB_NumOfRetry", 2)
         Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
     End Sub
 

@@ -53,6 +53,7 @@ Partial Friend Class Panaterm
             End If
             '新しいcountにメニューとパスを格納
             GLB_ToolMenu(GLB_ToolMenuCount).Menu = strMnu
+            If strMnu <> "" Then MnuTool(GLB_ToolMenuCount).Text = strMnu
 
             If strPath <> "" Then
                 If InStr(strPath, "%") > 0 Then
@@ -91,10 +92,10 @@ Partial Friend Class Panaterm
                     End If
                 End If
 
-                ' A path with no drive colon is taken as relative to the application folder. This
-                ' runs after expansion, so a variable that yields an absolute path is kept as it
-                ' is.
-                If InStr(strPath, ":") <= 0 Then
+                ' A path with no drive colon and no root is taken as relative to the application
+                ' folder. This runs after expansion, so a variable that yields an absolute path is
+                ' kept as it is.
+                If InStr(strPath, ":") <= 0 And Not System.IO.Path.IsPathRooted(strPath) Then
                     strPath = UTY_AppFullPath(strPath).ToString
                 End If
 
@@ -115,6 +116,7 @@ Partial Friend Class Panaterm
 
         Next
         ComHeartBeat.Enabled = False
+        AddHandler Controls.OfType(Of MdiClient)().First().ControlRemoved, AddressOf MdiChildRemoved
 
         GLB_PopStepInEEP.Initialize()
 
@@ -454,6 +456,17 @@ Partial Friend Class Panaterm
 
     End Sub
     ''' <summary>
+    ''' Mono undoes a child's merged menus only when no MDI child at all is left, and the hidden
+    ''' function launcher (FrmMenu) stays one: they are undone here when no shown child is left.
+    ''' </summary>
+    Private Sub MdiChildRemoved(ByVal sender As Object, ByVal e As ControlEventArgs)
+        Try
+            If ActiveMdiChild Is Nothing Then ToolStripManager.RevertMerge(MainMenu1)
+        Catch ex As ArgumentNullException ' Mono throws where nothing is merged
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Hidden items are simply not added and nothing is removed here, so the caller empties the
     ''' parent first. An unknown key adds nothing.
     ''' </summary>
@@ -471,6 +484,9 @@ Partial Friend Class Panaterm
             Case "MenuHyouji"
                 _MnuHyouji_Oya_0.DropDownItems.AddRange(New ToolStripItem() {item})
             Case "MenuHelp"
+                ' An open form's help item is still held by that form's own Help menu: Mono's Add
+                ' leaves it there (drawn there, hidden) unless it is taken out first.
+                If item.GetCurrentParent() IsNot Nothing AndAlso item.GetCurrentParent() IsNot MnuHelp.DropDown Then item.GetCurrentParent().Items.Remove(item)
                 MnuHelp.DropDownItems.AddRange(New ToolStripItem() {item})
             Case "MenuTool"
                 MnuTool_Oya.DropDownItems.AddRange(New ToolStripItem() {item})
