@@ -731,6 +731,11 @@ Partial Friend Class FrmGraph
         End If
     End Sub
 
+    Private Sub Style_Setting_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Style_Setting.CellContentClick
+        ' Mono's check box cell toggles only its editing value and never reports itself dirty: that value commits.
+        Dim cel As DataGridViewCheckBoxCell = TryCast(Style_Setting.CurrentCell, DataGridViewCheckBoxCell)
+        If cel IsNot Nothing AndAlso Not cel.ReadOnly AndAlso Not Object.Equals(cel.Value, cel.EditingCellFormattedValue) Then cel.Value = cel.EditingCellFormattedValue
+    End Sub
     Private Sub Style_Setting_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Style_Setting.CellValueChanged
         If Style_Setting.RowCount <> 0 Then
             If Style_Setting.CurrentCell IsNot Nothing Then

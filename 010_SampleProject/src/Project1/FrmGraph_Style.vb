@@ -108,7 +108,7 @@ Partial Friend Class FrmGraph
                                     '信号が存在する場合
                                     If (fDataValid Or fMesReq) Then
                                         If fDataValid = True Then
-                                            Style_Setting.Rows(m_num + m * k).Cells(1).Value = WGD.WGDAT(j).ChkDsp
+                                            Style_Setting.Rows(m_num + m * k).Cells(1).Value = CBool(WGD.WGDAT(j).ChkDsp)
                                         End If
                                         Style_Setting.Rows(m_num + m * k).Cells(2).Style.BackColor = ColorTranslator.FromOle(WGD.WGDAT(j).ColPlot)
                                         Dim dataGridViewCell As DataGridViewCell = New DataGridViewImageCell
@@ -170,7 +170,7 @@ Partial Friend Class FrmGraph
                                     '信号が存在する場合
                                     If (fDataValid Or fMesReq) Then
                                         If (fDataValid = True) Then
-                                            Style_Setting.Rows(m_num + m * k).Cells(1).Value = WGD.WGDATRef(num(k), j).ChkDsp
+                                            Style_Setting.Rows(m_num + m * k).Cells(1).Value = CBool(WGD.WGDATRef(num(k), j).ChkDsp)
                                         End If
                                         Style_Setting.Rows(m_num + m * k).Cells(2).Style.BackColor = ColorTranslator.FromOle(WGD.WGDATRef(num(k), j).ColPlot)
                                         Dim dataGridViewCell As DataGridViewCell = New DataGridViewImageCell
