@@ -88,6 +88,7 @@ Partial Friend Class FrmGraph
                             Style_Setting.Rows(m_num + m * k).Cells(2).Style.BackColor = Color.White
                             Dim dataGridViewCell2 As DataGridViewCell = New DataGridViewTextBoxCell()
                             Style_Setting.Rows(m_num + m * k).Cells(3) = dataGridViewCell2
+                            If Style_Setting.Rows(m_num + m * k).Cells.Count > Style_Setting.ColumnCount Then Style_Setting.Rows(m_num + m * k).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
 
                             Style_Setting.Rows(m_num + m * k).Cells(1).ReadOnly = True
 
@@ -107,12 +108,13 @@ Partial Friend Class FrmGraph
                                     '信号が存在する場合
                                     If (fDataValid Or fMesReq) Then
                                         If fDataValid = True Then
-                                            Style_Setting.Rows(m_num + m * k).Cells(1).Value = WGD.WGDAT(j).ChkDsp
+                                            Style_Setting.Rows(m_num + m * k).Cells(1).Value = CBool(WGD.WGDAT(j).ChkDsp)
                                         End If
                                         Style_Setting.Rows(m_num + m * k).Cells(2).Style.BackColor = ColorTranslator.FromOle(WGD.WGDAT(j).ColPlot)
                                         Dim dataGridViewCell As DataGridViewCell = New DataGridViewImageCell
 
                                         Style_Setting.Rows(m_num + m * k).Cells(3) = dataGridViewCell
+                                        If Style_Setting.Rows(m_num + m * k).Cells.Count > Style_Setting.ColumnCount Then Style_Setting.Rows(m_num + m * k).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
 
                                         ' A Thick of 0 shows ImgSenHoSo, and any other value shows
                                         ' ImgSenFuTo.
@@ -126,6 +128,7 @@ Partial Friend Class FrmGraph
                                     Else
                                         Dim dataGridViewCell As DataGridViewCell = New DataGridViewTextBoxCell
                                         Style_Setting.Rows(m_num + m * k).Cells(3) = dataGridViewCell
+                                        If Style_Setting.Rows(m_num + m * k).Cells.Count > Style_Setting.ColumnCount Then Style_Setting.Rows(m_num + m * k).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
                                     End If
 
                                     StyleGridWgdInfo(m_num + m * k).fKansoku = True
@@ -147,6 +150,7 @@ Partial Friend Class FrmGraph
                             Style_Setting.Rows(m_num + m * k).Cells(2).Style.BackColor = Color.White
                             Dim dataGridViewCell2 As DataGridViewCell = New DataGridViewTextBoxCell()
                             Style_Setting.Rows(m_num + m * k).Cells(3) = dataGridViewCell2
+                            If Style_Setting.Rows(m_num + m * k).Cells.Count > Style_Setting.ColumnCount Then Style_Setting.Rows(m_num + m * k).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
 
                             Style_Setting.Rows(m_num + m * k).Cells(1).ReadOnly = True
 
@@ -166,12 +170,13 @@ Partial Friend Class FrmGraph
                                     '信号が存在する場合
                                     If (fDataValid Or fMesReq) Then
                                         If (fDataValid = True) Then
-                                            Style_Setting.Rows(m_num + m * k).Cells(1).Value = WGD.WGDATRef(num(k), j).ChkDsp
+                                            Style_Setting.Rows(m_num + m * k).Cells(1).Value = CBool(WGD.WGDATRef(num(k), j).ChkDsp)
                                         End If
                                         Style_Setting.Rows(m_num + m * k).Cells(2).Style.BackColor = ColorTranslator.FromOle(WGD.WGDATRef(num(k), j).ColPlot)
                                         Dim dataGridViewCell As DataGridViewCell = New DataGridViewImageCell
 
                                         Style_Setting.Rows(m_num + m * k).Cells(3) = dataGridViewCell
+                                        If Style_Setting.Rows(m_num + m * k).Cells.Count > Style_Setting.ColumnCount Then Style_Setting.Rows(m_num + m * k).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
 
                                         If WGD.WGDATRef(num(k), j).Thick = 0 Then
                                             Style_Setting.Item(3, m_num + m * k).Value = ImgSenHoSo.Image
@@ -182,6 +187,7 @@ Partial Friend Class FrmGraph
                                     Else
                                         Dim dataGridViewCell As DataGridViewCell = New DataGridViewTextBoxCell
                                         Style_Setting.Rows(m_num + m * k).Cells(3) = dataGridViewCell
+                                        If Style_Setting.Rows(m_num + m * k).Cells.Count > Style_Setting.ColumnCount Then Style_Setting.Rows(m_num + m * k).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
                                     End If
 
                                     StyleGridWgdInfo(m_num + m * k).fKansoku = False
