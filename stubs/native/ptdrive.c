@@ -53,7 +53,7 @@ static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 16, 0, 7, 0, 255 }, { 18, 9, 0, -2147483647, 2147483647 },   /* an MPPE drive's only (PTDRIVE_MPPE=1): 16.00 the option (7: MPPE), 18.09 its data */
     { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 2 }, { 0, 3, 13, 0, 31 },
     { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 }, { 6, 32, 0, -32768, 32767 },   /* 6.32: auto tuning custom bits */
-    { 0, 4, 250, 0, 10000 }, { 2, 22, 0, 0, 10000 }, { 6, 7, 0, -100, 100 }, { 6, 47, 1, 0, 32767 }, { 4, 31, 10, 0, 2097152 },   /* fit gain: inertia ratio, command smoothing, friction compensation, 2DOF bits (on), in-position range */
+    { 0, 4, 250, 0, 10000 }, { 2, 22, 0, 0, 10000 }, { 6, 7, 0, -100, 100 }, { 6, 8, 0, -100, 100 }, { 6, 9, 0, -100, 100 }, { 6, 10, 0, 0, 10000 }, { 6, 47, 1, 0, 32767 }, { 4, 31, 10, 0, 2097152 },   /* fit gain: inertia ratio, command smoothing, friction compensation (unbalanced, +, -, viscous), 2DOF bits (on), in-position range */
     { 0, 13, 500, 0, 500 }, { 5, 13, 0, 0, 20000 }, { 5, 31, 0, 0, 127 }, { 6, 28, 0, 0, 1 },   /* 0.13, 5.13: limits the trial run protects; 6.28: block operation */
     { 6, 97, 0, 0, 0xFFFF },                                                                   /* 6.97 function extension: bit 1 deterioration diagnosis */
     /* 4.00-4.07 inputs SI1-SI8, 4.10-4.13 outputs SO1-SO4: function codes for torque, velocity, position, one byte each */
@@ -217,8 +217,11 @@ static int32_t wave_sample(int sig, int k)
 /* The auto tuning's trial record, 16-bit fields: 0 trial number, 1-3 settling time (ms, three time
  * constants 1/Pr1.00), 4 load factor (% mean torque), 5 cycle (ms), 6 positioning time (ms), 8-9
  * command speed max/min, 10-11 motor speed max/min (r/min), 12-13 torque max/min (%), from one
- * 2000 ms cycle of the wave_sample profile (no friction, vibration or overshoot: those fields stay
- * 0); 26-29 the estimated gains: those it runs with. */
+ * 2000 ms cycle of the wave_sample profile (no vibration or overshoot: those fields stay 0); 16-19
+ * and 22 the estimates of the load it drives (LOAD: inertia ratio %, dynamic and zero-speed friction %,
+ * unbalanced load %, viscous friction % at 10000 r/min), n/(n+1) of the load's values after n trials;
+ * 26-29 the estimated gains: those it runs with. */
+static const int LOAD[5] = { 250, 6, 4, 2, 8 };
 static void trial_result(uint8_t *out)
 {
     double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a, t, vmax = 0, vmin = 0, tmax = 0, tmin = 0, sq = 0;
@@ -234,6 +237,7 @@ static void trial_result(uint8_t *out)
     put16(out, trials); put16(out + 2, (int)(3000.0 / kp)); put16(out + 4, (int)(3000.0 / kp)); put16(out + 6, (int)(3000.0 / kp));
     put16(out + 52, mem->ram[1][0]); put16(out + 54, mem->ram[1][1]); put16(out + 56, mem->ram[1][2]); put16(out + 58, mem->ram[1][4]);
     put16(out + 8, (int)(sq / 2000.0)); put16(out + 10, 2000); put16(out + 12, 500);
+    for (j = 0; j < 5; j++) put16(out + (j < 4 ? 32 + 2 * j : 44), LOAD[j] * trials / (trials + 1));
     put16(out + 16, 1000); put16(out + 18, 0); put16(out + 20, (int)vmax); put16(out + 22, (int)vmin); put16(out + 24, (int)tmax); put16(out + 26, (int)tmin);
 }
 

@@ -310,8 +310,8 @@ Public Class FitGainExe    ' AllMode for Chudan
                 End If
                 count = fg_list.Count - 1
                 fg_list(count).Execute(False)
-            Case FG.Status.NONE
-            ' NONE, GAIN and VIB leave the list as it is, so the next Execute call checks the same
+            Case FG.Status.NONE, FG.Status.DOING
+            ' NONE, DOING, GAIN and VIB leave the list as it is, so the next Execute call checks the same
             ' entry again.
             Case FG.Status.GAIN     'Gain Down
             Case FG.Status.VIB          'No Vibrate
@@ -359,7 +359,7 @@ Public Class FitGainExe    ' AllMode for Chudan
         Dim next_mode As Integer = Me.next_mode(o_data.mode)
         Dim execute As Boolean = True
         Select Case ChkState
-            Case FG.Status.NONE, FG.Status.VIB, FG.Status.GAIN
+            Case FG.Status.NONE, FG.Status.DOING, FG.Status.VIB, FG.Status.GAIN
                 execute = False
             Case FG.Status.DETECT     'Vibrate Detection
 
@@ -418,7 +418,7 @@ Public Class FitGainExe    ' AllMode for Chudan
         o_data.mode = fg_list(count).at_mode
         o_data.max_rigidity = max_rigidity
         Select Case ChkState
-            Case FG.Status.NONE, FG.Status.VIB, FG.Status.GAIN
+            Case FG.Status.NONE, FG.Status.DOING, FG.Status.VIB, FG.Status.GAIN
                 execute = False
             Case FG.Status.DETECT     'Vibrate Detection
 
