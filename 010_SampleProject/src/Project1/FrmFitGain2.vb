@@ -182,7 +182,7 @@ Partial Friend Class FrmFitGain2
     Private Step4Move As Integer
     Private Step4Search As Glb0.Step4SearchMode
     Private Step4EndCondition As Glb0.Step4EndMode
-    Private Step4Select As Step4Measure
+    Private Step4Select As Step4Measure = Step4Measure.First  ' no friction run before step 4 sets one
     Private Step4Wait As Double
     Private Step4Vel As Double
     Private Step4Acc As Double
