@@ -91,6 +91,7 @@ Partial Friend Class FrmFitGain2
             colStyle.ForeColor = SystemColors.ControlText
             colStyle.SelectionBackColor = SystemColors.Control
             colStyle.SelectionForeColor = SystemColors.ControlText
+            colStyle.Font = Font
             .ColumnHeadersDefaultCellStyle = colStyle
             .DefaultCellStyle = m_OkStyle
 

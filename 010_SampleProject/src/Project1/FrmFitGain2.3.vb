@@ -87,6 +87,7 @@ Partial Friend Class FrmFitGain2
         m_DefStyle.SelectionForeColor = m_ForeColor
 
         m_OkStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        m_OkStyle.Font = Font
         m_OkStyle.BackColor = m_TextBackColor
         m_OkStyle.ForeColor = m_TextDataColor
         m_OkStyle.SelectionBackColor = m_TextBackColor

@@ -93,6 +93,7 @@ Partial Public Class FrmFitGain2Result
 
         'Ok
         m_OkStyle = New DataGridViewCellStyle
+        m_OkStyle.Font = Font
         m_OkStyle.BackColor = m_TextBackColor
         m_OkStyle.ForeColor = m_TextDataColor
         m_OkStyle.SelectionBackColor = m_TextBackColor

@@ -225,6 +225,7 @@ Partial Public Class FrmFitGain2Result
             colStyle.ForeColor = SystemColors.ControlText
             colStyle.SelectionBackColor = SystemColors.Control
             colStyle.SelectionForeColor = SystemColors.ControlText
+            colStyle.Font = Font
             .ColumnHeadersDefaultCellStyle = colStyle
 
             .DefaultCellStyle = m_OkStyle '通常はOKStyle
