@@ -86,6 +86,7 @@ Partial Public Class FrmFitGain2Result
 
         'Def
         m_DefStyle = New DataGridViewCellStyle
+        m_DefStyle.Font = Font
         m_DefStyle.BackColor = m_BackColor
         m_DefStyle.ForeColor = m_ForeColor
         m_DefStyle.SelectionBackColor = m_BackColor
