@@ -83,6 +83,7 @@ namespace DataGridViewNumericUpDownElements
 
         public object GetEditingControlFormattedValue(DataGridViewDataErrorContexts context)
         {
+            ValidateEditText();     // takes typed text into Value: Mono's grid reads it before the box loses focus
             return Value.ToString("F" + DecimalPlaces, CultureInfo.CurrentCulture);
         }
 
