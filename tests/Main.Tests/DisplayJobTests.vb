@@ -15,7 +15,7 @@ Public Class DisplayJobTests
         App.Set("Glb0", "GLB_CommType", 4)       ' useusb
         App.Set("Glb0", "GLB_axis_no", 0)
         App.Set("com", "GLB_NumOfRetry", 2)
-        App.Set("Glb0", "GLB_Model", 25)        ' the series the stand-in answers as
+        App.Set("Glb0", "GLB_Model", 26)        ' the series the stand-in answers as
         Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
     End Sub
 

@@ -64,7 +64,7 @@ Public Class WpfWindowJobsTests
     ' drive answers each of them (no attribute marks one absent).
     <Fact>
     Public Sub MotorAutoSetupDataHoldsEveryParameterTheManagerRequires()
-        App.Set("Glb0", "GLB_Model", 25)         ' LV1.DEF5's protocol family
+        App.Set("Glb0", "GLB_Model", 26)         ' LV1.DEF5's protocol family
         App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
         App.Set("Glb0", "GLB_CommType", 4)       ' useusb
         App.Set("Glb0", "GLB_axis_no", 0)
