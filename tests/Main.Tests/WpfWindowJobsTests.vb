@@ -17,9 +17,7 @@ Public Class WpfWindowJobsTests
         Dim bin As String = AppContext.BaseDirectory
         App.Set("Glb0", "GLB_CopyAppDataPath", bin)
         App.Set("Glb0", "GLB_SeriesMei", "LV1")
-        ' As StartUp and start.sh: the .XLS driver stand-in, and the ODBC metadata the program carries.
-        Environment.SetEnvironmentVariable("ODBCSYSINI", Path.GetFullPath(Path.Combine(bin, "../../../../stubs/native/bin")))
-        AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", Assembly.Load("Project1"), Nothing)
+        UseXlsDriver()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
