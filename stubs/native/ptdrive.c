@@ -54,6 +54,7 @@ static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 2 }, { 0, 3, 13, 0, 31 },
     { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 }, { 6, 32, 0, -32768, 32767 },   /* 6.32: auto tuning custom bits */
     { 0, 4, 250, 0, 10000 }, { 2, 22, 0, 0, 10000 }, { 6, 7, 0, -100, 100 }, { 6, 8, 0, -100, 100 }, { 6, 9, 0, -100, 100 }, { 6, 10, 0, 0, 10000 }, { 6, 47, 1, 0, 32767 }, { 4, 31, 10, 0, 2097152 },   /* fit gain: inertia ratio, command smoothing, friction compensation (unbalanced, +, -, viscous), 2DOF bits (on), in-position range */
+    { 2, 1, 5000, 50, 5000 }, { 2, 2, 2, 0, 20 }, { 2, 3, 0, 0, 99 }, { 2, 4, 5000, 50, 5000 }, { 2, 5, 2, 0, 20 }, { 2, 6, 0, 0, 99 },   /* fit gain: notch filters 1-2 (frequency, width, depth) */
     { 0, 13, 500, 0, 500 }, { 5, 13, 0, 0, 20000 }, { 5, 31, 0, 0, 127 }, { 6, 28, 0, 0, 1 },   /* 0.13, 5.13: limits the trial run protects; 6.28: block operation */
     { 6, 97, 0, 0, 0xFFFF },                                                                   /* 6.97 function extension: bit 1 deterioration diagnosis */
     /* 4.00-4.07 inputs SI1-SI8, 4.10-4.13 outputs SO1-SO4: function codes for torque, velocity, position, one byte each */
