@@ -159,10 +159,7 @@ Public Class FrmBlockCSetIN
 
         dgv = Nothing
 
-        dgvCustom.BindingContext = BindingContext ' Mono: a binding context made when a combo cell starts editing ends that edit
-        AddHandler dgvCustom.EditingControlShowing, Sub(s, ev) If TypeOf ev.Control Is ComboBox Then CType(ev.Control, ComboBox).SelectedValue = dgvCustom.CurrentCell.Value ' Mono selects no item of a bound list: the cell's value
-        AddHandler dgvCustom.DataError, Sub(s, ev) If TypeOf dgvCustom.EditingControl Is ComboBox Then dgvCustom.CurrentCell.Value = CType(dgvCustom.EditingControl, ComboBox).SelectedValue ' Mono parses the combo's text as the value: the chosen item's value commits
-        AddHandler dgvCustom.CellFormatting, Sub(s, ev) If TypeOf ev.Value Is Integer AndAlso TypeOf dgvCustom(ev.ColumnIndex, ev.RowIndex) Is DataGridViewComboBoxCell Then ev.Value = CType(dgvCustom(ev.ColumnIndex, ev.RowIndex), DataGridViewComboBoxCell).DataSource.Select("Value = " & ev.Value)(0)("Display") ' Mono paints the value, not its item's text
+        uty.UTY_BoundComboCells(dgvCustom, BindingContext)
         ' Editing is enabled only after all cells are filled. The designer's EditProgrammatically
         ' keeps the grid from opening an editor while it is being built.
         dgvCustom.EditMode = DataGridViewEditMode.EditOnEnter

@@ -269,10 +269,7 @@ Public Class FrmBlockTaskIN
 
             Next
         End With
-        dgvTask.BindingContext = BindingContext ' Mono: a binding context made when a combo cell starts editing ends that edit
-        AddHandler dgvTask.EditingControlShowing, Sub(s, ev) If TypeOf ev.Control Is ComboBox Then CType(ev.Control, ComboBox).SelectedValue = dgvTask.CurrentCell.Value ' Mono selects no item of a bound list: the cell's value
-        AddHandler dgvTask.DataError, Sub(s, ev) If TypeOf dgvTask.EditingControl Is ComboBox Then dgvTask.CurrentCell.Value = CType(dgvTask.EditingControl, ComboBox).SelectedValue ' Mono parses the combo's text as the value: the chosen item's value commits
-        AddHandler dgvTask.CellFormatting, Sub(s, ev) If TypeOf ev.Value Is Integer AndAlso TypeOf dgvTask(ev.ColumnIndex, ev.RowIndex) Is DataGridViewComboBoxCell Then ev.Value = CType(dgvTask(ev.ColumnIndex, ev.RowIndex), DataGridViewComboBoxCell).DataSource.Select("Value = " & ev.Value)(0)("Display") ' Mono paints the value, not its item's text
+        uty.UTY_BoundComboCells(dgvTask, BindingContext)
         ' Editing is switched on only after all the cells are built. The designer starts the grid
         ' as EditProgrammatically.
         dgvTask.EditMode() = DataGridViewEditMode.EditOnEnter

@@ -306,5 +306,16 @@ Module uty
 
 #End Region
 
+    ''' <summary>
+    ''' Lets a grid's combo cells bound to a Value/Display table edit under Mono. Called once the cells
+    ''' are built, before editing is switched on. On Windows the handlers leave the values as they are; the
+    ''' DataError handler also keeps the grid's own error box from showing.
+    ''' </summary>
+    Public Sub UTY_BoundComboCells(ByVal grid As DataGridView, ByVal context As BindingContext)
+        grid.BindingContext = context ' Mono: a binding context made when a combo cell starts editing ends that edit
+        AddHandler grid.EditingControlShowing, Sub(s, ev) If TypeOf ev.Control Is ComboBox Then CType(ev.Control, ComboBox).SelectedValue = grid.CurrentCell.Value ' Mono selects no item of a bound list: the cell's value
+        AddHandler grid.DataError, Sub(s, ev) If TypeOf grid.EditingControl Is ComboBox Then grid.CurrentCell.Value = CType(grid.EditingControl, ComboBox).SelectedValue ' Mono parses the combo's text as the value: the chosen item's value commits
+        AddHandler grid.CellFormatting, Sub(s, ev) If TypeOf ev.Value Is Integer AndAlso TypeOf grid(ev.ColumnIndex, ev.RowIndex) Is DataGridViewComboBoxCell Then ev.Value = CType(grid(ev.ColumnIndex, ev.RowIndex), DataGridViewComboBoxCell).DataSource.Select("Value = " & ev.Value)(0)("Display") ' Mono paints the value, not its item's text
+    End Sub
 End Module
 End Namespace
