@@ -42,7 +42,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
         public BorderSkin BorderSkin { get; } = new BorderSkin();
         public Color BorderlineColor { get; set; } = Color.White;
         public ChartDashStyle BorderlineDashStyle { get; set; }
-        public int BorderlineWidth { get; set; } = 1;
         public AntiAliasingStyles AntiAliasing { get; set; } = AntiAliasingStyles.All;
         public bool SuppressExceptions { get; set; }
         public ChartColorPalette Palette { get; set; }
@@ -596,6 +595,5 @@ namespace System.Windows.Forms.DataVisualization.Charting
                     if (d.ShowDialog() != DialogResult.OK) return;
             PrintDocument.Print();
         }
-        public void PrintPreview() { using (var d = new PrintPreviewDialog { Document = PrintDocument }) d.ShowDialog(); }
     }
 }

@@ -67,7 +67,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
         public double AnchorX { get; set; } = double.NaN;
         public double AnchorY { get; set; } = double.NaN;
         public string ClipToChartArea { get; set; } = "NotSet";
-        public string AxisXName { get; set; } = "";
         public string YAxisName { get; set; } = "";
         public Color LineColor { get; set; } = Color.Black;
         public int LineWidth { get; set; } = 1;
@@ -116,16 +115,13 @@ namespace System.Windows.Forms.DataVisualization.Charting
         public Cursor CursorY { get; } = new Cursor();
         public bool IsSameFontSizeForAllAxes { get; set; }
         public ElementPosition Position { get; } = new ElementPosition();
-        public ElementPosition InnerPlotPosition { get; } = new ElementPosition();
         public bool Visible { get; set; } = true;
-        public string AlignWithChartArea { get; set; } = "NotSet";
     }
 
     public class Cursor
     {
         public double Interval { get; set; } = 1;
         public bool IsUserSelectionEnabled { get; set; }
-        public bool IsUserEnabled { get; set; }
         public Color SelectionColor { get; set; } = Color.LightGray;
         public Color LineColor { get; set; } = Color.Red;
         public AxisType AxisType { get; set; }
@@ -146,17 +142,14 @@ namespace System.Windows.Forms.DataVisualization.Charting
         public AxisName AxisName { get; }
         public AxisEnabled Enabled { get; set; }
         public bool IsLogarithmic { get; set; }
-        public double LogarithmBase { get; set; } = 10;
         public bool IsMarksNextToAxis { get; set; } = true;
         public bool IsStartedFromZero { get; set; }
         public bool IsMarginVisible { get; set; } = true;
-        public bool IsReversed { get; set; }
         public double Minimum { get; set; } = double.NaN;
         public double Maximum { get; set; } = double.NaN;
         public double Interval { get; set; }
         public IntervalAutoMode IntervalAutoMode { get; set; }
         public Color InterlacedColor { get; set; }
-        public bool IsInterlaced { get; set; }
         public Color LineColor { get; set; } = Color.Black;
         public string Title { get; set; } = "";
         public Font TitleFont { get; set; } = new Font("Microsoft Sans Serif", 8F);
@@ -168,8 +161,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
         public TickMark MinorTickMark { get; } = new TickMark();
         public AxisScaleView ScaleView { get; }
         public AxisScrollBar ScrollBar { get; } = new AxisScrollBar();
-        public LabelAutoFitStyles LabelAutoFitStyle { get; set; }
-        public bool IsLabelAutoFit { get; set; } = true;
 
         internal double ToScale(double v) => IsLogarithmic ? Math.Log10(v) : v;
         internal double FromScale(double v) => IsLogarithmic ? Math.Pow(10, v) : v;
@@ -181,8 +172,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
         /// <summary>Position in percent of the chart's size, as the real control gives it.</summary>
         public double ValueToPosition(double value) => Pixel(ToScale(value)) * 100.0 / ChartSize;
         public double PositionToValue(double position) => FromScale(ScaledAt((float)(position * ChartSize / 100.0)));
-        public double ValueToPixelPosition(double value) => Pixel(ToScale(value));
-        public double PixelPositionToValue(double position) => FromScale(ScaledAt((float)position));
     }
 
     public class LabelStyle
@@ -232,8 +221,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
         private readonly Stack<double[]> views = new Stack<double[]>();
         internal AxisScaleView(Axis a) { axis = a; }
         public double SmallScrollMinSize { get; set; } = 1;
-        public double SmallScrollSize { get; set; } = double.NaN;
-        public bool Zoomable { get; set; } = true;
         public bool IsZoomed => views.Count > 0;
         public double Position => IsZoomed ? views.Peek()[0] : double.NaN;
         public double Size => IsZoomed ? views.Peek()[1] - views.Peek()[0] : double.NaN;
@@ -274,8 +261,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
         public int MarkerSize { get; set; }
         public Color MarkerColor { get; set; } = Color.Empty;
         public int BorderWidth { get; set; }
-        public void SetValueY(params object[] yValue) { YValues = Array.ConvertAll(yValue, Convert.ToDouble); }
-        public void SetValueXY(object xValue, params object[] yValue) { XValue = Convert.ToDouble(xValue); SetValueY(yValue); }
         public double GetValueByName(string valueName)
         {
             string n = valueName.ToUpperInvariant();
@@ -297,9 +282,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
             Add(Point(xValue, yValue));
             return Count - 1;
         }
-        public int AddY(params object[] yValue) { return AddXY(Count + 1, yValue); }
         public DataPoint Add(params double[] y) { var p = new DataPoint(Count + 1, y); Add(p); return p; }
-        public void InsertXY(int index, object xValue, params object[] yValue) { Insert(index, Point(xValue, yValue)); }
 
         /// <summary>Replaces the points with one per x value; a missing y (Nothing) gives an empty point.</summary>
         public void DataBindXY(IEnumerable xValue, params IEnumerable[] yValues)
@@ -316,12 +299,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
                 Items.Add(Point(xs[i], y));
             }
             series.Chart?.Invalidate();
-        }
-        public void DataBindY(params IEnumerable[] yValues)
-        {
-            var n = new List<object>(); int i = 0;
-            foreach (object v in yValues[0]) n.Add(++i);
-            DataBindXY(n, yValues);
         }
 
         private static DataPoint Point(object x, object[] y)
@@ -344,11 +321,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
             DataPoint best = null;
             for (int i = startIndex; i < Count; i++) if (best == null || this[i].GetValueByName(valueName) < best.GetValueByName(valueName)) best = this[i];
             return best;
-        }
-        public DataPoint FindByValue(double valueToFind, string useValue = "Y", int startIndex = 0)
-        {
-            for (int i = startIndex; i < Count; i++) if (this[i].GetValueByName(useValue) == valueToFind) return this[i];
-            return null;
         }
     }
 
@@ -376,11 +348,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
         public Color MarkerBorderColor { get; set; } = Color.Empty;
         public AxisType XAxisType { get; set; }
         public AxisType YAxisType { get; set; }
-        public ChartValueType XValueType { get; set; }
-        public ChartValueType YValueType { get; set; }
-        public int YValuesPerPoint { get; set; } = 1;
-        public bool IsValueShownAsLabel { get; set; }
-        public bool IsXValueIndexed { get; set; }
         public Font Font { get; set; } = new Font("Microsoft Sans Serif", 8F);
         public Dictionary<string, string> CustomPropertiesDictionary { get; } = new Dictionary<string, string>();
         public string this[string name] { get => CustomPropertiesDictionary.TryGetValue(name, out var v) ? v : null; set => CustomPropertiesDictionary[name] = value; }
@@ -438,7 +405,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
         public ChartArea ChartArea => Axis.Area;
         public double NewPosition { get; set; }
         public double NewSize { get; set; }
-        public DateTimeIntervalType NewSizeType { get; set; }
     }
 
     public class CursorEventArgs : EventArgs
