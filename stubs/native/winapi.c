@@ -1,7 +1,7 @@
 /* Stand-in for the few kernel32, user32, gdi32 and shell32 functions that the main program
  * declares (Windows DLLs that Mono has not). Mapped by <dllmap> in the program's .exe.config.
  * Each does the same work on Linux: Sleep sleeps, GlobalMemoryStatus reads /proc/meminfo,
- * GetDeviceCaps answers the screen size from the X display and Windows' standard 96 DPI,
+ * GetDeviceCaps answers the screen width from the X display,
  * FindExecutable looks up the file's handler. */
 #include <stdint.h>
 #include <stdio.h>
@@ -64,10 +64,6 @@ intptr_t ReleaseDC(intptr_t hwnd, intptr_t hdc) { (void)hwnd; (void)hdc; return 
 /* gdi32: GetDeviceCaps; the program asks HORZRES (8) and DESKTOPHORZRES (118), the width of the
  * screen in pixels. Mono's hdc is not a Windows DC, so the width comes from xdpyinfo of $DISPLAY. */
 #define HORZRES 8
-#define VERTRES 10
-#define LOGPIXELSX 88
-#define LOGPIXELSY 90
-#define DESKTOPVERTRES 117
 #define DESKTOPHORZRES 118
 
 static void screen_size(int *w, int *h)
@@ -91,8 +87,6 @@ int32_t GetDeviceCaps(intptr_t hdc, int32_t index)
     (void)hdc;
     switch (index) {
     case HORZRES: case DESKTOPHORZRES: screen_size(&w, &h); return w;
-    case VERTRES: case DESKTOPVERTRES: screen_size(&w, &h); return h;
-    case LOGPIXELSX: case LOGPIXELSY: return 96;
     default: return 0;
     }
 }
