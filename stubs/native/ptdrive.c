@@ -660,7 +660,6 @@ int32_t PTM_Version(char *v, char *r)
 }
 int16_t PTM_LogOn(int16_t on) { (void)on; return PTM_OK; }
 int16_t PTM_Ping(int16_t i) { return i; }
-int16_t PTM_Cnt(void) { return (int16_t)ptm_open; }
 
 static int drive_port(void) { const char *e = getenv("PTDRIVE_COM_PORT"); return e && *e ? atoi(e) : 1; }
 static int drive_baud(void) { const char *e = getenv("PTDRIVE_BAUD"); return e && *e ? atoi(e) : 9600; }
@@ -678,7 +677,6 @@ int16_t PTM_CloseAll(void) { ptm_open = 0; return PTM_OK; }
 int32_t PTM_SetT1(int32_t h, int32_t t) { (void)h; (void)t; return PTM_OK; }
 int32_t PTM_SetT2(int32_t h, int32_t t) { (void)h; (void)t; return PTM_OK; }
 int16_t PTM_SetRty(int32_t h, int16_t t) { (void)h; (void)t; return PTM_OK; }
-int16_t PTM_SetMaster(int32_t h, int16_t m) { (void)h; (void)m; return PTM_OK; }
 int16_t PTM_Clr(int32_t h) { (void)h; ptm_reply_len = -1; return PTM_OK; }
 
 /* A block goes to the drive; the drive answers when it sits on this port at this baud rate.
