@@ -1,5 +1,5 @@
 // Stand-in for the maker's EncryptionLib: the authentication crypto that A7 drives ask for. The real keys and
-// algorithm are the maker's and are not here, so this class keeps the key ID it is given and answers every
+// algorithm are the maker's and are not here, so this class takes the key ID it is given and answers every
 // crypto call with the error code "not available" and an empty out-buffer: authentication stays in force and fails, as it does where
 // the library is missing.
 namespace EncryptionLib
@@ -9,12 +9,8 @@ namespace EncryptionLib
         /// <summary>The return code of a call that this stand-in cannot carry out.</summary>
         public const uint ErrorNotAvailable = 0xFFFFFFFF;
 
-        /// <summary>The key ID (product number) last set.</summary>
-        public string KeyId { get; private set; }
-
         public uint CRYPT_SetID(string keyId)
         {
-            this.KeyId = keyId;
             return 0;
         }
 
