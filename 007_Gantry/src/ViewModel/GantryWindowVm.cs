@@ -1,4 +1,4 @@
-using Gantry.Common;
+using DelegateCommand = Gantry.Common.DelegateCommand;
 using Gantry.Model;
 using Gantry.View.Dialogs;
 using Gantry.ViewModel.Dialogs;
@@ -17,7 +17,6 @@ using static Gantry.ViewModel.Dialogs.GantryStartDialogVm;
 using static Gantry.Types.Enums;
 using SolveRex;
 using SolveRex.ViewModel;
-using DelegateCommand = Gantry.Common.DelegateCommand;
 
 namespace Gantry.ViewModel
 {
