@@ -21,11 +21,6 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
 
         public override bool SetDataSection(byte[] data)
         {
-            if (data == null || data.Length < 33)
-            {
-                return false;
-            }
-
             Buffer.BlockCopy(data, 0, this.RxStatus, 0, 16);
             Buffer.BlockCopy(data, 16, this.TxStatus, 0, 16);
             this.Phase = data[32];
