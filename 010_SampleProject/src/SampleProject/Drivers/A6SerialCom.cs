@@ -1,10 +1,10 @@
-using SampleProject.Drivers.WELVAREX7;
 using System;
 using System.Linq;
 using SampleProject.Drivers.PANATERM7;
 using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.Logs;
 using SampleProject.Drivers.PANATERM7.A6Command;
+using SampleProject.Drivers.WELVAREX7;
 
 namespace SampleProject.Drivers
 {

@@ -1,4 +1,3 @@
-using SampleProject.Drivers.WELVAREX7;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -10,6 +9,7 @@ using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model.AmpConnect;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
+using SampleProject.Drivers.WELVAREX7;
 using A7Command = SampleProject.Drivers.PANATERM7.A7Command;
 
 namespace SampleProject.Drivers

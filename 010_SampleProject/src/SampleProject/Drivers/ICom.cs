@@ -1,8 +1,8 @@
 namespace SampleProject.Drivers
 {
-    using SampleProject.Drivers.WELVAREX7;
     using System;
     using PANATERM7;
+    using SampleProject.Drivers.WELVAREX7;
 
     /// <summary>
     /// This is the common interface of Device Driver.

@@ -1,4 +1,3 @@
-using SampleProject.Drivers.WELVAREX7;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -6,6 +5,7 @@ using SampleProject.Drivers.PANATERM7;
 using CyleVik;
 using SampleProject.Model.Logs;
 using SampleProject.Model.Managers;
+using SampleProject.Drivers.WELVAREX7;
 
 namespace SampleProject.Drivers
 {

@@ -1,10 +1,10 @@
-using SampleProject.Drivers.PANATERM7.A6Command;
 using SampleProject.Drivers.WELVAREX7;
 using SampleProject.Drivers.WELVAREX7.A6Command;
 using SampleProject.Drivers.WELVAREX7.A7Command;
 using System;
 using System.Collections.Generic;
 using System.IO.Ports;
+using SampleProject.Drivers.PANATERM7.A6Command;
 
 namespace SampleProject.Drivers
 {

@@ -1,4 +1,3 @@
-using SampleProject.Drivers.WELVAREX7;
 using CyleVik;
 using SampleProject.Drivers;
 using SampleProject.Drivers.PANATERM7;
@@ -18,6 +17,7 @@ using SampleProject.ViewModel;
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using SampleProject.Drivers.WELVAREX7;
 using SampleProject.Drivers.WELVAREX7.A6Command;
 
 namespace SampleProject.Model.Device

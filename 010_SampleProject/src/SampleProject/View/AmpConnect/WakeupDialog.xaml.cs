@@ -1,7 +1,7 @@
-using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
 using SolveRex.Utilities.Helpers;
+using System.Linq;
 using SampleProject.ViewModel.AmpConnect;
 using SampleProject.ViewModel.Dialogs;
 

@@ -1,5 +1,3 @@
-using SolveRex;
-using static SolveRex.MessageDialog;
 using SolveRex.ViewModel;
 using static SampleProject.Drivers.WELVAREX7.Enums;
 using SampleProject.Model;
@@ -18,6 +16,8 @@ using System;
 using System.Linq;
 using System.Threading;
 using System.Windows;
+using SolveRex;
+using static SolveRex.MessageDialog;
 
 namespace SampleProject.ViewModel.A6Tuning
 {

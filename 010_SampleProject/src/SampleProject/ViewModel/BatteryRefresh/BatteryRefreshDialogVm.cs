@@ -1,4 +1,3 @@
-using static SolveRex.MessageDialog;
 using SolveRex.ViewModel;
 using SampleProject.Model;
 using SampleProject.Model.Device;
@@ -11,6 +10,7 @@ using SampleProject.ViewModel.Dialogs;
 using System.Diagnostics;
 using System.Linq;
 using System.Windows;
+using static SolveRex.MessageDialog;
 
 namespace SampleProject.ViewModel.BatteryRefresh
 {

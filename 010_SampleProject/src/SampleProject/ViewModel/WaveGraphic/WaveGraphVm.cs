@@ -1,6 +1,6 @@
-using static SampleProject.Model.Device.Motor;
 using SampleProject.Model.Managers;
 using SampleProject.Model.WaveGraphic;
+using static SampleProject.Model.Device.Motor;
 
 namespace SampleProject.ViewModel.WaveGraphic
 {

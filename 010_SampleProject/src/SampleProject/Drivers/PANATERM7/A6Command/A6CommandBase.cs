@@ -1,5 +1,5 @@
-using SampleProject.Drivers.WELVAREX7;
 using System;
+using SampleProject.Drivers.WELVAREX7;
 
 namespace SampleProject.Drivers.PANATERM7.A6Command
 {

@@ -1,7 +1,7 @@
 namespace SampleProject.Drivers.PANATERM7.A6Command
 {
-    using SampleProject.Drivers.WELVAREX7;
     using System;
+    using SampleProject.Drivers.WELVAREX7;
 
     /// <summary>
     /// <para>バージョン・リビジョン情報取得.</para>

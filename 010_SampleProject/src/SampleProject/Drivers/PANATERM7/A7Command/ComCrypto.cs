@@ -1,10 +1,10 @@
 namespace SampleProject.Drivers.PANATERM7.A7Command
 {
-    using SampleProject.Drivers.WELVAREX7.A7Command;
-    using SampleProject.Drivers.WELVAREX7;
     using System;
     using System.Linq;
     using EncryptionLib;
+    using SampleProject.Drivers.WELVAREX7.A7Command;
+    using SampleProject.Drivers.WELVAREX7;
 
     /// <summary>
     /// 暗号化コマンド (0xFF 0x00) を生成する。

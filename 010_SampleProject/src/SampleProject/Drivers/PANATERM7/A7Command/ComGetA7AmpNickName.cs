@@ -1,11 +1,11 @@
 namespace SampleProject.Drivers.PANATERM7.A7Command
 {
-    using SampleProject.Drivers.WELVAREX7.A7Command;
     using CyleVik;
     using SampleProject.Model.Managers;
     using SampleProject.Properties;
     using SampleProject.Types.Enums;
     using SampleProject.Utility;
+    using SampleProject.Drivers.WELVAREX7.A7Command;
 
     /// <summary>
     /// タイトル／ドライバ名／アンプ名を読み出すコマンド (0x00 0x01) を生成する。

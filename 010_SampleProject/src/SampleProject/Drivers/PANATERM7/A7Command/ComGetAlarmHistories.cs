@@ -1,6 +1,5 @@
 namespace SampleProject.Drivers.PANATERM7.A7Command
 {
-    using SampleProject.Drivers.WELVAREX7.A7Command;
     using System;
     using System.Collections.Generic;
     using CyleVik;
@@ -8,6 +7,7 @@ namespace SampleProject.Drivers.PANATERM7.A7Command
     using SampleProject.Model.Logs;
     using SampleProject.Model.Managers;
     using SampleProject.Types.Enums;
+    using SampleProject.Drivers.WELVAREX7.A7Command;
 
     /// <summary>
     /// アラーム発生時刻詳細情報を取得するコマンド(0x09 0x05)を生成する。

@@ -1,8 +1,8 @@
-using SampleProject.Drivers.WELVAREX7.A7Command;
 using System;
 using System.Collections.Generic;
 using SampleProject.Model.Managers;
 using SampleProject.Utility;
+using SampleProject.Drivers.WELVAREX7.A7Command;
 
 namespace SampleProject.Drivers.PANATERM7.A7Command
 {

@@ -1,7 +1,7 @@
-using SampleProject.Drivers.WELVAREX7.A7Command;
 using SampleProject.Model.Managers;
 using SampleProject.Types.Enums;
 using System;
+using SampleProject.Drivers.WELVAREX7.A7Command;
 
 namespace SampleProject.Drivers.PANATERM7.A7Command
 {

@@ -1,10 +1,10 @@
 namespace SampleProject.Drivers.PANATERM7.A7Command
 {
-    using SampleProject.Drivers.WELVAREX7.A7Command;
     using System;
     using CyleVik;
     using SampleProject.Model.Managers;
     using SampleProject.Types.Enums;
+    using SampleProject.Drivers.WELVAREX7.A7Command;
 
     /// <summary>
     /// 拡張FFTデータの読み出しを行うコマンド (0x0A 0x05) を生成する。

@@ -1,6 +1,6 @@
-using SampleProject.Drivers.WELVAREX7.A7Command;
 using System;
 using System.Linq;
+using SampleProject.Drivers.WELVAREX7.A7Command;
 
 namespace SampleProject.Drivers.PANATERM7.A7Command
 {

@@ -1,10 +1,10 @@
 namespace SampleProject.Drivers.PANATERM7.A7Command
 {
-    using SampleProject.Drivers.WELVAREX7.A7Command;
     using System;
     using CyleVik;
     using SampleProject.Model.Managers;
     using SampleProject.Types.Enums;
+    using SampleProject.Drivers.WELVAREX7.A7Command;
 
     /// <summary>
     /// タイムスタンプを書き込むコマンド (0x10 0x00) を生成する。

@@ -1,7 +1,7 @@
 namespace SampleProject.Drivers.PANATERM7.A7Command
 {
-    using SampleProject.Drivers.WELVAREX7.A7Command;
     using System;
+    using SampleProject.Drivers.WELVAREX7.A7Command;
     using SampleProject.Drivers.WELVAREX7;
 
     /// <summary>

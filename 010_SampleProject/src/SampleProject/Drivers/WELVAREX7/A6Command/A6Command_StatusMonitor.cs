@@ -1,7 +1,7 @@
-using SampleProject.Drivers.PANATERM7.A6Command;
 using System;
 using System.Text;
 using CyleVik.Models;
+using SampleProject.Drivers.PANATERM7.A6Command;
 
 namespace SampleProject.Drivers.WELVAREX7.A6Command
 {

@@ -1,4 +1,3 @@
-using SampleProject.Drivers.PANATERM7.A6Command;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -9,6 +8,7 @@ using SampleProject.Model.A6Tuning;
 using SampleProject.Model.Managers;
 using SampleProject.Model.ParameterSettings;
 using SampleProject.Utility;
+using SampleProject.Drivers.PANATERM7.A6Command;
 
 namespace SampleProject.Drivers.WELVAREX7.A6Command
 {

@@ -1,8 +1,8 @@
-using SampleProject.Drivers.WELVAREX7.A7Command;
 using SampleProject.Model.ParameterSettings;
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using SampleProject.Drivers.WELVAREX7.A7Command;
 
 namespace SampleProject.Drivers.PANATERM7.A7Command.C7Model
 {
