@@ -211,7 +211,7 @@ namespace SampleProject.ViewModel
                     return;
                 }
 
-                this.settingPageVm = new SettingPageVm();
+                this.settingPageVm = new SettingPageVm { Connected = this.Connected };
                 this.settingPageVm.SetParamEnableOutOfRange(projectFileInfo.UserParamEnableOutOfRange, projectFileInfo.SystemParamEnableOutOfRange);
                 this.settingPageVm.IsA6CompatibleMode = projectFileInfo.IsA6CompatibleMode;
                 this.settingPageVm.InitParamterGridVisibility();

@@ -162,6 +162,9 @@ namespace SampleProject.ViewModel
                 return;
             }
 
+            WelvarexManager.Instance.AddAmpParameterDatas(connectAmp);
+            (settingPageVm?.CurrentPageVm as ParameterSettings.UserParameterSettingPageVm)?.InitParameterDataGridItems();
+
             // 接続したのでアンプの接続状態に関わらずメッセージを変更する
             connectAmp.ConnectionChanged -= ConnectionChangedEventHandler;
             connectAmp.ConnectionChanged += ConnectionChangedEventHandler;

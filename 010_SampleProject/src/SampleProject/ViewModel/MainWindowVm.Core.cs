@@ -411,7 +411,7 @@ namespace SampleProject.ViewModel
 
             if (this.settingPageVm == null)
             {
-                this.settingPageVm = new SettingPageVm();
+                this.settingPageVm = new SettingPageVm { Connected = this.Connected };
             }
 
             if (this.FunctionType != FunctionTypes.ParameterSetting || this.CurrentPageVm != this.settingPageVm)
@@ -781,6 +781,7 @@ namespace SampleProject.ViewModel
                             PanatermManager.Instance.EditDevices.Add(amp);
                         }
 
+                        PanatermManager.Instance.AddAmpParameterDatas(amp);
                         amp.ConnectionChanged -= this.ConnectionChangedEventHandler;
                         amp.ConnectionChanged += this.ConnectionChangedEventHandler;
                         amp.ServoChenged -= this.ServoChangedEventHandler;

@@ -272,6 +272,14 @@ namespace SampleProject.Model.Managers
         public Dictionary<string, List<Parameter>> ParameterDatas { get; } = new Dictionary<string, List<Parameter>>();
         /// <summary>ファイルから読んだパラメータのデータ</summary>
         public Dictionary<string, List<Parameter>> ParameterFileDatas { get; } = new Dictionary<string, List<Parameter>>();
+
+        /// <summary>オンラインになったアンプのパラメータを読み、表示名の列として加える（ファイルの列と同じく名前ごと）</summary>
+        public bool AddAmpParameterDatas(ServoAmp amp)
+        {
+            bool result = amp.ReadParameters(true);
+            this.ParameterDatas[amp.DisplayName] = amp.Childs[0].DisplayParameters;
+            return result;
+        }
         /// <summary>オブジェクトのデータ</summary>
         public Dictionary<string, ObjectData> ObjectDatas { get; } = new Dictionary<string, ObjectData>();
         /// <summary>ファイルから読んだオブジェクトのデータ</summary>

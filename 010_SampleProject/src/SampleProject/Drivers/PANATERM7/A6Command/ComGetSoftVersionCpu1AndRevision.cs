@@ -29,5 +29,11 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             this.RevisionInfo = (data[0] & 0x0F).ToString();
             return true;
         }
+
+        public override byte[] DummyResponse(string productNo, string serialNo)
+        {
+            // The mock amp's CPU1 software is version 3.25, revision 1.
+            return new byte[] { 3, (byte)this.TargetMotorNo, 0x10, 0x31, 0x25, 0 };
+        }
     }
 }

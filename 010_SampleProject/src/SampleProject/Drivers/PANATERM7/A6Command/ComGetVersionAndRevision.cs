@@ -26,5 +26,11 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
 
         /// <summary>バージョン</summary>
         public string VersionInfo => this.VersionOrRevisionInfo;
+
+        public override byte[] DummyResponse(string productNo, string serialNo)
+        {
+            // The mock amp's CPU2 software is version 3.10 (ASCII "3.10").
+            return new byte[] { 8, (byte)this.TargetMotorNo, 0xC0, (byte)this.SelectMain, (byte)this.SelectSub, 0x33, 0x2E, 0x31, 0x30, 0, 0 };
+        }
     }
 }

@@ -1,6 +1,9 @@
 namespace SampleProject.Drivers.PANATERM7.A6Command
 {
     using System;
+    using System.Linq;
+    using SampleProject.Model.Managers;
+    using SampleProject.Model.ParameterSettings;
 
     /// <summary>
     /// パラメータ1個読込。送信 [分類, 番号]、受信 4バイト値（リトルエンディアン）。
@@ -39,6 +42,17 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
 
             this.Value = this.isSigned ? BitConverter.ToInt32(data, 0) : BitConverter.ToUInt32(data, 0);
             return true;
+        }
+
+        public override byte[] DummyResponse(string productNo, string serialNo)
+        {
+            // The mock answers from the edited device's setting parameter, as the C7 reads do; a
+            // parameter it lacks gives the error code 0x84.
+            var param = PanatermManager.Instance.EditDevices.First(x => x.ProductNo == productNo && x.SerialNo == serialNo).Childs[0].SettingParameters
+                .FirstOrDefault(p => p.Id == Parameter.GetId(this.Assortment, this.No));
+            var reply = new byte[] { 5, (byte)this.TargetMotorNo, (byte)((this.CommandMode << 4) + this.CommandKind), 0, 0, 0, 0, (byte)(param == null ? 0x84 : 0) };
+            Buffer.BlockCopy(BitConverter.GetBytes((int)(param?.Value ?? 0)), 0, reply, 3, 4);
+            return reply;
         }
     }
 

@@ -1,6 +1,8 @@
 namespace SampleProject.Drivers.PANATERM7.A6Command
 {
     using System;
+    using System.Linq;
+    using SampleProject.Model.Managers;
     using SampleProject.Model.ParameterSettings;
 
     /// <summary>
@@ -70,6 +72,43 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             }
 
             return true;
+        }
+
+        public override byte[] DummyResponse(string productNo, string serialNo)
+        {
+            // The mock answers from the edited device's setting parameters, as the C7 reads do; a
+            // requested parameter it lacks gives the error code 0x84.
+            var parameters = PanatermManager.Instance.EditDevices.First(x => x.ProductNo == productNo && x.SerialNo == serialNo).Childs[0].SettingParameters;
+            var ids = IdListSection(this.TargetParameterIdList);
+            var reply = new byte[this.HeaderSize + Parameters * EntrySize + 1];
+            reply[0] = (byte)(Parameters * EntrySize + 1);
+            reply[1] = (byte)this.TargetMotorNo;
+            reply[2] = (byte)((this.CommandMode << 4) + this.CommandKind);
+            for (int i = 0; i < Parameters; i++)
+            {
+                var offset = this.HeaderSize + i * EntrySize;
+                reply[offset] = ids[i * 2];
+                reply[offset + 1] = ids[i * 2 + 1];
+                var id = Parameter.GetId(ids[i * 2], ids[i * 2 + 1]);
+                if (id == BlankId)
+                {
+                    continue;
+                }
+
+                var param = parameters.FirstOrDefault(p => p.Id == id);
+                if (param == null)
+                {
+                    reply[reply.Length - 1] = 0x84;
+                    continue;
+                }
+
+                Buffer.BlockCopy(BitConverter.GetBytes((int)param.Value), 0, reply, offset + 2, 4);
+                Buffer.BlockCopy(BitConverter.GetBytes((int)param.Min), 0, reply, offset + 6, 4);
+                Buffer.BlockCopy(BitConverter.GetBytes((int)param.Max), 0, reply, offset + 10, 4);
+                Buffer.BlockCopy(BitConverter.GetBytes((ushort)param.Attribute), 0, reply, offset + 14, 2);
+            }
+
+            return reply;
         }
     }
 
