@@ -71,4 +71,22 @@ public class DriverTests
             Assert.Equal(string.Empty, command.VersionOrRevisionInfo);
         }
     }
+
+    // Motor auto setup's start (MotorAutoSetupControl.SetAmpData) parses the amp's CPU1 and CPU2
+    // versions as "major.minor" numbers. MockCom's log needs the manager, which Mono can't load
+    // (ServoAmp holds a WPF field), so the test hands each command the mock's reply as MockCom does.
+    [Fact]
+    public void Mock_amp_answers_numeric_CPU_versions_for_motor_auto_setup()
+    {
+        var cpu1 = new ComGetSoftVersionCpu1AndRevision();
+        var cpu2 = new ComGetSoftVersionCpu2();
+        foreach (CommandBase command in new CommandBase[] { cpu1, cpu2 })
+        {
+            Assert.True(command.SetDataSection(command.DummyResponse("MADLN05SE", "MOCK-START").Skip(command.HeaderSize).ToArray()));
+        }
+
+        Assert.Equal(new short[] { 3, 25 }, cpu1.VersionInfo.Split('.').Select(short.Parse));
+        Assert.Equal("1", cpu1.RevisionInfo);
+        Assert.Equal(new short[] { 3, 10 }, cpu2.VersionInfo.Split('.').Select(short.Parse));
+    }
 }
