@@ -3,6 +3,7 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
     using System;
     using System.Collections;
     using System.Linq;
+    using SampleProject.Model.Managers;
 
     /// <summary>
     /// 現在のアラーム読込（種別9・モード0）。送信なし、受信 [アラーム番号(主), アラーム番号(副)]。主番号0はアラームなし。
@@ -30,6 +31,17 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             this.AlarmNoMain = data[0];
             this.AlarmNoSub = data[1];
             return true;
+        }
+
+        public override byte[] DummyResponse(string productNo, string serialNo)
+        {
+            var device = MockManager.Instance.GetMockDevice(productNo, serialNo);
+            if (device == null)
+            {
+                return null;
+            }
+
+            return new byte[] { 3, (byte)this.TargetMotorNo, (byte)((this.CommandMode << 4) + this.CommandKind), (byte)device.AlarmNoMain, (byte)device.AlarmNoSub, 0 };
         }
     }
 

@@ -1,6 +1,8 @@
 namespace SampleProject.Drivers.PANATERM7.A6Command
 {
     using System;
+    using System.Linq;
+    using SampleProject.Model.Managers;
     using SampleProject.Model.WaveGraphic;
     using SampleProject.Types.Enums;
 
@@ -123,6 +125,26 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
 
             return true;
         }
+
+        public override byte[] DummyResponse(string productNo, string serialNo)
+        {
+            // As the A7 mock: a write is echoed, a read answers the edited device's measurement channels.
+            var reply = new byte[this.HeaderSize + 2 + ChannelCount];
+            reply[0] = 2 + ChannelCount;
+            reply[1] = (byte)this.TargetMotorNo;
+            reply[2] = (byte)((this.CommandMode << 4) + this.CommandKind);
+            this.GetDataSection().CopyTo(reply, 3);
+            var device = PanatermManager.Instance.EditDevices.FirstOrDefault(d => d.ProductNo == productNo && d.SerialNo == serialNo);
+            if (this.SendParameter.Mode != WaveGraphicMode.Write && device != null)
+            {
+                for (int i = 0; i < ChannelCount; i++)
+                {
+                    reply[4 + i] = (byte)device.WaveGraphicParameter.MeasurementParameter.Channels[i];
+                }
+            }
+
+            return reply;
+        }
     }
 
     /// <summary>
@@ -203,6 +225,25 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             }
 
             return true;
+        }
+
+        public override byte[] DummyResponse(string productNo, string serialNo)
+        {
+            // As the A7 mock: each channel's block is a ramp from channel x (block + 1).
+            var reply = new byte[this.HeaderSize + 2 + DataBytes + 1];
+            reply[0] = 2 + DataBytes + 1;
+            reply[1] = (byte)this.TargetMotorNo;
+            reply[2] = (byte)((this.CommandMode << 4) + this.CommandKind);
+            reply[3] = this.DataBlockNo;
+            reply[4] = this.Channel;
+            for (int i = 0; i < this.ResultData.Length; i++)
+            {
+                int value = this.Channel * (this.DataBlockNo + 1) + i;
+                var bytes = this.Is16bit ? BitConverter.GetBytes((short)value) : BitConverter.GetBytes(value);
+                bytes.CopyTo(reply, 5 + i * bytes.Length);
+            }
+
+            return reply;
         }
     }
 }
