@@ -80,6 +80,18 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
 
             return true;
         }
+
+        public override byte[] DummyResponse(string productNo, string serialNo)
+        {
+            // The reply has the request's layout; the mock gives back what was sent.
+            var data = this.GetDataSection();
+            var reply = new byte[this.HeaderSize + data.Length + 1];
+            reply[0] = (byte)(data.Length + 1);
+            reply[1] = (byte)this.TargetMotorNo;
+            reply[2] = (byte)((this.CommandMode << 4) + this.CommandKind);
+            data.CopyTo(reply, 3);
+            return reply;
+        }
     }
 
     /// <summary>
@@ -179,6 +191,18 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             this.RecvParameter.Mode = WaveGraphicMode.Read;
             Buffer.BlockCopy(data, 1, this.RecvParameter.DataType, 0, WaveGraphicDigitalSignalPackageParameter.ChannelCount);
             return true;
+        }
+
+        public override byte[] DummyResponse(string productNo, string serialNo)
+        {
+            // The reply has the request's layout; the mock gives back what was sent.
+            var data = this.GetDataSection();
+            var reply = new byte[this.HeaderSize + data.Length + 1];
+            reply[0] = (byte)(data.Length + 1);
+            reply[1] = (byte)this.TargetMotorNo;
+            reply[2] = (byte)((this.CommandMode << 4) + this.CommandKind);
+            data.CopyTo(reply, 3);
+            return reply;
         }
     }
 
