@@ -84,6 +84,21 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             Buffer.BlockCopy(BitConverter.GetBytes(unchecked((int)this.WriteValue)), 0, data, 2, 4);
             return data;
         }
+
+        public override byte[] DummyResponse(string productNo, string serialNo)
+        {
+            // The mock keeps the value in the edited device's setting parameter, which its reads
+            // answer from; a parameter it lacks or a value outside its range is refused (0x84).
+            var param = PanatermManager.Instance.EditDevices.First(x => x.ProductNo == productNo && x.SerialNo == serialNo).Childs[0].SettingParameters
+                .FirstOrDefault(p => p.Id == Parameter.GetId(this.Assortment, this.No));
+            bool isWritten = param != null && this.WriteValue >= param.Min && this.WriteValue <= param.Max;
+            if (isWritten)
+            {
+                param.Value = this.WriteValue;
+            }
+
+            return new byte[] { 1, (byte)this.TargetMotorNo, (byte)((this.CommandMode << 4) + this.CommandKind), (byte)(isWritten ? 0 : 0x84) };
+        }
     }
 
     /// <summary>ユーザーパラメータ1個読込</summary>
