@@ -59,7 +59,6 @@ Partial Friend Class FrmGraphDelete
         resources.ApplyResources(Me.Ref_List, "Ref_List")
         Me.Ref_List.Name = "Ref_List"
         Me.Ref_List.RowTemplate.Height = 20
-        Me.Ref_List.RowTemplate.ReadOnly = True
         Me.Ref_List.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.Ref_List.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.CellSelect
         Me.Ref_List.ShowEditingIcon = False

@@ -66,8 +66,9 @@ Partial Friend Class FrmGraphDelete
             .Columns.Remove(colName)
             chkColumn.Name = colName
             .Columns(colName).Width = CInt(.Width * 0.38)
-            ' Cells are read-only through the row template, so the tick column is opened here.
+            ' Only the tick column is edited; the names stay read-only.
             .Columns(colName).ReadOnly = False
+            .Columns(1).ReadOnly = True
         End With
 
         With notSelectstyle
