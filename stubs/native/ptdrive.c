@@ -198,19 +198,30 @@ static void set_para(uint8_t c, uint8_t n, int32_t v) { if (!(c == 0xFF && n == 
  * from sample 100 to 600: the speed settles with the position loop's time constant 1/Pr1.00 (0.1/s),
  * the torque command (0.1 %) follows the acceleration, the position deviation (pulses, 2^17 a turn)
  * is the speed over the loop gain. Signals 0 speed, 1 torque, 2 deviation, 3 position (pulses
- * from sample 100); others stay 0.
+ * from sample 100); the digital signals, 0 or 1: 16 servo on (as step, jog and Z-phase search left
+ * it), 17 an alarm raised, 18 positioning complete (servo on, deviation within Pr4.31); 15 their
+ * package, bit j the digital signal that the graph's digital items (command 10 mode 8) name j-th;
+ * others stay 0.
  * The monitor (command 2 mode 3) shows the sample of this cycle that the clock has reached,
  * repeated every 1024 ms. */
+static int step_servo;
 static int32_t wave_sample(int sig, int k)
 {
     double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a = 0, p = 0;
-    int j;
+    int j, w = 0;
+    if (sig == 15) {
+        for (j = 0; j < 16; j++) if (graph_set[8][j] >= 16 && wave_sample(graph_set[8][j], k)) w |= 1 << j;
+        return w;
+    }
     for (j = 100; j <= k; j++) { a = ((j < 600 ? 1000.0 : 0.0) - v) * kp / 1000.0; v += a; p += v / 60000.0 * 131072.0; }
     switch (sig) {
     case 0: return (int32_t)v;
     case 1: return (int32_t)(a * 20.0);
     case 2: return (int32_t)(v / 60.0 * 131072.0 / kp);
     case 3: return (int32_t)p;
+    case 16: return step_servo;
+    case 17: return alarm_main != 0;
+    case 18: a = v / 60.0 * 131072.0 / kp; return step_servo && (a < 0 ? -a : a) <= mem->ram[4][31];
     }
     return 0;
 }

@@ -1,0 +1,63 @@
+Imports System
+Imports Xunit
+
+' Waveform graphic (item 4): a digital signal chosen in the signal select stays chosen through a measurement's setup,
+' as FrmGraph.SokuTeiSub sends the items to the drive and reads them back, against the drive stand-in on USB.
+<Collection("drive")>
+Public Class WaveformJobTests
+    Implements IDisposable
+
+    Public Sub New()
+        UseXlsDriver()
+        UseDriveOnUsb()
+        App.Set("Glb0", "GLB_CopyAppDataPath", AppContext.BaseDirectory)
+        App.Set("Glb0", "GLB_SeriesMei", "LV1")
+        App.Set("GLB15", "culture", Threading.Thread.CurrentThread.CurrentUICulture)    ' as the start sets it
+        App.Set("Glb0", "GLB_Model", 26)
+        Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        App.Call("com", "COM_Close")
+    End Sub
+
+    Private Shared Function Item(no As Short) As Object
+        Dim items As Array = CType(App.Get("Glb0", "GLB_GrpMsrItm"), Array)
+        For i As Integer = 0 To items.Length - 1
+            If CShort(Field(items.GetValue(i), "ShingouNo")) = no Then Return items.GetValue(i)
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function Field(o As Object, name As String) As Object
+        Return o.GetType().GetField(name).GetValue(o)
+    End Function
+
+    Private Shared Sub SelectItem(no As Short)
+        Dim items As Array = CType(App.Get("Glb0", "GLB_GrpMsrItm"), Array)
+        For i As Integer = 0 To items.Length - 1
+            Dim o As ValueType = CType(items.GetValue(i), ValueType)    ' a boxed copy: set, then put back
+            If CShort(Field(o, "ShingouNo")) = no Then o.GetType().GetField("Selected").SetValue(o, True) : items.SetValue(o, i)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ServoOnChosenWithMotorSpeedStaysChosenAfterTheItemsAreReadBack()
+        Dim wave As Object = [Enum].Parse(App.Type("Glb0+DefFilePrm"), "WaveFormGraphic")
+        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadGrpMsrItm", App.Call("Glb0", "GLB_GetDefFilePath", wave, True))))
+        SelectItem(0)      ' Motor speed
+        SelectItem(16)     ' Servo-ON
+        Dim err() As Object = {0S}
+        Assert.True(CBool(App.Call("msd_cmd", "MSD_SendMesItem", err)))      ' SokuTeiSub's test: true and status 0
+        Assert.Equal(0S, CShort(err(0)))
+        Dim send() As Object = {CShort(Field(Item(16), "Ch")), 0S}
+        Assert.True(CBool(App.Call("msd_cmd", "MSD_SendDigitalMesItem", send)))
+        Assert.Equal(0S, CShort(send(1)))
+        Assert.NotEqual(0, CInt(App.Call("msd_cmd", "MSD_RecvMesItem")))
+        Assert.NotEqual(0, CInt(App.Call("msd_cmd", "MSD_RecvDigitalMesItem")))
+        Assert.True(CBool(Field(Item(0), "Selected")))
+        Assert.True(CBool(Field(Item(16), "Selected")))
+        Assert.Equal(1S, CShort(Field(Item(16), "Ch")))    ' the package's channel, after motor speed's
+        Assert.False(CBool(Field(Item(17), "Selected")))
+    End Sub
+End Class
