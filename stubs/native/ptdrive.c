@@ -204,7 +204,7 @@ static void set_para(uint8_t c, uint8_t n, int32_t v) { if (!(c == 0xFF && n == 
  * others stay 0.
  * The monitor (command 2 mode 3) shows the sample of this cycle that the clock has reached,
  * repeated every 1024 ms. */
-static int step_servo;
+static int step_servo;                     /* servo on, as step_command below leaves it */
 static int32_t wave_sample(int sig, int k)
 {
     double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a = 0, p = 0;
