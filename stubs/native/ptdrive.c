@@ -44,8 +44,12 @@ static const char AMP_MODEL[] = "LV1A05SD****";     /* 12 characters, '*' pads *
 static const char MOT_MODEL[] = "LM040A1*****";
 static const uint8_t AMP_SERIAL[4] = { 24, 1, 0xD2, 0x04 };  /* year, month, number 1234 LE */
 static const uint8_t MOT_SERIAL[4] = { 24, 2, 0x64, 0x00 };
-static const uint8_t VER[3][2] = { { 0x10, 0x10 }, { 0x10, 0x00 }, { 0x10, 0x00 } };  /* 1.10, 1.00, 1.00 */
-static const char EXT_VER[] = "1.10";
+static const uint8_t VER[3][4] = { { 0x10, 0x10, 0x10, 0x12 }, { 0x10, 0x00, 0x10, 0x03 }, { 0x10, 0x00, 0x10, 0x01 } };  /* CPUs 0-2, BCD: version 1.10, 1.00, 1.00; revision 1.12, 1.03, 1.01 */
+/* CPU cpu's version (sub 0) or revision (sub 1) as text, "00.00" past its last revision part, none for a CPU it lacks. */
+static void ver_text(char *s, int cpu, int sub)
+{
+    if (cpu < 3) sprintf(s, sub < 2 ? "%d.%02X" : "00.00", VER[cpu][2 * sub] >> 4, VER[cpu][2 * sub + 1]);
+}
 static const float MOT_CONST[2] = { 0.14e-4f, 0.19f };   /* rotor inertia (kg m2), rated torque (N m) */
 
 /* The series' parameters with their factory value and range: class, number, value, min, max. */
@@ -95,6 +99,7 @@ typedef struct { int32_t ram[NCLASS][NNO], eep[NCLASS][NNO]; } Mem;
 static Mem *mem;
 static int lock_held, powered;
 static uint8_t alarm_main, alarm_sub, history[14];
+static int16_t at_alarm[15][4];            /* data at alarm: 0 the current alarm's, 1-14 the history's */
 static const int32_t PMIN = -2147483647, PMAX = 2147483647;
 /* extended status items (command 3 mode 13) by kind: a flag and a value. 0: extended commands
  * supported, 1: load mode (a store writes the general-purpose parameters, classes 32 and up, to
@@ -132,15 +137,27 @@ static void eep_save(void)
 }
 
 /* The alarm and control mode the drive starts with, at power-on and after a restart: $PTDRIVE_ALARM,
- * $PTDRIVE_CONTROL_MODE. */
+ * $PTDRIVE_CONTROL_MODE. A raised alarm goes to the head of the history, with the drive's data at
+ * that moment: the motor speed (r/min) and torque command (%) of the speed cycle at the clock, the
+ * main power voltage (140 at the rated supply, which the program scales to its frame's voltage;
+ * braking raises it) and the drive temperature (C: 25, one more a minute since power-on, up to 55). */
+static int32_t wave_sample(int sig, int k);
+static double now_s(void), on_since;
 static void start_alarm(void)
 {
     const char *a = getenv("PTDRIVE_ALARM");
     if (a && *a) {
         char *end;
+        int k = (int)(now_s() * 1000) % 1024, v = wave_sample(0, k), t = wave_sample(1, k) / 10;
         alarm_main = (uint8_t)strtol(a, &end, 10);
         alarm_sub = *end == '.' ? (uint8_t)strtol(end + 1, NULL, 10) : 0;
+        memmove(history + 1, history, sizeof history - 1);
+        memmove(at_alarm[2], at_alarm[1], sizeof at_alarm - 2 * sizeof at_alarm[0]);
         history[0] = alarm_main;
+        at_alarm[0][0] = (int16_t)v; at_alarm[0][1] = (int16_t)t;
+        at_alarm[0][2] = (int16_t)(140 + (t * v < 0 ? -t * v / 2000 : 0));
+        at_alarm[0][3] = (int16_t)(25 + ((now_s() - on_since) / 60 < 30 ? (now_s() - on_since) / 60 : 30));
+        memcpy(at_alarm[1], at_alarm[0], sizeof at_alarm[0]);
     }
     if ((a = getenv("PTDRIVE_CONTROL_MODE")) && *a) mem->ram[0][1] = atoi(a);
 }
@@ -156,6 +173,7 @@ static void power_on(void)
     if (f) { if (fread(mem->eep, sizeof mem->eep, 1, f) != 1) memset(mem->eep, 0, sizeof mem->eep); fclose(f); }
     else { int i; for (i = FIRST; i < NFACTORY; i++) mem->eep[FACTORY[i].c][FACTORY[i].n] = FACTORY[i].def; }
     memcpy(mem->ram, mem->eep, sizeof mem->ram);
+    if (!on_since) on_since = now_s();
     start_alarm();
 }
 
@@ -273,6 +291,20 @@ static void step_command(const uint8_t *req, int n, uint8_t *out, int room, uint
     if (room >= 14) { put32(out + 2, step_pos); put32(out + 6, step_max); put32(out + 10, step_min); }
 }
 
+/* Why the motor doesn't turn (command 9 mode 12): bit n-1 for factor n of TroubleShooting.XLS. 2 no
+ * servo-on, while no step, jog or search holds the servo on; with the servo on and no move, 7 no
+ * command pulse (position control), 10 small speed command (velocity), 12 small torque command
+ * (torque); 4 torque limit, Pr0.13 at 0; 14 another factor, an alarm. */
+static uint32_t not_turning(void)
+{
+    uint32_t f = 0;
+    if (!step_servo) f |= 1u << 1;
+    else if (!step_left) f |= 1u << (mem->ram[0][1] == 0 ? 6 : mem->ram[0][1] == 1 ? 9 : 11);
+    if (mem->ram[0][13] == 0) f |= 1u << 3;
+    if (alarm_main) f |= 1u << 13;
+    return f;
+}
+
 /* Restart (command 1 mode 11, asked of the drive's CPUs 0 to 2): it waits for the parameters to
  * reach the EEPROM; 0.5 s after the next EEPROM write the drive goes away for 3 s and comes back
  * with its RAM loaded from the EEPROM, servo off, no execution right held and its start alarm. */
@@ -334,7 +366,7 @@ static int32_t diagnosis(int a)
     int k = (int)(now_s() * 1000) % 1024, i;
     int32_t w = (mem->ram[6][97] >> 1) & 1, v, up, low;
     switch (a) {
-    case 2: return 100;
+    case 2: return LOAD[0];
     case 3: return wave_sample(1, k);
     case 4: return wave_sample(0, k);
     case 5: return wave_sample(2, k);
@@ -388,7 +420,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 6: memcpy(out, MOT_MODEL, room < 12 ? room : 12); break;
         case 10: memcpy(out, AMP_SERIAL, room < 4 ? room : 4); if (second && room > 2) out[2]++; break;
         case 11: memcpy(out, MOT_SERIAL, room < 4 ? room : 4); break;
-        case 12: r[0] = REQ(0); r[1] = REQ(1); memcpy(r + 2, EXT_VER, strlen(EXT_VER)); memcpy(out, r, room < 8 ? room : 8); break;
+        case 12: r[0] = REQ(0); r[1] = REQ(1); ver_text((char *)r + 2, REQ(0), REQ(1)); memcpy(out, r, room < 8 ? room : 8); break;
         case 13: if (room >= 4 && REQ(0) < 2) memcpy(out, &MOT_CONST[REQ(0)], 4); break;
         }
         break;
@@ -465,10 +497,16 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         switch (mode) {
         case 0: if (room >= 1) out[0] = alarm_main; if (room >= 2) out[1] = alarm_sub; break;
         case 2: memcpy(out, history, room < 14 ? room : 14); break;
-        case 3: memset(history, 0, sizeof history); break;
+        case 3: memset(history, 0, sizeof history); memset(at_alarm[1], 0, sizeof at_alarm - sizeof at_alarm[0]); break;
         case 4: case 6: alarm_main = alarm_sub = 0; break;
         case 13: if (room >= 1) out[0] = (uint8_t)mem->ram[0][1]; if (room >= 2) out[1] = alarm_main; if (room >= 3) out[2] = alarm_sub; break;   /* control mode Pr0.01, alarm */
-        case 12: if (room >= 1 && !io_in) out[0] = 2; break;   /* why the motor doesn't turn: bit 1, no servo-on input, while no input is on */
+        case 12: if (room >= 4) put32(out, (int32_t)not_turning()); break;   /* why the motor doesn't turn */
+        case 15:                                           /* data at alarm of entry REQ(1) (kinds 0 and 1): from byte 1, speed, torque, voltage (2 bytes each), temperature */
+            if (REQ(0) < 2 && REQ(1) < 15 && room >= 8 && (REQ(1) ? history[REQ(1) - 1] : alarm_main)) {
+                for (i = 0; i < 3; i++) put16(out + 1 + 2 * i, at_alarm[REQ(1)][i]);
+                out[7] = (uint8_t)at_alarm[REQ(1)][3];
+            }
+            break;
         case 14:                                           /* alarm block: current alarm, bits, warning, 14 history records of 6 bytes from 39 */
             if (room >= 123) { out[0] = alarm_main; out[1] = alarm_sub; for (i = 0; i < 14; i++) out[39 + 6 * i] = history[i]; }
             break;
@@ -601,10 +639,12 @@ uint32_t PTWDL_BroadCast(int32_t *ampSum) { if (!ampSum) return ER_BAD_PARAM; *a
 /* "ip,nickname,model,serial bytes,motor model,motor serial bytes,time-out,version##" */
 uint32_t PTWDL_GetBroadData(char *info)
 {
+    char ver[8] = "";
     if (!info) return ER_BAD_PARAM;
+    ver_text(ver, 0, 0);
     snprintf(info, 100, "%s,%s,%s,%d:%d:%d:%d,%s,%d:%d:%d:%d,%d,%s##", wifi_ip(), "", AMP_MODEL,
              AMP_SERIAL[0], AMP_SERIAL[1], AMP_SERIAL[2], AMP_SERIAL[3], MOT_MODEL,
-             MOT_SERIAL[0], MOT_SERIAL[1], MOT_SERIAL[2], MOT_SERIAL[3], 60, EXT_VER);
+             MOT_SERIAL[0], MOT_SERIAL[1], MOT_SERIAL[2], MOT_SERIAL[3], 60, ver);
     return ER_OK;
 }
 
