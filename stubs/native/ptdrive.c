@@ -146,7 +146,7 @@ static double now_s(void), on_since;
 static void start_alarm(void)
 {
     const char *a = getenv("PTDRIVE_ALARM");
-    if (a && *a) {
+    if (a && *a && !second) {                 /* the second drive shares the first's alarm */
         char *end;
         int k = (int)(now_s() * 1000) % 1024, v = wave_sample(0, k), t = wave_sample(1, k) / 10;
         alarm_main = (uint8_t)strtol(a, &end, 10);

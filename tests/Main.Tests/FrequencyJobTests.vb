@@ -47,10 +47,16 @@ Public Class FrequencyJobTests
         Assert.InRange(peak, 100.0, 200.0)
     End Sub
 
-    ' FrmTrbl's poll: the drive's servo-on input is off, so only factor 2 (no servo-on input) is shown.
+    ' FrmTrbl's poll: with the servo off only factor 2 (no servo-on input) is shown; with the trial run's servo on
+    ' (position control, no move) only factor 7 (no command pulse).
     <Fact>
-    Public Sub TroubleshootingShowsTheNoServoOnInputFactor()
+    Public Sub TroubleshootingShowsWhyTheMotorDoesNotTurn()
         Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
+        App.Set("Glb0", "GLB_Model", 26)
+        App.Set("Glb0", "GLB_Protocol", 0)
+        App.Set("Glb0", "GLB_UseDriverLock", 1)
+        App.Set("Glb0", "GLB_ExecutionRight", 0)
+        Assert.NotEqual(0S, CShort(App.Call("MSDA_cmd", "MSDA_AlmClr", 0S)))     ' FrmAlm's clear: no alarm left by an earlier test
         Dim t As Type = Assembly.Load("Project1").GetType("Project1.Glb0+TroubleFactor", True)
         Dim factors As Array = Array.CreateInstance(t, 14)
         For i As Integer = 0 To 13
@@ -59,11 +65,24 @@ Public Class FrequencyJobTests
             factors.SetValue(f, i)
         Next
         App.Set("Glb0", "GLB_NotRotationFactor", factors)
-        Assert.NotEqual(0S, CShort(App.Call("MSDA_cmd", "MSDA_GetNotRotation")))
-        factors = DirectCast(App.Get("Glb0", "GLB_NotRotationFactor"), Array)
-        For i As Integer = 0 To 13
-            Assert.Equal(i = 1, CBool(t.GetField("Disp").GetValue(factors.GetValue(i))))
-        Next
+        Dim shown = Function() As String
+                        Assert.NotEqual(0S, CShort(App.Call("MSDA_cmd", "MSDA_GetNotRotation")))
+                        Dim read = DirectCast(App.Get("Glb0", "GLB_NotRotationFactor"), Array)
+                        Dim s As String = ""
+                        For i As Integer = 0 To 13
+                            If CBool(t.GetField("Disp").GetValue(read.GetValue(i))) Then s &= " " & (i + 1)
+                        Next
+                        Return s
+                    End Function
+        Dim err() As Object = {0S}
+        App.Call("msd_cmd", "MSD_StepModeEnd", err)
+        Assert.Equal(" 2", shown())
+        App.Call("msd_cmd", "MSD_StepSrvOn", err)
+        Try
+            Assert.Equal(" 7", shown())
+        Finally
+            App.Call("msd_cmd", "MSD_StepModeEnd", err)
+        End Try
     End Sub
 
     ' Over RS-232 a failed exchange leaves rcv_buf as it was: its status is no reply, not a byte of the last reply.
