@@ -2,11 +2,13 @@
  * PTM.dll (RS-232) and PTWifiDrvIF.dll (Wi-Fi): one plain simulated drive, connected on USB
  * amp number 0, on RS-232 port 1 at 9600 baud, and on Wi-Fi at this machine's 127.0.0.1.
  * It is not the drive's firmware: it answers every command with a well-formed reply of the
- * requested length and an OK status, with values from its own state:
+ * requested length and an OK status (but for a refused parameter write), with values from its
+ * own state:
  *   identification (model, serial, motor, versions, motor constants), parameters (user classes
  *   0-15 and system classes 16-255, 256 numbers each; the series' own ones, in FACTORY, have their
  *   range and are counted per class, the others are flagged absent) that read back what was
- *   written, an EEPROM copy that an EEPROM write keeps (saved to $PTDRIVE_EEPROM, default
+ *   written (one outside the range is refused with status 0x82), an EEPROM copy that an EEPROM
+ *   write keeps (saved to $PTDRIVE_EEPROM, default
  *   ~/.ptdrive-eeprom.bin, loaded at power-on; factory values when there is none), the current
  *   alarm and alarm history, the execution-right lock, the extended status items, the I/O state,
  *   the graph settings and trigger, the positioning tables (steps, 16- and 32-bit values), the
@@ -52,6 +54,12 @@ static const float MOT_CONST[2] = { 0.14e-4f, 0.19f };   /* rotor inertia (kg m2
 static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 16, 0, 7, 0, 255 }, { 18, 9, 0, -2147483647, 2147483647 },   /* an MPPE drive's only (PTDRIVE_MPPE=1): 16.00 the option (7: MPPE), 18.09 its data */
     { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 2 }, { 0, 3, 13, 0, 31 },
+    /* the setup wizard's (SetupWizard.XLS): 0.05-0.10 command pulse input, mode and electronic gear, 3.00-3.11
+     * velocity command selection and internal velocities, 3.18-3.21 torque command and velocity limit, 5.21-5.23 torque limit */
+    { 0, 5, 0, 0, 1 }, { 0, 6, 0, 0, 1 }, { 0, 7, 1, 0, 3 }, { 0, 8, 10000, 0, 8388608 }, { 0, 9, 0, 0, 1073741824 }, { 0, 10, 10000, 1, 1073741824 },
+    { 3, 0, 0, 0, 3 }, { 3, 1, 0, 0, 1 }, { 3, 4, 0, -20000, 20000 }, { 3, 5, 0, -20000, 20000 }, { 3, 6, 0, -20000, 20000 }, { 3, 7, 0, -20000, 20000 },
+    { 3, 8, 0, -20000, 20000 }, { 3, 9, 0, -20000, 20000 }, { 3, 10, 0, -20000, 20000 }, { 3, 11, 0, -20000, 20000 },
+    { 3, 18, 0, 0, 1 }, { 3, 19, 30, 10, 100 }, { 3, 20, 0, 0, 1 }, { 3, 21, 0, 0, 20000 }, { 5, 21, 1, 0, 6 }, { 5, 22, 500, 0, 500 }, { 5, 23, 0, 0, 1 },
     { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 }, { 6, 32, 0, -32768, 32767 },   /* 6.32: auto tuning custom bits */
     { 0, 4, 250, 0, 10000 }, { 2, 22, 0, 0, 10000 }, { 6, 7, 0, -100, 100 }, { 6, 8, 0, -100, 100 }, { 6, 9, 0, -100, 100 }, { 6, 10, 0, 0, 10000 }, { 6, 47, 1, 0, 32767 }, { 4, 31, 10, 0, 2097152 },   /* fit gain: inertia ratio, command smoothing, friction compensation (unbalanced, +, -, viscous), 2DOF bits (on), in-position range */
     { 2, 1, 5000, 50, 5000 }, { 2, 2, 2, 0, 20 }, { 2, 3, 0, 0, 99 }, { 2, 4, 5000, 50, 5000 }, { 2, 5, 2, 0, 20 }, { 2, 6, 0, 0, 99 },   /* fit gain: notch filters 1-2 (frequency, width, depth) */
@@ -192,7 +200,16 @@ static void settings(uint8_t *set, int size, const uint8_t *req, int n, uint8_t 
 static void put_pop16(uint8_t *p, int i) { put16(p, pop16[i]); put16(p + 2, -32768); put16(p + 4, 32767); put16(p + 6, 0); }
 static void put_pop32(uint8_t *p, int i) { put32(p, pop32[i]); put32(p + 4, PMIN); put32(p + 8, PMAX); put16(p + 12, 0); }
 
-static void set_para(uint8_t c, uint8_t n, int32_t v) { if (!(c == 0xFF && n == 0xFF)) mem->ram[c][n] = v; }
+/* A write outside the parameter's range is refused (status 0x82: error, number over) and the old value kept. */
+#define ST_RANGE 0x82
+static uint8_t set_para(uint8_t c, uint8_t n, int32_t v)
+{
+    int f = factory(c, n);
+    if (c == 0xFF && n == 0xFF) return 0;
+    if (f >= 0 && (v < FACTORY[f].min || v > FACTORY[f].max)) return ST_RANGE;
+    mem->ram[c][n] = v;
+    return 0;
+}
 
 /* Sample k (1 ms apart) of the graph signal sig while the drive follows a 1000 r/min speed command
  * from sample 100 to 600: the speed settles with the position loop's time constant 1/Pr1.00 (0.1/s),
@@ -438,13 +455,13 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         case 0: case 3: case 12:                           /* one value (12: the value at power-on) */
             if (room >= 4) put32(out, mode == 12 ? mem->eep[REQ(0)][REQ(1)] : mem->ram[REQ(0)][REQ(1)]);
             break;
-        case 1: case 4: set_para(REQ(0), REQ(1), get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) })); break;
+        case 1: case 4: st = set_para(REQ(0), REQ(1), get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) })); break;
         case 6: case 9: if (room >= 16) put_attr(out, REQ(0), REQ(1)); break;
         case 7: case 10:                                   /* up to 8 attributes */
             for (i = 0; i < 8 && 16 * (i + 1) <= room; i++) put_attr(out + 16 * i, REQ(2 * i), REQ(2 * i + 1));
             break;
         case 8: case 11:                                   /* up to 8 values */
-            for (i = 0; i < 8 && 6 * i + 5 < n; i++) set_para(req[6 * i], req[6 * i + 1], get32(req + 6 * i + 2));
+            for (i = 0; i < 8 && 6 * i + 5 < n; i++) st |= set_para(req[6 * i], req[6 * i + 1], get32(req + 6 * i + 2));
             break;
         case 13:                                           /* up to 8 power-on values */
             for (i = 0; i < 8 && 6 * (i + 1) <= room; i++) {
@@ -459,7 +476,7 @@ static void drive_command(int mode, int cmd, const uint8_t *req, int n, uint8_t 
         }
         break;
     case 8:
-        if (mode == 11) { set_para(REQ(0), REQ(1), get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) })); mem->eep[REQ(0)][REQ(1)] = mem->ram[REQ(0)][REQ(1)]; eep_save(); }
+        if (mode == 11 && !(st = set_para(REQ(0), REQ(1), get32((const uint8_t[]){ REQ(2), REQ(3), REQ(4), REQ(5) })))) { mem->eep[REQ(0)][REQ(1)] = mem->ram[REQ(0)][REQ(1)]; eep_save(); }
         break;
     case 9:                                  /* alarms */
         switch (mode) {
