@@ -50,6 +50,22 @@ Public Class DisplayJobTests
         Assert.Equal(0, CInt(App.Call("pmt_Renamed", "PMT_SetValue", 1, 0, -5.0)))
     End Sub
 
+    ' The analog input adjust's write (FrmAadj.CngPmtVal): a value outside the drive's range of
+    ' Pr3.02 (10-2000) fails, and the read back keeps the old value; one inside is kept.
+    <Fact>
+    Public Sub AWriteOutsideTheDrivesRangeFailsAndTheOldValueStays()
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_RecvOnePara", 3S, 2S)))
+        Dim old As Double = UserData()(3, 2)
+        UserData()(3, 2) = 5000
+        Assert.False(CBool(App.Call("MSDA_cmd", "MSDA_SendOnePara", 3S, 2S)))
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_RecvOnePara", 3S, 2S)))
+        Assert.Equal(old, UserData()(3, 2))
+        UserData()(3, 2) = 1500
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_SendOnePara", 3S, 2S)))
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_RecvOnePara", 3S, 2S)))
+        Assert.Equal(1500.0, UserData()(3, 2))
+    End Sub
+
     <Fact>
     Public Sub AParameterFileIsReadForTheComparison()
         Dim name As String = Path.Combine(Path.GetTempPath(), "display-jobs-compare")
