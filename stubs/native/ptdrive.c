@@ -53,46 +53,60 @@ static const float MOT_CONST[2] = { 0.14e-4f, 0.19f };   /* rotor inertia (kg m2
 /* The series' parameters with their factory value and range: class, number, value, min, max. */
 static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 16, 0, 7, 0, 255 }, { 18, 9, 0, -2147483647, 2147483647 },   /* an MPPE drive's only (PTDRIVE_MPPE=1): 16.00 the option (7: MPPE), 18.09 its data */
-    { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 2 }, { 0, 3, 13, 0, 31 },
-    /* the setup wizard's (SetupWizard.XLS): 0.05-0.10 command pulse input, mode and electronic gear, 3.00-3.11
-     * velocity command selection and internal velocities, 3.18-3.21 torque command and velocity limit, 5.21-5.23 torque limit */
-    { 0, 5, 0, 0, 1 }, { 0, 6, 0, 0, 1 }, { 0, 7, 1, 0, 3 }, { 0, 8, 10000, 0, 8388608 }, { 0, 9, 0, 0, 1073741824 }, { 0, 10, 10000, 1, 1073741824 },
-    { 3, 0, 0, 0, 3 }, { 3, 1, 0, 0, 1 }, { 3, 4, 0, -20000, 20000 }, { 3, 5, 0, -20000, 20000 }, { 3, 6, 0, -20000, 20000 }, { 3, 7, 0, -20000, 20000 },
-    { 3, 8, 0, -20000, 20000 }, { 3, 9, 0, -20000, 20000 }, { 3, 10, 0, -20000, 20000 }, { 3, 11, 0, -20000, 20000 },
-    { 3, 18, 0, 0, 1 }, { 3, 19, 30, 10, 100 }, { 3, 20, 0, 0, 1 }, { 3, 21, 0, 0, 20000 }, { 5, 21, 1, 0, 6 }, { 5, 22, 500, 0, 500 }, { 5, 23, 0, 0, 1 },
-    { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 }, { 6, 32, 0, -32768, 32767 },   /* 6.32: auto tuning custom bits */
-    { 0, 4, 250, 0, 10000 }, { 2, 22, 0, 0, 10000 }, { 6, 7, 0, -100, 100 }, { 6, 8, 0, -100, 100 }, { 6, 9, 0, -100, 100 }, { 6, 10, 0, 0, 10000 }, { 6, 47, 1, 0, 32767 }, { 4, 31, 10, 0, 2097152 },   /* fit gain: inertia ratio, command smoothing, friction compensation (unbalanced, +, -, viscous), 2DOF bits (on), in-position range */
-    { 2, 1, 5000, 50, 5000 }, { 2, 2, 2, 0, 20 }, { 2, 3, 0, 0, 99 }, { 2, 4, 5000, 50, 5000 }, { 2, 5, 2, 0, 20 }, { 2, 6, 0, 0, 99 },   /* fit gain: notch filters 1-2 (frequency, width, depth) */
-    { 0, 13, 500, 0, 500 }, { 5, 13, 0, 0, 20000 }, { 5, 31, 0, 0, 127 }, { 6, 28, 0, 0, 1 },   /* 0.13, 5.13: limits the trial run protects; 6.28: block operation */
-    { 6, 97, 0, 0, 0xFFFF },                                                                   /* 6.97 function extension: bit 1 deterioration diagnosis */
-    /* 4.00-4.07 inputs SI1-SI8, 4.10-4.13 outputs SO1-SO4: function codes for torque, velocity, position, one byte each */
+    /* 0.00-0.04 basic (0.04 inertia ratio: fit gain), 0.05-0.10 command pulse input, mode and electronic gear (setup wizard), 0.13 1st torque limit (the trial run protects it) */
+    { 0, 0, 1, 0, 1 }, { 0, 1, 0, 0, 2 }, { 0, 2, 1, 0, 2 }, { 0, 3, 13, 0, 31 }, { 0, 4, 250, 0, 10000 }, { 0, 5, 0, 0, 1 },
+    { 0, 6, 0, 0, 1 }, { 0, 7, 1, 0, 3 }, { 0, 8, 10000, 0, 8388608 }, { 0, 9, 0, 0, 1073741824 }, { 0, 10, 10000, 1, 1073741824 },
+    { 0, 13, 500, 0, 500 },
+    /* 1.00-1.04 gains */
+    { 1, 0, 480, 0, 30000 }, { 1, 1, 270, 1, 32767 }, { 1, 2, 210, 1, 10000 }, { 1, 4, 84, 0, 2500 },
+    /* 2.01-2.06 notch filters 1-2 (frequency, width, depth) and 2.22 command smoothing (fit gain) */
+    { 2, 1, 5000, 50, 5000 }, { 2, 2, 2, 0, 20 }, { 2, 3, 0, 0, 99 }, { 2, 4, 5000, 50, 5000 }, { 2, 5, 2, 0, 20 }, { 2, 6, 0, 0, 99 },
+    { 2, 22, 0, 0, 10000 },
+    /* 3.00-3.11 velocity command selection and internal velocities, 3.18-3.21 torque command and velocity limit (setup wizard); 3.02-3.03 analog
+     * velocity command gain and reversal (analog input adjust); 3.23, 3.26 motor data (MotorAutoSetup.XLS [Parameters]) */
+    { 3, 0, 0, 0, 3 }, { 3, 1, 0, 0, 1 }, { 3, 2, 500, 10, 2000 }, { 3, 3, 1, 0, 1 }, { 3, 4, 0, -20000, 20000 },
+    { 3, 5, 0, -20000, 20000 }, { 3, 6, 0, -20000, 20000 }, { 3, 7, 0, -20000, 20000 }, { 3, 8, 0, -20000, 20000 },
+    { 3, 9, 0, -20000, 20000 }, { 3, 10, 0, -20000, 20000 }, { 3, 11, 0, -20000, 20000 }, { 3, 18, 0, 0, 1 }, { 3, 19, 30, 10, 100 },
+    { 3, 20, 0, 0, 1 }, { 3, 21, 0, 0, 20000 }, { 3, 23, 0, 0, 1 }, { 3, 26, 0, 0, 3 },
+    /* 4.00-4.07 inputs SI1-SI8, 4.10-4.13 outputs SO1-SO4: function codes for torque, velocity, position, one byte each; 4.22-4.29 analog
+     * inputs 1-3: offsets, filters, over-voltage level; 4.31 in-position range (fit gain) */
     { 4, 0, 0x030303, 0, 0xFFFFFF }, { 4, 1, 0x818181, 0, 0xFFFFFF }, { 4, 2, 0x828282, 0, 0xFFFFFF }, { 4, 3, 0x040404, 0, 0xFFFFFF },
     { 4, 4, 0x060606, 0, 0xFFFFFF }, { 4, 5, 0x11110D, 0, 0xFFFFFF }, { 4, 6, 0x09090A, 0, 0xFFFFFF }, { 4, 7, 0, 0, 0xFFFFFF },
     { 4, 10, 0x010101, 0, 0xFFFFFF }, { 4, 11, 0x020202, 0, 0xFFFFFF }, { 4, 12, 0x030303, 0, 0xFFFFFF }, { 4, 13, 0x050504, 0, 0xFFFFFF },
-    /* analog inputs 1-3: velocity command gain and reversal, offsets, filters, over-voltage level */
-    { 3, 2, 500, 10, 2000 }, { 3, 3, 1, 0, 1 }, { 4, 22, 0, -5578, 5578 }, { 4, 23, 0, 0, 6400 }, { 4, 24, 0, 0, 100 },
-    { 4, 25, 0, -342, 342 }, { 4, 26, 0, 0, 6400 }, { 4, 28, 0, -342, 342 }, { 4, 29, 0, 0, 6400 },
-    /* 60.00-60.07 block table: command and data word of blocks 0-3 (objects 4100h-4107h of ObjectMonitor.XLS) */
-    { 60, 0, 0, INT32_MIN, 2147483647 }, { 60, 1, 0, INT32_MIN, 2147483647 }, { 60, 2, 0, INT32_MIN, 2147483647 }, { 60, 3, 0, INT32_MIN, 2147483647 },
-    { 60, 4, 0, INT32_MIN, 2147483647 }, { 60, 5, 0, INT32_MIN, 2147483647 }, { 60, 6, 0, INT32_MIN, 2147483647 }, { 60, 7, 0, INT32_MIN, 2147483647 },
-    /* 60.08-60.15: program steps 0-1 (command and data), task 0, custom enable, custom parameter 0, general memory 0 (BlockOperation.XLS) */
-    { 60, 8, 0, INT32_MIN, 2147483647 }, { 60, 9, 0, INT32_MIN, 2147483647 }, { 60, 10, 0, INT32_MIN, 2147483647 }, { 60, 11, 0, INT32_MIN, 2147483647 },
-    { 60, 12, 0, INT32_MIN, 2147483647 }, { 60, 13, 0, INT32_MIN, 2147483647 }, { 60, 14, 0, INT32_MIN, 2147483647 }, { 60, 15, 0, INT32_MIN, 2147483647 },
+    { 4, 22, 0, -5578, 5578 }, { 4, 23, 0, 0, 6400 }, { 4, 24, 0, 0, 100 }, { 4, 25, 0, -342, 342 }, { 4, 26, 0, 0, 6400 },
+    { 4, 28, 0, -342, 342 }, { 4, 29, 0, 0, 6400 }, { 4, 31, 10, 0, 2097152 },
+    /* 5.13 over-speed level (the trial run protects it), 5.21-5.23 torque limit (setup wizard), 5.31 axis address */
+    { 5, 13, 0, 0, 20000 }, { 5, 21, 1, 0, 6 }, { 5, 22, 500, 0, 500 }, { 5, 23, 0, 0, 1 }, { 5, 31, 0, 0, 127 },
+    /* 6.07-6.10 friction compensation (unbalanced, +, -, viscous), 6.15 motor data, 6.28 block operation, 6.32 auto tuning custom bits,
+     * 6.47 2DOF bits (on), 6.97 function extension (bit 1 deterioration diagnosis) */
+    { 6, 7, 0, -100, 100 }, { 6, 8, 0, -100, 100 }, { 6, 9, 0, -100, 100 }, { 6, 10, 0, 0, 10000 }, { 6, 15, 10000, 1, 2147483647 },
+    { 6, 28, 0, 0, 1 }, { 6, 32, 0, -32768, 32767 }, { 6, 47, 1, 0, 32767 }, { 6, 97, 0, 0, 0xFFFF },
     /* 7.20-7.22 RTEX communication cycle, command update ratio, function extension; 7.24 monitor command code (RtexMonitor.XLS) */
     { 7, 20, 0, 0, 1 }, { 7, 21, 1, 1, 2 }, { 7, 22, 0, 0, 32767 }, { 7, 24, 0, 0, 255 },
-    /* 3.23, 3.26, 6.15, 9.00-9.49, 16.03: the motor data motor auto setup reads (MotorAutoSetup.XLS [Parameters]) */
-    { 3, 23, 0, 0, 1 }, { 3, 26, 0, 0, 3 }, { 6, 15, 10000, 1, 2147483647 }, { 9, 0, 0, 0, 3 }, { 9, 1, 0, 0, 32767 },
-    { 9, 2, 0, 0, 1 }, { 9, 3, 0, 0, 32767 }, { 9, 4, 0, 0, 32767 }, { 9, 5, 0, 0, 32767 }, { 9, 6, 0, 0, 32767 },
-    { 9, 7, 0, 0, 32767 }, { 9, 8, 0, 0, 32767 }, { 9, 9, 0, 0, 32767 }, { 9, 10, 0, 0, 32767 }, { 9, 11, 0, 0, 32767 },
-    { 9, 12, 0, 0, 32767 }, { 9, 13, 0, 0, 32767 }, { 9, 14, 0, 0, 32767 }, { 9, 20, 0, 0, 32767 }, { 9, 21, 0, 0, 32767 },
-    { 9, 30, 0, 0, 32767 }, { 9, 48, 0, 0, 32767 }, { 9, 49, 0, 0, 32767 }, { 16, 3, 0, 0, 32767 },
-    { 16, 11, 5, 1, 127 }, { 16, 12, 14, 1, 32767 }, { 16, 13, 6000, 1, 32767 }, { 16, 14, 300, 1, 32767 },   /* motor data fit gain 2 reads: pole pairs, inertia, maximum speed [r/min], maximum torque [%] */
-    /* objects of the gantry pages (ObjectMonitor.XLS): 607Ch home offset, 6081h/6083h/6084h profile velocity,
-     * acceleration, deceleration, 6098h homing method, 6099h:01/02, 609Ah homing speeds and acceleration, 5350h-5352h */
-    { 34, 39, 0, -2147483647, 2147483647 }, { 34, 46, 10000, 0, 2147483647 }, { 34, 48, 100000, 0, 2147483647 }, { 34, 49, 100000, 0, 2147483647 },
-    { 34, 69, 35, -128, 127 }, { 34, 71, 5000, 0, 2147483647 }, { 34, 72, 1000, 0, 2147483647 }, { 34, 73, 100000, 0, 2147483647 },
-    { 34, 55, 1, 1, 2147483647 }, { 34, 56, 1, 1, 2147483647 }, { 34, 61, 1, 1, 2147483647 }, { 34, 62, 1, 1, 2147483647 }, { 34, 64, 1, 1, 2147483647 }, { 34, 65, 1, 1, 2147483647 },   /* electronic gear objects (fit gain 2): numerators and denominators, 1:1 */
+    /* 9.00-9.49 motor data (MotorAutoSetup.XLS [Parameters]) */
+    { 9, 0, 0, 0, 3 }, { 9, 1, 0, 0, 32767 }, { 9, 2, 0, 0, 1 }, { 9, 3, 0, 0, 32767 }, { 9, 4, 0, 0, 32767 }, { 9, 5, 0, 0, 32767 },
+    { 9, 6, 0, 0, 32767 }, { 9, 7, 0, 0, 32767 }, { 9, 8, 0, 0, 32767 }, { 9, 9, 0, 0, 32767 }, { 9, 10, 0, 0, 32767 },
+    { 9, 11, 0, 0, 32767 }, { 9, 12, 0, 0, 32767 }, { 9, 13, 0, 0, 32767 }, { 9, 14, 0, 0, 32767 }, { 9, 20, 0, 0, 32767 },
+    { 9, 21, 0, 0, 32767 }, { 9, 30, 0, 0, 32767 }, { 9, 48, 0, 0, 32767 }, { 9, 49, 0, 0, 32767 },
+    /* 16.03 motor data (motor auto setup); 16.11-16.14 motor data fit gain 2 reads: pole pairs, inertia, maximum speed [r/min], maximum torque [%] */
+    { 16, 3, 0, 0, 32767 }, { 16, 11, 5, 1, 127 }, { 16, 12, 14, 1, 32767 }, { 16, 13, 6000, 1, 32767 }, { 16, 14, 300, 1, 32767 },
+    /* objects of the gantry pages (ObjectMonitor.XLS): 607Ch home offset, 6081h/6083h/6084h profile velocity, acceleration, deceleration,
+     * 6098h homing method, 6099h:01/02, 609Ah homing speeds and acceleration; 34.55-34.65 electronic gear objects (fit gain 2),
+     * numerators and denominators, 1:1 */
+    { 34, 39, 0, -2147483647, 2147483647 }, { 34, 46, 10000, 0, 2147483647 }, { 34, 48, 100000, 0, 2147483647 },
+    { 34, 49, 100000, 0, 2147483647 }, { 34, 55, 1, 1, 2147483647 }, { 34, 56, 1, 1, 2147483647 }, { 34, 61, 1, 1, 2147483647 },
+    { 34, 62, 1, 1, 2147483647 }, { 34, 64, 1, 1, 2147483647 }, { 34, 65, 1, 1, 2147483647 }, { 34, 69, 35, -128, 127 },
+    { 34, 71, 5000, 0, 2147483647 }, { 34, 72, 1000, 0, 2147483647 }, { 34, 73, 100000, 0, 2147483647 },
+    /* 35.80-35.82: 5350h-5352h (ObjectMonitor.XLS) */
     { 35, 80, 100, 0, 500 }, { 35, 81, 100, 0, 1000 }, { 35, 82, 50, 0, 20000 },
+    /* 60.00-60.07 block table: command and data word of blocks 0-3 (objects 4100h-4107h of ObjectMonitor.XLS); 60.08-60.15: program steps
+     * 0-1 (command and data), task 0, custom enable, custom parameter 0, general memory 0 (BlockOperation.XLS) */
+    { 60, 0, 0, INT32_MIN, 2147483647 }, { 60, 1, 0, INT32_MIN, 2147483647 }, { 60, 2, 0, INT32_MIN, 2147483647 },
+    { 60, 3, 0, INT32_MIN, 2147483647 }, { 60, 4, 0, INT32_MIN, 2147483647 }, { 60, 5, 0, INT32_MIN, 2147483647 },
+    { 60, 6, 0, INT32_MIN, 2147483647 }, { 60, 7, 0, INT32_MIN, 2147483647 }, { 60, 8, 0, INT32_MIN, 2147483647 },
+    { 60, 9, 0, INT32_MIN, 2147483647 }, { 60, 10, 0, INT32_MIN, 2147483647 }, { 60, 11, 0, INT32_MIN, 2147483647 },
+    { 60, 12, 0, INT32_MIN, 2147483647 }, { 60, 13, 0, INT32_MIN, 2147483647 }, { 60, 14, 0, INT32_MIN, 2147483647 },
+    { 60, 15, 0, INT32_MIN, 2147483647 },
 };
 #define NFACTORY ((int)(sizeof FACTORY / sizeof FACTORY[0]))
 static int mppe(void) { const char *e = getenv("PTDRIVE_MPPE"); return e && atoi(e) == 1; }
