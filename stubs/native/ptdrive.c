@@ -214,7 +214,8 @@ static void settings(uint8_t *set, int size, const uint8_t *req, int n, uint8_t 
 static void put_pop16(uint8_t *p, int i) { put16(p, pop16[i]); put16(p + 2, -32768); put16(p + 4, 32767); put16(p + 6, 0); }
 static void put_pop32(uint8_t *p, int i) { put32(p, pop32[i]); put32(p + 4, PMIN); put32(p + 8, PMAX); put16(p + 12, 0); }
 
-/* A write outside the parameter's range is refused (status 0x82: error, number over) and the old value kept. */
+/* A write outside the parameter's range is refused and the old value kept: status 0x82, error and number over
+ * (Glb0.vb BIT_ERR_ERR | BIT_ERR_NUM_OVER), a bit of the 0x7E mask that the program's parameter writes test. */
 #define ST_RANGE 0x82
 static uint8_t set_para(uint8_t c, uint8_t n, int32_t v)
 {
