@@ -71,7 +71,6 @@ Partial Class FrmGadjSelect
         resources.ApplyResources(Me.Custom_List, "Custom_List")
         Me.Custom_List.Name = "Custom_List"
         Me.Custom_List.RowTemplate.Height = 20
-        Me.Custom_List.RowTemplate.ReadOnly = True
         Me.Custom_List.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.Custom_List.ShowEditingIcon = False
         Me.Custom_List.StandardTab = True

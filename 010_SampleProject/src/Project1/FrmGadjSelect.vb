@@ -209,6 +209,7 @@ Friend Class FrmGadjSelect
         Me.CmdOK.Top = Me.Custom_List.Top + Me.Custom_List.Height + 18
         Me.CmdCancel.Top = CmdOK.Top
         Me.Height = Me.CmdOK.Top + Me.CmdOK.Height + 47
+        Me.Custom_List.BindingContext = BindingContext ' Mono: a binding context made when a combo cell starts editing ends that edit (as uty.UTY_BoundComboCells)
         Me.Custom_List.Enabled = True
         Hyouji = False
     End Sub
