@@ -192,7 +192,8 @@ static void settings(uint8_t *set, int size, const uint8_t *req, int n, uint8_t 
 static void put_pop16(uint8_t *p, int i) { put16(p, pop16[i]); put16(p + 2, -32768); put16(p + 4, 32767); put16(p + 6, 0); }
 static void put_pop32(uint8_t *p, int i) { put32(p, pop32[i]); put32(p + 4, PMIN); put32(p + 8, PMAX); put16(p + 12, 0); }
 
-static void set_para(uint8_t c, uint8_t n, int32_t v) { if (!(c == 0xFF && n == 0xFF)) mem->ram[c][n] = v; }
+static void stiffness_gains(void);
+static void set_para(uint8_t c, uint8_t n, int32_t v) { if (!(c == 0xFF && n == 0xFF)) mem->ram[c][n] = v; if (c == 0 && (n == 2 || n == 3)) stiffness_gains(); }
 
 /* Sample k (1 ms apart) of the graph signal sig while the drive follows a 1000 r/min speed command
  * from sample 100 to 600: the speed settles with the position loop's time constant 1/Pr1.00 (0.1/s),
@@ -215,31 +216,68 @@ static int32_t wave_sample(int sig, int k)
     return 0;
 }
 
-/* The auto tuning's trial record, 16-bit fields: 0 trial number, 1-3 settling time (ms, three time
- * constants 1/Pr1.00), 4 load factor (% mean torque), 5 cycle (ms), 6 positioning time (ms), 8-9
- * command speed max/min, 10-11 motor speed max/min (r/min), 12-13 torque max/min (%), from one
- * 2000 ms cycle of the wave_sample profile (no vibration or overshoot: those fields stay 0); 16-19
- * and 22 the estimates of the load it drives (LOAD: inertia ratio %, dynamic and zero-speed friction %,
- * unbalanced load %, viscous friction % at 10000 r/min), n/(n+1) of the load's values after n trials;
- * 26-29 the estimated gains: those it runs with. */
+/* The auto tuning's trial record, 16-bit fields: 0 trial number, 1-3 settling time (ms from the
+ * command's end until the position deviation stays within the in-position range Pr4.31; 1500, the
+ * rest of the cycle less the positioning time, when it never does), 4 load factor (% mean torque),
+ * 5 cycle (ms), 6 positioning time (ms), 8-9 command speed max/min, 10-11 motor speed max/min
+ * (r/min), 12-13 torque max/min (%), 23-24 overshoot (pulses past the target, 2^17 a turn), from
+ * one 2000 ms cycle of its motor model: a position command of 1000 r/min from 100 to 600 ms (50 ms
+ * ramps), the position loop Pr1.00, the velocity loop Pr1.01 / Pr1.02 on the inertia ratio Pr0.04,
+ * the torque filter Pr1.04 and limit Pr0.13, 0.2 ms of delay, driving a load of LOAD's inertia
+ * ratio through a 150 Hz coupling; 16-19 and 22 the estimates of the load it drives (LOAD: inertia
+ * ratio %, dynamic and zero-speed friction %, unbalanced load %, viscous friction % at 10000 r/min),
+ * n/(n+1) of the load's values after n trials; 26-29 the estimated gains: those it runs with. */
 static const int LOAD[5] = { 250, 6, 4, 2, 8 };
+#define TRIAL_DT 0.00002
+static int clamp16(double v) { return v > 32767 ? 32767 : v < -32768 ? -32768 : (int)v; }
 static void trial_result(uint8_t *out)
 {
-    double kp = (mem->ram[1][0] > 0 ? mem->ram[1][0] : 1) / 10.0, v = 0, a, t, vmax = 0, vmin = 0, tmax = 0, tmin = 0, sq = 0;
-    int j;
-    for (j = 100; j < 2000; j++) {
-        a = ((j < 600 ? 1000.0 : 0.0) - v) * kp / 1000.0; v += a; t = a * 2.0;
-        if (v > vmax) vmax = v;
-        if (v < vmin) vmin = v;
-        if (t > tmax) tmax = t;
-        if (t < tmin) tmin = t;
-        sq += t < 0 ? -t : t;
+    const double Jm = MOT_CONST[0], Tr = MOT_CONST[1], JL = Jm * LOAD[0] / 100.0, mu = Jm * JL / (Jm + JL), wr = 6.2831853 * 150;
+    const double Jest = Jm * (1 + mem->ram[0][4] / 100.0), Tlim = Tr * mem->ram[0][13] / 100.0, vcm = 1000 / 60.0 * 6.2831853, pul = 131072 / 6.2831853;
+    double kp = mem->ram[1][0] / 10.0, wv = 6.2831853 * mem->ram[1][1] / 10.0, ti = (mem->ram[1][2] > 0 ? mem->ram[1][2] : 1) / 10000.0, tf = mem->ram[1][4] / 100000.0;
+    double pc = 0, p = 0, v = 0, pl = 0, vl = 0, ig = 0, tq = 0, lag[16] = { 0 }, t, vc, e, T, f, vmax = 0, vmin = 0, tmax = 0, tmin = 0, sq = 0, os = 0;
+    int k, nd = (int)(0.0002 / TRIAL_DT), settle = -1;
+    for (k = 0; k < (int)(1.9 / TRIAL_DT); k++) {                 /* from 100 ms on */
+        t = k * TRIAL_DT;
+        vc = t < 0.05 ? vcm * t / 0.05 : t < 0.45 ? vcm : t < 0.5 ? vcm * (0.5 - t) / 0.05 : 0;
+        pc += vc * TRIAL_DT; e = pc - p;
+        ig += (kp * e - v) * TRIAL_DT / ti;
+        T = wv * Jest * (kp * e - v + ig);
+        if (T > Tlim) T = Tlim;
+        if (T < -Tlim) T = -Tlim;
+        tq += (T - tq) * TRIAL_DT / (tf + TRIAL_DT);
+        T = lag[k % nd]; lag[k % nd] = tq;                        /* the torque of 0.2 ms ago */
+        f = wr * wr * mu * (p - pl) + 2 * 0.05 * wr * mu * (v - vl);
+        v += (T - f) / Jm * TRIAL_DT; p += v * TRIAL_DT; vl += f / JL * TRIAL_DT; pl += vl * TRIAL_DT;
+        if (v * 9.5493 > vmax) vmax = v * 9.5493;
+        if (v * 9.5493 < vmin) vmin = v * 9.5493;
+        if (T / Tr * 100 > tmax) tmax = T / Tr * 100;
+        if (T / Tr * 100 < tmin) tmin = T / Tr * 100;
+        sq += (T < 0 ? -T : T) / Tr * 100 * TRIAL_DT / 2.0;
+        if (t >= 0.5) {
+            if (-e * pul > os) os = -e * pul;
+            if (e * pul > mem->ram[4][31] || -e * pul > mem->ram[4][31]) settle = -1; else if (settle < 0) settle = (int)((t - 0.5) * 1000);
+        }
     }
-    put16(out, trials); put16(out + 2, (int)(3000.0 / kp)); put16(out + 4, (int)(3000.0 / kp)); put16(out + 6, (int)(3000.0 / kp));
+    if (settle < 0) settle = 1500;
+    put16(out, trials); put16(out + 2, settle); put16(out + 4, settle); put16(out + 6, settle);
     put16(out + 52, mem->ram[1][0]); put16(out + 54, mem->ram[1][1]); put16(out + 56, mem->ram[1][2]); put16(out + 58, mem->ram[1][4]);
-    put16(out + 8, (int)(sq / 2000.0)); put16(out + 10, 2000); put16(out + 12, 500);
-    for (j = 0; j < 5; j++) put16(out + (j < 4 ? 32 + 2 * j : 44), LOAD[j] * trials / (trials + 1));
-    put16(out + 16, 1000); put16(out + 18, 0); put16(out + 20, (int)vmax); put16(out + 22, (int)vmin); put16(out + 24, (int)tmax); put16(out + 26, (int)tmin);
+    put16(out + 8, clamp16(sq)); put16(out + 10, 2000); put16(out + 12, 500);
+    for (k = 0; k < 5; k++) put16(out + (k < 4 ? 32 + 2 * k : 44), LOAD[k] * trials / (trials + 1));
+    put16(out + 16, 1000); put16(out + 18, 0); put16(out + 20, clamp16(vmax)); put16(out + 22, clamp16(vmin)); put16(out + 24, clamp16(tmax)); put16(out + 26, clamp16(tmin));
+    put16(out + 46, clamp16(os)); put16(out + 48, clamp16(os));
+}
+
+/* Real-time auto tuning (Pr0.02 not 0) sets the gains from the stiffness Pr0.03: the velocity loop
+ * gain of this table (0.1 Hz), the position loop gain 16/9 of it (0.1/s), the velocity integration
+ * time (0.1 ms) and torque filter time (0.01 ms) in inverse proportion, 210 and 84 at stiffness 13. */
+static const int16_t STIFF_KV[32] = { 35, 41, 48, 56, 66, 77, 90, 105, 123, 144, 169, 197, 231, 270, 316, 370,
+                                      432, 506, 592, 693, 810, 948, 1109, 1298, 1518, 1777, 2079, 2432, 2845, 3329, 3895, 4557 };
+static void stiffness_gains(void)
+{
+    int kv = STIFF_KV[mem->ram[0][3] & 31];
+    if (!mem->ram[0][2]) return;
+    mem->ram[1][1] = kv; mem->ram[1][0] = kv * 16 / 9; mem->ram[1][2] = 210 * 270 / kv; mem->ram[1][4] = 84 * 270 / kv;
 }
 
 /* Step, jog and Z-phase search (command 6 mode 4). Request byte 0 is the action: 0 end (servo
