@@ -223,7 +223,7 @@ static int32_t wave_sample(int sig, int k)
  * (r/min), 12-13 torque max/min (%), 23-24 overshoot (pulses past the target, 2^17 a turn), from
  * one 2000 ms cycle of its motor model: a position command of 1000 r/min from 100 to 600 ms (50 ms
  * ramps), the position loop Pr1.00, the velocity loop Pr1.01 / Pr1.02 on the inertia ratio Pr0.04,
- * the torque filter Pr1.04 and limit Pr0.13, 0.2 ms of delay, driving a load of LOAD's inertia
+ * the torque filter Pr1.04 and limit Pr0.13, 0.3 ms of delay, driving a load of LOAD's inertia
  * ratio through a 150 Hz coupling; 16-19 and 22 the estimates of the load it drives (LOAD: inertia
  * ratio %, dynamic and zero-speed friction %, unbalanced load %, viscous friction % at 10000 r/min),
  * n/(n+1) of the load's values after n trials; 26-29 the estimated gains: those it runs with. */
@@ -236,7 +236,7 @@ static void trial_result(uint8_t *out)
     const double Jest = Jm * (1 + mem->ram[0][4] / 100.0), Tlim = Tr * mem->ram[0][13] / 100.0, vcm = 1000 / 60.0 * 6.2831853, pul = 131072 / 6.2831853;
     double kp = mem->ram[1][0] / 10.0, wv = 6.2831853 * mem->ram[1][1] / 10.0, ti = (mem->ram[1][2] > 0 ? mem->ram[1][2] : 1) / 10000.0, tf = mem->ram[1][4] / 100000.0;
     double pc = 0, p = 0, v = 0, pl = 0, vl = 0, ig = 0, tq = 0, lag[16] = { 0 }, t, vc, e, T, f, vmax = 0, vmin = 0, tmax = 0, tmin = 0, sq = 0, os = 0;
-    int k, nd = (int)(0.0002 / TRIAL_DT), settle = -1;
+    int k, nd = (int)(0.0003 / TRIAL_DT + 0.5), settle = -1;
     for (k = 0; k < (int)(1.9 / TRIAL_DT); k++) {                 /* from 100 ms on */
         t = k * TRIAL_DT;
         vc = t < 0.05 ? vcm * t / 0.05 : t < 0.45 ? vcm : t < 0.5 ? vcm * (0.5 - t) / 0.05 : 0;
@@ -246,7 +246,7 @@ static void trial_result(uint8_t *out)
         if (T > Tlim) T = Tlim;
         if (T < -Tlim) T = -Tlim;
         tq += (T - tq) * TRIAL_DT / (tf + TRIAL_DT);
-        T = lag[k % nd]; lag[k % nd] = tq;                        /* the torque of 0.2 ms ago */
+        T = lag[k % nd]; lag[k % nd] = tq;                        /* the torque of 0.3 ms ago */
         f = wr * wr * mu * (p - pl) + 2 * 0.05 * wr * mu * (v - vl);
         v += (T - f) / Jm * TRIAL_DT; p += v * TRIAL_DT; vl += f / JL * TRIAL_DT; pl += vl * TRIAL_DT;
         if (v * 9.5493 > vmax) vmax = v * 9.5493;
