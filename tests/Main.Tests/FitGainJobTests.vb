@@ -1,5 +1,7 @@
 Imports System
 Imports System.IO
+Imports System.Collections
+Imports System.Collections.Generic
 Imports System.Reflection
 Imports Xunit
 
@@ -33,5 +35,25 @@ Public Class FitGainJobTests
             If status = 2 Then Exit For              ' FG.Status.OK (18 is the friction fault)
         Next
         Assert.Equal(2, status)
+    End Sub
+
+    ' Fit gain 2's shortest-settling preset, as both windows build it: an at-most limit on the
+    ' settling time that starts at step 1's settling limit and follows the window's spinner.
+    <Fact>
+    Public Sub ShortestSettlingPresetLimitsTheSettlingTime()
+        Dim dir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ini", "def", "LV1", "en")
+        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadAutoGainTuningData", Path.Combine(dir, "AutoGainTuning.XLS"))))
+        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadFitGain2Data", Path.Combine(dir, "FitGain2.XLS"))))
+        Dim format = DirectCast(App.Get("Glb0", "GLB_RealtimeAutoTuningCommandFormat"), Array)
+        Dim header As New List(Of KeyValuePair(Of Integer, String)) From {New KeyValuePair(Of Integer, String)(-1, "")}
+        For i As Integer = 0 To format.Length - 1
+            header.Add(New KeyValuePair(Of Integer, String)(i, CStr(format.GetValue(i).GetType().GetField("DispName").GetValue(format.GetValue(i)))))
+        Next
+        Dim t As Type = Assembly.Load("Project1").GetType("Project1.FrmFitGain2Result", True)
+        Dim packs = DirectCast(t.GetMethod("ExtCondPacks", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Nothing, {header}), IList)
+        Dim first As Object = DirectCast(packs(0).GetType().GetField("Datalist").GetValue(packs(0)), IList)(0)
+        Assert.Equal(1, header(CInt(first.GetType().GetField("Index").GetValue(first))).Key)   ' the settling time
+        Assert.Equal(100, CInt(first.GetType().GetField("RestVal").GetValue(first)))
+        Assert.Equal(2, CInt(first.GetType().GetField("RestCond").GetValue(first)))           ' at most
     End Sub
 End Class

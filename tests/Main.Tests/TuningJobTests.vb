@@ -85,4 +85,26 @@ Public Class TuningJobTests
         Assert.Equal("3", CStr(boxes(0)))            ' trials run
         Assert.Equal("3", CStr(boxes(2)))            ' of the count asked
     End Sub
+
+    ' Fit gain 2's first trial round writes the stiffness and the in-position range it tests; the
+    ' stiffer round settles sooner.
+    Private Function SettlingOfRound(inp As Integer, stiffness As Integer) As Double
+        Dim chk As Object = NewOf("FitGainChk2", inp, 3, stiffness, 1, 1, 0, 2000, CByte(0), True)
+        For i As Integer = 1 To 20
+            If CInt(chk.GetType().GetMethod("Execute").Invoke(chk, Nothing)) = 2 Then Exit For
+        Next
+        Return CDbl(chk.GetType().GetProperty("max", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(chk, {1}))
+    End Function
+
+    <Fact>
+    Public Sub FitGain2TrialsFollowTheStiffnessAndInPositionRange()
+        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadAutoGainTuningData", DefFile("AutoGainTuning.XLS"))))
+        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadFitGain2Data", DefFile("FitGain2.XLS"))))
+        Dim soft As Double = SettlingOfRound(50, 13)
+        Dim stiff As Double = SettlingOfRound(50, 18)
+        UserData()(4, 31) = 0
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_RecvOnePara", 4S, 31S)))
+        Assert.Equal(50.0, UserData()(4, 31))        ' the range reached the drive
+        Assert.True(soft > 100 AndAlso stiff < 100, soft & " ms at 13, " & stiff & " ms at 18")
+    End Sub
 End Class
