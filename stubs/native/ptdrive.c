@@ -14,8 +14,7 @@
  *   frequency response measurement, the factors that keep the motor from turning, the monitor
  *   values of the speed cycle that the graph samples, the real-time auto tuning's trials (a
  *   counter and the measures of one cycle of its motor model; the gains it sets from the stiffness),
- *   the programmable monitor's memory
- *   and the deterioration diagnosis values.
+ *   the programmable monitor's memory and the deterioration diagnosis values.
  * Commands it does not know get a zero payload and status 0. PTDRIVE_ALARM=<main>[.<sub>] starts
  * it with that alarm, PTDRIVE_CONTROL_MODE=<Pr0.01> in that control mode (0 position, 1 velocity,
  * 2 torque); PTDRIVE_USB_AMP / PTDRIVE_COM_PORT / PTDRIVE_BAUD / PTDRIVE_WIFI_IP move it.
