@@ -286,10 +286,11 @@ static int32_t wave_sample(int sig, int k)
  * one 2000 ms cycle of its motor model: a position command of 1000 r/min from 100 to 600 ms (50 ms
  * ramps), the position loop Pr1.00, the velocity loop Pr1.01 / Pr1.02 on the inertia ratio Pr0.04,
  * the torque filter Pr1.04 and limit Pr0.13, 0.3 ms of delay, driving a load of LOAD's inertia
- * ratio through a 150 Hz coupling; 16-19 and 22 the estimates of the load it drives (LOAD: inertia
- * ratio %, dynamic and zero-speed friction %, unbalanced load %, viscous friction % at 10000 r/min),
- * n/(n+1) of the load's values after n trials; 26-29 the estimated gains: those it runs with. */
-static const int LOAD[5] = { 250, 6, 4, 2, 8 };
+ * ratio through a 150 Hz coupling; 16-19 the estimates of the load it drives, in the order the program
+ * reads them (LOAD: inertia ratio %, unbalanced load %, dynamic friction %, viscous friction % at
+ * 10000 r/min), n/(n+1) of the load's values after n trials; 22 the vibration count (none: 0);
+ * 26-29 the estimated gains: those it runs with. */
+static const int LOAD[4] = { 250, 2, 6, 8 };
 #define TRIAL_DT 0.00002
 static int clamp16(double v) { return v > 32767 ? 32767 : v < -32768 ? -32768 : (int)v; }
 static void trial_result(uint8_t *out)
@@ -325,7 +326,7 @@ static void trial_result(uint8_t *out)
     put16(out, trials); put16(out + 2, settle); put16(out + 4, settle); put16(out + 6, settle);
     put16(out + 52, mem->ram[1][0]); put16(out + 54, mem->ram[1][1]); put16(out + 56, mem->ram[1][2]); put16(out + 58, mem->ram[1][4]);
     put16(out + 8, clamp16(sq)); put16(out + 10, 2000); put16(out + 12, 500);
-    for (k = 0; k < 5; k++) put16(out + (k < 4 ? 32 + 2 * k : 44), LOAD[k] * trials / (trials + 1));
+    for (k = 0; k < 4; k++) put16(out + 32 + 2 * k, LOAD[k] * trials / (trials + 1));
     put16(out + 16, 1000); put16(out + 18, 0); put16(out + 20, clamp16(vmax)); put16(out + 22, clamp16(vmin)); put16(out + 24, clamp16(tmax)); put16(out + 26, clamp16(tmin));
     put16(out + 46, clamp16(os)); put16(out + 48, clamp16(os));
 }
