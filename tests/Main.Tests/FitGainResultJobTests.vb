@@ -5,6 +5,7 @@ Imports Xunit
 ' Fit gain 2's result window (display item 15) reads a .fit5 row as index values, six notch
 ' values, then the rest of the saved parameters; the saved parameter list is the definition's
 ' NF/NW/ND rows followed by the update parameters, so the definition must name all six notches.
+<Collection("drive")>
 Public Class FitGainResultJobTests
     <Fact>
     Public Sub SavedParametersNameTheSixNotchValuesOfEachRow()

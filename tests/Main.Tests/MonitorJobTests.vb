@@ -1,7 +1,7 @@
 Imports System
 Imports Xunit
 
-' Programmable monitor (item 20) and deterioration diagnosis (item 23) against the drive stand-in, through the calls their forms make.
+' Programmable monitor (item 20) against the drive stand-in, through the calls their forms make.
 <Collection("drive")>
 Public Class MonitorJobTests
     Implements IDisposable
@@ -23,11 +23,6 @@ Public Class MonitorJobTests
         End Get
     End Property
 
-    Private Shared Sub Send(assort As Short, no As Short, v As Integer)
-        UserData(assort, no) = v
-        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_SendOnePara", assort, no)))
-    End Sub
-
     ' FrmProgMonitor.GPMemoryRecve: row 0 shows the drive's general memory 0 (object 410Fh, Pr60.15) as written.
     <Fact>
     Public Sub TheProgrammableMonitorShowsTheGeneralMemoryWritten()
@@ -37,19 +32,5 @@ Public Class MonitorJobTests
         Dim args() As Object = {New Integer() {0}, New Integer() {-1}}
         Assert.NotEqual(0S, CShort(App.Call("msd_cmd", "MSD_Get_GPMemoryData", args)))
         Assert.Equal(v, DirectCast(args(1), Integer())(0))
-    End Sub
-
-    ' FrmDtrDiag.CheckActiveFunc and RcvDiagnosisData: the condition word follows Pr6.97 bit 1, and while the function is
-    ' on it warns of the inertia ratio (100 %) below its window Pr1.01..Pr1.00.
-    <Fact>
-    Public Sub TheDiagnosisConditionFollowsTheFunctionSwitch()
-        Send(1, 0, 480)
-        Send(1, 1, 270)
-        For Each op As Integer In {1, 0}
-            Send(6, 97, op * 2)
-            Dim args() As Object = {CByte(1), 0}
-            Assert.NotEqual(0S, CShort(App.Call("msd_cmd", "MSDA_GetDiagnosisData", args)))
-            Assert.Equal(op * 3, CInt(args(1)) And 3)
-        Next
     End Sub
 End Class

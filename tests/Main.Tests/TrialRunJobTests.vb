@@ -1,5 +1,8 @@
 Imports System
 Imports System.IO
+Imports System.Reflection
+Imports System.Runtime.Serialization
+Imports System.Windows.Forms
 Imports Xunit
 
 ' Trial run, Z-phase search and analog input adjust, through the drive commands their windows send,
@@ -50,18 +53,34 @@ Public Class TrialRunJobTests
         App.Call("msd_cmd", "MSD_StepModeEnd", err)
     End Sub
 
+    ' FrmSpsr (item 14): its worker's sequence (servo on, search, then the step state until the move ends) and the
+    ' position its window shows. Each search stops on the next Z-phase, so the positions found lie one turn apart.
     <Fact>
-    Public Sub ZPhaseSearchStopsOnTheNextZPhase()
-        Dim err() As Object = {0S}
-        App.Call("msd_cmd", "MSD_SpSearchSrvOn", err)
-        App.Call("msd_cmd", "MSD_SpSearch", 0S, 0, 60, 0)    ' what FrmSpsr sends: no distance, 60 r/min
-        WaitMoveEnd()
-        Dim z As Integer = Position()
-        Assert.Equal(0, ((z Mod 10000) + 10000) Mod 10000)  ' the stand-in's Z-phase: one a turn of 10000
-        App.Call("msd_cmd", "MSD_SpSearch", 0S, 0, 60, 0)
-        WaitMoveEnd()
-        Assert.Equal(z + 10000, Position())
-        App.Call("msd_cmd", "MSD_StepModeEnd", err)
+    Public Sub ZPhaseSearchShowsEvenlySpacedZPhases()
+        Dim t As Type = App.Type("FrmSpsr")
+        Dim f As Object = FormatterServices.GetUninitializedObject(t)    ' its constructor would open the main window
+        GC.SuppressFinalize(f)
+        Dim fld = Function(name As String) t.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic)
+        fld("Paras_Spsr").SetValue(f, Array.CreateInstance(App.Type("Glb0+Para"), 0))     ' as its Load leaves them
+        fld("Paras_Spsr_sys").SetValue(f, Array.CreateInstance(App.Type("Glb0+Para"), 0))
+        Dim cmd As FieldInfo = fld("trd_InReserveCommand")
+        Dim send As MethodInfo = t.GetMethod("Send_Command", BindingFlags.Instance Or BindingFlags.NonPublic)
+        cmd.SetValue(f, [Enum].ToObject(cmd.FieldType, 2))            ' SrvOn, as CmdSrvOn_Click asks
+        Assert.True(CBool(send.Invoke(f, Nothing)))
+        Dim found As New Collections.Generic.List(Of Integer)
+        For n As Integer = 1 To 3
+            cmd.SetValue(f, [Enum].ToObject(cmd.FieldType, 3))        ' Search, as CmdSearch_Click asks
+            For i As Integer = 1 To 100
+                send.Invoke(f, Nothing)
+                If CInt(cmd.GetValue(f)) = 2 Then Exit For           ' back to SrvOn once the move has ended
+            Next
+            Assert.Equal(2, CInt(cmd.GetValue(f)))
+            found.Add(CInt(t.GetProperty("g_TeuMotor").GetValue(f)))
+        Next
+        Assert.NotEqual(found(0), found(1))
+        Assert.Equal(found(1) - found(0), found(2) - found(1))
+        cmd.SetValue(f, [Enum].ToObject(cmd.FieldType, 1))            ' SrvOff
+        send.Invoke(f, Nothing)
     End Sub
 
     <Fact>
@@ -76,15 +95,35 @@ Public Class TrialRunJobTests
         Assert.NotEqual(0.0, data(4, 25))
     End Sub
 
+    ' FrmSelretiaSetting (item 12): its grids as its Load fills them, with the auto set box checked as Load leaves it. The
+    ' over-speed protection row follows twice the jog speed typed, and that is the value its servo on sends.
     <Fact>
-    Public Sub TrialRunAutoSetKeepsTheOverSpeedLevelInItsRange()
-        Dim root As String = UseXlsDriver()
-        Dim args() As Object = {Path.Combine(root, "010_SampleProject", "src", "AppFiles", "ini", "def", "LV1", "en", "TrialRun.XLS")}
-        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadTrialRunData", args)))
-        ' FrmSelretiaSetting's auto set writes twice the jog velocity into protect row 0.
-        Dim jog = DirectCast(App.Get("Glb0", "GLB_TesJogSetting"), Array)
-        Dim protect = DirectCast(App.Get("Glb0", "GLB_TesProtectSetting"), Array)
-        Dim highest As Integer = 2 * CInt(jog.GetValue(0).GetType().GetField("AreaTo").GetValue(jog.GetValue(0)))
-        Assert.InRange(highest, 0, CInt(protect.GetValue(0).GetType().GetField("AreaTo").GetValue(protect.GetValue(0))))
+    Public Sub TrialRunAutoSetSetsTheOverSpeedLevelToTwiceTheJogSpeed()
+        App.Set("Glb0", "GLB_CopyAppDataPath", AppContext.BaseDirectory)
+        App.Set("Glb0", "GLB_SeriesMei", "LV1")
+        UseXlsDriver()
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetTrialRunData")))
+        Dim t As Type = App.Type("FrmSelretiaSetting")
+        Dim f As Object = FormatterServices.GetUninitializedObject(t)    ' its constructor would open the main window
+        GC.SuppressFinalize(f)
+        Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Dim jog = CType(Activator.CreateInstance(App.Type("DataGridViewEx")), DataGridView)
+        Dim protect = CType(Activator.CreateInstance(App.Type("DataGridViewEx")), DataGridView)
+        jog.ColumnCount = 5
+        protect.ColumnCount = 7
+        t.GetProperty("dvgJogSetting", Flags).SetValue(f, jog)
+        t.GetProperty("dvgProtectSetting", Flags).SetValue(f, protect)
+        t.GetProperty("ChkAutoOverSpeed", Flags).SetValue(f, New CheckBox)
+        t.GetMethod("DispJogSetting", Flags).Invoke(f, Nothing)
+        t.GetMethod("DispProtectSetting", Flags).Invoke(f, Nothing)
+        CType(t.GetProperty("ChkAutoOverSpeed", Flags).GetValue(f), CheckBox).Checked = True
+        Dim protects = DirectCast(App.Get("Glb0", "GLB_TesProtectSetting"), Array)
+        For Each speed As Integer In {120, 250}
+            jog(2, 0).Value = CDec(speed)
+            Assert.Equal(2 * speed, CInt(protect(2, 0).Value))
+            t.GetMethod("GetDispUsrDATA", Flags).Invoke(f, Nothing)
+            Dim row As Object = protects.GetValue(0)
+            Assert.Equal(2.0 * speed, CDbl(row.GetType().GetField("Value").GetValue(row)) * CDbl(row.GetType().GetField("Scaling").GetValue(row)), 6)
+        Next
     End Sub
 End Class
