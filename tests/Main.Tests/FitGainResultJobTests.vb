@@ -1,41 +1,72 @@
 Imports System
-Imports System.Collections
 Imports System.IO
+Imports System.Reflection
 Imports System.Text
+Imports System.Windows.Forms
 Imports Xunit
 
-' Fit gain 2's result window (display item 15) reads a saved .fit5 through CsvFil.LoadFunction_Sub, as its file menu
-' and its drag and drop do; its LoadDataReflect then takes each response row as the condition's index values, six
-' notch values and the values of the rest of the file's saved-parameter list (the six notches come first in it).
+' Fit gain 2's result window (display item 15) on a saved .fit5, read through CsvFil.LoadFunction_Sub as the fit gain
+' 2 start screen reads it before it opens the window, with the series' fit gain 2 definition as the menu's check loads it.
 <Collection("drive")>
 Public Class FitGainResultJobTests
+    ''' <summary>The main window as the forms' constructors show it (My.Forms.Panaterm), without its start sequence
+    ''' (the Load and Shown handlers that search the drives and open the connect dialog).</summary>
+    Private Shared Function QuietMainWindow() As Form
+        Const Flags As BindingFlags = BindingFlags.Static Or BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+        Dim forms As Object = Assembly.Load("Project1").GetType("My.MyProject", True).GetProperty("Forms", Flags).GetValue(Nothing)
+        Dim main As Form = CType(forms.GetType().GetProperty("Panaterm", Flags).GetValue(forms), Form)
+        Dim events = CType(GetType(ComponentModel.Component).GetProperty("Events", Flags).GetValue(main), ComponentModel.EventHandlerList)
+        For Each key As String In {"LoadEvent", "ShownEvent"}
+            events(GetType(Form).GetField(key, Flags).GetValue(Nothing)) = Nothing
+        Next
+        Return main
+    End Function
+
     <Fact>
-    Public Sub ASavedFit5IsReadWithItsRowsValues()
+    Public Sub ASavedFit5ShowsItsRowsValues()
         LoadStrings()
+        App.Set("Glb0", "GLB_CopyAppDataPath", AppContext.BaseDirectory)
+        App.Set("Glb0", "GLB_SeriesMei", "LV1")
+        UseXlsDriver()
+        Dim main As Form = QuietMainWindow()
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetFitGain2Data", "")))
+        Dim n As Integer = CInt(App.Get("Glb0", "GLB_RealtimeAutoTuningCommandFormatCount"))
+        Dim fmt = DirectCast(App.Get("Glb0", "GLB_RealtimeAutoTuningCommandFormat"), Array)
+        Dim row = Function(rigidity As Integer, k As Integer) As String
+                      Dim v As New StringBuilder
+                      For i As Integer = 0 To n - 1
+                          Dim f As Object = fmt.GetValue(i)
+                          v.Append(CDbl(f.GetType().GetField("Scale").GetValue(f)) * (rigidity * 100 + i * k)).Append(",")
+                      Next
+                      Return v.Append("0,0,0,0,0,0,").Append(rigidity * 40).Append(",").Append(rigidity * 20).Append(",1,95,5,2000").ToString()
+                  End Function
         Dim name As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".fit5")
-        ' pattern, speed, in-position, level, stiffness 13, mode 1, overshoot, settling time, 2 index values
-        File.WriteAllLines(name, {"FitGain2Data", "FITGAIN COND", "0,0,10,1,13,1,5,100,2,0,0,0", "END,",
+        ' pattern, speed, in-position, level, stiffness 13, mode 1, overshoot, settling time, index count; a response row
+        ' of each stiffness (13, 14) holds its index values (stiffness x 100 + index x 1 or 2, as saved: times the
+        ' index's scale), six notch values, Pr1.00 and Pr1.01, then pattern, settling time, overshoot and level.
+        File.WriteAllLines(name, {"FitGain2Data", "FITGAIN COND", "0,0,10,1,13,1,5,100," & n & ",0,0,0", "END,",
             "FITGAIN SAVE PARAMETER", "2,1", "2,2", "2,3", "2,4", "2,5", "2,6", "1,0", "1,1", "END,", "FITGAIN DATA", "ACCEL INDEX,1", "1,2,3", "END,",
             "FITGAIN DATA RIGIDITY", "FITGAIN SETTING,13,1", "1,2,3", "END,",
-            "FITGAIN DATA RESPONSE", "FITGAIN SETTING,13,1,5", "40,7,1500,60,2,1500,80,2,480,270,1,95,5,2000",
-            "FITGAIN SETTING,14,1,5", "35,9,1600,60,2,1600,80,2,520,300,1,90,4,2000", "END,", "CSV END,"}, Encoding.Unicode)
+            "FITGAIN DATA RESPONSE", "FITGAIN SETTING,13,1,5", row(13, 1), "FITGAIN SETTING,14,1,5", row(14, 2), "END,", "CSV END,"}, Encoding.Unicode)
         Try
             Assert.True(CBool(App.Call("CsvFil", "LoadFunction_Sub", name)))
         Finally
             File.Delete(name)
         End Try
-        Dim cond As Object = App.Get("Glb0", "GLB_Load_FG_COND")
-        Assert.Equal(13, CInt(cond.GetType().GetField("IniRig").GetValue(cond)))
-        Assert.Equal(8, DirectCast(App.Get("Glb0", "GLB_Load_FG_SAVEPARA"), ICollection).Count)   ' six notches, then Pr1.00 and Pr1.01
-        Dim results = DirectCast(App.Get("Glb0", "GLB_Load_FG_DATARES"), IList)
-        Assert.Equal(2, results.Count)
-        For Each r In {New With {.At = 0, .Gain1 = 480.0, .Gain2 = 270.0}, New With {.At = 1, .Gain1 = 520.0, .Gain2 = 300.0}}
-            Dim block As Object = results(r.At)
-            Dim rows = DirectCast(block.GetType().GetField("Datas").GetValue(block), IList)
-            Dim row = DirectCast(rows(0), IList)
-            ' index values 0-1, notches 2-7, then the saved parameters past the notches: Pr1.00 and Pr1.01 as saved with the row
-            Assert.Equal(r.Gain1, CDbl(row(2 + 6)))
-            Assert.Equal(r.Gain2, CDbl(row(2 + 6 + 1)))
-        Next
+        Dim w As Form = CType(Activator.CreateInstance(App.Type("FrmFitGain2Result")), Form)
+        Try
+            w.Show()
+            ' The manual grid: a column for each stiffness saved, a row for each response, each cell the row's value of
+            ' the index chosen in its box.
+            Dim g = CType(w.Controls.Find("dgvManual", True)(0), DataGridView)
+            Dim index As Integer = CInt(CType(w.Controls.Find("cobManual_Index", True)(0), ComboBox).SelectedValue)
+            Assert.Equal(1, g.RowCount)
+            Assert.Equal(CStr(1300 + index), CStr(g(1, 0).Value))
+            Assert.Equal(CStr(1400 + 2 * index), CStr(g(2, 0).Value))
+        Finally
+            w.Close()
+            w.Dispose()
+            main.Dispose()
+        End Try
     End Sub
 End Class
