@@ -9,19 +9,6 @@ Imports Xunit
 ' 2 start screen reads it before it opens the window, with the series' fit gain 2 definition as the menu's check loads it.
 <Collection("drive")>
 Public Class FitGainResultJobTests
-    ''' <summary>The main window as the forms' constructors show it (My.Forms.Panaterm), without its start sequence
-    ''' (the Load and Shown handlers that search the drives and open the connect dialog).</summary>
-    Private Shared Function QuietMainWindow() As Form
-        Const Flags As BindingFlags = BindingFlags.Static Or BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
-        Dim forms As Object = Assembly.Load("Project1").GetType("My.MyProject", True).GetProperty("Forms", Flags).GetValue(Nothing)
-        Dim main As Form = CType(forms.GetType().GetProperty("Panaterm", Flags).GetValue(forms), Form)
-        Dim events = CType(GetType(ComponentModel.Component).GetProperty("Events", Flags).GetValue(main), ComponentModel.EventHandlerList)
-        For Each key As String In {"LoadEvent", "ShownEvent"}
-            events(GetType(Form).GetField(key, Flags).GetValue(Nothing)) = Nothing
-        Next
-        Return main
-    End Function
-
     <Fact>
     Public Sub ASavedFit5ShowsItsRowsValues()
         LoadStrings()

@@ -1,7 +1,9 @@
 Imports System
+Imports System.Reflection
+Imports System.Windows.Forms
 Imports Xunit
 
-' Programmable monitor (item 20) against the drive stand-in, through the calls their forms make.
+' Programmable monitor (item 20) and deterioration diagnosis (item 23) against the drive stand-in.
 <Collection("drive")>
 Public Class MonitorJobTests
     Implements IDisposable
@@ -32,5 +34,35 @@ Public Class MonitorJobTests
         Dim args() As Object = {New Integer() {0}, New Integer() {-1}}
         Assert.NotEqual(0S, CShort(App.Call("msd_cmd", "MSD_Get_GPMemoryData", args)))
         Assert.Equal(v, DirectCast(args(1), Integer())(0))
+    End Sub
+
+    ' FrmDtrDiag (item 23) opened online as the menu opens it: its check loads the series' diagnosis definition, and the
+    ' window shows the function switch (Pr6.97 bit 1) as the drive's condition word reports it.
+    <Fact>
+    Public Sub TheDiagnosisWindowShowsTheFunctionSwitch()
+        App.Set("Glb0", "GLB_CopyAppDataPath", AppContext.BaseDirectory)
+        App.Set("Glb0", "GLB_SeriesMei", "LV1")
+        UseXlsDriver()
+        Dim main As Form = QuietMainWindow()
+        Try
+            For Each op As Integer In {1, 0}
+                UserData(6, 97) = op * 2
+                Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_SendOnePara", 6S, 97S)))
+                Assert.True(CBool(main.GetType().GetMethod("MnuHyouji_Click_Diag_DispChk", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(main, Nothing)))
+                Using w As Form = CType(Activator.CreateInstance(App.Type("FrmDtrDiag")), Form)
+                    w.Show()
+                    For i As Integer = 1 To 20                       ' its timers read the drive
+                        Application.DoEvents()
+                        Threading.Thread.Sleep(25)
+                    Next
+                    Assert.Equal(op = 1, CType(w.Controls.Find("rbtnEnable", True)(0), RadioButton).Checked)
+                    Assert.Equal(op = 0, CType(w.Controls.Find("rbtnDisable", True)(0), RadioButton).Checked)
+                    Assert.Equal(op = 1, CType(w.Controls.Find("grbInertia", True)(0), GroupBox).Enabled)
+                    w.Close()
+                End Using
+            Next
+        Finally
+            main.Dispose()
+        End Try
     End Sub
 End Class
