@@ -1,22 +1,59 @@
 Imports System
 Imports System.IO
+Imports System.Reflection
+Imports System.Text
+Imports System.Windows.Forms
 Imports Xunit
 
-' Fit gain 2's result window (display item 15) reads a .fit5 row as index values, six notch
-' values, then the rest of the saved parameters; the saved parameter list is the definition's
-' NF/NW/ND rows followed by the update parameters, so the definition must name all six notches.
+' Fit gain 2's result window (display item 15) on a saved .fit5, read through CsvFil.LoadFunction_Sub as the fit gain
+' 2 start screen reads it before it opens the window, with the series' fit gain 2 definition as the menu's check loads it.
+<Collection("drive")>
 Public Class FitGainResultJobTests
     <Fact>
-    Public Sub SavedParametersNameTheSixNotchValuesOfEachRow()
-        UseXlsDriver()
+    Public Sub ASavedFit5ShowsItsRowsValues()
         LoadStrings()
-        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadFitGain2Data", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ini", "def", "LV1", "en", "FitGain2.XLS"))))
-        Dim paras As Array = DirectCast(App.Get("Glb0", "GLB_FitGain2Parameter"), Array)
-        Dim notches As Integer = 0
-        For i As Integer = 0 To CInt(App.Get("Glb0", "GLB_FitGain2ParameterCount")) - 1
-            Dim kind As String = CStr(paras.GetValue(i).GetType().GetField("Kind").GetValue(paras.GetValue(i)))
-            If kind = "NF" OrElse kind = "NW" OrElse kind = "ND" Then notches += 1
-        Next
-        Assert.Equal(6, notches)
+        App.Set("Glb0", "GLB_CopyAppDataPath", AppContext.BaseDirectory)
+        App.Set("Glb0", "GLB_SeriesMei", "LV1")
+        UseXlsDriver()
+        Dim main As Form = QuietMainWindow()
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetFitGain2Data", "")))
+        Dim n As Integer = CInt(App.Get("Glb0", "GLB_RealtimeAutoTuningCommandFormatCount"))
+        Dim fmt = DirectCast(App.Get("Glb0", "GLB_RealtimeAutoTuningCommandFormat"), Array)
+        Dim row = Function(rigidity As Integer, k As Integer) As String
+                      Dim v As New StringBuilder
+                      For i As Integer = 0 To n - 1
+                          Dim f As Object = fmt.GetValue(i)
+                          v.Append(CDbl(f.GetType().GetField("Scale").GetValue(f)) * (rigidity * 100 + i * k)).Append(",")
+                      Next
+                      Return v.Append("0,0,0,0,0,0,").Append(rigidity * 40).Append(",").Append(rigidity * 20).Append(",1,95,5,2000").ToString()
+                  End Function
+        Dim name As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".fit5")
+        ' pattern, speed, in-position, level, stiffness 13, mode 1, overshoot, settling time, index count; a response row
+        ' of each stiffness (13, 14) holds its index values (stiffness x 100 + index x 1 or 2, as saved: times the
+        ' index's scale), six notch values, Pr1.00 and Pr1.01, then pattern, settling time, overshoot and level.
+        File.WriteAllLines(name, {"FitGain2Data", "FITGAIN COND", "0,0,10,1,13,1,5,100," & n & ",0,0,0", "END,",
+            "FITGAIN SAVE PARAMETER", "2,1", "2,2", "2,3", "2,4", "2,5", "2,6", "1,0", "1,1", "END,", "FITGAIN DATA", "ACCEL INDEX,1", "1,2,3", "END,",
+            "FITGAIN DATA RIGIDITY", "FITGAIN SETTING,13,1", "1,2,3", "END,",
+            "FITGAIN DATA RESPONSE", "FITGAIN SETTING,13,1,5", row(13, 1), "FITGAIN SETTING,14,1,5", row(14, 2), "END,", "CSV END,"}, Encoding.Unicode)
+        Try
+            Assert.True(CBool(App.Call("CsvFil", "LoadFunction_Sub", name)))
+        Finally
+            File.Delete(name)
+        End Try
+        Dim w As Form = CType(Activator.CreateInstance(App.Type("FrmFitGain2Result")), Form)
+        Try
+            w.Show()
+            ' The manual grid: a column for each stiffness saved, a row for each response, each cell the row's value of
+            ' the index chosen in its box.
+            Dim g = CType(w.Controls.Find("dgvManual", True)(0), DataGridView)
+            Dim index As Integer = CInt(CType(w.Controls.Find("cobManual_Index", True)(0), ComboBox).SelectedValue)
+            Assert.Equal(1, g.RowCount)
+            Assert.Equal(CStr(1300 + index), CStr(g(1, 0).Value))
+            Assert.Equal(CStr(1400 + 2 * index), CStr(g(2, 0).Value))
+        Finally
+            w.Close()
+            w.Dispose()
+            main.Dispose()
+        End Try
     End Sub
 End Class
