@@ -4,6 +4,9 @@ using Minas6Tools.Common;
 using Minas6Tools.Drivers;
 using Xunit;
 
+// This class sets process-wide state (an environment variable, the current directory) that the other classes read.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace Minas6Tools.Tests
 {
     public class SearchTests
