@@ -45,5 +45,17 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             buf[2] = System.Convert.ToByte((this.CommandMode << 4) + this.CommandKind);
             return buf;
         }
+
+        /// <summary>The mock's reply in the request's layout: it gives back what was sent.</summary>
+        protected byte[] EchoResponse()
+        {
+            var data = this.GetDataSection();
+            var reply = new byte[this.HeaderSize + data.Length + 1];
+            reply[0] = (byte)(data.Length + 1);
+            reply[1] = (byte)this.TargetMotorNo;
+            reply[2] = (byte)((this.CommandMode << 4) + this.CommandKind);
+            data.CopyTo(reply, 3);
+            return reply;
+        }
     }
 }

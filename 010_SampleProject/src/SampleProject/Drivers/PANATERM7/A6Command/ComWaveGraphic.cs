@@ -81,17 +81,7 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             return true;
         }
 
-        public override byte[] DummyResponse(string productNo, string serialNo)
-        {
-            // The reply has the request's layout; the mock gives back what was sent.
-            var data = this.GetDataSection();
-            var reply = new byte[this.HeaderSize + data.Length + 1];
-            reply[0] = (byte)(data.Length + 1);
-            reply[1] = (byte)this.TargetMotorNo;
-            reply[2] = (byte)((this.CommandMode << 4) + this.CommandKind);
-            data.CopyTo(reply, 3);
-            return reply;
-        }
+        public override byte[] DummyResponse(string productNo, string serialNo) => this.EchoResponse();
     }
 
     /// <summary>
@@ -193,17 +183,7 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
             return true;
         }
 
-        public override byte[] DummyResponse(string productNo, string serialNo)
-        {
-            // The reply has the request's layout; the mock gives back what was sent.
-            var data = this.GetDataSection();
-            var reply = new byte[this.HeaderSize + data.Length + 1];
-            reply[0] = (byte)(data.Length + 1);
-            reply[1] = (byte)this.TargetMotorNo;
-            reply[2] = (byte)((this.CommandMode << 4) + this.CommandKind);
-            data.CopyTo(reply, 3);
-            return reply;
-        }
+        public override byte[] DummyResponse(string productNo, string serialNo) => this.EchoResponse();
     }
 
     /// <summary>
