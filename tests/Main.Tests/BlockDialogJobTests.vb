@@ -8,9 +8,7 @@ Public Class BlockDialogJobTests
     <Fact>
     Public Sub TheCustomEnableChoiceCommitsItsValue()
         LoadStrings()
-        App.Set("Glb0", "GLB_CopyAppDataPath", AppContext.BaseDirectory)
-        App.Set("Glb0", "GLB_SeriesMei", "LV1")
-        UseXlsDriver()
+        UseSeriesDefinition()
         Assert.True(CBool(App.Call("CsvFil", "CSV_GetBlockEditorData", "")))
         Using f As Form = CType(Activator.CreateInstance(App.Type("FrmBlockCSetIN")), Form)
             f.Show()

@@ -46,10 +46,7 @@ Public Class BlockJobTests
     ' program, so the block check dialog opens; with it on, the editor opens on the series' block data.
     <Fact>
     Public Sub TheBlockEditorOpensOnlyOnTheDrivesBlockProgram()
-        Dim bin As String = AppContext.BaseDirectory
-        App.Set("Glb0", "GLB_CopyAppDataPath", bin)
-        App.Set("Glb0", "GLB_SeriesMei", "LV1")
-        UseXlsDriver()
+        UseSeriesDefinition()
         Assert.True(CBool(App.Call("CsvFil", "CSV_GetBlockEditorData", "")))
         Dim main As Object = Activator.CreateInstance(Assembly.Load("Project1").GetType("Project1.Panaterm", True), True)
         For Each op As Integer In {0, 1}

@@ -12,9 +12,7 @@ Public Class FitGainResultJobTests
     <Fact>
     Public Sub ASavedFit5ShowsItsRowsValues()
         LoadStrings()
-        App.Set("Glb0", "GLB_CopyAppDataPath", AppContext.BaseDirectory)
-        App.Set("Glb0", "GLB_SeriesMei", "LV1")
-        UseXlsDriver()
+        UseSeriesDefinition()
         Dim main As Form = QuietMainWindow()
         Assert.True(CBool(App.Call("CsvFil", "CSV_GetFitGain2Data", "")))
         Dim n As Integer = CInt(App.Get("Glb0", "GLB_RealtimeAutoTuningCommandFormatCount"))

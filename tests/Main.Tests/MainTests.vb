@@ -58,6 +58,14 @@ Friend Module App
         AddHandler AppDomain.CurrentDomain.ResourceResolve, Function(s, e) If(e.Name = "System.Data.Odbc.OdbcMetaData.xml", Asm, Nothing)
         Return Root
     End Function
+
+    ''' <summary>The shipped series LV1's definition files beside the tests, as the start's series check leaves them,
+    ''' read through the .XLS driver.</summary>
+    Public Sub UseSeriesDefinition()
+        [Set]("Glb0", "GLB_CopyAppDataPath", AppContext.BaseDirectory)
+        [Set]("Glb0", "GLB_SeriesMei", "LV1")
+        UseXlsDriver()
+    End Sub
 End Module
 
 ' The connect dialog (FrmPortCom) against the drive stand-in on USB: the open of OkUsb and its

@@ -40,9 +40,7 @@ Public Class MonitorJobTests
     ' window shows the function switch (Pr6.97 bit 1) as the drive's condition word reports it.
     <Fact>
     Public Sub TheDiagnosisWindowShowsTheFunctionSwitch()
-        App.Set("Glb0", "GLB_CopyAppDataPath", AppContext.BaseDirectory)
-        App.Set("Glb0", "GLB_SeriesMei", "LV1")
-        UseXlsDriver()
+        UseSeriesDefinition()
         Dim main As Form = QuietMainWindow()
         Try
             For Each op As Integer In {1, 0}

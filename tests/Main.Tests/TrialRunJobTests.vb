@@ -99,9 +99,7 @@ Public Class TrialRunJobTests
     ' over-speed protection row follows twice the jog speed typed, and that is the value its servo on sends.
     <Fact>
     Public Sub TrialRunAutoSetSetsTheOverSpeedLevelToTwiceTheJogSpeed()
-        App.Set("Glb0", "GLB_CopyAppDataPath", AppContext.BaseDirectory)
-        App.Set("Glb0", "GLB_SeriesMei", "LV1")
-        UseXlsDriver()
+        UseSeriesDefinition()
         Assert.True(CBool(App.Call("CsvFil", "CSV_GetTrialRunData")))
         Dim t As Type = App.Type("FrmSelretiaSetting")
         Dim f As Object = FormatterServices.GetUninitializedObject(t)    ' its constructor would open the main window

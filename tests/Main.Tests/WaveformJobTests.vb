@@ -8,10 +8,8 @@ Public Class WaveformJobTests
     Implements IDisposable
 
     Public Sub New()
-        UseXlsDriver()
+        UseSeriesDefinition()
         UseDriveOnUsb()
-        App.Set("Glb0", "GLB_CopyAppDataPath", AppContext.BaseDirectory)
-        App.Set("Glb0", "GLB_SeriesMei", "LV1")
         App.Set("GLB15", "culture", Threading.Thread.CurrentThread.CurrentUICulture)    ' as the start sets it
         App.Set("Glb0", "GLB_Model", 26)
         Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))

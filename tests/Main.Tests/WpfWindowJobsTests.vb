@@ -14,10 +14,7 @@ Public Class WpfWindowJobsTests
 
     Public Sub New()
         LoadStrings()
-        Dim bin As String = AppContext.BaseDirectory
-        App.Set("Glb0", "GLB_CopyAppDataPath", bin)
-        App.Set("Glb0", "GLB_SeriesMei", "LV1")
-        UseXlsDriver()
+        UseSeriesDefinition()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
