@@ -93,7 +93,8 @@ int32_t GetDeviceCaps(intptr_t hdc, int32_t index)
 
 /* shell32: FindExecutable(file, dir, result) puts the program that opens the file into result
  * (a StringBuilder of 255 chars, marshalled as ANSI) and returns > 32; 2 when the file is not
- * there, 31 when no program is associated. The handler comes from xdg-mime. */
+ * there, 31 when no program is associated. The handler comes from xdg-mime. The file is a Windows
+ * path: a backslash separates its folders, as '/' does here. */
 int32_t FindExecutable(const char *file, const char *dir, char *result)
 {
     char path[1024], cmd[1400], desk[256], line[1024];
@@ -103,6 +104,7 @@ int32_t FindExecutable(const char *file, const char *dir, char *result)
     if (!file || !*file) return 2;
     if (file[0] != '/' && dir && *dir) snprintf(path, sizeof path, "%s/%s", dir, file);
     else snprintf(path, sizeof path, "%s", file);
+    for (char *s = path; *s; s++) if (*s == '\\') *s = '/';
     if (access(path, F_OK) != 0) return 2;
     snprintf(cmd, sizeof cmd, "xdg-mime query default \"$(xdg-mime query filetype '%s' 2>/dev/null)\" 2>/dev/null", path);
     p = popen(cmd, "r");
