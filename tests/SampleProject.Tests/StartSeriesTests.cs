@@ -1,5 +1,9 @@
+using System.IO;
 using System.Linq;
+using SampleProject.Drivers;
+using SampleProject.Model;
 using SampleProject.Model.Device;
+using SampleProject.Model.Entity.ParameterSettings;
 using SampleProject.Model.Managers;
 using Xunit;
 
@@ -16,5 +20,18 @@ public class StartSeriesTests
 
         Assert.True(series.IsA6);
         Assert.Equal("A6SE", series.SeriesName);
+    }
+
+    // The amp's parameter list (PanatermManager.GetParameterDB) names each parameter in the saved language, which
+    // AppSettings holds with the program's version; the settings folder is the one SeriesDBInitializer.Initialize makes.
+    [Fact]
+    public void The_start_reads_its_mock_amps_parameter_names_from_the_series_database()
+    {
+        Directory.CreateDirectory(AppPath.Instance.AppDataBasePath);
+        var path = SeriesInfo.Instance.GetSeriesDBFilePath(SeriesInfo.Instance.GetDBName(StartDevice().ProductNo));
+
+        var names = new SQLiteWrapper().Select<ParametersEntity>(path, "Parameters", null).Select(p => p.Name);
+
+        Assert.Contains("Over-speed level setup", names);
     }
 }
