@@ -88,12 +88,38 @@ Public Class TuningJobTests
 
     ' Fit gain 2's first trial round writes the stiffness and the in-position range it tests; the
     ' stiffer round settles sooner.
-    Private Function SettlingOfRound(inp As Integer, stiffness As Integer) As Double
-        Dim chk As Object = NewOf("FitGainChk2", inp, 3, stiffness, 1, 1, 0, 2000, CByte(0), True)
+    Private Function SettlingOfRound(inp As Integer, stiffness As Integer, Optional ByRef chk As Object = Nothing) As Double
+        chk = NewOf("FitGainChk2", inp, 3, stiffness, 1, 1, 0, 2000, CByte(0), True)
         For i As Integer = 1 To 20
             If CInt(chk.GetType().GetMethod("Execute").Invoke(chk, Nothing)) = 2 Then Exit For
         Next
         Return CDbl(chk.GetType().GetProperty("max", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(chk, {1}))
+    End Function
+
+    ' Step 2's acceptance (SetStep3_ActSet, the check of InputActionCheck) on a round's last trial record as step 2
+    ' saves it (DataSaveFunc): a setting is taken only when the record carries the load's friction estimates.
+    Private Function Step2Accepts(chk As Object) As Boolean
+        For Each p As Short() In {New Short() {0, 4}, New Short() {6, 7}, New Short() {6, 8}, New Short() {6, 10}}
+            Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_RecvOneParaAtr", p(0), p(1), True)))   ' the LC parameters' ranges
+        Next
+        Const F As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
+        Dim t As Type = App.Type("FrmFitGain2")
+        Dim frm As Object = Runtime.Serialization.FormatterServices.GetUninitializedObject(t)   ' its step 2 state, without its window
+        GC.SuppressFinalize(frm)
+        Dim input As ValueType = DirectCast(NewOf("FrmFitGain2+Comp_Value"), ValueType)
+        input.GetType().GetField("Acc").SetValue(input, 1000) : input.GetType().GetField("V_max").SetValue(input, 3000)
+        Dim inertia As ValueType = DirectCast(NewOf("FrmFitGain2+LCPara"), ValueType)
+        inertia.GetType().GetField("No").SetValue(inertia, 4)                                    ' Pr0.04, the first LC row
+        Dim rows As New Collections.Generic.List(Of Collections.Generic.List(Of Double))
+        For Each field As (String, Object) In New (String, Object)() {("NowInput", input), ("LS_inertia", inertia), ("move_pattern", chk),
+                ("Limit_Trq_Max", 100), ("MesResultCount", -1), ("MesInertiaResult", rows),
+                ("InputListStep2", Activator.CreateInstance(GetType(Collections.Generic.List(Of )).MakeGenericType(input.GetType())))}
+            t.GetField(field.Item1, F).SetValue(frm, field.Item2)
+        Next
+        Assert.True(CBool(t.GetMethod("DataSaveFunc", F).Invoke(frm, {chk.GetType().GetProperty("at_data").GetValue(chk)})))
+        t.GetField("MesResultAccNo", F).SetValue(frm, rows(0).Count - 1)                       ' the acceleration, last
+        t.GetMethod("SetInputListStep2", F).Invoke(frm, Nothing)
+        Return CBool(t.GetMethod("SetStep3_ActSet", F).Invoke(frm, Nothing))
     End Function
 
     <Fact>
@@ -101,10 +127,12 @@ Public Class TuningJobTests
         Assert.True(CBool(App.Call("CsvFil", "FIL_LoadAutoGainTuningData", DefFile("AutoGainTuning.XLS"))))
         Assert.True(CBool(App.Call("CsvFil", "FIL_LoadFitGain2Data", DefFile("FitGain2.XLS"))))
         Dim soft As Double = SettlingOfRound(50, 13)
-        Dim stiff As Double = SettlingOfRound(50, 18)
+        Dim chk As Object = Nothing
+        Dim stiff As Double = SettlingOfRound(50, 18, chk)
         UserData()(4, 31) = 0
         Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_RecvOnePara", 4S, 31S)))
         Assert.Equal(50.0, UserData()(4, 31))        ' the range reached the drive
         Assert.True(soft > 100 AndAlso stiff < 100, soft & " ms at 13, " & stiff & " ms at 18")
+        Assert.True(Step2Accepts(chk))
     End Sub
 End Class

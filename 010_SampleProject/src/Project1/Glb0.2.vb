@@ -190,14 +190,15 @@ Partial Module Glb0
         FirTime = 2
     End Enum
 
-    'リアルタイムオートチューニング計測結果（MesInertiaResult）の列
+    'リアルタイムオートチューニング計測結果（MesInertiaResult）の列: 16-19 the load estimates as SetInputListStep2 reads them
+    ' (inertia ratio, unbalanced load, dynamic friction, viscous friction); 22 is the vibration count (FitGainChk2)
     Public Enum Gainchk_list
         gc_Total_TRQ = 12
         gc_LoadInertia = 16
-        gc_FricDynamic = 17
+        gc_FricDynamic = 16
         gc_FricSpd0 = 18
-        gc_DFrq = 19
-        gc_Vibration = 22
+        gc_DFrq = 17
+        gc_Vibration = 19
     End Enum
 
 End Module
