@@ -317,8 +317,8 @@ Friend Class FrmAlm
             .Columns("dgvPastErrorCasusCol2").Width = Casuswidth
             .Columns("dgvPastErrorCasusCol1").AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
             .Columns("dgvPastErrorCasusCol2").AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
-            .Columns("dgvPastErrorCasusCol1").MinimumWidth = .Columns("dgvPastErrorCasusCol1").Width
-            .Columns("dgvPastErrorCasusCol2").MinimumWidth = .Columns("dgvPastErrorCasusCol2").Width
+            .Columns("dgvPastErrorCasusCol1").MinimumWidth = Casuswidth
+            .Columns("dgvPastErrorCasusCol2").MinimumWidth = Casuswidth
         End With
 
         With dgvErrorCasus
@@ -329,8 +329,8 @@ Friend Class FrmAlm
             .Columns("dgvErrorCasusCol2").Width = Casuswidth
             .Columns("dgvErrorCasusCol1").AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
             .Columns("dgvErrorCasusCol2").AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
-            .Columns("dgvErrorCasusCol1").MinimumWidth = .Columns("dgvErrorCasusCol1").Width
-            .Columns("dgvErrorCasusCol2").MinimumWidth = .Columns("dgvErrorCasusCol2").Width
+            .Columns("dgvErrorCasusCol1").MinimumWidth = Casuswidth
+            .Columns("dgvErrorCasusCol2").MinimumWidth = Casuswidth
         End With
 
         With dgvWarningCasus
@@ -341,8 +341,8 @@ Friend Class FrmAlm
             .Columns("dgvWarningCasusCol2").Width = Casuswidth
             .Columns("dgvWarningCasusCol1").AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
             .Columns("dgvWarningCasusCol2").AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
-            .Columns("dgvWarningCasusCol1").MinimumWidth = .Columns("dgvWarningCasusCol1").Width
-            .Columns("dgvWarningCasusCol2").MinimumWidth = .Columns("dgvWarningCasusCol2").Width
+            .Columns("dgvWarningCasusCol1").MinimumWidth = Casuswidth
+            .Columns("dgvWarningCasusCol2").MinimumWidth = Casuswidth
         End With
 
         dgvError.ColumnHeadersDefaultCellStyle = HeaderDefaultStyle

@@ -78,7 +78,7 @@ Friend Class FrmEEP
         For Each rng As Integer() In Ranges
             For ax As Integer = rng(0) To rng(1)
                 For pr As Integer = 0 To GLB_ParaY - 1
-                    If GLB_ParaMenu(ax, pr).Name = "" Then Continue For
+                    If Not GLB_user_use(ax, pr) Then Continue For
                     If Not Get_GLB_PrevUserData_Disp(GLB_axis_no, ax, pr, ExecOption) Then Continue For
                     Dim formerWork As Integer, laterWork As Integer
                     If VB.InStr(ExecOption, "/初期化") <> 0 Then
