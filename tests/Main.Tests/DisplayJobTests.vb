@@ -9,9 +9,7 @@ Public Class DisplayJobTests
     Implements IDisposable
 
     Public Sub New()
-        UseDriveOnUsb()
-        App.Set("Glb0", "GLB_Model", 26)        ' the series the stand-in answers as (LV1.DEF5)
-        Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
+        OpenDriveOnUsb()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

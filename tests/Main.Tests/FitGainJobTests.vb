@@ -13,9 +13,7 @@ Public Class FitGainJobTests
 
     Public Sub New()
         UseXlsDriver()
-        UseDriveOnUsb()
-        App.Set("Glb0", "GLB_Model", 26)
-        Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
+        OpenDriveOnUsb()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

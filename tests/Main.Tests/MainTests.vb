@@ -44,6 +44,13 @@ Friend Module App
         [Set]("com", "GLB_NumOfRetry", 2)
     End Sub
 
+    ''' <summary>The drive stand-in on USB, opened for the series it answers as (LV1.DEF5's protocol family 26).</summary>
+    Public Sub OpenDriveOnUsb()
+        UseDriveOnUsb()
+        [Set]("Glb0", "GLB_Model", 26)
+        Assert.True(CBool([Call]("com", "COM_Open", 1, 0, False)))
+    End Sub
+
     Private Root As String
 
     ''' <summary>The .XLS definition files' ODBC driver, as start.sh sets it, and the ODBC metadata, as StartUp.Main

@@ -9,10 +9,8 @@ Public Class WaveformJobTests
 
     Public Sub New()
         UseSeriesDefinition()
-        UseDriveOnUsb()
         App.Set("GLB15", "culture", Threading.Thread.CurrentThread.CurrentUICulture)    ' as the start sets it
-        App.Set("Glb0", "GLB_Model", 26)
-        Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
+        OpenDriveOnUsb()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

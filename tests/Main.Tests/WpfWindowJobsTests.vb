@@ -59,11 +59,7 @@ Public Class WpfWindowJobsTests
     ' drive answers each of them (no attribute marks one absent).
     <Fact>
     Public Sub MotorAutoSetupDataHoldsEveryParameterTheManagerRequires()
-        App.Set("Glb0", "GLB_Model", 26)         ' LV1.DEF5's protocol family
-        App.Set("Glb0", "GLB_ComEnable", 1)      ' UseUsb
-        App.Set("Glb0", "GLB_CommType", 4)       ' useusb
-        App.Set("Glb0", "GLB_axis_no", 0)
-        Assert.True(CBool(App.Call("com", "COM_Open", 1, 0, False)))
+        OpenDriveOnUsb()
         Assert.True(CBool(App.Call("CsvFil", "CSV_GetMotorAutoSetupData", "LV1\en\MotorAutoSetup")))
         Assert.True(CBool(App.Call("ModMotorAutoSetup", "RcvMoasData")))
         Assert.False(CBool(App.Call("pmt_Renamed", "PMT_ChkAtr", 16S, 3S, 128S)))
