@@ -4,7 +4,7 @@ using System.IO;
 namespace SampleProject.Model
 {
     /// <summary>
-    /// アプリケーションが使うフォルダのパス（設定・ログ・一時ファイルは利用者のアプリデータ、機種定義DBは実行ファイルの隣）
+    /// アプリケーションが使うフォルダのパス（設定・ログ・一時ファイル・機種定義DBは利用者のアプリデータ）
     /// </summary>
     public class AppPath
     {
@@ -13,7 +13,7 @@ namespace SampleProject.Model
         private AppPath()
         {
             this.AppDataBasePath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "SampleProject");
-            this.DBFilePath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DB");
+            this.DBFilePath = Path.Combine(this.AppDataBasePath, "DB");
             this.LogPath = Path.Combine(this.AppDataBasePath, "Log");
             this.MonitorTempFilePath = Path.Combine(this.AppDataBasePath, "MonitorTemp");
         }

@@ -69,7 +69,7 @@ namespace SampleProject.Model.Managers
         public bool IsMakerMode { get; set; }
 
         /// <summary>ログを出力するか</summary>
-        public bool IsLogOutput { get; set; } = true;
+        public bool IsLogOutput { get; set; } = AppSettings.Instance.IsLogOutput == 1;
 
         /// <summary>オフラインモードか</summary>
         public bool IsOfflineMode { get; set; }
