@@ -782,6 +782,7 @@ namespace SampleProject.ViewModel
                         }
 
                         PanatermManager.Instance.AddAmpParameterDatas(amp);
+                        amp.Connected();
                         amp.ConnectionChanged -= this.ConnectionChangedEventHandler;
                         amp.ConnectionChanged += this.ConnectionChangedEventHandler;
                         amp.ServoChenged -= this.ServoChangedEventHandler;

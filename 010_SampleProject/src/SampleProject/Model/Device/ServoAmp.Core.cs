@@ -121,7 +121,8 @@ namespace SampleProject.Model.Device
                 if (this.isOnline != value)
                 {
                     this.isOnline = value;
-                    this.ConnectionState = value ? ConnectionStatus.Online : ConnectionStatus.Offline;
+                    if (value) this.Connected();
+                    else this.ConnectionState = ConnectionStatus.Offline;
                     OnPropertyChanged(() => this.IsOnline);
                     this.ConnectionChanged?.Invoke(this, this);
                 }
