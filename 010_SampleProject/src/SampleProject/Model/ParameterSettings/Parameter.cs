@@ -149,6 +149,10 @@ namespace SampleProject.Model.ParameterSettings
         public long Min { get; set; }
         /// <summary>最大値</summary>
         public long Max { get; set; }
+        /// <summary>入力欄の最小値（単位つき、NumericValue と同じ）</summary>
+        public double MinValue => this.Min * this.IncreaseValue;
+        /// <summary>入力欄の最大値（単位つき、NumericValue と同じ）</summary>
+        public double MaxValue => this.Max * this.IncreaseValue;
         /// <summary>属性</summary>
         public int Attribute { get; set; }
         /// <summary>データサイズ（バイト数：32ビットの属性なら4、ほかは2）</summary>
