@@ -41,6 +41,9 @@ Public Class MonitorJobTests
     <Fact>
     Public Sub TheDiagnosisWindowShowsTheFunctionSwitch()
         UseSeriesDefinition()
+        App.Set("GLB15", "culture", Globalization.CultureInfo.CurrentUICulture)
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetMasterData", True, False, 0S, True, False)))   ' the series' parameters, as a connect loads them
+        App.Set("com", "GLB_Port", 1)                                ' as the connect dialog leaves it
         Dim main As Form = QuietMainWindow()
         Try
             For Each op As Integer In {1, 0}
@@ -56,11 +59,31 @@ Public Class MonitorJobTests
                     Assert.Equal(op = 1, CType(w.Controls.Find("rbtnEnable", True)(0), RadioButton).Checked)
                     Assert.Equal(op = 0, CType(w.Controls.Find("rbtnDisable", True)(0), RadioButton).Checked)
                     Assert.Equal(op = 1, CType(w.Controls.Find("grbInertia", True)(0), GroupBox).Enabled)
+                    ' The inertia ratio's upper threshold, entered as the user enters it (Enter in its box), below and above the
+                    ' stand-in's inertia ratio (250 %): a parameter of its own, so the position loop gain and the torque limit
+                    ' keep their values, and the condition word's inertia bit follows the threshold.
+                    Dim kept() As Double = {Recv(1, 0), Recv(0, 13)}
+                    Dim nud As NumericUpDown = CType(w.Controls.Find("nudLimitMax00", True)(0), NumericUpDown)
+                    For Each up As Integer In {200, 300}
+                        If op = 0 Then Exit For
+                        nud.Value = up
+                        nud.GetType().GetMethod("ProcessDialogKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(nud, New Object() {Keys.Return})
+                        Assert.Equal(kept, {Recv(1, 0), Recv(0, 13)})
+                        Dim args() As Object = {CByte(1), 0}
+                        App.Call("msd_cmd", "MSDA_GetDiagnosisData", args)
+                        Assert.Equal(up < 250, (CInt(args(1)) And 2) <> 0)
+                    Next
                     w.Close()
                 End Using
             Next
         Finally
+            App.Set("com", "GLB_Port", 0)
             main.Dispose()
         End Try
     End Sub
+
+    Private Shared Function Recv(c As Short, n As Short) As Double
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_RecvOnePara", c, n)))
+        Return UserData(c, n)
+    End Function
 End Class
