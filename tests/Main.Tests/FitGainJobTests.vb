@@ -53,5 +53,7 @@ Public Class FitGainJobTests
         Assert.Equal(1, header(CInt(first.GetType().GetField("Index").GetValue(first))).Key)   ' the settling time
         Assert.Equal(100, CInt(first.GetType().GetField("RestVal").GetValue(first)))
         Assert.Equal(2, CInt(first.GetType().GetField("RestCond").GetValue(first)))           ' at most
+        Assert.Equal(1, CInt(first.GetType().GetField("Ext").GetValue(first)))                ' maximum: 1, as GetRecommData reads it
+        Assert.Equal(1, CInt(first.GetType().GetField("Sort").GetValue(first)))               ' ascending: 1, as SortRecommData ranks it
     End Sub
 End Class
