@@ -536,7 +536,7 @@ Partial Friend Class FrmFitGain
 
             End If
 
-            SetRigidityAndMode(fg_result.at_rigidity, fg_result.at_mode)                                 ' 剛性情報
+            SetRigidityAndMode(move_pattern.at_rigidity, move_pattern.at_mode)                                 ' 剛性情報
         End If
 
     End Sub
