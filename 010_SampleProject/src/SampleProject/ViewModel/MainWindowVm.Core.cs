@@ -848,12 +848,20 @@ namespace SampleProject.ViewModel
         /// </summary>
         private ProjectFile CreateProjectFile()
         {
+            // お気に入りのIDを、アンプのパラメータの FavoriteInfo にする(開くときは Id を読み戻す。アンプに無い ID は Id だけ)
+            Func<List<int>, List<FavoriteInfo>> favorites = ids => ids.Select(id => PanatermManager.Instance.EditDevices.SelectMany(a => a.Parameters).FirstOrDefault(p => p.Id == id) ?? new Parameter { Id = id })
+                .Select(p => new FavoriteInfo(p.Id, p.Name, p.RebootAttribute, p.FromBit, p.Unit, p.InputType, p.Message)).ToList();
             var projectFile = new ProjectFile
             {
                 MakerMode = PanatermManager.Instance.IsMakerMode,
                 WaveGraphicParameters = PanatermManager.Instance.WaveGraphicParameters,
                 DeviceData = new List<ProjectFileDeviceInfo>(),
                 IsA6CompatibleMode = this.settingPageVm?.IsA6CompatibleMode ?? false,
+                FavoriteUserParameterIds = favorites(PanatermManager.Instance.FavoriteUserParameterIds),
+                FavoriteSystemParameterIds = favorites(PanatermManager.Instance.FavoriteSystemParameterIds),
+                FavoriteObjectIds = favorites(PanatermManager.Instance.FavoriteObjectIds),
+                UserParamEnableOutOfRange = this.settingPageVm?.UserParamEnableOutOfRange ?? false,
+                SystemParamEnableOutOfRange = this.settingPageVm?.SystemParamEnableOutOfRange ?? false,
             };
 
             foreach (ServoAmp amp in PanatermManager.Instance.EditDevices)

@@ -136,7 +136,7 @@ namespace SampleProject.ViewModel.ParameterSettings
             var rows = new ObservableCollection<ParameterDataGridRowItem>();
             foreach (var param in datas.Values.FirstOrDefault()?.Where(p => p.ParameterType == this.parameterType) ?? Enumerable.Empty<Parameter>())
             {
-                rows.Add(new ParameterDataGridRowItem(param, datas, this.ParameterChanged));
+                rows.Add(new ParameterDataGridRowItem(param, datas, this.ParameterChanged) { IsFavorite = this.favoriteIds.Contains(param.Id) });
             }
 
             this.ParameterDataGridRows = rows;

@@ -109,6 +109,12 @@ namespace SampleProject.ViewModel.SettingCommon
             }
         }
 
+        /// <summary>ユーザーパラメータで範囲外の値の入力を許すか(SetParamEnableOutOfRange が設定する)</summary>
+        public bool UserParamEnableOutOfRange => this.userParameterPageVm.EnableOutOfRange;
+
+        /// <summary>システムパラメータで範囲外の値の入力を許すか(SetParamEnableOutOfRange が設定する)</summary>
+        public bool SystemParamEnableOutOfRange => this.systemParameterPageVm.EnableOutOfRange;
+
         #endregion
 
         #region Method
