@@ -83,12 +83,13 @@ static const struct { uint8_t c, n; int32_t def, min, max; } FACTORY[] = {
     { 5, 13, 0, 0, 20000 }, { 5, 21, 1, 0, 6 }, { 5, 22, 500, 0, 500 }, { 5, 23, 0, 0, 1 }, { 5, 31, 0, 0, 127 },
     /* 6.07-6.10 friction compensation (unbalanced, +, -, viscous), 6.15 motor data, 6.28 block operation, 6.32 auto tuning custom bits,
      * 6.47 2DOF bits (on), 6.80-6.89 deterioration diagnosis thresholds (upper, lower: inertia ratio %, torque command 0.1 %,
-     * speed r/min, deviation pulses, analog input mV), 6.97 function extension (bit 1 deterioration diagnosis) */
+     * speed r/min, deviation pulses, analog input mV), 6.90-6.92 its conditions (SignMonitor.XLS [SIGN CONDITION]: decision time s,
+     * velocity r/min, torque averaging time ms), 6.97 function extension (bit 1 deterioration diagnosis) */
     { 6, 7, 0, -100, 100 }, { 6, 8, 0, -100, 100 }, { 6, 9, 0, -100, 100 }, { 6, 10, 0, 0, 10000 }, { 6, 15, 10000, 1, 2147483647 },
     { 6, 28, 0, 0, 1 }, { 6, 32, 0, -32768, 32767 }, { 6, 47, 1, 0, 32767 }, { 6, 80, 0, 0, 10000 }, { 6, 81, 0, 0, 10000 },
     { 6, 82, 0, -5000, 5000 }, { 6, 83, 0, -5000, 5000 }, { 6, 84, 0, -20000, 20000 }, { 6, 85, 0, -20000, 20000 },
     { 6, 86, 0, -2097152, 2097152 }, { 6, 87, 0, -2097152, 2097152 }, { 6, 88, 0, -10000, 10000 }, { 6, 89, 0, -10000, 10000 },
-    { 6, 97, 0, 0, 0xFFFF },
+    { 6, 90, 0, 0, 1000 }, { 6, 91, 0, -20000, 20000 }, { 6, 92, 0, 0, 10000 }, { 6, 97, 0, 0, 0xFFFF },
     /* 7.20-7.22 RTEX communication cycle, command update ratio, function extension; 7.24 monitor command code (RtexMonitor.XLS) */
     { 7, 20, 0, 0, 1 }, { 7, 21, 1, 1, 2 }, { 7, 22, 0, 0, 32767 }, { 7, 24, 0, 0, 255 },
     /* 9.00-9.49 motor data (MotorAutoSetup.XLS [Parameters]) */

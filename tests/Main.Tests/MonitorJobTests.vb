@@ -62,13 +62,16 @@ Public Class MonitorJobTests
                     ' The inertia ratio's upper threshold, entered as the user enters it (Enter in its box), below and above the
                     ' stand-in's inertia ratio (250 %): a parameter of its own, so the position loop gain and the torque limit
                     ' keep their values, and the condition word's inertia bit follows the threshold.
-                    Dim kept() As Double = {Recv(1, 0), Recv(0, 13)}
+                    Dim kept() As Double = {Recv(1, 0), Recv(0, 13), Recv(0, 3)}
                     Dim nud As NumericUpDown = CType(w.Controls.Find("nudLimitMax00", True)(0), NumericUpDown)
+                    Dim cond As NumericUpDown = CType(w.Controls.Find("nudDecisionTime", True)(0), NumericUpDown)   ' a condition box: the stiffness Pr0.03 stays too
                     For Each up As Integer In {200, 300}
                         If op = 0 Then Exit For
                         nud.Value = up
                         nud.GetType().GetMethod("ProcessDialogKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(nud, New Object() {Keys.Return})
-                        Assert.Equal(kept, {Recv(1, 0), Recv(0, 13)})
+                        cond.Value = up \ 10
+                        cond.GetType().GetMethod("ProcessDialogKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(cond, New Object() {Keys.Return})
+                        Assert.Equal(kept, {Recv(1, 0), Recv(0, 13), Recv(0, 3)})
                         Dim args() As Object = {CByte(1), 0}
                         App.Call("msd_cmd", "MSDA_GetDiagnosisData", args)
                         Assert.Equal(up < 250, (CInt(args(1)) And 2) <> 0)
