@@ -196,6 +196,7 @@ namespace SampleProject.ViewModel
                             notSelectedAmp += amp.DisplayPIN + Environment.NewLine;
                         }
                         PanatermManager.Instance.EditDevices.Add(amp);
+                        PanatermManager.Instance.ParameterDatas[amp.DisplayName] = amp.Childs[0].DisplayParameters; // its column, as the online paths add one (the offline amp is not read)
                         // This is raised once per added amp so the tree shows each device as it is
                         // added, and raised once more after the dispatcher block.
                         PropertyChangedOnDeviceTree();

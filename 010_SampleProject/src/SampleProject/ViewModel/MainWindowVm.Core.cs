@@ -679,6 +679,7 @@ namespace SampleProject.ViewModel
             }
 
             this.DisconnectAllDevices();
+            PanatermManager.Instance.EditDevices.ForEach(amp => PanatermManager.Instance.ParameterDatas.Remove(amp.DisplayName)); // 消すアンプの列
             PanatermManager.Instance.EditDevices.Clear();
             this.selectedDeviceItems = new List<IDeviceTreeItem>();
             this.settingPageVm = null;

@@ -87,6 +87,7 @@ namespace SampleProject.Model.Device
             this.Comm = com;
             this.isOnline = com != null;
             this.CanGetExecutionRight = new AmpConnect.CanGetExecutionRight.AmpCanGetExecutionRight(this.GetCom);
+            this.AmpInfo = new AmpInfo(this.GetCom); // 機種別のもの（A7AmpInfo）は派生のコンストラクタが置き換える
         }
 
         #region 型定義
