@@ -880,6 +880,7 @@ namespace SampleProject.ViewModel
                     ProtocolType = amp.ProtocolType,
                     AmpVersionInfo = new ServoAmpVersionInfo(),
                     Children = new List<ProjectFileDeviceInfo>(),
+                    AlarmAndWarnings = new List<Model.Alarm.AlarmAndWarningsInfo.AlarmInfo>(), // アラーム履歴は保存しない（空の一覧なら UpdateByProjectFile は復元を飛ばす。null では開けない）
                 };
 
                 foreach (Motor motor in amp.Childs)
