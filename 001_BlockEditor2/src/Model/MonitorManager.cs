@@ -19,10 +19,10 @@ namespace BlockEditor2.Model
 
         MonitorData monitorData = new MonitorData();
         /// <summary>
-        /// Takes the dispatcher of the thread that reads it. Execute runs on a pool thread, so
-        /// Invoke goes to that thread's dispatcher, not the UI one.
+        /// The dispatcher of the thread that calls Start, the UI thread. Execute runs on a pool
+        /// thread, so Invoke marshals the Update handlers onto the UI thread.
         /// </summary>
-        private static Dispatcher Dispatcher => Dispatcher.CurrentDispatcher;
+        private static Dispatcher Dispatcher;
 
         private MonitorManager()
         {
@@ -33,6 +33,7 @@ namespace BlockEditor2.Model
         {
             // Each Start begins a new loop, so calling Start twice runs two polling loops.
             monitoring = true;
+            Dispatcher = Dispatcher.CurrentDispatcher;
 
             Task.Run(Execute);
         }
