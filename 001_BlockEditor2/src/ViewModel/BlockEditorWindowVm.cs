@@ -687,7 +687,7 @@ namespace BlockEditor2.ViewModel
                         {
                             case MessageBoxResult.Yes:
                                 //ファイル保存
-                                SaveCommandExec();
+                                if (!SaveFileOnClosing()) e.Cancel = true;
                                 break;
 
                             case MessageBoxResult.No:
@@ -1395,7 +1395,17 @@ namespace BlockEditor2.ViewModel
 
             await ShowSplashDialogForWait(Resources.MsgReadFile);
 
-            OpenFile(dialog.FileName);
+            // As in OpenFile(), only code 1 (a read failure) is reported here.
+            int result = BlockEditorManager.Instance.OpenParams(dialog.FileName);
+            if (result != 0)
+            {
+                CloseSplashDialog();
+                if (result == 1) this.ShowMessageDialog(Resources.MsgErrorFailedReadFile);
+                return;
+            }
+            CreateBlockItems();
+            CreateParameterItems();
+            CreatePinItems();
 
             CloseSplashDialog();
 
@@ -1441,6 +1451,19 @@ namespace BlockEditor2.ViewModel
         private bool CanSaveCommandExec()
         {
             return !OnMonitoring;
+        }
+
+        private bool SaveFileOnClosing()
+        {
+            SaveFileDialog dialog = new SaveFileDialog();
+            dialog.FileName = string.Format("{0:yyyyMMddHHmmss}", DateTime.Now);
+            dialog.Filter = "PANATERM ver.7 Parameter Data File|*.prm7";
+            if (dialog.ShowDialog() != true) return false;
+
+            this.ShowSplashDialog(Resources.MagSaveFile);
+            BlockEditorManager.Instance.SaveParams(dialog.FileName);
+            this.CloseSplashDialog();
+            return true;
         }
 
         private void CommentCommandExec()
