@@ -409,7 +409,7 @@ namespace BlockEditor2.ViewModel.Pages
             var supportedBlocks = BlockItem.SupportedBlocks[BlockEditorManager.Instance.BlockVersion];
 
             // 範囲チェック
-            if (!supportedBlocks.Any(b => blocks[jump].Code == (byte)b))
+            if (jump >= blocks.Count || !supportedBlocks.Any(b => blocks[jump].Code == (byte)b))
             {
                 return Resources.MsgErrorJumpBlockInvalid;
             }
