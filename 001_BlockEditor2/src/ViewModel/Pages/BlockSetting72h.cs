@@ -193,8 +193,8 @@ namespace BlockEditor2.ViewModel.Pages
         {
             var firstItem = BlockItemsSelections.Instance.Blocks[item.Block.Arg6];
             // The last watched index is Arg6 + Arg1 - 1. For example, start 3 and count 4 gives 6.
-            // Past the end of the list, the index is shown with an invalid-name text instead.
-            var lastItem = item.Block.Arg6 + item.Block.Arg1 - 1 < BlockItemsSelections.Instance.Blocks.Count ? BlockItemsSelections.Instance.Blocks[item.Block.Arg6 + item.Block.Arg1 - 1] : string.Format("{0} : {1}", item.Block.Arg6 + item.Block.Arg1 - 1, Resources.BlockItemNameInvalid);
+            // Outside the list, the index is shown with an invalid-name text instead.
+            var lastItem = item.Block.Arg6 + item.Block.Arg1 - 1 >= 0 && item.Block.Arg6 + item.Block.Arg1 - 1 < BlockItemsSelections.Instance.Blocks.Count ? BlockItemsSelections.Instance.Blocks[item.Block.Arg6 + item.Block.Arg1 - 1] : string.Format("{0} : {1}", item.Block.Arg6 + item.Block.Arg1 - 1, Resources.BlockItemNameInvalid);
             string not;
             // Any mode other than KEEP adds the negation word to the condition text.
             if (item.Block.Arg5_L == (byte)SelfLosicals.KEEP)
