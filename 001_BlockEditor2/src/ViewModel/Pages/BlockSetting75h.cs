@@ -289,9 +289,9 @@ namespace BlockEditor2.ViewModel.Pages
         public static string GetConditionString(BlockItem item)
         {
             string first = BlockItemsSelections.Instance.Blocks[item.Block.Arg6];
-            // The last index is first + count - 1; when it is past the name list it is shown as
+            // The last index is first + count - 1; when it is outside the name list it is shown as
             // that number with an invalid-name label.
-            string last = ((item.Block.Arg6 + item.Block.Arg1 - 1) < BlockItemsSelections.Instance.Blocks.Count) ?
+            string last = ((item.Block.Arg6 + item.Block.Arg1 - 1) >= 0 && (item.Block.Arg6 + item.Block.Arg1 - 1) < BlockItemsSelections.Instance.Blocks.Count) ?
                 BlockItemsSelections.Instance.Blocks[item.Block.Arg6 + item.Block.Arg1 - 1] : 
                 $"{item.Block.Arg6 + item.Block.Arg1 - 1} : {Resources.BlockItemNameInvalid}";
             return Resources.ParamConditionsIf + first + Resources.ParamConditionsTo + last + Resources.ParamConditionsEnd;
