@@ -295,10 +295,10 @@ namespace BlockEditor2.ViewModel.Pages
             // Any nonzero Arg5_L is shown as a negation.
             string NOT = (item.Block.Arg5_L == 0) ? string.Empty : Resources.ParamConditionsNot;
             string first = BlockItemsSelections.Instance.Blocks[item.Block.Arg6];
-            // The last watched index is first + count - 1; when it is past the name list it is
+            // The last watched index is first + count - 1; when it is outside the name list it is
             // shown as that number with an invalid-name label instead of throwing. With count 0
             // the last index is first - 1.
-            string last = ((item.Block.Arg6 + item.Block.Arg1 - 1) < BlockItemsSelections.Instance.Blocks.Count) ?
+            string last = ((item.Block.Arg6 + item.Block.Arg1 - 1) >= 0 && (item.Block.Arg6 + item.Block.Arg1 - 1) < BlockItemsSelections.Instance.Blocks.Count) ?
                 BlockItemsSelections.Instance.Blocks[item.Block.Arg6 + item.Block.Arg1 - 1] :
                 $"{item.Block.Arg6 + item.Block.Arg1 - 1} : {Resources.BlockItemNameInvalid}";
             return Resources.ParamConditionsIf + NOT + first + Resources.ParamConditionsTo + last + Resources.ParamConditionsEnd;
