@@ -59,6 +59,16 @@ namespace SolveRex.CustomControls
       CustomCheckBox customCheckBox = d as CustomCheckBox;
       if (customCheckBox != null)
       {
+        ObservableCollection<CheckBox> oldChildren = e.OldValue as ObservableCollection<CheckBox>;
+        if (oldChildren != null)
+        {
+          foreach (var child in oldChildren)
+          {
+            child.Checked -= customCheckBox.ChildrenCheckBoxChanged;
+            child.Unchecked -= customCheckBox.ChildrenCheckBoxChanged;
+            child.IsVisibleChanged -= customCheckBox.CheckBox_IsVisibleChanged;
+          }
+        }
         if (customCheckBox.ChildrenItemsSource != null)
         {
           // Handlers are removed before they are added so that repeated calls never attach the
