@@ -69,6 +69,9 @@ namespace SolveRex.CustomControls
 
         protected override void OnOpened(EventArgs e)
         {
+            timer?.Stop();
+            timer = null;
+
             if (IsAutoClose)
             {
                 // A new one-shot timer is made on each opening. Timer_Tick stops and drops it, so
@@ -95,10 +98,10 @@ namespace SolveRex.CustomControls
             if (IsOpen == true)
             {
                 IsOpen = false;
-
-                popupControlTimer.Stop();
-                popupControlTimer = null;
             }
+
+            popupControlTimer?.Stop();
+            popupControlTimer = null;
 
             base.OnClosed(e);
         }
