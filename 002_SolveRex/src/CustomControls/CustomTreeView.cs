@@ -188,14 +188,17 @@ namespace SolveRex.CustomControls
                         // When child containers are not generated yet, as right after setting
                         // IsExpanded, each child is loaded once the generator reports
                         // ContainersGenerated.
-                        tvItem.ItemContainerGenerator.StatusChanged += (sender, e) =>
+                        EventHandler handler = null;
+                        handler = (sender, e) =>
                         {
                             if (tvItem.ItemContainerGenerator.Status == GeneratorStatus.ContainersGenerated)
                             {
+                                tvItem.ItemContainerGenerator.StatusChanged -= handler;
                                 var childTvItem = tvItem.ItemContainerGenerator.ContainerFromItem(item) as TreeViewItem;
                                 Load(childTvItem);
                             }
                         };
+                        tvItem.ItemContainerGenerator.StatusChanged += handler;
                     }
                 }
             }
