@@ -223,20 +223,21 @@ namespace SolveRex.CustomControls
         protected static string ConvertValueToText(double value, int decimalDigit)
         {
             // 小数点以下の有無
-            int idx = value.ToString().IndexOf(System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator);
+            string valueText = value.ToString("0.############################");
+            int idx = valueText.IndexOf(System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator);
             if (idx == -1)
             {
                 return value.ToString("F" + decimalDigit.ToString());
             }
 
             // 小数点以下の桁数計算
-            int figure = value.ToString().Substring(idx + 1).Length;
+            int figure = valueText.Substring(idx + 1).Length;
 
             // 現在の桁数が入力小数点以下を超えている場合
             if (figure > decimalDigit)
             {
                 // 超えた桁を切り捨てて表示
-                return value.ToString().Substring(0, idx + 1 + decimalDigit);
+                return valueText.Substring(0, idx + 1 + decimalDigit);
             }
 
             return value.ToString("F" + decimalDigit.ToString());
@@ -420,7 +421,7 @@ namespace SolveRex.CustomControls
             double value;
             string beforeText;
             // The text is always parsed as double and compared with Minimum and Maximum
-            // inclusively, whatever the mode.
+            // inclusively, whatever the mode; IntValue's mode also checks the int range.
             bool success = ConvertTextToValue(Text, out value);
             if (!success)
             {
@@ -438,7 +439,8 @@ namespace SolveRex.CustomControls
                     InputValidationError(this, beforeText, e);
                 }
             }
-            else if (value < Minimum || Maximum < value)
+            else if (value < Minimum || Maximum < value
+                || (DecimalPlaces == 0 && !IsLongValue && (value < int.MinValue || int.MaxValue < value)))
             {
                 // 範囲外
                 Text = ConvertValueToText(nowValue, DecimalPlaces);
