@@ -488,8 +488,8 @@ namespace SolveRex
             SetDialogIcon(dialog, iconType == MessageBoxIcon.None ? IconOf(type) : iconType);
 
             // 0 means the process default culture. DefaultThreadCurrentCulture is null unless it
-            // has been set somewhere, and then this line throws NullReferenceException.
-            var lang = culture != 0 ? culture : System.Globalization.CultureInfo.DefaultThreadCurrentCulture.LCID;
+            // has been set somewhere; while it is null the current culture is used.
+            var lang = culture != 0 ? culture : (System.Globalization.CultureInfo.DefaultThreadCurrentCulture ?? System.Globalization.CultureInfo.CurrentCulture).LCID;
 
             // All four captions are set even if their buttons are collapsed; any LCID GetResource
             // does not know gets English.
@@ -562,7 +562,7 @@ namespace SolveRex
 
             // The localized captions come first, and a non-empty entry in buttonContents then
             // overrides one caption.
-            var lang = culture != 0 ? culture : System.Globalization.CultureInfo.DefaultThreadCurrentCulture.LCID;
+            var lang = culture != 0 ? culture : (System.Globalization.CultureInfo.DefaultThreadCurrentCulture ?? System.Globalization.CultureInfo.CurrentCulture).LCID;
 
             dialog.OKButton.Content = Resource.GetResource(lang, Resource.ResourceId.OK);
             dialog.CancelButton.Content = Resource.GetResource(lang, Resource.ResourceId.Cancel);
@@ -804,13 +804,14 @@ namespace SolveRex
 
             if (icon != null)
             {
+                icon = (Icon)icon.Clone();
                 // Converts the GDI icon to a WPF BitmapSource; Int32Rect.Empty takes the whole
                 // icon.
                 dialog.Icon_1.Source = Imaging.CreateBitmapSourceFromHIcon(icon.Handle,
                     Int32Rect.Empty,
                     BitmapSizeOptions.FromEmptyOptions());
 
-                // Called on the icon taken from SystemIcons after it has been converted to a
+                // Called on the copy of the SystemIcons icon after it has been converted to a
                 // bitmap.
                 icon.Dispose();
             }
