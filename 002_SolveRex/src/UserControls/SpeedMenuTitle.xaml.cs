@@ -796,42 +796,42 @@ namespace SolveRex.UserControls
     }
 
     /// <summary>
-    /// Sent as WM_SYSCOMMAND to the main window, so Windows carries out restore, move and size as
-    /// it would from the native menu.
+    /// Sent as WM_SYSCOMMAND to the window holding this control, so Windows carries out restore,
+    /// move and size as it would from the native menu.
     /// </summary>
     private void MenuRestore_Click(object sender, RoutedEventArgs e)
     {
-      IntPtr handle = new WindowInteropHelper(Application.Current.MainWindow).Handle;
+      IntPtr handle = new WindowInteropHelper(Window.GetWindow(this)).Handle;
       NativeHelper.SendMessage(handle, 0x112, new IntPtr(SC_RESTORE), IntPtr.Zero);
     }
 
     private void MenuMove_Click(object sender, RoutedEventArgs e)
     {
-      IntPtr handle = new WindowInteropHelper(Application.Current.MainWindow).Handle;
+      IntPtr handle = new WindowInteropHelper(Window.GetWindow(this)).Handle;
       NativeHelper.SendMessage(handle, 0x112, new IntPtr(SC_MOVE), IntPtr.Zero);
     }
 
     private void MenuSize_Click(object sender, RoutedEventArgs e)
     {
-      IntPtr handle = new WindowInteropHelper(Application.Current.MainWindow).Handle;
+      IntPtr handle = new WindowInteropHelper(Window.GetWindow(this)).Handle;
       NativeHelper.SendMessage(handle, 0x112, new IntPtr(SC_SIZE), IntPtr.Zero);
     }
 
     private void MenuMini_Click(object sender, RoutedEventArgs e)
     {
-      IntPtr handle = new WindowInteropHelper(Application.Current.MainWindow).Handle;
+      IntPtr handle = new WindowInteropHelper(Window.GetWindow(this)).Handle;
       NativeHelper.SendMessage(handle, 0x112, new IntPtr(SC_MINIMIZE), IntPtr.Zero);
     }
 
     private void MenuMax_Click(object sender, RoutedEventArgs e)
     {
-      IntPtr handle = new WindowInteropHelper(Application.Current.MainWindow).Handle;
+      IntPtr handle = new WindowInteropHelper(Window.GetWindow(this)).Handle;
       NativeHelper.SendMessage(handle, 0x112, new IntPtr(SC_MAXIMIZE), IntPtr.Zero);
     }
 
     private void MenuClose_Click(object sender, RoutedEventArgs e)
     {
-      IntPtr handle = new WindowInteropHelper(Application.Current.MainWindow).Handle;
+      IntPtr handle = new WindowInteropHelper(Window.GetWindow(this)).Handle;
       NativeHelper.SendMessage(handle, 0x112, new IntPtr(SC_CLOSE), IntPtr.Zero);
     }
 
@@ -1138,13 +1138,16 @@ namespace SolveRex.UserControls
                                  Command = speedItem.Command,
                                  CommandParameter = speedItem.CommandParameter
                                };
-        // Command must not be null, since it is dereferenced here. The remove-then-add stops this
-        // handler piling up across the many calls.
-        customMenuItem.Command.CanExecuteChanged -= Command_CanExecuteChanged;
-        customMenuItem.Command.CanExecuteChanged += Command_CanExecuteChanged;
+        // Items without a command are not watched. The remove-then-add stops this handler piling
+        // up across the many calls.
+        if (customMenuItem.Command != null)
+        {
+          customMenuItem.Command.CanExecuteChanged -= Command_CanExecuteChanged;
+          customMenuItem.Command.CanExecuteChanged += Command_CanExecuteChanged;
+        }
         // IsCheckable reflects whether the command can run now. Command_CanExecuteChanged keeps
         // that current.
-        if (speedItem.Command.CanExecute(speedItem.CommandParameter))
+        if (speedItem.Command == null || speedItem.Command.CanExecute(speedItem.CommandParameter))
         {
           customMenuItem.IsCheckable = true;
         }
@@ -1159,6 +1162,42 @@ namespace SolveRex.UserControls
         customMenuItems.Add(customMenuItem);
       }
       return customMenuItems;
+    }
+
+    private void SetSpeedButtonContextMenu(MenuItem menuItem)
+    {
+      menuItem.ContextMenu = new ContextMenu
+                             {
+                               Resources =
+                                 ((System.Windows.Controls.ContextMenu)this.Resources["SpeedMenuContextStyle"]).Resources,
+                               Style =
+                                 ((System.Windows.Controls.ContextMenu)this.Resources["SpeedMenuContextStyle"]).Style
+                             };
+      var newItemsSource = new ObservableCollection<Control>();
+      if (menuItem.Items.Count > 0)
+      {
+        foreach (Control itemsSource in new ObservableCollection<Control>((ObservableCollection<Control>)menuItem.ItemsSource))
+        {
+          if (itemsSource is MenuItem)
+          {
+            newItemsSource.Add(new MenuItem
+                               {
+                                 Header = ((MenuItem)itemsSource).Header,
+                                 Command = ((MenuItem)itemsSource).Command,
+                               });
+          }
+          else if (itemsSource is Separator)
+          {
+            newItemsSource.Add(new Separator());
+          }
+          else
+          {
+            newItemsSource.Add(itemsSource);
+          }
+        }
+      }
+      menuItem.ContextMenu.ItemsSource = newItemsSource;
+      menuItem.ContextMenu.Closed += SpeedButtonContextMenuClosed;
     }
 
 
@@ -1336,6 +1375,10 @@ namespace SolveRex.UserControls
           continue;
         }
         var item = control as MenuItem;
+        if (item.Command == null)
+        {
+          continue;
+        }
         MenuItem speedItem = speedMenuItems.FirstOrDefault(i => (string)i.Header == (string)item.Header);
 
         if (speedItem != null)
@@ -1445,6 +1488,7 @@ namespace SolveRex.UserControls
                 // The item added is the fresh copy from GetCustomMenuItems, matched by Header, not
                 // the overflow instance. The drag handlers are swapped onto it for that reason.
                 speedMenuItems.Add(customMenuItem);
+                SetSpeedButtonContextMenu(customMenuItem);
                 customMenuItem.RemoveHandler(PreviewMouseLeftButtonDownEvent, new MouseButtonEventHandler(HiddenButtonItem_MouseLeftButtonDown));
                 customMenuItem.RemoveHandler(PreviewMouseLeftButtonUpEvent, new MouseButtonEventHandler(HiddenButtonItem_MouseLeftButtonUp));
                 customMenuItem.AddHandler(PreviewMouseLeftButtonDownEvent, new MouseButtonEventHandler(SpeedMenuItem_MouseLeftButtonDown), true);
