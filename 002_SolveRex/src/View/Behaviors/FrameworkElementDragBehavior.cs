@@ -110,7 +110,11 @@ namespace SolveRex.View.Behaviors
             {
                 // Defaults to the content of the hosting window, so drag positions and the overlay
                 // are measured across the whole window.
-                this.DragScope = Window.GetWindow(this.AssociatedObject).Content as FrameworkElement;
+                Window window = Window.GetWindow(this.AssociatedObject);
+                if (window != null)
+                {
+                    this.DragScope = window.Content as FrameworkElement;
+                }
             }
             // マニュピレーションを有効にする
             AssociatedObject.IsManipulationEnabled = true;
@@ -163,6 +167,14 @@ namespace SolveRex.View.Behaviors
         /// <param name="e"></param>
         private void AssociatedObject_Loaded(object sender, RoutedEventArgs e)
         {
+            if (this.DragScope == null)
+            {
+                Window window = Window.GetWindow(this.AssociatedObject);
+                if (window != null)
+                {
+                    this.DragScope = window.Content as FrameworkElement;
+                }
+            }
             if (IsEnabled)
             {
                 // Removing first keeps each handler registered once when the IsEnabled callback
