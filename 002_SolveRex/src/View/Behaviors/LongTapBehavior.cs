@@ -129,6 +129,7 @@ namespace SolveRex.View.Behaviors
         {
             // Measured in the element's own coordinates, which the move threshold also uses.
             this.startPoint = e.GetTouchPoint(this.AssociatedObject).Position;
+            StopTimer();
 
             // A new timer per touch; DispatcherTimer ticks on the UI thread, so the command runs
             // there.
