@@ -321,16 +321,24 @@ namespace FFT2
         /// <returns></returns>
         public static double ISouRenZokuKa(double p, double pBefore)
         {
-            // Moves p by one full turn toward pBefore when they differ by 180 degrees or more,
-            // once only; for example, 170 after -170 becomes -190.
+            // Moves p by whole turns toward pBefore while they differ by 180 degrees or more;
+            // for example, 170 after -170 becomes -190.
             double ibuf = p - pBefore;
             if (ibuf >= 180.0)
             {
-                p = p - 360.0;
+                do
+                {
+                    p = p - 360.0;
+                    ibuf = p - pBefore;
+                } while (ibuf >= 180.0);
             }
             else if (ibuf <= -180.0)
             {
-                p = p + 360.0;
+                do
+                {
+                    p = p + 360.0;
+                    ibuf = p - pBefore;
+                } while (ibuf <= -180.0);
             }
             return (p);
         }
