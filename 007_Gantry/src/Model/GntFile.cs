@@ -313,7 +313,11 @@ namespace Gantry.Model
             {
                 return false;
             }
-            // Axis1 and Axis2 device info and IsRepeatedCorrection are not part of equality.
+            if (IsRepeatedCorrection != comparedFile.IsRepeatedCorrection)
+            {
+                return false;
+            }
+            // Axis1 and Axis2 device info are not part of equality.
             if (Comment != comparedFile.Comment)
             {
                 return false;
