@@ -312,7 +312,7 @@ namespace Gantry.ViewModel.Dialogs
                 Search.Instance.UpdateDevices();
                 PanatermDevice.Product = Search.Instance.GetProduct(PanatermDevice.Model);
                 // Takes the nickname from the rescanned list entry with the same model and serial.
-                PanatermDevice.NickName = Search.Instance.Devices.FirstOrDefault(x => x.Model == PanatermDevice.Model && x.Serial == PanatermDevice.Serial).NickName;
+                PanatermDevice.NickName = Search.Instance.Devices.FirstOrDefault(x => x.Model == PanatermDevice.Model && x.Serial == PanatermDevice.Serial)?.NickName ?? PanatermDevice.NickName;
                 // Axis2 is fixed to PanatermDevice. Axis1 is picked from the remaining devices.
                 _ = Application.Current.Dispatcher.Invoke(() => Axis2 = PanatermDevice);
                 RefreshAxis1Options();
