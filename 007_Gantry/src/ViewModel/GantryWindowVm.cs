@@ -511,6 +511,7 @@ namespace Gantry.ViewModel
                     }
 
                     this.adjustmentPage.ConnectType = value;
+                    connectType = value;
                     this.AlarmClearCommandAxis1.RaiseCanExecuteChanged();
                     this.AlarmClearCommandAxis2.RaiseCanExecuteChanged();
                 }
@@ -590,8 +591,8 @@ namespace Gantry.ViewModel
                     Task.Run(() => MonitoringAxisState(GantryManager.Instance.Axis2, 1));         // 監視スレッド開始
                 }
 
-                // The field is stored after the side effects. Code run above therefore still sees
-                // the previous ConnectType.
+                // In Position mode the field is stored after the side effects. Code run there
+                // therefore still sees the previous ConnectType.
                 connectType = value;
                 OnPropertyChanged(() => ConnectType);
             }
@@ -1474,10 +1475,17 @@ namespace Gantry.ViewModel
                     gntFile.AdjustmentItems = new System.Collections.ObjectModel.ObservableCollection<AdjustmentItem>(gntFile.AdjustmentItems.Reverse<AdjustmentItem>());
                 }
 
-                // The baseline for IsEdited moves only when the save succeeds. A failed save still
-                // returns true here, so the splash is closed and the edit stays pending.
-                if (GantryManager.Instance.SaveFile(dlg.FileName, gntFile))
-                    this.gntFileOrg = gntFile;
+                // The baseline for IsEdited moves only when the save succeeds. A failed save closes
+                // the splash and returns false, so the edit stays pending.
+                if (!GantryManager.Instance.SaveFile(dlg.FileName, gntFile))
+                {
+                    Application.Current.Dispatcher.Invoke(new Action(() =>
+                    {
+                        CloseSplashDialog();
+                    }));
+                    return false;
+                }
+                this.gntFileOrg = gntFile;
 
                 return true;
             }))
