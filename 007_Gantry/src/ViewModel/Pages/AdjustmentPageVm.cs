@@ -1391,6 +1391,7 @@ namespace Gantry.ViewModel.Pages
                 // instead of pausing with nothing left to do.
                 if (pauseReq && nowPoint < AdjustmentItems.Count - 1)
                 {
+                    nowPoint++;
                     adjustmentMode = AdjustmentMode.Pause;
                     return;
                 }
@@ -1505,7 +1506,7 @@ namespace Gantry.ViewModel.Pages
                     nextAdjustmentMode = AdjustmentMode.BreakIn;
                     // Only BreakIn has a partial move to undo. A pause in Prepare or Search
                     // restarts that step, and a pause after PostSearch goes on to the next point,
-                    // because nowPoint has not advanced.
+                    // because nowPoint has already advanced.
                     if (recoverDelta != 0)
                     {
                         // The move results are not checked, and CheckMoveDone returns false at
@@ -1981,9 +1982,9 @@ namespace Gantry.ViewModel.Pages
                         // with the current table. The amp values must line up point for point with
                         // what PostSearch adds to.
                         paramStart = -(param.StartPosition + (param.Step * (param.Count - 1)));
-                        tableStart = -((GantryTableDialogEndPositionPulse - (GantryTableDialogStepValuePulse * (GantryTableDialogCountValue - 1))) +
+                        tableStart = (GantryTableDialogEndPositionPulse - (GantryTableDialogStepValuePulse * (GantryTableDialogCountValue - 1))) -
                             ElectricGearUtility.ConvertToPulse(gantryWindowVm.HomeOffsetAxis2,
-                            GantryManager.Instance.Axis2.GearRatioNumerator, GantryManager.Instance.Axis2.GearRatioDenominator));
+                            GantryManager.Instance.Axis2.GearRatioNumerator, GantryManager.Instance.Axis2.GearRatioDenominator);
                     }
                     else
                     {
