@@ -872,7 +872,7 @@ namespace Gantry.ViewModel.Pages
                     });
                 }));
 
-                return false;
+                return true;
             }
 
             if (!GantryManager.Instance.TestRun1.MoveOrigin()) return true;
@@ -917,7 +917,7 @@ namespace Gantry.ViewModel.Pages
                         Message = string.Format(Resources.MsgErrorCommAmpTryAgain, Resources.Axis1)
                     });
                 }));
-                return false;
+                return true;
             }
 
             // Axis2原点復帰パラメータ設定
@@ -935,7 +935,7 @@ namespace Gantry.ViewModel.Pages
                         Message = string.Format(Resources.MsgErrorCommAmpTryAgain, Resources.Axis2)
                     });
                 }));
-                return false;
+                return true;
             }
 
             if (!GantryManager.Instance.TestRun1.MoveOrigin()) return true;
