@@ -19,7 +19,7 @@ namespace Minas6Tools.Drivers
         // 通信ハンドル
         private IntPtr handle = IntPtr.Zero;
         // 運転モード保持タイマ
-        private static Timer keepRunModeTimer;
+        private Timer keepRunModeTimer;
         // サーボON状態からの強制解除に使用
         private bool isServoOn = false;
 
@@ -206,7 +206,8 @@ namespace Minas6Tools.Drivers
             // The last received byte carries the error code. When bit 0x80 is set, the command is
             // marked as an error response, but the data section is still parsed.
             command.ErrorResultCode = response[Convert.ToUInt16(command.RecieveDataSize) - 1];
-            if ((command.ErrorResultCode & 0x80) == 0x80)
+            bool isErrorResponse = (command.ErrorResultCode & 0x80) == 0x80;
+            if (isErrorResponse)
             {
                 command.Result = CommandResultTypes.ErrorResponse;
             }
@@ -214,7 +215,7 @@ namespace Minas6Tools.Drivers
             // ResponseSize bytes are copied starting at RecieveDataStartIndex. The source must
             // hold at least that many bytes past the start.
             Buffer.BlockCopy(response, command.RecieveDataStartIndex, buf, 0, buf.Length);
-            return command.SetDataSection(buf);
+            return command.SetDataSection(buf) && !isErrorResponse;
         }
 
         /// <summary>オブジェクトの書込み</summary>
@@ -369,6 +370,7 @@ namespace Minas6Tools.Drivers
                 return false;
             }
             // 運転モード保持タイマ起動
+            keepRunModeTimer?.Dispose();
             keepRunModeTimer = new Timer(KeepRunMode, null, RunModeInterval, RunModeInterval);
 
             // SM1 Control Word 設定
@@ -378,11 +380,13 @@ namespace Minas6Tools.Drivers
             uint PDS_Setting = (uint)(PDS_smcontorlword & 0xFFFFFFFE);
             if (!SetObject(0x33, 0x36, (Int32)PDS_Setting))
             {
+                keepRunModeTimer?.Dispose();
                 return false;
             }
             PDS_Setting = PDS_Setting | 0x02;
             if (!SetObject(0x33, 0x36, (Int32)PDS_Setting))
             {
+                keepRunModeTimer?.Dispose();
                 return false;
             }
             // IsRunMode is set before the run bit is written. The wait loop below exits early if
@@ -391,11 +395,13 @@ namespace Minas6Tools.Drivers
             PDS_Setting = PDS_Setting | 0x04;
             if (!SetObject(0x33, 0x36, (Int32)PDS_Setting))
             {
+                keepRunModeTimer?.Dispose();
                 return false;
             }
             // PHASE=3確認
             if (PHASE != 3)
             {
+                keepRunModeTimer?.Dispose();
                 return false;
             }
 
@@ -403,6 +409,7 @@ namespace Minas6Tools.Drivers
             PDS_Setting = PDS_Setting & 0xFFFFFFF7;
             if (!SetObject(0x33, 0x36, (Int32)PDS_Setting))
             {
+                keepRunModeTimer?.Dispose();
                 return false;
             }
 
@@ -414,12 +421,14 @@ namespace Minas6Tools.Drivers
             PDS_Setting |= 0x06;
             if (!SetObject(0x22, 0x02, (Int32)PDS_Setting))
             {
+                keepRunModeTimer?.Dispose();
                 return false;
             }
 
             // PDSｽﾃｰﾀｽ確認
             if (!GetObject(0x22, 0x03, out PDS_state))
             {
+                keepRunModeTimer?.Dispose();
                 return false;
             }
 
@@ -453,6 +462,10 @@ namespace Minas6Tools.Drivers
                 timer.Enabled = false;
             }
 
+            if (!ret)
+            {
+                keepRunModeTimer?.Dispose();
+            }
             return ret;
         }
         /// <summary>運転モード終了</summary>
