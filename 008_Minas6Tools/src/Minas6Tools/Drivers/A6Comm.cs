@@ -468,6 +468,7 @@ namespace Minas6Tools.Drivers
 
             // CDD020(フォース制御モード追加)以降のアンプ機種ではTEST_RUN_MODE_KEEP_ALIVE
             // を定期的に送信しないと切断時 アンプ内部で異常発生となる
+            keepRunModeTimer?.Dispose();
             keepRunModeTimer = new Timer(this.Timer_delegate, null, 0, RunModeInterval);
 
             // サーボオン有効化
@@ -477,25 +478,25 @@ namespace Minas6Tools.Drivers
             // separate write; the order is kept.
             setData |= 0x0002;
             setValue = (uint)setData;
-            if (SetObject(51, 54, (int)setValue) == false) return false;
+            if (SetObject(51, 54, (int)setValue) == false) { StopKeepRunModeTimer(); return false; }
 
             // 仮想サーボオン有効化
             setValue |= 0x0004u;
-            if (SetObject(51, 54, (int)setValue) == false) return false;
+            if (SetObject(51, 54, (int)setValue) == false) { StopKeepRunModeTimer(); return false; }
 
             // 有効化待ち
             Thread.Sleep(10);
-            if (PHASE != 3) return false;
+            if (PHASE != 3) { StopKeepRunModeTimer(); return false; }
 
             // サーボオン
             GetObject(34, 2, out setData);
             // Only the low four bits are replaced with 6; upper bits of the control word are kept.
             setValue = (uint)(setData & 0xfffffff0);
             setValue |= 0x6;
-            if (SetObject(34, 2, (int)setValue) == false) return false;
+            if (SetObject(34, 2, (int)setValue) == false) { StopKeepRunModeTimer(); return false; }
 
             // サーボオン完了チェック
-            if (GetObject(34, 3, out value) == false) return false;
+            if (GetObject(34, 3, out value) == false) { StopKeepRunModeTimer(); return false; }
 
             bool ret = false;
             // Polls for up to 5 s for masked status 0x21, stopping early if run mode drops or bit
@@ -950,6 +951,11 @@ namespace Minas6Tools.Drivers
             SendCommand(command);
 
             GetSerial(out string serial);
+        }
+        private void StopKeepRunModeTimer()
+        {
+            keepRunModeTimer?.Dispose();
+            keepRunModeTimer = null;
         }
         private bool GetExecutePermission()
         {
