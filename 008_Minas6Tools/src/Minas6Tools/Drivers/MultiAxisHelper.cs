@@ -21,10 +21,12 @@ namespace Minas6Tools.Drivers
             ITestRun ctrl1 = new TestRunA5CiA(axis1);
             ITestRun ctrl2 = new TestRunA5CiA(axis2);
 
-            // Negative deltas wrap to large uints when cast; WarmUp passes -delta through this
+            // The signed delta is passed to Move; WarmUp passes -delta through this
             // path.
-            ctrl1.SetMoveParams((uint)delta, (uint)velocity, (uint)accel, PositioningOption.Relative);
-            ctrl2.SetMoveParams((uint)delta, (uint)velocity, (uint)accel, PositioningOption.Relative);
+            ctrl1.SetMoveParams((uint)velocity, (uint)accel, (uint)accel, PositioningOption.Relative);
+            ctrl2.SetMoveParams((uint)velocity, (uint)accel, (uint)accel, PositioningOption.Relative);
+            ctrl1.Move(delta);
+            ctrl2.Move(delta);
 
             // 移動完了を待つ
             while (true)
@@ -50,8 +52,6 @@ namespace Minas6Tools.Drivers
             ITestRun ctrl1 = new TestRunA5CiA(axis1);
             ITestRun ctrl2 = new TestRunA5CiA(axis2);
 
-            // Here velocity goes in the first slot and accel in the second and third, unlike
-            // MoveSync, and the move is started explicitly.
             ctrl1.SetMoveParams((uint)velocity, (uint)accel, (uint)accel, PositioningOption.Relative);
             ctrl2.SetMoveParams((uint)velocity, (uint)accel, (uint)accel, PositioningOption.Relative);
             ctrl1.Move(delta);
