@@ -34,6 +34,8 @@ namespace Minas6Tools
 
         private Dictionary<string, Toolsoft> tools = new Dictionary<string, Toolsoft>();
 
+        private readonly object toolsLock = new object();
+
         public Func<Toolsoft, Device, bool> CloseDeviceRequest { get; set; }
 
         public Toolsoft Myself { get; private set; }
@@ -70,7 +72,10 @@ namespace Minas6Tools
                 // entries.
                 if (Type == Types.Master)
                 {
-                    return new List<Toolsoft>(this.tools.Values);
+                    lock (toolsLock)
+                    {
+                        return new List<Toolsoft>(this.tools.Values);
+                    }
                 }
 
                 try
@@ -120,7 +125,10 @@ namespace Minas6Tools
             {
                 // On Master, the pipe is aborted without telling the slaves; their next heartbeat
                 // fails and one of them takes over.
-                tools.Remove(Myself.Id);
+                lock (toolsLock)
+                {
+                    tools.Remove(Myself.Id);
+                }
                 masterHost.Abort();
             }
             else
@@ -157,18 +165,16 @@ namespace Minas6Tools
                 using (var factory = new ChannelFactory<IToolsoftService>(new NetNamedPipeBinding(NetNamedPipeSecurityMode.None)))
                 {
                     var client = factory.CreateChannel(new EndpointAddress($"{target.HostName}/{target.EndName}"));
-                    // The remote result is ignored; true here only means the call went through
-                    // without an exception.
-                    client.CloseDevice(target, dev);
+                    // The remote tool's answer is returned to the caller.
+                    var result = client.CloseDevice(target, dev);
                     factory.Close();
+                    return result;
                 }
             }
             catch
             {
                 return false;
             }
-
-            return true;
         }
 
         /// <summary>
@@ -176,6 +182,14 @@ namespace Minas6Tools
         /// always returns false.
         /// </summary>
         internal bool HandleHello(Toolsoft tool, bool keep)
+        {
+            lock (toolsLock)
+            {
+                return HandleHelloLocked(tool, keep);
+            }
+        }
+
+        private bool HandleHelloLocked(Toolsoft tool, bool keep)
         {
             if (!keep)
             {
@@ -214,8 +228,11 @@ namespace Minas6Tools
                 this.Type = Types.Master;
                 // The table is rebuilt from scratch; slaves come back in through their next
                 // heartbeat, within about 3 s.
-                tools.Clear();
-                tools.Add(Myself.Id, Myself);
+                lock (toolsLock)
+                {
+                    tools.Clear();
+                    tools.Add(Myself.Id, Myself);
+                }
 
                 Task.Run(MasterPolling);
             }
@@ -233,8 +250,7 @@ namespace Minas6Tools
 
         /// <summary>
         /// Every 6 s, drops tools whose last heartbeat is more than 10 s old, never this process
-        /// itself. tools is also changed by WCF calls on other threads, so the loop can throw; that
-        /// ends polling for good.
+        /// itself. tools is also changed by WCF calls on other threads, so access to it is locked.
         /// </summary>
         private void MasterPolling()
         {
@@ -242,18 +258,21 @@ namespace Minas6Tools
             {
                 try
                 {
-                    var removeKeys = new List<string>();
-                    foreach (var kv in tools.Values)
+                    lock (toolsLock)
                     {
-                        if ((DateTime.Now - kv.Updated).TotalSeconds > 10 && !kv.Id.Equals(Myself.Id))
+                        var removeKeys = new List<string>();
+                        foreach (var kv in tools.Values)
                         {
-                            removeKeys.Add(kv.Id);
+                            if ((DateTime.Now - kv.Updated).TotalSeconds > 10 && !kv.Id.Equals(Myself.Id))
+                            {
+                                removeKeys.Add(kv.Id);
+                            }
                         }
-                    }
 
-                    foreach (var e in removeKeys)
-                    {
-                        tools.Remove(e);
+                        foreach (var e in removeKeys)
+                        {
+                            tools.Remove(e);
+                        }
                     }
 
                     System.Threading.Thread.Sleep(1000 * 6);
