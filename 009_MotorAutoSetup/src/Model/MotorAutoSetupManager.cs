@@ -698,9 +698,8 @@ namespace MotorAutoSetup.Model
             foreach (var column in ColumnDataSourceList)
             {
                 index++;
-                // Here selectGridNum is set to the list position, not to the wave index used by
-                // RefreshGraph.
-                selectGridNum = index;
+                // Here selectGridNum is set to the wave index used by RefreshGraph.
+                selectGridNum = column.MASFileData.WaveGraphics.Index;
                 if (column.IsSelected)
                 {
                     ReceiveDeleteGraphDataEventHandler?.Invoke();
@@ -711,7 +710,7 @@ namespace MotorAutoSetup.Model
             foreach (var column in ColumnDataSourceList)
             {
                 index++;
-                selectGridNum = index;
+                selectGridNum = column.MASFileData.WaveGraphics.Index;
                 // The column that stands for the live connection is skipped when series are added
                 // back.
                 if (column.ColumnName != Properties.Resources.MsgConnecting &&
@@ -807,7 +806,7 @@ namespace MotorAutoSetup.Model
             int ownCount = Application.Current.MainWindow.OwnedWindows.Count;
             if (ownCount > 0)
             {
-                for (int num = 0; num < ownCount; ++num)
+                for (int num = ownCount - 1; num >= 0; --num)
                 {
                     MessageDialog md = Application.Current.MainWindow.OwnedWindows[num] as MessageDialog;
                     if (md != null)
