@@ -212,6 +212,7 @@ namespace MotorAutoSetup.ViewModel.Pages
             {
                 selectMagneticPole = value;
                 OnPropertyChanged(() => SelectMagneticPole);
+                OnPropertyChanged(() => IsOverSupportInputPulsePerMagneticPole);
             }
         }
 
@@ -225,6 +226,7 @@ namespace MotorAutoSetup.ViewModel.Pages
             {
                 selectPulseInput = value;
                 OnPropertyChanged(() => SelectPulseInput);
+                OnPropertyChanged(() => IsOverSupportInputPulsePerMagneticPole);
             }
         }
 
