@@ -249,7 +249,7 @@ namespace MotorAutoSetup.ViewModel.Pages
             set
             {
                 this.overlayText = value;
-                this.OnPropertyChanged(() => overlayText);
+                this.OnPropertyChanged(() => this.OverlayText);
             }
         }
 
