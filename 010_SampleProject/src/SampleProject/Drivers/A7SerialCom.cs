@@ -334,7 +334,18 @@ namespace SampleProject.Drivers
                             P7Log.Print(P7LogTypes.Abnormal, "==========");
                             if (isCommandErrorAsSendError)
                             {
-                                Close();
+                                Close(false);
+                                if (!PanatermManager.Instance.PortList[serialOptions.Port].IsOpen)
+                                {
+                                    if (!PanatermManager.Instance.PortList[serialOptions.Port].Open(serialOptions.Port, serialOptions.Baundrate, serialOptions.DataBit, serialOptions.ParityBit, serialOptions.StopBit))
+                                    {
+                                        command.Result = CommandResultTypes.Another;
+                                        return false;
+                                    }
+
+                                    // HW_PROTOCTLで弾かれるので
+                                    Thread.Sleep(2000);
+                                }
                             }
                             continue;
                         }
