@@ -137,7 +137,7 @@ namespace SampleProject.Drivers
                 {
                     command.Result = Enums.CommandResultTypes.ErrorResponse;
                 }
-                else
+                else if ((command.ErrorResultCode & 128) != 128)
                 {
                     command.Result = Enums.CommandResultTypes.OkResponse;
                 }
