@@ -281,7 +281,7 @@ namespace SampleProject.Drivers.WELVAREX7.A6Command
         {
             // When no mock device is found, the random path gets null and leaves State untouched.
             var device = MockManager.Instance.GetMockDevice(productNo, serialNo);
-            if (device.MonitorData == null)
+            if (device == null || device.MonitorData == null)
             {
                 DummyResposeRandom(device);
             }
@@ -356,6 +356,10 @@ namespace SampleProject.Drivers.WELVAREX7.A6Command
         {
             // Rows are played back in order and wrap to the first after the last, so repeated
             // polling loops through the recorded data.
+            if (monitorDataIndex >= target.MonitorData.Count)
+            {
+                monitorDataIndex = 0;
+            }
             int[] data = target.MonitorData[monitorDataIndex];
             monitorDataIndex++;
             if (monitorDataIndex >= target.MonitorData.Count)
