@@ -235,6 +235,10 @@ namespace SampleProject.Drivers.WELVAREX7.A7Command
         private void DummyResponseMock(CyleVik.Device target)
         {
             // Each call takes the next recorded row and wraps to row 0 after the last one.
+            if (monitorDataIndex >= target.MonitorData.Count)
+            {
+                monitorDataIndex = 0;
+            }
             var monitorData = target.MonitorData[monitorDataIndex++];
             if (monitorDataIndex >= target.MonitorData.Count)
             {
