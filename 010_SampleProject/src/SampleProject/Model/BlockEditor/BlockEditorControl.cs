@@ -187,9 +187,9 @@ namespace SampleProject.Model.BlockEditor
                 //対象パラメータのみ
                 Func<Parameter, bool> f = x =>
                 {
-                    // Parameter ids are compared with the amp-side No, so only block-assigned
+                    // Parameters are matched by Id, so only block-assigned
                     // parameters are read.
-                    return usedParams.Any(y => y.Id == x.No);
+                    return usedParams.Any(y => y.Id == x.Id);
                 };
 
                 //パラメータ読取
