@@ -198,8 +198,7 @@ namespace SampleProject.Model.Device
 			this.VersionInfo.Update();
 			base.IsOfflineMode = false;
 			int maxMotorCount = this.MaxMotorCount;
-			// Childs[0] is read further down, so an axis that fails to initialise here makes
-			// SetWaveGraphItemsDB throw.
+			// Childs[0] is read further down, so setup fails when no axis is initialised here.
 			if (maxMotorCount == 1 && base.Childs.Count == 0)
 			{
 				A7Motor a7Motor = new A7Motor(base.Comm, this.Parameters);
@@ -229,6 +228,10 @@ namespace SampleProject.Model.Device
 						base.Childs.Add(a7Motor2);
 					}
 				}
+			}
+			if (base.Childs.Count == 0)
+			{
+				return false;
 			}
 			base.IsOnline = true;
 			base.InitPinSettingItem(false);
@@ -357,7 +360,7 @@ namespace SampleProject.Model.Device
 				List<Parameter> list;
 				if (parameterDB2 == null)
 				{
-					list = null;
+					return false;
 				}
 				else
 				{
@@ -598,17 +601,16 @@ namespace SampleProject.Model.Device
 		}
 
 		/// <summary>
-		/// The command is sent but its result is not copied, so the alarm numbers come from the
-		/// AlarmAndWarnings already held.
+		/// The alarm numbers are taken from the reply to the status command.
 		/// </summary>
 		public override bool HasAlarm()
 		{
 			ComGetCurrentStatus cmd = new ComGetCurrentStatus(this.AlarmAndWarnings.AlarmList.Length, this.AlarmAndWarnings.SimultaneousAlarmList.Length);
 			if (base.Comm != null && base.Comm.SendCommand(cmd))
 			{
-				bool result = this.AlarmAndWarnings.AlarmList[0].AlarmNoMain > 0;
-				this.AlarmNoMain = this.AlarmAndWarnings.AlarmList[0].AlarmNoMain;
-				this.AlarmNoSub = this.AlarmAndWarnings.AlarmList[0].AlarmNoSub;
+				bool result = cmd.AlarmAndWarnings.AlarmList[0].AlarmNoMain > 0;
+				this.AlarmNoMain = cmd.AlarmAndWarnings.AlarmList[0].AlarmNoMain;
+				this.AlarmNoSub = cmd.AlarmAndWarnings.AlarmList[0].AlarmNoSub;
 				return result;
 			}
 			return false;
@@ -629,8 +631,7 @@ namespace SampleProject.Model.Device
 		}
 
 		/// <summary>
-		/// The history is read before the whole status object is swapped in. The history written
-		/// then is lost when AlarmAndWarnings is replaced.
+		/// The whole status object is swapped in first, and the history is then read into it.
 		/// </summary>
 		public override bool GetAlarms()
 		{
@@ -647,11 +648,11 @@ namespace SampleProject.Model.Device
 				P7Log.Print(P7LogTypes.Abnormal, "エラー", 1);
 				return false;
 			}
+			this.AlarmAndWarnings = comGetCurrentStatus.AlarmAndWarnings;
 			if (this.ShouldGetAlarmHistory)
 			{
 				this.GetAlarmHistories();
 			}
-			this.AlarmAndWarnings = comGetCurrentStatus.AlarmAndWarnings;
 			return true;
 		}
 
@@ -1342,7 +1343,7 @@ namespace SampleProject.Model.Device
 
 		/// <summary>
 		/// Authenticates, runs the embed command under the execution right, then always closes the
-		/// session. An exception is logged and reported as success.
+		/// session. An exception is logged, the session is closed, and failure is reported.
 		/// </summary>
 		public bool DoAmpEmbededUncertified()
 		{
@@ -1372,7 +1373,12 @@ namespace SampleProject.Model.Device
 			catch (Exception ex)
 			{
 				P7Log.Print(P7LogTypes.Exception, ex.Message, 1);
-				return true;
+				A7SerialCom comm2;
+				if ((comm2 = (base.Comm as A7SerialCom)) != null && comm2.EncryptLib != null)
+				{
+					this.ExecuteUnauthReq(comm2);
+				}
+				return false;
 			}
 			return true;
 		}
