@@ -519,6 +519,7 @@ namespace SampleProject.Model.Device
             catch (Exception ex)
             {
                 P7Log.Print(P7LogTypes.Exception, ex.Message);
+                return false;
             }
             return true;
         }
