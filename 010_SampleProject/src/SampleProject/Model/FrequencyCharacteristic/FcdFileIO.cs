@@ -1726,8 +1726,9 @@ namespace SampleProject.Model.FrequencyCharacteristic
             {
                 // In mode 0, the sum of the absolute amplitude and offset must stay within
                 // AmplitudeOffsetMax. Otherwise the offset is reset to 0. If the sum is in range,
-                // the offset is replaced by that sum.
-                fp.Offset = GetRangeValue(Math.Abs(fp.Amplitude) + Math.Abs(fp.Offset), fp.OffsetMinimum, fp.AmplitudeOffsetMax, 0);
+                // the offset is kept.
+                var sum = Math.Abs(fp.Amplitude) + Math.Abs(fp.Offset);
+                fp.Offset = (sum >= fp.OffsetMinimum && sum <= fp.AmplitudeOffsetMax) ? fp.Offset : 0;
             }
         }
         static void DefaultIfOutOfRangeForA7(FrequencyData frequencyData)
