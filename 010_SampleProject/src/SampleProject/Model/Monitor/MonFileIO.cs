@@ -1728,6 +1728,8 @@ namespace SampleProject.Model.Monitor
                     }
                 }
                 state.State.Pin14Voltage = dev.MonitorItemAnalogInput.FirstOrDefault(x => x.Command2FVarNo == 1)?.CommandValue ?? 0;
+                state.State.Pin16Voltage = dev.MonitorItemAnalogInput.FirstOrDefault(x => x.Command2FVarNo == 2)?.CommandValue ?? 0;
+                state.State.Pin18Voltage = dev.MonitorItemAnalogInput.FirstOrDefault(x => x.Command2FVarNo == 3)?.CommandValue ?? 0;
             }
 
             // Pin counts follow the count-target list. A target with no matching X4 item, or one
@@ -1782,7 +1784,7 @@ namespace SampleProject.Model.Monitor
             extendLogicalSignals = new ExtendLogicalSignals();
             bits = new bool[128];
 
-            if (items.Count() == 64)
+            if (items.Count() < 64)
             {
                 return FileLoadResult.AnotherError;
             }
