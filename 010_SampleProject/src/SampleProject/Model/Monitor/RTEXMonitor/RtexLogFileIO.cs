@@ -30,8 +30,8 @@ namespace SampleProject.Model.Monitor.RTEXMonitor
 		#region パブリック検索メソッド
 
 		/// <summary>
-		/// Builds the whole file in memory and appends it, so an existing file grows instead of
-		/// being replaced. Errors come back through exception with a false result.
+		/// Builds the whole file in memory and writes it, so an existing file is replaced.
+		/// Errors come back through exception with a false result.
 		/// </summary>
 		public static bool SaveRtexFile(
 			string filePath,
@@ -71,7 +71,7 @@ namespace SampleProject.Model.Monitor.RTEXMonitor
 				stringBuilder.AppendLine(FileIOSeparatorLine);
 				stringBuilder.AppendLine(FileCsvEnd2);
 
-				File.AppendAllText(filePath, stringBuilder.ToString());
+				File.WriteAllText(filePath, stringBuilder.ToString());
 			}
 			catch (Exception e)
 			{
