@@ -170,9 +170,9 @@ namespace SampleProject.Model.TrialRun
                         {
                             result = MotorStatus.Error;
                         }
-                        // This check comes last so a stopped motor reports ServoOnZphase even if
-                        // an error flag was set above; the order decides which result wins.
-                        if (comStep.ResultIsMoving == false)
+                        // This check comes last so a stopped motor reports ServoOnZphase only when
+                        // no error was detected above; an Error result is kept.
+                        if (result != MotorStatus.Error && comStep.ResultIsMoving == false)
                         {
                             result = MotorStatus.ServoOnZphase;
                         }
