@@ -188,12 +188,15 @@ namespace SampleProject.Model.TrialRun
                 ExecStop(ref comStep);
                 return MotorStatus.Stop;
             }
-            // The range check runs every cycle, including Pause and Stopping, so going out of
-            // range during a move forces a fresh emergency stop.
-            if (!paramStep.IsStepRotate(ref comStep))
+            // The range check runs every cycle except Stopping, so going out of range during a
+            // move forces an emergency stop and then waits in Stopping for the motor to halt.
+            if (this.stateStep != STEPStatus.Stopping && !paramStep.IsStepRotate(ref comStep))
             {
-                ExecStop(ref comStep);
-                return MotorStatus.Stop;
+                if (!ExecStop(ref comStep))
+                {
+                    return MotorStatus.Error;
+                }
+                return MotorStatus.Step;
             }
             bool funcRes = true;
             switch (this.stateStep)
