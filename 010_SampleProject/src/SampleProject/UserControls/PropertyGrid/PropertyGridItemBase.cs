@@ -129,8 +129,8 @@ namespace SampleProject.UserControls.PropertyGrid
             // own condition check during construction.
             this.DisplayValue = value;
             this.Message = message;
-            // Items created through the parameterless constructor or by deserialization never
-            // subscribe, so their Condition is never evaluated.
+            // Items created through the parameterless constructor never subscribe, so their
+            // Condition is never evaluated. Deserialized items subscribe in OnDeserialized.
             PropertyGridItemBase.ConditionCheckEvent += this.ConditionCheck;
         }
         /// <summary>
@@ -248,6 +248,7 @@ namespace SampleProject.UserControls.PropertyGrid
             // a later value change runs the conditions again.
             IsVisible = true;
             IsEnabled = true;
+            PropertyGridItemBase.ConditionCheckEvent += this.ConditionCheck;
         }
         #endregion
     }
