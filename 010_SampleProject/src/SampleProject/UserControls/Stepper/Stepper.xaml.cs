@@ -118,7 +118,7 @@ namespace SampleProject.UserControls.Stepper
             DependencyProperty.Register(nameof(Value),
                 typeof(double),
                 typeof(Stepper),
-                new FrameworkPropertyMetadata());
+                new FrameworkPropertyMetadata(0.0, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault));
         /// <summary>
         /// 数値
         /// </summary>
