@@ -43,10 +43,15 @@ namespace SampleProject.Utility
 
                 foreach (ColumnDefinition columnDefinition in columnDefinitions)
                 {
-                    // The same ColumnDefinition instances are added directly. If one collection is
-                    // shared between two grids, adding the same instance to the second grid
-                    // throws.
-                    grid.ColumnDefinitions.Add(columnDefinition);
+                    // A copy of each ColumnDefinition is added, so one collection can be shared
+                    // between several grids.
+                    grid.ColumnDefinitions.Add(new ColumnDefinition
+                    {
+                        Width = columnDefinition.Width,
+                        MinWidth = columnDefinition.MinWidth,
+                        MaxWidth = columnDefinition.MaxWidth,
+                        SharedSizeGroup = columnDefinition.SharedSizeGroup
+                    });
                 }
             }
         }
