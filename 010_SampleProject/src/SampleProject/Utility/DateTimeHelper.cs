@@ -55,7 +55,7 @@ namespace SampleProject.Utility
                 case TimeUnitFormats.NS:
                     // DateTime resolves only to 100 ns, so the last two of these nine digits carry
                     // no real data.
-                    msec = ".fffffffff";
+                    msec = ".fffffff'00'";
                     break;
                 case TimeUnitFormats.US:
                     msec = ".ffffff";
