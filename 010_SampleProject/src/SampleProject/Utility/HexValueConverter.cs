@@ -26,7 +26,7 @@ namespace SampleProject.Utility
             {
                 adrs = long.Parse(value.ToString());
             }
-            else
+            else if (value != null)
             {
                 adrs = (long)value;
             }
@@ -37,10 +37,15 @@ namespace SampleProject.Utility
 
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
-            // AllowHexSpecifier does not accept the "0x" prefix that Convert writes, so displayed
-            // text returned unchanged fails to parse. On failure the result is a boxed int 0, not
+            // AllowHexSpecifier does not accept the "0x" prefix that Convert writes, so the prefix
+            // is removed before parsing. On failure the result is a boxed int 0, not
             // a long.
-            if (long.TryParse((string)value, NumberStyles.AllowHexSpecifier, null, out v))
+            string text = (string)value;
+            if (text != null && text.StartsWith("0x", StringComparison.OrdinalIgnoreCase))
+            {
+                text = text.Substring(2);
+            }
+            if (long.TryParse(text, NumberStyles.AllowHexSpecifier, null, out v))
             {
                 return v;
             }
