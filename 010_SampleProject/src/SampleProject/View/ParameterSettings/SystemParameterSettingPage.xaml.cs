@@ -601,7 +601,7 @@ namespace SampleProject.View.ParameterSettings
             // The visible width is the sum of the fixed columns plus only the widest generated
             // column. For example, fixed columns totalling 500 and a widest column of 270 give
             // 770.
-            columnsWidth += paramDataGrid.Columns.Skip(7).Max(x => x.ActualWidth);
+            columnsWidth += paramDataGrid.Columns.Skip(7).Select(x => x.ActualWidth).DefaultIfEmpty(0).Max();
 
             if (scrollViewer.ActualWidth >= columnsWidth)
             {
