@@ -620,7 +620,7 @@ namespace SampleProject.View.ParameterSettings
             // The required width is all seven fixed columns plus the widest data column. For
             // example, fixed columns summing to 700 plus a 270-wide column give 970, and any
             // viewer width of 970 or more disables horizontal scrolling.
-            dataGridWidth += this.paramDataGrid.Columns.Skip(7).Max(x => x.ActualWidth);
+            dataGridWidth += this.paramDataGrid.Columns.Skip(7).Select(x => x.ActualWidth).DefaultIfEmpty(0).Max();
 
             if (scrollViewer.ActualWidth >= dataGridWidth)
             {
@@ -718,7 +718,7 @@ namespace SampleProject.View.ParameterSettings
                         e.Handled = true;
                         // Wheel up (positive delta) moves to the previous item and wheel down
                         // moves to the next one.
-                        if (e.Delta > 0)
+                        if (e.Delta > 0 && comboBox.SelectedIndex > 0)
                         {
                             --comboBox.SelectedIndex;
                         }
