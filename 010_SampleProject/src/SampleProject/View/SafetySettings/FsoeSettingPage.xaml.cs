@@ -449,9 +449,9 @@ namespace SampleProject.View.SafetySettings
         /// <param name="e">Control.LostFocus</param>
         private void ComboBox_LostFocus(object sender, RoutedEventArgs e)
         {
-            // When OriginalSource equals Source, the focus left the combo box itself rather than
-            // an inner element, and nothing is cleared in that case.
-            if (e.OriginalSource == e.Source)
+            // When OriginalSource differs from Source, the focus left an inner element rather than
+            // the combo box itself, and nothing is cleared in that case.
+            if (e.OriginalSource != e.Source)
             { return; }
 
             if (e.OriginalSource is ComboBox comboBox)
@@ -500,9 +500,12 @@ namespace SampleProject.View.SafetySettings
                 if (e.Delta > 0)
                 {
                     // A positive delta (wheel up) moves to the previous choice, and a negative
-                    // delta moves to the next. Stepping past either end is left to the ComboBox
-                    // SelectedIndex handling.
-                    comboBox.SelectedIndex--;
+                    // delta moves to the next. The choice stays put at the first item, and
+                    // stepping past the last is left to the ComboBox SelectedIndex handling.
+                    if (comboBox.SelectedIndex > 0)
+                    {
+                        comboBox.SelectedIndex--;
+                    }
                 }
                 else if (e.Delta < 0)
                 {
