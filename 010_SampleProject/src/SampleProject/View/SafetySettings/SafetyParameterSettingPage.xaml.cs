@@ -445,7 +445,10 @@ namespace SampleProject.View.SafetySettings
                         // Wheel up moves to the previous item and wheel down to the next.
                         if (e.Delta > 0)
                         {
-                            comboBox.SelectedIndex--;
+                            if (comboBox.SelectedIndex > 0)
+                            {
+                                comboBox.SelectedIndex--;
+                            }
                         }
                         else if (e.Delta < 0)
                         {
