@@ -313,6 +313,8 @@ namespace SampleProject.ViewModel.A6Tuning
                             MessageDialog.ShowDialog(MessageDialog.MessageTypes.Error, message, Application.Current.MainWindow);
                             return;
                         }
+                        try
+                        {
                         bool isRecoveryStart = false;
                         if (AITuningPageBaseVm.IsEnableRecoveryStart())
                         {
@@ -353,6 +355,11 @@ namespace SampleProject.ViewModel.A6Tuning
                         if (vm.IsRecoveryParameter())
                         {
                             AITuningPageBaseVm.RestoreParameters();
+                        }
+                        }
+                        finally
+                        {
+                            mtx.ReleaseMutex();
                         }
                     }
 
