@@ -417,6 +417,7 @@ namespace SampleProject.ViewModel.A7PostAutoTuning
             // DMCの更新は波形機能及びモニタ内でのみ行うため残りの機能は実装しない。
             this.WaveGraphVm.UpdateOnDeleteDevice(deleteDevice, isNeedRenumberAxis);
             this.FrequencyGraph.UpdateOnDeleteDevice(deleteDevice, isNeedRenumberAxis);
+            if (this.MonitorVm.SelectedAmp == deleteDevice) this.MonitorVm.SelectedAmp = null;
         }
         #endregion
 
