@@ -490,7 +490,7 @@ namespace SampleProject.ViewModel.A7PostAutoTuning
             FbGain = A7PostAutoTuningModel.GetFbGainParameter(SelectedAmp);
             // FbGain comes from the model rather than from GetParameter, so it is added to the
             // watch list by hand to be detached on Closing.
-            if (!watchingParameters.Any(p => p == FbGain)) watchingParameters.Add(FbGain);
+            if (FbGain != null && !watchingParameters.Any(p => p == FbGain)) watchingParameters.Add(FbGain);
             OnPropertyChanged(() => FbGain);
             OnPropertyChanged(() => FbGainValue);
 
@@ -520,7 +520,7 @@ namespace SampleProject.ViewModel.A7PostAutoTuning
             LoadFluctuationSuppression = GetParameter(6, 10);
             // This extra handler keeps the two bit check boxes in step with edits of 6-10. It is
             // removed again in Closing.
-            LoadFluctuationSuppression.ParameterValueChangeEventHandler += UpdatedLoadFluctuationSuppression;
+            if (LoadFluctuationSuppression != null) LoadFluctuationSuppression.ParameterValueChangeEventHandler += UpdatedLoadFluctuationSuppression;
             LoadFluctuationGain = GetParameter(6, 23);
             LoadFluctuationFilter = GetParameter(6, 24);
             LoadEstimationFilter = GetParameter(6, 73);
@@ -542,7 +542,7 @@ namespace SampleProject.ViewModel.A7PostAutoTuning
         /// </summary>
         public override bool Closing(CloseReason closeReason = CloseReason.Succession)
         {
-            LoadFluctuationSuppression.ParameterValueChangeEventHandler -= UpdatedLoadFluctuationSuppression;
+            if (LoadFluctuationSuppression != null) LoadFluctuationSuppression.ParameterValueChangeEventHandler -= UpdatedLoadFluctuationSuppression;
             foreach (var param in watchingParameters)
             {
                 param.ParameterValueChangeEventHandler -= ParameterValueChanged;
