@@ -303,7 +303,7 @@ namespace SampleProject.ViewModel.A7StandardTuning
         /// <summary>
         /// 許容オーバーシュート量
         /// </summary>
-        public int PermitOverShoot => Pref.PermitOverShoot / 100 * Pref.PositioningFinishRange;
+        public int PermitOverShoot => (int)((long)Pref.PermitOverShoot * Pref.PositioningFinishRange / 100);
 
         /// <summary>
         /// 制御指令条件:移動量が0エラー
