@@ -561,11 +561,13 @@ namespace SampleProject.ViewModel.BlockPatternSetting
         public override void Shown()
         {
             var productNo = PanatermManager.Instance.GetParentProductNo(item.Motor);
-            // Only analog-type servo amps get signal rows. For any other amp this returns early,
-            // so both signal lists stay empty and the initial notifications and visibility update
-            // below are skipped.
+            // Only analog-type servo amps get signal rows. For any other amp this raises the
+            // initial notifications and visibility update and returns early, so both signal lists
+            // stay empty.
             if (!SeriesInfo.Instance.IsAnalogTypeServoAmp(productNo))
             {
+                OnPropertyChangedAllSettingProperty();
+                UpdateVisibility();
                 return;
             }
 
@@ -587,8 +589,8 @@ namespace SampleProject.ViewModel.BlockPatternSetting
                 OutputSignalStates.Add(new(item.OutputSignalConditions, item.OutputSignalNames[i], i));
             }
             // This is the same 7/8 mapping used in the BranchConditionTargetSelectedIndex setter.
-            // It is repeated here because the setter does not run when the dialog opens, so both
-            // places must change together.
+            // It is repeated here because the setter does not run when the dialog opens, so all
+            // places that use it must change together.
             BlockBranchType = BranchConditionTargetSelectedIndex switch
             {
                 7 => BlockBranchTypeEnum.InputSignal,
@@ -748,6 +750,14 @@ namespace SampleProject.ViewModel.BlockPatternSetting
 
             OnPropertyChanged(() => BlockConditionSelectedIndex);
             OnPropertyChanged(() => BranchConditionSelectedIndex);
+            OnPropertyChanged(() => BranchConditionTargetSelectedIndex);
+            OnPropertyChanged(() => BranchConditionTargetValue);
+            BlockBranchType = BranchConditionTargetSelectedIndex switch
+            {
+                7 => BlockBranchTypeEnum.InputSignal,
+                8 => BlockBranchTypeEnum.OutputSignal,
+                _ => BlockBranchTypeEnum.AnalogValue,
+            };
             OnPropertyChangedAllVisibility();
         }
 
