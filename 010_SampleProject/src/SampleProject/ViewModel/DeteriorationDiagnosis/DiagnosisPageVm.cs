@@ -98,7 +98,7 @@ namespace SampleProject.ViewModel.DeteriorationDiagnosis
                 // Enabling diagnosis when the value is already 1 returns with no notifications
                 // raised. Disabling always assigns 0 and raises the notifications, even if the
                 // value is already 0.
-                if (param?.Value == 1 && value)
+                if (param == null || (param.Value == 1 && value))
                 {
                     return;
                 }
@@ -230,6 +230,11 @@ namespace SampleProject.ViewModel.DeteriorationDiagnosis
         /// <summary>パラメータ読込</summary>
         private async void ExecuteReadCommand()
         {
+            if (selectedAmp == null)
+            {
+                return;
+            }
+
             // ローディング画面表示
             ShowSplash(Resources.MsgParameterLoading, null);
 
@@ -276,6 +281,11 @@ namespace SampleProject.ViewModel.DeteriorationDiagnosis
         /// <summary>パラメータ書込</summary>
         private async void ExecuteWriteCommand()
         {
+            if (selectedAmp == null)
+            {
+                return;
+            }
+
             ParameterWriteResult writeResult = ParameterWriteResult.Ok;
             // ローディング画面表示
             ShowSplash(Resources.MsgParameterWriting, null);
