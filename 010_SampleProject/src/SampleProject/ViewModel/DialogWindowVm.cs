@@ -28,9 +28,9 @@ namespace SampleProject.ViewModel
             set
             {
                 dialogPageVm = value;
-                // The notification names the backing field, so the raised property name follows
-                // that field.
-                OnPropertyChanged(() => dialogPageVm);
+                // The notification names the public property, so the raised property name follows
+                // that property.
+                OnPropertyChanged(() => DialogPageVm);
             }
         }
 
