@@ -140,7 +140,7 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
             // The servo was on when the link dropped, so any measurement is stopped. The user is
             // warned only if the servo was turned on by hand and no manual-servo measurement
             // absorbed the loss.
-            if (SelectedAmp.IsServoOn && !SelectedAmp.IsOnline)
+            if (SelectedAmp != null && SelectedAmp.IsServoOn && !SelectedAmp.IsOnline)
             {
                 FrequencyGraph.IsFrequencyMeasuring = false;
                 if (!FrequencyGraph.IsAutoServoOn)
