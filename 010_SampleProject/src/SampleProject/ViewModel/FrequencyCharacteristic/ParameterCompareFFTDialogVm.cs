@@ -278,7 +278,7 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
                 Datas[FirstSelectedIndex].DisplayName,
                 Datas[SecondSelectedIndex].DisplayName,
                 SelectedCopySrcData.DisplayName,
-                SelectedCopyDestAmp.PIN);
+                SelectedCopyDestAmp?.PIN);
 
             // Returning false means closing is never cancelled.
             return false;
@@ -347,7 +347,7 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
                 Datas[FirstSelectedIndex].DisplayName,
                 Datas[SecondSelectedIndex].DisplayName,
                 SelectedCopySrcData.DisplayName,
-                SelectedCopyDestAmp.PIN);
+                SelectedCopyDestAmp?.PIN);
 
             CloseDialogWindow(this);
         }
