@@ -427,8 +427,7 @@ namespace SampleProject.ViewModel.LoadFluctuationSuppression
         public override bool Closing(CloseReason closeReason = CloseReason.Succession)
         {
             // watchingParameters is only created in SetInitValue, so this loop assumes Shown has
-            // already run. Returning false is what the base contract defines as keeping the page
-            // open.
+            // already run. Returning false lets the page close.
             foreach (var p in watchingParameters)
             {
                 p.ParameterValueChangeEventHandler -= new Parameter.ParameterValueChangeEvent(Param_PropertyChanged);
@@ -580,7 +579,8 @@ namespace SampleProject.ViewModel.LoadFluctuationSuppression
             PanatermManager.Instance.ChangeConnectionPolling(amp, false);
             // The handler detaches itself from this parameter while writing, so values assigned
             // during the read-back do not re-enter this method and start another write. It is
-            // attached again at the end of the method on every path.
+            // attached again at the end of the method on every path, except for FbGain, whose
+            // writes come only from FbGainValue.
             param.ParameterValueChangeEventHandler -= new Parameter.ParameterValueChangeEvent(Param_PropertyChanged);
 
 
@@ -717,7 +717,10 @@ namespace SampleProject.ViewModel.LoadFluctuationSuppression
                     });
                 }
             }
-            param.ParameterValueChangeEventHandler += new Parameter.ParameterValueChangeEvent(Param_PropertyChanged);
+            if (param != FbGain)
+            {
+                param.ParameterValueChangeEventHandler += new Parameter.ParameterValueChangeEvent(Param_PropertyChanged);
+            }
         }
 
         private void ReadParameterForFBGainChanged()
