@@ -77,6 +77,11 @@ namespace SampleProject.ViewModel
                                     break;
                                 }
 
+                                if (beforeAmpList[i].Children == null && afterAmp.Children == null)
+                                {
+                                    continue;
+                                }
+
                                 // The third test reads Children.Count() on both sides, so it is
                                 // only reached when neither Children is null; the first two tests
                                 // catch a null on one side.
