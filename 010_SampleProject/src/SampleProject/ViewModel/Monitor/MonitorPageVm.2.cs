@@ -628,6 +628,7 @@ namespace SampleProject.ViewModel.Monitor
             SetResultForOffline(time, dev.MonitorItemInternal);
             SetResultForOffline(time, dev.MonitorItemPulse);
             SetResultForOffline(time, dev.MonitorItemEncorderInfo);
+            SetResultForOffline(time, dev.MonitorItemAnalogInput);
             SetResultForOffline(time, dev.MonitorItemPhysicStatus);
             SetResultForOffline(time, dev.MonitorItemLogicInStatus);
             SetResultForOffline(time, dev.MonitorItemLogicOutStatus);
