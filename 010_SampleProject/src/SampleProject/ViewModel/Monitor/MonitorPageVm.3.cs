@@ -494,7 +494,8 @@ namespace SampleProject.ViewModel.Monitor
             }
             catch (Exception screenException)
             {
-                P7Log.Print(P7LogTypes.Exception, screenException.InnerException, 1);
+                P7Log.Print(P7LogTypes.Exception, screenException, 1);
+                writeException = screenException;
             }
             finally
             {
