@@ -664,6 +664,26 @@ namespace SampleProject.ViewModel.Monitor
                 SetResultForOffline(time, dev.MonitorItemEncorderInfo);
                 SetResultForOffline(time, dev.MonitorItemAnalogInput);
                 SetResultForOffline(time, dev.MonitorItemPulse);
+
+                // 物理入力モニタのX3フォーマットは直前の値をそのまま入れる
+                foreach (var item in dev.MonitorItemPhysicStatus)
+                {
+                    if (item.Type == MonitorItemType.PhysicalInputSignalX3 || item.Type == MonitorItemType.PhysicalOutputSignalX3)
+                    {
+                        if (item.CommandValues.Count > 0)
+                        {
+                            item.CommandValue = (int)(item.CommandValues.Last().Y);
+                            item.CommandValues.Add(new DataPoint(time, item.CommandValues.Last().Y));
+                        }
+                        else
+                        {
+                            item.CommandValue = 0;
+                            item.CommandValues.Add(new DataPoint(time, 0));
+                        }
+
+                        item.DisplayValues.Add(new DataPoint(time, double.Parse(item.DisplayValue)));
+                    }
+                }
             }
 
             if (signalState != null)
