@@ -219,12 +219,12 @@ namespace SampleProject.ViewModel.Pages
             // is no longer in PresetParameterDatas, the first default preset's parameters are
             // used, but under the chosen name.
             var selectedPresetName = string.IsNullOrEmpty(PanatermManager.Instance.SelectedPresetParameterNameOnGainTuningPage)
-                ? PanatermManager.Instance.PresetParameterDefaultDatas.Keys.FirstOrDefault()
+                ? PanatermManager.Instance.PresetParameterDefaultDatas.Keys.FirstOrDefault() ?? string.Empty
                 : PanatermManager.Instance.SelectedPresetParameterNameOnGainTuningPage;
             var selectedPresetParameters = PanatermManager.Instance.PresetParameterDatas.ContainsKey(selectedPresetName) ?
                 PanatermManager.Instance.PresetParameterDatas[selectedPresetName]
                 : PanatermManager.Instance.PresetParameterDefaultDatas.Values.FirstOrDefault();
-            TargetPreset = new ParameterPreset(selectedPresetName, selectedPresetParameters);
+            TargetPreset = new ParameterPreset(selectedPresetName, selectedPresetParameters ?? new List<Parameter>());
 
             var parentLoggingFreqVm = CurrentParentVm as LoggingFrequencyCharacteristicPageVm;
             // Under the frequency characteristic logging page, polling starts only if that page
@@ -864,8 +864,8 @@ namespace SampleProject.ViewModel.Pages
             var amp = SelectedAmp;
 
             // Connection polling is paused before the write. It is resumed on every exit: the
-            // early return for a duplicate edit, and after the write. It is not resumed when amp
-            // is null or offline, so those paths leave it paused.
+            // early return for a duplicate edit, and after the write. It is also resumed when amp
+            // is offline, where nothing is written.
             PanatermManager.Instance.ChangeConnectionPolling(amp, false);
             if (param != null)
             {
@@ -996,6 +996,7 @@ namespace SampleProject.ViewModel.Pages
                     }
                     else // ドライバとオフライン時はRAM書き込みしない
                     {
+                        PanatermManager.Instance.ChangeConnectionPolling(amp, true);
                         Application.Current.Dispatcher.Invoke(new Action(() =>
                         {
                             MessageDialog.ShowDialog(MessageDialog.MessageTypes.Alert,
@@ -1118,7 +1119,7 @@ namespace SampleProject.ViewModel.Pages
 
 
                 // With no selected drive the default preset stays empty. Shown then falls back to
-                // a null name and null parameters.
+                // an empty name and an empty parameter list.
                 PanatermManager.Instance.PresetParameterDefaultDatas.Add(Resources.AllParameters, tmpList2);
             }
 
