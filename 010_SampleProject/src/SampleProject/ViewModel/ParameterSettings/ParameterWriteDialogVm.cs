@@ -373,9 +373,9 @@ namespace SampleProject.ViewModel.ParameterSettings
 
         public void UpdateAllAmpParameterList(List<ServoAmp> targets)
         {
-            // The old list is cleared in place before a new list replaces it. Any holder of the
-            // old reference, such as the grid's DifferenceParameters, sees it empty.
-            Devices[Properties.Resources.All].Clear();
+            // The old list is detached, not cleared, before a new list replaces it. Any holder of
+            // the old reference, such as the grid's DifferenceParameters, keeps its rows.
+            Devices[Properties.Resources.All] = new List<DifferenceParameter>();
 
             var diffParameters = new List<DifferenceParameter>();
             foreach (var amp in targets)
@@ -561,8 +561,7 @@ namespace SampleProject.ViewModel.ParameterSettings
             DifferenceParameters = Devices[DeviceNames[deviceIndex]];
             OnPropertyChanged(nameof(SelectedSettingDeviceIndex));
             OnPropertyChanged(() => DifferenceParameters);
-            // Unlike polling, this loop does not stop early, so the last amp in the group decides
-            // the value.
+            // Like polling, this loop stops at the first amp that allows writing.
             foreach (var amp in DriveModules[DeviceNames[SelectedSettingDeviceIndex]])
             {
                 if (SeriesInfo.Instance.IsEtherCATTypeServoAmp(amp.ProductNo))
@@ -572,6 +571,10 @@ namespace SampleProject.ViewModel.ParameterSettings
                 else
                 {
                     CanWritePr32to55 = true;
+                }
+                if (CanWritePr32to55)
+                {
+                    break;
                 }
             }
             if (Devices[DeviceNames[SelectedSettingDeviceIndex]].Count == 0)
@@ -671,12 +674,9 @@ namespace SampleProject.ViewModel.ParameterSettings
         private async Task<FuncResult> WriteParameterDiffCommandExecute(ServoAmp targetAmp)
         {
             P7Log.Print(P7LogTypes.Normal, Title + "ダイアログ:書き込み開始");
-            // Always reads the "All" list at index 0, never the list of the selected drive, so the
-            // boxes ticked there are the ones written. This works because every list is built from
-            // the same DifferenceParameter objects only after a refresh of "All"; a single drive
-            // list that was refreshed on its own holds new objects, and ticks made there may not
-            // reach this filter.
-            var differenceParameters = Devices[DeviceNames[0]].Where(x => x.AmpDisplayName.Equals(targetAmp.DisplayName) && x.IsSelected == true).ToList();
+            // Reads the list of the selected group, the one the grid shows, so the boxes ticked
+            // there are the ones written, also after the poll has rebuilt "All".
+            var differenceParameters = Devices[DeviceNames[SelectedSettingDeviceIndex]].Where(x => x.AmpDisplayName.Equals(targetAmp.DisplayName) && x.IsSelected == true).ToList();
             // 1つもパラメータがなければ即終わる
             if (differenceParameters.Count() <= 0)
             {
@@ -746,8 +746,8 @@ namespace SampleProject.ViewModel.ParameterSettings
                         foreach (var diffparam in differenceParameters)
                         {
                             // Parameters are looked up on the first child only. An amp with no
-                            // children would throw here, and the exception is logged and swallowed
-                            // by the catch below.
+                            // children would throw here, and the catch below logs the exception and
+                            // reports the write as failed.
                             var displayParam = targetAmp.Childs[0].DisplayParameters.Where(p => p.Id == diffparam.Id).FirstOrDefault();
                             if (displayParam != null)
                             {
@@ -769,6 +769,7 @@ namespace SampleProject.ViewModel.ParameterSettings
             catch (Exception e)
             {
                 P7Log.Print(P7LogTypes.Exception, e.Message);
+                return new FuncResult(targetAmp, ParameterWriteResult.ErrWriteRAM_All);
             }
             finally
             {
@@ -840,9 +841,9 @@ namespace SampleProject.ViewModel.ParameterSettings
                     returnresult = new FuncResult(targetAmp, ParameterWriteResult.Ok);
                 }
                 returnresult.IsReset = true;
-                // In RAM-only mode the request is for a power cycle. Otherwise the values reached
-                // EEPROM and a different message is shown.
-                returnresult.IsEeprom = (WriteMode != WriteMode.RamOnly);
+                // In RAM-only mode the values are not in EEPROM, so an EEPROM write is requested.
+                // Otherwise the values reached EEPROM and a power cycle is requested.
+                returnresult.IsEeprom = (WriteMode == WriteMode.RamOnly);
             }
 
             // This can be null when the write succeeded and no config or reset applies. Every
@@ -927,8 +928,8 @@ namespace SampleProject.ViewModel.ParameterSettings
         {
             var targetAmps = new List<ServoAmp>();
             var currentWindow = Application.Current.MainWindow;
-            // The selection is read from the list of the selected group, but the write step reads
-            // ticks from "All". The amp names only choose which amps are written.
+            // The selection is read from the list of the selected group, as in the write step. The
+            // amp names only choose which amps are written.
             var diffparams = (from x in Devices[DeviceNames[SelectedSettingDeviceIndex]]
                               where x.IsSelected == true
                               select x).ToList();
