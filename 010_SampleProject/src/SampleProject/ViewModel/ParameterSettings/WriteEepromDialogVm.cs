@@ -117,9 +117,9 @@ namespace SampleProject.ViewModel.ParameterSettings
             var ngNames = string.Empty;
             try
             {
-                // Each amp is written on its own thread-pool task, so the drives are written in
+                // Each online amp is written on its own thread-pool task, so they are written in
                 // parallel. Each result is paired with its amp so failures can be named.
-                var tasks = amps.Select(amp => Task.Run(() => (amp, result: amp.WriteParameterToROMAll(ampWriteMode))));
+                var tasks = amps.Where(x => x.IsOnline).Select(amp => Task.Run(() => (amp, result: amp.WriteParameterToROMAll(ampWriteMode))));
 
                 var resultArray = await Task.WhenAll(tasks);
                 // One failed amp makes the whole write count as failed. The dialog then stays open
