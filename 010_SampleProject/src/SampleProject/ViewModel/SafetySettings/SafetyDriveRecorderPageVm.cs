@@ -114,8 +114,9 @@ namespace SampleProject.ViewModel.SafetySettings
         {
             this.UpdateMeasurementSignals();
 
-            // The collection is replaced but no change notification is raised for DataKinds.
+            // The collection is replaced and a change notification is raised for DataKinds.
             this.DataKinds = new ObservableCollection<string>(safetyWaveGraphItem.DataKinds);
+            OnPropertyChanged(() => DataKinds);
 
             // Both triggers default to the second data kind, so DataKinds needs at least two
             // entries or this throws.
@@ -162,6 +163,8 @@ namespace SampleProject.ViewModel.SafetySettings
 
                 SampleDriveRecorderHistoryInfoList.Add(safetyDriveRecorderHistoryInfo);
             }
+            SampleDriveRecorderHistoryInfoList = new List<SafetyDriveRecorderHistoryInfo>(SampleDriveRecorderHistoryInfoList);
+            OnPropertyChanged(() => SampleDriveRecorderHistoryInfoList);
         }
     }
 }
