@@ -131,7 +131,7 @@ namespace SampleProject.ViewModel.SafetySettings
             // SelectedAuthority is cast straight to SafetyRole, so its index must match the order
             // of the names in AuthorityList.
             regUsrInfo.UserRole = (SafetyRole)SelectedAuthority;
-            regUsrInfo.UserPassword = "12345678"; //初期カードパス
+            regUsrInfo.UserPassword = UsrPasswordStr; //入力されたパスワード
 
             var userInfos = PanatermManager.Instance.SafetyUserInfos;
             // IDs are compared exactly. When a user with the same ID already exists, nothing is
