@@ -69,6 +69,7 @@ namespace SampleProject.ViewModel.Setup
                 // IsOnline has no setter of its own; it is derived from SelectedAmp, so its change
                 // has to be raised here.
                 OnPropertyChanged(() => IsOnline);
+                OnPropertyChanged(() => MonitorItemPulse);
                 // Runs last and returns early when the new amplifier is null or has no children,
                 // so the Pr properties then keep the values found for the previous amplifier.
                 UpdateParameterBindings();
