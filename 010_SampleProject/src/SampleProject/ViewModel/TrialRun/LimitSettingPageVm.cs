@@ -100,6 +100,17 @@ namespace SampleProject.ViewModel.TrialRun
                     this.targetDevice.ServoOffEvent -= this.ServoOffEvent;
                     this.targetDevice.ServoStateChangeEvent -= this.ServoStateChangeEvent;
                     this.targetDevice.StopRotatedHandler -= this.JogEnd;
+                    this.targetDevice.PositionResetEndEvent -= this.PositionResetEndEvent;
+                    this.targetDevice.WriteParamCompleted -= this.TargetDevice_WriteParamCompleted;
+                    this.targetDevice.ReadParamCompleted -= this.TargetDevice_ReadParamCompleted;
+                    this.targetDevice.UpdateLimitSpeedEventHandler -= this.TargetDevice_LimitSpeedUpdated;
+
+                    var oldAmp = this.GetServoAmp();
+                    if (oldAmp != null)
+                    {
+                        oldAmp.WriteParamCompleted -= this.TargetDevice_WriteParamCompleted;
+                        oldAmp.UpdateLinearMotorAmpTypeEventHandler -= this.UpdateLinearMotorAmpTypeEvent;
+                    }
 
                     // OverSpeedLevel is looked up from the device still assigned at this point, so
                     // the old device's parameter is the one detached.
@@ -1013,15 +1024,18 @@ namespace SampleProject.ViewModel.TrialRun
         {
             PollingManager.Instance.Event_Every500ms -= this.CheckOnline;
             PollingManager.Instance.Event_Every100ms -= this.CheckRotating;
-            // Closing assumes TargetDevice is set and dereferences it.
-            this.TargetDevice.ServoOffEvent -= this.ServoOffEvent;
+            // Device handlers are detached only when TargetDevice is set.
+            if (this.TargetDevice != null)
+            {
+                this.TargetDevice.ServoOffEvent -= this.ServoOffEvent;
+            }
 
-            if (this.IsUsedAutoTuning)
+            if (this.IsUsedAutoTuning && this.TargetDevice != null)
             {
                 this.TargetDevice.MovingRangeChangeEventHandler -= this.MovingRangeChangeEvent;
             }
 
-            if (this.IsUsedAITuning)
+            if (this.IsUsedAITuning && this.TargetDevice != null)
             {
                 this.TargetDevice.AITuningMovingRangeChangeEventHandler -= this.AITuningMovingRangeChangeEvent;
             }
