@@ -223,7 +223,7 @@ namespace SampleProject.ViewModel.WaveGraphic
         {
             // The current selections are saved by name and PIN so the next dialog instance can
             // restore them through the constructor's backupCombo argument.
-            backupComboItems = (Datas[FirstSelectedIndex].DisplayName, Datas[SecondSelectedIndex].DisplayName, SelectedCopySrcData.DisplayName, SelectedCopyDestAmp.PIN);
+            backupComboItems = (Datas[FirstSelectedIndex].DisplayName, Datas[SecondSelectedIndex].DisplayName, SelectedCopySrcData.DisplayName, SelectedCopyDestAmp?.PIN);
             return false;
         }
 
@@ -240,8 +240,8 @@ namespace SampleProject.ViewModel.WaveGraphic
 
             if (Amps.Count > 0)
             {
-                // With no amps, SelectedCopyDestAmp stays null. Closing and OK then dereference
-                // it.
+                // With no amps, SelectedCopyDestAmp stays null. Closing and OK then store no
+                // destination PIN.
                 SelectedCopyDestAmp = Amps[0];
             }
 
@@ -286,7 +286,7 @@ namespace SampleProject.ViewModel.WaveGraphic
         /// <param name="obj">イベント引数</param>
         private void ExecuteOkCommand(object obj)
         {
-            backupComboItems = (Datas[FirstSelectedIndex].DisplayName, Datas[SecondSelectedIndex].DisplayName, SelectedCopySrcData.DisplayName, SelectedCopyDestAmp.PIN);
+            backupComboItems = (Datas[FirstSelectedIndex].DisplayName, Datas[SecondSelectedIndex].DisplayName, SelectedCopySrcData.DisplayName, SelectedCopyDestAmp?.PIN);
             CloseDialogWindow.Invoke(this);
         }
 
