@@ -298,9 +298,6 @@ namespace SampleProject.ViewModel.WaveGraphic
                 if(maxX > xMax)
                 {
                     xMax = maxX;
-                    // Points[1] requires at least two points in the series that sets the new
-                    // maximum, otherwise this throws.
-                    var mmm1 = item.Points[1].X;
                     var mmm2 = item.Points[0].X;
                 }
             }
@@ -310,7 +307,6 @@ namespace SampleProject.ViewModel.WaveGraphic
                 if (maxX > xMax)
                 {
                     xMax = maxX;
-                    var mmm1 = item.Points[1].X;
                     var mmm2 = item.Points[0].X;
                 }
             }
@@ -346,6 +342,12 @@ namespace SampleProject.ViewModel.WaveGraphic
                     maxYValue = Math.Max(maxYValue, recordYValue);
                     minYValue = Math.Min(minYValue, recordYValue);
                 }
+            }
+
+            if (maxYValue < minYValue)
+            {
+                maxYValue = 0;
+                minYValue = 0;
             }
 
             // 最大値と最小値の絶対値を比較して広い方に合わせる
