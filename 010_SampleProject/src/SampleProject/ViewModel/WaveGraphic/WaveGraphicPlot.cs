@@ -320,7 +320,7 @@ namespace SampleProject.ViewModel.WaveGraphic
             foreach (var axis in PlotModel.Axes.OfType<LinearAxis>().Skip(1))
             {
                 var titleSize = new FormattedText(
-                    axis.Title,
+                    axis.Title ?? string.Empty,
                     PlotModel.ActualCulture,
                     FlowDirection.LeftToRight,
                     new Typeface(PlotModel.DefaultFont),
@@ -427,9 +427,8 @@ namespace SampleProject.ViewModel.WaveGraphic
         protected override void AxisXChanged(object sender, AxisChangedEventArgs e)
         {
             base.AxisXChanged(sender, e);
-            // This is invoked without a null check, so a listener has to be attached before the
-            // time axis changes.
-            UpdateAxisXChangeEventHandler(this);
+            // Listeners are notified only when at least one is attached.
+            UpdateAxisXChangeEventHandler?.Invoke(this);
         }
 
         protected override void AxisYChanged(object sender, AxisChangedEventArgs e)
