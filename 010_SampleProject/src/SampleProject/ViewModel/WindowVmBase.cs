@@ -52,7 +52,7 @@ namespace SampleProject.ViewModel
         public WindowVmBase()
         {
             // ShowWindowVm is set to each new instance, so the window view model created last
-            // becomes the command target until ShowDialogWindow sets it back after a modal dialog.
+            // becomes the command target until ShowDialogWindow sets it back after a dialog closes.
             this.menuItems = new ObservableCollection<Control>();
             ViewCommand.ShowWindowVm = this;
         }
@@ -307,6 +307,7 @@ namespace SampleProject.ViewModel
                 if (dwVm.IsModeless == true)
                 {
                     // モードレスで表示
+                    dialogWindow.Closed += (s, e) => ViewCommand.ShowWindowVm = this;
                     dialogWindow.Show();
                 }
                 else
