@@ -77,6 +77,10 @@ namespace CyleVik.Models
             RegenerationLoadRate = src.RegenerationLoadRate;
             AlarmNo = src.AlarmNo;
             ErrorStatusNo = src.ErrorStatusNo;
+            AmpDeratingMonitor = src.AmpDeratingMonitor;
+            PressureDirection = src.PressureDirection;
+            PressureActual = src.PressureActual;
+            PressureDeviation = src.PressureDeviation;
 
             // Each loop runs over this object's own array, which the initializers size from the
             // constants. Because the setters allow an array to be replaced, src arrays must be at
