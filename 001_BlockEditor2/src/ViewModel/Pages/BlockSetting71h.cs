@@ -241,7 +241,7 @@ namespace BlockEditor2.ViewModel.Pages
         public static string GetConditionString(BlockItem item)
         {
             var firstItem = BlockItemsSelections.Instance.Blocks[item.Block.Arg6];
-            var lastItem = item.Block.Arg6 + item.Block.Arg1 - 1 < BlockItemsSelections.Instance.Blocks.Count ? BlockItemsSelections.Instance.Blocks[item.Block.Arg6 + item.Block.Arg1 - 1] : string.Format("{0} : {1}", item.Block.Arg6 + item.Block.Arg1 - 1, Resources.BlockItemNameInvalid);
+            var lastItem = item.Block.Arg6 + item.Block.Arg1 - 1 >= 0 && item.Block.Arg6 + item.Block.Arg1 - 1 < BlockItemsSelections.Instance.Blocks.Count ? BlockItemsSelections.Instance.Blocks[item.Block.Arg6 + item.Block.Arg1 - 1] : string.Format("{0} : {1}", item.Block.Arg6 + item.Block.Arg1 - 1, Resources.BlockItemNameInvalid);
             // Unlike the comparison page, the condition text here is assembled from fixed English
             // words and never includes negation.
             return "(IF " + firstItem + " to " + lastItem + ")";
