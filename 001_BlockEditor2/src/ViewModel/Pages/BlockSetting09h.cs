@@ -173,7 +173,7 @@ namespace BlockEditor2.ViewModel.Pages
             // active in the editor.
             List<BlockItem.BlockFunctionTypes> blockcheck = BlockItem.SupportedBlocks[BlockEditorManager.Instance.BlockVersion];
 
-            if (blockcheck.Any(b => blocks[jump].Code == (byte)b) == false)
+            if (jump >= blocks.Count || blockcheck.Any(b => blocks[jump].Code == (byte)b) == false)
             {
                 // Jump Blockに指定することの出来ないものをJump Blockに指定していた時に、警告アイコンを表示する。
                 return Resources.MsgErrorJumpBlockInvalid;
