@@ -769,9 +769,9 @@ namespace BlockEditor2.ViewModel.Pages
             // Only block codes listed for the current BlockVersion count as valid jump targets.
             List<BlockItem.BlockFunctionTypes> s = BlockItem.SupportedBlocks[BlockEditorManager.Instance.BlockVersion];
 
-            // Arg2_4 indexes the block list directly, so an index at or beyond blocks.Count throws
-            // here rather than returning the warning.
-            if(!s.Any(b=>blocks[jump].Code == (byte)b))
+            // Arg2_4 indexes the block list directly, so an index at or beyond blocks.Count gets
+            // the warning too.
+            if(jump >= blocks.Count || !s.Any(b=>blocks[jump].Code == (byte)b))
             {
                 return Properties.Resources.MsgErrorJumpBlockInvalid;
             }
