@@ -64,6 +64,37 @@ namespace BlockEditor2.Tests
         }
 
         [Fact]
+        public void StoredIndicesOutsideTheBlockListGiveAWarningOrAnInvalidName()
+        {
+            var blocks = BlockEditorManager.Instance.Params.Blocks;
+            blocks.Clear();
+            for (int i = 0; i < BlockEditorManager.Instance.BlockCount; i++)
+            {
+                blocks.Add(new Block { Index = i });
+            }
+            BlockItemsSelections.Instance.UpdateBlocks();
+
+            // a jump target past the 256 blocks, as the 10-bit field of stored data can hold
+            foreach (uint code in new uint[] { 0x71, 0x09, 0x0A })
+            {
+                blocks[1].First = code << 24;
+                blocks[1].Arg2_4 = 300;
+                var jump = new BlockItem(blocks[1]);
+                string warning = code == 0x71 ? BlockSetting71h.GetJumpWarningString(jump)
+                    : code == 0x09 ? BlockSetting09h.GetWarningString(jump) : BlockSetting0Ah.GetWarningString(jump);
+                Assert.Equal(Properties.Resources.MsgErrorJumpBlockInvalid, warning);
+            }
+
+            // watch count 0 from block 0: the last watched index is -1
+            var watch = new BlockItem(new Block { First = 0x72000000 });
+            foreach (var condition in new Func<BlockItem, string>[] { BlockSetting71h.GetConditionString,
+                BlockSetting72h.GetConditionString, BlockSetting75h.GetConditionString, BlockSetting76h.GetConditionString })
+            {
+                Assert.Contains("-1 : " + Properties.Resources.BlockItemNameInvalid, condition(watch));
+            }
+        }
+
+        [Fact]
         public void ASignalConditionGetsTheNotEqualOperatorAndStaysAConditionalJump()
         {
             var item = new BlockItem(new Block { First = 0x0A000000 });
