@@ -53,6 +53,23 @@ public class FftTests
     }
 
     [Fact]
+    public void A_steady_phase_delay_is_unwrapped_over_several_turns()
+    {
+        // the output lags the input by 100 degrees more at each bin
+        double[] ix = new double[8], iy = new double[8], ox = new double[8], oy = new double[8];
+        for (int i = 0; i < 8; i++)
+        {
+            ix[i] = 1;
+            ox[i] = Math.Cos(-i * 100 * Math.PI / 180);
+            oy[i] = Math.Sin(-i * 100 * Math.PI / 180);
+        }
+        var phase = new double[8];
+        FFT_Methods.FFT_ISou(phase, ix, iy, ox, oy, 1, 8);
+        for (int i = 1; i < 8; i++)
+            Assert.Equal(-100.0 * i, phase[i], 6);
+    }
+
+    [Fact]
     public void Phase_is_unwrapped_by_one_turn_and_smoothing_averages_forward()
     {
         Assert.Equal(-190.0, FFT_Methods.ISouRenZokuKa(170, -170));
