@@ -1,5 +1,6 @@
 using System.Collections.Generic;
 using CyleVik;
+using CyleVik.Models;
 using Xunit;
 
 public class MockApiTests
@@ -17,5 +18,12 @@ public class MockApiTests
 
         Assert.Same(device, received.SharedParameters[Types.EventName.ADD_DEVICE]);
         Assert.Empty(received.SharedTextDatas);
+    }
+
+    [Fact]
+    public void A_copied_drive_state_keeps_the_derating_and_pressure_values()
+    {
+        var copy = new AmpState(new AmpState { AlarmNo = 12, AmpDeratingMonitor = 3, PressureDirection = 1, PressureActual = 250, PressureDeviation = -4 });
+        Assert.Equal(new[] { 12, 3, 1, 250, -4 }, new[] { copy.AlarmNo, copy.AmpDeratingMonitor, copy.PressureDirection, copy.PressureActual, copy.PressureDeviation });
     }
 }
