@@ -221,6 +221,11 @@ namespace SampleProject.Model.Device
                 }
             }
 
+            if (Childs.Count == 0)
+            {
+                return false;
+            }
+
             //オンラインモードに設定
             IsOnline = true;
 
