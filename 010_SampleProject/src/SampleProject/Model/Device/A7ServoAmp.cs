@@ -292,6 +292,10 @@ namespace SampleProject.Model.Device
 						}
 					}
 				}
+				if (base.Childs.Count == 0)
+				{
+					return false;
+				}
 				base.IsOnline = true;
 				base.InitPinSettingItem(false);
 				base.SetWaveGraphicItemsDB(base.Childs[0].LinearAmpType);
