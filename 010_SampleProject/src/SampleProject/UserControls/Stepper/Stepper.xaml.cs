@@ -49,7 +49,7 @@ namespace SampleProject.UserControls.Stepper
             DependencyProperty.Register(nameof(LongValue),
                 typeof(long),
                 typeof(Stepper),
-                new FrameworkPropertyMetadata());
+                new FrameworkPropertyMetadata(0L, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault));
         /// <summary>
         /// long型値
         /// </summary>
