@@ -676,9 +676,9 @@ namespace SampleProject.View.ParameterSettings
         /// <param name="e">RoutedEventArgs</param>
         private void ComboBox_LostFocus(object sender, RoutedEventArgs e)
         {
-            // Reset only when focus was lost by an inner element, and only if the row is the
+            // Reset only when focus was lost by the combo box itself, and only if the row is the
             // remembered one, so losing focus in another row keeps the current pair.
-            if (e.OriginalSource != e.Source)
+            if (e.OriginalSource == e.Source)
             {
                 if (e.OriginalSource is ComboBox comboBox)
                 {
