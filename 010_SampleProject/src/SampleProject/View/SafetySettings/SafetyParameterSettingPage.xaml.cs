@@ -410,9 +410,9 @@ namespace SampleProject.View.SafetySettings
 
         private void ComboBox_LostFocus(object sender, RoutedEventArgs e)
         {
-            // The reset happens only when the event came from a different element than Source, and
+            // The reset happens only when the event came from the combo box itself (Source), and
             // only if that combo box belongs to the remembered row.
-            if (e.OriginalSource != e.Source)
+            if (e.OriginalSource == e.Source)
             {
                 var comboBox = e.OriginalSource as ComboBox;
                 if (comboBox != null && comboBox.DataContext == this.lastRow)
