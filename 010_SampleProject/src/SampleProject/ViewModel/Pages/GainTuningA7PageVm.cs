@@ -473,8 +473,8 @@ namespace SampleProject.ViewModel.Pages
             else if (!PanatermManager.Instance.PresetParameterDatas.ContainsKey(TargetPreset.PresetName))
             {
                 // 何らかの理由でプリセットが消されていたので、デフォルトに戻す
-                var selectedPresetDatas = PanatermManager.Instance.PresetParameterDefaultDatas.Values.FirstOrDefault();
-                TargetPreset = new ParameterPreset(PanatermManager.Instance.PresetParameterDefaultDatas.Keys.FirstOrDefault(), selectedPresetDatas);
+                var selectedPresetDatas = PanatermManager.Instance.PresetParameterDefaultDatas.Values.FirstOrDefault() ?? new List<Parameter>();
+                TargetPreset = new ParameterPreset(PanatermManager.Instance.PresetParameterDefaultDatas.Keys.FirstOrDefault() ?? string.Empty, selectedPresetDatas);
             }
         }
 
