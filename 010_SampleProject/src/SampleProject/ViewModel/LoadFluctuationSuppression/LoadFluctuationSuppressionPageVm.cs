@@ -711,6 +711,7 @@ namespace SampleProject.ViewModel.LoadFluctuationSuppression
                 else
                 {
                     // 例外）オフライン...
+                    PanatermManager.Instance.ChangeConnectionPolling(amp, true);
                     System.Windows.Application.Current.Dispatcher.Invoke(() =>
                     {
                         MessageDialog.ShowDialog(MessageDialog.MessageTypes.Error, Resources.MsgErrorWriteByOffline, System.Windows.Application.Current.MainWindow);
