@@ -359,11 +359,11 @@ namespace Minas6Tools.Drivers
             }
 
             byte[] receveData = new byte[command.ResponseSize];
-            // The data section is still copied and parsed for error replies, so the return value
-            // reflects parsing, not the error bit.
+            // The data section is still copied and parsed for error replies, but an error reply
+            // returns false.
             Buffer.BlockCopy(buffer, command.RecieveDataStartIndex, receveData, 0, receveData.Length);
 
-            return command.SetDataSection(receveData);
+            return command.SetDataSection(receveData) && command.Result == CommandResultTypes.OkResponse;
         }
         public bool SetObject(int assortment, int no, int value)
         {
@@ -844,8 +844,6 @@ namespace Minas6Tools.Drivers
         }
         public bool GetMotorType(out int value)
         {
-            // The result is checked twice because SendCommand may return true while Result is an
-            // error reply.
             var comRun = new ComReadGenericParameter(1, 0, 0, 0, 5);
             if (SendCommand(comRun) == false || comRun.Result != CommandResultTypes.OkResponse)
             {
