@@ -84,6 +84,17 @@ namespace Gantry.Tests
         }
 
         [Fact]
+        public void GntFileWithOnlyRepeatedCorrectionToggledIsNotEqual()
+        {
+            var saved = Activator.CreateInstance(GntFileType, true);
+            var edited = Activator.CreateInstance(GntFileType, saved);
+            Assert.Equal(saved, edited);
+
+            Set(edited, "IsRepeatedCorrection", true);
+            Assert.NotEqual(saved, edited);
+        }
+
+        [Fact]
         public void ElectricGearConvertsCommandAndPulseWithHalfUpRounding()
         {
             Assert.Equal(5, ElectricGearUtility.ConvertToPulse(3, 3, 2));
