@@ -81,6 +81,20 @@ namespace Minas6Tools.Tests
                 Assert.Equal(new[] { -100, 100, -100, 100 }, targets);
             }
         }
+
+        [Fact]
+        public void WarmUpWithSCurveMovesBothAxesBackAndForthAtTheWarmUpSpeed()
+        {
+            var axis1 = new FakeDrive(Ready);
+            var axis2 = new FakeDrive(Ready);
+            MultiAxisHelper.WarmUp(axis1, axis2, 100, 1000, 50, 2);
+            foreach (var axis in new[] { axis1, axis2 })
+            {
+                var targets = axis.Writes.Where(w => w[0] == 0x22 && w[1] == 0x23).Select(w => w[2]);
+                Assert.Equal(new[] { -100, 100, -100, 100 }, targets);
+                Assert.Equal(1000, axis.Objects[FakeDrive.Key(0x22, 0x2E)]);
+            }
+        }
     }
 
     public class ToolsCommTests
