@@ -106,7 +106,7 @@ Partial Friend Class FrmGraph
         SetScaleY()
     End Sub
 
-    '測定項目グリッド：選択中の表示対象の測定項目を並べ直す（列 0 は FrmGraph.5 の working が書式を変える）
+    '測定項目グリッド：選択中の表示対象の測定項目を並べ直す（列 0 は FrmGraph.TriggerAndMeasureSettings の working が書式を変える）
     Private Sub DispGrid()
         Dim i As Integer
         Dim cnt As Integer = 0
