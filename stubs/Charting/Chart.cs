@@ -15,7 +15,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
 {
     public class Chart : Control, ISupportInitialize
     {
-        private static readonly Color[] Palette1 = { Color.Blue, Color.Red, Color.Green, Color.Orange, Color.Purple, Color.Teal, Color.Brown, Color.Magenta, Color.Olive, Color.Navy };
+        private static readonly Color[] SeriesColors = { Color.Blue, Color.Red, Color.Green, Color.Orange, Color.Purple, Color.Teal, Color.Brown, Color.Magenta, Color.Olive, Color.Navy };
         private readonly Dictionary<ChartArea, Rectangle> plots = new Dictionary<ChartArea, Rectangle>();
         private Point? dragStart;
         private Point dragNow;
@@ -274,7 +274,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
             }
         }
 
-        private Color ColorOf(Series s) => s.Color.IsEmpty ? Palette1[Series.IndexOf(s) % Palette1.Length] : s.Color;
+        private Color ColorOf(Series s) => s.Color.IsEmpty ? SeriesColors[Series.IndexOf(s) % SeriesColors.Length] : s.Color;
 
         private Rectangle DrawLegend(Graphics g, Legend l, Rectangle free)
         {
