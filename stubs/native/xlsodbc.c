@@ -64,7 +64,7 @@ static size_t u8to16(const char *s, WC *out, size_t max)   /* returns units need
 static char *u16to8(const SQLWCHAR *w, SQLINTEGER len)   /* len in chars, or SQL_NTS */
 {
     const WC *s = (const WC *)w;
-    size_t n = 0, i, cap;
+    size_t i, cap;
     char *out, *o;
     if (!s) return strdup("");
     if (len == SQL_NTS) { len = 0; while (s[len]) len++; }
@@ -77,7 +77,6 @@ static char *u16to8(const SQLWCHAR *w, SQLINTEGER len)   /* len in chars, or SQL
         else if (cp < 0x800) { *o++ = (char)(0xC0 | (cp >> 6)); *o++ = (char)(0x80 | (cp & 63)); }
         else if (cp < 0x10000) { *o++ = (char)(0xE0 | (cp >> 12)); *o++ = (char)(0x80 | ((cp >> 6) & 63)); *o++ = (char)(0x80 | (cp & 63)); }
         else { *o++ = (char)(0xF0 | (cp >> 18)); *o++ = (char)(0x80 | ((cp >> 12) & 63)); *o++ = (char)(0x80 | ((cp >> 6) & 63)); *o++ = (char)(0x80 | (cp & 63)); }
-        n++;
     }
     *o = 0;
     return out;
