@@ -297,7 +297,7 @@ Module com
         Dim rbuf() As Byte = If(t, t_rcv_buf, rcv_buf)
         Dim sbuf() As Byte = If(t, t_send_buf, send_buf)
         Dim size As Short = If(RN < 0, MAX_RCV, RN)
-        Dim kk As Short
+        Dim result As Short
         If PTM = 0 AndAlso FrmSysCon.ChkDmyCom.CheckState = CheckState.Unchecked Then
             Err = ERR_PORT
             Return False
@@ -307,25 +307,25 @@ Module com
             Case EnumComEnable.UseRs232C
                 Dim ra, rc, rmd As Short
                 If t Then
-                    If t_PTM_SndCmd2(PTM, Axis, cmd, mode, sbuf(0), N) = PTM_OK Then kk = t_PTM_RcvCmd2(PTM, ra, rc, rmd, rbuf(0), size)
+                    If t_PTM_SndCmd2(PTM, Axis, cmd, mode, sbuf(0), N) = PTM_OK Then result = t_PTM_RcvCmd2(PTM, ra, rc, rmd, rbuf(0), size)
                 Else
-                    If PTM_SndCmd2(PTM, Axis, cmd, mode, sbuf(0), N) = PTM_OK Then kk = PTM_RcvCmd2(PTM, ra, rc, rmd, rbuf(0), size)
+                    If PTM_SndCmd2(PTM, Axis, cmd, mode, sbuf(0), N) = PTM_OK Then result = PTM_RcvCmd2(PTM, ra, rc, rmd, rbuf(0), size)
                 End If
             Case EnumComEnable.UseWifi
                 If t Then
-                    kk = t_PTWDL_SndCmdAndRcvRsp2(PTM, Axis, cmd, mode, sbuf(0), N, rbuf(0), size)
+                    result = t_PTWDL_SndCmdAndRcvRsp2(PTM, Axis, cmd, mode, sbuf(0), N, rbuf(0), size)
                 Else
-                    kk = PTWDL_SndCmdAndRcvRsp2(PTM, Axis, cmd, mode, sbuf(0), N, rbuf(0), size)
+                    result = PTWDL_SndCmdAndRcvRsp2(PTM, Axis, cmd, mode, sbuf(0), N, rbuf(0), size)
                 End If
             Case Else
                 If t Then
-                    kk = t_PTUDL_SndCmdAndRcvRsp2(PTM, Axis, cmd, mode, sbuf(0), N, rbuf(0), size)
+                    result = t_PTUDL_SndCmdAndRcvRsp2(PTM, Axis, cmd, mode, sbuf(0), N, rbuf(0), size)
                 Else
-                    kk = PTUDL_SndCmdAndRcvRsp2(PTM, Axis, cmd, mode, sbuf(0), N, rbuf(0), size)
+                    result = PTUDL_SndCmdAndRcvRsp2(PTM, Axis, cmd, mode, sbuf(0), N, rbuf(0), size)
                 End If
         End Select
         Err = If(size > 0, rbuf(size - 1), CByte(0))
-        If kk = PTM_OK Then N = size : Return True
+        If result = PTM_OK Then N = size : Return True
         If Err = 0 Then Err = ERR_NO_REPLY
         Return False
     End Function
