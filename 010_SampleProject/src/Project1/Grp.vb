@@ -176,8 +176,8 @@ Module Grp
         ReleaseGraphics(pic, g)
     End Sub
 
-    Public Sub GRP_Cursor(ByRef pic As Object, ByRef GD As GrpDat, ByVal hh As Short)
-        GD.CurPos = hh
+    Public Sub GRP_Cursor(ByRef pic As Object, ByRef GD As GrpDat, ByVal Pos As Short)
+        GD.CurPos = Pos
     End Sub
 
     Public Sub DrawCursor(ByRef pic As Object, ByRef GD As GrpDat)
