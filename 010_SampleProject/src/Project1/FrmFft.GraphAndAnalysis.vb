@@ -360,8 +360,8 @@ Partial Friend Class FrmFft
 
         ' Logical layout units map to pixels here: 6800 across and 5600 down. A 680 pixel wide
         ' picture gives a scale of 0.1.
-        Grp.GrpScale_x = PicGrp.Width / (3400 * 2)
-        Grp.GrpScale_y = PicGrp.Height / (2800 * 2)
+        Grp.GrpScale_x = PicGrp.Width / BASESCALE_X
+        Grp.GrpScale_y = PicGrp.Height / BASESCALE_Y
 
         RefreshGraph()
 

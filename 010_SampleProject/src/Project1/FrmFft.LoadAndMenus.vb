@@ -125,8 +125,8 @@ Partial Friend Class FrmFft
 		Picture1Bitmap_boxback = New Bitmap(PicGrp.Width, PicGrp.Height)
 		' Graph layout uses a fixed 6800 x 5600 logical space scaled to the panel. For example, a
 		' 680 pixel wide panel gives GrpScale_x = 0.1.
-		Grp.GrpScale_x = CSng(PicGrp.Width / 6800.0)
-		Grp.GrpScale_y = CSng(PicGrp.Height / 5600.0)
+		Grp.GrpScale_x = CSng(PicGrp.Width / BASESCALE_X)
+		Grp.GrpScale_y = CSng(PicGrp.Height / BASESCALE_Y)
 
 		Glb1.RD.Initialize()
 		Glb1.RD.DataReady = False
@@ -506,8 +506,8 @@ Partial Friend Class FrmFft
 			RemoveHandler PRD.pdoc.PrintPage, AddressOf pdoc_PrintPage
 			' pdoc_PrintPage overwrote the scale with page values, so the panel scale is restored
 			' even after a failed print.
-			Grp.GrpScale_x = CSng(PicGrp.Width / 6800.0)
-			Grp.GrpScale_y = CSng(PicGrp.Height / 5600.0)
+			Grp.GrpScale_x = CSng(PicGrp.Width / BASESCALE_X)
+			Grp.GrpScale_y = CSng(PicGrp.Height / BASESCALE_Y)
 		End Try
 	End Sub
 
