@@ -244,7 +244,7 @@ namespace SampleProject.Model.Device
         {
             this.isLimitSettingJog = false;
             return this.Begin(MotorStatus.Jog, new TaskJog.TaskParameterJog(
-                direction, (short)this.JogSpeed, (short)this.SpeedTime, (int)this.CurrentPosition, isLimitMoving, this.MovementMax, this.MovementMin));
+                direction, (short)this.JogSpeed, (short)this.SpeedTime, this.CurrentPosition, isLimitMoving, this.MovementMax, this.MovementMin));
         }
 
         /// <summary>
@@ -253,7 +253,7 @@ namespace SampleProject.Model.Device
         public bool JogForLimitSetting(MotorRotateDirection direction, bool isLimitMoving)
         {
             var started = this.Begin(MotorStatus.Jog, new TaskJog.TaskParameterJog(
-                direction, (short)this.LimitJogSpeed, (short)this.LimitSpeedTime, (int)this.CurrentPosition, isLimitMoving, this.MovementMax, this.MovementMin));
+                direction, (short)this.LimitJogSpeed, (short)this.LimitSpeedTime, this.CurrentPosition, isLimitMoving, this.MovementMax, this.MovementMin));
             this.isLimitSettingJog = started;
             return started;
         }
@@ -380,7 +380,7 @@ namespace SampleProject.Model.Device
                 { MotorStatus.RunZphase, new TaskRunZphase(this.Comm) },
                 { MotorStatus.AIStep, new TaskAIStep(this.Comm) },
             };
-            this.sharedComStep = new ComStep(this.AxisNo) { CurrentPosition = (int)this.CurrentPosition };
+            this.sharedComStep = new ComStep(this.AxisNo) { CurrentPosition = this.CurrentPosition };
         }
 
         /// <summary>指定した状態のタスクを始める（始められる状態でなければ false）</summary>
