@@ -124,7 +124,7 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
         {
             this.Assortment = assortment;
             this.No = no;
-            this.Value = (long)Math.Max(int.MinValue, Math.Min(int.MaxValue, value));
+            this.Value = Math.Max(int.MinValue, Math.Min(int.MaxValue, value));
         }
 
         public int Assortment { get; }
