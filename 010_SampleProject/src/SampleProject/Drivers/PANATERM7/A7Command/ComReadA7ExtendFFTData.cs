@@ -212,7 +212,7 @@ namespace SampleProject.Drivers.PANATERM7.A7Command
             // Mock results are reset first, so an error return still leaves empty arrays and
             // ErrorResultCode 0 unless it is set below.
             this.ErrorResultCode = 0;
-            this.ResultData = new int[64];
+            this.ResultData = new int[DataNumPerBlock];
             this.ResultDoubleData = new double[DataNumPerBlock];
             this.ResultShortData = new short[40];
             Device device = MockManager.Instance.GetMockDevice(productNo, serialNo);
