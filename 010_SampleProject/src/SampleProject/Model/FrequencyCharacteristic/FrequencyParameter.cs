@@ -445,8 +445,8 @@ namespace SampleProject.Model.FrequencyCharacteristic
         public FftOutputSignals ManualOutputSignal1 { get; set; } = FftOutputSignals.None;
         public FftOutputSignals ManualOutputSignal2 { get; set; } = FftOutputSignals.None;
 
-        public int InputSignal1AmplitudeValue { get; set; } = 50;
-        public double InputSignal2AmplitudeValue { get; set; } = 1;
+        public int InputSignal1AmplitudeValue { get; set; } = InputSignal1AmplitudeDefaultValue;
+        public double InputSignal2AmplitudeValue { get; set; } = InputSignal2AmplitudeDefaultValue;
 
         /// <summary>
         /// コンストラクタ
