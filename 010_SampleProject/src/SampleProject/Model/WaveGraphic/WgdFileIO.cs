@@ -259,16 +259,16 @@ namespace SampleProject.Model.WaveGraphic
       evaluationValue = -10000.0;
       evaluationStartTime = -10000.0;
       waveGraphFileViewState = (WaveGraphFileViewState) null;
-      bool flag1 = WgdFileIO.CheckIsWelvarex6WaveFile(filePath);
-      bool flag2 = WgdFileIO.CheckIsWelvarex7WaveFile(filePath);
+      bool isWelvarex6File = WgdFileIO.CheckIsWelvarex6WaveFile(filePath);
+      bool isWelvarex7File = WgdFileIO.CheckIsWelvarex7WaveFile(filePath);
       // Exactly one of the two extension checks has to match; a path that matches both patterns or
       // neither ends here as AnotherError before the file is opened.
-      if (flag1 == flag2)
+      if (isWelvarex6File == isWelvarex7File)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) ("Extension Errror filePath:" + filePath));
         return FileLoadResult.AnotherError;
       }
-      if (!flag2 && !flag1)
+      if (!isWelvarex7File && !isWelvarex6File)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) ("Welvarex7以外のファイルのため読込エラー filePath:" + filePath));
         return FileLoadResult.NotSupportExtension;
@@ -296,7 +296,7 @@ namespace SampleProject.Model.WaveGraphic
         MotorType motorType = MotorType.Basic;
         // Legacy files carry no MOTOR PRODUCT ID line; their motor type comes from the MODEL line.
         // Current files must have that line, or the load fails with AnotherError.
-        if (flag1)
+        if (isWelvarex6File)
         {
           if (!WgdFileIO.ParseModelSectionForWELVAREX6File(stringList, out productId, out string _, out motorType))
             return string.IsNullOrEmpty(productId) ? FileLoadResult.NotSupportVersion : FileLoadResult.AnotherError;
@@ -310,7 +310,7 @@ namespace SampleProject.Model.WaveGraphic
             return FileLoadResult.AnotherError;
         }
         WaveGraphicParameter parameter = (WaveGraphicParameter) null;
-        if (flag1)
+        if (isWelvarex6File)
         {
           // Legacy .wgc files use the plain "WAVE GRAPH ..." setting headers, while the other
           // legacy extensions use the "WAVE GRAPH STATUS ..." headers.
@@ -328,7 +328,7 @@ namespace SampleProject.Model.WaveGraphic
         WgdFileIO.ParseDateTimeSection(stringList, out DateTime dateTime);
         // Only current-format files carry a trigger timestamp. Legacy files always get 0, and so
         // does a current file that has no timestamp line.
-        ulong timestamp = flag2 ? WgdFileIO.ParseDateTimestamp(stringList) : 0UL;
+        ulong timestamp = isWelvarex7File ? WgdFileIO.ParseDateTimestamp(stringList) : 0UL;
         loadWaveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.File, 0, Path.GetFileName(filePath), dateTime, timestamp, productId)
         {
           WaveGraphicParameter = parameter
@@ -341,7 +341,7 @@ namespace SampleProject.Model.WaveGraphic
         // Preset parsing never fails the load. Bad or incomplete presets just leave presetSettings
         // empty or shorter.
         WgdFileIO.ParsePresetSettingSection(stringList, fileVersion, productId, filePath, out presetSettings);
-        if (flag1)
+        if (isWelvarex6File)
         {
           // A failed data or parameter section leaves DataList or Parameters at whatever the
           // constructor set, and the load still returns Success.
@@ -350,14 +350,14 @@ namespace SampleProject.Model.WaveGraphic
         }
         else if (WgdFileIO.ParseWaveGraphDataSectionWELVAREX7File(stringList, productId, parameter, out Dictionary<ushort, List<WaveGraphicMeasurementGraphItem.MeasurementData>> waveDatas))
           loadWaveGraphicData.DataList = waveDatas;
-        if (flag1)
+        if (isWelvarex6File)
         {
           if (WgdFileIO.ParseParameterSectionWELVAREX6File(stringList, productId, out List<WaveGraphicData.LightParameter> lightParameters))
             loadWaveGraphicData.Parameters = lightParameters;
         }
         else if (WgdFileIO.ParseParameterSectionWELVAREX7File(stringList, productId, fileVersion, motorType, out List<WaveGraphicData.LightParameter> lightParameters))
           loadWaveGraphicData.Parameters = lightParameters;
-        if (flag1)
+        if (isWelvarex6File)
         {
           WaveGraphicMeasurementGraphItem.AxisRangeInfo xRangeInfo1;
           List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfoList;
@@ -379,7 +379,7 @@ namespace SampleProject.Model.WaveGraphic
         }
         // The evaluation values exist only in current-format files. When the line is absent or
         // does not parse, the -10000 default set at the start stays in place.
-        if (flag2)
+        if (isWelvarex7File)
         {
           string input1 = ((IEnumerable<string>) stringList).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusEvaluationValue))).FirstOrDefault<string>();
           if (input1 != null)
