@@ -111,25 +111,25 @@ namespace SampleProject.Model.WaveGraphic
         if (saveMeasurementData1.SelectedNameIndex > 0)
           isSaveRange = true;
         List<List<string>> wgd7File = WgdFileIO.CreateWgd7File(saveMeasurementData1.Amp, saveMeasurementData2, wgd7FileList, isSaveRange);
-        string str1 = saveMeasurementData2.FileName + ".wgd7";
-        string str2 = baseFolderPath + "\\" + str1;
+        string fileName = saveMeasurementData2.FileName + ".wgd7";
+        string filePath = baseFolderPath + "\\" + fileName;
         // An existing file is never overwritten here. The name gets a counter suffix instead, e.g.
         // "run.wgd7" is taken, so "run(1).wgd7" is tried next, then "run(2).wgd7".
         int num = 1;
-        while (File.Exists(str2))
+        while (File.Exists(filePath))
         {
-          str1 = string.Format("{0}({1}){2}", (object) saveMeasurementData2.FileName, (object) num, (object) ".wgd7");
-          str2 = baseFolderPath + "\\" + str1;
+          fileName = string.Format("{0}({1}){2}", (object) saveMeasurementData2.FileName, (object) num, (object) ".wgd7");
+          filePath = baseFolderPath + "\\" + fileName;
           ++num;
         }
         try
         {
-          using (StreamWriter streamWriter = new StreamWriter(str2, false, Encoding.UTF8))
+          using (StreamWriter streamWriter = new StreamWriter(filePath, false, Encoding.UTF8))
           {
             foreach (IEnumerable<string> strings in wgd7File)
             {
-              foreach (string str3 in strings)
-                streamWriter.WriteLine(str3);
+              foreach (string line in strings)
+                streamWriter.WriteLine(line);
             }
           }
         }
@@ -141,7 +141,7 @@ namespace SampleProject.Model.WaveGraphic
           // the caller can list them all. errFileWrite keeps only the most recent exception.
           StringBuilder stringBuilder = new StringBuilder(ngFilePath);
           stringBuilder.Append("\n");
-          stringBuilder.Append(str2);
+          stringBuilder.Append(filePath);
           ngFilePath = stringBuilder.ToString();
         }
         // When a failed write carries this particular HResult, the remaining targets are not
@@ -202,30 +202,30 @@ namespace SampleProject.Model.WaveGraphic
         stringListList.Add(WgdFileIO.CreateParameterDataList(data));
         stringListList.Add(WgdFileIO.CreateEvaluationDataList(data));
         stringListList.Add(WgdFileIO.CreateSystemInfoDataList());
-        string str1 = data.FileName + ".wgd7";
-        string str2 = string.Format("{0}\\{1}", (object) baseFolderPath, (object) str1);
+        string fileName = data.FileName + ".wgd7";
+        string filePath = string.Format("{0}\\{1}", (object) baseFolderPath, (object) fileName);
         int num = 1;
-        while (File.Exists(str2))
+        while (File.Exists(filePath))
         {
           if (isOverwrite)
           {
-            // On overwrite the original path in str2 is kept unchanged, and the loop ends after
+            // On overwrite the original path in filePath is kept unchanged, and the loop ends after
             // the first existence check.
-            str1 = data.FileName + ".wgd7";
+            fileName = data.FileName + ".wgd7";
             break;
           }
-          str1 = string.Format("{0}({1}){2}", (object) data.FileName, (object) num, (object) ".wgd7");
-          str2 = string.Format("{0}\\{1}", (object) baseFolderPath, (object) str1);
+          fileName = string.Format("{0}({1}){2}", (object) data.FileName, (object) num, (object) ".wgd7");
+          filePath = string.Format("{0}\\{1}", (object) baseFolderPath, (object) fileName);
           ++num;
         }
         try
         {
-          using (StreamWriter streamWriter = new StreamWriter(str2, false, Encoding.UTF8))
+          using (StreamWriter streamWriter = new StreamWriter(filePath, false, Encoding.UTF8))
           {
             foreach (List<string> stringList in stringListList)
             {
-              foreach (string str3 in stringList)
-                streamWriter.WriteLine(str3);
+              foreach (string line in stringList)
+                streamWriter.WriteLine(line);
             }
           }
         }
