@@ -97,28 +97,28 @@ namespace SampleProject.Model.WaveGraphic
       ngFilePath = string.Empty;
       // Only entries marked IsSaveTarget are written. Each one becomes its own file, named from
       // its FileName.
-      foreach (SaveMeasurementDataDialogVm.SaveMeasurementData saveMeasurementData1 in ((IEnumerable<SaveMeasurementDataDialogVm.SaveMeasurementData>) saveMeasurementDatas).Where<SaveMeasurementDataDialogVm.SaveMeasurementData>((Func<SaveMeasurementDataDialogVm.SaveMeasurementData, bool>) (v => v.IsSaveTarget)))
+      foreach (SaveMeasurementDataDialogVm.SaveMeasurementData saveMeasurementData in ((IEnumerable<SaveMeasurementDataDialogVm.SaveMeasurementData>) saveMeasurementDatas).Where<SaveMeasurementDataDialogVm.SaveMeasurementData>((Func<SaveMeasurementDataDialogVm.SaveMeasurementData, bool>) (v => v.IsSaveTarget)))
       {
-        WgdFileIO.Wgd7FileData saveMeasurementData2 = new WgdFileIO.Wgd7FileData();
-        saveMeasurementData2.FileName = saveMeasurementData1.FileName;
-        saveMeasurementData2.WaveData = saveMeasurementData1.WaveGraphicData;
-        saveMeasurementData2.EvaluationValue = 0.0;
-        saveMeasurementData2.EvaluationStartTime = 0.0;
-        saveMeasurementData2.SaveMeasurementData = saveMeasurementData1;
+        WgdFileIO.Wgd7FileData fileData = new WgdFileIO.Wgd7FileData();
+        fileData.FileName = saveMeasurementData.FileName;
+        fileData.WaveData = saveMeasurementData.WaveGraphicData;
+        fileData.EvaluationValue = 0.0;
+        fileData.EvaluationStartTime = 0.0;
+        fileData.SaveMeasurementData = saveMeasurementData;
         bool isSaveRange = false;
         // Index 0 of the graph name list adds no range section. Any higher index writes the view
         // range, colours, bold flags and smoothing of the graph with that tab title.
-        if (saveMeasurementData1.SelectedNameIndex > 0)
+        if (saveMeasurementData.SelectedNameIndex > 0)
           isSaveRange = true;
-        List<List<string>> wgd7File = WgdFileIO.CreateWgd7File(saveMeasurementData1.Amp, saveMeasurementData2, wgd7FileList, isSaveRange);
-        string fileName = saveMeasurementData2.FileName + ".wgd7";
+        List<List<string>> wgd7File = WgdFileIO.CreateWgd7File(saveMeasurementData.Amp, fileData, wgd7FileList, isSaveRange);
+        string fileName = fileData.FileName + ".wgd7";
         string filePath = baseFolderPath + "\\" + fileName;
         // An existing file is never overwritten here. The name gets a counter suffix instead, e.g.
         // "run.wgd7" is taken, so "run(1).wgd7" is tried next, then "run(2).wgd7".
         int num = 1;
         while (File.Exists(filePath))
         {
-          fileName = string.Format("{0}({1}){2}", (object) saveMeasurementData2.FileName, (object) num, (object) ".wgd7");
+          fileName = string.Format("{0}({1}){2}", (object) fileData.FileName, (object) num, (object) ".wgd7");
           filePath = baseFolderPath + "\\" + fileName;
           ++num;
         }
@@ -149,7 +149,7 @@ namespace SampleProject.Model.WaveGraphic
         // to the next target.
         if (!flag && errFileWrite.HResult == -2147024784)
           return flag;
-        saveMeasurementData1.WaveGraphicData.IsSaved = true;
+        saveMeasurementData.WaveGraphicData.IsSaved = true;
       }
       return flag;
     }
