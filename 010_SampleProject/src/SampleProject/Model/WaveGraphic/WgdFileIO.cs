@@ -97,39 +97,39 @@ namespace SampleProject.Model.WaveGraphic
       ngFilePath = string.Empty;
       // Only entries marked IsSaveTarget are written. Each one becomes its own file, named from
       // its FileName.
-      foreach (SaveMeasurementDataDialogVm.SaveMeasurementData saveMeasurementData1 in ((IEnumerable<SaveMeasurementDataDialogVm.SaveMeasurementData>) saveMeasurementDatas).Where<SaveMeasurementDataDialogVm.SaveMeasurementData>((Func<SaveMeasurementDataDialogVm.SaveMeasurementData, bool>) (v => v.IsSaveTarget)))
+      foreach (SaveMeasurementDataDialogVm.SaveMeasurementData saveMeasurementData in ((IEnumerable<SaveMeasurementDataDialogVm.SaveMeasurementData>) saveMeasurementDatas).Where<SaveMeasurementDataDialogVm.SaveMeasurementData>((Func<SaveMeasurementDataDialogVm.SaveMeasurementData, bool>) (v => v.IsSaveTarget)))
       {
-        WgdFileIO.Wgd7FileData saveMeasurementData2 = new WgdFileIO.Wgd7FileData();
-        saveMeasurementData2.FileName = saveMeasurementData1.FileName;
-        saveMeasurementData2.WaveData = saveMeasurementData1.WaveGraphicData;
-        saveMeasurementData2.EvaluationValue = 0.0;
-        saveMeasurementData2.EvaluationStartTime = 0.0;
-        saveMeasurementData2.SaveMeasurementData = saveMeasurementData1;
+        WgdFileIO.Wgd7FileData fileData = new WgdFileIO.Wgd7FileData();
+        fileData.FileName = saveMeasurementData.FileName;
+        fileData.WaveData = saveMeasurementData.WaveGraphicData;
+        fileData.EvaluationValue = 0.0;
+        fileData.EvaluationStartTime = 0.0;
+        fileData.SaveMeasurementData = saveMeasurementData;
         bool isSaveRange = false;
         // Index 0 of the graph name list adds no range section. Any higher index writes the view
         // range, colours, bold flags and smoothing of the graph with that tab title.
-        if (saveMeasurementData1.SelectedNameIndex > 0)
+        if (saveMeasurementData.SelectedNameIndex > 0)
           isSaveRange = true;
-        List<List<string>> wgd7File = WgdFileIO.CreateWgd7File(saveMeasurementData1.Amp, saveMeasurementData2, wgd7FileList, isSaveRange);
-        string str1 = saveMeasurementData2.FileName + ".wgd7";
-        string str2 = baseFolderPath + "\\" + str1;
+        List<List<string>> wgd7File = WgdFileIO.CreateWgd7File(saveMeasurementData.Amp, fileData, wgd7FileList, isSaveRange);
+        string fileName = fileData.FileName + ".wgd7";
+        string filePath = baseFolderPath + "\\" + fileName;
         // An existing file is never overwritten here. The name gets a counter suffix instead, e.g.
         // "run.wgd7" is taken, so "run(1).wgd7" is tried next, then "run(2).wgd7".
         int num = 1;
-        while (File.Exists(str2))
+        while (File.Exists(filePath))
         {
-          str1 = string.Format("{0}({1}){2}", (object) saveMeasurementData2.FileName, (object) num, (object) ".wgd7");
-          str2 = baseFolderPath + "\\" + str1;
+          fileName = string.Format("{0}({1}){2}", (object) fileData.FileName, (object) num, (object) ".wgd7");
+          filePath = baseFolderPath + "\\" + fileName;
           ++num;
         }
         try
         {
-          using (StreamWriter streamWriter = new StreamWriter(str2, false, Encoding.UTF8))
+          using (StreamWriter streamWriter = new StreamWriter(filePath, false, Encoding.UTF8))
           {
             foreach (IEnumerable<string> strings in wgd7File)
             {
-              foreach (string str3 in strings)
-                streamWriter.WriteLine(str3);
+              foreach (string line in strings)
+                streamWriter.WriteLine(line);
             }
           }
         }
@@ -141,7 +141,7 @@ namespace SampleProject.Model.WaveGraphic
           // the caller can list them all. errFileWrite keeps only the most recent exception.
           StringBuilder stringBuilder = new StringBuilder(ngFilePath);
           stringBuilder.Append("\n");
-          stringBuilder.Append(str2);
+          stringBuilder.Append(filePath);
           ngFilePath = stringBuilder.ToString();
         }
         // When a failed write carries this particular HResult, the remaining targets are not
@@ -149,7 +149,7 @@ namespace SampleProject.Model.WaveGraphic
         // to the next target.
         if (!flag && errFileWrite.HResult == -2147024784)
           return flag;
-        saveMeasurementData1.WaveGraphicData.IsSaved = true;
+        saveMeasurementData.WaveGraphicData.IsSaved = true;
       }
       return flag;
     }
@@ -202,30 +202,30 @@ namespace SampleProject.Model.WaveGraphic
         stringListList.Add(WgdFileIO.CreateParameterDataList(data));
         stringListList.Add(WgdFileIO.CreateEvaluationDataList(data));
         stringListList.Add(WgdFileIO.CreateSystemInfoDataList());
-        string str1 = data.FileName + ".wgd7";
-        string str2 = string.Format("{0}\\{1}", (object) baseFolderPath, (object) str1);
+        string fileName = data.FileName + ".wgd7";
+        string filePath = string.Format("{0}\\{1}", (object) baseFolderPath, (object) fileName);
         int num = 1;
-        while (File.Exists(str2))
+        while (File.Exists(filePath))
         {
           if (isOverwrite)
           {
-            // On overwrite the original path in str2 is kept unchanged, and the loop ends after
+            // On overwrite the original path in filePath is kept unchanged, and the loop ends after
             // the first existence check.
-            str1 = data.FileName + ".wgd7";
+            fileName = data.FileName + ".wgd7";
             break;
           }
-          str1 = string.Format("{0}({1}){2}", (object) data.FileName, (object) num, (object) ".wgd7");
-          str2 = string.Format("{0}\\{1}", (object) baseFolderPath, (object) str1);
+          fileName = string.Format("{0}({1}){2}", (object) data.FileName, (object) num, (object) ".wgd7");
+          filePath = string.Format("{0}\\{1}", (object) baseFolderPath, (object) fileName);
           ++num;
         }
         try
         {
-          using (StreamWriter streamWriter = new StreamWriter(str2, false, Encoding.UTF8))
+          using (StreamWriter streamWriter = new StreamWriter(filePath, false, Encoding.UTF8))
           {
             foreach (List<string> stringList in stringListList)
             {
-              foreach (string str3 in stringList)
-                streamWriter.WriteLine(str3);
+              foreach (string line in stringList)
+                streamWriter.WriteLine(line);
             }
           }
         }
@@ -259,16 +259,16 @@ namespace SampleProject.Model.WaveGraphic
       evaluationValue = -10000.0;
       evaluationStartTime = -10000.0;
       waveGraphFileViewState = (WaveGraphFileViewState) null;
-      bool flag1 = WgdFileIO.CheckIsWelvarex6WaveFile(filePath);
-      bool flag2 = WgdFileIO.CheckIsWelvarex7WaveFile(filePath);
+      bool isWelvarex6File = WgdFileIO.CheckIsWelvarex6WaveFile(filePath);
+      bool isWelvarex7File = WgdFileIO.CheckIsWelvarex7WaveFile(filePath);
       // Exactly one of the two extension checks has to match; a path that matches both patterns or
       // neither ends here as AnotherError before the file is opened.
-      if (flag1 == flag2)
+      if (isWelvarex6File == isWelvarex7File)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) ("Extension Errror filePath:" + filePath));
         return FileLoadResult.AnotherError;
       }
-      if (!flag2 && !flag1)
+      if (!isWelvarex7File && !isWelvarex6File)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) ("Welvarex7以外のファイルのため読込エラー filePath:" + filePath));
         return FileLoadResult.NotSupportExtension;
@@ -296,7 +296,7 @@ namespace SampleProject.Model.WaveGraphic
         MotorType motorType = MotorType.Basic;
         // Legacy files carry no MOTOR PRODUCT ID line; their motor type comes from the MODEL line.
         // Current files must have that line, or the load fails with AnotherError.
-        if (flag1)
+        if (isWelvarex6File)
         {
           if (!WgdFileIO.ParseModelSectionForWELVAREX6File(stringList, out productId, out string _, out motorType))
             return string.IsNullOrEmpty(productId) ? FileLoadResult.NotSupportVersion : FileLoadResult.AnotherError;
@@ -310,7 +310,7 @@ namespace SampleProject.Model.WaveGraphic
             return FileLoadResult.AnotherError;
         }
         WaveGraphicParameter parameter = (WaveGraphicParameter) null;
-        if (flag1)
+        if (isWelvarex6File)
         {
           // Legacy .wgc files use the plain "WAVE GRAPH ..." setting headers, while the other
           // legacy extensions use the "WAVE GRAPH STATUS ..." headers.
@@ -328,7 +328,7 @@ namespace SampleProject.Model.WaveGraphic
         WgdFileIO.ParseDateTimeSection(stringList, out DateTime dateTime);
         // Only current-format files carry a trigger timestamp. Legacy files always get 0, and so
         // does a current file that has no timestamp line.
-        ulong timestamp = flag2 ? WgdFileIO.ParseDateTimestamp(stringList) : 0UL;
+        ulong timestamp = isWelvarex7File ? WgdFileIO.ParseDateTimestamp(stringList) : 0UL;
         loadWaveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.File, 0, Path.GetFileName(filePath), dateTime, timestamp, productId)
         {
           WaveGraphicParameter = parameter
@@ -341,7 +341,7 @@ namespace SampleProject.Model.WaveGraphic
         // Preset parsing never fails the load. Bad or incomplete presets just leave presetSettings
         // empty or shorter.
         WgdFileIO.ParsePresetSettingSection(stringList, fileVersion, productId, filePath, out presetSettings);
-        if (flag1)
+        if (isWelvarex6File)
         {
           // A failed data or parameter section leaves DataList or Parameters at whatever the
           // constructor set, and the load still returns Success.
@@ -350,14 +350,14 @@ namespace SampleProject.Model.WaveGraphic
         }
         else if (WgdFileIO.ParseWaveGraphDataSectionWELVAREX7File(stringList, productId, parameter, out Dictionary<ushort, List<WaveGraphicMeasurementGraphItem.MeasurementData>> waveDatas))
           loadWaveGraphicData.DataList = waveDatas;
-        if (flag1)
+        if (isWelvarex6File)
         {
           if (WgdFileIO.ParseParameterSectionWELVAREX6File(stringList, productId, out List<WaveGraphicData.LightParameter> lightParameters))
             loadWaveGraphicData.Parameters = lightParameters;
         }
         else if (WgdFileIO.ParseParameterSectionWELVAREX7File(stringList, productId, fileVersion, motorType, out List<WaveGraphicData.LightParameter> lightParameters))
           loadWaveGraphicData.Parameters = lightParameters;
-        if (flag1)
+        if (isWelvarex6File)
         {
           WaveGraphicMeasurementGraphItem.AxisRangeInfo xRangeInfo1;
           List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfoList;
@@ -379,7 +379,7 @@ namespace SampleProject.Model.WaveGraphic
         }
         // The evaluation values exist only in current-format files. When the line is absent or
         // does not parse, the -10000 default set at the start stays in place.
-        if (flag2)
+        if (isWelvarex7File)
         {
           string input1 = ((IEnumerable<string>) stringList).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusEvaluationValue))).FirstOrDefault<string>();
           if (input1 != null)
