@@ -694,10 +694,8 @@ namespace MotorAutoSetup.Model
         {
             // Every selected series is removed first, then the graph is updated, then the series
             // are added back. Reversing this order would leave stale series on the graph.
-            int index = -1;
             foreach (var column in ColumnDataSourceList)
             {
-                index++;
                 // Here selectGridNum is set to the wave index used by RefreshGraph.
                 selectGridNum = column.MASFileData.WaveGraphics.Index;
                 if (column.IsSelected)
@@ -706,10 +704,8 @@ namespace MotorAutoSetup.Model
                 }
             }
             UpdateGraphDataEventHandler?.Invoke();
-            index = -1;
             foreach (var column in ColumnDataSourceList)
             {
-                index++;
                 selectGridNum = column.MASFileData.WaveGraphics.Index;
                 // The column that stands for the live connection is skipped when series are added
                 // back.
