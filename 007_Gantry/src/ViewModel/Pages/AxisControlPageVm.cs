@@ -5,7 +5,6 @@ using Minas6Tools.Drivers;
 using SolveRex;
 using SolveRex.ViewModel;
 using System;
-using System.Linq.Expressions;
 using System.Threading;
 using System.Threading.Tasks;
 using System.Windows;
@@ -179,8 +178,8 @@ namespace Gantry.ViewModel.Pages
         /// </summary>
         public void RefreshControlAvailability()
         {
-            OnPropertyChanged((Expression<Func<IComm>>)(() => Device));
-            OnPropertyChanged((Expression<Func<IComm>>)(() => DeviceY2));
+            OnPropertyChanged(() => Device);
+            OnPropertyChanged(() => DeviceY2);
             OnPropertyChanged(() => Position);
             AbsolutePositioningPage.RefreshControlAvailability();
             if (Application.Current?.Dispatcher == null || Application.Current.Dispatcher.CheckAccess())
