@@ -4,7 +4,6 @@ namespace Gantry.ViewModel.Pages
 {
     using System;
     using System.IO.Ports;
-    using System.Linq.Expressions;
     using System.Windows;
     using SolveRex.ViewModel;
     using Microsoft.Win32;
@@ -43,7 +42,7 @@ namespace Gantry.ViewModel.Pages
                 this.OnPropertyChanged(() => this.AccelerationValue);
                 this.OnPropertyChanged(() => this.DecelerationValue);
                 this.OnPropertyChanged(() => this.AbsolutePositionValue);
-                this.OnPropertyChanged((Expression<Func<IComm>>)(() => this.Device));
+                this.OnPropertyChanged(() => this.Device);
                 this.OnPropertyChanged(() => this.SpeedValueY2);
                 this.OnPropertyChanged(() => this.AccelerationValueY2);
                 this.OnPropertyChanged(() => this.DecelerationValueY2);
@@ -211,8 +210,8 @@ namespace Gantry.ViewModel.Pages
         /// </summary>
         public void RefreshControlAvailability()
         {
-            this.OnPropertyChanged((Expression<Func<IComm>>)(() => this.Device));
-            this.OnPropertyChanged((Expression<Func<IComm>>)(() => this.DeviceY2));
+            this.OnPropertyChanged(() => this.Device);
+            this.OnPropertyChanged(() => this.DeviceY2);
         }
     }
 }
