@@ -214,18 +214,18 @@ namespace SampleProject.Model.Device
 			}
 			else if (maxMotorCount > 1 && base.Childs.Count < maxMotorCount)
 			{
-				int num = maxMotorCount - base.Childs.Count;
-				for (int i = 1; i <= num; i++)
+				int missingMotorCount = maxMotorCount - base.Childs.Count;
+				for (int i = 1; i <= missingMotorCount; i++)
 				{
-					A7Motor a7Motor2 = new A7Motor(base.Comm, this.Parameters);
-					if (!a7Motor2.UpdateForOnline())
+					A7Motor axisMotor = new A7Motor(base.Comm, this.Parameters);
+					if (!axisMotor.UpdateForOnline())
 					{
 						P7Log.Print(P7LogTypes.Abnormal, string.Format("モータ{0}の初期化エラー", i), 1);
 					}
 					else
 					{
-						a7Motor2.AxisNo = (byte)i;
-						base.Childs.Add(a7Motor2);
+						axisMotor.AxisNo = (byte)i;
+						base.Childs.Add(axisMotor);
 					}
 				}
 			}
@@ -277,18 +277,18 @@ namespace SampleProject.Model.Device
 				}
 				else if (maxMotorCount > 1 && base.Childs.Count < maxMotorCount)
 				{
-					int num = maxMotorCount - base.Childs.Count;
-					for (int i = 1; i <= num; i++)
+					int missingMotorCount = maxMotorCount - base.Childs.Count;
+					for (int i = 1; i <= missingMotorCount; i++)
 					{
-						A7Motor a7Motor2 = new A7Motor(base.Comm, this.Parameters);
-						if (!a7Motor2.UpdateForOnline())
+						A7Motor axisMotor = new A7Motor(base.Comm, this.Parameters);
+						if (!axisMotor.UpdateForOnline())
 						{
 							P7Log.Print(P7LogTypes.Abnormal, string.Format("モータ{0}の初期化エラー", i), 1);
 						}
 						else
 						{
-							a7Motor2.AxisNo = (byte)i;
-							base.Childs.Add(a7Motor2);
+							axisMotor.AxisNo = (byte)i;
+							base.Childs.Add(axisMotor);
 						}
 					}
 				}
@@ -328,14 +328,14 @@ namespace SampleProject.Model.Device
 				}
 				else
 				{
-					Motor.MotorType motorType2;
-					if (!Enum.TryParse<Motor.MotorType>(motorType, out motorType2))
+					Motor.MotorType parsedMotorType;
+					if (!Enum.TryParse<Motor.MotorType>(motorType, out parsedMotorType))
 					{
 						return false;
 					}
-					if (Enum.IsDefined(typeof(Motor.MotorType), motorType2))
+					if (Enum.IsDefined(typeof(Motor.MotorType), parsedMotorType))
 					{
-						base.SetWaveGraphicItemsDB(motorType2);
+						base.SetWaveGraphicItemsDB(parsedMotorType);
 					}
 					else
 					{
@@ -360,27 +360,27 @@ namespace SampleProject.Model.Device
 			}
 			else
 			{
-				List<Parameter> parameterDB2 = WelvarexManager.Instance.GetParameterDB(this.ProductNo);
-				List<Parameter> list;
-				if (parameterDB2 == null)
+				List<Parameter> parameterDB = WelvarexManager.Instance.GetParameterDB(this.ProductNo);
+				List<Parameter> childParameters;
+				if (parameterDB == null)
 				{
 					return false;
 				}
 				else
 				{
-					list = (from p in parameterDB2
+					childParameters = (from p in parameterDB
 					where p.ParentId > 0
 					select p).ToList<Parameter>();
 				}
-				List<Parameter> list2 = list;
-				using (List<Parameter>.Enumerator enumerator = list2.GetEnumerator())
+				List<Parameter> childParameterList = childParameters;
+				using (List<Parameter>.Enumerator enumerator = childParameterList.GetEnumerator())
 				{
 					while (enumerator.MoveNext())
 					{
-						Parameter p2 = enumerator.Current;
-						if (!this.Parameters.Any((Parameter x) => x.Id == p2.Id))
+						Parameter childParameter = enumerator.Current;
+						if (!this.Parameters.Any((Parameter x) => x.Id == childParameter.Id))
 						{
-							this.Parameters.Add(p2);
+							this.Parameters.Add(childParameter);
 						}
 					}
 				}
@@ -412,18 +412,18 @@ namespace SampleProject.Model.Device
 			}
 			else if (maxMotorCount > 1 && base.Childs.Count < maxMotorCount)
 			{
-				int num = maxMotorCount - base.Childs.Count;
-				for (int i = 1; i <= num; i++)
+				int missingMotorCount = maxMotorCount - base.Childs.Count;
+				for (int i = 1; i <= missingMotorCount; i++)
 				{
-					A7Motor a7Motor2 = new A7Motor(null, this.Parameters);
-					if (!a7Motor2.UpdateForOffline(string.Empty, string.Empty, string.Empty, null, "", false))
+					A7Motor axisMotor = new A7Motor(null, this.Parameters);
+					if (!axisMotor.UpdateForOffline(string.Empty, string.Empty, string.Empty, null, "", false))
 					{
 						P7Log.Print(P7LogTypes.Abnormal, string.Format("モータ{0}の初期化エラー", i), 1);
 					}
 					else
 					{
-						a7Motor2.AxisNo = (byte)i;
-						base.Childs.Add(a7Motor2);
+						axisMotor.AxisNo = (byte)i;
+						base.Childs.Add(axisMotor);
 					}
 				}
 			}
