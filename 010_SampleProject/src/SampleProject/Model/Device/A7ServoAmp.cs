@@ -372,8 +372,7 @@ namespace SampleProject.Model.Device
 					where p.ParentId > 0
 					select p).ToList<Parameter>();
 				}
-				List<Parameter> childParameterList = childParameters;
-				using (List<Parameter>.Enumerator enumerator = childParameterList.GetEnumerator())
+				using (List<Parameter>.Enumerator enumerator = childParameters.GetEnumerator())
 				{
 					while (enumerator.MoveNext())
 					{
