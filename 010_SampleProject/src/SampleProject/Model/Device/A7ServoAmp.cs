@@ -734,25 +734,25 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		public override bool CanBootBatteryRefresh()
 		{
-			bool flag = true;
-			flag &= this.Childs[0].IsOnline;
-			bool flag2 = false;
-			if (this.HasAlarm(ref flag2))
+			bool canBoot = true;
+			canBoot &= this.Childs[0].IsOnline;
+			bool hasAlarm = false;
+			if (this.HasAlarm(ref hasAlarm))
 			{
 				if (this.AlarmAndWarnings.AlarmList[0].AlarmNoMain == 21 && this.AlarmAndWarnings.AlarmList[0].AlarmNoSub == 0)
 				{
-					flag = false;
+					canBoot = false;
 				}
 				else if ((this.AlarmAndWarnings.SimultaneousAlarmList[4].SoftErr & 64) > 0 || (this.AlarmAndWarnings.SimultaneousAlarmList[4].SoftErr & 32) > 0 || (this.AlarmAndWarnings.SimultaneousAlarmList[0].HardErr & 8) > 0)
 				{
-					flag = false;
+					canBoot = false;
 				}
 			}
 			else
 			{
-				flag = false;
+				canBoot = false;
 			}
-			return flag;
+			return canBoot;
 		}
 
 		public override bool IsForceOutput()
