@@ -905,7 +905,7 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		public override bool GetTotalFftData(FrequencyData frequencyData, out FftErrorFactor fftErrorFactor)
 		{
-			FftDataType[] array = new FftDataType[]
+			FftDataType[] dataTypes = new FftDataType[]
 			{
 				FftDataType.Input,
 				FftDataType.Output1,
@@ -913,17 +913,17 @@ namespace SampleProject.Model.Device
 				FftDataType.Phase1
 			};
 			fftErrorFactor = FftErrorFactor.ConnectionFaildError;
-			byte b = 0;
-			while ((int)b < array.Count<FftDataType>())
+			byte typeIndex = 0;
+			while ((int)typeIndex < dataTypes.Count<FftDataType>())
 			{
 				List<int> resultData;
 				List<double> resultDoubleData;
 				List<short> resultShortData;
-				if (!this.ReadFftData(array[(int)b], out resultData, out resultDoubleData, out resultShortData, out fftErrorFactor))
+				if (!this.ReadFftData(dataTypes[(int)typeIndex], out resultData, out resultDoubleData, out resultShortData, out fftErrorFactor))
 				{
 					return false;
 				}
-				switch (array[(int)b])
+				switch (dataTypes[(int)typeIndex])
 				{
 				case FftDataType.Input:
 					frequencyData.InputDataList = resultData;
@@ -938,7 +938,7 @@ namespace SampleProject.Model.Device
 					frequencyData.Phase1List = resultDoubleData;
 					break;
 				}
-				b += 1;
+				typeIndex += 1;
 			}
 			try
 			{
@@ -965,7 +965,7 @@ namespace SampleProject.Model.Device
 
 		public override bool A7TuningGetTotalFftData(FrequencyData frequencyData, out FftErrorFactor fftErrorFactor)
 		{
-			FftDataType[] array = new FftDataType[]
+			FftDataType[] dataTypes = new FftDataType[]
 			{
 				FftDataType.TuningFrequency,
 				FftDataType.TuningGain,
@@ -973,17 +973,17 @@ namespace SampleProject.Model.Device
 				FftDataType.DataNo
 			};
 			fftErrorFactor = FftErrorFactor.ConnectionFaildError;
-			byte b = 0;
-			while ((int)b < array.Count<FftDataType>())
+			byte typeIndex = 0;
+			while ((int)typeIndex < dataTypes.Count<FftDataType>())
 			{
 				List<int> resultData;
 				List<double> resultDoubleData;
 				List<short> resultShortData;
-				if (!this.ReadFftData(array[(int)b], out resultData, out resultDoubleData, out resultShortData, out fftErrorFactor))
+				if (!this.ReadFftData(dataTypes[(int)typeIndex], out resultData, out resultDoubleData, out resultShortData, out fftErrorFactor))
 				{
 					return false;
 				}
-				FftDataType fftDataType = array[(int)b];
+				FftDataType fftDataType = dataTypes[(int)typeIndex];
 				if (fftDataType != FftDataType.TuningFrequency)
 				{
 					if (fftDataType != FftDataType.TuningGain)
@@ -997,18 +997,18 @@ namespace SampleProject.Model.Device
 								// anti-resonance indices. These are 1-based into FreqList, and
 								// pairs out of range are skipped. FreqList, gain and phase must
 								// already be loaded, which the array order ensures.
-								IEnumerable<short> first = resultShortData.Take(20);
-								IEnumerable<short> second = resultShortData.Skip(20).Take(20);
-								IEnumerable<Tuple<short, short>> enumerable = first.Zip(second, (short r, short a) => Tuple.Create<short, short>(r, a));
-								int num = 1;
-								foreach (Tuple<short, short> tuple in enumerable)
+								IEnumerable<short> resonanceIndices = resultShortData.Take(20);
+								IEnumerable<short> antiresonanceIndices = resultShortData.Skip(20).Take(20);
+								IEnumerable<Tuple<short, short>> indexPairs = resonanceIndices.Zip(antiresonanceIndices, (short r, short a) => Tuple.Create<short, short>(r, a));
+								int resonanceNo = 1;
+								foreach (Tuple<short, short> tuple in indexPairs)
 								{
 									if (tuple.Item1 >= 1 && (int)tuple.Item1 <= frequencyData.FreqList.Count<double>() && tuple.Item2 >= 1 && (int)tuple.Item2 <= frequencyData.FreqList.Count<double>())
 									{
 										FrequencyData.MeasurementData resonanceMeasurementData = new FrequencyData.MeasurementData(frequencyData.FreqList[(int)(tuple.Item1 - 1)], frequencyData.Gain1List[(int)(tuple.Item1 - 1)], frequencyData.Phase1List[(int)(tuple.Item1 - 1)]);
 										FrequencyData.MeasurementData antiresonanceMeasurementData = new FrequencyData.MeasurementData(frequencyData.FreqList[(int)(tuple.Item2 - 1)], frequencyData.Gain1List[(int)(tuple.Item2 - 1)], frequencyData.Phase1List[(int)(tuple.Item2 - 1)]);
-										frequencyData.ResonanceDatas.Add(new FrequencyData.ResonanceData(num, resonanceMeasurementData, antiresonanceMeasurementData));
-										num++;
+										frequencyData.ResonanceDatas.Add(new FrequencyData.ResonanceData(resonanceNo, resonanceMeasurementData, antiresonanceMeasurementData));
+										resonanceNo++;
 									}
 								}
 							}
@@ -1027,7 +1027,7 @@ namespace SampleProject.Model.Device
 				{
 					frequencyData.FreqList = resultDoubleData;
 				}
-				b += 1;
+				typeIndex += 1;
 			}
 			try
 			{
@@ -1066,40 +1066,40 @@ namespace SampleProject.Model.Device
 			{
 				return false;
 			}
-			int num = 0;
-			bool flag = SeriesInfo.Instance.IsFamilyC7(this.ProductNo);
-			double num2 = 0.0;
+			int receivedDataCount = 0;
+			bool isFamilyC7 = SeriesInfo.Instance.IsFamilyC7(this.ProductNo);
+			double expectedDataCount = 0.0;
 			switch (type)
 			{
 			case FftDataType.Input:
 			case FftDataType.Output1:
-				num2 = 4096.0;
+				expectedDataCount = 4096.0;
 				break;
 			case FftDataType.Gain1:
 			case FftDataType.Phase1:
 				if (this.FrequencyParameter.MeasurementMode == 10)
 				{
-					num2 = (flag ? 2100.0 : 2356.0);
+					expectedDataCount = (isFamilyC7 ? 2100.0 : 2356.0);
 				}
 				else
 				{
-					num2 = 2048.0;
+					expectedDataCount = 2048.0;
 				}
 				break;
 			case FftDataType.TuningFrequency:
 			case FftDataType.TuningGain:
 			case FftDataType.TuningPhase:
-				num2 = (flag ? 2100.0 : 2356.0);
+				expectedDataCount = (isFamilyC7 ? 2100.0 : 2356.0);
 				break;
 			case FftDataType.DataNo:
-				num2 = 64.0;
+				expectedDataCount = 64.0;
 				break;
 			}
-			double num3 = 64.0;
-			int num4 = (int)Math.Ceiling(num2 / num3);
-			for (byte b = 0; b < (byte)num4; b += 1)
+			double dataNumPerBlock = 64.0;
+			int blockCount = (int)Math.Ceiling(expectedDataCount / dataNumPerBlock);
+			for (byte blockNo = 0; blockNo < (byte)blockCount; blockNo += 1)
 			{
-				ComReadA7ExtendFFTData comReadA7ExtendFFTData = new ComReadA7ExtendFFTData(type, b);
+				ComReadA7ExtendFFTData comReadA7ExtendFFTData = new ComReadA7ExtendFFTData(type, blockNo);
 				// Torque saturation still delivers data, so it only sets a warning factor. A servo
 				// alarm aborts the read even when the command succeeded.
 				if ((base.Comm == null || !base.Comm.SendCommand(comReadA7ExtendFFTData)) && !comReadA7ExtendFFTData.ResultIsTorqueSaturationError)
@@ -1119,7 +1119,7 @@ namespace SampleProject.Model.Device
 				{
 					fftErrorFactor = FftErrorFactor.TorqueSaturationError;
 				}
-				num += comReadA7ExtendFFTData.DataNum;
+				receivedDataCount += comReadA7ExtendFFTData.DataNum;
 				switch (type)
 				{
 				case FftDataType.Input:
@@ -1141,9 +1141,9 @@ namespace SampleProject.Model.Device
 			}
 			// The last block is padded, so double data is cut back to the count the device
 			// reported.
-			if ((type == FftDataType.Gain1 || type == FftDataType.Phase1 || type == FftDataType.TuningGain || type == FftDataType.TuningPhase || type == FftDataType.TuningFrequency) && num < resultDoubleData.Count)
+			if ((type == FftDataType.Gain1 || type == FftDataType.Phase1 || type == FftDataType.TuningGain || type == FftDataType.TuningPhase || type == FftDataType.TuningFrequency) && receivedDataCount < resultDoubleData.Count)
 			{
-				resultDoubleData.RemoveRange(num, resultDoubleData.Count - num);
+				resultDoubleData.RemoveRange(receivedDataCount, resultDoubleData.Count - receivedDataCount);
 			}
 			// Torque saturation survives as the result factor even though the call returns true.
 			if (fftErrorFactor != FftErrorFactor.TorqueSaturationError)
@@ -1164,11 +1164,11 @@ namespace SampleProject.Model.Device
 			{
 				return true;
 			}
-			int num = this.FrequencyParameter.InputSignal1AmplitudeValue + Math.Abs(this.FrequencyParameter.InputSignal1OffsetValue);
-			if (num >= (int)this.FrequencyParameter.AmplitudeOffsetMax)
+			int amplitudePlusOffset = this.FrequencyParameter.InputSignal1AmplitudeValue + Math.Abs(this.FrequencyParameter.InputSignal1OffsetValue);
+			if (amplitudePlusOffset >= (int)this.FrequencyParameter.AmplitudeOffsetMax)
 			{
 				errorMessage = string.Format(Resources.MsgErrFftCondition, this.FrequencyParameter.AmplitudeOffsetMax);
-				P7Log.Print(P7LogTypes.Abnormal, string.Format("測定モード速度閉ループ特性、測定設定エラー 振幅＋オフセット絶対値{0}以上 v:{1}", this.FrequencyParameter.AmplitudeOffsetMax, num), 1);
+				P7Log.Print(P7LogTypes.Abnormal, string.Format("測定モード速度閉ループ特性、測定設定エラー 振幅＋オフセット絶対値{0}以上 v:{1}", this.FrequencyParameter.AmplitudeOffsetMax, amplitudePlusOffset), 1);
 				return false;
 			}
 			return true;
