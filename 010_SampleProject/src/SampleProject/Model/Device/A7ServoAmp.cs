@@ -1005,8 +1005,8 @@ namespace SampleProject.Model.Device
 								{
 									if (tuple.Item1 >= 1 && (int)tuple.Item1 <= frequencyData.FreqList.Count<double>() && tuple.Item2 >= 1 && (int)tuple.Item2 <= frequencyData.FreqList.Count<double>())
 									{
-										FrequencyData.MeasurementData resonanceMeasurementData = new FrequencyData.MeasurementData(frequencyData.FreqList[(int)(tuple.Item1 - 1)], frequencyData.Gain1List[(int)(tuple.Item1 - 1)], frequencyData.Phase1List[(int)(tuple.Item1 - 1)]);
-										FrequencyData.MeasurementData antiresonanceMeasurementData = new FrequencyData.MeasurementData(frequencyData.FreqList[(int)(tuple.Item2 - 1)], frequencyData.Gain1List[(int)(tuple.Item2 - 1)], frequencyData.Phase1List[(int)(tuple.Item2 - 1)]);
+										FrequencyData.MeasurementData resonanceMeasurementData = new FrequencyData.MeasurementData(frequencyData.FreqList[tuple.Item1 - 1], frequencyData.Gain1List[tuple.Item1 - 1], frequencyData.Phase1List[tuple.Item1 - 1]);
+										FrequencyData.MeasurementData antiresonanceMeasurementData = new FrequencyData.MeasurementData(frequencyData.FreqList[tuple.Item2 - 1], frequencyData.Gain1List[tuple.Item2 - 1], frequencyData.Phase1List[tuple.Item2 - 1]);
 										frequencyData.ResonanceDatas.Add(new FrequencyData.ResonanceData(resonanceNo, resonanceMeasurementData, antiresonanceMeasurementData));
 										resonanceNo++;
 									}
@@ -1165,7 +1165,7 @@ namespace SampleProject.Model.Device
 				return true;
 			}
 			int amplitudePlusOffset = this.FrequencyParameter.InputSignal1AmplitudeValue + Math.Abs(this.FrequencyParameter.InputSignal1OffsetValue);
-			if (amplitudePlusOffset >= (int)this.FrequencyParameter.AmplitudeOffsetMax)
+			if (amplitudePlusOffset >= this.FrequencyParameter.AmplitudeOffsetMax)
 			{
 				errorMessage = string.Format(Resources.MsgErrFftCondition, this.FrequencyParameter.AmplitudeOffsetMax);
 				P7Log.Print(P7LogTypes.Abnormal, string.Format("測定モード速度閉ループ特性、測定設定エラー 振幅＋オフセット絶対値{0}以上 v:{1}", this.FrequencyParameter.AmplitudeOffsetMax, amplitudePlusOffset), 1);
