@@ -1190,41 +1190,41 @@ namespace SampleProject.Model.Device
 			WaveGraphItem waveGraphItem = (from x in WelvarexManager.Instance.GetWaveGraphItemDB(this.ProductNo, Motor.MotorType.Basic)
 			where x.Id == this.WaveGraphicParameter.MeasurementParameter.Channels[(int)channel]
 			select x).FirstOrDefault<WaveGraphItem>();
-			byte b;
-			bool flag = true;
+			byte blockCount;
+			bool is16bit = true;
 			if (waveGraphItem == null)
 			{
-				b = (byte)(this.WaveGraphicParameter.SamplingDataNum / 128L);
+				blockCount = (byte)(this.WaveGraphicParameter.SamplingDataNum / 128L);
 			}
 			else
 			{
-				flag = (waveGraphItem.Size <= 16);
-				if (flag)
+				is16bit = (waveGraphItem.Size <= 16);
+				if (is16bit)
 				{
-					b = (byte)(this.WaveGraphicParameter.SamplingDataNum / 128L);
+					blockCount = (byte)(this.WaveGraphicParameter.SamplingDataNum / 128L);
 				}
 				else
 				{
-					b = (byte)(this.WaveGraphicParameter.SamplingDataNum / 64L);
+					blockCount = (byte)(this.WaveGraphicParameter.SamplingDataNum / 64L);
 				}
 			}
-			for (byte b2 = 0; b2 < b; b2 += 1)
+			for (byte blockNo = 0; blockNo < blockCount; blockNo += 1)
 			{
-				ComA7WaveGraphicSplitReading cmd = new ComA7WaveGraphicSplitReading(b2, channel, flag);
+				ComA7WaveGraphicSplitReading cmd = new ComA7WaveGraphicSplitReading(blockNo, channel, is16bit);
 				MockCom mockCom = base.Comm as MockCom;
 				if (mockCom != null)
 				{
-					bool flag2;
+					bool isSent;
 					if (base.Comm != null)
 					{
-						flag2 = base.Comm.SendCommand(cmd);
+						isSent = base.Comm.SendCommand(cmd);
 					}
 					else
 					{
-						flag2 = false;
+						isSent = false;
 					}
 					errorCode = cmd.ErrorResultCode;
-					if (!flag2)
+					if (!isSent)
 					{
 						return false;
 					}
@@ -1263,15 +1263,15 @@ namespace SampleProject.Model.Device
 				for (int i = 0; i < cmd.ResultData.Length; i++)
 				{
 					// Each block fills its own slice. Block b starts at b times the block length.
-					resultData[(int)b2 * cmd.ResultData.Length + i] = cmd.ResultData[i];
+					resultData[(int)blockNo * cmd.ResultData.Length + i] = cmd.ResultData[i];
 				}
 			}
 			// Mock devices with a moving start trigger must be told the channel was read, or the
 			// mock keeps the trigger pending.
-			MockCom mockCom2 = base.Comm as MockCom;
-			if (mockCom2 != null)
+			MockCom mockDeviceCom = base.Comm as MockCom;
+			if (mockDeviceCom != null)
 			{
-				CyleVik.Device mockDevice = MockManager.Instance.GetMockDevice(mockCom2.ProductNo, mockCom2.SerialNo);
+				CyleVik.Device mockDevice = MockManager.Instance.GetMockDevice(mockDeviceCom.ProductNo, mockDeviceCom.SerialNo);
 				if (mockDevice != null && mockDevice.IsUseMovingStartTrigger)
 				{
 					mockDevice.SetWaveTriggerReadedFlag(channel);
