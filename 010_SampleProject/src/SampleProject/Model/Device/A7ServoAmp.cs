@@ -1235,7 +1235,7 @@ namespace SampleProject.Model.Device
 				}
 				else
 				{
-					bool flag3 = base.Comm != null && base.Comm.SendCommandForGetMotorError(cmd);
+					base.Comm?.SendCommandForGetMotorError(cmd);
 					errorCode = cmd.ErrorResultCode;
 					if (base.Comm == null || (cmd.Result != CommandResultTypes.OK && cmd.Result != CommandResultTypes.ErrorResponse))
 					{
