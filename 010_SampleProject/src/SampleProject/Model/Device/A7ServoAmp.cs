@@ -1194,14 +1194,14 @@ namespace SampleProject.Model.Device
 			bool is16bit = true;
 			if (waveGraphItem == null)
 			{
-				blockCount = (byte)(this.WaveGraphicParameter.SamplingDataNum / 128L);
+				blockCount = (byte)(this.WaveGraphicParameter.SamplingDataNum / ComA7WaveGraphicSplitReading.DataBytes);
 			}
 			else
 			{
 				is16bit = (waveGraphItem.Size <= 16);
 				if (is16bit)
 				{
-					blockCount = (byte)(this.WaveGraphicParameter.SamplingDataNum / 128L);
+					blockCount = (byte)(this.WaveGraphicParameter.SamplingDataNum / ComA7WaveGraphicSplitReading.DataBytes);
 				}
 				else
 				{
