@@ -1393,43 +1393,43 @@ namespace SampleProject.Model.Device
 			{
 				return false;
 			}
-			int[,] array = new int[waveGraphicParameter.MeasurementParameter.ChNum, (int)waveGraphicParameter.SamplingDataNum];
-			ulong num = 0UL;
-			for (byte b = 0; b < (byte)array.GetLength(0); b += 1)
+			int[,] channelData = new int[waveGraphicParameter.MeasurementParameter.ChNum, (int)waveGraphicParameter.SamplingDataNum];
+			ulong timeStamp = 0UL;
+			for (byte channel = 0; channel < (byte)channelData.GetLength(0); channel += 1)
 			{
-				if (waveGraphicParameter.MeasurementParameter.IsUsed(b))
+				if (waveGraphicParameter.MeasurementParameter.IsUsed(channel))
 				{
-					int[] array2;
-					byte b2;
-					if (!this.SplitReadingWaveGraphic(b, out num, out array2, out b2) || b2 != 0)
+					int[] readData;
+					byte errorCode;
+					if (!this.SplitReadingWaveGraphic(channel, out timeStamp, out readData, out errorCode) || errorCode != 0)
 					{
 						return false;
 					}
-					for (int i = 0; i < array2.Length; i++)
+					for (int i = 0; i < readData.Length; i++)
 					{
-						array[(int)b, i] = array2[i];
+						channelData[(int)channel, i] = readData[i];
 					}
 				}
 			}
-			WaveGraphicData waveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.Measurement, 0, this.DisplayName, DateTime.Now, num, this.ProductNo, this.SequenceNo);
-			for (byte b3 = 0; b3 < waveGraphicParameter.MeasurementParameter.ChNum; b3 += 1)
+			WaveGraphicData waveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.Measurement, 0, this.DisplayName, DateTime.Now, timeStamp, this.ProductNo, this.SequenceNo);
+			for (byte channel = 0; channel < waveGraphicParameter.MeasurementParameter.ChNum; channel += 1)
 			{
 				List<WaveGraphItem> waveGraphItemDB = WelvarexManager.Instance.GetWaveGraphItemDB(this.ProductNo, Motor.MotorType.Basic);
 				if (waveGraphItemDB != null)
 				{
-					ushort num2 = waveGraphicParameter.MeasurementParameter.Channels[(int)b3];
-					if (num2 != 255)
+					ushort waveItemId = waveGraphicParameter.MeasurementParameter.Channels[(int)channel];
+					if (waveItemId != 255)
 					{
-						waveGraphicData.DataList.Add(num2, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
+						waveGraphicData.DataList.Add(waveItemId, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
 						double scaling;
-						if (num2 == 60)
+						if (waveItemId == 60)
 						{
 							scaling = 1.0;
 						}
 						else
 						{
 							WaveGraphItem waveGraphItem = (from x in waveGraphItemDB
-							where x.Id == (int)num2
+							where x.Id == (int)waveItemId
 							select x).FirstOrDefault<WaveGraphItem>();
 							if (waveGraphItem == null)
 							{
@@ -1437,30 +1437,30 @@ namespace SampleProject.Model.Device
 							}
 							scaling = (double)waveGraphItem.Scaling;
 						}
-						double num3 = waveGraphicParameter.BootParameter.SamplingCycle / 1000.0 / 1000.0;
-						double num4 = 0.0;
-						for (int j = 0; j < array.GetLength(1); j++)
+						double timeStep = waveGraphicParameter.BootParameter.SamplingCycle / 1000.0 / 1000.0;
+						double time = 0.0;
+						for (int j = 0; j < channelData.GetLength(1); j++)
 						{
-							WaveGraphicMeasurementGraphItem.MeasurementData item2 = new WaveGraphicMeasurementGraphItem.MeasurementData
+							WaveGraphicMeasurementGraphItem.MeasurementData measurementPoint = new WaveGraphicMeasurementGraphItem.MeasurementData
 							{
-								Time = num4,
-								Value = (double)array[(int)b3, j] * scaling
+								Time = time,
+								Value = (double)channelData[(int)channel, j] * scaling
 							};
-							waveGraphicData.DataList[num2].Add(item2);
-							num4 += num3;
+							waveGraphicData.DataList[waveItemId].Add(measurementPoint);
+							time += timeStep;
 						}
 					}
 				}
 			}
 			waveGraphicData.WaveGraphicParameter = new WaveGraphicParameter(waveGraphicParameter);
-			int num5 = 1;
-			foreach (WaveGraphicData waveGraphicData2 in this.WaveGraphicDataList.Reverse<WaveGraphicData>())
+			int position = 1;
+			foreach (WaveGraphicData existingData in this.WaveGraphicDataList.Reverse<WaveGraphicData>())
 			{
-				if (waveGraphicData2.Index >= num5++)
+				if (existingData.Index >= position++)
 				{
 					break;
 				}
-				waveGraphicData2.Index++;
+				existingData.Index++;
 			}
 			this.WaveGraphicDataList.Add(waveGraphicData);
 			return true;
@@ -1573,27 +1573,27 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		protected override void GetWaveGraphicData(object sender, PollingEventArgs arg)
 		{
-			int[,] array = new int[base.WaveGraphicParameter.MeasurementParameter.ChNum, (int)base.WaveGraphicParameter.SamplingDataNum];
-			bool flag = true;
-			bool flag2 = false;
-			ulong num = 0UL;
-			for (byte b = 0; b < (byte)array.GetLength(0); b += 1)
+			int[,] channelData = new int[base.WaveGraphicParameter.MeasurementParameter.ChNum, (int)base.WaveGraphicParameter.SamplingDataNum];
+			bool isReadOk = true;
+			bool isPending = false;
+			ulong timeStamp = 0UL;
+			for (byte channel = 0; channel < (byte)channelData.GetLength(0); channel += 1)
 			{
-				if (base.WaveGraphicParameter.MeasurementParameter.IsUsed(b))
+				if (base.WaveGraphicParameter.MeasurementParameter.IsUsed(channel))
 				{
-					int[] array2;
-					byte b2;
-					bool flag3 = this.SplitReadingWaveGraphic(b, out num, out array2, out b2);
-					if (flag3 && ((b2 & 1) != 0 || (b2 & 4) != 0))
+					int[] readData;
+					byte errorCode;
+					bool isRead = this.SplitReadingWaveGraphic(channel, out timeStamp, out readData, out errorCode);
+					if (isRead && ((errorCode & 1) != 0 || (errorCode & 4) != 0))
 					{
-						flag = true;
-						flag2 = true;
-						if ((b2 & 4) != 0)
+						isReadOk = true;
+						isPending = true;
+						if ((errorCode & 4) != 0)
 						{
 							this.WaveMeasurementStatus = WaveMeasurementStatus.Trigger;
 							break;
 						}
-						if ((b2 & 1) != 0)
+						if ((errorCode & 1) != 0)
 						{
 							this.WaveMeasurementStatus = WaveMeasurementStatus.Sampling;
 							break;
@@ -1601,22 +1601,22 @@ namespace SampleProject.Model.Device
 						this.WaveMeasurementStatus = WaveMeasurementStatus.Non;
 						break;
 					}
-					else if (!flag3 || (b2 & 2) != 0 || (b2 & 8) != 0 || (b2 & 16) != 0 || (b2 & 32) != 0 || (b2 & 64) != 0 || (b2 & 128) != 0)
+					else if (!isRead || (errorCode & 2) != 0 || (errorCode & 8) != 0 || (errorCode & 16) != 0 || (errorCode & 32) != 0 || (errorCode & 64) != 0 || (errorCode & 128) != 0)
 					{
-						flag = false;
+						isReadOk = false;
 						this.WaveMeasurementStatus = WaveMeasurementStatus.Error;
 						break;
 					}
 					else
 					{
-						for (int i = 0; i < array2.Length; i++)
+						for (int i = 0; i < readData.Length; i++)
 						{
-							array[(int)b, i] = array2[i];
+							channelData[(int)channel, i] = readData[i];
 						}
 					}
 				}
 			}
-			if (!flag)
+			if (!isReadOk)
 			{
 				this.IsMeasurementCompleted = false;
 				this.IsMeasuring = false;
@@ -1625,29 +1625,29 @@ namespace SampleProject.Model.Device
 				base.StopReadingWaveGraphic(false);
 				return;
 			}
-			if (flag2)
+			if (isPending)
 			{
 				return;
 			}
-			WaveGraphicData waveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.Measurement, 0, this.DisplayName, DateTime.Now, num, this.ProductNo, this.SequenceNo);
-			for (byte b3 = 0; b3 < base.WaveGraphicParameter.MeasurementParameter.ChNum; b3 += 1)
+			WaveGraphicData waveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.Measurement, 0, this.DisplayName, DateTime.Now, timeStamp, this.ProductNo, this.SequenceNo);
+			for (byte channel = 0; channel < base.WaveGraphicParameter.MeasurementParameter.ChNum; channel += 1)
 			{
 				List<WaveGraphItem> waveGraphItemDB = WelvarexManager.Instance.GetWaveGraphItemDB(this.ProductNo, Motor.MotorType.Basic);
 				if (waveGraphItemDB != null)
 				{
-					ushort num2 = base.WaveGraphicParameter.MeasurementParameter.Channels[(int)b3];
-					if (num2 != 255)
+					ushort waveItemId = base.WaveGraphicParameter.MeasurementParameter.Channels[(int)channel];
+					if (waveItemId != 255)
 					{
-						waveGraphicData.DataList.Add(num2, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
+						waveGraphicData.DataList.Add(waveItemId, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
 						double scaling;
-						if (num2 == 60)
+						if (waveItemId == 60)
 						{
 							scaling = 1.0;
 						}
 						else
 						{
 							WaveGraphItem waveGraphItem = (from x in waveGraphItemDB
-							where x.Id == (int)num2
+							where x.Id == (int)waveItemId
 							select x).FirstOrDefault<WaveGraphItem>();
 							if (waveGraphItem == null)
 							{
@@ -1657,17 +1657,17 @@ namespace SampleProject.Model.Device
 						}
 						// SamplingCycle is divided by 10^6 for the time step. A cycle of 62500
 						// gives 0.0625 per sample.
-						double num3 = (double)base.WaveGraphicParameter.BootParameter.SamplingCycle / 1000.0 / 1000.0;
-						double num4 = 0.0;
-						for (int j = 0; j < array.GetLength(1); j++)
+						double timeStep = (double)base.WaveGraphicParameter.BootParameter.SamplingCycle / 1000.0 / 1000.0;
+						double time = 0.0;
+						for (int j = 0; j < channelData.GetLength(1); j++)
 						{
-							WaveGraphicMeasurementGraphItem.MeasurementData item2 = new WaveGraphicMeasurementGraphItem.MeasurementData
+							WaveGraphicMeasurementGraphItem.MeasurementData measurementPoint = new WaveGraphicMeasurementGraphItem.MeasurementData
 							{
-								Time = num4,
-								Value = (double)array[(int)b3, j] * scaling
+								Time = time,
+								Value = (double)channelData[(int)channel, j] * scaling
 							};
-							waveGraphicData.DataList[num2].Add(item2);
-							num4 += num3;
+							waveGraphicData.DataList[waveItemId].Add(measurementPoint);
+							time += timeStep;
 						}
 					}
 				}
@@ -1679,16 +1679,16 @@ namespace SampleProject.Model.Device
 				if (mockWaveGraphDataFilePath != string.Empty)
 				{
 					waveGraphicData.DataList.Clear();
-					WaveGraphicData waveGraphicData2;
+					WaveGraphicData mockData;
 					WaveGraphicMeasurementGraphItem.AxisRangeInfo axisRangeInfo;
-					List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> list;
-					List<WaveGraphicParameter> list2;
-					double v;
-					double v2;
+					List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfos;
+					List<WaveGraphicParameter> presetSettings;
+					double evaluationValue;
+					double evaluationStartTime;
 					WaveGraphFileViewState wgFileState;
-					WgdFileIO.LoadWgd7File(mockWaveGraphDataFilePath, out waveGraphicData2, out axisRangeInfo, out list, out list2, out v, out v2, out wgFileState);
-					waveGraphicData.DataList = waveGraphicData2.DataList;
-					waveGraphicData.WaveGraphicParameter = new WaveGraphicParameter(waveGraphicData2.WaveGraphicParameter);
+					WgdFileIO.LoadWgd7File(mockWaveGraphDataFilePath, out mockData, out axisRangeInfo, out yRangeInfos, out presetSettings, out evaluationValue, out evaluationStartTime, out wgFileState);
+					waveGraphicData.DataList = mockData.DataList;
+					waveGraphicData.WaveGraphicParameter = new WaveGraphicParameter(mockData.WaveGraphicParameter);
 				}
 			}
 			if (this.IsMeasuringFromA7Tuning)
@@ -1699,14 +1699,14 @@ namespace SampleProject.Model.Device
 			{
 				// Shifts the trailing run of consecutive indices up by one so the new set can take
 				// index 0.
-				int num5 = 1;
-				foreach (WaveGraphicData waveGraphicData3 in base.WaveGraphicDataList.Reverse<WaveGraphicData>())
+				int position = 1;
+				foreach (WaveGraphicData existingData in base.WaveGraphicDataList.Reverse<WaveGraphicData>())
 				{
-					if (waveGraphicData3.Index >= num5++)
+					if (existingData.Index >= position++)
 					{
 						break;
 					}
-					waveGraphicData3.Index++;
+					existingData.Index++;
 				}
 				base.WaveGraphicDataList.Add(waveGraphicData);
 			}
