@@ -1435,7 +1435,7 @@ namespace SampleProject.Model.Device
 							{
 								continue;
 							}
-							scaling = (double)waveGraphItem.Scaling;
+							scaling = waveGraphItem.Scaling;
 						}
 						double timeStep = waveGraphicParameter.BootParameter.SamplingCycle / 1000.0 / 1000.0;
 						double time = 0.0;
@@ -1653,7 +1653,7 @@ namespace SampleProject.Model.Device
 							{
 								continue;
 							}
-							scaling = (double)waveGraphItem.Scaling;
+							scaling = waveGraphItem.Scaling;
 						}
 						// SamplingCycle is divided by 10^6 for the time step. A cycle of 62500
 						// gives 0.0625 per sample.
