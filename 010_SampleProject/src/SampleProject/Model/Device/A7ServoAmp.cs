@@ -1418,11 +1418,11 @@ namespace SampleProject.Model.Device
 				if (waveGraphItemDB != null)
 				{
 					ushort waveItemId = waveGraphicParameter.MeasurementParameter.Channels[(int)channel];
-					if (waveItemId != 255)
+					if (waveItemId != WaveGraphicMeasurementParameter.UnUsed)
 					{
 						waveGraphicData.DataList.Add(waveItemId, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
 						double scaling;
-						if (waveItemId == 60)
+						if (waveItemId == WaveGraphicMeasurementParameter.DigitalSignal)
 						{
 							scaling = 1.0;
 						}
@@ -1636,11 +1636,11 @@ namespace SampleProject.Model.Device
 				if (waveGraphItemDB != null)
 				{
 					ushort waveItemId = base.WaveGraphicParameter.MeasurementParameter.Channels[(int)channel];
-					if (waveItemId != 255)
+					if (waveItemId != WaveGraphicMeasurementParameter.UnUsed)
 					{
 						waveGraphicData.DataList.Add(waveItemId, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
 						double scaling;
-						if (waveItemId == 60)
+						if (waveItemId == WaveGraphicMeasurementParameter.DigitalSignal)
 						{
 							scaling = 1.0;
 						}
