@@ -643,9 +643,9 @@ namespace SampleProject.Model.Device
 				return false;
 			}
 			AlarmAndWarningsInfo alarmAndWarnings = this.AlarmAndWarnings;
-			int num = (alarmAndWarnings != null) ? alarmAndWarnings.AlarmList.Length : 0;
+			int alarmCount = (alarmAndWarnings != null) ? alarmAndWarnings.AlarmList.Length : 0;
 			AlarmAndWarningsInfo alarmAndWarnings2 = this.AlarmAndWarnings;
-			ComGetCurrentStatus comGetCurrentStatus = new ComGetCurrentStatus(num, (alarmAndWarnings2 != null) ? alarmAndWarnings2.SimultaneousAlarmList.Length : 0);
+			ComGetCurrentStatus comGetCurrentStatus = new ComGetCurrentStatus(alarmCount, (alarmAndWarnings2 != null) ? alarmAndWarnings2.SimultaneousAlarmList.Length : 0);
 			if (!(base.Comm != null && base.Comm.SendCommand(comGetCurrentStatus)))
 			{
 				P7Log.Print(P7LogTypes.Abnormal, "エラー", 1);
@@ -1475,11 +1475,11 @@ namespace SampleProject.Model.Device
 			{
 				return false;
 			}
-			ulong num = time.ConvertDateTimeToTimeStampA7Format();
-			ComSetTimestamp cmd = new ComSetTimestamp(num);
+			ulong timeStamp = time.ConvertDateTimeToTimeStampA7Format();
+			ComSetTimestamp cmd = new ComSetTimestamp(timeStamp);
 			if (base.Comm != null && base.Comm.SendCommand(cmd))
 			{
-				this.TimeStamp = num;
+				this.TimeStamp = timeStamp;
 				return true;
 			}
 			return false;
@@ -1491,22 +1491,22 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		public override void SetAlarmOccurTimestamp(int cnt)
 		{
-			long value = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
+			long occurTime = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
 			where x.Id == 35
 			select x).FirstOrDefault<IncidentalItem>().Value;
-			this.AlarmAndWarnings.AlarmList[cnt].AlarmOccurTime = (ulong)value;
+			this.AlarmAndWarnings.AlarmList[cnt].AlarmOccurTime = (ulong)occurTime;
 			if (cnt != 0)
 			{
 				return;
 			}
-			long value2 = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
+			long powerOnAccrualDetailTime = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
 			where x.Id == 37
 			select x).FirstOrDefault<IncidentalItem>().Value;
-			long value3 = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
+			long powerOnAccrualDetailCount = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
 			where x.Id == 38
 			select x).FirstOrDefault<IncidentalItem>().Value;
-			this.AlarmAndWarnings.AlarmList[cnt].PowerOnAccrualDetailTime = (uint)value2;
-			this.AlarmAndWarnings.AlarmList[cnt].PowerOnAccrualDetailCount = (uint)value3;
+			this.AlarmAndWarnings.AlarmList[cnt].PowerOnAccrualDetailTime = (uint)powerOnAccrualDetailTime;
+			this.AlarmAndWarnings.AlarmList[cnt].PowerOnAccrualDetailCount = (uint)powerOnAccrualDetailCount;
 		}
 
 		/// <summary>
@@ -1815,29 +1815,29 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		private bool GetAlarmHistory()
 		{
-			List<AlarmAndWarningsInfo.AlarmInfo> list = new List<AlarmAndWarningsInfo.AlarmInfo>();
+			List<AlarmAndWarningsInfo.AlarmInfo> alarmInfos = new List<AlarmAndWarningsInfo.AlarmInfo>();
 			for (int i = 0; i < 2; i++)
 			{
 				ComGetAlarmHistories comGetAlarmHistories = new ComGetAlarmHistories(i, WelvarexManager.Instance.IsMakerMode);
 				if (base.Comm != null && base.Comm.SendCommand(comGetAlarmHistories))
 				{
-					list.AddRange(comGetAlarmHistories.AlarmInfos);
+					alarmInfos.AddRange(comGetAlarmHistories.AlarmInfos);
 				}
 			}
-			for (int j = 0; j < list.Count; j++)
+			for (int j = 0; j < alarmInfos.Count; j++)
 			{
 				// Offset by one so the current alarm in slot 0 is never overwritten.
-				int num = j + 1;
-				this.AlarmAndWarnings.AlarmList[num].AlarmNoMain = list[j].AlarmNoMain;
-				this.AlarmAndWarnings.AlarmList[num].AlarmNoSub = list[j].AlarmNoSub;
-				this.AlarmAndWarnings.AlarmList[num].AlarmNoFactor = list[j].AlarmNoFactor;
-				this.AlarmAndWarnings.AlarmList[num].Time = list[j].Time;
-				this.AlarmAndWarnings.AlarmList[num].TimeStamp = list[j].TimeStamp;
-				this.AlarmAndWarnings.AlarmList[num].AlarmOccurTime = list[j].AlarmOccurTime;
-				this.AlarmAndWarnings.AlarmList[num].PowerOnAccrualDetailTime = list[j].PowerOnAccrualDetailTime;
-				this.AlarmAndWarnings.AlarmList[num].PowerOnAccrualDetailCount = list[j].PowerOnAccrualDetailCount;
-				this.AlarmAndWarnings.AlarmList[num].RecoveryDetailTime = list[j].RecoveryDetailTime;
-				this.AlarmAndWarnings.AlarmList[num].RecoveryDetailCount = list[j].RecoveryDetailCount;
+				int slot = j + 1;
+				this.AlarmAndWarnings.AlarmList[slot].AlarmNoMain = alarmInfos[j].AlarmNoMain;
+				this.AlarmAndWarnings.AlarmList[slot].AlarmNoSub = alarmInfos[j].AlarmNoSub;
+				this.AlarmAndWarnings.AlarmList[slot].AlarmNoFactor = alarmInfos[j].AlarmNoFactor;
+				this.AlarmAndWarnings.AlarmList[slot].Time = alarmInfos[j].Time;
+				this.AlarmAndWarnings.AlarmList[slot].TimeStamp = alarmInfos[j].TimeStamp;
+				this.AlarmAndWarnings.AlarmList[slot].AlarmOccurTime = alarmInfos[j].AlarmOccurTime;
+				this.AlarmAndWarnings.AlarmList[slot].PowerOnAccrualDetailTime = alarmInfos[j].PowerOnAccrualDetailTime;
+				this.AlarmAndWarnings.AlarmList[slot].PowerOnAccrualDetailCount = alarmInfos[j].PowerOnAccrualDetailCount;
+				this.AlarmAndWarnings.AlarmList[slot].RecoveryDetailTime = alarmInfos[j].RecoveryDetailTime;
+				this.AlarmAndWarnings.AlarmList[slot].RecoveryDetailCount = alarmInfos[j].RecoveryDetailCount;
 			}
 			return true;
 		}
