@@ -1514,16 +1514,16 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		public override List<WaveGraphicData.LightParameter> GetBackupParameters()
 		{
-			List<WaveGraphicData.LightParameter> list = new List<WaveGraphicData.LightParameter>();
+			List<WaveGraphicData.LightParameter> backupParameters = new List<WaveGraphicData.LightParameter>();
 			List<WaveGraphicData.LightParameter> result;
 			try
 			{
 				base.ReadParameters(true, null);
 				foreach (Parameter parameter in base.Childs[0].SettingParameters)
 				{
-					list.Add(new WaveGraphicData.LightParameter(parameter));
+					backupParameters.Add(new WaveGraphicData.LightParameter(parameter));
 				}
-				result = list;
+				result = backupParameters;
 			}
 			catch (Exception ex)
 			{
@@ -1751,26 +1751,26 @@ namespace SampleProject.Model.Device
 			{
 				return false;
 			}
-			bool flag = base.Comm != null && base.Comm.SendCommand(comA7WaveGraphicMeasurement);
-			if (flag)
+			bool isRead = base.Comm != null && base.Comm.SendCommand(comA7WaveGraphicMeasurement);
+			if (isRead)
 			{
 				if (!(base.Comm is MockCom))
 				{
 					waveGraphicParameter.MeasurementParameter = new WaveGraphicMeasurementParameter(comA7WaveGraphicMeasurement.RecvParameter);
-					return flag;
+					return isRead;
 				}
 				List<PresetDataInfo> presetDataInfoDB = WelvarexManager.Instance.GetPresetDataInfoDB(this.ProductNo);
 				if (presetDataInfoDB != null)
 				{
 					waveGraphicParameter.MeasurementParameter.SetPresetData(presetDataInfoDB[0]);
-					return flag;
+					return isRead;
 				}
 			}
 			else
 			{
 				P7Log.Print(P7LogTypes.Abnormal, "測定データの取得に失敗", 1);
 			}
-			return flag;
+			return isRead;
 		}
 
 		/// <summary>
