@@ -2048,25 +2048,25 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		private void CreateReloadParameterFilter()
 		{
-			List<Expression<Func<Parameter, bool>>> list = new List<Expression<Func<Parameter, bool>>>();
-			foreach (ValueTuple<int, int> valueTuple in this.reloadParameterList)
+			List<Expression<Func<Parameter, bool>>> predicates = new List<Expression<Func<Parameter, bool>>>();
+			foreach (ValueTuple<int, int> groupAndNumber in this.reloadParameterList)
 			{
 				// The id is copied into a per-iteration local so each closure captures its own
 				// value.
-				int id = Parameter.GetId(valueTuple.Item1, valueTuple.Item2);
-				list.Add((Parameter x) => x.Id == id && x.IsEnable && x.ParentId < 0);
+				int id = Parameter.GetId(groupAndNumber.Item1, groupAndNumber.Item2);
+				predicates.Add((Parameter x) => x.Id == id && x.IsEnable && x.ParentId < 0);
 			}
-			Expression<Func<Parameter, bool>> expression = list.First<Expression<Func<Parameter, bool>>>();
-			System.Linq.Expressions.Expression expression2 = expression.Body;
-			ParameterExpression expression3 = expression.Parameters[0];
-			foreach (Expression<Func<Parameter, bool>> expression4 in from x in list.Skip(1)
+			Expression<Func<Parameter, bool>> firstPredicate = predicates.First<Expression<Func<Parameter, bool>>>();
+			System.Linq.Expressions.Expression body = firstPredicate.Body;
+			ParameterExpression sharedParameter = firstPredicate.Parameters[0];
+			foreach (Expression<Func<Parameter, bool>> predicate in from x in predicates.Skip(1)
 			select x)
 			{
-				expression2 = System.Linq.Expressions.Expression.OrElse(expression2, new ParameterReplaceVisitor(expression4.Parameters[0], expression3).Visit(expression4.Body));
+				body = System.Linq.Expressions.Expression.OrElse(body, new ParameterReplaceVisitor(predicate.Parameters[0], sharedParameter).Visit(predicate.Body));
 			}
-			this.reloadParameterFilter = System.Linq.Expressions.Expression.Lambda<Func<Parameter, bool>>(expression2, new ParameterExpression[]
+			this.reloadParameterFilter = System.Linq.Expressions.Expression.Lambda<Func<Parameter, bool>>(body, new ParameterExpression[]
 			{
-				expression3
+				sharedParameter
 			}).Compile();
 		}
 
