@@ -214,18 +214,18 @@ namespace SampleProject.Model.Device
 			}
 			else if (maxMotorCount > 1 && base.Childs.Count < maxMotorCount)
 			{
-				int num = maxMotorCount - base.Childs.Count;
-				for (int i = 1; i <= num; i++)
+				int missingMotorCount = maxMotorCount - base.Childs.Count;
+				for (int i = 1; i <= missingMotorCount; i++)
 				{
-					A7Motor a7Motor2 = new A7Motor(base.Comm, this.Parameters);
-					if (!a7Motor2.UpdateForOnline())
+					A7Motor axisMotor = new A7Motor(base.Comm, this.Parameters);
+					if (!axisMotor.UpdateForOnline())
 					{
 						P7Log.Print(P7LogTypes.Abnormal, string.Format("モータ{0}の初期化エラー", i), 1);
 					}
 					else
 					{
-						a7Motor2.AxisNo = (byte)i;
-						base.Childs.Add(a7Motor2);
+						axisMotor.AxisNo = (byte)i;
+						base.Childs.Add(axisMotor);
 					}
 				}
 			}
@@ -277,18 +277,18 @@ namespace SampleProject.Model.Device
 				}
 				else if (maxMotorCount > 1 && base.Childs.Count < maxMotorCount)
 				{
-					int num = maxMotorCount - base.Childs.Count;
-					for (int i = 1; i <= num; i++)
+					int missingMotorCount = maxMotorCount - base.Childs.Count;
+					for (int i = 1; i <= missingMotorCount; i++)
 					{
-						A7Motor a7Motor2 = new A7Motor(base.Comm, this.Parameters);
-						if (!a7Motor2.UpdateForOnline())
+						A7Motor axisMotor = new A7Motor(base.Comm, this.Parameters);
+						if (!axisMotor.UpdateForOnline())
 						{
 							P7Log.Print(P7LogTypes.Abnormal, string.Format("モータ{0}の初期化エラー", i), 1);
 						}
 						else
 						{
-							a7Motor2.AxisNo = (byte)i;
-							base.Childs.Add(a7Motor2);
+							axisMotor.AxisNo = (byte)i;
+							base.Childs.Add(axisMotor);
 						}
 					}
 				}
@@ -328,14 +328,14 @@ namespace SampleProject.Model.Device
 				}
 				else
 				{
-					Motor.MotorType motorType2;
-					if (!Enum.TryParse<Motor.MotorType>(motorType, out motorType2))
+					Motor.MotorType parsedMotorType;
+					if (!Enum.TryParse<Motor.MotorType>(motorType, out parsedMotorType))
 					{
 						return false;
 					}
-					if (Enum.IsDefined(typeof(Motor.MotorType), motorType2))
+					if (Enum.IsDefined(typeof(Motor.MotorType), parsedMotorType))
 					{
-						base.SetWaveGraphicItemsDB(motorType2);
+						base.SetWaveGraphicItemsDB(parsedMotorType);
 					}
 					else
 					{
@@ -360,27 +360,26 @@ namespace SampleProject.Model.Device
 			}
 			else
 			{
-				List<Parameter> parameterDB2 = WelvarexManager.Instance.GetParameterDB(this.ProductNo);
-				List<Parameter> list;
-				if (parameterDB2 == null)
+				List<Parameter> parameterDB = WelvarexManager.Instance.GetParameterDB(this.ProductNo);
+				List<Parameter> childParameters;
+				if (parameterDB == null)
 				{
 					return false;
 				}
 				else
 				{
-					list = (from p in parameterDB2
+					childParameters = (from p in parameterDB
 					where p.ParentId > 0
 					select p).ToList<Parameter>();
 				}
-				List<Parameter> list2 = list;
-				using (List<Parameter>.Enumerator enumerator = list2.GetEnumerator())
+				using (List<Parameter>.Enumerator enumerator = childParameters.GetEnumerator())
 				{
 					while (enumerator.MoveNext())
 					{
-						Parameter p2 = enumerator.Current;
-						if (!this.Parameters.Any((Parameter x) => x.Id == p2.Id))
+						Parameter childParameter = enumerator.Current;
+						if (!this.Parameters.Any((Parameter x) => x.Id == childParameter.Id))
 						{
-							this.Parameters.Add(p2);
+							this.Parameters.Add(childParameter);
 						}
 					}
 				}
@@ -412,18 +411,18 @@ namespace SampleProject.Model.Device
 			}
 			else if (maxMotorCount > 1 && base.Childs.Count < maxMotorCount)
 			{
-				int num = maxMotorCount - base.Childs.Count;
-				for (int i = 1; i <= num; i++)
+				int missingMotorCount = maxMotorCount - base.Childs.Count;
+				for (int i = 1; i <= missingMotorCount; i++)
 				{
-					A7Motor a7Motor2 = new A7Motor(null, this.Parameters);
-					if (!a7Motor2.UpdateForOffline(string.Empty, string.Empty, string.Empty, null, "", false))
+					A7Motor axisMotor = new A7Motor(null, this.Parameters);
+					if (!axisMotor.UpdateForOffline(string.Empty, string.Empty, string.Empty, null, "", false))
 					{
 						P7Log.Print(P7LogTypes.Abnormal, string.Format("モータ{0}の初期化エラー", i), 1);
 					}
 					else
 					{
-						a7Motor2.AxisNo = (byte)i;
-						base.Childs.Add(a7Motor2);
+						axisMotor.AxisNo = (byte)i;
+						base.Childs.Add(axisMotor);
 					}
 				}
 			}
@@ -644,9 +643,9 @@ namespace SampleProject.Model.Device
 				return false;
 			}
 			AlarmAndWarningsInfo alarmAndWarnings = this.AlarmAndWarnings;
-			int num = (alarmAndWarnings != null) ? alarmAndWarnings.AlarmList.Length : 0;
+			int alarmCount = (alarmAndWarnings != null) ? alarmAndWarnings.AlarmList.Length : 0;
 			AlarmAndWarningsInfo alarmAndWarnings2 = this.AlarmAndWarnings;
-			ComGetCurrentStatus comGetCurrentStatus = new ComGetCurrentStatus(num, (alarmAndWarnings2 != null) ? alarmAndWarnings2.SimultaneousAlarmList.Length : 0);
+			ComGetCurrentStatus comGetCurrentStatus = new ComGetCurrentStatus(alarmCount, (alarmAndWarnings2 != null) ? alarmAndWarnings2.SimultaneousAlarmList.Length : 0);
 			if (!(base.Comm != null && base.Comm.SendCommand(comGetCurrentStatus)))
 			{
 				P7Log.Print(P7LogTypes.Abnormal, "エラー", 1);
@@ -735,25 +734,25 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		public override bool CanBootBatteryRefresh()
 		{
-			bool flag = true;
-			flag &= this.Childs[0].IsOnline;
-			bool flag2 = false;
-			if (this.HasAlarm(ref flag2))
+			bool canBoot = true;
+			canBoot &= this.Childs[0].IsOnline;
+			bool hasAlarm = false;
+			if (this.HasAlarm(ref hasAlarm))
 			{
 				if (this.AlarmAndWarnings.AlarmList[0].AlarmNoMain == 21 && this.AlarmAndWarnings.AlarmList[0].AlarmNoSub == 0)
 				{
-					flag = false;
+					canBoot = false;
 				}
 				else if ((this.AlarmAndWarnings.SimultaneousAlarmList[4].SoftErr & 64) > 0 || (this.AlarmAndWarnings.SimultaneousAlarmList[4].SoftErr & 32) > 0 || (this.AlarmAndWarnings.SimultaneousAlarmList[0].HardErr & 8) > 0)
 				{
-					flag = false;
+					canBoot = false;
 				}
 			}
 			else
 			{
-				flag = false;
+				canBoot = false;
 			}
-			return flag;
+			return canBoot;
 		}
 
 		public override bool IsForceOutput()
@@ -906,7 +905,7 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		public override bool GetTotalFftData(FrequencyData frequencyData, out FftErrorFactor fftErrorFactor)
 		{
-			FftDataType[] array = new FftDataType[]
+			FftDataType[] dataTypes = new FftDataType[]
 			{
 				FftDataType.Input,
 				FftDataType.Output1,
@@ -914,17 +913,17 @@ namespace SampleProject.Model.Device
 				FftDataType.Phase1
 			};
 			fftErrorFactor = FftErrorFactor.ConnectionFaildError;
-			byte b = 0;
-			while ((int)b < array.Count<FftDataType>())
+			byte typeIndex = 0;
+			while ((int)typeIndex < dataTypes.Count<FftDataType>())
 			{
 				List<int> resultData;
 				List<double> resultDoubleData;
 				List<short> resultShortData;
-				if (!this.ReadFftData(array[(int)b], out resultData, out resultDoubleData, out resultShortData, out fftErrorFactor))
+				if (!this.ReadFftData(dataTypes[(int)typeIndex], out resultData, out resultDoubleData, out resultShortData, out fftErrorFactor))
 				{
 					return false;
 				}
-				switch (array[(int)b])
+				switch (dataTypes[(int)typeIndex])
 				{
 				case FftDataType.Input:
 					frequencyData.InputDataList = resultData;
@@ -939,7 +938,7 @@ namespace SampleProject.Model.Device
 					frequencyData.Phase1List = resultDoubleData;
 					break;
 				}
-				b += 1;
+				typeIndex += 1;
 			}
 			try
 			{
@@ -966,7 +965,7 @@ namespace SampleProject.Model.Device
 
 		public override bool A7TuningGetTotalFftData(FrequencyData frequencyData, out FftErrorFactor fftErrorFactor)
 		{
-			FftDataType[] array = new FftDataType[]
+			FftDataType[] dataTypes = new FftDataType[]
 			{
 				FftDataType.TuningFrequency,
 				FftDataType.TuningGain,
@@ -974,17 +973,17 @@ namespace SampleProject.Model.Device
 				FftDataType.DataNo
 			};
 			fftErrorFactor = FftErrorFactor.ConnectionFaildError;
-			byte b = 0;
-			while ((int)b < array.Count<FftDataType>())
+			byte typeIndex = 0;
+			while ((int)typeIndex < dataTypes.Count<FftDataType>())
 			{
 				List<int> resultData;
 				List<double> resultDoubleData;
 				List<short> resultShortData;
-				if (!this.ReadFftData(array[(int)b], out resultData, out resultDoubleData, out resultShortData, out fftErrorFactor))
+				if (!this.ReadFftData(dataTypes[(int)typeIndex], out resultData, out resultDoubleData, out resultShortData, out fftErrorFactor))
 				{
 					return false;
 				}
-				FftDataType fftDataType = array[(int)b];
+				FftDataType fftDataType = dataTypes[(int)typeIndex];
 				if (fftDataType != FftDataType.TuningFrequency)
 				{
 					if (fftDataType != FftDataType.TuningGain)
@@ -998,18 +997,18 @@ namespace SampleProject.Model.Device
 								// anti-resonance indices. These are 1-based into FreqList, and
 								// pairs out of range are skipped. FreqList, gain and phase must
 								// already be loaded, which the array order ensures.
-								IEnumerable<short> first = resultShortData.Take(20);
-								IEnumerable<short> second = resultShortData.Skip(20).Take(20);
-								IEnumerable<Tuple<short, short>> enumerable = first.Zip(second, (short r, short a) => Tuple.Create<short, short>(r, a));
-								int num = 1;
-								foreach (Tuple<short, short> tuple in enumerable)
+								IEnumerable<short> resonanceIndices = resultShortData.Take(20);
+								IEnumerable<short> antiresonanceIndices = resultShortData.Skip(20).Take(20);
+								IEnumerable<Tuple<short, short>> indexPairs = resonanceIndices.Zip(antiresonanceIndices, (short r, short a) => Tuple.Create<short, short>(r, a));
+								int resonanceNo = 1;
+								foreach (Tuple<short, short> tuple in indexPairs)
 								{
 									if (tuple.Item1 >= 1 && (int)tuple.Item1 <= frequencyData.FreqList.Count<double>() && tuple.Item2 >= 1 && (int)tuple.Item2 <= frequencyData.FreqList.Count<double>())
 									{
-										FrequencyData.MeasurementData resonanceMeasurementData = new FrequencyData.MeasurementData(frequencyData.FreqList[(int)(tuple.Item1 - 1)], frequencyData.Gain1List[(int)(tuple.Item1 - 1)], frequencyData.Phase1List[(int)(tuple.Item1 - 1)]);
-										FrequencyData.MeasurementData antiresonanceMeasurementData = new FrequencyData.MeasurementData(frequencyData.FreqList[(int)(tuple.Item2 - 1)], frequencyData.Gain1List[(int)(tuple.Item2 - 1)], frequencyData.Phase1List[(int)(tuple.Item2 - 1)]);
-										frequencyData.ResonanceDatas.Add(new FrequencyData.ResonanceData(num, resonanceMeasurementData, antiresonanceMeasurementData));
-										num++;
+										FrequencyData.MeasurementData resonanceMeasurementData = new FrequencyData.MeasurementData(frequencyData.FreqList[tuple.Item1 - 1], frequencyData.Gain1List[tuple.Item1 - 1], frequencyData.Phase1List[tuple.Item1 - 1]);
+										FrequencyData.MeasurementData antiresonanceMeasurementData = new FrequencyData.MeasurementData(frequencyData.FreqList[tuple.Item2 - 1], frequencyData.Gain1List[tuple.Item2 - 1], frequencyData.Phase1List[tuple.Item2 - 1]);
+										frequencyData.ResonanceDatas.Add(new FrequencyData.ResonanceData(resonanceNo, resonanceMeasurementData, antiresonanceMeasurementData));
+										resonanceNo++;
 									}
 								}
 							}
@@ -1028,7 +1027,7 @@ namespace SampleProject.Model.Device
 				{
 					frequencyData.FreqList = resultDoubleData;
 				}
-				b += 1;
+				typeIndex += 1;
 			}
 			try
 			{
@@ -1067,40 +1066,40 @@ namespace SampleProject.Model.Device
 			{
 				return false;
 			}
-			int num = 0;
-			bool flag = SeriesInfo.Instance.IsFamilyC7(this.ProductNo);
-			double num2 = 0.0;
+			int receivedDataCount = 0;
+			bool isFamilyC7 = SeriesInfo.Instance.IsFamilyC7(this.ProductNo);
+			double expectedDataCount = 0.0;
 			switch (type)
 			{
 			case FftDataType.Input:
 			case FftDataType.Output1:
-				num2 = 4096.0;
+				expectedDataCount = 4096.0;
 				break;
 			case FftDataType.Gain1:
 			case FftDataType.Phase1:
 				if (this.FrequencyParameter.MeasurementMode == 10)
 				{
-					num2 = (flag ? 2100.0 : 2356.0);
+					expectedDataCount = (isFamilyC7 ? 2100.0 : 2356.0);
 				}
 				else
 				{
-					num2 = 2048.0;
+					expectedDataCount = 2048.0;
 				}
 				break;
 			case FftDataType.TuningFrequency:
 			case FftDataType.TuningGain:
 			case FftDataType.TuningPhase:
-				num2 = (flag ? 2100.0 : 2356.0);
+				expectedDataCount = (isFamilyC7 ? 2100.0 : 2356.0);
 				break;
 			case FftDataType.DataNo:
-				num2 = 64.0;
+				expectedDataCount = 64.0;
 				break;
 			}
-			double num3 = 64.0;
-			int num4 = (int)Math.Ceiling(num2 / num3);
-			for (byte b = 0; b < (byte)num4; b += 1)
+			double dataNumPerBlock = 64.0;
+			int blockCount = (int)Math.Ceiling(expectedDataCount / dataNumPerBlock);
+			for (byte blockNo = 0; blockNo < (byte)blockCount; blockNo += 1)
 			{
-				ComReadA7ExtendFFTData comReadA7ExtendFFTData = new ComReadA7ExtendFFTData(type, b);
+				ComReadA7ExtendFFTData comReadA7ExtendFFTData = new ComReadA7ExtendFFTData(type, blockNo);
 				// Torque saturation still delivers data, so it only sets a warning factor. A servo
 				// alarm aborts the read even when the command succeeded.
 				if ((base.Comm == null || !base.Comm.SendCommand(comReadA7ExtendFFTData)) && !comReadA7ExtendFFTData.ResultIsTorqueSaturationError)
@@ -1120,7 +1119,7 @@ namespace SampleProject.Model.Device
 				{
 					fftErrorFactor = FftErrorFactor.TorqueSaturationError;
 				}
-				num += comReadA7ExtendFFTData.DataNum;
+				receivedDataCount += comReadA7ExtendFFTData.DataNum;
 				switch (type)
 				{
 				case FftDataType.Input:
@@ -1142,9 +1141,9 @@ namespace SampleProject.Model.Device
 			}
 			// The last block is padded, so double data is cut back to the count the device
 			// reported.
-			if ((type == FftDataType.Gain1 || type == FftDataType.Phase1 || type == FftDataType.TuningGain || type == FftDataType.TuningPhase || type == FftDataType.TuningFrequency) && num < resultDoubleData.Count)
+			if ((type == FftDataType.Gain1 || type == FftDataType.Phase1 || type == FftDataType.TuningGain || type == FftDataType.TuningPhase || type == FftDataType.TuningFrequency) && receivedDataCount < resultDoubleData.Count)
 			{
-				resultDoubleData.RemoveRange(num, resultDoubleData.Count - num);
+				resultDoubleData.RemoveRange(receivedDataCount, resultDoubleData.Count - receivedDataCount);
 			}
 			// Torque saturation survives as the result factor even though the call returns true.
 			if (fftErrorFactor != FftErrorFactor.TorqueSaturationError)
@@ -1165,11 +1164,11 @@ namespace SampleProject.Model.Device
 			{
 				return true;
 			}
-			int num = this.FrequencyParameter.InputSignal1AmplitudeValue + Math.Abs(this.FrequencyParameter.InputSignal1OffsetValue);
-			if (num >= (int)this.FrequencyParameter.AmplitudeOffsetMax)
+			int amplitudePlusOffset = this.FrequencyParameter.InputSignal1AmplitudeValue + Math.Abs(this.FrequencyParameter.InputSignal1OffsetValue);
+			if (amplitudePlusOffset >= this.FrequencyParameter.AmplitudeOffsetMax)
 			{
 				errorMessage = string.Format(Resources.MsgErrFftCondition, this.FrequencyParameter.AmplitudeOffsetMax);
-				P7Log.Print(P7LogTypes.Abnormal, string.Format("測定モード速度閉ループ特性、測定設定エラー 振幅＋オフセット絶対値{0}以上 v:{1}", this.FrequencyParameter.AmplitudeOffsetMax, num), 1);
+				P7Log.Print(P7LogTypes.Abnormal, string.Format("測定モード速度閉ループ特性、測定設定エラー 振幅＋オフセット絶対値{0}以上 v:{1}", this.FrequencyParameter.AmplitudeOffsetMax, amplitudePlusOffset), 1);
 				return false;
 			}
 			return true;
@@ -1191,41 +1190,41 @@ namespace SampleProject.Model.Device
 			WaveGraphItem waveGraphItem = (from x in WelvarexManager.Instance.GetWaveGraphItemDB(this.ProductNo, Motor.MotorType.Basic)
 			where x.Id == this.WaveGraphicParameter.MeasurementParameter.Channels[(int)channel]
 			select x).FirstOrDefault<WaveGraphItem>();
-			byte b;
-			bool flag = true;
+			byte blockCount;
+			bool is16bit = true;
 			if (waveGraphItem == null)
 			{
-				b = (byte)(this.WaveGraphicParameter.SamplingDataNum / 128L);
+				blockCount = (byte)(this.WaveGraphicParameter.SamplingDataNum / ComA7WaveGraphicSplitReading.DataBytes);
 			}
 			else
 			{
-				flag = (waveGraphItem.Size <= 16);
-				if (flag)
+				is16bit = (waveGraphItem.Size <= 16);
+				if (is16bit)
 				{
-					b = (byte)(this.WaveGraphicParameter.SamplingDataNum / 128L);
+					blockCount = (byte)(this.WaveGraphicParameter.SamplingDataNum / ComA7WaveGraphicSplitReading.DataBytes);
 				}
 				else
 				{
-					b = (byte)(this.WaveGraphicParameter.SamplingDataNum / 64L);
+					blockCount = (byte)(this.WaveGraphicParameter.SamplingDataNum / 64L);
 				}
 			}
-			for (byte b2 = 0; b2 < b; b2 += 1)
+			for (byte blockNo = 0; blockNo < blockCount; blockNo += 1)
 			{
-				ComA7WaveGraphicSplitReading cmd = new ComA7WaveGraphicSplitReading(b2, channel, flag);
+				ComA7WaveGraphicSplitReading cmd = new ComA7WaveGraphicSplitReading(blockNo, channel, is16bit);
 				MockCom mockCom = base.Comm as MockCom;
 				if (mockCom != null)
 				{
-					bool flag2;
+					bool isSent;
 					if (base.Comm != null)
 					{
-						flag2 = base.Comm.SendCommand(cmd);
+						isSent = base.Comm.SendCommand(cmd);
 					}
 					else
 					{
-						flag2 = false;
+						isSent = false;
 					}
 					errorCode = cmd.ErrorResultCode;
-					if (!flag2)
+					if (!isSent)
 					{
 						return false;
 					}
@@ -1236,7 +1235,7 @@ namespace SampleProject.Model.Device
 				}
 				else
 				{
-					bool flag3 = base.Comm != null && base.Comm.SendCommandForGetMotorError(cmd);
+					base.Comm?.SendCommandForGetMotorError(cmd);
 					errorCode = cmd.ErrorResultCode;
 					if (base.Comm == null || (cmd.Result != CommandResultTypes.OK && cmd.Result != CommandResultTypes.ErrorResponse))
 					{
@@ -1264,15 +1263,15 @@ namespace SampleProject.Model.Device
 				for (int i = 0; i < cmd.ResultData.Length; i++)
 				{
 					// Each block fills its own slice. Block b starts at b times the block length.
-					resultData[(int)b2 * cmd.ResultData.Length + i] = cmd.ResultData[i];
+					resultData[(int)blockNo * cmd.ResultData.Length + i] = cmd.ResultData[i];
 				}
 			}
 			// Mock devices with a moving start trigger must be told the channel was read, or the
 			// mock keeps the trigger pending.
-			MockCom mockCom2 = base.Comm as MockCom;
-			if (mockCom2 != null)
+			MockCom mockDeviceCom = base.Comm as MockCom;
+			if (mockDeviceCom != null)
 			{
-				CyleVik.Device mockDevice = MockManager.Instance.GetMockDevice(mockCom2.ProductNo, mockCom2.SerialNo);
+				CyleVik.Device mockDevice = MockManager.Instance.GetMockDevice(mockDeviceCom.ProductNo, mockDeviceCom.SerialNo);
 				if (mockDevice != null && mockDevice.IsUseMovingStartTrigger)
 				{
 					mockDevice.SetWaveTriggerReadedFlag(channel);
@@ -1394,74 +1393,74 @@ namespace SampleProject.Model.Device
 			{
 				return false;
 			}
-			int[,] array = new int[waveGraphicParameter.MeasurementParameter.ChNum, (int)waveGraphicParameter.SamplingDataNum];
-			ulong num = 0UL;
-			for (byte b = 0; b < (byte)array.GetLength(0); b += 1)
+			int[,] channelData = new int[waveGraphicParameter.MeasurementParameter.ChNum, (int)waveGraphicParameter.SamplingDataNum];
+			ulong timeStamp = 0UL;
+			for (byte channel = 0; channel < (byte)channelData.GetLength(0); channel += 1)
 			{
-				if (waveGraphicParameter.MeasurementParameter.IsUsed(b))
+				if (waveGraphicParameter.MeasurementParameter.IsUsed(channel))
 				{
-					int[] array2;
-					byte b2;
-					if (!this.SplitReadingWaveGraphic(b, out num, out array2, out b2) || b2 != 0)
+					int[] readData;
+					byte errorCode;
+					if (!this.SplitReadingWaveGraphic(channel, out timeStamp, out readData, out errorCode) || errorCode != 0)
 					{
 						return false;
 					}
-					for (int i = 0; i < array2.Length; i++)
+					for (int i = 0; i < readData.Length; i++)
 					{
-						array[(int)b, i] = array2[i];
+						channelData[(int)channel, i] = readData[i];
 					}
 				}
 			}
-			WaveGraphicData waveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.Measurement, 0, this.DisplayName, DateTime.Now, num, this.ProductNo, this.SequenceNo);
-			for (byte b3 = 0; b3 < waveGraphicParameter.MeasurementParameter.ChNum; b3 += 1)
+			WaveGraphicData waveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.Measurement, 0, this.DisplayName, DateTime.Now, timeStamp, this.ProductNo, this.SequenceNo);
+			for (byte channel = 0; channel < waveGraphicParameter.MeasurementParameter.ChNum; channel += 1)
 			{
 				List<WaveGraphItem> waveGraphItemDB = WelvarexManager.Instance.GetWaveGraphItemDB(this.ProductNo, Motor.MotorType.Basic);
 				if (waveGraphItemDB != null)
 				{
-					ushort num2 = waveGraphicParameter.MeasurementParameter.Channels[(int)b3];
-					if (num2 != 255)
+					ushort waveItemId = waveGraphicParameter.MeasurementParameter.Channels[(int)channel];
+					if (waveItemId != WaveGraphicMeasurementParameter.UnUsed)
 					{
-						waveGraphicData.DataList.Add(num2, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
+						waveGraphicData.DataList.Add(waveItemId, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
 						double scaling;
-						if (num2 == 60)
+						if (waveItemId == WaveGraphicMeasurementParameter.DigitalSignal)
 						{
 							scaling = 1.0;
 						}
 						else
 						{
 							WaveGraphItem waveGraphItem = (from x in waveGraphItemDB
-							where x.Id == (int)num2
+							where x.Id == (int)waveItemId
 							select x).FirstOrDefault<WaveGraphItem>();
 							if (waveGraphItem == null)
 							{
 								continue;
 							}
-							scaling = (double)waveGraphItem.Scaling;
+							scaling = waveGraphItem.Scaling;
 						}
-						double num3 = waveGraphicParameter.BootParameter.SamplingCycle / 1000.0 / 1000.0;
-						double num4 = 0.0;
-						for (int j = 0; j < array.GetLength(1); j++)
+						double timeStep = waveGraphicParameter.BootParameter.SamplingCycle / 1000.0 / 1000.0;
+						double time = 0.0;
+						for (int j = 0; j < channelData.GetLength(1); j++)
 						{
-							WaveGraphicMeasurementGraphItem.MeasurementData item2 = new WaveGraphicMeasurementGraphItem.MeasurementData
+							WaveGraphicMeasurementGraphItem.MeasurementData measurementPoint = new WaveGraphicMeasurementGraphItem.MeasurementData
 							{
-								Time = num4,
-								Value = (double)array[(int)b3, j] * scaling
+								Time = time,
+								Value = (double)channelData[(int)channel, j] * scaling
 							};
-							waveGraphicData.DataList[num2].Add(item2);
-							num4 += num3;
+							waveGraphicData.DataList[waveItemId].Add(measurementPoint);
+							time += timeStep;
 						}
 					}
 				}
 			}
 			waveGraphicData.WaveGraphicParameter = new WaveGraphicParameter(waveGraphicParameter);
-			int num5 = 1;
-			foreach (WaveGraphicData waveGraphicData2 in this.WaveGraphicDataList.Reverse<WaveGraphicData>())
+			int position = 1;
+			foreach (WaveGraphicData existingData in this.WaveGraphicDataList.Reverse<WaveGraphicData>())
 			{
-				if (waveGraphicData2.Index >= num5++)
+				if (existingData.Index >= position++)
 				{
 					break;
 				}
-				waveGraphicData2.Index++;
+				existingData.Index++;
 			}
 			this.WaveGraphicDataList.Add(waveGraphicData);
 			return true;
@@ -1476,11 +1475,11 @@ namespace SampleProject.Model.Device
 			{
 				return false;
 			}
-			ulong num = time.ConvertDateTimeToTimeStampA7Format();
-			ComSetTimestamp cmd = new ComSetTimestamp(num);
+			ulong timeStamp = time.ConvertDateTimeToTimeStampA7Format();
+			ComSetTimestamp cmd = new ComSetTimestamp(timeStamp);
 			if (base.Comm != null && base.Comm.SendCommand(cmd))
 			{
-				this.TimeStamp = num;
+				this.TimeStamp = timeStamp;
 				return true;
 			}
 			return false;
@@ -1492,22 +1491,22 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		public override void SetAlarmOccurTimestamp(int cnt)
 		{
-			long value = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
+			long occurTime = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
 			where x.Id == 35
 			select x).FirstOrDefault<IncidentalItem>().Value;
-			this.AlarmAndWarnings.AlarmList[cnt].AlarmOccurTime = (ulong)value;
+			this.AlarmAndWarnings.AlarmList[cnt].AlarmOccurTime = (ulong)occurTime;
 			if (cnt != 0)
 			{
 				return;
 			}
-			long value2 = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
+			long powerOnAccrualDetailTime = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
 			where x.Id == 37
 			select x).FirstOrDefault<IncidentalItem>().Value;
-			long value3 = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
+			long powerOnAccrualDetailCount = (from x in this.AlarmAndWarnings.AlarmList[cnt].IncidentalItemList
 			where x.Id == 38
 			select x).FirstOrDefault<IncidentalItem>().Value;
-			this.AlarmAndWarnings.AlarmList[cnt].PowerOnAccrualDetailTime = (uint)value2;
-			this.AlarmAndWarnings.AlarmList[cnt].PowerOnAccrualDetailCount = (uint)value3;
+			this.AlarmAndWarnings.AlarmList[cnt].PowerOnAccrualDetailTime = (uint)powerOnAccrualDetailTime;
+			this.AlarmAndWarnings.AlarmList[cnt].PowerOnAccrualDetailCount = (uint)powerOnAccrualDetailCount;
 		}
 
 		/// <summary>
@@ -1515,16 +1514,16 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		public override List<WaveGraphicData.LightParameter> GetBackupParameters()
 		{
-			List<WaveGraphicData.LightParameter> list = new List<WaveGraphicData.LightParameter>();
+			List<WaveGraphicData.LightParameter> backupParameters = new List<WaveGraphicData.LightParameter>();
 			List<WaveGraphicData.LightParameter> result;
 			try
 			{
 				base.ReadParameters(true, null);
 				foreach (Parameter parameter in base.Childs[0].SettingParameters)
 				{
-					list.Add(new WaveGraphicData.LightParameter(parameter));
+					backupParameters.Add(new WaveGraphicData.LightParameter(parameter));
 				}
-				result = list;
+				result = backupParameters;
 			}
 			catch (Exception ex)
 			{
@@ -1574,27 +1573,27 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		protected override void GetWaveGraphicData(object sender, PollingEventArgs arg)
 		{
-			int[,] array = new int[base.WaveGraphicParameter.MeasurementParameter.ChNum, (int)base.WaveGraphicParameter.SamplingDataNum];
-			bool flag = true;
-			bool flag2 = false;
-			ulong num = 0UL;
-			for (byte b = 0; b < (byte)array.GetLength(0); b += 1)
+			int[,] channelData = new int[base.WaveGraphicParameter.MeasurementParameter.ChNum, (int)base.WaveGraphicParameter.SamplingDataNum];
+			bool isReadOk = true;
+			bool isPending = false;
+			ulong timeStamp = 0UL;
+			for (byte channel = 0; channel < (byte)channelData.GetLength(0); channel += 1)
 			{
-				if (base.WaveGraphicParameter.MeasurementParameter.IsUsed(b))
+				if (base.WaveGraphicParameter.MeasurementParameter.IsUsed(channel))
 				{
-					int[] array2;
-					byte b2;
-					bool flag3 = this.SplitReadingWaveGraphic(b, out num, out array2, out b2);
-					if (flag3 && ((b2 & 1) != 0 || (b2 & 4) != 0))
+					int[] readData;
+					byte errorCode;
+					bool isRead = this.SplitReadingWaveGraphic(channel, out timeStamp, out readData, out errorCode);
+					if (isRead && ((errorCode & 1) != 0 || (errorCode & 4) != 0))
 					{
-						flag = true;
-						flag2 = true;
-						if ((b2 & 4) != 0)
+						isReadOk = true;
+						isPending = true;
+						if ((errorCode & 4) != 0)
 						{
 							this.WaveMeasurementStatus = WaveMeasurementStatus.Trigger;
 							break;
 						}
-						if ((b2 & 1) != 0)
+						if ((errorCode & 1) != 0)
 						{
 							this.WaveMeasurementStatus = WaveMeasurementStatus.Sampling;
 							break;
@@ -1602,22 +1601,22 @@ namespace SampleProject.Model.Device
 						this.WaveMeasurementStatus = WaveMeasurementStatus.Non;
 						break;
 					}
-					else if (!flag3 || (b2 & 2) != 0 || (b2 & 8) != 0 || (b2 & 16) != 0 || (b2 & 32) != 0 || (b2 & 64) != 0 || (b2 & 128) != 0)
+					else if (!isRead || (errorCode & 2) != 0 || (errorCode & 8) != 0 || (errorCode & 16) != 0 || (errorCode & 32) != 0 || (errorCode & 64) != 0 || (errorCode & 128) != 0)
 					{
-						flag = false;
+						isReadOk = false;
 						this.WaveMeasurementStatus = WaveMeasurementStatus.Error;
 						break;
 					}
 					else
 					{
-						for (int i = 0; i < array2.Length; i++)
+						for (int i = 0; i < readData.Length; i++)
 						{
-							array[(int)b, i] = array2[i];
+							channelData[(int)channel, i] = readData[i];
 						}
 					}
 				}
 			}
-			if (!flag)
+			if (!isReadOk)
 			{
 				this.IsMeasurementCompleted = false;
 				this.IsMeasuring = false;
@@ -1626,49 +1625,49 @@ namespace SampleProject.Model.Device
 				base.StopReadingWaveGraphic(false);
 				return;
 			}
-			if (flag2)
+			if (isPending)
 			{
 				return;
 			}
-			WaveGraphicData waveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.Measurement, 0, this.DisplayName, DateTime.Now, num, this.ProductNo, this.SequenceNo);
-			for (byte b3 = 0; b3 < base.WaveGraphicParameter.MeasurementParameter.ChNum; b3 += 1)
+			WaveGraphicData waveGraphicData = new WaveGraphicData(WaveGraphicData.DataType.Measurement, 0, this.DisplayName, DateTime.Now, timeStamp, this.ProductNo, this.SequenceNo);
+			for (byte channel = 0; channel < base.WaveGraphicParameter.MeasurementParameter.ChNum; channel += 1)
 			{
 				List<WaveGraphItem> waveGraphItemDB = WelvarexManager.Instance.GetWaveGraphItemDB(this.ProductNo, Motor.MotorType.Basic);
 				if (waveGraphItemDB != null)
 				{
-					ushort num2 = base.WaveGraphicParameter.MeasurementParameter.Channels[(int)b3];
-					if (num2 != 255)
+					ushort waveItemId = base.WaveGraphicParameter.MeasurementParameter.Channels[(int)channel];
+					if (waveItemId != WaveGraphicMeasurementParameter.UnUsed)
 					{
-						waveGraphicData.DataList.Add(num2, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
+						waveGraphicData.DataList.Add(waveItemId, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
 						double scaling;
-						if (num2 == 60)
+						if (waveItemId == WaveGraphicMeasurementParameter.DigitalSignal)
 						{
 							scaling = 1.0;
 						}
 						else
 						{
 							WaveGraphItem waveGraphItem = (from x in waveGraphItemDB
-							where x.Id == (int)num2
+							where x.Id == (int)waveItemId
 							select x).FirstOrDefault<WaveGraphItem>();
 							if (waveGraphItem == null)
 							{
 								continue;
 							}
-							scaling = (double)waveGraphItem.Scaling;
+							scaling = waveGraphItem.Scaling;
 						}
 						// SamplingCycle is divided by 10^6 for the time step. A cycle of 62500
 						// gives 0.0625 per sample.
-						double num3 = (double)base.WaveGraphicParameter.BootParameter.SamplingCycle / 1000.0 / 1000.0;
-						double num4 = 0.0;
-						for (int j = 0; j < array.GetLength(1); j++)
+						double timeStep = (double)base.WaveGraphicParameter.BootParameter.SamplingCycle / 1000.0 / 1000.0;
+						double time = 0.0;
+						for (int j = 0; j < channelData.GetLength(1); j++)
 						{
-							WaveGraphicMeasurementGraphItem.MeasurementData item2 = new WaveGraphicMeasurementGraphItem.MeasurementData
+							WaveGraphicMeasurementGraphItem.MeasurementData measurementPoint = new WaveGraphicMeasurementGraphItem.MeasurementData
 							{
-								Time = num4,
-								Value = (double)array[(int)b3, j] * scaling
+								Time = time,
+								Value = (double)channelData[(int)channel, j] * scaling
 							};
-							waveGraphicData.DataList[num2].Add(item2);
-							num4 += num3;
+							waveGraphicData.DataList[waveItemId].Add(measurementPoint);
+							time += timeStep;
 						}
 					}
 				}
@@ -1680,16 +1679,16 @@ namespace SampleProject.Model.Device
 				if (mockWaveGraphDataFilePath != string.Empty)
 				{
 					waveGraphicData.DataList.Clear();
-					WaveGraphicData waveGraphicData2;
+					WaveGraphicData mockData;
 					WaveGraphicMeasurementGraphItem.AxisRangeInfo axisRangeInfo;
-					List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> list;
-					List<WaveGraphicParameter> list2;
-					double v;
-					double v2;
+					List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfos;
+					List<WaveGraphicParameter> presetSettings;
+					double evaluationValue;
+					double evaluationStartTime;
 					WaveGraphFileViewState wgFileState;
-					WgdFileIO.LoadWgd7File(mockWaveGraphDataFilePath, out waveGraphicData2, out axisRangeInfo, out list, out list2, out v, out v2, out wgFileState);
-					waveGraphicData.DataList = waveGraphicData2.DataList;
-					waveGraphicData.WaveGraphicParameter = new WaveGraphicParameter(waveGraphicData2.WaveGraphicParameter);
+					WgdFileIO.LoadWgd7File(mockWaveGraphDataFilePath, out mockData, out axisRangeInfo, out yRangeInfos, out presetSettings, out evaluationValue, out evaluationStartTime, out wgFileState);
+					waveGraphicData.DataList = mockData.DataList;
+					waveGraphicData.WaveGraphicParameter = new WaveGraphicParameter(mockData.WaveGraphicParameter);
 				}
 			}
 			if (this.IsMeasuringFromA7Tuning)
@@ -1700,14 +1699,14 @@ namespace SampleProject.Model.Device
 			{
 				// Shifts the trailing run of consecutive indices up by one so the new set can take
 				// index 0.
-				int num5 = 1;
-				foreach (WaveGraphicData waveGraphicData3 in base.WaveGraphicDataList.Reverse<WaveGraphicData>())
+				int position = 1;
+				foreach (WaveGraphicData existingData in base.WaveGraphicDataList.Reverse<WaveGraphicData>())
 				{
-					if (waveGraphicData3.Index >= num5++)
+					if (existingData.Index >= position++)
 					{
 						break;
 					}
-					waveGraphicData3.Index++;
+					existingData.Index++;
 				}
 				base.WaveGraphicDataList.Add(waveGraphicData);
 			}
@@ -1752,26 +1751,26 @@ namespace SampleProject.Model.Device
 			{
 				return false;
 			}
-			bool flag = base.Comm != null && base.Comm.SendCommand(comA7WaveGraphicMeasurement);
-			if (flag)
+			bool isRead = base.Comm != null && base.Comm.SendCommand(comA7WaveGraphicMeasurement);
+			if (isRead)
 			{
 				if (!(base.Comm is MockCom))
 				{
 					waveGraphicParameter.MeasurementParameter = new WaveGraphicMeasurementParameter(comA7WaveGraphicMeasurement.RecvParameter);
-					return flag;
+					return isRead;
 				}
 				List<PresetDataInfo> presetDataInfoDB = WelvarexManager.Instance.GetPresetDataInfoDB(this.ProductNo);
 				if (presetDataInfoDB != null)
 				{
 					waveGraphicParameter.MeasurementParameter.SetPresetData(presetDataInfoDB[0]);
-					return flag;
+					return isRead;
 				}
 			}
 			else
 			{
 				P7Log.Print(P7LogTypes.Abnormal, "測定データの取得に失敗", 1);
 			}
-			return flag;
+			return isRead;
 		}
 
 		/// <summary>
@@ -1816,29 +1815,29 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		private bool GetAlarmHistory()
 		{
-			List<AlarmAndWarningsInfo.AlarmInfo> list = new List<AlarmAndWarningsInfo.AlarmInfo>();
+			List<AlarmAndWarningsInfo.AlarmInfo> alarmInfos = new List<AlarmAndWarningsInfo.AlarmInfo>();
 			for (int i = 0; i < 2; i++)
 			{
 				ComGetAlarmHistories comGetAlarmHistories = new ComGetAlarmHistories(i, WelvarexManager.Instance.IsMakerMode);
 				if (base.Comm != null && base.Comm.SendCommand(comGetAlarmHistories))
 				{
-					list.AddRange(comGetAlarmHistories.AlarmInfos);
+					alarmInfos.AddRange(comGetAlarmHistories.AlarmInfos);
 				}
 			}
-			for (int j = 0; j < list.Count; j++)
+			for (int j = 0; j < alarmInfos.Count; j++)
 			{
 				// Offset by one so the current alarm in slot 0 is never overwritten.
-				int num = j + 1;
-				this.AlarmAndWarnings.AlarmList[num].AlarmNoMain = list[j].AlarmNoMain;
-				this.AlarmAndWarnings.AlarmList[num].AlarmNoSub = list[j].AlarmNoSub;
-				this.AlarmAndWarnings.AlarmList[num].AlarmNoFactor = list[j].AlarmNoFactor;
-				this.AlarmAndWarnings.AlarmList[num].Time = list[j].Time;
-				this.AlarmAndWarnings.AlarmList[num].TimeStamp = list[j].TimeStamp;
-				this.AlarmAndWarnings.AlarmList[num].AlarmOccurTime = list[j].AlarmOccurTime;
-				this.AlarmAndWarnings.AlarmList[num].PowerOnAccrualDetailTime = list[j].PowerOnAccrualDetailTime;
-				this.AlarmAndWarnings.AlarmList[num].PowerOnAccrualDetailCount = list[j].PowerOnAccrualDetailCount;
-				this.AlarmAndWarnings.AlarmList[num].RecoveryDetailTime = list[j].RecoveryDetailTime;
-				this.AlarmAndWarnings.AlarmList[num].RecoveryDetailCount = list[j].RecoveryDetailCount;
+				int slot = j + 1;
+				this.AlarmAndWarnings.AlarmList[slot].AlarmNoMain = alarmInfos[j].AlarmNoMain;
+				this.AlarmAndWarnings.AlarmList[slot].AlarmNoSub = alarmInfos[j].AlarmNoSub;
+				this.AlarmAndWarnings.AlarmList[slot].AlarmNoFactor = alarmInfos[j].AlarmNoFactor;
+				this.AlarmAndWarnings.AlarmList[slot].Time = alarmInfos[j].Time;
+				this.AlarmAndWarnings.AlarmList[slot].TimeStamp = alarmInfos[j].TimeStamp;
+				this.AlarmAndWarnings.AlarmList[slot].AlarmOccurTime = alarmInfos[j].AlarmOccurTime;
+				this.AlarmAndWarnings.AlarmList[slot].PowerOnAccrualDetailTime = alarmInfos[j].PowerOnAccrualDetailTime;
+				this.AlarmAndWarnings.AlarmList[slot].PowerOnAccrualDetailCount = alarmInfos[j].PowerOnAccrualDetailCount;
+				this.AlarmAndWarnings.AlarmList[slot].RecoveryDetailTime = alarmInfos[j].RecoveryDetailTime;
+				this.AlarmAndWarnings.AlarmList[slot].RecoveryDetailCount = alarmInfos[j].RecoveryDetailCount;
 			}
 			return true;
 		}
@@ -2049,25 +2048,25 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		private void CreateReloadParameterFilter()
 		{
-			List<Expression<Func<Parameter, bool>>> list = new List<Expression<Func<Parameter, bool>>>();
-			foreach (ValueTuple<int, int> valueTuple in this.reloadParameterList)
+			List<Expression<Func<Parameter, bool>>> predicates = new List<Expression<Func<Parameter, bool>>>();
+			foreach (ValueTuple<int, int> groupAndNumber in this.reloadParameterList)
 			{
 				// The id is copied into a per-iteration local so each closure captures its own
 				// value.
-				int id = Parameter.GetId(valueTuple.Item1, valueTuple.Item2);
-				list.Add((Parameter x) => x.Id == id && x.IsEnable && x.ParentId < 0);
+				int id = Parameter.GetId(groupAndNumber.Item1, groupAndNumber.Item2);
+				predicates.Add((Parameter x) => x.Id == id && x.IsEnable && x.ParentId < 0);
 			}
-			Expression<Func<Parameter, bool>> expression = list.First<Expression<Func<Parameter, bool>>>();
-			System.Linq.Expressions.Expression expression2 = expression.Body;
-			ParameterExpression expression3 = expression.Parameters[0];
-			foreach (Expression<Func<Parameter, bool>> expression4 in from x in list.Skip(1)
+			Expression<Func<Parameter, bool>> firstPredicate = predicates.First<Expression<Func<Parameter, bool>>>();
+			System.Linq.Expressions.Expression body = firstPredicate.Body;
+			ParameterExpression sharedParameter = firstPredicate.Parameters[0];
+			foreach (Expression<Func<Parameter, bool>> predicate in from x in predicates.Skip(1)
 			select x)
 			{
-				expression2 = System.Linq.Expressions.Expression.OrElse(expression2, new ParameterReplaceVisitor(expression4.Parameters[0], expression3).Visit(expression4.Body));
+				body = System.Linq.Expressions.Expression.OrElse(body, new ParameterReplaceVisitor(predicate.Parameters[0], sharedParameter).Visit(predicate.Body));
 			}
-			this.reloadParameterFilter = System.Linq.Expressions.Expression.Lambda<Func<Parameter, bool>>(expression2, new ParameterExpression[]
+			this.reloadParameterFilter = System.Linq.Expressions.Expression.Lambda<Func<Parameter, bool>>(body, new ParameterExpression[]
 			{
-				expression3
+				sharedParameter
 			}).Compile();
 		}
 
