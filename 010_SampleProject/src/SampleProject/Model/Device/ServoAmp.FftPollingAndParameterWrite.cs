@@ -174,25 +174,25 @@ namespace SampleProject.Model.Device
                         if (this.IsA6)
                         {
                             // A6 returns a single data set, read into fixed 4096-point buffers.
-                            FrequencyData frequencyData1 = new FrequencyData(WaveGraphicData.DataType.FREQUENCY_CHARACTERISTICS_AXIS, 0, this.DisplayName, DateTime.Now, this.ProductNo, this.Childs[0].ProductNo, new double[4096], new double[4096], new double[4096], new double[4096], this.SerialNo, this.Childs[0].SerialNo, this.SequenceNo);
-                            if (this.GetTotalFftData(frequencyData1, out fftErrorFactor))
+                            FrequencyData newFrequencyData = new FrequencyData(WaveGraphicData.DataType.FREQUENCY_CHARACTERISTICS_AXIS, 0, this.DisplayName, DateTime.Now, this.ProductNo, this.Childs[0].ProductNo, new double[4096], new double[4096], new double[4096], new double[4096], this.SerialNo, this.Childs[0].SerialNo, this.SequenceNo);
+                            if (this.GetTotalFftData(newFrequencyData, out fftErrorFactor))
                             {
-                                frequencyData1.FrequencyParameter = new FrequencyParameter(this.FrequencyParameter);
-                                frequencyData1.Parameters = this.GetBackupParameters();
+                                newFrequencyData.FrequencyParameter = new FrequencyParameter(this.FrequencyParameter);
+                                newFrequencyData.Parameters = this.GetBackupParameters();
                                 PollingManager.Instance.Event_Every20ms -= new EventHandler<PollingEventArgs>(this.CheckFFTState);
-                                int num1 = 1;
+                                int shiftedIndex = 1;
                                 // Renumbers the stored results before the new one is added with
                                 // Index 0. Walking from the newest entry, every entry in an
                                 // unbroken run 0,1,2,... is shifted up by one, and the walk stops
                                 // at the first gap. For example, newest-first indices 0,1,2,5
                                 // become 1,2,3,5.
-                                foreach (FrequencyData frequencyData2 in Enumerable.Reverse<FrequencyData>(this.FrequencyDataList))
+                                foreach (FrequencyData storedFrequencyData in Enumerable.Reverse<FrequencyData>(this.FrequencyDataList))
                                 {
-                                    if (frequencyData2.Index >= num1++)
+                                    if (storedFrequencyData.Index >= shiftedIndex++)
                                         break;
-                                    ++frequencyData2.Index;
+                                    ++storedFrequencyData.Index;
                                 }
-                                this.FrequencyDataList.Add(frequencyData1);
+                                this.FrequencyDataList.Add(newFrequencyData);
                                 this.FFTStatus = SampleProject.Types.Enums.FFTStatus.Finish;
                                 break;
                             }
@@ -202,20 +202,20 @@ namespace SampleProject.Model.Device
                         // Non-A6 returns one data set per output signal, each tagged with its
                         // DataNo.
                         int outputSignalCount = this.FrequencyParameter.OutputSignalCount;
-                        bool flag = false;
-                        List<FrequencyData> list = new List<FrequencyData>();
+                        bool isAnyReadFailed = false;
+                        List<FrequencyData> newFrequencyDataList = new List<FrequencyData>();
                         for (int y = 0; y < outputSignalCount; ++y)
                         {
-                            FrequencyData frequencyData1 = new FrequencyData(WaveGraphicData.DataType.FREQUENCY_CHARACTERISTICS_AXIS, 0, this.DisplayName, DateTime.Now, this.ProductNo, this.Childs[0].ProductNo, this.SerialNo, this.Childs[0].SerialNo, this.SequenceNo);
-                            frequencyData1.FrequencyParameter = new FrequencyParameter(this.FrequencyParameter);
-                            frequencyData1.FrequencyParameter.DataNo = y;
-                            if (!this.GetTotalFftData(frequencyData1, out fftErrorFactor))
-                                flag = true;
-                            list.Add(frequencyData1);
+                            FrequencyData newFrequencyData = new FrequencyData(WaveGraphicData.DataType.FREQUENCY_CHARACTERISTICS_AXIS, 0, this.DisplayName, DateTime.Now, this.ProductNo, this.Childs[0].ProductNo, this.SerialNo, this.Childs[0].SerialNo, this.SequenceNo);
+                            newFrequencyData.FrequencyParameter = new FrequencyParameter(this.FrequencyParameter);
+                            newFrequencyData.FrequencyParameter.DataNo = y;
+                            if (!this.GetTotalFftData(newFrequencyData, out fftErrorFactor))
+                                isAnyReadFailed = true;
+                            newFrequencyDataList.Add(newFrequencyData);
                         }
                         // The sets are all-or-nothing: if any set fails to read, none of them is
                         // added to FrequencyDataList.
-                        if (flag)
+                        if (isAnyReadFailed)
                         {
                             this.FFTStatus = SampleProject.Types.Enums.FFTStatus.Error;
                             break;
@@ -228,21 +228,21 @@ namespace SampleProject.Model.Device
                         List<WaveGraphicData.LightParameter> backupParameters = this.GetBackupParameters();
                         // Every data set from this run shares the same backup parameter list
                         // instance.
-                        foreach (FrequencyData frequencyData in list)
+                        foreach (FrequencyData frequencyData in newFrequencyDataList)
                             frequencyData.Parameters = backupParameters;
                         PollingManager.Instance.Event_Every20ms -= new EventHandler<PollingEventArgs>(this.CheckFFTState);
                         // The same renumbering runs for each set, so after N sets the newest one
                         // has Index 0 and the earlier ones from this run have Index 1 to N-1.
-                        foreach (FrequencyData frequencyData1 in list)
+                        foreach (FrequencyData newFrequencyData in newFrequencyDataList)
                         {
-                            int num2 = 1;
-                            foreach (FrequencyData frequencyData2 in Enumerable.Reverse<FrequencyData>(this.FrequencyDataList))
+                            int shiftedIndex = 1;
+                            foreach (FrequencyData storedFrequencyData in Enumerable.Reverse<FrequencyData>(this.FrequencyDataList))
                             {
-                                if (frequencyData2.Index >= num2++)
+                                if (storedFrequencyData.Index >= shiftedIndex++)
                                     break;
-                                ++frequencyData2.Index;
+                                ++storedFrequencyData.Index;
                             }
-                            this.FrequencyDataList.Add(frequencyData1);
+                            this.FrequencyDataList.Add(newFrequencyData);
                         }
                         this.FFTStatus = SampleProject.Types.Enums.FFTStatus.Finish;
                         break;
@@ -258,10 +258,10 @@ namespace SampleProject.Model.Device
             // The end-of-step event fires on every path that reaches this point, including
             // transitions into Error that were set inside the switch.
             P7Log.Print(P7LogTypes.Normal, string.Format("[END]{0}", this.FFTStatus), 1);
-            ServoAmp.ReceiveFFTEvent receiveFftEventHandler1 = this.ReceiveFFTEventHandler;
-            if (receiveFftEventHandler1 == null)
+            ServoAmp.ReceiveFFTEvent endOfStepHandler = this.ReceiveFFTEventHandler;
+            if (endOfStepHandler == null)
                 return;
-            receiveFftEventHandler1(null, this.FFTStatus, this.FFTProgress, fftErrorFactor);
+            endOfStepHandler(null, this.FFTStatus, this.FFTProgress, fftErrorFactor);
         }
 
         /// <summary>
