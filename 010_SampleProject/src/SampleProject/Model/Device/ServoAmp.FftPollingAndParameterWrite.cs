@@ -33,8 +33,7 @@ namespace SampleProject.Model.Device
         {
             SampleProject.Types.Enums.FftErrorFactor fftErrorFactor = SampleProject.Types.Enums.FftErrorFactor.Normal;
             P7Log.Print(P7LogTypes.Normal, string.Format("[START]{0}", this.FFTStatus), 1);
-            object obj = this.fftPollinglock;
-            lock (obj)
+            lock (this.fftPollinglock)
             {
                 // Only non-A6 amplifiers are polled for connection and STO here. A failure reports
                 // Error right away and skips the rest of the step.
@@ -269,8 +268,7 @@ namespace SampleProject.Model.Device
         /// </summary>
         public void ChangeFFTStatusToServoOffWaiting()
         {
-            object obj = this.fftPollinglock;
-            lock (obj)
+            lock (this.fftPollinglock)
                 this.FFTStatus = SampleProject.Types.Enums.FFTStatus.ServoOffWaiting;
         }
 
