@@ -230,11 +230,11 @@ namespace SampleProject.Utility
                 }
                 else
                 {
-                    string str1 = versionStr.Substring(0, index);
+                    string majorPart = versionStr.Substring(0, index);
                     // A trailing dot, as in "3.", gives a minor part of "0".
-                    string str2 = index + 1 < versionStr.Length ? versionStr.Substring(index + 1) : "0";
+                    string minorPart = index + 1 < versionStr.Length ? versionStr.Substring(index + 1) : "0";
 
-                    cpuVer = new Tuple<string, string>(str1, str2);
+                    cpuVer = new Tuple<string, string>(majorPart, minorPart);
                 }
             }
 
