@@ -259,13 +259,13 @@ namespace SampleProject.ViewModel
             // The comparison dialogs get back the combo box contents saved when they were last
             // closed, so their selections survive reopening. Before the first close this is a
             // default tuple with all four strings null.
-            if (dwVm is ParameterCompareDialogVm obj)
+            if (dwVm is ParameterCompareDialogVm compareDialogVm)
             {
-                obj.BackupComboItems = this.parameterCompareDialogVmComboItems;
+                compareDialogVm.BackupComboItems = this.parameterCompareDialogVmComboItems;
             }
-            if (dwVm is ParameterCompareFFTDialogVm obj2)
+            if (dwVm is ParameterCompareFFTDialogVm fftCompareDialogVm)
             {
-                obj2.BackupComboItems = this.parameterCompareDialogVmComboItemsFFTD;
+                fftCompareDialogVm.BackupComboItems = this.parameterCompareDialogVmComboItemsFFTD;
             }
             // ウィンドウ生成
             DialogWindow dialogWindow;
@@ -343,15 +343,15 @@ namespace SampleProject.ViewModel
             // 子画面がリストにない場合は何もしない
             if (dlgWindow != null)
             {
-                if (dwVm is ParameterCompareDialogVm obj) // ParameterCompareDialogVmの場合、ComboBoxの一覧をメインViewへ渡す
+                if (dwVm is ParameterCompareDialogVm compareDialogVm) // ParameterCompareDialogVmの場合、ComboBoxの一覧をメインViewへ渡す
                 {
                     // Saving the combo box contents happens before the window closes, so the next
                     // opening of the same dialog type can restore them.
-                    this.parameterCompareDialogVmComboItems = obj.BackupComboItems;
+                    this.parameterCompareDialogVmComboItems = compareDialogVm.BackupComboItems;
                 }
-                if (dwVm is ParameterCompareFFTDialogVm obj2) // ParameterCompareFFTDialogVmの場合、ComboBoxの一覧をメインViewへ渡す
+                if (dwVm is ParameterCompareFFTDialogVm fftCompareDialogVm) // ParameterCompareFFTDialogVmの場合、ComboBoxの一覧をメインViewへ渡す
                 {
-                    this.parameterCompareDialogVmComboItemsFFTD = obj2.BackupComboItems;
+                    this.parameterCompareDialogVmComboItemsFFTD = fftCompareDialogVm.BackupComboItems;
                 }
 
                 // 親画面をActiveにするため控えておく
