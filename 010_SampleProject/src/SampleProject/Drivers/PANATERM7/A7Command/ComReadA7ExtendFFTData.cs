@@ -221,34 +221,34 @@ namespace SampleProject.Drivers.PANATERM7.A7Command
                 return null;
             }
 
-            int num;
+            int itemCount;
             switch (this.DataType)
             {
             case FftDataType.Gain1:
             case FftDataType.Gain2:
             case FftDataType.Phase1:
             case FftDataType.Phase2:
-                // num is the total item count for the type. For example, 512 × 4 = 2048 items
+                // itemCount is the total for the type. For example, 512 × 4 = 2048 items
                 // gives 32 valid blocks (0 to 31).
-                num = 512 * 4;
+                itemCount = 512 * 4;
                 break;
             case FftDataType.TuningFrequency:
             case FftDataType.TuningGain:
             case FftDataType.TuningPhase:
-                num = 589 * 4;
+                itemCount = 589 * 4;
                 break;
             case FftDataType.DataNo:
                 // DataNo has only 64 items, so block 0 is the only valid block.
-                num = DataNumPerBlock;
+                itemCount = DataNumPerBlock;
                 break;
             default:
-                num = 1024 * 4;
+                itemCount = 1024 * 4;
                 break;
             }
 
-            // An undefined type, or a block number at or beyond num / 64, gives error 136.
+            // An undefined type, or a block number at or beyond itemCount / 64, gives error 136.
             if (!Enum.IsDefined(typeof(FftDataType), this.DataType)
-                || this.DataBlockNo >= num / DataNumPerBlock)
+                || this.DataBlockNo >= itemCount / DataNumPerBlock)
             {
                 // ブロック番号不正
                 this.ErrorResultCode = 136;
@@ -282,7 +282,7 @@ namespace SampleProject.Drivers.PANATERM7.A7Command
                 return null;
             }
 
-            this.DataNum = num;
+            this.DataNum = itemCount;
             switch (this.DataType)
             {
             case FftDataType.Gain1:
