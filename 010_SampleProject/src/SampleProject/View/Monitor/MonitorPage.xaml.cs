@@ -116,8 +116,8 @@ namespace SampleProject.View.Monitor
                 dataGrid.Columns.RemoveAt(dataGrid.Columns.Count - 1);
             }
 
-            var num = 0;
-            // num must stay in step with the amp order, because each column binds to MonitorItems
+            var ampIndex = 0;
+            // ampIndex must stay in step with the amp order, because each column binds to MonitorItems
             // at the same index.
             foreach (var info in amps)
             {
@@ -131,7 +131,7 @@ namespace SampleProject.View.Monitor
                     // A value of "-" means no data and greys the cell.
                     var displayValueRed = new DataTrigger
                     {
-                        Binding = new Binding($"MonitorItems[{num}].DisplayValue"),
+                        Binding = new Binding($"MonitorItems[{ampIndex}].DisplayValue"),
                         Value = "-"
                     };
                     displayValueRed.Setters.Add(new Setter(BackgroundProperty,
@@ -141,7 +141,7 @@ namespace SampleProject.View.Monitor
                     // 新たに option off か on で背景色を変える設定を加える
                     var displayValueWhite = new DataTrigger
                     {
-                        Binding = new Binding($"MonitorItems[{num}].DisplayValue"),
+                        Binding = new Binding($"MonitorItems[{ampIndex}].DisplayValue"),
                         Value = "0"
                     };
                     displayValueWhite.Setters.Add(new Setter(BackgroundProperty,
@@ -149,7 +149,7 @@ namespace SampleProject.View.Monitor
 
                     var displayValueBlue = new DataTrigger
                     {
-                        Binding = new Binding($"MonitorItems[{num}].DisplayValue"),
+                        Binding = new Binding($"MonitorItems[{ampIndex}].DisplayValue"),
                         Value = "1"
                     };
                     displayValueBlue.Setters.Add(new Setter(BackgroundProperty,
@@ -170,7 +170,7 @@ namespace SampleProject.View.Monitor
                     {
                         // "PIN"+"AXIS"、物理入力信号はそれぞれ幅を広げて、名前も出す
                         nameColumn.Width = 218;
-                        nameColumn.Binding = new Binding($"MonitorItems[{num}].DisplayName");
+                        nameColumn.Binding = new Binding($"MonitorItems[{ampIndex}].DisplayName");
                         displayValueBlue.Setters.Add(new Setter(ForegroundProperty,
                                                     new SolidColorBrush(Color.FromRgb(255, 255, 255))));
                         displayValueWhite.Setters.Add(new Setter(ForegroundProperty,
@@ -182,10 +182,10 @@ namespace SampleProject.View.Monitor
                 else
                 {
                     // ON/OFFでないものは普通のやつ(色なし)
-                    nameColumn.Binding = new Binding($"MonitorItems[{num}].DisplayValue");
+                    nameColumn.Binding = new Binding($"MonitorItems[{ampIndex}].DisplayValue");
                     var displayValueRed = new DataTrigger
                     {
-                        Binding = new Binding($"MonitorItems[{num}].DisplayValue"),
+                        Binding = new Binding($"MonitorItems[{ampIndex}].DisplayValue"),
                         Value = "-"
                     };
                     displayValueRed.Setters.Add(new Setter(BackgroundProperty,
@@ -197,7 +197,7 @@ namespace SampleProject.View.Monitor
                 }
 
                 dataGrid.Columns.Add(nameColumn);
-                ++num;
+                ++ampIndex;
             }
         }
 
@@ -212,19 +212,19 @@ namespace SampleProject.View.Monitor
                 dataGrid.Columns.RemoveAt(dataGrid.Columns.Count - 1);
             }
 
-            var num = 0;
+            var ampIndex = 0;
             foreach (var info in amps)
             {
                 var nameColumn = new DataGridTextColumn { Header = info.DisplayName };
                 nameColumn.Width = 130;
-                nameColumn.Binding = new Binding($"MonitorItems[{num}].PinAndDisplayName");
+                nameColumn.Binding = new Binding($"MonitorItems[{ampIndex}].PinAndDisplayName");
                 dataGrid.Columns.Add(nameColumn);
 
                 var valueColumn = new DataGridTextColumn { Header = info.DisplayNameWithoutNickName + Properties.Resources.AxisValue };
                 valueColumn.Width = new DataGridLength(50, DataGridLengthUnitType.Auto);
-                valueColumn.Binding = new Binding($"MonitorItems[{num}].DisplayValue");
+                valueColumn.Binding = new Binding($"MonitorItems[{ampIndex}].DisplayValue");
                 dataGrid.Columns.Add(valueColumn);
-                ++num;
+                ++ampIndex;
             }
         }
     }
