@@ -606,14 +606,14 @@ namespace SampleProject.Model.Monitor
 
                             foreach (var cmdVerNo in WelvarexFileIO.SaveCommand2FVars)
                             {
-                                var item2 = monitorItemList[ampNo].FirstOrDefault(x => x.Command2FVarNo == cmdVerNo);
+                                var monitorItem = monitorItemList[ampNo].FirstOrDefault(x => x.Command2FVarNo == cmdVerNo);
                                 // Each listed command writes one column, with 0 when the amp has
                                 // no such item or no value, so column positions stay fixed for the
                                 // loader.
-                                if (item2 != null && state != null)
+                                if (monitorItem != null && state != null)
                                 {
                                     bool isEnableValue;
-                                    var value = GetValueFromState(state.State, item2.Command2FVarNo, out isEnableValue);
+                                    var value = GetValueFromState(state.State, monitorItem.Command2FVarNo, out isEnableValue);
                                     if (isEnableValue)
                                     {
                                         stringBuilder.Append($"{value},");
@@ -629,11 +629,11 @@ namespace SampleProject.Model.Monitor
                                 }
                             }
                             var x3PhysicalSignals = amp.MonitorItemPhysicStatus.Where(x => x.Type == MonitorItemType.PhysicalInputSignalX3).Take(2).ToList();
-                            foreach (var item2 in x3PhysicalSignals)
+                            foreach (var monitorItem in x3PhysicalSignals)
                             {
                                 if (state.State != null)
                                 {
-                                    stringBuilder.Append($"{(state.State.X3PhysicalSignals[item2.Command2FX3PhysicalSignalBit] ? 1 : 0)},");
+                                    stringBuilder.Append($"{(state.State.X3PhysicalSignals[monitorItem.Command2FX3PhysicalSignalBit] ? 1 : 0)},");
                                 }
                                 else
                                 {
@@ -647,10 +647,10 @@ namespace SampleProject.Model.Monitor
                                 stringBuilder.Append("0,");
                             }
                             {
-                                var item2 = amp.MonitorItemPhysicStatus.FirstOrDefault(x => x.Type == MonitorItemType.PhysicalInputSignalX3);
-                                if (item2 != null && state.State != null)
+                                var monitorItem = amp.MonitorItemPhysicStatus.FirstOrDefault(x => x.Type == MonitorItemType.PhysicalInputSignalX3);
+                                if (monitorItem != null && state.State != null)
                                 {
-                                    stringBuilder.Append($"{(state.State.X3PhysicalSignals[item2.Command2FX3PhysicalSignalBit] ? 1 : 0)},");
+                                    stringBuilder.Append($"{(state.State.X3PhysicalSignals[monitorItem.Command2FX3PhysicalSignalBit] ? 1 : 0)},");
                                 }
                                 else
                                 {
@@ -659,11 +659,11 @@ namespace SampleProject.Model.Monitor
                             }
                             for (int physicalInputSignalX4 = 0; physicalInputSignalX4 < 10; physicalInputSignalX4++)
                             {
-                                var item2 = amp.MonitorItemPhysicStatus.FirstOrDefault(x => x.Type == MonitorItemType.PhysicalInputSignalX4 && x.Command33PhysicalSignalBit == physicalInputSignalX4);
-                                if (item2 != null && state != null)
+                                var monitorItem = amp.MonitorItemPhysicStatus.FirstOrDefault(x => x.Type == MonitorItemType.PhysicalInputSignalX4 && x.Command33PhysicalSignalBit == physicalInputSignalX4);
+                                if (monitorItem != null && state != null)
                                 {
                                     bool isEnableValue;
-                                    var value = GetValueFromExtendedSignalState(item2, state.SignalState, out isEnableValue);
+                                    var value = GetValueFromExtendedSignalState(monitorItem, state.SignalState, out isEnableValue);
                                     if (isEnableValue)
                                     {
                                         stringBuilder.Append($"{value},");
@@ -675,7 +675,7 @@ namespace SampleProject.Model.Monitor
 
                                     // The count column holds the on/off count for this sample, or
                                     // 0 when fewer counts were recorded.
-                                    stringBuilder.Append(plotCount < item2.OnOffCounts.Count ? $"{item2.OnOffCounts[plotCount]}," : "0,");
+                                    stringBuilder.Append(plotCount < monitorItem.OnOffCounts.Count ? $"{monitorItem.OnOffCounts[plotCount]}," : "0,");
                                 }
                                 else
                                 {
@@ -685,11 +685,11 @@ namespace SampleProject.Model.Monitor
 
                             for (int physicalOutputSignalX4 = 0; physicalOutputSignalX4 < 6; physicalOutputSignalX4++)
                             {
-                                var item2 = amp.MonitorItemPhysicStatus.FirstOrDefault(x => x.Type == MonitorItemType.PhysicalOutputSignalX4 && x.Command33PhysicalSignalBit == physicalOutputSignalX4);
-                                if (item2 != null && state != null)
+                                var monitorItem = amp.MonitorItemPhysicStatus.FirstOrDefault(x => x.Type == MonitorItemType.PhysicalOutputSignalX4 && x.Command33PhysicalSignalBit == physicalOutputSignalX4);
+                                if (monitorItem != null && state != null)
                                 {
                                     bool isEnableValue;
-                                    var value = GetValueFromExtendedSignalState(item2, state.SignalState, out isEnableValue);
+                                    var value = GetValueFromExtendedSignalState(monitorItem, state.SignalState, out isEnableValue);
                                     if (isEnableValue)
                                     {
                                         stringBuilder.Append($"{value},");
@@ -699,7 +699,7 @@ namespace SampleProject.Model.Monitor
                                         stringBuilder.Append("0,");
                                     }
 
-                                    stringBuilder.Append(plotCount < item2.OnOffCounts.Count ? $"{item2.OnOffCounts[plotCount]}," : "0,");
+                                    stringBuilder.Append(plotCount < monitorItem.OnOffCounts.Count ? $"{monitorItem.OnOffCounts[plotCount]}," : "0,");
                                 }
                                 else
                                 {
@@ -712,11 +712,11 @@ namespace SampleProject.Model.Monitor
 
                             for (int logicInputSignal = 0; logicInputSignal <= 31; logicInputSignal++)
                             {
-                                var item2 = amp.MonitorItemLogicInStatus.FirstOrDefault(x => x.Command2FLogicalSignalBit == logicInputSignal);
-                                if (item2 != null && state != null)
+                                var monitorItem = amp.MonitorItemLogicInStatus.FirstOrDefault(x => x.Command2FLogicalSignalBit == logicInputSignal);
+                                if (monitorItem != null && state != null)
                                 {
                                     bool isEnableValue;
-                                    var value = GetValueFromExtendedSignalState(item2, state.SignalState, out isEnableValue);
+                                    var value = GetValueFromExtendedSignalState(monitorItem, state.SignalState, out isEnableValue);
                                     if (isEnableValue)
                                     {
                                         stringBuilder.Append($",{value}");
@@ -734,11 +734,11 @@ namespace SampleProject.Model.Monitor
 
                             for (int logicOutputSignal = 32; logicOutputSignal <= 63; logicOutputSignal++)
                             {
-                                var item2 = amp.MonitorItemLogicOutStatus.FirstOrDefault(x => x.Command2FLogicalSignalBit == logicOutputSignal);
-                                if (item2 != null && state != null)
+                                var monitorItem = amp.MonitorItemLogicOutStatus.FirstOrDefault(x => x.Command2FLogicalSignalBit == logicOutputSignal);
+                                if (monitorItem != null && state != null)
                                 {
                                     bool isEnableValue;
-                                    var value = GetValueFromExtendedSignalState(item2, state.SignalState, out isEnableValue);
+                                    var value = GetValueFromExtendedSignalState(monitorItem, state.SignalState, out isEnableValue);
                                     if (isEnableValue)
                                     {
                                         stringBuilder.Append($",{value}");
@@ -756,11 +756,11 @@ namespace SampleProject.Model.Monitor
 
                             for (int logicInputSignal = 0; logicInputSignal <= 31; logicInputSignal++)
                             {
-                                var item2 = amp.MonitorItemLogicInStatus.FirstOrDefault(x => x.Command33LogicalSignalBit == logicInputSignal);
-                                if (item2 != null && state != null)
+                                var monitorItem = amp.MonitorItemLogicInStatus.FirstOrDefault(x => x.Command33LogicalSignalBit == logicInputSignal);
+                                if (monitorItem != null && state != null)
                                 {
                                     bool isEnableValue;
-                                    var value = GetValueFromExtendedSignalState(item2, state.SignalState, out isEnableValue);
+                                    var value = GetValueFromExtendedSignalState(monitorItem, state.SignalState, out isEnableValue);
                                     if (isEnableValue)
                                     {
                                         stringBuilder.Append($",{value}");
@@ -778,11 +778,11 @@ namespace SampleProject.Model.Monitor
 
                             for (int logicOutputSignal = 0; logicOutputSignal <= 31; logicOutputSignal++)
                             {
-                                var item2 = amp.MonitorItemLogicOutStatus.FirstOrDefault(x => x.Command33LogicalSignalBit == logicOutputSignal);
-                                if (item2 != null && state != null)
+                                var monitorItem = amp.MonitorItemLogicOutStatus.FirstOrDefault(x => x.Command33LogicalSignalBit == logicOutputSignal);
+                                if (monitorItem != null && state != null)
                                 {
                                     bool isEnableValue;
-                                    var value = GetValueFromExtendedSignalState(item2, state.SignalState, out isEnableValue);
+                                    var value = GetValueFromExtendedSignalState(monitorItem, state.SignalState, out isEnableValue);
                                     if (isEnableValue)
                                     {
                                         stringBuilder.Append($",{value}");
