@@ -1568,18 +1568,18 @@ namespace SampleProject.Model.Monitor
             var physicalInputSignalX3 = dev.MonitorItemPhysicStatus.FirstOrDefault(x => x.Type == MonitorItemType.PhysicalInputSignalX3);
             // This column is always present and is always consumed, even when no X3 input exists,
             // to keep the column cursor aligned.
-            var value2 = int.Parse(items.Skip(no++).First());
+            var x3Value = int.Parse(items.Skip(no++).First());
             if (physicalInputSignalX3 != null)
             {
                 if (physicalInputSignalX3.CommandValues.Count < 100)
                 {
-                    physicalInputSignalX3.AddCommandValue(time, value2);
+                    physicalInputSignalX3.AddCommandValue(time, x3Value);
                 }
                 else
                 {
-                    physicalInputSignalX3.CommandValue = value2;
+                    physicalInputSignalX3.CommandValue = x3Value;
                 }
-                state.State.X3PhysicalSignals[physicalInputSignalX3.Command2FX3PhysicalSignalBit] = value2 == 1;
+                state.State.X3PhysicalSignals[physicalInputSignalX3.Command2FX3PhysicalSignalBit] = x3Value == 1;
             }
 
             for (int physicalInputSignalX4 = 0; physicalInputSignalX4 < 10; physicalInputSignalX4++)
