@@ -374,8 +374,8 @@ namespace SampleProject.Model.MotorAutoSetupControl
             {
                 string lineText;
                 string[] items;
-                var lst0 = new List<double>();
-                var lst1 = new List<double>();
+                var diffAmplitudeList = new List<double>();
+                var diffPhaseList = new List<double>();
                 while ((lineText = sr.ReadLine()) != null)
                 {
                     if (GetFftDataRecord(lineText, out items))
@@ -385,20 +385,20 @@ namespace SampleProject.Model.MotorAutoSetupControl
                             int index = 0;
                             if (int.TryParse(items[1], out index))
                             {
-                                double data1 = double.Parse(items[2]);
-                                double data2 = double.Parse(items[3]);
-                                var data10 = items[4];
+                                double inputValue = double.Parse(items[2]);
+                                double outputValue = double.Parse(items[3]);
+                                var lswField = items[4];
                                 int lsw = 0;
-                                if (data10.Length > 4)
+                                if (lswField.Length > 4)
                                 {
                                     // Only the last four characters of field 4 are read, as hex; a
                                     // field of four characters or fewer makes the row be skipped.
-                                    lsw = int.Parse(data10.Substring(data10.Length - 4, 4), System.Globalization.NumberStyles.HexNumber);                                    
-                                    var data = new FFTData(index, lsw) { Input = data1, Output = data2 };
+                                    lsw = int.Parse(lswField.Substring(lswField.Length - 4, 4), System.Globalization.NumberStyles.HexNumber);                                    
+                                    var data = new FFTData(index, lsw) { Input = inputValue, Output = outputValue };
                                     this.fftDataList.Add(data);
                                     // Index is one-based here; index 0 or one past the buffer
                                     // throws.
-                                    MotorAutoSetupManager.Instance.ServoAmp.FFTParameter.OriginalOutput[index - 1] = data2;
+                                    MotorAutoSetupManager.Instance.ServoAmp.FFTParameter.OriginalOutput[index - 1] = outputValue;
                                 }
                             }
                         }
@@ -411,16 +411,16 @@ namespace SampleProject.Model.MotorAutoSetupControl
                                 // double.Parse throws on bad numbers, unlike the wave loader.
                                 double dataA = double.Parse(items[3]);
                                 double dataP = double.Parse(items[4]);
-                                lst0.Add(dataA);
-                                lst1.Add(dataP);
+                                diffAmplitudeList.Add(dataA);
+                                diffPhaseList.Add(dataP);
                             }
                         }
                     }
                 }
                 
                 // Replaces the difference arrays with every FFT row read, in file order.
-                MotorAutoSetupManager.Instance.ServoAmp.FFTParameter.DiffAmplitude = lst0.ToArray();
-                MotorAutoSetupManager.Instance.ServoAmp.FFTParameter.DiffPhase = lst1.ToArray();
+                MotorAutoSetupManager.Instance.ServoAmp.FFTParameter.DiffAmplitude = diffAmplitudeList.ToArray();
+                MotorAutoSetupManager.Instance.ServoAmp.FFTParameter.DiffPhase = diffPhaseList.ToArray();
             }
         }
         
