@@ -298,7 +298,6 @@ namespace SampleProject.ViewModel.WaveGraphic
                 if(maxX > xMax)
                 {
                     xMax = maxX;
-                    var mmm2 = item.Points[0].X;
                 }
             }
             foreach (var item in DigitalPlotData.PlotModel.Series.Select(x => (LineSeries)x))
@@ -307,7 +306,6 @@ namespace SampleProject.ViewModel.WaveGraphic
                 if (maxX > xMax)
                 {
                     xMax = maxX;
-                    var mmm2 = item.Points[0].X;
                 }
             }
 
