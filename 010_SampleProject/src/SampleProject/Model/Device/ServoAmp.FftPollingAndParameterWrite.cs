@@ -503,9 +503,9 @@ namespace SampleProject.Model.Device
             int count = 0;
             // Writes go in a fixed order: SYSTEM, OBJECT, GENERIC, then USER. A failed parameter
             // is counted and skipped, and the rest are still written.
-            List<Parameter> source1 = parameters.Where(p => p.ParameterType == ParameterType.USER).ToList();
-            List<Parameter> source2 = parameters.Where(p => p.ParameterType == ParameterType.OBJECT).ToList();
-            List<Parameter> source3 = parameters.Where(p => p.ParameterType == ParameterType.GENERIC).ToList();
+            List<Parameter> paramUserList = parameters.Where(p => p.ParameterType == ParameterType.USER).ToList();
+            List<Parameter> paramObjectList = parameters.Where(p => p.ParameterType == ParameterType.OBJECT).ToList();
+            List<Parameter> paramGenericList = parameters.Where(p => p.ParameterType == ParameterType.GENERIC).ToList();
 
             var paramSystemList = parameters.Where(p => p.ParameterType == ParameterType.SYSTEM).ToList();
             foreach (var param in paramSystemList)
@@ -517,7 +517,7 @@ namespace SampleProject.Model.Device
                 }
                 writeParameterFlagas |= ParameterType.SYSTEM;
             }
-            foreach (var param in source2)
+            foreach (var param in paramObjectList)
             {
                 if (this.WriteParameterToRAM(param, param.Value, false) == false)
                 {
@@ -526,7 +526,7 @@ namespace SampleProject.Model.Device
                 }
                 writeParameterFlagas |= ParameterType.OBJECT;
             }
-            foreach (var param in source3)
+            foreach (var param in paramGenericList)
             {
                 if (this.WriteParameterToRAM(param, param.Value, false) == false)
                 {
@@ -535,7 +535,7 @@ namespace SampleProject.Model.Device
                 }
                     writeParameterFlagas |= ParameterType.GENERIC;
             }
-            foreach (var param in source1)
+            foreach (var param in paramUserList)
             {
                 if (this.WriteParameterToRAM(param, param.Value, false) == false)
                 {
