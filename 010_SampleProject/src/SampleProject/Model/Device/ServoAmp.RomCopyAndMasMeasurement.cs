@@ -357,15 +357,15 @@ namespace SampleProject.Model.Device
             long value;
             // This is a read-modify-write of system parameter 0x12/0x2C, so every bit except
             // 0x0040 keeps the value the device reported.
-            var data1 = new ComSystemParameterReadSingle(0x12, 0x2C, true);
-            if (Comm != null && Comm.SendCommand(data1))
+            var readCommand = new ComSystemParameterReadSingle(0x12, 0x2C, true);
+            if (Comm != null && Comm.SendCommand(readCommand))
             {
-                value = data1.Value;
+                value = readCommand.Value;
             }
             else
             {
                 // When Comm is null, errcode is whatever the unsent command holds.
-                errcode = data1.ErrorResultCode;
+                errcode = readCommand.ErrorResultCode;
                 return false;
             }
 
@@ -380,15 +380,15 @@ namespace SampleProject.Model.Device
                 value &= ~0x0040L;
             }
 
-            var data2 = new ComSystemParameterWriteSingle(0x12, 0x2C);
-            data2.WriteValue = value;
-            if (Comm != null && Comm.SendCommand(data2))
+            var writeCommand = new ComSystemParameterWriteSingle(0x12, 0x2C);
+            writeCommand.WriteValue = value;
+            if (Comm != null && Comm.SendCommand(writeCommand))
             {
                 return true;
             }
             else
             {
-                errcode = data2.ErrorResultCode;
+                errcode = writeCommand.ErrorResultCode;
                 return false;
             }
         }
