@@ -280,12 +280,12 @@ namespace SampleProject.Model.WaveGraphic
         {
           while (!streamReader.EndOfStream)
           {
-            string str = streamReader.ReadLine();
+            string line = streamReader.ReadLine();
             // Every line that starts with '#' is dropped, so the separator lines and any comment
             // lines never reach the section parsers. A '#' later in a line, such as a hex colour
             // field, is kept.
-            if (str.IndexOf("#") != 0)
-              stringList.Add(str);
+            if (line.IndexOf("#") != 0)
+              stringList.Add(line);
           }
         }
         // When no FileVersion line parses, fileVersion stays -1. The parameter parser then reads
@@ -359,40 +359,40 @@ namespace SampleProject.Model.WaveGraphic
           loadWaveGraphicData.Parameters = lightParameters;
         if (isWelvarex6File)
         {
-          WaveGraphicMeasurementGraphItem.AxisRangeInfo xRangeInfo1;
-          List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfoList;
-          if (WgdFileIO.ParseViewRectSectionWELVAREX6File(stringList, productId, parameter, out xRangeInfo1, out yRangeInfoList, out waveGraphFileViewState))
+          WaveGraphicMeasurementGraphItem.AxisRangeInfo parsedXRangeInfo;
+          List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> parsedYRangeInfos;
+          if (WgdFileIO.ParseViewRectSectionWELVAREX6File(stringList, productId, parameter, out parsedXRangeInfo, out parsedYRangeInfos, out waveGraphFileViewState))
           {
-            xRangeInfo = xRangeInfo1;
-            yRangeInfos = yRangeInfoList;
+            xRangeInfo = parsedXRangeInfo;
+            yRangeInfos = parsedYRangeInfos;
           }
         }
         else
         {
-          WaveGraphicMeasurementGraphItem.AxisRangeInfo xRangeInfo2;
-          List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfo;
-          if (WgdFileIO.ParseViewRectSectionWELVAREX7File(stringList, parameter, out xRangeInfo2, out yRangeInfo, out waveGraphFileViewState))
+          WaveGraphicMeasurementGraphItem.AxisRangeInfo parsedXRangeInfo;
+          List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> parsedYRangeInfos;
+          if (WgdFileIO.ParseViewRectSectionWELVAREX7File(stringList, parameter, out parsedXRangeInfo, out parsedYRangeInfos, out waveGraphFileViewState))
           {
-            xRangeInfo = xRangeInfo2;
-            yRangeInfos = yRangeInfo;
+            xRangeInfo = parsedXRangeInfo;
+            yRangeInfos = parsedYRangeInfos;
           }
         }
         // The evaluation values exist only in current-format files. When the line is absent or
         // does not parse, the -10000 default set at the start stays in place.
         if (isWelvarex7File)
         {
-          string input1 = ((IEnumerable<string>) stringList).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusEvaluationValue))).FirstOrDefault<string>();
-          if (input1 != null)
+          string evaluationValueLine = ((IEnumerable<string>) stringList).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusEvaluationValue))).FirstOrDefault<string>();
+          if (evaluationValueLine != null)
           {
-            string[] strArray = input1.Split(',');
+            string[] strArray = evaluationValueLine.Split(',');
             double result;
             if (((IEnumerable<string>) strArray).Count<string>() > 1 && double.TryParse(strArray[1], out result))
               evaluationValue = result;
           }
-          string input2 = ((IEnumerable<string>) stringList).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusEvaluationStartTime))).FirstOrDefault<string>();
-          if (input2 != null)
+          string evaluationStartTimeLine = ((IEnumerable<string>) stringList).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusEvaluationStartTime))).FirstOrDefault<string>();
+          if (evaluationStartTimeLine != null)
           {
-            string[] strArray = input2.Split(',');
+            string[] strArray = evaluationStartTimeLine.Split(',');
             double result;
             if (((IEnumerable<string>) strArray).Count<string>() > 1 && double.TryParse(strArray[1], out result))
               evaluationStartTime = result;
