@@ -92,7 +92,7 @@ namespace SampleProject.Model.WaveGraphic
       ref Exception errFileWrite,
       ref string ngFilePath)
     {
-      bool flag = true;
+      bool isAllWritten = true;
       errFileWrite = (Exception) null;
       ngFilePath = string.Empty;
       // Only entries marked IsSaveTarget are written. Each one becomes its own file, named from
@@ -115,12 +115,12 @@ namespace SampleProject.Model.WaveGraphic
         string filePath = baseFolderPath + "\\" + fileName;
         // An existing file is never overwritten here. The name gets a counter suffix instead, e.g.
         // "run.wgd7" is taken, so "run(1).wgd7" is tried next, then "run(2).wgd7".
-        int num = 1;
+        int suffixNumber = 1;
         while (File.Exists(filePath))
         {
-          fileName = string.Format("{0}({1}){2}", (object) fileData.FileName, (object) num, (object) ".wgd7");
+          fileName = string.Format("{0}({1}){2}", (object) fileData.FileName, (object) suffixNumber, (object) ".wgd7");
           filePath = baseFolderPath + "\\" + fileName;
-          ++num;
+          ++suffixNumber;
         }
         try
         {
@@ -135,7 +135,7 @@ namespace SampleProject.Model.WaveGraphic
         }
         catch (Exception ex)
         {
-          flag = false;
+          isAllWritten = false;
           errFileWrite = ex;
           // ngFilePath gathers every path that failed to write, each one preceded by a newline, so
           // the caller can list them all. errFileWrite keeps only the most recent exception.
@@ -147,11 +147,11 @@ namespace SampleProject.Model.WaveGraphic
         // When a failed write carries this particular HResult, the remaining targets are not
         // attempted and false is returned straight away. Any other write error lets the loop go on
         // to the next target.
-        if (!flag && errFileWrite.HResult == -2147024784)
-          return flag;
+        if (!isAllWritten && errFileWrite.HResult == -2147024784)
+          return isAllWritten;
         saveMeasurementData.WaveGraphicData.IsSaved = true;
       }
-      return flag;
+      return isAllWritten;
     }
 
     public static List<List<string>> CreateWgd7File(
@@ -193,18 +193,18 @@ namespace SampleProject.Model.WaveGraphic
     {
       foreach (WgdFileIO.Wgd7FileData data in dataList)
       {
-        List<List<string>> stringListList = new List<List<string>>();
-        stringListList.Add(WgdFileIO.CreateInfoDataList(amp, data));
-        stringListList.Add(WgdFileIO.CreateSettingDataList(amp, data));
+        List<List<string>> wgd7File = new List<List<string>>();
+        wgd7File.Add(WgdFileIO.CreateInfoDataList(amp, data));
+        wgd7File.Add(WgdFileIO.CreateSettingDataList(amp, data));
         if (!amp.IsA6)
-          stringListList.Add(WgdFileIO.CreateTimestampDataList(amp, data));
-        stringListList.Add(WgdFileIO.CreateMeasurementDataList(amp, data));
-        stringListList.Add(WgdFileIO.CreateParameterDataList(data));
-        stringListList.Add(WgdFileIO.CreateEvaluationDataList(data));
-        stringListList.Add(WgdFileIO.CreateSystemInfoDataList());
+          wgd7File.Add(WgdFileIO.CreateTimestampDataList(amp, data));
+        wgd7File.Add(WgdFileIO.CreateMeasurementDataList(amp, data));
+        wgd7File.Add(WgdFileIO.CreateParameterDataList(data));
+        wgd7File.Add(WgdFileIO.CreateEvaluationDataList(data));
+        wgd7File.Add(WgdFileIO.CreateSystemInfoDataList());
         string fileName = data.FileName + ".wgd7";
         string filePath = string.Format("{0}\\{1}", (object) baseFolderPath, (object) fileName);
-        int num = 1;
+        int suffixNumber = 1;
         while (File.Exists(filePath))
         {
           if (isOverwrite)
@@ -214,15 +214,15 @@ namespace SampleProject.Model.WaveGraphic
             fileName = data.FileName + ".wgd7";
             break;
           }
-          fileName = string.Format("{0}({1}){2}", (object) data.FileName, (object) num, (object) ".wgd7");
+          fileName = string.Format("{0}({1}){2}", (object) data.FileName, (object) suffixNumber, (object) ".wgd7");
           filePath = string.Format("{0}\\{1}", (object) baseFolderPath, (object) fileName);
-          ++num;
+          ++suffixNumber;
         }
         try
         {
           using (StreamWriter streamWriter = new StreamWriter(filePath, false, Encoding.UTF8))
           {
-            foreach (List<string> stringList in stringListList)
+            foreach (List<string> stringList in wgd7File)
             {
               foreach (string line in stringList)
                 streamWriter.WriteLine(line);
