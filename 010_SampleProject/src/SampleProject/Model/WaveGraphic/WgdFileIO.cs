@@ -445,13 +445,13 @@ namespace SampleProject.Model.WaveGraphic
       out List<string> parameterCsvDatas)
     {
       parameterCsvDatas = new List<string>();
-      List<int> intList = new List<int>();
+      List<int> savedIds = new List<int>();
       foreach (WaveGraphicData.LightParameter parameter in parameters)
       {
         int id = Parameter.GetId(parameter.Assrotment, parameter.No);
-        if (!intList.Contains(id))
+        if (!savedIds.Contains(id))
         {
-          intList.Add(id);
+          savedIds.Add(id);
           string name = parameter.Name;
           if (Parameter.GetParameterType(parameter.Assrotment) == ParameterType.SYSTEM)
             name = Resources.ForManufacturerUse;
@@ -491,10 +491,10 @@ namespace SampleProject.Model.WaveGraphic
       List<string> source = new List<string>();
       source.Add(FileIOHelper.CreateToolVersionInfo());
       source.Add(WgdFileIO.FileHedderFileVersion0);
-      string str = amp?.SeriesName ?? string.Empty;
+      string seriesName = amp?.SeriesName ?? string.Empty;
       // Field order is Model, nickname, series, product number, serial. The reader takes the
       // product id from index 3 and the serial from index 4, so at least 5 fields are required.
-      source.Add($"{WgdFileIO.FileHedderModel},{amp.NickName},{str},{amp.ProductNo},{amp.SerialNo}");
+      source.Add($"{WgdFileIO.FileHedderModel},{amp.NickName},{seriesName},{amp.ProductNo},{amp.SerialNo}");
       // Linear amplifiers store a motor product id derived from the motor type, with an empty
       // serial. Other amplifiers store the first child's product number and serial. With no child,
       // no motor line is written, and the current-format loader rejects a file that has none.
@@ -645,8 +645,8 @@ namespace SampleProject.Model.WaveGraphic
       List<string> source = new List<string>();
       // The header constant already ends in a comma, so the line reads "…TIMESTAMP,<value>". The
       // reader parses field 1 as a ulong.
-      string str = saveMeasurementData.WaveData.TimeStamp.ToString();
-      source.Add(WgdFileIO.FileHeaderWaveGraphDispTriggerTimeStamp + str);
+      string timeStamp = saveMeasurementData.WaveData.TimeStamp.ToString();
+      source.Add(WgdFileIO.FileHeaderWaveGraphDispTriggerTimeStamp + timeStamp);
       source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
       return source;
     }
@@ -661,16 +661,16 @@ namespace SampleProject.Model.WaveGraphic
       // Columns follow the dictionary's key order. The reader assigns columns to channels in
       // channel-slot order, so the two orders have to agree for values to land on the right
       // signal.
-      List<ushort> list = ((IEnumerable<ushort>) dataList.Keys).ToList<ushort>();
-      List<List<double>> doubleListList = new List<List<double>>();
+      List<ushort> keys = ((IEnumerable<ushort>) dataList.Keys).ToList<ushort>();
+      List<List<double>> rows = new List<List<double>>();
       // One row is written per sample index up to SamplingDataNum. Every channel list must hold at
       // least that many samples, or the indexer throws.
       for (int index = 0; index < saveMeasurementData.WaveData.WaveGraphicParameterForPolymorphism.SamplingDataNum; ++index)
       {
-        List<double> doubleList = new List<double>();
-        foreach (ushort key in list)
+        List<double> row = new List<double>();
+        foreach (ushort key in keys)
         {
-          double num = dataList[key][index].Value;
+          double value = dataList[key][index].Value;
           double scaling = 1.0;
           WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) key)).FirstOrDefault<WaveGraphItem>();
           // Values are stored divided by the database scaling, and the reader multiplies by it
@@ -678,12 +678,12 @@ namespace SampleProject.Model.WaveGraphic
           // the database are written unscaled.
           if (waveGraphItem != null)
             scaling = 1.0 / waveGraphItem.Scaling;
-          doubleList.Add(num * scaling);
+          row.Add(value * scaling);
         }
-        doubleListList.Add(doubleList);
+        rows.Add(row);
       }
-      for (int index = 0; index < doubleListList.Count; ++index)
-        source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphData + string.Format("{0:0000}", (object) (index + 1)), doubleListList[index]));
+      for (int index = 0; index < rows.Count; ++index)
+        source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphData + string.Format("{0:0000}", (object) (index + 1)), rows[index]));
       source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
       return source;
     }
@@ -783,9 +783,9 @@ namespace SampleProject.Model.WaveGraphic
       // turn the value into a motor type; all others keep Basic.
       if (((IEnumerable<string>) strArray).Count<string>() < 2)
         return false;
-      string str = strArray[1];
+      string motorProductId = strArray[1];
       if (SeriesInfo.Instance.IsLinearAmp(productId))
-        motorType = MotorProductIdConverter.GetMotorTypeValue(str);
+        motorType = MotorProductIdConverter.GetMotorTypeValue(motorProductId);
       return true;
     }
 
