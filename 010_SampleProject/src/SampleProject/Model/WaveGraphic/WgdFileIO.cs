@@ -542,8 +542,6 @@ namespace SampleProject.Model.WaveGraphic
           case 0:
             for (int chNum = 0; chNum < waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum; ++chNum)
             {
-              string[] strArray6 = strArray1;
-              int index2 = chNum;
               int? nullable;
               // Unused analog slots are written as -1. The reader turns -1 back into 255, the
               // unused marker.
@@ -551,9 +549,7 @@ namespace SampleProject.Model.WaveGraphic
                 nullable = new int?(-1);
               else
                 nullable = new int?((int) waveGraphicParameterForPolymorphism.MeasurementParameter.Channels[chNum]);
-              int num = nullable.Value;
-              string str = num.ToString();
-              strArray6[index2] = str;
+              strArray1[chNum] = nullable.Value.ToString();
             }
             int index3 = 0;
             while (index3 < 16)
@@ -561,18 +557,13 @@ namespace SampleProject.Model.WaveGraphic
               // A digital slot whose id is not in the signal database for this product is written
               // as -1, so the reader never meets an unknown id there.
               WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[index3])).FirstOrDefault<WaveGraphItem>();
-              string[] strArray7 = strArray1;
-              int index4 = waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + index3;
               int? nullable;
               if (waveGraphItem != null)
                 nullable = new int?((int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[index3]);
               else
                 nullable = new int?(-1);
-              int num1 = nullable.Value;
-              string str = num1.ToString();
-              strArray7[index4] = str;
-              int num2 = index3;
-              index3 = num2 + 1;
+              strArray1[waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + index3] = nullable.Value.ToString();
+              ++index3;
               continue;
             }
             continue;
@@ -1494,33 +1485,24 @@ namespace SampleProject.Model.WaveGraphic
               case 0:
                 for (int chNum = 0; chNum < (int) target.MeasurementParameter.ChNum; ++chNum)
                 {
-                  string[] strArray6 = strArray1;
-                  int index2 = chNum;
                   int? nullable;
                   if (!target.MeasurementParameter.IsUsed(chNum))
                     nullable = new int?(-1);
                   else
                     nullable = new int?((int) target.MeasurementParameter.Channels[chNum]);
-                  int num2 = nullable.Value;
-                  string str = num2.ToString();
-                  strArray6[index2] = str;
+                  strArray1[chNum] = nullable.Value.ToString();
                 }
                 int index3 = 0;
                 while (index3 < 16)
                 {
                   WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) target.DigitalSignalPackageParameter.DataType[index3])).FirstOrDefault<WaveGraphItem>();
-                  string[] strArray7 = strArray1;
-                  int index4 = target.MeasurementParameter.ChNum + index3;
                   int? nullable;
                   if (waveGraphItem != null)
                     nullable = new int?((int) target.DigitalSignalPackageParameter.DataType[index3]);
                   else
                     nullable = new int?(-1);
-                  int num3 = nullable.Value;
-                  string str = num3.ToString();
-                  strArray7[index4] = str;
-                  int num4 = index3;
-                  index3 = num4 + 1;
+                  strArray1[target.MeasurementParameter.ChNum + index3] = nullable.Value.ToString();
+                  ++index3;
                   continue;
                 }
                 continue;
