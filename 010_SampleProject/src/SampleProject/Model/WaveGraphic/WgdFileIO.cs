@@ -529,75 +529,75 @@ namespace SampleProject.Model.WaveGraphic
       WaveGraphicParameter waveGraphicParameterForPolymorphism = saveMeasurementData.WaveData.WaveGraphicParameterForPolymorphism;
       // The signal row holds ChNum analog slots followed by exactly 16 digital slots. The reader
       // checks for this same layout.
-      string[] strArray1 = new string[waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + 16];
-      string[] strArray2 = new string[2];
-      string[] strArray3 = new string[2];
-      string[] strArray4 = new string[4];
-      string[] strArray5 = new string[4];
+      string[] signalNos = new string[waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + 16];
+      string[] samplingFields = new string[2];
+      string[] triggerSetFields = new string[2];
+      string[] subSetAFields = new string[4];
+      string[] subSetBFields = new string[4];
       List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(amp.ProductNo, MotorType.Basic);
-      for (int index1 = 0; index1 < 5; ++index1)
+      for (int section = 0; section < 5; ++section)
       {
-        switch (index1)
+        switch (section)
         {
           case 0:
             for (int chNum = 0; chNum < waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum; ++chNum)
             {
-              int? nullable;
+              int? signalNo;
               // Unused analog slots are written as -1. The reader turns -1 back into 255, the
               // unused marker.
               if (!waveGraphicParameterForPolymorphism.MeasurementParameter.IsUsed(chNum))
-                nullable = new int?(-1);
+                signalNo = new int?(-1);
               else
-                nullable = new int?((int) waveGraphicParameterForPolymorphism.MeasurementParameter.Channels[chNum]);
-              strArray1[chNum] = nullable.Value.ToString();
+                signalNo = new int?((int) waveGraphicParameterForPolymorphism.MeasurementParameter.Channels[chNum]);
+              signalNos[chNum] = signalNo.Value.ToString();
             }
-            int index3 = 0;
-            while (index3 < 16)
+            int digitalCh = 0;
+            while (digitalCh < 16)
             {
               // A digital slot whose id is not in the signal database for this product is written
               // as -1, so the reader never meets an unknown id there.
-              WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[index3])).FirstOrDefault<WaveGraphItem>();
-              int? nullable;
+              WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[digitalCh])).FirstOrDefault<WaveGraphItem>();
+              int? signalNo;
               if (waveGraphItem != null)
-                nullable = new int?((int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[index3]);
+                signalNo = new int?((int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[digitalCh]);
               else
-                nullable = new int?(-1);
-              strArray1[waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + index3] = nullable.Value.ToString();
-              ++index3;
+                signalNo = new int?(-1);
+              signalNos[waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + digitalCh] = signalNo.Value.ToString();
+              ++digitalCh;
               continue;
             }
             continue;
           case 1:
             // The sampling cycle is stored divided by 1000, and the reader multiplies by 1000. For
             // example, a cycle of 62500 is written as 62.5.
-            strArray2[0] = (waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.SamplingCycle / 1000.0).ToString();
-            strArray2[1] = waveGraphicParameterForPolymorphism.TriggerAveraging ? "1" : "0";
+            samplingFields[0] = (waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.SamplingCycle / 1000.0).ToString();
+            samplingFields[1] = waveGraphicParameterForPolymorphism.TriggerAveraging ? "1" : "0";
             continue;
           case 2:
-            strArray3[0] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TrgPosition).ToString();
-            strArray3[1] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TrgCombination).ToString();
+            triggerSetFields[0] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TrgPosition).ToString();
+            triggerSetFields[1] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TrgCombination).ToString();
             continue;
           case 3:
             int trgTarget1 = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].TrgTarget;
             int trgLevels1 = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].TrgLevels;
-            int item1;
-            int item2;
-            (item1, item2) = ConversionTriggerIdForDriveRecorder(trgTarget1, trgLevels1);
-            strArray4[0] = item1.ToString();
-            strArray4[1] = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].Filter.ToString();
-            strArray4[2] = item2.ToString();
-            strArray4[3] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].TrgSlope).ToString();
+            int fileTrgTarget1;
+            int fileTrgLevels1;
+            (fileTrgTarget1, fileTrgLevels1) = ConversionTriggerIdForDriveRecorder(trgTarget1, trgLevels1);
+            subSetAFields[0] = fileTrgTarget1.ToString();
+            subSetAFields[1] = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].Filter.ToString();
+            subSetAFields[2] = fileTrgLevels1.ToString();
+            subSetAFields[3] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].TrgSlope).ToString();
             continue;
           case 4:
             int trgTarget2 = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].TrgTarget;
             int trgLevels2 = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].TrgLevels;
-            int item3;
-            int item4;
-            (item3, item4) = ConversionTriggerIdForDriveRecorder(trgTarget2, trgLevels2);
-            strArray5[0] = item3.ToString();
-            strArray5[1] = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].Filter.ToString();
-            strArray5[2] = item4.ToString();
-            strArray5[3] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].TrgSlope).ToString();
+            int fileTrgTarget2;
+            int fileTrgLevels2;
+            (fileTrgTarget2, fileTrgLevels2) = ConversionTriggerIdForDriveRecorder(trgTarget2, trgLevels2);
+            subSetBFields[0] = fileTrgTarget2.ToString();
+            subSetBFields[1] = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].Filter.ToString();
+            subSetBFields[2] = fileTrgLevels2.ToString();
+            subSetBFields[3] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].TrgSlope).ToString();
             continue;
           default:
             continue;
@@ -607,11 +607,11 @@ namespace SampleProject.Model.WaveGraphic
       // for the culture's separators, so the date reads back only under a culture with matching
       // separators.
       source.Add("WAVE GRAPH DATE," + saveMeasurementData.WaveData.MeasurementTime.ToString("yyyy/MM/dd HH:mm:ss.fff"));
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSignalNo, strArray1));
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatisSampling, strArray2));
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusTrigerSet, strArray3));
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSubSetA, strArray4));
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSubSetB, strArray5));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSignalNo, signalNos));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatisSampling, samplingFields));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusTrigerSet, triggerSetFields));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSubSetA, subSetAFields));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSubSetB, subSetBFields));
       source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
       return source;
 
@@ -1465,68 +1465,68 @@ namespace SampleProject.Model.WaveGraphic
       // that of productNo.
       List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(WelvarexManager.Instance.EditDevices[0].ProductNo, MotorType.Basic);
       string seriesName = SeriesInfo.Instance.GetSeriesName(productNo);
-      int num = 1;
-      foreach (WaveGraphicParameter waveGraphicParameter1 in presetList)
+      int presetNumber = 1;
+      foreach (WaveGraphicParameter preset in presetList)
       {
         // Only presets of the same series as the amplifier are written. They are numbered 01, 02,
         // … in list order.
-        if (!(seriesName != waveGraphicParameter1.SeriesName))
+        if (!(seriesName != preset.SeriesName))
         {
-          WaveGraphicParameter target = waveGraphicParameter1;
-          string[] strArray1 = new string[(int) target.MeasurementParameter.ChNum + 16];
-          string[] strArray2 = new string[2];
-          string[] strArray3 = new string[2];
-          string[] strArray4 = new string[4];
-          string[] strArray5 = new string[4];
-          for (int index1 = 0; index1 < 5; ++index1)
+          WaveGraphicParameter target = preset;
+          string[] signalNos = new string[(int) target.MeasurementParameter.ChNum + 16];
+          string[] samplingFields = new string[2];
+          string[] triggerSetFields = new string[2];
+          string[] subSetAFields = new string[4];
+          string[] subSetBFields = new string[4];
+          for (int section = 0; section < 5; ++section)
           {
-            switch (index1)
+            switch (section)
             {
               case 0:
                 for (int chNum = 0; chNum < (int) target.MeasurementParameter.ChNum; ++chNum)
                 {
-                  int? nullable;
+                  int? signalNo;
                   if (!target.MeasurementParameter.IsUsed(chNum))
-                    nullable = new int?(-1);
+                    signalNo = new int?(-1);
                   else
-                    nullable = new int?((int) target.MeasurementParameter.Channels[chNum]);
-                  strArray1[chNum] = nullable.Value.ToString();
+                    signalNo = new int?((int) target.MeasurementParameter.Channels[chNum]);
+                  signalNos[chNum] = signalNo.Value.ToString();
                 }
-                int index3 = 0;
-                while (index3 < 16)
+                int digitalCh = 0;
+                while (digitalCh < 16)
                 {
-                  WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) target.DigitalSignalPackageParameter.DataType[index3])).FirstOrDefault<WaveGraphItem>();
-                  int? nullable;
+                  WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) target.DigitalSignalPackageParameter.DataType[digitalCh])).FirstOrDefault<WaveGraphItem>();
+                  int? signalNo;
                   if (waveGraphItem != null)
-                    nullable = new int?((int) target.DigitalSignalPackageParameter.DataType[index3]);
+                    signalNo = new int?((int) target.DigitalSignalPackageParameter.DataType[digitalCh]);
                   else
-                    nullable = new int?(-1);
-                  strArray1[target.MeasurementParameter.ChNum + index3] = nullable.Value.ToString();
-                  ++index3;
+                    signalNo = new int?(-1);
+                  signalNos[target.MeasurementParameter.ChNum + digitalCh] = signalNo.Value.ToString();
+                  ++digitalCh;
                   continue;
                 }
                 continue;
               case 1:
-                strArray2[0] = (target.BootParameter.SamplingCycle / 1000.0).ToString();
-                strArray2[1] = target.TriggerAveraging ? "1" : "0";
+                samplingFields[0] = (target.BootParameter.SamplingCycle / 1000.0).ToString();
+                samplingFields[1] = target.TriggerAveraging ? "1" : "0";
                 continue;
               case 2:
-                strArray3[0] = ((int) target.BootParameter.TrgPosition).ToString();
-                strArray3[1] = ((int) target.BootParameter.TrgCombination).ToString();
+                triggerSetFields[0] = ((int) target.BootParameter.TrgPosition).ToString();
+                triggerSetFields[1] = ((int) target.BootParameter.TrgCombination).ToString();
                 continue;
               case 3:
                 // Preset trigger targets and levels are written as stored, without the remapping
                 // applied to the main settings.
-                strArray4[0] = target.BootParameter.TriggerParameters[0].TrgTarget.ToString();
-                strArray4[1] = target.BootParameter.TriggerParameters[0].Filter.ToString();
-                strArray4[2] = target.BootParameter.TriggerParameters[0].TrgLevels.ToString();
-                strArray4[3] = ((int) target.BootParameter.TriggerParameters[0].TrgSlope).ToString();
+                subSetAFields[0] = target.BootParameter.TriggerParameters[0].TrgTarget.ToString();
+                subSetAFields[1] = target.BootParameter.TriggerParameters[0].Filter.ToString();
+                subSetAFields[2] = target.BootParameter.TriggerParameters[0].TrgLevels.ToString();
+                subSetAFields[3] = ((int) target.BootParameter.TriggerParameters[0].TrgSlope).ToString();
                 continue;
               case 4:
-                strArray5[0] = target.BootParameter.TriggerParameters[1].TrgTarget.ToString();
-                strArray5[1] = target.BootParameter.TriggerParameters[1].Filter.ToString();
-                strArray5[2] = target.BootParameter.TriggerParameters[1].TrgLevels.ToString();
-                strArray5[3] = ((int) target.BootParameter.TriggerParameters[1].TrgSlope).ToString();
+                subSetBFields[0] = target.BootParameter.TriggerParameters[1].TrgTarget.ToString();
+                subSetBFields[1] = target.BootParameter.TriggerParameters[1].Filter.ToString();
+                subSetBFields[2] = target.BootParameter.TriggerParameters[1].TrgLevels.ToString();
+                subSetBFields[3] = ((int) target.BootParameter.TriggerParameters[1].TrgSlope).ToString();
                 continue;
               default:
                 continue;
@@ -1534,13 +1534,13 @@ namespace SampleProject.Model.WaveGraphic
           }
           // The "PRESETnn " prefix keeps these lines distinct from the main settings, while each
           // line still contains the setting header that the preset parser looks for.
-          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatusSignalNo, strArray1));
-          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatisSampling, strArray2));
-          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatusTrigerSet, strArray3));
-          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatusSubSetA, strArray4));
-          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatusSubSetB, strArray5));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{presetNumber:00} " + WgdFileIO.FileHeaderWaveGraphStatusSignalNo, signalNos));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{presetNumber:00} " + WgdFileIO.FileHeaderWaveGraphStatisSampling, samplingFields));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{presetNumber:00} " + WgdFileIO.FileHeaderWaveGraphStatusTrigerSet, triggerSetFields));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{presetNumber:00} " + WgdFileIO.FileHeaderWaveGraphStatusSubSetA, subSetAFields));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{presetNumber:00} " + WgdFileIO.FileHeaderWaveGraphStatusSubSetB, subSetBFields));
           source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
-          ++num;
+          ++presetNumber;
         }
       }
       return source;
