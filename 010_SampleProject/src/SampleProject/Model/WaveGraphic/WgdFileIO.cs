@@ -797,32 +797,32 @@ namespace SampleProject.Model.WaveGraphic
         waveGraphicParameter = new WaveGraphicParameter(productId);
       // These are first-match Contains lookups. When called on a full file they find the main
       // settings only because those come before any "PRESETnn" lines.
-      string productid = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSignalNo))).FirstOrDefault<string>();
-      if (productid == null)
+      string signalNoLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSignalNo))).FirstOrDefault<string>();
+      if (signalNoLine == null)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatusSignalNo}が存在しない");
         return false;
       }
-      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatisSampling))).FirstOrDefault<string>();
-      if (input1 == null)
+      string samplingLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatisSampling))).FirstOrDefault<string>();
+      if (samplingLine == null)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatisSampling}が存在しない");
         return false;
       }
-      string input2 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusTrigerSet))).FirstOrDefault<string>();
-      if (input2 == null)
+      string triggerSetLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusTrigerSet))).FirstOrDefault<string>();
+      if (triggerSetLine == null)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatusTrigerSet}が存在しない");
         return false;
       }
-      string input3 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSubSetA))).FirstOrDefault<string>();
-      if (input3 == null)
+      string subSetALine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSubSetA))).FirstOrDefault<string>();
+      if (subSetALine == null)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatusSubSetA}が存在しない");
         return false;
       }
-      string input4 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSubSetB))).FirstOrDefault<string>();
-      if (input4 == null)
+      string subSetBLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSubSetB))).FirstOrDefault<string>();
+      if (subSetBLine == null)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatusSubSetB}が存在しない");
         return false;
@@ -833,19 +833,19 @@ namespace SampleProject.Model.WaveGraphic
         P7Log.Print(P7LogTypes.Abnormal, (object) "DBが見つからない");
         return false;
       }
-      string[] strArray1 = productid.Split(',');
-      int num1 = 0;
+      string[] signalNos = signalNoLine.Split(',');
+      int analogChCount = 0;
       // Signals whose database entry is wider than one bit count as analog channels; -1 and 60 are
       // not counted. When the file holds more of them than the default ChNum, the channel array is
       // enlarged and filled with the unused marker 255.
-      for (int index = 1; index < strArray1.Length; ++index)
+      for (int index = 1; index < signalNos.Length; ++index)
       {
         short data;
-        if (short.TryParse(strArray1[index], out data))
+        if (short.TryParse(signalNos[index], out data))
         {
           short chData = data;
           if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData && (int) item.Size != 1)).FirstOrDefault<WaveGraphItem>() != null && (int) chData != -1 && (int) chData != 60)
-            ++num1;
+            ++analogChCount;
         }
         else
         {
@@ -853,30 +853,30 @@ namespace SampleProject.Model.WaveGraphic
           return false;
         }
       }
-      if ((int) waveGraphicParameter.MeasurementParameter.ChNum < num1)
+      if ((int) waveGraphicParameter.MeasurementParameter.ChNum < analogChCount)
       {
-        waveGraphicParameter.MeasurementParameter.ChNum = num1;
-        waveGraphicParameter.MeasurementParameter.Channels = new ushort[num1];
-        for (int index = 0; index < num1; ++index)
+        waveGraphicParameter.MeasurementParameter.ChNum = analogChCount;
+        waveGraphicParameter.MeasurementParameter.Channels = new ushort[analogChCount];
+        for (int index = 0; index < analogChCount; ++index)
           waveGraphicParameter.MeasurementParameter.Channels[index] = (ushort) byte.MaxValue;
       }
       int chNum = (int) waveGraphicParameter.MeasurementParameter.ChNum;
-      int num2 = 16;
+      int digitalChCount = 16;
       // Field count after the header must be ChNum + 16. One fewer analog slot is also accepted:
       // with ChNum 8, a row of 24 or 23 values passes.
-      if (((IEnumerable<string>) strArray1).Count<string>() - 1 != chNum + num2)
+      if (((IEnumerable<string>) signalNos).Count<string>() - 1 != chNum + digitalChCount)
       {
         --chNum;
-        if (((IEnumerable<string>) strArray1).Count<string>() - 1 != chNum + num2)
+        if (((IEnumerable<string>) signalNos).Count<string>() - 1 != chNum + digitalChCount)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数が不一致 期待値:{chNum + num2} ファイル内:{((IEnumerable<string>) strArray1).Count<string>()}");
+          P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数が不一致 期待値:{chNum + digitalChCount} ファイル内:{((IEnumerable<string>) signalNos).Count<string>()}");
           return false;
         }
       }
       for (int index = 0; index < chNum; ++index)
       {
         short data;
-        if (short.TryParse(strArray1[index + 1], out data))
+        if (short.TryParse(signalNos[index + 1], out data))
         {
           short chData = data;
           // Ids -1 and 60 are accepted even when the database has no entry for them. -1 is stored
@@ -894,10 +894,10 @@ namespace SampleProject.Model.WaveGraphic
           return false;
         }
       }
-      for (int index = 0; index < num2; ++index)
+      for (int index = 0; index < digitalChCount; ++index)
       {
         int result;
-        if (int.TryParse(strArray1[index + 1 + chNum], out result))
+        if (int.TryParse(signalNos[index + 1 + chNum], out result))
         {
           if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == result)).FirstOrDefault<WaveGraphItem>() == null && result != -1 && result != 60)
           {
@@ -914,18 +914,18 @@ namespace SampleProject.Model.WaveGraphic
           return false;
         }
       }
-      string[] strArray2 = input1.Split(',');
-      if (((IEnumerable<string>) strArray2).Count<string>() < 2)
+      string[] samplingFields = samplingLine.Split(',');
+      if (((IEnumerable<string>) samplingFields).Count<string>() < 2)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) "サンプリング周期が不足");
         return false;
       }
-      double result1;
-      if (double.TryParse(strArray2[1], out result1))
-        waveGraphicParameter.BootParameter.SamplingCycle = (long) (result1 * 1000.0);
+      double samplingValue;
+      if (double.TryParse(samplingFields[1], out samplingValue))
+        waveGraphicParameter.BootParameter.SamplingCycle = (long) (samplingValue * 1000.0);
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("サンプリング周期がParseできない " + strArray2[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("サンプリング周期がParseできない " + samplingFields[1]));
         return false;
       }
       if (productId != null)
@@ -939,143 +939,143 @@ namespace SampleProject.Model.WaveGraphic
       }
       // The averaging flag is optional for compatibility. When it is absent, averaging is on; when
       // it is present, it must be exactly "0" or "1".
-      if (((IEnumerable<string>) strArray2).Count<string>() > 2)
+      if (((IEnumerable<string>) samplingFields).Count<string>() > 2)
       {
-        if (!(strArray2[2] == "0") && !(strArray2[2] == "1"))
+        if (!(samplingFields[2] == "0") && !(samplingFields[2] == "1"))
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("データ平均が許容範囲でない " + strArray2[2]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("データ平均が許容範囲でない " + samplingFields[2]));
           return false;
         }
-        waveGraphicParameter.TriggerAveraging = strArray2[2] == "1";
+        waveGraphicParameter.TriggerAveraging = samplingFields[2] == "1";
       }
       else
         waveGraphicParameter.TriggerAveraging = true;
-      string[] strArray3 = input2.Split(',');
-      if (((IEnumerable<string>) strArray3).Count<string>() < 3)
+      string[] triggerSetFields = triggerSetLine.Split(',');
+      if (((IEnumerable<string>) triggerSetFields).Count<string>() < 3)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) "トリガ設定が不足");
         return false;
       }
       // Enum.TryParse also accepts numeric strings outside the defined members, so the byte value
       // is bounded separately.
-      if (Enum.TryParse<TriggerPosition>(strArray3[1], out TriggerPosition result2) && (byte) result2 <= 7)
-        waveGraphicParameter.BootParameter.TrgPosition = result2;
+      if (Enum.TryParse<TriggerPosition>(triggerSetFields[1], out TriggerPosition trgPosition) && (byte) trgPosition <= 7)
+        waveGraphicParameter.BootParameter.TrgPosition = trgPosition;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerPositionにParseできない " + strArray3[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerPositionにParseできない " + triggerSetFields[1]));
         return false;
       }
-      if (Enum.TryParse<TriggerCombination>(strArray3[2], out TriggerCombination result3) && (byte) result3 <= 4)
-        waveGraphicParameter.BootParameter.TrgCombination = result3;
+      if (Enum.TryParse<TriggerCombination>(triggerSetFields[2], out TriggerCombination trgCombination) && (byte) trgCombination <= 4)
+        waveGraphicParameter.BootParameter.TrgCombination = trgCombination;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerCombinationにParseできない " + strArray3[2]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerCombinationにParseできない " + triggerSetFields[2]));
         return false;
       }
-      string[] strArray4 = input3.Split(',');
-      if (((IEnumerable<string>) strArray4).Count<string>() < 5)
+      string[] subSetAFields = subSetALine.Split(',');
+      if (((IEnumerable<string>) subSetAFields).Count<string>() < 5)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1が不足 " + input3));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1が不足 " + subSetALine));
         return false;
       }
-      byte result4;
-      if (byte.TryParse(strArray4[1], out result4))
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = result4;
+      byte trgTarget1;
+      if (byte.TryParse(subSetAFields[1], out trgTarget1))
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = trgTarget1;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1ターゲットにParseできない " + strArray4[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1ターゲットにParseできない " + subSetAFields[1]));
         return false;
       }
-      byte result5;
+      byte filter1;
       // The filter is an index into TriggerFilterList and must be smaller than its count.
-      if (byte.TryParse(strArray4[2], out result5) && (int) result5 < WelvarexManager.Instance.TriggerFilterList.Count)
-        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = result5;
+      if (byte.TryParse(subSetAFields[2], out filter1) && (int) filter1 < WelvarexManager.Instance.TriggerFilterList.Count)
+        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = filter1;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1FilterにParseできない " + strArray4[2]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1FilterにParseできない " + subSetAFields[2]));
         return false;
       }
-      int result6;
-      if (int.TryParse(strArray4[3], out result6))
+      int trgLevels1;
+      if (int.TryParse(subSetAFields[3], out trgLevels1))
       {
         // The level is checked against the width of the target signal: a 1-bit signal allows only
         // 0 or 1, and a 16-bit signal allows the short range. A target not found in the database
         // is rejected.
-        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) result4)).FirstOrDefault<WaveGraphItem>();
+        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) trgTarget1)).FirstOrDefault<WaveGraphItem>();
         if (waveGraphItem == null)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + strArray4[3]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + subSetAFields[3]));
           return false;
         }
-        if ((int) waveGraphItem.Size == 1 && result6 != 0 && result6 != 1 || (int) waveGraphItem.Size == 16 && (result6 < (int) short.MinValue || result6 > (int) short.MaxValue))
+        if ((int) waveGraphItem.Size == 1 && trgLevels1 != 0 && trgLevels1 != 1 || (int) waveGraphItem.Size == 16 && (trgLevels1 < (int) short.MinValue || trgLevels1 > (int) short.MaxValue))
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + strArray4[3]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + subSetAFields[3]));
           return false;
         }
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgLevels = result6;
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgLevels = trgLevels1;
       }
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + strArray4[3]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + subSetAFields[3]));
         return false;
       }
-      TriggerSlope result7;
-      if (Enum.TryParse<TriggerSlope>(strArray4[4], out result7) && (byte) result7 <= 5)
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgSlope = result7;
+      TriggerSlope trgSlope1;
+      if (Enum.TryParse<TriggerSlope>(subSetAFields[4], out trgSlope1) && (byte) trgSlope1 <= 5)
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgSlope = trgSlope1;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1SlopeにParseできない " + strArray4[4]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1SlopeにParseできない " + subSetAFields[4]));
         return false;
       }
-      string[] strArray5 = input4.Split(',');
-      if (((IEnumerable<string>) strArray5).Count<string>() < 5)
+      string[] subSetBFields = subSetBLine.Split(',');
+      if (((IEnumerable<string>) subSetBFields).Count<string>() < 5)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2が不足 " + input4));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2が不足 " + subSetBLine));
         return false;
       }
-      byte result8;
-      if (byte.TryParse(strArray5[1], out result8))
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = result8;
+      byte trgTarget2;
+      if (byte.TryParse(subSetBFields[1], out trgTarget2))
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = trgTarget2;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2ターゲットにParseできない " + strArray5[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2ターゲットにParseできない " + subSetBFields[1]));
         return false;
       }
-      byte result9;
-      if (byte.TryParse(strArray5[2], out result9) && (int) result9 < WelvarexManager.Instance.TriggerFilterList.Count)
-        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = result9;
+      byte filter2;
+      if (byte.TryParse(subSetBFields[2], out filter2) && (int) filter2 < WelvarexManager.Instance.TriggerFilterList.Count)
+        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = filter2;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2FilterにParseできない " + strArray5[2]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2FilterにParseできない " + subSetBFields[2]));
         return false;
       }
-      int result10;
-      if (int.TryParse(strArray5[3], out result10))
+      int trgLevels2;
+      if (int.TryParse(subSetBFields[3], out trgLevels2))
       {
-        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) result8)).FirstOrDefault<WaveGraphItem>();
+        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) trgTarget2)).FirstOrDefault<WaveGraphItem>();
         if (waveGraphItem == null)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + strArray5[3]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + subSetBFields[3]));
           return false;
         }
-        if ((int) waveGraphItem.Size == 1 && result10 != 0 && result10 != 1 || (int) waveGraphItem.Size == 16 && (result10 < (int) short.MinValue || result10 > (int) short.MaxValue))
+        if ((int) waveGraphItem.Size == 1 && trgLevels2 != 0 && trgLevels2 != 1 || (int) waveGraphItem.Size == 16 && (trgLevels2 < (int) short.MinValue || trgLevels2 > (int) short.MaxValue))
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + strArray5[3]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + subSetBFields[3]));
           return false;
         }
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgLevels = result10;
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgLevels = trgLevels2;
       }
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + strArray5[3]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + subSetBFields[3]));
         return false;
       }
-      TriggerSlope result11;
-      if (Enum.TryParse<TriggerSlope>(strArray5[4], out result11) && (byte) result11 <= 5)
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgSlope = result11;
+      TriggerSlope trgSlope2;
+      if (Enum.TryParse<TriggerSlope>(subSetBFields[4], out trgSlope2) && (byte) trgSlope2 <= 5)
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgSlope = trgSlope2;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2SlopeにParseできない " + strArray5[4]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2SlopeにParseできない " + subSetBFields[4]));
         return false;
       }
       return true;
