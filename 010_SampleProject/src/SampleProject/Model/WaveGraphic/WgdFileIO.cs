@@ -1864,62 +1864,62 @@ namespace SampleProject.Model.WaveGraphic
       out WaveGraphicParameter waveGraphicParameter)
     {
       waveGraphicParameter = new WaveGraphicParameter(productId);
-      string key = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSingnalNo : WgdFileIO.FileHeaderWaveGraphStatusSignalNo;
-      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(key))).FirstOrDefault<string>();
-      if (input1 == null)
+      string signalNoHeader = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSingnalNo : WgdFileIO.FileHeaderWaveGraphStatusSignalNo;
+      string signalNoLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(signalNoHeader))).FirstOrDefault<string>();
+      if (signalNoLine == null)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) (key + "がない"));
+        P7Log.Print(P7LogTypes.Abnormal, (object) (signalNoHeader + "がない"));
         return false;
       }
-      string header1 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphNum : WgdFileIO.FileHeaderWaveGraphStatusNum;
-      string input2 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header1))).FirstOrDefault<string>();
-      if (input2 == null)
+      string numHeader = isWgcFile ? WgdFileIO.FileHeaderWaveGraphNum : WgdFileIO.FileHeaderWaveGraphStatusNum;
+      string numLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(numHeader))).FirstOrDefault<string>();
+      if (numLine == null)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) (header1 + "がない"));
+        P7Log.Print(P7LogTypes.Abnormal, (object) (numHeader + "がない"));
         return false;
       }
-      string header2 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSampling : WgdFileIO.FileHeaderWaveGraphStatisSampling;
-      string input3 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header2))).FirstOrDefault<string>();
-      if (input3 == null)
+      string samplingHeader = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSampling : WgdFileIO.FileHeaderWaveGraphStatisSampling;
+      string samplingLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(samplingHeader))).FirstOrDefault<string>();
+      if (samplingLine == null)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) (header2 + "がない"));
+        P7Log.Print(P7LogTypes.Abnormal, (object) (samplingHeader + "がない"));
         return false;
       }
-      string header3 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphTrigerSet : WgdFileIO.FileHeaderWaveGraphStatusTrigerSet;
-      string input4 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header3))).FirstOrDefault<string>();
-      if (input4 == null)
+      string triggerSetHeader = isWgcFile ? WgdFileIO.FileHeaderWaveGraphTrigerSet : WgdFileIO.FileHeaderWaveGraphStatusTrigerSet;
+      string triggerSetLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(triggerSetHeader))).FirstOrDefault<string>();
+      if (triggerSetLine == null)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) (header3 + "がない"));
+        P7Log.Print(P7LogTypes.Abnormal, (object) (triggerSetHeader + "がない"));
         return false;
       }
-      string header4 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSubSetA : WgdFileIO.FileHeaderWaveGraphStatusSubSetA;
-      string input5 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header4))).FirstOrDefault<string>();
-      if (input5 == null)
+      string subSetAHeader = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSubSetA : WgdFileIO.FileHeaderWaveGraphStatusSubSetA;
+      string subSetALine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(subSetAHeader))).FirstOrDefault<string>();
+      if (subSetALine == null)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) (header4 + "がない"));
+        P7Log.Print(P7LogTypes.Abnormal, (object) (subSetAHeader + "がない"));
         return false;
       }
-      string header5 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSubSetB : WgdFileIO.FileHeaderWaveGraphStatusSubSetB;
-      string input6 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header5))).FirstOrDefault<string>();
-      if (input6 == null)
+      string subSetBHeader = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSubSetB : WgdFileIO.FileHeaderWaveGraphStatusSubSetB;
+      string subSetBLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(subSetBHeader))).FirstOrDefault<string>();
+      if (subSetBLine == null)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) (header5 + "がない"));
+        P7Log.Print(P7LogTypes.Abnormal, (object) (subSetBHeader + "がない"));
         return false;
       }
-      string[] strArray1 = input2.Split(',');
-      int result1;
-      if (((IEnumerable<string>) strArray1).Count<string>() < 2 || !int.TryParse(strArray1[1], out result1))
+      string[] numFields = numLine.Split(',');
+      int columnCount;
+      if (((IEnumerable<string>) numFields).Count<string>() < 2 || !int.TryParse(numFields[1], out columnCount))
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) "列数が見つからない");
         return false;
       }
-      string[] strArray2 = input1.Split(',');
+      string[] signalNos = signalNoLine.Split(',');
       int chNum = (int) waveGraphicParameter.MeasurementParameter.ChNum;
-      int num1 = 16;
+      int digitalChCount = 16;
       // Legacy signal rows must have exactly ChNum + 16 fields, the header included.
-      if (((IEnumerable<string>) strArray2).Count<string>() != chNum + num1)
+      if (((IEnumerable<string>) signalNos).Count<string>() != chNum + digitalChCount)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数が不一致 期待値:{chNum + num1} ファイル内:{((IEnumerable<string>) strArray2).Count<string>()}");
+        P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数が不一致 期待値:{chNum + digitalChCount} ファイル内:{((IEnumerable<string>) signalNos).Count<string>()}");
         return false;
       }
       List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(productId, MotorType.Basic);
@@ -1928,31 +1928,31 @@ namespace SampleProject.Model.WaveGraphic
         P7Log.Print(P7LogTypes.Abnormal, (object) "DBが見つからない");
         return false;
       }
-      int num2 = 0;
-      int num3 = 0;
-      for (int index = 1; index < chNum + num1; ++index)
+      int analogSlot = 0;
+      int digitalSlot = 0;
+      for (int index = 1; index < chNum + digitalChCount; ++index)
       {
-        int result2;
+        int signalId;
         // Empty fields after the declared column count are skipped. Up to that count every field
         // must be an integer.
-        if (!string.IsNullOrEmpty(strArray2[index]) || index <= result1)
+        if (!string.IsNullOrEmpty(signalNos[index]) || index <= columnCount)
         {
-          if (int.TryParse(strArray2[index], out result2))
+          if (int.TryParse(signalNos[index], out signalId))
           {
-            if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == result2)).FirstOrDefault<WaveGraphItem>() == null && result2 != 60)
+            if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == signalId)).FirstOrDefault<WaveGraphItem>() == null && signalId != 60)
             {
-              P7Log.Print(P7LogTypes.Abnormal, (object) $"DBに存在しない項目 ID:{result2}");
+              P7Log.Print(P7LogTypes.Abnormal, (object) $"DBに存在しない項目 ID:{signalId}");
               return false;
             }
             // Ids of 60 and above go to the digital slots, and each one also marks the last unused
             // analog slot as digital. Lower ids fill the analog slots in order.
-            if (result2 >= 60)
+            if (signalId >= 60)
             {
-              waveGraphicParameter.DigitalSignalPackageParameter.DataType[num3++] = (byte) result2;
+              waveGraphicParameter.DigitalSignalPackageParameter.DataType[digitalSlot++] = (byte) signalId;
               waveGraphicParameter.MeasurementParameter.SetDigitalSignalUseToLastUnUsedCh();
             }
             else
-              waveGraphicParameter.MeasurementParameter.Channels[num2++] = (byte) result2;
+              waveGraphicParameter.MeasurementParameter.Channels[analogSlot++] = (byte) signalId;
           }
           else
           {
@@ -1961,137 +1961,137 @@ namespace SampleProject.Model.WaveGraphic
           }
         }
       }
-      string[] strArray3 = input3.Split(',');
-      if (((IEnumerable<string>) strArray3).Count<string>() < 2)
+      string[] samplingFields = samplingLine.Split(',');
+      if (((IEnumerable<string>) samplingFields).Count<string>() < 2)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) "サンプリング周期が不足");
         return false;
       }
-      double result3;
-      int result4;
+      double samplingTime;
+      int samplingMultiplier;
       // Legacy sampling is stored as a time in seconds plus a multiplier, and the cycle is their
       // product × 1e9. For example, 0.0000625 × 1 gives 62500.
-      if (double.TryParse(strArray3[1], out result3) && int.TryParse(strArray3[2], out result4))
-        waveGraphicParameter.BootParameter.SamplingCycle = (long) (result3 * (double) result4 * 1000.0 * 1000.0 * 1000.0);
+      if (double.TryParse(samplingFields[1], out samplingTime) && int.TryParse(samplingFields[2], out samplingMultiplier))
+        waveGraphicParameter.BootParameter.SamplingCycle = (long) (samplingTime * (double) samplingMultiplier * 1000.0 * 1000.0 * 1000.0);
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("サンプリング周期がParseできない " + input3));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("サンプリング周期がParseできない " + samplingLine));
         return false;
       }
-      string[] strArray4 = input4.Split(',');
-      if (((IEnumerable<string>) strArray4).Count<string>() < 3)
+      string[] triggerSetFields = triggerSetLine.Split(',');
+      if (((IEnumerable<string>) triggerSetFields).Count<string>() < 3)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) "トリガ設定が不足");
         return false;
       }
-      TriggerPosition result5;
-      if (Enum.TryParse<TriggerPosition>(strArray4[1], out result5))
-        waveGraphicParameter.BootParameter.TrgPosition = result5;
+      TriggerPosition trgPosition;
+      if (Enum.TryParse<TriggerPosition>(triggerSetFields[1], out trgPosition))
+        waveGraphicParameter.BootParameter.TrgPosition = trgPosition;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerPositionにParseできない " + strArray4[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerPositionにParseできない " + triggerSetFields[1]));
         return false;
       }
-      TriggerCombination result6;
-      if (Enum.TryParse<TriggerCombination>(strArray4[3], out result6))
-        waveGraphicParameter.BootParameter.TrgCombination = result6;
+      TriggerCombination trgCombination;
+      if (Enum.TryParse<TriggerCombination>(triggerSetFields[3], out trgCombination))
+        waveGraphicParameter.BootParameter.TrgCombination = trgCombination;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerCombinationにParseできない " + strArray4[3]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerCombinationにParseできない " + triggerSetFields[3]));
         return false;
       }
       // A bad averaging value is only logged; averaging then defaults to on.
-      TriggerAveraging result7;
-      if (Enum.TryParse<TriggerAveraging>(strArray4[4], out result7))
-        waveGraphicParameter.TriggerAveraging = result7 == TriggerAveraging.Enable;
+      TriggerAveraging trgAveraging;
+      if (Enum.TryParse<TriggerAveraging>(triggerSetFields[4], out trgAveraging))
+        waveGraphicParameter.TriggerAveraging = trgAveraging == TriggerAveraging.Enable;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerAveragingにParseできない " + strArray4[4]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerAveragingにParseできない " + triggerSetFields[4]));
         waveGraphicParameter.TriggerAveraging = true;
       }
-      string[] strArray5 = input5.Split(',');
-      if (((IEnumerable<string>) strArray5).Count<string>() < 4)
+      string[] subSetAFields = subSetALine.Split(',');
+      if (((IEnumerable<string>) subSetAFields).Count<string>() < 4)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1が不足 " + input5));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1が不足 " + subSetALine));
         return false;
       }
-      byte result8;
-      if (byte.TryParse(strArray5[1], out result8))
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = result8;
+      byte trgTarget1;
+      if (byte.TryParse(subSetAFields[1], out trgTarget1))
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = trgTarget1;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1ターゲットにParseできない " + strArray5[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1ターゲットにParseできない " + subSetAFields[1]));
         return false;
       }
-      byte result9;
+      byte filter1;
       // A filter of "-1" is accepted and stored as filter 0.
-      if (!byte.TryParse(strArray5[2], out result9))
+      if (!byte.TryParse(subSetAFields[2], out filter1))
       {
-        if (!(strArray5[2] == "-1"))
+        if (!(subSetAFields[2] == "-1"))
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1FilterにParseできない " + strArray5[2]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1FilterにParseできない " + subSetAFields[2]));
           return false;
         }
         waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = 0;
       }
       else
-        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = result9;
-      int result10;
-      if (int.TryParse(strArray5[3], out result10))
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgLevels = result10;
+        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = filter1;
+      int trgLevels1;
+      if (int.TryParse(subSetAFields[3], out trgLevels1))
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgLevels = trgLevels1;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + strArray5[3]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + subSetAFields[3]));
         return false;
       }
-      TriggerSlope result11;
-      if (Enum.TryParse<TriggerSlope>(strArray5[4], out result11))
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgSlope = result11;
+      TriggerSlope trgSlope1;
+      if (Enum.TryParse<TriggerSlope>(subSetAFields[4], out trgSlope1))
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgSlope = trgSlope1;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1SlopeにParseできない " + strArray5[4]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1SlopeにParseできない " + subSetAFields[4]));
         return false;
       }
-      string[] strArray6 = input6.Split(',');
-      if (((IEnumerable<string>) strArray6).Count<string>() < 4)
+      string[] subSetBFields = subSetBLine.Split(',');
+      if (((IEnumerable<string>) subSetBFields).Count<string>() < 4)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2が不足 " + input6));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2が不足 " + subSetBLine));
         return false;
       }
-      byte result12;
-      if (byte.TryParse(strArray6[1], out result12))
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = result12;
+      byte trgTarget2;
+      if (byte.TryParse(subSetBFields[1], out trgTarget2))
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = trgTarget2;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2ターゲットにParseできない " + strArray6[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2ターゲットにParseできない " + subSetBFields[1]));
         return false;
       }
-      byte result13;
-      if (!byte.TryParse(strArray6[2], out result13))
+      byte filter2;
+      if (!byte.TryParse(subSetBFields[2], out filter2))
       {
-        if (!(strArray6[2] == "-1"))
+        if (!(subSetBFields[2] == "-1"))
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2FilterにParseできない " + strArray6[2]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2FilterにParseできない " + subSetBFields[2]));
           return false;
         }
         waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = 0;
       }
       else
-        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = result13;
-      int result14;
-      if (int.TryParse(strArray6[3], out result14))
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgLevels = result14;
+        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = filter2;
+      int trgLevels2;
+      if (int.TryParse(subSetBFields[3], out trgLevels2))
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgLevels = trgLevels2;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + strArray6[3]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + subSetBFields[3]));
         return false;
       }
-      TriggerSlope result15;
-      if (Enum.TryParse<TriggerSlope>(strArray6[4], out result15))
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgSlope = result15;
+      TriggerSlope trgSlope2;
+      if (Enum.TryParse<TriggerSlope>(subSetBFields[4], out trgSlope2))
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgSlope = trgSlope2;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2SlopeにParseできない " + strArray6[4]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2SlopeにParseできない " + subSetBFields[4]));
         return false;
       }
       return true;
