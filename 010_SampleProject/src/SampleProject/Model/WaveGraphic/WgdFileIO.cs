@@ -1092,7 +1092,7 @@ namespace SampleProject.Model.WaveGraphic
       List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(productId, MotorType.Basic);
       if (waveGraphitemDb == null)
         return false;
-      int num = 0;
+      int readRows = 0;
       // A row is any line that contains "WAVE GRAPH DATA"; the row number is in field 1 and the
       // values start at field 2.
       foreach (string input in ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphData2))).ToList<string>())
@@ -1106,7 +1106,7 @@ namespace SampleProject.Model.WaveGraphic
           P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数とデータ列数が不一致のためエラー File:{((IEnumerable<string>) strArray).Count<string>() - 1} 設定:{usedChNum}");
           return false;
         }
-        int index1 = 0;
+        int column = 0;
         for (int chNum = 0; chNum < (int) measurementParameter.ChNum; ++chNum)
         {
           if (measurementParameter.IsUsed(chNum))
@@ -1121,24 +1121,24 @@ namespace SampleProject.Model.WaveGraphic
               P7Log.Print(P7LogTypes.Abnormal, (object) $"DBに存在しない測定項目 SignalId:{channel}");
               return false;
             }
-            double num1 = waveGraphItem == null ? 1.0 : waveGraphItem.Scaling;
+            double scaling = waveGraphItem == null ? 1.0 : waveGraphItem.Scaling;
             WaveGraphicMeasurementGraphItem.MeasurementData measurementData = new WaveGraphicMeasurementGraphItem.MeasurementData();
             double result;
-            if (double.TryParse(strArray[index1 + 2], out result))
-              measurementData.Value = double.Parse(strArray[index1 + 2]) * num1;
+            if (double.TryParse(strArray[column + 2], out result))
+              measurementData.Value = double.Parse(strArray[column + 2]) * scaling;
             else
             {
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("Parseできないためエラー " + strArray[index1 + 2]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("Parseできないためエラー " + strArray[column + 2]));
               return false;
             }
-            double num2;
-            if (double.TryParse(strArray[1], out num2))
+            double rowNo;
+            if (double.TryParse(strArray[1], out rowNo))
             {
               // Rows must be numbered 1, 2, 3, … with no gaps. Time in seconds is cycle / 1e6 ×
               // (row - 1); with a cycle of 62500 and row 3, that gives 0.125. The division is done
               // in float.
-              if (num2 == (double) (num + 1))
-                measurementData.Time = parameter.BootParameter.SamplingCycle / 1000f / 1000f * (num2 - 1.0);
+              if (rowNo == (double) (readRows + 1))
+                measurementData.Time = parameter.BootParameter.SamplingCycle / 1000f / 1000f * (rowNo - 1.0);
               else
               {
                 P7Log.Print(P7LogTypes.Abnormal, (object) ("Timeが不連続 " + strArray[1]));
@@ -1151,10 +1151,10 @@ namespace SampleProject.Model.WaveGraphic
               return false;
             }
             waveDatas[channel].Add(measurementData);
-            ++index1;
+            ++column;
           }
         }
-        ++num;
+        ++readRows;
       }
       return true;
     }
@@ -1668,7 +1668,7 @@ namespace SampleProject.Model.WaveGraphic
       WaveGraphicDigitalSignalPackageParameter signalPackageParameter = parameter.DigitalSignalPackageParameter;
       int usedAnalogChNum = measurementParameter.GetUsedAnalogChNum();
       int usedChNum = signalPackageParameter.GetUsedChNum();
-      int num = 0;
+      int readRows = 0;
       foreach (string input in ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphData2))).ToList<string>())
       {
         string[] strArray = input.Split(',');
@@ -1680,12 +1680,12 @@ namespace SampleProject.Model.WaveGraphic
           P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目設定とデータ数が不一致 データ数:{count},アナログ設定:{usedAnalogChNum},デジタル設定:{usedChNum} ファイル行:{input}");
           return false;
         }
-        int index1 = 2;
-        for (int chNum1 = 0; chNum1 < usedAnalogChNum; ++chNum1)
+        int column = 2;
+        for (int chNum = 0; chNum < usedAnalogChNum; ++chNum)
         {
-          if (parameter.MeasurementParameter.IsUsed(chNum1))
+          if (parameter.MeasurementParameter.IsUsed(chNum))
           {
-            ushort channel = measurementParameter.Channels[chNum1];
+            ushort channel = measurementParameter.Channels[chNum];
             if (!waveDatas.ContainsKey(channel))
               waveDatas.Add(channel, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
             WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (d => d.Id == channel)).FirstOrDefault<WaveGraphItem>();
@@ -1695,18 +1695,18 @@ namespace SampleProject.Model.WaveGraphic
               return false;
             }
             WaveGraphicMeasurementGraphItem.MeasurementData measurementData = new WaveGraphicMeasurementGraphItem.MeasurementData();
-            double result1;
-            if (double.TryParse(strArray[index1], out result1))
-              measurementData.Value = double.Parse(strArray[index1]) * waveGraphItem.Scaling;
+            double value;
+            if (double.TryParse(strArray[column], out value))
+              measurementData.Value = double.Parse(strArray[column]) * waveGraphItem.Scaling;
             else
             {
               P7Log.Print(P7LogTypes.Abnormal, (object) ("Parseできないためエラー ファイル行内容:" + input));
               return false;
             }
-            double result2;
-            if (double.TryParse(strArray[1], out result2))
+            double sampleRowNo;
+            if (double.TryParse(strArray[1], out sampleRowNo))
             {
-              measurementData.Time = parameter.BootParameter.SamplingCycle / 1000f / 1000f * (result2 - 1.0);
+              measurementData.Time = parameter.BootParameter.SamplingCycle / 1000f / 1000f * (sampleRowNo - 1.0);
             }
             else
             {
@@ -1714,41 +1714,41 @@ namespace SampleProject.Model.WaveGraphic
               return false;
             }
             waveDatas[channel].Add(measurementData);
-            ++index1;
+            ++column;
           }
         }
         // All digital signals of a legacy row are packed into a single value under key 60: a
         // nonzero value in digital column i sets bit i. For example, columns 1, 0, 1 give 5.
         if (!waveDatas.ContainsKey((ushort) 60))
           waveDatas.Add((ushort) 60, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
-        int index2 = 2 + usedAnalogChNum;
-        int num1 = 0;
+        int digitalColumn = 2 + usedAnalogChNum;
+        int digitalBits = 0;
         for (int dataType = 0; dataType < usedChNum; ++dataType)
         {
           if (signalPackageParameter.IsUsed(dataType))
           {
-            double result4;
-            if (double.TryParse(strArray[index2], out result4))
+            double digitalValue;
+            if (double.TryParse(strArray[digitalColumn], out digitalValue))
             {
-              if (result4 != 0.0)
-                num1 |= 1 << dataType;
+              if (digitalValue != 0.0)
+                digitalBits |= 1 << dataType;
             }
             else
             {
-              P7Log.Print(P7LogTypes.Abnormal, (object) $"Parseできないためエラー ファイル行内容:{input}, Index:{index2}");
+              P7Log.Print(P7LogTypes.Abnormal, (object) $"Parseできないためエラー ファイル行内容:{input}, Index:{digitalColumn}");
               return false;
             }
-            ++index2;
+            ++digitalColumn;
           }
         }
         double time = 0.0;
-        int result3;
-        if (int.TryParse(strArray[1], out result3))
+        int rowNo;
+        if (int.TryParse(strArray[1], out rowNo))
         {
           // The packed digital sample uses the same time rule as the analog ones: cycle × (row -
           // 1) / 1e6, with rows numbered from 1 and no gaps.
-          if (result3 == num + 1)
-            time = (double) parameter.BootParameter.SamplingCycle * (double) (result3 - 1);
+          if (rowNo == readRows + 1)
+            time = (double) parameter.BootParameter.SamplingCycle * (double) (rowNo - 1);
           else
           {
             P7Log.Print(P7LogTypes.Abnormal, (object) ("Timeが不連続 " + strArray[1]));
@@ -1760,13 +1760,13 @@ namespace SampleProject.Model.WaveGraphic
           P7Log.Print(P7LogTypes.Abnormal, (object) ("TimeをParseできないためエラー " + strArray[1]));
           return false;
         }
-        WaveGraphicMeasurementGraphItem.MeasurementData measurementData1 = new WaveGraphicMeasurementGraphItem.MeasurementData()
+        WaveGraphicMeasurementGraphItem.MeasurementData digitalData = new WaveGraphicMeasurementGraphItem.MeasurementData()
         {
           Time = time / 1000.0 / 1000.0,
-          Value = (double) num1
+          Value = (double) digitalBits
         };
-        waveDatas[(ushort) 60].Add(measurementData1);
-        ++num;
+        waveDatas[(ushort) 60].Add(digitalData);
+        ++readRows;
       }
       return true;
     }
