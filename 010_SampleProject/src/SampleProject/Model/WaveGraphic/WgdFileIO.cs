@@ -1172,69 +1172,69 @@ namespace SampleProject.Model.WaveGraphic
         return false;
       foreach (string input in ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderParameter))).ToList<string>())
       {
-        string str1;
+        string name;
         if (((IEnumerable<string>) input.Split(',')).Count<string>() >= 4)
         {
-          int result2 = -1;
-          int result3 = -1;
-          long result4 = -1;
+          int assortment = -1;
+          int no = -1;
+          long value = -1;
           // A versioned file stores the value in column 3 and the name in column 4. An unversioned
           // file swaps them. Lines with non-numeric ids or value are skipped without failing the
           // section.
           if (fileVersion >= 0)
           {
-            if (!int.TryParse(input.Split(',')[1], out result2) || !int.TryParse(input.Split(',')[2], out result3) || !long.TryParse(input.Split(',')[3], out result4))
+            if (!int.TryParse(input.Split(',')[1], out assortment) || !int.TryParse(input.Split(',')[2], out no) || !long.TryParse(input.Split(',')[3], out value))
               continue;
-            str1 = input.Split(',')[4];
+            name = input.Split(',')[4];
           }
           else
           {
-            if (!int.TryParse(input.Split(',')[1], out result2) || !int.TryParse(input.Split(',')[2], out result3) || !long.TryParse(input.Split(',')[4], out result4))
+            if (!int.TryParse(input.Split(',')[1], out assortment) || !int.TryParse(input.Split(',')[2], out no) || !long.TryParse(input.Split(',')[4], out value))
               continue;
-            str1 = input.Split(',')[3];
+            name = input.Split(',')[3];
           }
-          int id1 = Parameter.GetId(result2, result3);
-          string str8;
-          string str9;
+          int id = Parameter.GetId(assortment, no);
+          string unit;
+          string displayValue;
           InputTypes inputType;
-          Parameter parameter1 = ((IEnumerable<Parameter>) parameterDb).Where<Parameter>((Func<Parameter, bool>) (p => p.Id == id1)).FirstOrDefault<Parameter>();
+          Parameter dbParameter = ((IEnumerable<Parameter>) parameterDb).Where<Parameter>((Func<Parameter, bool>) (p => p.Id == id)).FirstOrDefault<Parameter>();
           // An id that is not in the parameter database still shows up, using a placeholder built
           // from the name and value in the file.
-          if (parameter1 == null)
+          if (dbParameter == null)
           {
-            Parameter parameter2 = new Parameter(new Parameter(id1, -1, -1, (short) -1, (byte) 0, str1, "-", string.Empty, "-", 0, 0, result4, 0, 0, str1, string.Empty, 1.0, (byte) 0, (byte) 0, (short) 0, (short) 0, 0, 0, 0, 0, 1, (byte) 0, (byte) 1, 0, (byte) 0, (short) 0, (short) 0, (short) 0, (short) 0, string.Empty, (ushort) 0, (ushort) 0), false, true)
+            Parameter placeholder = new Parameter(new Parameter(id, -1, -1, (short) -1, (byte) 0, name, "-", string.Empty, "-", 0, 0, value, 0, 0, name, string.Empty, 1.0, (byte) 0, (byte) 0, (short) 0, (short) 0, 0, 0, 0, 0, 1, (byte) 0, (byte) 1, 0, (byte) 0, (short) 0, (short) 0, (short) 0, (short) 0, string.Empty, (ushort) 0, (ushort) 0), false, true)
             {
-              Value = result4
+              Value = value
             };
-            str9 = parameter2.DisplayValue;
-            inputType = parameter2.InputType;
-            str8 = parameter2.Unit;
+            displayValue = placeholder.DisplayValue;
+            inputType = placeholder.InputType;
+            unit = placeholder.Unit;
           }
           else
           {
             // Disabled database entries are listed under the manufacturer-use name with unit "-".
             // The file's own name is not used for them.
-            if (parameter1.IsEnable)
+            if (dbParameter.IsEnable)
             {
-              str1 = parameter1.Name;
-              str8 = parameter1.Unit;
+              name = dbParameter.Name;
+              unit = dbParameter.Unit;
             }
             else
             {
-              str1 = Resources.ForManufacturerUse;
-              str8 = "-";
+              name = Resources.ForManufacturerUse;
+              unit = "-";
             }
-            Parameter parameter3 = new Parameter(parameter1, false, true)
+            Parameter valueParameter = new Parameter(dbParameter, false, true)
             {
-              Value = result4
+              Value = value
             };
-            str9 = parameter3.DisplayValue;
-            inputType = parameter3.InputType;
+            displayValue = valueParameter.DisplayValue;
+            inputType = valueParameter.InputType;
           }
-          ((List<WaveGraphicData.LightParameter>) lightParameters).Add(new WaveGraphicData.LightParameter(Parameter.GetId(result2, result3), result2, result3, str8, str1, false, true)
+          ((List<WaveGraphicData.LightParameter>) lightParameters).Add(new WaveGraphicData.LightParameter(Parameter.GetId(assortment, no), assortment, no, unit, name, false, true)
           {
-            DisplayValue = str9,
-            Value = result4,
+            DisplayValue = displayValue,
+            Value = value,
             InputType = inputType
           });
           // For linear amplifiers, names, units and enum texts are replaced from the motor-type
@@ -1811,47 +1811,47 @@ namespace SampleProject.Model.WaveGraphic
         string[] strArray = input.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < 4)
           return false;
-        int result1 = -1;
-        int result2 = -1;
-        long result3 = -1;
-        if (!int.TryParse(strArray[0], out result1) || !int.TryParse(strArray[1], out result2) || !long.TryParse(strArray[2], out result3))
+        int assortment = -1;
+        int no = -1;
+        long value = -1;
+        if (!int.TryParse(strArray[0], out assortment) || !int.TryParse(strArray[1], out no) || !long.TryParse(strArray[2], out value))
           return false;
-        string str1 = strArray[3].Substring(1);
-        int id1 = Parameter.GetId(result1, result2);
-        string str2 = string.Empty;
-        string str3;
-        Parameter parameter1 = ((IEnumerable<Parameter>) parameterDb).Where<Parameter>((Func<Parameter, bool>) (p => p.Id == id1)).FirstOrDefault<Parameter>();
-        if (parameter1 == null)
+        string name = strArray[3].Substring(1);
+        int id = Parameter.GetId(assortment, no);
+        string unit = string.Empty;
+        string displayValue;
+        Parameter dbParameter = ((IEnumerable<Parameter>) parameterDb).Where<Parameter>((Func<Parameter, bool>) (p => p.Id == id)).FirstOrDefault<Parameter>();
+        if (dbParameter == null)
         {
-          Parameter parameter2 = new Parameter(new Parameter(id1, -1, -1, (short) -1, (byte) 0, str1, "-", string.Empty, "-", 0, 0, result3, 0, 0, str1, string.Empty, 1.0, (byte) 0, (byte) 0, (short) 0, (short) 0, 0, 0, 0, 0, 1, (byte) 0, (byte) 1, 0, (byte) 0, (short) 0, (short) 0, (short) 0, (short) 0, string.Empty, (ushort) 0, (ushort) 0), false, true)
+          Parameter placeholder = new Parameter(new Parameter(id, -1, -1, (short) -1, (byte) 0, name, "-", string.Empty, "-", 0, 0, value, 0, 0, name, string.Empty, 1.0, (byte) 0, (byte) 0, (short) 0, (short) 0, 0, 0, 0, 0, 1, (byte) 0, (byte) 1, 0, (byte) 0, (short) 0, (short) 0, (short) 0, (short) 0, string.Empty, (ushort) 0, (ushort) 0), false, true)
           {
-            Value = result3
+            Value = value
           };
-          str3 = parameter2.DisplayValue;
-          str2 = parameter2.Unit;
+          displayValue = placeholder.DisplayValue;
+          unit = placeholder.Unit;
         }
         else
         {
-          if (parameter1.IsEnable)
+          if (dbParameter.IsEnable)
           {
-            str1 = parameter1.Name;
-            str2 = parameter1.Unit;
+            name = dbParameter.Name;
+            unit = dbParameter.Unit;
           }
           else
           {
-            str1 = Resources.ForManufacturerUse;
-            str2 = "-";
+            name = Resources.ForManufacturerUse;
+            unit = "-";
           }
-          Parameter parameter3 = new Parameter(parameter1, false, true)
+          Parameter valueParameter = new Parameter(dbParameter, false, true)
           {
-            Value = result3
+            Value = value
           };
-          str3 = parameter3.DisplayValue;
+          displayValue = valueParameter.DisplayValue;
         }
-        ((List<WaveGraphicData.LightParameter>) lightParameters).Add(new WaveGraphicData.LightParameter(Parameter.GetId(result1, result2), result1, result2, str2, str1, false, true)
+        ((List<WaveGraphicData.LightParameter>) lightParameters).Add(new WaveGraphicData.LightParameter(Parameter.GetId(assortment, no), assortment, no, unit, name, false, true)
         {
-          DisplayValue = str3,
-          Value = result3
+          DisplayValue = displayValue,
+          Value = value
         });
       }
       return true;
