@@ -1297,29 +1297,29 @@ namespace SampleProject.Model.WaveGraphic
       // be present.
       int usedAnalogChNum = waveGraphicParameter.MeasurementParameter.GetUsedAnalogChNum();
       int usedChNum = waveGraphicParameter.DigitalSignalPackageParameter.GetUsedChNum();
-      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderViewRectX))).FirstOrDefault<string>();
-      List<string> list1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderViewRectY))).ToList<string>();
-      string input2 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectColor))).FirstOrDefault<string>();
-      string input3 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectBold))).FirstOrDefault<string>();
-      string input4 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectSmoothing))).FirstOrDefault<string>();
+      string xRangeLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderViewRectX))).FirstOrDefault<string>();
+      List<string> yRangeLines = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderViewRectY))).ToList<string>();
+      string colorLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectColor))).FirstOrDefault<string>();
+      string boldLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectBold))).FirstOrDefault<string>();
+      string smoothingLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectSmoothing))).FirstOrDefault<string>();
       xRangeInfo = new WaveGraphicMeasurementGraphItem.AxisRangeInfo(false, -1.0, -1.0);
       yRangeInfo = new List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>();
       waveGraphFileState = new WaveGraphFileViewState();
       // A current-format view section needs the X range line. Without it, or when it does not have
       // exactly three fields, the whole view state is rejected.
-      if (input1 != null)
+      if (xRangeLine != null)
       {
-        string[] strArray = input1.Split(',');
+        string[] strArray = xRangeLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() == 3)
         {
-          double result1 = 0.0;
-          double result2 = 0.0;
-          if (double.TryParse(strArray[1], out result1) && double.TryParse(strArray[2], out result2))
+          double minimum = 0.0;
+          double maximum = 0.0;
+          if (double.TryParse(strArray[1], out minimum) && double.TryParse(strArray[2], out maximum))
           {
             // IsAutoRange is set from CheckRangeData. For X this only requires min <= max.
-            xRangeInfo.IsAutoRange = WgdFileIO.CheckRangeData(result1, result2, false);
-            xRangeInfo.Minimum = result1;
-            xRangeInfo.Maximum = result2;
+            xRangeInfo.IsAutoRange = WgdFileIO.CheckRangeData(minimum, maximum, false);
+            xRangeInfo.Minimum = minimum;
+            xRangeInfo.Maximum = maximum;
           }
           else
             return false;
@@ -1329,35 +1329,35 @@ namespace SampleProject.Model.WaveGraphic
       }
       else
         return false;
-      foreach (string input5 in list1)
+      foreach (string yRangeLine in yRangeLines)
       {
-        string[] strArray = input5.Split(',');
+        string[] strArray = yRangeLine.Split(',');
         // Y lines must be "VIEW RECT Y,<channel>,<min>,<max>". The channel field is not read, so
         // ranges are matched to analog channels by their order in the file.
         if (((IEnumerable<string>) strArray).Count<string>() == 4)
         {
-          double result3 = 0.0;
-          double result4 = 0.0;
-          if (double.TryParse(strArray[2], out result3) && double.TryParse(strArray[3], out result4))
-            ((List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) yRangeInfo).Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(result3, result4, true), result3, result4));
+          double minimum = 0.0;
+          double maximum = 0.0;
+          if (double.TryParse(strArray[2], out minimum) && double.TryParse(strArray[3], out maximum))
+            ((List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) yRangeInfo).Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(minimum, maximum, true), minimum, maximum));
           else
             return false;
         }
         else
           return false;
       }
-      if (input2 != null)
+      if (colorLine != null)
       {
-        string[] strArray = input2.Split(',');
+        string[] strArray = colorLine.Split(',');
         // Analog colours come first, in channel-slot order, then digital colours in data-type
         // order. Slots holding 60 or 255 use no field.
         if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定が不足 " + input2));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定が不足 " + colorLine));
           return false;
         }
-        int num = 0;
-        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num < usedAnalogChNum; ++chNum)
+        int dataCount = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && dataCount < usedAnalogChNum; ++chNum)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
@@ -1366,35 +1366,35 @@ namespace SampleProject.Model.WaveGraphic
             case (ushort) byte.MaxValue:
               continue;
             default:
-              if (WgdFileIO.ParseLineColor(strArray, num, channel, waveGraphFileState.Color))
+              if (WgdFileIO.ParseLineColor(strArray, dataCount, channel, waveGraphFileState.Color))
               {
-                ++num;
+                ++dataCount;
                 continue;
               }
               return false;
           }
         }
-        for (int chNum1 = 0; chNum1 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num < usedAnalogChNum + usedChNum; ++chNum1)
+        for (int digitalCh = 0; digitalCh < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && dataCount < usedAnalogChNum + usedChNum; ++digitalCh)
         {
-          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum1];
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[digitalCh];
           if ((int) channel != (int) byte.MaxValue)
           {
-            if (!WgdFileIO.ParseLineColor(strArray, num, (ushort) channel, waveGraphFileState.Color))
+            if (!WgdFileIO.ParseLineColor(strArray, dataCount, (ushort) channel, waveGraphFileState.Color))
               return false;
-            ++num;
+            ++dataCount;
           }
         }
       }
-      if (input3 != null)
+      if (boldLine != null)
       {
-        string[] strArray = input3.Split(',');
+        string[] strArray = boldLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定が不足 " + input3));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定が不足 " + boldLine));
           return false;
         }
-        int num = 0;
-        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num < usedAnalogChNum; ++chNum)
+        int dataCount = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && dataCount < usedAnalogChNum; ++chNum)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
@@ -1404,43 +1404,43 @@ namespace SampleProject.Model.WaveGraphic
               continue;
             default:
               int result;
-              if (int.TryParse(strArray[num + 1], out result))
+              if (int.TryParse(strArray[dataCount + 1], out result))
               {
                 // BoldState.Add throws on a repeated channel id. The exception reaches the
                 // caller's catch, and the load returns AnotherError.
                 waveGraphFileState.BoldState.Add((ushort) (byte) channel, result > 0);
-                ++num;
+                ++dataCount;
                 continue;
               }
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[num + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[dataCount + 1]));
               return false;
           }
         }
-        for (int chNum2 = 0; chNum2 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num < usedAnalogChNum + usedChNum; ++chNum2)
+        for (int digitalCh = 0; digitalCh < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && dataCount < usedAnalogChNum + usedChNum; ++digitalCh)
         {
-          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum2];
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[digitalCh];
           if ((int) channel != (int) byte.MaxValue)
           {
             int result;
-            if (int.TryParse(strArray[num + 1], out result))
+            if (int.TryParse(strArray[dataCount + 1], out result))
             {
               waveGraphFileState.BoldState.Add((ushort) channel, result > 0);
-              ++num;
+              ++dataCount;
             }
             else
             {
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[num + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[dataCount + 1]));
               return false;
             }
           }
         }
       }
-      if (input4 != null)
+      if (smoothingLine != null)
       {
-        string[] strArray = input4.Split(',');
+        string[] strArray = smoothingLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < 2)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("スムージング値が不足 " + input4));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("スムージング値が不足 " + smoothingLine));
           return false;
         }
         int result;
