@@ -2107,65 +2107,65 @@ namespace SampleProject.Model.WaveGraphic
     {
       int usedAnalogChNum = waveGraphicParameter.MeasurementParameter.GetUsedAnalogChNum();
       int usedChNum = waveGraphicParameter.DigitalSignalPackageParameter.GetUsedChNum();
-      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH TIME"))).FirstOrDefault<string>();
-      string input2 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH OFFSET"))).FirstOrDefault<string>();
-      string input3 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH RANGE"))).FirstOrDefault<string>();
-      string input4 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH COLOR"))).FirstOrDefault<string>();
-      string input5 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH BOLD"))).FirstOrDefault<string>();
-      string input6 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH SMOOTHING"))).FirstOrDefault<string>();
-      string input7 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH DISP"))).FirstOrDefault<string>();
+      string timeLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH TIME"))).FirstOrDefault<string>();
+      string offsetLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH OFFSET"))).FirstOrDefault<string>();
+      string rangeLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH RANGE"))).FirstOrDefault<string>();
+      string colorLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH COLOR"))).FirstOrDefault<string>();
+      string boldLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH BOLD"))).FirstOrDefault<string>();
+      string smoothingLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH SMOOTHING"))).FirstOrDefault<string>();
+      string dispLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH DISP"))).FirstOrDefault<string>();
       xRangeInfo = (WaveGraphicMeasurementGraphItem.AxisRangeInfo) null;
       yRangeInfoList = (List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) null;
       waveGraphFileState = new WaveGraphFileViewState();
-      if (input1 != null)
+      if (timeLine != null)
       {
-        string[] strArray = input1.Split(',');
+        string[] strArray = timeLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < 4)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH TIMEが不足 " + input1));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH TIMEが不足 " + timeLine));
           return false;
         }
-        int result1;
+        int scroll;
         // Scroll position must be in 0..1024 and zoom in 1..64. A zoom of 1 leaves xRangeInfo
         // null.
-        if (!int.TryParse(strArray[3], out result1) || result1 < 0 || result1 > 1024)
+        if (!int.TryParse(strArray[3], out scroll) || scroll < 0 || scroll > 1024)
         {
           P7Log.Print(P7LogTypes.Abnormal, (object) ("スクロール量にParseできない " + strArray[1]));
           return false;
         }
-        int result2;
-        if (!int.TryParse(strArray[2], out result2) || result2 < 1 || result2 > (int) Math.Pow(2.0, 6.0))
+        int zoom;
+        if (!int.TryParse(strArray[2], out zoom) || zoom < 1 || zoom > (int) Math.Pow(2.0, 6.0))
         {
           P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率にParseできない " + strArray[2]));
           return false;
         }
-        if (result2 > 1)
+        if (zoom > 1)
         {
           xRangeInfo = new WaveGraphicMeasurementGraphItem.AxisRangeInfo(true, -1.0, -1.0);
           // Full span = cycle / 1e6 × samples, window = span / zoom, and the start is shifted by
           // scroll / 1024 of the remaining span. With span 1.0, zoom 4 and scroll 512, the window
           // is 0.25, the shift 0.375, and the range 0.375..0.625.
-          double num1 = waveGraphicParameter.BootParameter.SamplingCycle / 1000f / 1000f * waveGraphicParameter.SamplingDataNum;
-          double num2 = num1 / (double) result2;
-          double num3 = (num1 - num2) * (double) result1 / 1024.0;
-          xRangeInfo.Maximum = num2 + num3;
-          xRangeInfo.Minimum = xRangeInfo.Maximum - num2;
+          double span = waveGraphicParameter.BootParameter.SamplingCycle / 1000f / 1000f * waveGraphicParameter.SamplingDataNum;
+          double window = span / (double) zoom;
+          double shift = (span - window) * (double) scroll / 1024.0;
+          xRangeInfo.Maximum = window + shift;
+          xRangeInfo.Minimum = xRangeInfo.Maximum - window;
           xRangeInfo.IsAutoRange = WgdFileIO.CheckRangeData(xRangeInfo.Minimum, xRangeInfo.Maximum, false);
         }
       }
       // The Y ranges are rebuilt only when both the offset and the range lines are present;
       // otherwise yRangeInfoList stays null.
-      if (input2 != null && input3 != null)
+      if (offsetLine != null && rangeLine != null)
       {
-        string[] strArray1 = input2.Split(',');
-        if (((IEnumerable<string>) strArray1).Count<string>() < waveGraphicParameter.MeasurementParameter.GetUsedChNum() + 1)
+        string[] offsetFields = offsetLine.Split(',');
+        if (((IEnumerable<string>) offsetFields).Count<string>() < waveGraphicParameter.MeasurementParameter.GetUsedChNum() + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH OFFSETが不足 " + input2));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH OFFSETが不足 " + offsetLine));
           return false;
         }
-        int num = 0;
-        List<double> doubleList = new List<double>();
-        for (int index = 0; index < strArray1.Length && num < usedAnalogChNum && index < (int) waveGraphicParameter.MeasurementParameter.ChNum; ++index)
+        int offsetCount = 0;
+        List<double> offsets = new List<double>();
+        for (int index = 0; index < offsetFields.Length && offsetCount < usedAnalogChNum && index < (int) waveGraphicParameter.MeasurementParameter.ChNum; ++index)
         {
           switch (waveGraphicParameter.MeasurementParameter.Channels[index])
           {
@@ -2173,26 +2173,26 @@ namespace SampleProject.Model.WaveGraphic
             case (ushort) byte.MaxValue:
               continue;
             default:
-              double result1;
-              if (double.TryParse(strArray1[index + 1], out result1))
+              double offset;
+              if (double.TryParse(offsetFields[index + 1], out offset))
               {
-                doubleList.Add(result1);
-                ++num;
+                offsets.Add(offset);
+                ++offsetCount;
                 continue;
               }
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("スクロール量にParseできない " + strArray1[index + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("スクロール量にParseできない " + offsetFields[index + 1]));
               return false;
           }
         }
-        string[] strArray2 = input3.Split(',');
-        if (((IEnumerable<string>) strArray2).Count<string>() < waveGraphicParameter.MeasurementParameter.GetUsedAnalogChNum() + 1)
+        string[] rangeFields = rangeLine.Split(',');
+        if (((IEnumerable<string>) rangeFields).Count<string>() < waveGraphicParameter.MeasurementParameter.GetUsedAnalogChNum() + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH RANGEが不足 " + input3));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH RANGEが不足 " + rangeLine));
           return false;
         }
-        int num1 = 0;
-        List<int> intList = new List<int>();
-        for (int index = 0; index < strArray2.Length && num1 < usedAnalogChNum && index < (int) waveGraphicParameter.MeasurementParameter.ChNum; ++index)
+        int rangeCount = 0;
+        List<int> rangeIndexes = new List<int>();
+        for (int index = 0; index < rangeFields.Length && rangeCount < usedAnalogChNum && index < (int) waveGraphicParameter.MeasurementParameter.ChNum; ++index)
         {
           switch (waveGraphicParameter.MeasurementParameter.Channels[index])
           {
@@ -2201,42 +2201,42 @@ namespace SampleProject.Model.WaveGraphic
               continue;
             default:
               int result;
-              if (int.TryParse(strArray2[index + 1], out result))
+              if (int.TryParse(rangeFields[index + 1], out result))
               {
                 if (result >= 0)
                 {
                   // A range index has to point into the 40-entry table below.
                   if (result < 40)
                   {
-                    intList.Add(result);
-                    ++num1;
+                    rangeIndexes.Add(result);
+                    ++rangeCount;
                     continue;
                   }
-                  P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスが範囲外 " + strArray2[index + 1]));
+                  P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスが範囲外 " + rangeFields[index + 1]));
                   return false;
                 }
-                P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスが範囲外 " + strArray2[index + 1]));
+                P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスが範囲外 " + rangeFields[index + 1]));
                 return false;
               }
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスにParseできない " + strArray2[index + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスにParseできない " + rangeFields[index + 1]));
               return false;
           }
         }
         // The table starts at 0.0005, and each later entry is the previous one times the next rate
         // in RateListItems, cycling through that list.
-        decimal[] numArray = new decimal[40];
-        numArray[0] = 0.0005m;
-        for (int index = 1; index < numArray.Length; ++index)
-          numArray[index] = numArray[index - 1] * WelvarexManager.Instance.RateListItems[(index - 1) % WelvarexManager.Instance.RateListItems.Count];
+        decimal[] rangeTable = new decimal[40];
+        rangeTable[0] = 0.0005m;
+        for (int index = 1; index < rangeTable.Length; ++index)
+          rangeTable[index] = rangeTable[index - 1] * WelvarexManager.Instance.RateListItems[(index - 1) % WelvarexManager.Instance.RateListItems.Count];
         List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(productNo, MotorType.Basic);
         if (waveGraphitemDb == null)
         {
           P7Log.Print(P7LogTypes.Abnormal, (object) ("プロダクト番号からシリーズ特定が不可 " + productNo));
           return false;
         }
-        int num2 = 0;
+        int analogIndex = 0;
         yRangeInfoList = new List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>();
-        for (int index = 0; index < (int) waveGraphicParameter.MeasurementParameter.ChNum && num2 < doubleList.Count; ++index)
+        for (int index = 0; index < (int) waveGraphicParameter.MeasurementParameter.ChNum && analogIndex < offsets.Count; ++index)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[index];
           if ((int) channel != 60 && (int) channel != (int) byte.MaxValue)
@@ -2250,20 +2250,20 @@ namespace SampleProject.Model.WaveGraphic
             // A unit is one fifth of the table value, and the axis covers ±5 units around the
             // offset. With a table value of 1 and offset 0, the range is -1..1; with offset 1, it
             // is -1.2..0.8.
-            double num10 = (double) (decimal.ToDouble(numArray[intList[num2]]) / 5.0);
-            double num11 = (5.0 - doubleList[num2]) * num10;
-            double num12 = (-5.0 - doubleList[num2]) * num10;
-            ((List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) yRangeInfoList).Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(num12, num11, true), num12, num11));
-            ++num2;
+            double unit = (double) (decimal.ToDouble(rangeTable[rangeIndexes[analogIndex]]) / 5.0);
+            double maximum = (5.0 - offsets[analogIndex]) * unit;
+            double minimum = (-5.0 - offsets[analogIndex]) * unit;
+            ((List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) yRangeInfoList).Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(minimum, maximum, true), minimum, maximum));
+            ++analogIndex;
           }
         }
       }
-      if (input4 != null)
+      if (colorLine != null)
       {
-        string[] strArray = input4.Split(',');
+        string[] strArray = colorLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定が不足 " + input4));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定が不足 " + colorLine));
           return false;
         }
         string[] colorList = new string[strArray.Length];
@@ -2284,10 +2284,10 @@ namespace SampleProject.Model.WaveGraphic
             {
               // The colour is a packed integer whose low byte comes first, written out as "#" plus
               // three hex pairs. For example, 255 becomes "#FF0000".
-              long bitRangeValue1 = BitValueUtility.GetBitRangeValue((long) result, 0, 8);
-              long bitRangeValue2 = BitValueUtility.GetBitRangeValue((long) result, 8, 8);
-              long bitRangeValue3 = BitValueUtility.GetBitRangeValue((long) result, 16, 8);
-              colorList[index] = "#" + bitRangeValue1.ToString("X2") + bitRangeValue2.ToString("X2") + bitRangeValue3.ToString("X2");
+              long red = BitValueUtility.GetBitRangeValue((long) result, 0, 8);
+              long green = BitValueUtility.GetBitRangeValue((long) result, 8, 8);
+              long blue = BitValueUtility.GetBitRangeValue((long) result, 16, 8);
+              colorList[index] = "#" + red.ToString("X2") + green.ToString("X2") + blue.ToString("X2");
             }
             else
             {
@@ -2296,8 +2296,8 @@ namespace SampleProject.Model.WaveGraphic
             }
           }
         }
-        int num1 = 0;
-        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num1 < usedAnalogChNum; ++chNum)
+        int dataCount = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && dataCount < usedAnalogChNum; ++chNum)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
@@ -2306,35 +2306,35 @@ namespace SampleProject.Model.WaveGraphic
             case (ushort) byte.MaxValue:
               continue;
             default:
-              if (WgdFileIO.ParseLineColor(colorList, num1, channel, waveGraphFileState.Color))
+              if (WgdFileIO.ParseLineColor(colorList, dataCount, channel, waveGraphFileState.Color))
               {
-                ++num1;
+                ++dataCount;
                 continue;
               }
               return false;
           }
         }
-        for (int chNum1 = 0; chNum1 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num1 < usedAnalogChNum + usedChNum; ++chNum1)
+        for (int digitalCh = 0; digitalCh < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && dataCount < usedAnalogChNum + usedChNum; ++digitalCh)
         {
-          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum1];
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[digitalCh];
           if ((int) channel != (int) byte.MaxValue)
           {
-            if (!WgdFileIO.ParseLineColor(colorList, num1, (ushort) channel, waveGraphFileState.Color))
+            if (!WgdFileIO.ParseLineColor(colorList, dataCount, (ushort) channel, waveGraphFileState.Color))
               return false;
-            ++num1;
+            ++dataCount;
           }
         }
       }
-      if (input5 != null)
+      if (boldLine != null)
       {
-        string[] strArray = input5.Split(',');
+        string[] strArray = boldLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定が不足 " + input5));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定が不足 " + boldLine));
           return false;
         }
-        int num = 0;
-        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num < usedAnalogChNum; ++chNum)
+        int dataCount = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && dataCount < usedAnalogChNum; ++chNum)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
@@ -2344,45 +2344,45 @@ namespace SampleProject.Model.WaveGraphic
               continue;
             default:
               int result;
-              if (int.TryParse(strArray[num + 1], out result))
+              if (int.TryParse(strArray[dataCount + 1], out result))
               {
                 waveGraphFileState.BoldState.Add((ushort) (byte) channel, result > 0);
-                ++num;
+                ++dataCount;
                 continue;
               }
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[num + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[dataCount + 1]));
               return false;
           }
         }
-        for (int chNum1 = 0; chNum1 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num < usedAnalogChNum + usedChNum; ++chNum1)
+        for (int digitalCh = 0; digitalCh < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && dataCount < usedAnalogChNum + usedChNum; ++digitalCh)
         {
-          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum1];
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[digitalCh];
           if ((int) channel != (int) byte.MaxValue)
           {
             int result;
-            if (int.TryParse(strArray[num + 1], out result))
+            if (int.TryParse(strArray[dataCount + 1], out result))
             {
               waveGraphFileState.BoldState.Add((ushort) channel, result > 0);
-              ++num;
+              ++dataCount;
             }
             else
             {
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[num + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[dataCount + 1]));
               return false;
             }
           }
         }
       }
-      if (input7 != null)
+      if (dispLine != null)
       {
-        string[] strArray = input7.Split(',');
+        string[] strArray = dispLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示設定が不足 " + input7));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示設定が不足 " + dispLine));
           return false;
         }
-        int num = 0;
-        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num < usedAnalogChNum; ++chNum)
+        int dataCount = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && dataCount < usedAnalogChNum; ++chNum)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
@@ -2392,41 +2392,41 @@ namespace SampleProject.Model.WaveGraphic
               continue;
             default:
               int result;
-              if (int.TryParse(strArray[num + 1], out result))
+              if (int.TryParse(strArray[dataCount + 1], out result))
               {
                 waveGraphFileState.ViewState.Add((ushort) (byte) channel, result != 0);
-                ++num;
+                ++dataCount;
                 continue;
               }
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示にParseできない " + strArray[num + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示にParseできない " + strArray[dataCount + 1]));
               return false;
           }
         }
-        for (int chNum1 = 0; chNum1 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num < usedAnalogChNum + usedChNum; ++chNum1)
+        for (int digitalCh = 0; digitalCh < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && dataCount < usedAnalogChNum + usedChNum; ++digitalCh)
         {
-          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum1];
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[digitalCh];
           if ((int) channel != (int) byte.MaxValue)
           {
             int result;
-            if (int.TryParse(strArray[num + 1], out result))
+            if (int.TryParse(strArray[dataCount + 1], out result))
             {
               waveGraphFileState.ViewState.Add((ushort) channel, result != 0);
-              ++num;
+              ++dataCount;
             }
             else
             {
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示にParseできない " + strArray[num + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示にParseできない " + strArray[dataCount + 1]));
               return false;
             }
           }
         }
       }
-      if (input6 != null)
+      if (smoothingLine != null)
       {
-        string[] strArray = input6.Split(',');
+        string[] strArray = smoothingLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < 2)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("スムージング値が不足 " + input6));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("スムージング値が不足 " + smoothingLine));
           return false;
         }
         int result;
