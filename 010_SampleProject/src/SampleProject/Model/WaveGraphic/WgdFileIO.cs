@@ -715,16 +715,16 @@ namespace SampleProject.Model.WaveGraphic
       presetSettings = new List<WaveGraphicParameter>();
       // Every line that contains "PRESET" counts, in file order. Each preset has to contribute
       // exactly the five setting lines written by CreatePresetList.
-      List<string> list = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderPreset))).ToList<string>();
-      int num = 5;
+      List<string> presetLines = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderPreset))).ToList<string>();
+      int linesPerPreset = 5;
       // When the number of preset lines is zero or not a multiple of 5, no presets are loaded at
       // all.
-      if (list.Count <= 0 || list.Count % num != 0)
+      if (presetLines.Count <= 0 || presetLines.Count % linesPerPreset != 0)
         return;
-      int splitSize = num;
+      int splitSize = linesPerPreset;
       // Lines are grouped in fives by position, e.g. lines 0-4 form preset 0 and lines 5-9 form
       // preset 1. A group that fails to parse is skipped, but its index is still used up.
-      foreach (var grouping in list.Select((v, i) => new { v, i }).GroupBy(x => x.i / splitSize).Select(g => g.Select(x => x.v)).Select((value, index) => new { value, index }))
+      foreach (var grouping in presetLines.Select((v, i) => new { v, i }).GroupBy(x => x.i / splitSize).Select(g => g.Select(x => x.v)).Select((value, index) => new { value, index }))
       {
         WaveGraphicParameter parameter;
         if (WgdFileIO.ParseSettingSectionWELVAREX7File(grouping.value.ToList<string>(), fileVersion, productId, out parameter))
@@ -1265,13 +1265,13 @@ namespace SampleProject.Model.WaveGraphic
 
     protected static bool ParseDateTimeSection(List<string> fileDatas, out DateTime dateTime)
     {
-      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphDate))).FirstOrDefault<string>();
-      if (input1 == null)
+      string dateLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphDate))).FirstOrDefault<string>();
+      if (dateLine == null)
       {
         dateTime = DateTime.Now;
         return true;
       }
-      string[] strArray = input1.Split(',');
+      string[] strArray = dateLine.Split(',');
       if (((IEnumerable<string>) strArray).Count<string>() >= 2)
       {
         CultureInfo currentCulture = CultureInfo.CurrentCulture;
@@ -1556,7 +1556,7 @@ namespace SampleProject.Model.WaveGraphic
       // the graph list and the target list.
       WaveGraphicMeasurementGraphItem target = ((IEnumerable<WaveGraphicMeasurementGraphItem>) waveGraphList).Where<WaveGraphicMeasurementGraphItem>((Func<WaveGraphicMeasurementGraphItem, bool>) (x => x.GraphTabTitle == saveMeasurementData.GraphNameList[saveMeasurementData.SelectedNameIndex])).FirstOrDefault<WaveGraphicMeasurementGraphItem>();
       int index = waveGraphList.IndexOf(target);
-      bool flag1 = false;
+      bool hasAnalogCh = false;
       WaveGraphicMeasurementParameter measurementParameter = saveMeasurementData.WaveGraphicData.WaveGraphicParameter.MeasurementParameter;
       // The X range comes from the analog plot when at least one used channel is analog, and
       // otherwise from the digital plot.
@@ -1564,7 +1564,7 @@ namespace SampleProject.Model.WaveGraphic
       {
         if (measurementParameter.IsUsed(chNum) && !measurementParameter.IsDigitalCh(chNum))
         {
-          flag1 = true;
+          hasAnalogCh = true;
           break;
         }
       }
@@ -1572,19 +1572,19 @@ namespace SampleProject.Model.WaveGraphic
       // this line tag is used, and with no backup no X line is written.
       if (((IEnumerable<GraphTargetMeasureData>) graphTargetMeasureDataList[index]).Any<GraphTargetMeasureData>((Func<GraphTargetMeasureData, bool>) (x => x.WaveGraphicData == saveMeasurementData.WaveGraphicData && x.IsVisible)))
       {
-        if (flag1)
+        if (hasAnalogCh)
         {
           Axis axisX = target.PlotData.GetAxisX();
-          double num3 = axisX.ActualMaximum;
-          double num4 = axisX.ActualMinimum;
-          source.Add($"{WgdFileIO.FileHeaderViewRectX},{num4.ToString()},{num3.ToString()}");
+          double actualMaximum = axisX.ActualMaximum;
+          double actualMinimum = axisX.ActualMinimum;
+          source.Add($"{WgdFileIO.FileHeaderViewRectX},{actualMinimum.ToString()},{actualMaximum.ToString()}");
         }
         else
         {
           Axis axisX = target.DigitalPlotData.GetAxisX();
-          double num5 = axisX.ActualMaximum;
-          double num6 = axisX.ActualMinimum;
-          source.Add($"{WgdFileIO.FileHeaderViewRectX},{num6.ToString()},{num5.ToString()}");
+          double actualMaximum = axisX.ActualMaximum;
+          double actualMinimum = axisX.ActualMinimum;
+          source.Add($"{WgdFileIO.FileHeaderViewRectX},{actualMinimum.ToString()},{actualMaximum.ToString()}");
         }
       }
       else if (target.XValueBackUp.ContainsKey(saveMeasurementData.WaveGraphicData.LineTag))
@@ -1593,7 +1593,7 @@ namespace SampleProject.Model.WaveGraphic
         double minimum = target.XValueBackUp[saveMeasurementData.WaveGraphicData.LineTag].Minimum;
         source.Add($"{WgdFileIO.FileHeaderViewRectX},{minimum.ToString()},{maximum.ToString()}");
       }
-      if (flag1)
+      if (hasAnalogCh)
       {
         for (byte chNum = 0; (int) chNum < (int) measurementParameter.ChNum; ++chNum)
         {
@@ -1619,16 +1619,16 @@ namespace SampleProject.Model.WaveGraphic
         }
       }
       ObservableCollection<GraphTargetMeasureData> observableCollection = graphTargetMeasureDataList[index];
-      string[] strArray1 = new string[observableCollection.Count];
-      string[] strArray2 = new string[observableCollection.Count];
-      for (int index1 = 0; index1 < observableCollection.Count; ++index1)
+      string[] lineColors = new string[observableCollection.Count];
+      string[] boldFlags = new string[observableCollection.Count];
+      for (int entryIndex = 0; entryIndex < observableCollection.Count; ++entryIndex)
       {
         // One colour and one bold flag are written per target-list entry, as "#RRGGBB" and as 1/0.
-        strArray1[index1] = "#" + observableCollection[index1].LineColor.R.ToString("X2") + observableCollection[index1].LineColor.G.ToString("X2") + observableCollection[index1].LineColor.B.ToString("X2");
-        strArray2[index1] = !observableCollection[index1].IsBold ? "0" : "1";
+        lineColors[entryIndex] = "#" + observableCollection[entryIndex].LineColor.R.ToString("X2") + observableCollection[entryIndex].LineColor.G.ToString("X2") + observableCollection[entryIndex].LineColor.B.ToString("X2");
+        boldFlags[entryIndex] = !observableCollection[entryIndex].IsBold ? "0" : "1";
       }
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectColor, strArray1));
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectBold, strArray2));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectColor, lineColors));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectBold, boldFlags));
       if (waveGraphList != null)
         source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectSmoothing, new string[1]
         {
@@ -2454,18 +2454,18 @@ namespace SampleProject.Model.WaveGraphic
         P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定にParseできない " + colorList[dataCount + 1]));
         return false;
       }
-      string s1 = colorList[dataCount + 1].Substring(1, 2);
-      string s2 = colorList[dataCount + 1].Substring(3, 2);
-      string s3 = colorList[dataCount + 1].Substring(5, 2);
-      byte result1;
-      byte result2;
-      byte result3;
-      if (!byte.TryParse(s1, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out result1) || !byte.TryParse(s2, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out result2) || !byte.TryParse(s3, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out result3))
+      string redHex = colorList[dataCount + 1].Substring(1, 2);
+      string greenHex = colorList[dataCount + 1].Substring(3, 2);
+      string blueHex = colorList[dataCount + 1].Substring(5, 2);
+      byte red;
+      byte green;
+      byte blue;
+      if (!byte.TryParse(redHex, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out red) || !byte.TryParse(greenHex, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out green) || !byte.TryParse(blueHex, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out blue))
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定にParseできない " + colorList[dataCount + 1]));
         return false;
       }
-      colors.Add(code, Color.FromRgb(result1, result2, result3));
+      colors.Add(code, Color.FromRgb(red, green, blue));
       return true;
     }
 
