@@ -529,7 +529,7 @@ namespace SampleProject.Model.WaveGraphic
       WaveGraphicParameter waveGraphicParameterForPolymorphism = saveMeasurementData.WaveData.WaveGraphicParameterForPolymorphism;
       // The signal row holds ChNum analog slots followed by exactly 16 digital slots. The reader
       // checks for this same layout.
-      string[] signalNos = new string[waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + 16];
+      string[] signalNos = new string[waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + WaveGraphicDigitalSignalPackageParameter.ChannelCount];
       string[] samplingFields = new string[2];
       string[] triggerSetFields = new string[2];
       string[] subSetAFields = new string[4];
@@ -552,7 +552,7 @@ namespace SampleProject.Model.WaveGraphic
               signalNos[chNum] = signalNo.Value.ToString();
             }
             int digitalCh = 0;
-            while (digitalCh < 16)
+            while (digitalCh < WaveGraphicDigitalSignalPackageParameter.ChannelCount)
             {
               // A digital slot whose id is not in the signal database for this product is written
               // as -1, so the reader never meets an unknown id there.
@@ -861,7 +861,7 @@ namespace SampleProject.Model.WaveGraphic
           waveGraphicParameter.MeasurementParameter.Channels[index] = (ushort) byte.MaxValue;
       }
       int chNum = (int) waveGraphicParameter.MeasurementParameter.ChNum;
-      int digitalChCount = 16;
+      int digitalChCount = WaveGraphicDigitalSignalPackageParameter.ChannelCount;
       // Field count after the header must be ChNum + 16. One fewer analog slot is also accepted:
       // with ChNum 8, a row of 24 or 23 values passes.
       if (((IEnumerable<string>) signalNos).Count<string>() - 1 != chNum + digitalChCount)
@@ -1473,7 +1473,7 @@ namespace SampleProject.Model.WaveGraphic
         if (!(seriesName != preset.SeriesName))
         {
           WaveGraphicParameter target = preset;
-          string[] signalNos = new string[(int) target.MeasurementParameter.ChNum + 16];
+          string[] signalNos = new string[(int) target.MeasurementParameter.ChNum + WaveGraphicDigitalSignalPackageParameter.ChannelCount];
           string[] samplingFields = new string[2];
           string[] triggerSetFields = new string[2];
           string[] subSetAFields = new string[4];
@@ -1493,7 +1493,7 @@ namespace SampleProject.Model.WaveGraphic
                   signalNos[chNum] = signalNo.Value.ToString();
                 }
                 int digitalCh = 0;
-                while (digitalCh < 16)
+                while (digitalCh < WaveGraphicDigitalSignalPackageParameter.ChannelCount)
                 {
                   WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) target.DigitalSignalPackageParameter.DataType[digitalCh])).FirstOrDefault<WaveGraphItem>();
                   int? signalNo;
