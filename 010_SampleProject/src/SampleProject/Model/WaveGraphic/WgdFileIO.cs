@@ -844,7 +844,7 @@ namespace SampleProject.Model.WaveGraphic
         if (short.TryParse(signalNos[index], out data))
         {
           short chData = data;
-          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData && (int) item.Size != 1)).FirstOrDefault<WaveGraphItem>() != null && (int) chData != -1 && (int) chData != 60)
+          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData && (int) item.Size != 1)).FirstOrDefault<WaveGraphItem>() != null && (int) chData != -1 && (int) chData != WaveGraphicMeasurementParameter.DigitalSignal)
             ++analogChCount;
         }
         else
@@ -881,7 +881,7 @@ namespace SampleProject.Model.WaveGraphic
           short chData = data;
           // Ids -1 and 60 are accepted even when the database has no entry for them. -1 is stored
           // as 255.
-          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData)).FirstOrDefault<WaveGraphItem>() == null && (int) chData != -1 && (int) chData != 60)
+          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData)).FirstOrDefault<WaveGraphItem>() == null && (int) chData != -1 && (int) chData != WaveGraphicMeasurementParameter.DigitalSignal)
           {
             P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目にDBに存在しないIDが含まれる ID:{chData}");
             return false;
@@ -899,7 +899,7 @@ namespace SampleProject.Model.WaveGraphic
         int result;
         if (int.TryParse(signalNos[index + 1 + chNum], out result))
         {
-          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == result)).FirstOrDefault<WaveGraphItem>() == null && result != -1 && result != 60)
+          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == result)).FirstOrDefault<WaveGraphItem>() == null && result != -1 && result != WaveGraphicMeasurementParameter.DigitalSignal)
           {
             P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目にDBに存在しないIDが含まれる ID:{result}");
             return false;
@@ -1116,7 +1116,7 @@ namespace SampleProject.Model.WaveGraphic
               waveDatas.Add(channel, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
             WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (d => (int) d.Id == (int) channel)).FirstOrDefault<WaveGraphItem>();
             // Id 60 may be missing from the database; its values are then kept with scaling 1.
-            if (waveGraphItem == null && (int) channel != 60)
+            if (waveGraphItem == null && (int) channel != WaveGraphicMeasurementParameter.DigitalSignal)
             {
               P7Log.Print(P7LogTypes.Abnormal, (object) $"DBに存在しない測定項目 SignalId:{channel}");
               return false;
@@ -1362,7 +1362,7 @@ namespace SampleProject.Model.WaveGraphic
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
@@ -1399,7 +1399,7 @@ namespace SampleProject.Model.WaveGraphic
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
@@ -1719,8 +1719,8 @@ namespace SampleProject.Model.WaveGraphic
         }
         // All digital signals of a legacy row are packed into a single value under key 60: a
         // nonzero value in digital column i sets bit i. For example, columns 1, 0, 1 give 5.
-        if (!waveDatas.ContainsKey((ushort) 60))
-          waveDatas.Add((ushort) 60, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
+        if (!waveDatas.ContainsKey((ushort) WaveGraphicMeasurementParameter.DigitalSignal))
+          waveDatas.Add((ushort) WaveGraphicMeasurementParameter.DigitalSignal, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
         int digitalColumn = 2 + usedAnalogChNum;
         int digitalBits = 0;
         for (int dataType = 0; dataType < usedChNum; ++dataType)
@@ -1765,7 +1765,7 @@ namespace SampleProject.Model.WaveGraphic
           Time = time / 1000.0 / 1000.0,
           Value = (double) digitalBits
         };
-        waveDatas[(ushort) 60].Add(digitalData);
+        waveDatas[(ushort) WaveGraphicMeasurementParameter.DigitalSignal].Add(digitalData);
         ++readRows;
       }
       return true;
@@ -1939,7 +1939,7 @@ namespace SampleProject.Model.WaveGraphic
         {
           if (int.TryParse(signalNos[index], out signalId))
           {
-            if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == signalId)).FirstOrDefault<WaveGraphItem>() == null && signalId != 60)
+            if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == signalId)).FirstOrDefault<WaveGraphItem>() == null && signalId != WaveGraphicMeasurementParameter.DigitalSignal)
             {
               P7Log.Print(P7LogTypes.Abnormal, (object) $"DBに存在しない項目 ID:{signalId}");
               return false;
@@ -2169,7 +2169,7 @@ namespace SampleProject.Model.WaveGraphic
         {
           switch (waveGraphicParameter.MeasurementParameter.Channels[index])
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
@@ -2196,7 +2196,7 @@ namespace SampleProject.Model.WaveGraphic
         {
           switch (waveGraphicParameter.MeasurementParameter.Channels[index])
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
@@ -2239,7 +2239,7 @@ namespace SampleProject.Model.WaveGraphic
         for (int index = 0; index < (int) waveGraphicParameter.MeasurementParameter.ChNum && analogIndex < offsets.Count; ++index)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[index];
-          if ((int) channel != 60 && (int) channel != (int) byte.MaxValue)
+          if ((int) channel != WaveGraphicMeasurementParameter.DigitalSignal && (int) channel != (int) byte.MaxValue)
           {
             WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (a => (int) a.Id == (int) channel)).FirstOrDefault<WaveGraphItem>();
             if (waveGraphItem == null)
@@ -2302,7 +2302,7 @@ namespace SampleProject.Model.WaveGraphic
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
@@ -2339,7 +2339,7 @@ namespace SampleProject.Model.WaveGraphic
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
@@ -2387,7 +2387,7 @@ namespace SampleProject.Model.WaveGraphic
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
