@@ -92,7 +92,7 @@ namespace SampleProject.Model.WaveGraphic
       ref Exception errFileWrite,
       ref string ngFilePath)
     {
-      bool flag = true;
+      bool isAllWritten = true;
       errFileWrite = (Exception) null;
       ngFilePath = string.Empty;
       // Only entries marked IsSaveTarget are written. Each one becomes its own file, named from
@@ -115,12 +115,12 @@ namespace SampleProject.Model.WaveGraphic
         string filePath = baseFolderPath + "\\" + fileName;
         // An existing file is never overwritten here. The name gets a counter suffix instead, e.g.
         // "run.wgd7" is taken, so "run(1).wgd7" is tried next, then "run(2).wgd7".
-        int num = 1;
+        int suffixNumber = 1;
         while (File.Exists(filePath))
         {
-          fileName = string.Format("{0}({1}){2}", (object) fileData.FileName, (object) num, (object) ".wgd7");
+          fileName = string.Format("{0}({1}){2}", (object) fileData.FileName, (object) suffixNumber, (object) ".wgd7");
           filePath = baseFolderPath + "\\" + fileName;
-          ++num;
+          ++suffixNumber;
         }
         try
         {
@@ -135,7 +135,7 @@ namespace SampleProject.Model.WaveGraphic
         }
         catch (Exception ex)
         {
-          flag = false;
+          isAllWritten = false;
           errFileWrite = ex;
           // ngFilePath gathers every path that failed to write, each one preceded by a newline, so
           // the caller can list them all. errFileWrite keeps only the most recent exception.
@@ -147,11 +147,11 @@ namespace SampleProject.Model.WaveGraphic
         // When a failed write carries this particular HResult, the remaining targets are not
         // attempted and false is returned straight away. Any other write error lets the loop go on
         // to the next target.
-        if (!flag && errFileWrite.HResult == -2147024784)
-          return flag;
+        if (!isAllWritten && errFileWrite.HResult == -2147024784)
+          return isAllWritten;
         saveMeasurementData.WaveGraphicData.IsSaved = true;
       }
-      return flag;
+      return isAllWritten;
     }
 
     public static List<List<string>> CreateWgd7File(
@@ -193,18 +193,18 @@ namespace SampleProject.Model.WaveGraphic
     {
       foreach (WgdFileIO.Wgd7FileData data in dataList)
       {
-        List<List<string>> stringListList = new List<List<string>>();
-        stringListList.Add(WgdFileIO.CreateInfoDataList(amp, data));
-        stringListList.Add(WgdFileIO.CreateSettingDataList(amp, data));
+        List<List<string>> wgd7File = new List<List<string>>();
+        wgd7File.Add(WgdFileIO.CreateInfoDataList(amp, data));
+        wgd7File.Add(WgdFileIO.CreateSettingDataList(amp, data));
         if (!amp.IsA6)
-          stringListList.Add(WgdFileIO.CreateTimestampDataList(amp, data));
-        stringListList.Add(WgdFileIO.CreateMeasurementDataList(amp, data));
-        stringListList.Add(WgdFileIO.CreateParameterDataList(data));
-        stringListList.Add(WgdFileIO.CreateEvaluationDataList(data));
-        stringListList.Add(WgdFileIO.CreateSystemInfoDataList());
+          wgd7File.Add(WgdFileIO.CreateTimestampDataList(amp, data));
+        wgd7File.Add(WgdFileIO.CreateMeasurementDataList(amp, data));
+        wgd7File.Add(WgdFileIO.CreateParameterDataList(data));
+        wgd7File.Add(WgdFileIO.CreateEvaluationDataList(data));
+        wgd7File.Add(WgdFileIO.CreateSystemInfoDataList());
         string fileName = data.FileName + ".wgd7";
         string filePath = string.Format("{0}\\{1}", (object) baseFolderPath, (object) fileName);
-        int num = 1;
+        int suffixNumber = 1;
         while (File.Exists(filePath))
         {
           if (isOverwrite)
@@ -214,15 +214,15 @@ namespace SampleProject.Model.WaveGraphic
             fileName = data.FileName + ".wgd7";
             break;
           }
-          fileName = string.Format("{0}({1}){2}", (object) data.FileName, (object) num, (object) ".wgd7");
+          fileName = string.Format("{0}({1}){2}", (object) data.FileName, (object) suffixNumber, (object) ".wgd7");
           filePath = string.Format("{0}\\{1}", (object) baseFolderPath, (object) fileName);
-          ++num;
+          ++suffixNumber;
         }
         try
         {
           using (StreamWriter streamWriter = new StreamWriter(filePath, false, Encoding.UTF8))
           {
-            foreach (List<string> stringList in stringListList)
+            foreach (List<string> stringList in wgd7File)
             {
               foreach (string line in stringList)
                 streamWriter.WriteLine(line);
@@ -280,12 +280,12 @@ namespace SampleProject.Model.WaveGraphic
         {
           while (!streamReader.EndOfStream)
           {
-            string str = streamReader.ReadLine();
+            string line = streamReader.ReadLine();
             // Every line that starts with '#' is dropped, so the separator lines and any comment
             // lines never reach the section parsers. A '#' later in a line, such as a hex colour
             // field, is kept.
-            if (str.IndexOf("#") != 0)
-              stringList.Add(str);
+            if (line.IndexOf("#") != 0)
+              stringList.Add(line);
           }
         }
         // When no FileVersion line parses, fileVersion stays -1. The parameter parser then reads
@@ -359,40 +359,40 @@ namespace SampleProject.Model.WaveGraphic
           loadWaveGraphicData.Parameters = lightParameters;
         if (isWelvarex6File)
         {
-          WaveGraphicMeasurementGraphItem.AxisRangeInfo xRangeInfo1;
-          List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfoList;
-          if (WgdFileIO.ParseViewRectSectionWELVAREX6File(stringList, productId, parameter, out xRangeInfo1, out yRangeInfoList, out waveGraphFileViewState))
+          WaveGraphicMeasurementGraphItem.AxisRangeInfo parsedXRangeInfo;
+          List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> parsedYRangeInfos;
+          if (WgdFileIO.ParseViewRectSectionWELVAREX6File(stringList, productId, parameter, out parsedXRangeInfo, out parsedYRangeInfos, out waveGraphFileViewState))
           {
-            xRangeInfo = xRangeInfo1;
-            yRangeInfos = yRangeInfoList;
+            xRangeInfo = parsedXRangeInfo;
+            yRangeInfos = parsedYRangeInfos;
           }
         }
         else
         {
-          WaveGraphicMeasurementGraphItem.AxisRangeInfo xRangeInfo2;
-          List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> yRangeInfo;
-          if (WgdFileIO.ParseViewRectSectionWELVAREX7File(stringList, parameter, out xRangeInfo2, out yRangeInfo, out waveGraphFileViewState))
+          WaveGraphicMeasurementGraphItem.AxisRangeInfo parsedXRangeInfo;
+          List<WaveGraphicMeasurementGraphItem.AxisRangeInfo> parsedYRangeInfos;
+          if (WgdFileIO.ParseViewRectSectionWELVAREX7File(stringList, parameter, out parsedXRangeInfo, out parsedYRangeInfos, out waveGraphFileViewState))
           {
-            xRangeInfo = xRangeInfo2;
-            yRangeInfos = yRangeInfo;
+            xRangeInfo = parsedXRangeInfo;
+            yRangeInfos = parsedYRangeInfos;
           }
         }
         // The evaluation values exist only in current-format files. When the line is absent or
         // does not parse, the -10000 default set at the start stays in place.
         if (isWelvarex7File)
         {
-          string input1 = ((IEnumerable<string>) stringList).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusEvaluationValue))).FirstOrDefault<string>();
-          if (input1 != null)
+          string evaluationValueLine = ((IEnumerable<string>) stringList).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusEvaluationValue))).FirstOrDefault<string>();
+          if (evaluationValueLine != null)
           {
-            string[] strArray = input1.Split(',');
+            string[] strArray = evaluationValueLine.Split(',');
             double result;
             if (((IEnumerable<string>) strArray).Count<string>() > 1 && double.TryParse(strArray[1], out result))
               evaluationValue = result;
           }
-          string input2 = ((IEnumerable<string>) stringList).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusEvaluationStartTime))).FirstOrDefault<string>();
-          if (input2 != null)
+          string evaluationStartTimeLine = ((IEnumerable<string>) stringList).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusEvaluationStartTime))).FirstOrDefault<string>();
+          if (evaluationStartTimeLine != null)
           {
-            string[] strArray = input2.Split(',');
+            string[] strArray = evaluationStartTimeLine.Split(',');
             double result;
             if (((IEnumerable<string>) strArray).Count<string>() > 1 && double.TryParse(strArray[1], out result))
               evaluationStartTime = result;
@@ -445,13 +445,13 @@ namespace SampleProject.Model.WaveGraphic
       out List<string> parameterCsvDatas)
     {
       parameterCsvDatas = new List<string>();
-      List<int> intList = new List<int>();
+      List<int> savedIds = new List<int>();
       foreach (WaveGraphicData.LightParameter parameter in parameters)
       {
         int id = Parameter.GetId(parameter.Assrotment, parameter.No);
-        if (!intList.Contains(id))
+        if (!savedIds.Contains(id))
         {
-          intList.Add(id);
+          savedIds.Add(id);
           string name = parameter.Name;
           if (Parameter.GetParameterType(parameter.Assrotment) == ParameterType.SYSTEM)
             name = Resources.ForManufacturerUse;
@@ -491,10 +491,10 @@ namespace SampleProject.Model.WaveGraphic
       List<string> source = new List<string>();
       source.Add(FileIOHelper.CreateToolVersionInfo());
       source.Add(WgdFileIO.FileHedderFileVersion0);
-      string str = amp?.SeriesName ?? string.Empty;
+      string seriesName = amp?.SeriesName ?? string.Empty;
       // Field order is Model, nickname, series, product number, serial. The reader takes the
       // product id from index 3 and the serial from index 4, so at least 5 fields are required.
-      source.Add($"{WgdFileIO.FileHedderModel},{amp.NickName},{str},{amp.ProductNo},{amp.SerialNo}");
+      source.Add($"{WgdFileIO.FileHedderModel},{amp.NickName},{seriesName},{amp.ProductNo},{amp.SerialNo}");
       // Linear amplifiers store a motor product id derived from the motor type, with an empty
       // serial. Other amplifiers store the first child's product number and serial. With no child,
       // no motor line is written, and the current-format loader rejects a file that has none.
@@ -529,84 +529,75 @@ namespace SampleProject.Model.WaveGraphic
       WaveGraphicParameter waveGraphicParameterForPolymorphism = saveMeasurementData.WaveData.WaveGraphicParameterForPolymorphism;
       // The signal row holds ChNum analog slots followed by exactly 16 digital slots. The reader
       // checks for this same layout.
-      string[] strArray1 = new string[waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + 16];
-      string[] strArray2 = new string[2];
-      string[] strArray3 = new string[2];
-      string[] strArray4 = new string[4];
-      string[] strArray5 = new string[4];
+      string[] signalNos = new string[waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + WaveGraphicDigitalSignalPackageParameter.ChannelCount];
+      string[] samplingFields = new string[2];
+      string[] triggerSetFields = new string[2];
+      string[] subSetAFields = new string[4];
+      string[] subSetBFields = new string[4];
       List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(amp.ProductNo, MotorType.Basic);
-      for (int index1 = 0; index1 < 5; ++index1)
+      for (int section = 0; section < 5; ++section)
       {
-        switch (index1)
+        switch (section)
         {
           case 0:
             for (int chNum = 0; chNum < waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum; ++chNum)
             {
-              string[] strArray6 = strArray1;
-              int index2 = chNum;
-              int? nullable;
+              int? signalNo;
               // Unused analog slots are written as -1. The reader turns -1 back into 255, the
               // unused marker.
               if (!waveGraphicParameterForPolymorphism.MeasurementParameter.IsUsed(chNum))
-                nullable = new int?(-1);
+                signalNo = new int?(-1);
               else
-                nullable = new int?((int) waveGraphicParameterForPolymorphism.MeasurementParameter.Channels[chNum]);
-              int num = nullable.Value;
-              string str = num.ToString();
-              strArray6[index2] = str;
+                signalNo = new int?((int) waveGraphicParameterForPolymorphism.MeasurementParameter.Channels[chNum]);
+              signalNos[chNum] = signalNo.Value.ToString();
             }
-            int index3 = 0;
-            while (index3 < 16)
+            int digitalCh = 0;
+            while (digitalCh < WaveGraphicDigitalSignalPackageParameter.ChannelCount)
             {
               // A digital slot whose id is not in the signal database for this product is written
               // as -1, so the reader never meets an unknown id there.
-              WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[index3])).FirstOrDefault<WaveGraphItem>();
-              string[] strArray7 = strArray1;
-              int index4 = waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + index3;
-              int? nullable;
+              WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[digitalCh])).FirstOrDefault<WaveGraphItem>();
+              int? signalNo;
               if (waveGraphItem != null)
-                nullable = new int?((int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[index3]);
+                signalNo = new int?((int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[digitalCh]);
               else
-                nullable = new int?(-1);
-              int num1 = nullable.Value;
-              string str = num1.ToString();
-              strArray7[index4] = str;
-              int num2 = index3;
-              index3 = num2 + 1;
+                signalNo = new int?(-1);
+              signalNos[waveGraphicParameterForPolymorphism.MeasurementParameter.ChNum + digitalCh] = signalNo.Value.ToString();
+              ++digitalCh;
               continue;
             }
             continue;
           case 1:
             // The sampling cycle is stored divided by 1000, and the reader multiplies by 1000. For
             // example, a cycle of 62500 is written as 62.5.
-            strArray2[0] = (waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.SamplingCycle / 1000.0).ToString();
-            strArray2[1] = waveGraphicParameterForPolymorphism.TriggerAveraging ? "1" : "0";
+            samplingFields[0] = (waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.SamplingCycle / 1000.0).ToString();
+            samplingFields[1] = waveGraphicParameterForPolymorphism.TriggerAveraging ? "1" : "0";
             continue;
           case 2:
-            strArray3[0] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TrgPosition).ToString();
-            strArray3[1] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TrgCombination).ToString();
+            triggerSetFields[0] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TrgPosition).ToString();
+            triggerSetFields[1] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TrgCombination).ToString();
             continue;
           case 3:
             int trgTarget1 = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].TrgTarget;
             int trgLevels1 = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].TrgLevels;
-            int item1;
-            int item2;
-            (item1, item2) = ConversionTriggerIdForDriveRecorder(trgTarget1, trgLevels1);
-            strArray4[0] = item1.ToString();
-            strArray4[1] = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].Filter.ToString();
-            strArray4[2] = item2.ToString();
-            strArray4[3] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].TrgSlope).ToString();
+            int fileTrgTarget1;
+            int fileTrgLevels1;
+            (fileTrgTarget1, fileTrgLevels1) = ConversionTriggerIdForDriveRecorder(trgTarget1, trgLevels1);
+            subSetAFields[0] = fileTrgTarget1.ToString();
+            subSetAFields[1] = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].Filter.ToString();
+            subSetAFields[2] = fileTrgLevels1.ToString();
+            subSetAFields[3] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[0].TrgSlope).ToString();
             continue;
           case 4:
             int trgTarget2 = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].TrgTarget;
             int trgLevels2 = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].TrgLevels;
-            int item3;
-            int item4;
-            (item3, item4) = ConversionTriggerIdForDriveRecorder(trgTarget2, trgLevels2);
-            strArray5[0] = item3.ToString();
-            strArray5[1] = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].Filter.ToString();
-            strArray5[2] = item4.ToString();
-            strArray5[3] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].TrgSlope).ToString();
+            int fileTrgTarget2;
+            int fileTrgLevels2;
+            (fileTrgTarget2, fileTrgLevels2) = ConversionTriggerIdForDriveRecorder(trgTarget2, trgLevels2);
+            subSetBFields[0] = fileTrgTarget2.ToString();
+            subSetBFields[1] = waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].Filter.ToString();
+            subSetBFields[2] = fileTrgLevels2.ToString();
+            subSetBFields[3] = ((int) waveGraphicParameterForPolymorphism.BootParameterForPolymorphism.TriggerParameters[1].TrgSlope).ToString();
             continue;
           default:
             continue;
@@ -616,11 +607,11 @@ namespace SampleProject.Model.WaveGraphic
       // for the culture's separators, so the date reads back only under a culture with matching
       // separators.
       source.Add("WAVE GRAPH DATE," + saveMeasurementData.WaveData.MeasurementTime.ToString("yyyy/MM/dd HH:mm:ss.fff"));
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSignalNo, strArray1));
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatisSampling, strArray2));
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusTrigerSet, strArray3));
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSubSetA, strArray4));
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSubSetB, strArray5));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSignalNo, signalNos));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatisSampling, samplingFields));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusTrigerSet, triggerSetFields));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSubSetA, subSetAFields));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphStatusSubSetB, subSetBFields));
       source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
       return source;
 
@@ -645,8 +636,8 @@ namespace SampleProject.Model.WaveGraphic
       List<string> source = new List<string>();
       // The header constant already ends in a comma, so the line reads "…TIMESTAMP,<value>". The
       // reader parses field 1 as a ulong.
-      string str = saveMeasurementData.WaveData.TimeStamp.ToString();
-      source.Add(WgdFileIO.FileHeaderWaveGraphDispTriggerTimeStamp + str);
+      string timeStamp = saveMeasurementData.WaveData.TimeStamp.ToString();
+      source.Add(WgdFileIO.FileHeaderWaveGraphDispTriggerTimeStamp + timeStamp);
       source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
       return source;
     }
@@ -661,16 +652,16 @@ namespace SampleProject.Model.WaveGraphic
       // Columns follow the dictionary's key order. The reader assigns columns to channels in
       // channel-slot order, so the two orders have to agree for values to land on the right
       // signal.
-      List<ushort> list = ((IEnumerable<ushort>) dataList.Keys).ToList<ushort>();
-      List<List<double>> doubleListList = new List<List<double>>();
+      List<ushort> keys = ((IEnumerable<ushort>) dataList.Keys).ToList<ushort>();
+      List<List<double>> rows = new List<List<double>>();
       // One row is written per sample index up to SamplingDataNum. Every channel list must hold at
       // least that many samples, or the indexer throws.
       for (int index = 0; index < saveMeasurementData.WaveData.WaveGraphicParameterForPolymorphism.SamplingDataNum; ++index)
       {
-        List<double> doubleList = new List<double>();
-        foreach (ushort key in list)
+        List<double> row = new List<double>();
+        foreach (ushort key in keys)
         {
-          double num = dataList[key][index].Value;
+          double value = dataList[key][index].Value;
           double scaling = 1.0;
           WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) key)).FirstOrDefault<WaveGraphItem>();
           // Values are stored divided by the database scaling, and the reader multiplies by it
@@ -678,12 +669,12 @@ namespace SampleProject.Model.WaveGraphic
           // the database are written unscaled.
           if (waveGraphItem != null)
             scaling = 1.0 / waveGraphItem.Scaling;
-          doubleList.Add(num * scaling);
+          row.Add(value * scaling);
         }
-        doubleListList.Add(doubleList);
+        rows.Add(row);
       }
-      for (int index = 0; index < doubleListList.Count; ++index)
-        source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphData + string.Format("{0:0000}", (object) (index + 1)), doubleListList[index]));
+      for (int index = 0; index < rows.Count; ++index)
+        source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderWaveGraphData + string.Format("{0:0000}", (object) (index + 1)), rows[index]));
       source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
       return source;
     }
@@ -724,16 +715,16 @@ namespace SampleProject.Model.WaveGraphic
       presetSettings = new List<WaveGraphicParameter>();
       // Every line that contains "PRESET" counts, in file order. Each preset has to contribute
       // exactly the five setting lines written by CreatePresetList.
-      List<string> list = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderPreset))).ToList<string>();
-      int num = 5;
+      List<string> presetLines = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderPreset))).ToList<string>();
+      int linesPerPreset = 5;
       // When the number of preset lines is zero or not a multiple of 5, no presets are loaded at
       // all.
-      if (list.Count <= 0 || list.Count % num != 0)
+      if (presetLines.Count <= 0 || presetLines.Count % linesPerPreset != 0)
         return;
-      int splitSize = num;
+      int splitSize = linesPerPreset;
       // Lines are grouped in fives by position, e.g. lines 0-4 form preset 0 and lines 5-9 form
       // preset 1. A group that fails to parse is skipped, but its index is still used up.
-      foreach (var grouping in list.Select((v, i) => new { v, i }).GroupBy(x => x.i / splitSize).Select(g => g.Select(x => x.v)).Select((value, index) => new { value, index }))
+      foreach (var grouping in presetLines.Select((v, i) => new { v, i }).GroupBy(x => x.i / splitSize).Select(g => g.Select(x => x.v)).Select((value, index) => new { value, index }))
       {
         WaveGraphicParameter parameter;
         if (WgdFileIO.ParseSettingSectionWELVAREX7File(grouping.value.ToList<string>(), fileVersion, productId, out parameter))
@@ -783,9 +774,9 @@ namespace SampleProject.Model.WaveGraphic
       // turn the value into a motor type; all others keep Basic.
       if (((IEnumerable<string>) strArray).Count<string>() < 2)
         return false;
-      string str = strArray[1];
+      string motorProductId = strArray[1];
       if (SeriesInfo.Instance.IsLinearAmp(productId))
-        motorType = MotorProductIdConverter.GetMotorTypeValue(str);
+        motorType = MotorProductIdConverter.GetMotorTypeValue(motorProductId);
       return true;
     }
 
@@ -806,32 +797,32 @@ namespace SampleProject.Model.WaveGraphic
         waveGraphicParameter = new WaveGraphicParameter(productId);
       // These are first-match Contains lookups. When called on a full file they find the main
       // settings only because those come before any "PRESETnn" lines.
-      string productid = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSignalNo))).FirstOrDefault<string>();
-      if (productid == null)
+      string signalNoLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSignalNo))).FirstOrDefault<string>();
+      if (signalNoLine == null)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatusSignalNo}が存在しない");
         return false;
       }
-      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatisSampling))).FirstOrDefault<string>();
-      if (input1 == null)
+      string samplingLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatisSampling))).FirstOrDefault<string>();
+      if (samplingLine == null)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatisSampling}が存在しない");
         return false;
       }
-      string input2 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusTrigerSet))).FirstOrDefault<string>();
-      if (input2 == null)
+      string triggerSetLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusTrigerSet))).FirstOrDefault<string>();
+      if (triggerSetLine == null)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatusTrigerSet}が存在しない");
         return false;
       }
-      string input3 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSubSetA))).FirstOrDefault<string>();
-      if (input3 == null)
+      string subSetALine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSubSetA))).FirstOrDefault<string>();
+      if (subSetALine == null)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatusSubSetA}が存在しない");
         return false;
       }
-      string input4 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSubSetB))).FirstOrDefault<string>();
-      if (input4 == null)
+      string subSetBLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphStatusSubSetB))).FirstOrDefault<string>();
+      if (subSetBLine == null)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) $"{WgdFileIO.FileHeaderWaveGraphStatusSubSetB}が存在しない");
         return false;
@@ -842,19 +833,19 @@ namespace SampleProject.Model.WaveGraphic
         P7Log.Print(P7LogTypes.Abnormal, (object) "DBが見つからない");
         return false;
       }
-      string[] strArray1 = productid.Split(',');
-      int num1 = 0;
+      string[] signalNos = signalNoLine.Split(',');
+      int analogChCount = 0;
       // Signals whose database entry is wider than one bit count as analog channels; -1 and 60 are
       // not counted. When the file holds more of them than the default ChNum, the channel array is
       // enlarged and filled with the unused marker 255.
-      for (int index = 1; index < strArray1.Length; ++index)
+      for (int index = 1; index < signalNos.Length; ++index)
       {
         short data;
-        if (short.TryParse(strArray1[index], out data))
+        if (short.TryParse(signalNos[index], out data))
         {
           short chData = data;
-          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData && (int) item.Size != 1)).FirstOrDefault<WaveGraphItem>() != null && (int) chData != -1 && (int) chData != 60)
-            ++num1;
+          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData && (int) item.Size != 1)).FirstOrDefault<WaveGraphItem>() != null && (int) chData != -1 && (int) chData != WaveGraphicMeasurementParameter.DigitalSignal)
+            ++analogChCount;
         }
         else
         {
@@ -862,35 +853,35 @@ namespace SampleProject.Model.WaveGraphic
           return false;
         }
       }
-      if ((int) waveGraphicParameter.MeasurementParameter.ChNum < num1)
+      if ((int) waveGraphicParameter.MeasurementParameter.ChNum < analogChCount)
       {
-        waveGraphicParameter.MeasurementParameter.ChNum = num1;
-        waveGraphicParameter.MeasurementParameter.Channels = new ushort[num1];
-        for (int index = 0; index < num1; ++index)
+        waveGraphicParameter.MeasurementParameter.ChNum = analogChCount;
+        waveGraphicParameter.MeasurementParameter.Channels = new ushort[analogChCount];
+        for (int index = 0; index < analogChCount; ++index)
           waveGraphicParameter.MeasurementParameter.Channels[index] = (ushort) byte.MaxValue;
       }
       int chNum = (int) waveGraphicParameter.MeasurementParameter.ChNum;
-      int num2 = 16;
+      int digitalChCount = WaveGraphicDigitalSignalPackageParameter.ChannelCount;
       // Field count after the header must be ChNum + 16. One fewer analog slot is also accepted:
       // with ChNum 8, a row of 24 or 23 values passes.
-      if (((IEnumerable<string>) strArray1).Count<string>() - 1 != chNum + num2)
+      if (((IEnumerable<string>) signalNos).Count<string>() - 1 != chNum + digitalChCount)
       {
         --chNum;
-        if (((IEnumerable<string>) strArray1).Count<string>() - 1 != chNum + num2)
+        if (((IEnumerable<string>) signalNos).Count<string>() - 1 != chNum + digitalChCount)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数が不一致 期待値:{chNum + num2} ファイル内:{((IEnumerable<string>) strArray1).Count<string>()}");
+          P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数が不一致 期待値:{chNum + digitalChCount} ファイル内:{((IEnumerable<string>) signalNos).Count<string>()}");
           return false;
         }
       }
       for (int index = 0; index < chNum; ++index)
       {
         short data;
-        if (short.TryParse(strArray1[index + 1], out data))
+        if (short.TryParse(signalNos[index + 1], out data))
         {
           short chData = data;
           // Ids -1 and 60 are accepted even when the database has no entry for them. -1 is stored
           // as 255.
-          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData)).FirstOrDefault<WaveGraphItem>() == null && (int) chData != -1 && (int) chData != 60)
+          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData)).FirstOrDefault<WaveGraphItem>() == null && (int) chData != -1 && (int) chData != WaveGraphicMeasurementParameter.DigitalSignal)
           {
             P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目にDBに存在しないIDが含まれる ID:{chData}");
             return false;
@@ -903,12 +894,12 @@ namespace SampleProject.Model.WaveGraphic
           return false;
         }
       }
-      for (int index = 0; index < num2; ++index)
+      for (int index = 0; index < digitalChCount; ++index)
       {
         int result;
-        if (int.TryParse(strArray1[index + 1 + chNum], out result))
+        if (int.TryParse(signalNos[index + 1 + chNum], out result))
         {
-          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == result)).FirstOrDefault<WaveGraphItem>() == null && result != -1 && result != 60)
+          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == result)).FirstOrDefault<WaveGraphItem>() == null && result != -1 && result != WaveGraphicMeasurementParameter.DigitalSignal)
           {
             P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目にDBに存在しないIDが含まれる ID:{result}");
             return false;
@@ -923,18 +914,18 @@ namespace SampleProject.Model.WaveGraphic
           return false;
         }
       }
-      string[] strArray2 = input1.Split(',');
-      if (((IEnumerable<string>) strArray2).Count<string>() < 2)
+      string[] samplingFields = samplingLine.Split(',');
+      if (((IEnumerable<string>) samplingFields).Count<string>() < 2)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) "サンプリング周期が不足");
         return false;
       }
-      double result1;
-      if (double.TryParse(strArray2[1], out result1))
-        waveGraphicParameter.BootParameter.SamplingCycle = (long) (result1 * 1000.0);
+      double samplingValue;
+      if (double.TryParse(samplingFields[1], out samplingValue))
+        waveGraphicParameter.BootParameter.SamplingCycle = (long) (samplingValue * 1000.0);
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("サンプリング周期がParseできない " + strArray2[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("サンプリング周期がParseできない " + samplingFields[1]));
         return false;
       }
       if (productId != null)
@@ -948,143 +939,143 @@ namespace SampleProject.Model.WaveGraphic
       }
       // The averaging flag is optional for compatibility. When it is absent, averaging is on; when
       // it is present, it must be exactly "0" or "1".
-      if (((IEnumerable<string>) strArray2).Count<string>() > 2)
+      if (((IEnumerable<string>) samplingFields).Count<string>() > 2)
       {
-        if (!(strArray2[2] == "0") && !(strArray2[2] == "1"))
+        if (!(samplingFields[2] == "0") && !(samplingFields[2] == "1"))
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("データ平均が許容範囲でない " + strArray2[2]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("データ平均が許容範囲でない " + samplingFields[2]));
           return false;
         }
-        waveGraphicParameter.TriggerAveraging = strArray2[2] == "1";
+        waveGraphicParameter.TriggerAveraging = samplingFields[2] == "1";
       }
       else
         waveGraphicParameter.TriggerAveraging = true;
-      string[] strArray3 = input2.Split(',');
-      if (((IEnumerable<string>) strArray3).Count<string>() < 3)
+      string[] triggerSetFields = triggerSetLine.Split(',');
+      if (((IEnumerable<string>) triggerSetFields).Count<string>() < 3)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) "トリガ設定が不足");
         return false;
       }
       // Enum.TryParse also accepts numeric strings outside the defined members, so the byte value
       // is bounded separately.
-      if (Enum.TryParse<TriggerPosition>(strArray3[1], out TriggerPosition result2) && (byte) result2 <= 7)
-        waveGraphicParameter.BootParameter.TrgPosition = result2;
+      if (Enum.TryParse<TriggerPosition>(triggerSetFields[1], out TriggerPosition trgPosition) && (byte) trgPosition <= 7)
+        waveGraphicParameter.BootParameter.TrgPosition = trgPosition;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerPositionにParseできない " + strArray3[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerPositionにParseできない " + triggerSetFields[1]));
         return false;
       }
-      if (Enum.TryParse<TriggerCombination>(strArray3[2], out TriggerCombination result3) && (byte) result3 <= 4)
-        waveGraphicParameter.BootParameter.TrgCombination = result3;
+      if (Enum.TryParse<TriggerCombination>(triggerSetFields[2], out TriggerCombination trgCombination) && (byte) trgCombination <= 4)
+        waveGraphicParameter.BootParameter.TrgCombination = trgCombination;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerCombinationにParseできない " + strArray3[2]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerCombinationにParseできない " + triggerSetFields[2]));
         return false;
       }
-      string[] strArray4 = input3.Split(',');
-      if (((IEnumerable<string>) strArray4).Count<string>() < 5)
+      string[] subSetAFields = subSetALine.Split(',');
+      if (((IEnumerable<string>) subSetAFields).Count<string>() < 5)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1が不足 " + input3));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1が不足 " + subSetALine));
         return false;
       }
-      byte result4;
-      if (byte.TryParse(strArray4[1], out result4))
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = result4;
+      byte trgTarget1;
+      if (byte.TryParse(subSetAFields[1], out trgTarget1))
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = trgTarget1;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1ターゲットにParseできない " + strArray4[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1ターゲットにParseできない " + subSetAFields[1]));
         return false;
       }
-      byte result5;
+      byte filter1;
       // The filter is an index into TriggerFilterList and must be smaller than its count.
-      if (byte.TryParse(strArray4[2], out result5) && (int) result5 < WelvarexManager.Instance.TriggerFilterList.Count)
-        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = result5;
+      if (byte.TryParse(subSetAFields[2], out filter1) && (int) filter1 < WelvarexManager.Instance.TriggerFilterList.Count)
+        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = filter1;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1FilterにParseできない " + strArray4[2]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1FilterにParseできない " + subSetAFields[2]));
         return false;
       }
-      int result6;
-      if (int.TryParse(strArray4[3], out result6))
+      int trgLevels1;
+      if (int.TryParse(subSetAFields[3], out trgLevels1))
       {
         // The level is checked against the width of the target signal: a 1-bit signal allows only
         // 0 or 1, and a 16-bit signal allows the short range. A target not found in the database
         // is rejected.
-        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) result4)).FirstOrDefault<WaveGraphItem>();
+        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) trgTarget1)).FirstOrDefault<WaveGraphItem>();
         if (waveGraphItem == null)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + strArray4[3]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + subSetAFields[3]));
           return false;
         }
-        if ((int) waveGraphItem.Size == 1 && result6 != 0 && result6 != 1 || (int) waveGraphItem.Size == 16 && (result6 < (int) short.MinValue || result6 > (int) short.MaxValue))
+        if ((int) waveGraphItem.Size == 1 && trgLevels1 != 0 && trgLevels1 != 1 || (int) waveGraphItem.Size == 16 && (trgLevels1 < (int) short.MinValue || trgLevels1 > (int) short.MaxValue))
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + strArray4[3]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + subSetAFields[3]));
           return false;
         }
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgLevels = result6;
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgLevels = trgLevels1;
       }
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + strArray4[3]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + subSetAFields[3]));
         return false;
       }
-      TriggerSlope result7;
-      if (Enum.TryParse<TriggerSlope>(strArray4[4], out result7) && (byte) result7 <= 5)
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgSlope = result7;
+      TriggerSlope trgSlope1;
+      if (Enum.TryParse<TriggerSlope>(subSetAFields[4], out trgSlope1) && (byte) trgSlope1 <= 5)
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgSlope = trgSlope1;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1SlopeにParseできない " + strArray4[4]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1SlopeにParseできない " + subSetAFields[4]));
         return false;
       }
-      string[] strArray5 = input4.Split(',');
-      if (((IEnumerable<string>) strArray5).Count<string>() < 5)
+      string[] subSetBFields = subSetBLine.Split(',');
+      if (((IEnumerable<string>) subSetBFields).Count<string>() < 5)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2が不足 " + input4));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2が不足 " + subSetBLine));
         return false;
       }
-      byte result8;
-      if (byte.TryParse(strArray5[1], out result8))
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = result8;
+      byte trgTarget2;
+      if (byte.TryParse(subSetBFields[1], out trgTarget2))
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = trgTarget2;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2ターゲットにParseできない " + strArray5[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2ターゲットにParseできない " + subSetBFields[1]));
         return false;
       }
-      byte result9;
-      if (byte.TryParse(strArray5[2], out result9) && (int) result9 < WelvarexManager.Instance.TriggerFilterList.Count)
-        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = result9;
+      byte filter2;
+      if (byte.TryParse(subSetBFields[2], out filter2) && (int) filter2 < WelvarexManager.Instance.TriggerFilterList.Count)
+        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = filter2;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2FilterにParseできない " + strArray5[2]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2FilterにParseできない " + subSetBFields[2]));
         return false;
       }
-      int result10;
-      if (int.TryParse(strArray5[3], out result10))
+      int trgLevels2;
+      if (int.TryParse(subSetBFields[3], out trgLevels2))
       {
-        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) result8)).FirstOrDefault<WaveGraphItem>();
+        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) trgTarget2)).FirstOrDefault<WaveGraphItem>();
         if (waveGraphItem == null)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + strArray5[3]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + subSetBFields[3]));
           return false;
         }
-        if ((int) waveGraphItem.Size == 1 && result10 != 0 && result10 != 1 || (int) waveGraphItem.Size == 16 && (result10 < (int) short.MinValue || result10 > (int) short.MaxValue))
+        if ((int) waveGraphItem.Size == 1 && trgLevels2 != 0 && trgLevels2 != 1 || (int) waveGraphItem.Size == 16 && (trgLevels2 < (int) short.MinValue || trgLevels2 > (int) short.MaxValue))
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + strArray5[3]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + subSetBFields[3]));
           return false;
         }
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgLevels = result10;
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgLevels = trgLevels2;
       }
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + strArray5[3]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + subSetBFields[3]));
         return false;
       }
-      TriggerSlope result11;
-      if (Enum.TryParse<TriggerSlope>(strArray5[4], out result11) && (byte) result11 <= 5)
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgSlope = result11;
+      TriggerSlope trgSlope2;
+      if (Enum.TryParse<TriggerSlope>(subSetBFields[4], out trgSlope2) && (byte) trgSlope2 <= 5)
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgSlope = trgSlope2;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2SlopeにParseできない " + strArray5[4]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2SlopeにParseできない " + subSetBFields[4]));
         return false;
       }
       return true;
@@ -1101,7 +1092,7 @@ namespace SampleProject.Model.WaveGraphic
       List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(productId, MotorType.Basic);
       if (waveGraphitemDb == null)
         return false;
-      int num = 0;
+      int readRows = 0;
       // A row is any line that contains "WAVE GRAPH DATA"; the row number is in field 1 and the
       // values start at field 2.
       foreach (string input in ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphData2))).ToList<string>())
@@ -1115,7 +1106,7 @@ namespace SampleProject.Model.WaveGraphic
           P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数とデータ列数が不一致のためエラー File:{((IEnumerable<string>) strArray).Count<string>() - 1} 設定:{usedChNum}");
           return false;
         }
-        int index1 = 0;
+        int column = 0;
         for (int chNum = 0; chNum < (int) measurementParameter.ChNum; ++chNum)
         {
           if (measurementParameter.IsUsed(chNum))
@@ -1125,29 +1116,29 @@ namespace SampleProject.Model.WaveGraphic
               waveDatas.Add(channel, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
             WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (d => (int) d.Id == (int) channel)).FirstOrDefault<WaveGraphItem>();
             // Id 60 may be missing from the database; its values are then kept with scaling 1.
-            if (waveGraphItem == null && (int) channel != 60)
+            if (waveGraphItem == null && (int) channel != WaveGraphicMeasurementParameter.DigitalSignal)
             {
               P7Log.Print(P7LogTypes.Abnormal, (object) $"DBに存在しない測定項目 SignalId:{channel}");
               return false;
             }
-            double num1 = waveGraphItem == null ? 1.0 : waveGraphItem.Scaling;
+            double scaling = waveGraphItem == null ? 1.0 : waveGraphItem.Scaling;
             WaveGraphicMeasurementGraphItem.MeasurementData measurementData = new WaveGraphicMeasurementGraphItem.MeasurementData();
             double result;
-            if (double.TryParse(strArray[index1 + 2], out result))
-              measurementData.Value = double.Parse(strArray[index1 + 2]) * num1;
+            if (double.TryParse(strArray[column + 2], out result))
+              measurementData.Value = double.Parse(strArray[column + 2]) * scaling;
             else
             {
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("Parseできないためエラー " + strArray[index1 + 2]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("Parseできないためエラー " + strArray[column + 2]));
               return false;
             }
-            double num2;
-            if (double.TryParse(strArray[1], out num2))
+            double rowNo;
+            if (double.TryParse(strArray[1], out rowNo))
             {
               // Rows must be numbered 1, 2, 3, … with no gaps. Time in seconds is cycle / 1e6 ×
               // (row - 1); with a cycle of 62500 and row 3, that gives 0.125. The division is done
               // in float.
-              if (num2 == (double) (num + 1))
-                measurementData.Time = parameter.BootParameter.SamplingCycle / 1000f / 1000f * (num2 - 1.0);
+              if (rowNo == (double) (readRows + 1))
+                measurementData.Time = parameter.BootParameter.SamplingCycle / 1000f / 1000f * (rowNo - 1.0);
               else
               {
                 P7Log.Print(P7LogTypes.Abnormal, (object) ("Timeが不連続 " + strArray[1]));
@@ -1160,10 +1151,10 @@ namespace SampleProject.Model.WaveGraphic
               return false;
             }
             waveDatas[channel].Add(measurementData);
-            ++index1;
+            ++column;
           }
         }
-        ++num;
+        ++readRows;
       }
       return true;
     }
@@ -1181,69 +1172,69 @@ namespace SampleProject.Model.WaveGraphic
         return false;
       foreach (string input in ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderParameter))).ToList<string>())
       {
-        string str1;
+        string name;
         if (((IEnumerable<string>) input.Split(',')).Count<string>() >= 4)
         {
-          int result2 = -1;
-          int result3 = -1;
-          long result4 = -1;
+          int assortment = -1;
+          int no = -1;
+          long value = -1;
           // A versioned file stores the value in column 3 and the name in column 4. An unversioned
           // file swaps them. Lines with non-numeric ids or value are skipped without failing the
           // section.
           if (fileVersion >= 0)
           {
-            if (!int.TryParse(input.Split(',')[1], out result2) || !int.TryParse(input.Split(',')[2], out result3) || !long.TryParse(input.Split(',')[3], out result4))
+            if (!int.TryParse(input.Split(',')[1], out assortment) || !int.TryParse(input.Split(',')[2], out no) || !long.TryParse(input.Split(',')[3], out value))
               continue;
-            str1 = input.Split(',')[4];
+            name = input.Split(',')[4];
           }
           else
           {
-            if (!int.TryParse(input.Split(',')[1], out result2) || !int.TryParse(input.Split(',')[2], out result3) || !long.TryParse(input.Split(',')[4], out result4))
+            if (!int.TryParse(input.Split(',')[1], out assortment) || !int.TryParse(input.Split(',')[2], out no) || !long.TryParse(input.Split(',')[4], out value))
               continue;
-            str1 = input.Split(',')[3];
+            name = input.Split(',')[3];
           }
-          int id1 = Parameter.GetId(result2, result3);
-          string str8;
-          string str9;
+          int id = Parameter.GetId(assortment, no);
+          string unit;
+          string displayValue;
           InputTypes inputType;
-          Parameter parameter1 = ((IEnumerable<Parameter>) parameterDb).Where<Parameter>((Func<Parameter, bool>) (p => p.Id == id1)).FirstOrDefault<Parameter>();
+          Parameter dbParameter = ((IEnumerable<Parameter>) parameterDb).Where<Parameter>((Func<Parameter, bool>) (p => p.Id == id)).FirstOrDefault<Parameter>();
           // An id that is not in the parameter database still shows up, using a placeholder built
           // from the name and value in the file.
-          if (parameter1 == null)
+          if (dbParameter == null)
           {
-            Parameter parameter2 = new Parameter(new Parameter(id1, -1, -1, (short) -1, (byte) 0, str1, "-", string.Empty, "-", 0, 0, result4, 0, 0, str1, string.Empty, 1.0, (byte) 0, (byte) 0, (short) 0, (short) 0, 0, 0, 0, 0, 1, (byte) 0, (byte) 1, 0, (byte) 0, (short) 0, (short) 0, (short) 0, (short) 0, string.Empty, (ushort) 0, (ushort) 0), false, true)
+            Parameter placeholder = new Parameter(new Parameter(id, -1, -1, (short) -1, (byte) 0, name, "-", string.Empty, "-", 0, 0, value, 0, 0, name, string.Empty, 1.0, (byte) 0, (byte) 0, (short) 0, (short) 0, 0, 0, 0, 0, 1, (byte) 0, (byte) 1, 0, (byte) 0, (short) 0, (short) 0, (short) 0, (short) 0, string.Empty, (ushort) 0, (ushort) 0), false, true)
             {
-              Value = result4
+              Value = value
             };
-            str9 = parameter2.DisplayValue;
-            inputType = parameter2.InputType;
-            str8 = parameter2.Unit;
+            displayValue = placeholder.DisplayValue;
+            inputType = placeholder.InputType;
+            unit = placeholder.Unit;
           }
           else
           {
             // Disabled database entries are listed under the manufacturer-use name with unit "-".
             // The file's own name is not used for them.
-            if (parameter1.IsEnable)
+            if (dbParameter.IsEnable)
             {
-              str1 = parameter1.Name;
-              str8 = parameter1.Unit;
+              name = dbParameter.Name;
+              unit = dbParameter.Unit;
             }
             else
             {
-              str1 = Resources.ForManufacturerUse;
-              str8 = "-";
+              name = Resources.ForManufacturerUse;
+              unit = "-";
             }
-            Parameter parameter3 = new Parameter(parameter1, false, true)
+            Parameter valueParameter = new Parameter(dbParameter, false, true)
             {
-              Value = result4
+              Value = value
             };
-            str9 = parameter3.DisplayValue;
-            inputType = parameter3.InputType;
+            displayValue = valueParameter.DisplayValue;
+            inputType = valueParameter.InputType;
           }
-          ((List<WaveGraphicData.LightParameter>) lightParameters).Add(new WaveGraphicData.LightParameter(Parameter.GetId(result2, result3), result2, result3, str8, str1, false, true)
+          ((List<WaveGraphicData.LightParameter>) lightParameters).Add(new WaveGraphicData.LightParameter(Parameter.GetId(assortment, no), assortment, no, unit, name, false, true)
           {
-            DisplayValue = str9,
-            Value = result4,
+            DisplayValue = displayValue,
+            Value = value,
             InputType = inputType
           });
           // For linear amplifiers, names, units and enum texts are replaced from the motor-type
@@ -1274,13 +1265,13 @@ namespace SampleProject.Model.WaveGraphic
 
     protected static bool ParseDateTimeSection(List<string> fileDatas, out DateTime dateTime)
     {
-      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphDate))).FirstOrDefault<string>();
-      if (input1 == null)
+      string dateLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphDate))).FirstOrDefault<string>();
+      if (dateLine == null)
       {
         dateTime = DateTime.Now;
         return true;
       }
-      string[] strArray = input1.Split(',');
+      string[] strArray = dateLine.Split(',');
       if (((IEnumerable<string>) strArray).Count<string>() >= 2)
       {
         CultureInfo currentCulture = CultureInfo.CurrentCulture;
@@ -1306,29 +1297,29 @@ namespace SampleProject.Model.WaveGraphic
       // be present.
       int usedAnalogChNum = waveGraphicParameter.MeasurementParameter.GetUsedAnalogChNum();
       int usedChNum = waveGraphicParameter.DigitalSignalPackageParameter.GetUsedChNum();
-      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderViewRectX))).FirstOrDefault<string>();
-      List<string> list1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderViewRectY))).ToList<string>();
-      string input2 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectColor))).FirstOrDefault<string>();
-      string input3 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectBold))).FirstOrDefault<string>();
-      string input4 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectSmoothing))).FirstOrDefault<string>();
+      string xRangeLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderViewRectX))).FirstOrDefault<string>();
+      List<string> yRangeLines = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderViewRectY))).ToList<string>();
+      string colorLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectColor))).FirstOrDefault<string>();
+      string boldLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectBold))).FirstOrDefault<string>();
+      string smoothingLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderRectSmoothing))).FirstOrDefault<string>();
       xRangeInfo = new WaveGraphicMeasurementGraphItem.AxisRangeInfo(false, -1.0, -1.0);
       yRangeInfo = new List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>();
       waveGraphFileState = new WaveGraphFileViewState();
       // A current-format view section needs the X range line. Without it, or when it does not have
       // exactly three fields, the whole view state is rejected.
-      if (input1 != null)
+      if (xRangeLine != null)
       {
-        string[] strArray = input1.Split(',');
+        string[] strArray = xRangeLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() == 3)
         {
-          double result1 = 0.0;
-          double result2 = 0.0;
-          if (double.TryParse(strArray[1], out result1) && double.TryParse(strArray[2], out result2))
+          double minimum = 0.0;
+          double maximum = 0.0;
+          if (double.TryParse(strArray[1], out minimum) && double.TryParse(strArray[2], out maximum))
           {
             // IsAutoRange is set from CheckRangeData. For X this only requires min <= max.
-            xRangeInfo.IsAutoRange = WgdFileIO.CheckRangeData(result1, result2, false);
-            xRangeInfo.Minimum = result1;
-            xRangeInfo.Maximum = result2;
+            xRangeInfo.IsAutoRange = WgdFileIO.CheckRangeData(minimum, maximum, false);
+            xRangeInfo.Minimum = minimum;
+            xRangeInfo.Maximum = maximum;
           }
           else
             return false;
@@ -1338,118 +1329,118 @@ namespace SampleProject.Model.WaveGraphic
       }
       else
         return false;
-      foreach (string input5 in list1)
+      foreach (string yRangeLine in yRangeLines)
       {
-        string[] strArray = input5.Split(',');
+        string[] strArray = yRangeLine.Split(',');
         // Y lines must be "VIEW RECT Y,<channel>,<min>,<max>". The channel field is not read, so
         // ranges are matched to analog channels by their order in the file.
         if (((IEnumerable<string>) strArray).Count<string>() == 4)
         {
-          double result3 = 0.0;
-          double result4 = 0.0;
-          if (double.TryParse(strArray[2], out result3) && double.TryParse(strArray[3], out result4))
-            ((List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) yRangeInfo).Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(result3, result4, true), result3, result4));
+          double minimum = 0.0;
+          double maximum = 0.0;
+          if (double.TryParse(strArray[2], out minimum) && double.TryParse(strArray[3], out maximum))
+            ((List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) yRangeInfo).Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(minimum, maximum, true), minimum, maximum));
           else
             return false;
         }
         else
           return false;
       }
-      if (input2 != null)
+      if (colorLine != null)
       {
-        string[] strArray = input2.Split(',');
+        string[] strArray = colorLine.Split(',');
         // Analog colours come first, in channel-slot order, then digital colours in data-type
         // order. Slots holding 60 or 255 use no field.
         if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定が不足 " + input2));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定が不足 " + colorLine));
           return false;
         }
-        int num = 0;
-        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num < usedAnalogChNum; ++chNum)
+        int dataCount = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && dataCount < usedAnalogChNum; ++chNum)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
-              if (WgdFileIO.ParseLineColor(strArray, num, channel, waveGraphFileState.Color))
+              if (WgdFileIO.ParseLineColor(strArray, dataCount, channel, waveGraphFileState.Color))
               {
-                ++num;
+                ++dataCount;
                 continue;
               }
               return false;
           }
         }
-        for (int chNum1 = 0; chNum1 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num < usedAnalogChNum + usedChNum; ++chNum1)
+        for (int digitalCh = 0; digitalCh < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && dataCount < usedAnalogChNum + usedChNum; ++digitalCh)
         {
-          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum1];
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[digitalCh];
           if ((int) channel != (int) byte.MaxValue)
           {
-            if (!WgdFileIO.ParseLineColor(strArray, num, (ushort) channel, waveGraphFileState.Color))
+            if (!WgdFileIO.ParseLineColor(strArray, dataCount, (ushort) channel, waveGraphFileState.Color))
               return false;
-            ++num;
+            ++dataCount;
           }
         }
       }
-      if (input3 != null)
+      if (boldLine != null)
       {
-        string[] strArray = input3.Split(',');
+        string[] strArray = boldLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定が不足 " + input3));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定が不足 " + boldLine));
           return false;
         }
-        int num = 0;
-        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num < usedAnalogChNum; ++chNum)
+        int dataCount = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && dataCount < usedAnalogChNum; ++chNum)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
               int result;
-              if (int.TryParse(strArray[num + 1], out result))
+              if (int.TryParse(strArray[dataCount + 1], out result))
               {
                 // BoldState.Add throws on a repeated channel id. The exception reaches the
                 // caller's catch, and the load returns AnotherError.
                 waveGraphFileState.BoldState.Add((ushort) (byte) channel, result > 0);
-                ++num;
+                ++dataCount;
                 continue;
               }
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[num + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[dataCount + 1]));
               return false;
           }
         }
-        for (int chNum2 = 0; chNum2 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num < usedAnalogChNum + usedChNum; ++chNum2)
+        for (int digitalCh = 0; digitalCh < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && dataCount < usedAnalogChNum + usedChNum; ++digitalCh)
         {
-          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum2];
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[digitalCh];
           if ((int) channel != (int) byte.MaxValue)
           {
             int result;
-            if (int.TryParse(strArray[num + 1], out result))
+            if (int.TryParse(strArray[dataCount + 1], out result))
             {
               waveGraphFileState.BoldState.Add((ushort) channel, result > 0);
-              ++num;
+              ++dataCount;
             }
             else
             {
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[num + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[dataCount + 1]));
               return false;
             }
           }
         }
       }
-      if (input4 != null)
+      if (smoothingLine != null)
       {
-        string[] strArray = input4.Split(',');
+        string[] strArray = smoothingLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < 2)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("スムージング値が不足 " + input4));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("スムージング値が不足 " + smoothingLine));
           return false;
         }
         int result;
@@ -1474,77 +1465,68 @@ namespace SampleProject.Model.WaveGraphic
       // that of productNo.
       List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(WelvarexManager.Instance.EditDevices[0].ProductNo, MotorType.Basic);
       string seriesName = SeriesInfo.Instance.GetSeriesName(productNo);
-      int num = 1;
-      foreach (WaveGraphicParameter waveGraphicParameter1 in presetList)
+      int presetNumber = 1;
+      foreach (WaveGraphicParameter preset in presetList)
       {
         // Only presets of the same series as the amplifier are written. They are numbered 01, 02,
         // … in list order.
-        if (!(seriesName != waveGraphicParameter1.SeriesName))
+        if (!(seriesName != preset.SeriesName))
         {
-          WaveGraphicParameter target = waveGraphicParameter1;
-          string[] strArray1 = new string[(int) target.MeasurementParameter.ChNum + 16];
-          string[] strArray2 = new string[2];
-          string[] strArray3 = new string[2];
-          string[] strArray4 = new string[4];
-          string[] strArray5 = new string[4];
-          for (int index1 = 0; index1 < 5; ++index1)
+          WaveGraphicParameter target = preset;
+          string[] signalNos = new string[(int) target.MeasurementParameter.ChNum + WaveGraphicDigitalSignalPackageParameter.ChannelCount];
+          string[] samplingFields = new string[2];
+          string[] triggerSetFields = new string[2];
+          string[] subSetAFields = new string[4];
+          string[] subSetBFields = new string[4];
+          for (int section = 0; section < 5; ++section)
           {
-            switch (index1)
+            switch (section)
             {
               case 0:
                 for (int chNum = 0; chNum < (int) target.MeasurementParameter.ChNum; ++chNum)
                 {
-                  string[] strArray6 = strArray1;
-                  int index2 = chNum;
-                  int? nullable;
+                  int? signalNo;
                   if (!target.MeasurementParameter.IsUsed(chNum))
-                    nullable = new int?(-1);
+                    signalNo = new int?(-1);
                   else
-                    nullable = new int?((int) target.MeasurementParameter.Channels[chNum]);
-                  int num2 = nullable.Value;
-                  string str = num2.ToString();
-                  strArray6[index2] = str;
+                    signalNo = new int?((int) target.MeasurementParameter.Channels[chNum]);
+                  signalNos[chNum] = signalNo.Value.ToString();
                 }
-                int index3 = 0;
-                while (index3 < 16)
+                int digitalCh = 0;
+                while (digitalCh < WaveGraphicDigitalSignalPackageParameter.ChannelCount)
                 {
-                  WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) target.DigitalSignalPackageParameter.DataType[index3])).FirstOrDefault<WaveGraphItem>();
-                  string[] strArray7 = strArray1;
-                  int index4 = target.MeasurementParameter.ChNum + index3;
-                  int? nullable;
+                  WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) target.DigitalSignalPackageParameter.DataType[digitalCh])).FirstOrDefault<WaveGraphItem>();
+                  int? signalNo;
                   if (waveGraphItem != null)
-                    nullable = new int?((int) target.DigitalSignalPackageParameter.DataType[index3]);
+                    signalNo = new int?((int) target.DigitalSignalPackageParameter.DataType[digitalCh]);
                   else
-                    nullable = new int?(-1);
-                  int num3 = nullable.Value;
-                  string str = num3.ToString();
-                  strArray7[index4] = str;
-                  int num4 = index3;
-                  index3 = num4 + 1;
+                    signalNo = new int?(-1);
+                  signalNos[target.MeasurementParameter.ChNum + digitalCh] = signalNo.Value.ToString();
+                  ++digitalCh;
                   continue;
                 }
                 continue;
               case 1:
-                strArray2[0] = (target.BootParameter.SamplingCycle / 1000.0).ToString();
-                strArray2[1] = target.TriggerAveraging ? "1" : "0";
+                samplingFields[0] = (target.BootParameter.SamplingCycle / 1000.0).ToString();
+                samplingFields[1] = target.TriggerAveraging ? "1" : "0";
                 continue;
               case 2:
-                strArray3[0] = ((int) target.BootParameter.TrgPosition).ToString();
-                strArray3[1] = ((int) target.BootParameter.TrgCombination).ToString();
+                triggerSetFields[0] = ((int) target.BootParameter.TrgPosition).ToString();
+                triggerSetFields[1] = ((int) target.BootParameter.TrgCombination).ToString();
                 continue;
               case 3:
                 // Preset trigger targets and levels are written as stored, without the remapping
                 // applied to the main settings.
-                strArray4[0] = target.BootParameter.TriggerParameters[0].TrgTarget.ToString();
-                strArray4[1] = target.BootParameter.TriggerParameters[0].Filter.ToString();
-                strArray4[2] = target.BootParameter.TriggerParameters[0].TrgLevels.ToString();
-                strArray4[3] = ((int) target.BootParameter.TriggerParameters[0].TrgSlope).ToString();
+                subSetAFields[0] = target.BootParameter.TriggerParameters[0].TrgTarget.ToString();
+                subSetAFields[1] = target.BootParameter.TriggerParameters[0].Filter.ToString();
+                subSetAFields[2] = target.BootParameter.TriggerParameters[0].TrgLevels.ToString();
+                subSetAFields[3] = ((int) target.BootParameter.TriggerParameters[0].TrgSlope).ToString();
                 continue;
               case 4:
-                strArray5[0] = target.BootParameter.TriggerParameters[1].TrgTarget.ToString();
-                strArray5[1] = target.BootParameter.TriggerParameters[1].Filter.ToString();
-                strArray5[2] = target.BootParameter.TriggerParameters[1].TrgLevels.ToString();
-                strArray5[3] = ((int) target.BootParameter.TriggerParameters[1].TrgSlope).ToString();
+                subSetBFields[0] = target.BootParameter.TriggerParameters[1].TrgTarget.ToString();
+                subSetBFields[1] = target.BootParameter.TriggerParameters[1].Filter.ToString();
+                subSetBFields[2] = target.BootParameter.TriggerParameters[1].TrgLevels.ToString();
+                subSetBFields[3] = ((int) target.BootParameter.TriggerParameters[1].TrgSlope).ToString();
                 continue;
               default:
                 continue;
@@ -1552,13 +1534,13 @@ namespace SampleProject.Model.WaveGraphic
           }
           // The "PRESETnn " prefix keeps these lines distinct from the main settings, while each
           // line still contains the setting header that the preset parser looks for.
-          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatusSignalNo, strArray1));
-          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatisSampling, strArray2));
-          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatusTrigerSet, strArray3));
-          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatusSubSetA, strArray4));
-          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{num:00} " + WgdFileIO.FileHeaderWaveGraphStatusSubSetB, strArray5));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{presetNumber:00} " + WgdFileIO.FileHeaderWaveGraphStatusSignalNo, signalNos));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{presetNumber:00} " + WgdFileIO.FileHeaderWaveGraphStatisSampling, samplingFields));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{presetNumber:00} " + WgdFileIO.FileHeaderWaveGraphStatusTrigerSet, triggerSetFields));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{presetNumber:00} " + WgdFileIO.FileHeaderWaveGraphStatusSubSetA, subSetAFields));
+          source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderPreset + $"{presetNumber:00} " + WgdFileIO.FileHeaderWaveGraphStatusSubSetB, subSetBFields));
           source.Add(WgdFileIO.WelvarexFileIOSeparatorLine);
-          ++num;
+          ++presetNumber;
         }
       }
       return source;
@@ -1574,7 +1556,7 @@ namespace SampleProject.Model.WaveGraphic
       // the graph list and the target list.
       WaveGraphicMeasurementGraphItem target = ((IEnumerable<WaveGraphicMeasurementGraphItem>) waveGraphList).Where<WaveGraphicMeasurementGraphItem>((Func<WaveGraphicMeasurementGraphItem, bool>) (x => x.GraphTabTitle == saveMeasurementData.GraphNameList[saveMeasurementData.SelectedNameIndex])).FirstOrDefault<WaveGraphicMeasurementGraphItem>();
       int index = waveGraphList.IndexOf(target);
-      bool flag1 = false;
+      bool hasAnalogCh = false;
       WaveGraphicMeasurementParameter measurementParameter = saveMeasurementData.WaveGraphicData.WaveGraphicParameter.MeasurementParameter;
       // The X range comes from the analog plot when at least one used channel is analog, and
       // otherwise from the digital plot.
@@ -1582,7 +1564,7 @@ namespace SampleProject.Model.WaveGraphic
       {
         if (measurementParameter.IsUsed(chNum) && !measurementParameter.IsDigitalCh(chNum))
         {
-          flag1 = true;
+          hasAnalogCh = true;
           break;
         }
       }
@@ -1590,19 +1572,19 @@ namespace SampleProject.Model.WaveGraphic
       // this line tag is used, and with no backup no X line is written.
       if (((IEnumerable<GraphTargetMeasureData>) graphTargetMeasureDataList[index]).Any<GraphTargetMeasureData>((Func<GraphTargetMeasureData, bool>) (x => x.WaveGraphicData == saveMeasurementData.WaveGraphicData && x.IsVisible)))
       {
-        if (flag1)
+        if (hasAnalogCh)
         {
           Axis axisX = target.PlotData.GetAxisX();
-          double num3 = axisX.ActualMaximum;
-          double num4 = axisX.ActualMinimum;
-          source.Add($"{WgdFileIO.FileHeaderViewRectX},{num4.ToString()},{num3.ToString()}");
+          double actualMaximum = axisX.ActualMaximum;
+          double actualMinimum = axisX.ActualMinimum;
+          source.Add($"{WgdFileIO.FileHeaderViewRectX},{actualMinimum.ToString()},{actualMaximum.ToString()}");
         }
         else
         {
           Axis axisX = target.DigitalPlotData.GetAxisX();
-          double num5 = axisX.ActualMaximum;
-          double num6 = axisX.ActualMinimum;
-          source.Add($"{WgdFileIO.FileHeaderViewRectX},{num6.ToString()},{num5.ToString()}");
+          double actualMaximum = axisX.ActualMaximum;
+          double actualMinimum = axisX.ActualMinimum;
+          source.Add($"{WgdFileIO.FileHeaderViewRectX},{actualMinimum.ToString()},{actualMaximum.ToString()}");
         }
       }
       else if (target.XValueBackUp.ContainsKey(saveMeasurementData.WaveGraphicData.LineTag))
@@ -1611,7 +1593,7 @@ namespace SampleProject.Model.WaveGraphic
         double minimum = target.XValueBackUp[saveMeasurementData.WaveGraphicData.LineTag].Minimum;
         source.Add($"{WgdFileIO.FileHeaderViewRectX},{minimum.ToString()},{maximum.ToString()}");
       }
-      if (flag1)
+      if (hasAnalogCh)
       {
         for (byte chNum = 0; (int) chNum < (int) measurementParameter.ChNum; ++chNum)
         {
@@ -1637,16 +1619,16 @@ namespace SampleProject.Model.WaveGraphic
         }
       }
       ObservableCollection<GraphTargetMeasureData> observableCollection = graphTargetMeasureDataList[index];
-      string[] strArray1 = new string[observableCollection.Count];
-      string[] strArray2 = new string[observableCollection.Count];
-      for (int index1 = 0; index1 < observableCollection.Count; ++index1)
+      string[] lineColors = new string[observableCollection.Count];
+      string[] boldFlags = new string[observableCollection.Count];
+      for (int entryIndex = 0; entryIndex < observableCollection.Count; ++entryIndex)
       {
         // One colour and one bold flag are written per target-list entry, as "#RRGGBB" and as 1/0.
-        strArray1[index1] = "#" + observableCollection[index1].LineColor.R.ToString("X2") + observableCollection[index1].LineColor.G.ToString("X2") + observableCollection[index1].LineColor.B.ToString("X2");
-        strArray2[index1] = !observableCollection[index1].IsBold ? "0" : "1";
+        lineColors[entryIndex] = "#" + observableCollection[entryIndex].LineColor.R.ToString("X2") + observableCollection[entryIndex].LineColor.G.ToString("X2") + observableCollection[entryIndex].LineColor.B.ToString("X2");
+        boldFlags[entryIndex] = !observableCollection[entryIndex].IsBold ? "0" : "1";
       }
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectColor, strArray1));
-      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectBold, strArray2));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectColor, lineColors));
+      source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectBold, boldFlags));
       if (waveGraphList != null)
         source.Add(WgdFileIO.CreateFileTag(WgdFileIO.FileHeaderRectSmoothing, new string[1]
         {
@@ -1686,7 +1668,7 @@ namespace SampleProject.Model.WaveGraphic
       WaveGraphicDigitalSignalPackageParameter signalPackageParameter = parameter.DigitalSignalPackageParameter;
       int usedAnalogChNum = measurementParameter.GetUsedAnalogChNum();
       int usedChNum = signalPackageParameter.GetUsedChNum();
-      int num = 0;
+      int readRows = 0;
       foreach (string input in ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(WgdFileIO.FileHeaderWaveGraphData2))).ToList<string>())
       {
         string[] strArray = input.Split(',');
@@ -1698,12 +1680,12 @@ namespace SampleProject.Model.WaveGraphic
           P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目設定とデータ数が不一致 データ数:{count},アナログ設定:{usedAnalogChNum},デジタル設定:{usedChNum} ファイル行:{input}");
           return false;
         }
-        int index1 = 2;
-        for (int chNum1 = 0; chNum1 < usedAnalogChNum; ++chNum1)
+        int column = 2;
+        for (int chNum = 0; chNum < usedAnalogChNum; ++chNum)
         {
-          if (parameter.MeasurementParameter.IsUsed(chNum1))
+          if (parameter.MeasurementParameter.IsUsed(chNum))
           {
-            ushort channel = measurementParameter.Channels[chNum1];
+            ushort channel = measurementParameter.Channels[chNum];
             if (!waveDatas.ContainsKey(channel))
               waveDatas.Add(channel, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
             WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (d => d.Id == channel)).FirstOrDefault<WaveGraphItem>();
@@ -1713,18 +1695,18 @@ namespace SampleProject.Model.WaveGraphic
               return false;
             }
             WaveGraphicMeasurementGraphItem.MeasurementData measurementData = new WaveGraphicMeasurementGraphItem.MeasurementData();
-            double result1;
-            if (double.TryParse(strArray[index1], out result1))
-              measurementData.Value = double.Parse(strArray[index1]) * waveGraphItem.Scaling;
+            double value;
+            if (double.TryParse(strArray[column], out value))
+              measurementData.Value = double.Parse(strArray[column]) * waveGraphItem.Scaling;
             else
             {
               P7Log.Print(P7LogTypes.Abnormal, (object) ("Parseできないためエラー ファイル行内容:" + input));
               return false;
             }
-            double result2;
-            if (double.TryParse(strArray[1], out result2))
+            double sampleRowNo;
+            if (double.TryParse(strArray[1], out sampleRowNo))
             {
-              measurementData.Time = parameter.BootParameter.SamplingCycle / 1000f / 1000f * (result2 - 1.0);
+              measurementData.Time = parameter.BootParameter.SamplingCycle / 1000f / 1000f * (sampleRowNo - 1.0);
             }
             else
             {
@@ -1732,41 +1714,41 @@ namespace SampleProject.Model.WaveGraphic
               return false;
             }
             waveDatas[channel].Add(measurementData);
-            ++index1;
+            ++column;
           }
         }
         // All digital signals of a legacy row are packed into a single value under key 60: a
         // nonzero value in digital column i sets bit i. For example, columns 1, 0, 1 give 5.
-        if (!waveDatas.ContainsKey((ushort) 60))
-          waveDatas.Add((ushort) 60, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
-        int index2 = 2 + usedAnalogChNum;
-        int num1 = 0;
+        if (!waveDatas.ContainsKey((ushort) WaveGraphicMeasurementParameter.DigitalSignal))
+          waveDatas.Add((ushort) WaveGraphicMeasurementParameter.DigitalSignal, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
+        int digitalColumn = 2 + usedAnalogChNum;
+        int digitalBits = 0;
         for (int dataType = 0; dataType < usedChNum; ++dataType)
         {
           if (signalPackageParameter.IsUsed(dataType))
           {
-            double result4;
-            if (double.TryParse(strArray[index2], out result4))
+            double digitalValue;
+            if (double.TryParse(strArray[digitalColumn], out digitalValue))
             {
-              if (result4 != 0.0)
-                num1 |= 1 << dataType;
+              if (digitalValue != 0.0)
+                digitalBits |= 1 << dataType;
             }
             else
             {
-              P7Log.Print(P7LogTypes.Abnormal, (object) $"Parseできないためエラー ファイル行内容:{input}, Index:{index2}");
+              P7Log.Print(P7LogTypes.Abnormal, (object) $"Parseできないためエラー ファイル行内容:{input}, Index:{digitalColumn}");
               return false;
             }
-            ++index2;
+            ++digitalColumn;
           }
         }
         double time = 0.0;
-        int result3;
-        if (int.TryParse(strArray[1], out result3))
+        int rowNo;
+        if (int.TryParse(strArray[1], out rowNo))
         {
           // The packed digital sample uses the same time rule as the analog ones: cycle × (row -
           // 1) / 1e6, with rows numbered from 1 and no gaps.
-          if (result3 == num + 1)
-            time = (double) parameter.BootParameter.SamplingCycle * (double) (result3 - 1);
+          if (rowNo == readRows + 1)
+            time = (double) parameter.BootParameter.SamplingCycle * (double) (rowNo - 1);
           else
           {
             P7Log.Print(P7LogTypes.Abnormal, (object) ("Timeが不連続 " + strArray[1]));
@@ -1778,13 +1760,13 @@ namespace SampleProject.Model.WaveGraphic
           P7Log.Print(P7LogTypes.Abnormal, (object) ("TimeをParseできないためエラー " + strArray[1]));
           return false;
         }
-        WaveGraphicMeasurementGraphItem.MeasurementData measurementData1 = new WaveGraphicMeasurementGraphItem.MeasurementData()
+        WaveGraphicMeasurementGraphItem.MeasurementData digitalData = new WaveGraphicMeasurementGraphItem.MeasurementData()
         {
           Time = time / 1000.0 / 1000.0,
-          Value = (double) num1
+          Value = (double) digitalBits
         };
-        waveDatas[(ushort) 60].Add(measurementData1);
-        ++num;
+        waveDatas[(ushort) WaveGraphicMeasurementParameter.DigitalSignal].Add(digitalData);
+        ++readRows;
       }
       return true;
     }
@@ -1829,47 +1811,47 @@ namespace SampleProject.Model.WaveGraphic
         string[] strArray = input.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < 4)
           return false;
-        int result1 = -1;
-        int result2 = -1;
-        long result3 = -1;
-        if (!int.TryParse(strArray[0], out result1) || !int.TryParse(strArray[1], out result2) || !long.TryParse(strArray[2], out result3))
+        int assortment = -1;
+        int no = -1;
+        long value = -1;
+        if (!int.TryParse(strArray[0], out assortment) || !int.TryParse(strArray[1], out no) || !long.TryParse(strArray[2], out value))
           return false;
-        string str1 = strArray[3].Substring(1);
-        int id1 = Parameter.GetId(result1, result2);
-        string str2 = string.Empty;
-        string str3;
-        Parameter parameter1 = ((IEnumerable<Parameter>) parameterDb).Where<Parameter>((Func<Parameter, bool>) (p => p.Id == id1)).FirstOrDefault<Parameter>();
-        if (parameter1 == null)
+        string name = strArray[3].Substring(1);
+        int id = Parameter.GetId(assortment, no);
+        string unit = string.Empty;
+        string displayValue;
+        Parameter dbParameter = ((IEnumerable<Parameter>) parameterDb).Where<Parameter>((Func<Parameter, bool>) (p => p.Id == id)).FirstOrDefault<Parameter>();
+        if (dbParameter == null)
         {
-          Parameter parameter2 = new Parameter(new Parameter(id1, -1, -1, (short) -1, (byte) 0, str1, "-", string.Empty, "-", 0, 0, result3, 0, 0, str1, string.Empty, 1.0, (byte) 0, (byte) 0, (short) 0, (short) 0, 0, 0, 0, 0, 1, (byte) 0, (byte) 1, 0, (byte) 0, (short) 0, (short) 0, (short) 0, (short) 0, string.Empty, (ushort) 0, (ushort) 0), false, true)
+          Parameter placeholder = new Parameter(new Parameter(id, -1, -1, (short) -1, (byte) 0, name, "-", string.Empty, "-", 0, 0, value, 0, 0, name, string.Empty, 1.0, (byte) 0, (byte) 0, (short) 0, (short) 0, 0, 0, 0, 0, 1, (byte) 0, (byte) 1, 0, (byte) 0, (short) 0, (short) 0, (short) 0, (short) 0, string.Empty, (ushort) 0, (ushort) 0), false, true)
           {
-            Value = result3
+            Value = value
           };
-          str3 = parameter2.DisplayValue;
-          str2 = parameter2.Unit;
+          displayValue = placeholder.DisplayValue;
+          unit = placeholder.Unit;
         }
         else
         {
-          if (parameter1.IsEnable)
+          if (dbParameter.IsEnable)
           {
-            str1 = parameter1.Name;
-            str2 = parameter1.Unit;
+            name = dbParameter.Name;
+            unit = dbParameter.Unit;
           }
           else
           {
-            str1 = Resources.ForManufacturerUse;
-            str2 = "-";
+            name = Resources.ForManufacturerUse;
+            unit = "-";
           }
-          Parameter parameter3 = new Parameter(parameter1, false, true)
+          Parameter valueParameter = new Parameter(dbParameter, false, true)
           {
-            Value = result3
+            Value = value
           };
-          str3 = parameter3.DisplayValue;
+          displayValue = valueParameter.DisplayValue;
         }
-        ((List<WaveGraphicData.LightParameter>) lightParameters).Add(new WaveGraphicData.LightParameter(Parameter.GetId(result1, result2), result1, result2, str2, str1, false, true)
+        ((List<WaveGraphicData.LightParameter>) lightParameters).Add(new WaveGraphicData.LightParameter(Parameter.GetId(assortment, no), assortment, no, unit, name, false, true)
         {
-          DisplayValue = str3,
-          Value = result3
+          DisplayValue = displayValue,
+          Value = value
         });
       }
       return true;
@@ -1882,62 +1864,62 @@ namespace SampleProject.Model.WaveGraphic
       out WaveGraphicParameter waveGraphicParameter)
     {
       waveGraphicParameter = new WaveGraphicParameter(productId);
-      string key = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSingnalNo : WgdFileIO.FileHeaderWaveGraphStatusSignalNo;
-      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(key))).FirstOrDefault<string>();
-      if (input1 == null)
+      string signalNoHeader = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSingnalNo : WgdFileIO.FileHeaderWaveGraphStatusSignalNo;
+      string signalNoLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(signalNoHeader))).FirstOrDefault<string>();
+      if (signalNoLine == null)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) (key + "がない"));
+        P7Log.Print(P7LogTypes.Abnormal, (object) (signalNoHeader + "がない"));
         return false;
       }
-      string header1 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphNum : WgdFileIO.FileHeaderWaveGraphStatusNum;
-      string input2 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header1))).FirstOrDefault<string>();
-      if (input2 == null)
+      string numHeader = isWgcFile ? WgdFileIO.FileHeaderWaveGraphNum : WgdFileIO.FileHeaderWaveGraphStatusNum;
+      string numLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(numHeader))).FirstOrDefault<string>();
+      if (numLine == null)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) (header1 + "がない"));
+        P7Log.Print(P7LogTypes.Abnormal, (object) (numHeader + "がない"));
         return false;
       }
-      string header2 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSampling : WgdFileIO.FileHeaderWaveGraphStatisSampling;
-      string input3 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header2))).FirstOrDefault<string>();
-      if (input3 == null)
+      string samplingHeader = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSampling : WgdFileIO.FileHeaderWaveGraphStatisSampling;
+      string samplingLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(samplingHeader))).FirstOrDefault<string>();
+      if (samplingLine == null)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) (header2 + "がない"));
+        P7Log.Print(P7LogTypes.Abnormal, (object) (samplingHeader + "がない"));
         return false;
       }
-      string header3 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphTrigerSet : WgdFileIO.FileHeaderWaveGraphStatusTrigerSet;
-      string input4 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header3))).FirstOrDefault<string>();
-      if (input4 == null)
+      string triggerSetHeader = isWgcFile ? WgdFileIO.FileHeaderWaveGraphTrigerSet : WgdFileIO.FileHeaderWaveGraphStatusTrigerSet;
+      string triggerSetLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(triggerSetHeader))).FirstOrDefault<string>();
+      if (triggerSetLine == null)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) (header3 + "がない"));
+        P7Log.Print(P7LogTypes.Abnormal, (object) (triggerSetHeader + "がない"));
         return false;
       }
-      string header4 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSubSetA : WgdFileIO.FileHeaderWaveGraphStatusSubSetA;
-      string input5 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header4))).FirstOrDefault<string>();
-      if (input5 == null)
+      string subSetAHeader = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSubSetA : WgdFileIO.FileHeaderWaveGraphStatusSubSetA;
+      string subSetALine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(subSetAHeader))).FirstOrDefault<string>();
+      if (subSetALine == null)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) (header4 + "がない"));
+        P7Log.Print(P7LogTypes.Abnormal, (object) (subSetAHeader + "がない"));
         return false;
       }
-      string header5 = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSubSetB : WgdFileIO.FileHeaderWaveGraphStatusSubSetB;
-      string input6 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(header5))).FirstOrDefault<string>();
-      if (input6 == null)
+      string subSetBHeader = isWgcFile ? WgdFileIO.FileHeaderWaveGraphSubSetB : WgdFileIO.FileHeaderWaveGraphStatusSubSetB;
+      string subSetBLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains(subSetBHeader))).FirstOrDefault<string>();
+      if (subSetBLine == null)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) (header5 + "がない"));
+        P7Log.Print(P7LogTypes.Abnormal, (object) (subSetBHeader + "がない"));
         return false;
       }
-      string[] strArray1 = input2.Split(',');
-      int result1;
-      if (((IEnumerable<string>) strArray1).Count<string>() < 2 || !int.TryParse(strArray1[1], out result1))
+      string[] numFields = numLine.Split(',');
+      int columnCount;
+      if (((IEnumerable<string>) numFields).Count<string>() < 2 || !int.TryParse(numFields[1], out columnCount))
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) "列数が見つからない");
         return false;
       }
-      string[] strArray2 = input1.Split(',');
+      string[] signalNos = signalNoLine.Split(',');
       int chNum = (int) waveGraphicParameter.MeasurementParameter.ChNum;
-      int num1 = 16;
+      int digitalChCount = 16;
       // Legacy signal rows must have exactly ChNum + 16 fields, the header included.
-      if (((IEnumerable<string>) strArray2).Count<string>() != chNum + num1)
+      if (((IEnumerable<string>) signalNos).Count<string>() != chNum + digitalChCount)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数が不一致 期待値:{chNum + num1} ファイル内:{((IEnumerable<string>) strArray2).Count<string>()}");
+        P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目数が不一致 期待値:{chNum + digitalChCount} ファイル内:{((IEnumerable<string>) signalNos).Count<string>()}");
         return false;
       }
       List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(productId, MotorType.Basic);
@@ -1946,31 +1928,31 @@ namespace SampleProject.Model.WaveGraphic
         P7Log.Print(P7LogTypes.Abnormal, (object) "DBが見つからない");
         return false;
       }
-      int num2 = 0;
-      int num3 = 0;
-      for (int index = 1; index < chNum + num1; ++index)
+      int analogSlot = 0;
+      int digitalSlot = 0;
+      for (int index = 1; index < chNum + digitalChCount; ++index)
       {
-        int result2;
+        int signalId;
         // Empty fields after the declared column count are skipped. Up to that count every field
         // must be an integer.
-        if (!string.IsNullOrEmpty(strArray2[index]) || index <= result1)
+        if (!string.IsNullOrEmpty(signalNos[index]) || index <= columnCount)
         {
-          if (int.TryParse(strArray2[index], out result2))
+          if (int.TryParse(signalNos[index], out signalId))
           {
-            if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == result2)).FirstOrDefault<WaveGraphItem>() == null && result2 != 60)
+            if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == signalId)).FirstOrDefault<WaveGraphItem>() == null && signalId != WaveGraphicMeasurementParameter.DigitalSignal)
             {
-              P7Log.Print(P7LogTypes.Abnormal, (object) $"DBに存在しない項目 ID:{result2}");
+              P7Log.Print(P7LogTypes.Abnormal, (object) $"DBに存在しない項目 ID:{signalId}");
               return false;
             }
             // Ids of 60 and above go to the digital slots, and each one also marks the last unused
             // analog slot as digital. Lower ids fill the analog slots in order.
-            if (result2 >= 60)
+            if (signalId >= 60)
             {
-              waveGraphicParameter.DigitalSignalPackageParameter.DataType[num3++] = (byte) result2;
+              waveGraphicParameter.DigitalSignalPackageParameter.DataType[digitalSlot++] = (byte) signalId;
               waveGraphicParameter.MeasurementParameter.SetDigitalSignalUseToLastUnUsedCh();
             }
             else
-              waveGraphicParameter.MeasurementParameter.Channels[num2++] = (byte) result2;
+              waveGraphicParameter.MeasurementParameter.Channels[analogSlot++] = (byte) signalId;
           }
           else
           {
@@ -1979,137 +1961,137 @@ namespace SampleProject.Model.WaveGraphic
           }
         }
       }
-      string[] strArray3 = input3.Split(',');
-      if (((IEnumerable<string>) strArray3).Count<string>() < 2)
+      string[] samplingFields = samplingLine.Split(',');
+      if (((IEnumerable<string>) samplingFields).Count<string>() < 2)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) "サンプリング周期が不足");
         return false;
       }
-      double result3;
-      int result4;
+      double samplingTime;
+      int samplingMultiplier;
       // Legacy sampling is stored as a time in seconds plus a multiplier, and the cycle is their
       // product × 1e9. For example, 0.0000625 × 1 gives 62500.
-      if (double.TryParse(strArray3[1], out result3) && int.TryParse(strArray3[2], out result4))
-        waveGraphicParameter.BootParameter.SamplingCycle = (long) (result3 * (double) result4 * 1000.0 * 1000.0 * 1000.0);
+      if (double.TryParse(samplingFields[1], out samplingTime) && int.TryParse(samplingFields[2], out samplingMultiplier))
+        waveGraphicParameter.BootParameter.SamplingCycle = (long) (samplingTime * (double) samplingMultiplier * 1000.0 * 1000.0 * 1000.0);
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("サンプリング周期がParseできない " + input3));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("サンプリング周期がParseできない " + samplingLine));
         return false;
       }
-      string[] strArray4 = input4.Split(',');
-      if (((IEnumerable<string>) strArray4).Count<string>() < 3)
+      string[] triggerSetFields = triggerSetLine.Split(',');
+      if (((IEnumerable<string>) triggerSetFields).Count<string>() < 3)
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) "トリガ設定が不足");
         return false;
       }
-      TriggerPosition result5;
-      if (Enum.TryParse<TriggerPosition>(strArray4[1], out result5))
-        waveGraphicParameter.BootParameter.TrgPosition = result5;
+      TriggerPosition trgPosition;
+      if (Enum.TryParse<TriggerPosition>(triggerSetFields[1], out trgPosition))
+        waveGraphicParameter.BootParameter.TrgPosition = trgPosition;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerPositionにParseできない " + strArray4[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerPositionにParseできない " + triggerSetFields[1]));
         return false;
       }
-      TriggerCombination result6;
-      if (Enum.TryParse<TriggerCombination>(strArray4[3], out result6))
-        waveGraphicParameter.BootParameter.TrgCombination = result6;
+      TriggerCombination trgCombination;
+      if (Enum.TryParse<TriggerCombination>(triggerSetFields[3], out trgCombination))
+        waveGraphicParameter.BootParameter.TrgCombination = trgCombination;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerCombinationにParseできない " + strArray4[3]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerCombinationにParseできない " + triggerSetFields[3]));
         return false;
       }
       // A bad averaging value is only logged; averaging then defaults to on.
-      TriggerAveraging result7;
-      if (Enum.TryParse<TriggerAveraging>(strArray4[4], out result7))
-        waveGraphicParameter.TriggerAveraging = result7 == TriggerAveraging.Enable;
+      TriggerAveraging trgAveraging;
+      if (Enum.TryParse<TriggerAveraging>(triggerSetFields[4], out trgAveraging))
+        waveGraphicParameter.TriggerAveraging = trgAveraging == TriggerAveraging.Enable;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerAveragingにParseできない " + strArray4[4]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("TriggerAveragingにParseできない " + triggerSetFields[4]));
         waveGraphicParameter.TriggerAveraging = true;
       }
-      string[] strArray5 = input5.Split(',');
-      if (((IEnumerable<string>) strArray5).Count<string>() < 4)
+      string[] subSetAFields = subSetALine.Split(',');
+      if (((IEnumerable<string>) subSetAFields).Count<string>() < 4)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1が不足 " + input5));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1が不足 " + subSetALine));
         return false;
       }
-      byte result8;
-      if (byte.TryParse(strArray5[1], out result8))
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = result8;
+      byte trgTarget1;
+      if (byte.TryParse(subSetAFields[1], out trgTarget1))
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgTarget = trgTarget1;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1ターゲットにParseできない " + strArray5[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1ターゲットにParseできない " + subSetAFields[1]));
         return false;
       }
-      byte result9;
+      byte filter1;
       // A filter of "-1" is accepted and stored as filter 0.
-      if (!byte.TryParse(strArray5[2], out result9))
+      if (!byte.TryParse(subSetAFields[2], out filter1))
       {
-        if (!(strArray5[2] == "-1"))
+        if (!(subSetAFields[2] == "-1"))
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1FilterにParseできない " + strArray5[2]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1FilterにParseできない " + subSetAFields[2]));
           return false;
         }
         waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = 0;
       }
       else
-        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = result9;
-      int result10;
-      if (int.TryParse(strArray5[3], out result10))
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgLevels = result10;
+        waveGraphicParameter.BootParameter.TriggerParameters[0].Filter = filter1;
+      int trgLevels1;
+      if (int.TryParse(subSetAFields[3], out trgLevels1))
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgLevels = trgLevels1;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + strArray5[3]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + subSetAFields[3]));
         return false;
       }
-      TriggerSlope result11;
-      if (Enum.TryParse<TriggerSlope>(strArray5[4], out result11))
-        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgSlope = result11;
+      TriggerSlope trgSlope1;
+      if (Enum.TryParse<TriggerSlope>(subSetAFields[4], out trgSlope1))
+        waveGraphicParameter.BootParameter.TriggerParameters[0].TrgSlope = trgSlope1;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1SlopeにParseできない " + strArray5[4]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1SlopeにParseできない " + subSetAFields[4]));
         return false;
       }
-      string[] strArray6 = input6.Split(',');
-      if (((IEnumerable<string>) strArray6).Count<string>() < 4)
+      string[] subSetBFields = subSetBLine.Split(',');
+      if (((IEnumerable<string>) subSetBFields).Count<string>() < 4)
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2が不足 " + input6));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2が不足 " + subSetBLine));
         return false;
       }
-      byte result12;
-      if (byte.TryParse(strArray6[1], out result12))
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = result12;
+      byte trgTarget2;
+      if (byte.TryParse(subSetBFields[1], out trgTarget2))
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgTarget = trgTarget2;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2ターゲットにParseできない " + strArray6[1]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2ターゲットにParseできない " + subSetBFields[1]));
         return false;
       }
-      byte result13;
-      if (!byte.TryParse(strArray6[2], out result13))
+      byte filter2;
+      if (!byte.TryParse(subSetBFields[2], out filter2))
       {
-        if (!(strArray6[2] == "-1"))
+        if (!(subSetBFields[2] == "-1"))
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2FilterにParseできない " + strArray6[2]));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2FilterにParseできない " + subSetBFields[2]));
           return false;
         }
         waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = 0;
       }
       else
-        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = result13;
-      int result14;
-      if (int.TryParse(strArray6[3], out result14))
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgLevels = result14;
+        waveGraphicParameter.BootParameter.TriggerParameters[1].Filter = filter2;
+      int trgLevels2;
+      if (int.TryParse(subSetBFields[3], out trgLevels2))
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgLevels = trgLevels2;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + strArray6[3]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + subSetBFields[3]));
         return false;
       }
-      TriggerSlope result15;
-      if (Enum.TryParse<TriggerSlope>(strArray6[4], out result15))
-        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgSlope = result15;
+      TriggerSlope trgSlope2;
+      if (Enum.TryParse<TriggerSlope>(subSetBFields[4], out trgSlope2))
+        waveGraphicParameter.BootParameter.TriggerParameters[1].TrgSlope = trgSlope2;
       else
       {
-        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2SlopeにParseできない " + strArray6[4]));
+        P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2SlopeにParseできない " + subSetBFields[4]));
         return false;
       }
       return true;
@@ -2125,139 +2107,139 @@ namespace SampleProject.Model.WaveGraphic
     {
       int usedAnalogChNum = waveGraphicParameter.MeasurementParameter.GetUsedAnalogChNum();
       int usedChNum = waveGraphicParameter.DigitalSignalPackageParameter.GetUsedChNum();
-      string input1 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH TIME"))).FirstOrDefault<string>();
-      string input2 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH OFFSET"))).FirstOrDefault<string>();
-      string input3 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH RANGE"))).FirstOrDefault<string>();
-      string input4 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH COLOR"))).FirstOrDefault<string>();
-      string input5 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH BOLD"))).FirstOrDefault<string>();
-      string input6 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH SMOOTHING"))).FirstOrDefault<string>();
-      string input7 = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH DISP"))).FirstOrDefault<string>();
+      string timeLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH TIME"))).FirstOrDefault<string>();
+      string offsetLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH OFFSET"))).FirstOrDefault<string>();
+      string rangeLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH RANGE"))).FirstOrDefault<string>();
+      string colorLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH COLOR"))).FirstOrDefault<string>();
+      string boldLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH BOLD"))).FirstOrDefault<string>();
+      string smoothingLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH SMOOTHING"))).FirstOrDefault<string>();
+      string dispLine = ((IEnumerable<string>) fileDatas).Where<string>((Func<string, bool>) (d => d.Contains("WAVE GRAPH DISP"))).FirstOrDefault<string>();
       xRangeInfo = (WaveGraphicMeasurementGraphItem.AxisRangeInfo) null;
       yRangeInfoList = (List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) null;
       waveGraphFileState = new WaveGraphFileViewState();
-      if (input1 != null)
+      if (timeLine != null)
       {
-        string[] strArray = input1.Split(',');
+        string[] strArray = timeLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < 4)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH TIMEが不足 " + input1));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH TIMEが不足 " + timeLine));
           return false;
         }
-        int result1;
+        int scroll;
         // Scroll position must be in 0..1024 and zoom in 1..64. A zoom of 1 leaves xRangeInfo
         // null.
-        if (!int.TryParse(strArray[3], out result1) || result1 < 0 || result1 > 1024)
+        if (!int.TryParse(strArray[3], out scroll) || scroll < 0 || scroll > 1024)
         {
           P7Log.Print(P7LogTypes.Abnormal, (object) ("スクロール量にParseできない " + strArray[1]));
           return false;
         }
-        int result2;
-        if (!int.TryParse(strArray[2], out result2) || result2 < 1 || result2 > (int) Math.Pow(2.0, 6.0))
+        int zoom;
+        if (!int.TryParse(strArray[2], out zoom) || zoom < 1 || zoom > (int) Math.Pow(2.0, 6.0))
         {
           P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率にParseできない " + strArray[2]));
           return false;
         }
-        if (result2 > 1)
+        if (zoom > 1)
         {
           xRangeInfo = new WaveGraphicMeasurementGraphItem.AxisRangeInfo(true, -1.0, -1.0);
           // Full span = cycle / 1e6 × samples, window = span / zoom, and the start is shifted by
           // scroll / 1024 of the remaining span. With span 1.0, zoom 4 and scroll 512, the window
           // is 0.25, the shift 0.375, and the range 0.375..0.625.
-          double num1 = waveGraphicParameter.BootParameter.SamplingCycle / 1000f / 1000f * waveGraphicParameter.SamplingDataNum;
-          double num2 = num1 / (double) result2;
-          double num3 = (num1 - num2) * (double) result1 / 1024.0;
-          xRangeInfo.Maximum = num2 + num3;
-          xRangeInfo.Minimum = xRangeInfo.Maximum - num2;
+          double span = waveGraphicParameter.BootParameter.SamplingCycle / 1000f / 1000f * waveGraphicParameter.SamplingDataNum;
+          double window = span / (double) zoom;
+          double shift = (span - window) * (double) scroll / 1024.0;
+          xRangeInfo.Maximum = window + shift;
+          xRangeInfo.Minimum = xRangeInfo.Maximum - window;
           xRangeInfo.IsAutoRange = WgdFileIO.CheckRangeData(xRangeInfo.Minimum, xRangeInfo.Maximum, false);
         }
       }
       // The Y ranges are rebuilt only when both the offset and the range lines are present;
       // otherwise yRangeInfoList stays null.
-      if (input2 != null && input3 != null)
+      if (offsetLine != null && rangeLine != null)
       {
-        string[] strArray1 = input2.Split(',');
-        if (((IEnumerable<string>) strArray1).Count<string>() < waveGraphicParameter.MeasurementParameter.GetUsedChNum() + 1)
+        string[] offsetFields = offsetLine.Split(',');
+        if (((IEnumerable<string>) offsetFields).Count<string>() < waveGraphicParameter.MeasurementParameter.GetUsedChNum() + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH OFFSETが不足 " + input2));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH OFFSETが不足 " + offsetLine));
           return false;
         }
-        int num = 0;
-        List<double> doubleList = new List<double>();
-        for (int index = 0; index < strArray1.Length && num < usedAnalogChNum && index < (int) waveGraphicParameter.MeasurementParameter.ChNum; ++index)
+        int offsetCount = 0;
+        List<double> offsets = new List<double>();
+        for (int index = 0; index < offsetFields.Length && offsetCount < usedAnalogChNum && index < (int) waveGraphicParameter.MeasurementParameter.ChNum; ++index)
         {
           switch (waveGraphicParameter.MeasurementParameter.Channels[index])
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
-              double result1;
-              if (double.TryParse(strArray1[index + 1], out result1))
+              double offset;
+              if (double.TryParse(offsetFields[index + 1], out offset))
               {
-                doubleList.Add(result1);
-                ++num;
+                offsets.Add(offset);
+                ++offsetCount;
                 continue;
               }
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("スクロール量にParseできない " + strArray1[index + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("スクロール量にParseできない " + offsetFields[index + 1]));
               return false;
           }
         }
-        string[] strArray2 = input3.Split(',');
-        if (((IEnumerable<string>) strArray2).Count<string>() < waveGraphicParameter.MeasurementParameter.GetUsedAnalogChNum() + 1)
+        string[] rangeFields = rangeLine.Split(',');
+        if (((IEnumerable<string>) rangeFields).Count<string>() < waveGraphicParameter.MeasurementParameter.GetUsedAnalogChNum() + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH RANGEが不足 " + input3));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("WAVE GRAPH RANGEが不足 " + rangeLine));
           return false;
         }
-        int num1 = 0;
-        List<int> intList = new List<int>();
-        for (int index = 0; index < strArray2.Length && num1 < usedAnalogChNum && index < (int) waveGraphicParameter.MeasurementParameter.ChNum; ++index)
+        int rangeCount = 0;
+        List<int> rangeIndexes = new List<int>();
+        for (int index = 0; index < rangeFields.Length && rangeCount < usedAnalogChNum && index < (int) waveGraphicParameter.MeasurementParameter.ChNum; ++index)
         {
           switch (waveGraphicParameter.MeasurementParameter.Channels[index])
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
               int result;
-              if (int.TryParse(strArray2[index + 1], out result))
+              if (int.TryParse(rangeFields[index + 1], out result))
               {
                 if (result >= 0)
                 {
                   // A range index has to point into the 40-entry table below.
                   if (result < 40)
                   {
-                    intList.Add(result);
-                    ++num1;
+                    rangeIndexes.Add(result);
+                    ++rangeCount;
                     continue;
                   }
-                  P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスが範囲外 " + strArray2[index + 1]));
+                  P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスが範囲外 " + rangeFields[index + 1]));
                   return false;
                 }
-                P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスが範囲外 " + strArray2[index + 1]));
+                P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスが範囲外 " + rangeFields[index + 1]));
                 return false;
               }
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスにParseできない " + strArray2[index + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("倍率インデックスにParseできない " + rangeFields[index + 1]));
               return false;
           }
         }
         // The table starts at 0.0005, and each later entry is the previous one times the next rate
         // in RateListItems, cycling through that list.
-        decimal[] numArray = new decimal[40];
-        numArray[0] = 0.0005m;
-        for (int index = 1; index < numArray.Length; ++index)
-          numArray[index] = numArray[index - 1] * WelvarexManager.Instance.RateListItems[(index - 1) % WelvarexManager.Instance.RateListItems.Count];
+        decimal[] rangeTable = new decimal[40];
+        rangeTable[0] = 0.0005m;
+        for (int index = 1; index < rangeTable.Length; ++index)
+          rangeTable[index] = rangeTable[index - 1] * WelvarexManager.Instance.RateListItems[(index - 1) % WelvarexManager.Instance.RateListItems.Count];
         List<WaveGraphItem> waveGraphitemDb = WelvarexManager.Instance.GetWaveGraphItemDB(productNo, MotorType.Basic);
         if (waveGraphitemDb == null)
         {
           P7Log.Print(P7LogTypes.Abnormal, (object) ("プロダクト番号からシリーズ特定が不可 " + productNo));
           return false;
         }
-        int num2 = 0;
+        int analogIndex = 0;
         yRangeInfoList = new List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>();
-        for (int index = 0; index < (int) waveGraphicParameter.MeasurementParameter.ChNum && num2 < doubleList.Count; ++index)
+        for (int index = 0; index < (int) waveGraphicParameter.MeasurementParameter.ChNum && analogIndex < offsets.Count; ++index)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[index];
-          if ((int) channel != 60 && (int) channel != (int) byte.MaxValue)
+          if ((int) channel != WaveGraphicMeasurementParameter.DigitalSignal && (int) channel != (int) byte.MaxValue)
           {
             WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (a => (int) a.Id == (int) channel)).FirstOrDefault<WaveGraphItem>();
             if (waveGraphItem == null)
@@ -2268,20 +2250,20 @@ namespace SampleProject.Model.WaveGraphic
             // A unit is one fifth of the table value, and the axis covers ±5 units around the
             // offset. With a table value of 1 and offset 0, the range is -1..1; with offset 1, it
             // is -1.2..0.8.
-            double num10 = (double) (decimal.ToDouble(numArray[intList[num2]]) / 5.0);
-            double num11 = (5.0 - doubleList[num2]) * num10;
-            double num12 = (-5.0 - doubleList[num2]) * num10;
-            ((List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) yRangeInfoList).Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(num12, num11, true), num12, num11));
-            ++num2;
+            double unit = (double) (decimal.ToDouble(rangeTable[rangeIndexes[analogIndex]]) / 5.0);
+            double maximum = (5.0 - offsets[analogIndex]) * unit;
+            double minimum = (-5.0 - offsets[analogIndex]) * unit;
+            ((List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) yRangeInfoList).Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(minimum, maximum, true), minimum, maximum));
+            ++analogIndex;
           }
         }
       }
-      if (input4 != null)
+      if (colorLine != null)
       {
-        string[] strArray = input4.Split(',');
+        string[] strArray = colorLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定が不足 " + input4));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定が不足 " + colorLine));
           return false;
         }
         string[] colorList = new string[strArray.Length];
@@ -2302,10 +2284,10 @@ namespace SampleProject.Model.WaveGraphic
             {
               // The colour is a packed integer whose low byte comes first, written out as "#" plus
               // three hex pairs. For example, 255 becomes "#FF0000".
-              long bitRangeValue1 = BitValueUtility.GetBitRangeValue((long) result, 0, 8);
-              long bitRangeValue2 = BitValueUtility.GetBitRangeValue((long) result, 8, 8);
-              long bitRangeValue3 = BitValueUtility.GetBitRangeValue((long) result, 16, 8);
-              colorList[index] = "#" + bitRangeValue1.ToString("X2") + bitRangeValue2.ToString("X2") + bitRangeValue3.ToString("X2");
+              long red = BitValueUtility.GetBitRangeValue((long) result, 0, 8);
+              long green = BitValueUtility.GetBitRangeValue((long) result, 8, 8);
+              long blue = BitValueUtility.GetBitRangeValue((long) result, 16, 8);
+              colorList[index] = "#" + red.ToString("X2") + green.ToString("X2") + blue.ToString("X2");
             }
             else
             {
@@ -2314,137 +2296,137 @@ namespace SampleProject.Model.WaveGraphic
             }
           }
         }
-        int num1 = 0;
-        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num1 < usedAnalogChNum; ++chNum)
+        int dataCount = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && dataCount < usedAnalogChNum; ++chNum)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
-              if (WgdFileIO.ParseLineColor(colorList, num1, channel, waveGraphFileState.Color))
+              if (WgdFileIO.ParseLineColor(colorList, dataCount, channel, waveGraphFileState.Color))
               {
-                ++num1;
+                ++dataCount;
                 continue;
               }
               return false;
           }
         }
-        for (int chNum1 = 0; chNum1 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num1 < usedAnalogChNum + usedChNum; ++chNum1)
+        for (int digitalCh = 0; digitalCh < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && dataCount < usedAnalogChNum + usedChNum; ++digitalCh)
         {
-          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum1];
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[digitalCh];
           if ((int) channel != (int) byte.MaxValue)
           {
-            if (!WgdFileIO.ParseLineColor(colorList, num1, (ushort) channel, waveGraphFileState.Color))
+            if (!WgdFileIO.ParseLineColor(colorList, dataCount, (ushort) channel, waveGraphFileState.Color))
               return false;
-            ++num1;
+            ++dataCount;
           }
         }
       }
-      if (input5 != null)
+      if (boldLine != null)
       {
-        string[] strArray = input5.Split(',');
+        string[] strArray = boldLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定が不足 " + input5));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定が不足 " + boldLine));
           return false;
         }
-        int num = 0;
-        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num < usedAnalogChNum; ++chNum)
+        int dataCount = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && dataCount < usedAnalogChNum; ++chNum)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
               int result;
-              if (int.TryParse(strArray[num + 1], out result))
+              if (int.TryParse(strArray[dataCount + 1], out result))
               {
                 waveGraphFileState.BoldState.Add((ushort) (byte) channel, result > 0);
-                ++num;
+                ++dataCount;
                 continue;
               }
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[num + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[dataCount + 1]));
               return false;
           }
         }
-        for (int chNum1 = 0; chNum1 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num < usedAnalogChNum + usedChNum; ++chNum1)
+        for (int digitalCh = 0; digitalCh < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && dataCount < usedAnalogChNum + usedChNum; ++digitalCh)
         {
-          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum1];
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[digitalCh];
           if ((int) channel != (int) byte.MaxValue)
           {
             int result;
-            if (int.TryParse(strArray[num + 1], out result))
+            if (int.TryParse(strArray[dataCount + 1], out result))
             {
               waveGraphFileState.BoldState.Add((ushort) channel, result > 0);
-              ++num;
+              ++dataCount;
             }
             else
             {
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[num + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("太線設定値にParseできない " + strArray[dataCount + 1]));
               return false;
             }
           }
         }
       }
-      if (input7 != null)
+      if (dispLine != null)
       {
-        string[] strArray = input7.Split(',');
+        string[] strArray = dispLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < usedAnalogChNum + usedChNum + 1)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示設定が不足 " + input7));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示設定が不足 " + dispLine));
           return false;
         }
-        int num = 0;
-        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && num < usedAnalogChNum; ++chNum)
+        int dataCount = 0;
+        for (int chNum = 0; chNum < waveGraphicParameter.MeasurementParameter.Channels.Length && dataCount < usedAnalogChNum; ++chNum)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[chNum];
           switch (channel)
           {
-            case 60:
+            case WaveGraphicMeasurementParameter.DigitalSignal:
             case (ushort) byte.MaxValue:
               continue;
             default:
               int result;
-              if (int.TryParse(strArray[num + 1], out result))
+              if (int.TryParse(strArray[dataCount + 1], out result))
               {
                 waveGraphFileState.ViewState.Add((ushort) (byte) channel, result != 0);
-                ++num;
+                ++dataCount;
                 continue;
               }
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示にParseできない " + strArray[num + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示にParseできない " + strArray[dataCount + 1]));
               return false;
           }
         }
-        for (int chNum1 = 0; chNum1 < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && num < usedAnalogChNum + usedChNum; ++chNum1)
+        for (int digitalCh = 0; digitalCh < waveGraphicParameter.DigitalSignalPackageParameter.DataType.Length && dataCount < usedAnalogChNum + usedChNum; ++digitalCh)
         {
-          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[chNum1];
+          byte channel = waveGraphicParameter.DigitalSignalPackageParameter.DataType[digitalCh];
           if ((int) channel != (int) byte.MaxValue)
           {
             int result;
-            if (int.TryParse(strArray[num + 1], out result))
+            if (int.TryParse(strArray[dataCount + 1], out result))
             {
               waveGraphFileState.ViewState.Add((ushort) channel, result != 0);
-              ++num;
+              ++dataCount;
             }
             else
             {
-              P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示にParseできない " + strArray[num + 1]));
+              P7Log.Print(P7LogTypes.Abnormal, (object) ("線の表示にParseできない " + strArray[dataCount + 1]));
               return false;
             }
           }
         }
       }
-      if (input6 != null)
+      if (smoothingLine != null)
       {
-        string[] strArray = input6.Split(',');
+        string[] strArray = smoothingLine.Split(',');
         if (((IEnumerable<string>) strArray).Count<string>() < 2)
         {
-          P7Log.Print(P7LogTypes.Abnormal, (object) ("スムージング値が不足 " + input6));
+          P7Log.Print(P7LogTypes.Abnormal, (object) ("スムージング値が不足 " + smoothingLine));
           return false;
         }
         int result;
@@ -2472,18 +2454,18 @@ namespace SampleProject.Model.WaveGraphic
         P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定にParseできない " + colorList[dataCount + 1]));
         return false;
       }
-      string s1 = colorList[dataCount + 1].Substring(1, 2);
-      string s2 = colorList[dataCount + 1].Substring(3, 2);
-      string s3 = colorList[dataCount + 1].Substring(5, 2);
-      byte result1;
-      byte result2;
-      byte result3;
-      if (!byte.TryParse(s1, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out result1) || !byte.TryParse(s2, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out result2) || !byte.TryParse(s3, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out result3))
+      string redHex = colorList[dataCount + 1].Substring(1, 2);
+      string greenHex = colorList[dataCount + 1].Substring(3, 2);
+      string blueHex = colorList[dataCount + 1].Substring(5, 2);
+      byte red;
+      byte green;
+      byte blue;
+      if (!byte.TryParse(redHex, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out red) || !byte.TryParse(greenHex, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out green) || !byte.TryParse(blueHex, NumberStyles.HexNumber, (IFormatProvider) NumberFormatInfo.CurrentInfo, out blue))
       {
         P7Log.Print(P7LogTypes.Abnormal, (object) ("色設定にParseできない " + colorList[dataCount + 1]));
         return false;
       }
-      colors.Add(code, Color.FromRgb(result1, result2, result3));
+      colors.Add(code, Color.FromRgb(red, green, blue));
       return true;
     }
 
