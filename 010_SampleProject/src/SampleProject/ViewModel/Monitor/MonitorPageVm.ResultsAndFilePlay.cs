@@ -392,7 +392,7 @@ namespace SampleProject.ViewModel.Monitor
         /// With no live data, each item repeats its last raw value, or 0 when empty. This keeps the
         /// time axis advancing.
         /// </summary>
-        private void SetResultForOffline(int time, ObservableCollection<MonitorItem> itemList)
+        private void SetResultForOffline(int time, IEnumerable<MonitorItem> itemList)
         {
             foreach (var item in itemList)
             {

@@ -543,12 +543,7 @@ namespace SampleProject.ViewModel.Monitor
                 SetResultForOffline(time, dev.MonitorItemPulse);
 
                 // X3 physical signals come from the state too, so they repeat their last value.
-                foreach (var item in dev.MonitorItemPhysicStatus.Where(x => x.Type == MonitorItemType.PhysicalInputSignalX3 || x.Type == MonitorItemType.PhysicalOutputSignalX3))
-                {
-                    var previousY = item.CommandValues.Count > 0 ? (int)item.CommandValues.Last().Y : 0;
-                    item.CommandValues.Add(new OxyPlot.DataPoint(time, previousY));
-                    item.DisplayValues.Add(new OxyPlot.DataPoint(time, double.Parse(item.GetDisplayValue(previousY))));
-                }
+                SetResultForOffline(time, dev.MonitorItemPhysicStatus.Where(x => x.Type == MonitorItemType.PhysicalInputSignalX3 || x.Type == MonitorItemType.PhysicalOutputSignalX3));
             }
 
             if (extendedSignals != null)

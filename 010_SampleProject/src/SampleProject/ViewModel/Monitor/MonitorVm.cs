@@ -666,24 +666,7 @@ namespace SampleProject.ViewModel.Monitor
                 SetResultForOffline(time, dev.MonitorItemPulse);
 
                 // 物理入力モニタのX3フォーマットは直前の値をそのまま入れる
-                foreach (var item in dev.MonitorItemPhysicStatus)
-                {
-                    if (item.Type == MonitorItemType.PhysicalInputSignalX3 || item.Type == MonitorItemType.PhysicalOutputSignalX3)
-                    {
-                        if (item.CommandValues.Count > 0)
-                        {
-                            item.CommandValue = (int)(item.CommandValues.Last().Y);
-                            item.CommandValues.Add(new DataPoint(time, item.CommandValues.Last().Y));
-                        }
-                        else
-                        {
-                            item.CommandValue = 0;
-                            item.CommandValues.Add(new DataPoint(time, 0));
-                        }
-
-                        item.DisplayValues.Add(new DataPoint(time, double.Parse(item.DisplayValue)));
-                    }
-                }
+                SetResultForOffline(time, dev.MonitorItemPhysicStatus.Where(item => item.Type == MonitorItemType.PhysicalInputSignalX3 || item.Type == MonitorItemType.PhysicalOutputSignalX3));
             }
 
             if (signalState != null)
@@ -826,7 +809,7 @@ namespace SampleProject.ViewModel.Monitor
         /// </summary>
         /// <param name="time"></param>
         /// <param name="itemList"></param>
-        private void SetResultForOffline(int time, ObservableCollection<MonitorItem> itemList)
+        private void SetResultForOffline(int time, IEnumerable<MonitorItem> itemList)
         {
             foreach (MonitorItem item in itemList)
             {
