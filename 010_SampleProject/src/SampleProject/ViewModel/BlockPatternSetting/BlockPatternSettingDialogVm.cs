@@ -588,17 +588,8 @@ namespace SampleProject.ViewModel.BlockPatternSetting
             {
                 OutputSignalStates.Add(new(item.OutputSignalConditions, item.OutputSignalNames[i], i));
             }
-            // This is the same 7/8 mapping used in the BranchConditionTargetSelectedIndex setter.
-            // It is repeated here because the setter does not run when the dialog opens, so all
-            // places that use it must change together.
-            BlockBranchType = BranchConditionTargetSelectedIndex switch
-            {
-                7 => BlockBranchTypeEnum.InputSignal,
-                8 => BlockBranchTypeEnum.OutputSignal,
-                _ => BlockBranchTypeEnum.AnalogValue,
-            };
-            // Notifications are raised after the signal rows are built and the branch type is set,
-            // so bindings read the final state once.
+            // Notifications are raised after the signal rows are built, so bindings read the final
+            // state once; they also set the branch type from the target index.
             OnPropertyChangedAllSettingProperty();
             UpdateVisibility();
         }
@@ -750,14 +741,9 @@ namespace SampleProject.ViewModel.BlockPatternSetting
 
             OnPropertyChanged(() => BlockConditionSelectedIndex);
             OnPropertyChanged(() => BranchConditionSelectedIndex);
-            OnPropertyChanged(() => BranchConditionTargetSelectedIndex);
+            // The setter raises the notification and sets the branch display type from the index.
+            BranchConditionTargetSelectedIndex = BranchConditionTargetSelectedIndex;
             OnPropertyChanged(() => BranchConditionTargetValue);
-            BlockBranchType = BranchConditionTargetSelectedIndex switch
-            {
-                7 => BlockBranchTypeEnum.InputSignal,
-                8 => BlockBranchTypeEnum.OutputSignal,
-                _ => BlockBranchTypeEnum.AnalogValue,
-            };
             OnPropertyChangedAllVisibility();
         }
 
