@@ -940,49 +940,8 @@ namespace SolveRex.UserControls
             {
               // Each button gets its own ContextMenu that copies the shared resource's style and
               // resources, since one ContextMenu instance cannot belong to several items.
-              menuItem.ContextMenu = new ContextMenu
-                                     {
-                                       Resources =
-                                         ((System.Windows.Controls.ContextMenu)this.Resources["SpeedMenuContextStyle"])
-                                         .Resources,
-                                       Style =
-                                         ((System.Windows.Controls.ContextMenu)
-                                          this.Resources["SpeedMenuContextStyle"]).Style
-                                     };
-
+              SetSpeedButtonContextMenu(menuItem);
               menuItem.IsChecked = false;
-
-              ObservableCollection<Control> oldItemsSource = null;
-              var newItemsSource = new ObservableCollection<Control>();
-              if (menuItem.Items.Count > 0)
-              {
-                // Sub-items are rebuilt as new MenuItems because a MenuItem cannot sit in two
-                // logical trees at once. Only Header and Command are copied, so CommandParameter
-                // and Icon are dropped.
-                oldItemsSource = new ObservableCollection<Control>((ObservableCollection<Control>)menuItem.ItemsSource);
-
-                foreach (Control itemsSource in oldItemsSource)
-                {
-                  if (itemsSource is MenuItem)
-                  {
-                    var newMenuItem = new MenuItem()
-                                        {
-                                          Header = ((MenuItem) itemsSource).Header,
-                                          Command = ((MenuItem) itemsSource).Command,
-                                        };
-                    newItemsSource.Add(newMenuItem);
-                  }
-                  else if (itemsSource is Separator)
-                  {
-                    newItemsSource.Add(new Separator());
-                  }
-                  else
-                  {
-                    newItemsSource.Add(itemsSource);
-                  }
-                }
-              }
-              menuItem.ContextMenu.ItemsSource = newItemsSource;
 
               speedMenuItems.Add(menuItem);
               // handledEventsToo is true so the drag handlers still run after MenuItem has handled
@@ -991,7 +950,6 @@ namespace SolveRex.UserControls
                                   new MouseButtonEventHandler(SpeedMenuItem_MouseLeftButtonDown), true);
               menuItem.AddHandler(PreviewMouseLeftButtonUpEvent,
                                   new MouseButtonEventHandler(SpeedMenuItem_MouseLeftButtonUp), true);
-              menuItem.ContextMenu.Closed += SpeedButtonContextMenuClosed;
               menuItem.Checked += SpeedButtonCheckedChange;
             }
           }
@@ -1043,52 +1001,14 @@ namespace SolveRex.UserControls
                 customMenuItems.FirstOrDefault(aItem => ((string)aItem.Header == (string)customItem.Header));
               if (menuItem != null)
               {
-                menuItem.ContextMenu = new ContextMenu
-                                       {
-                                         Resources =
-                                           ((System.Windows.Controls.ContextMenu)
-                                            this.Resources["SpeedMenuContextStyle"]).Resources,
-                                         Style =
-                                           ((System.Windows.Controls.ContextMenu)
-                                            this.Resources["SpeedMenuContextStyle"]).Style
-                                       };
+                SetSpeedButtonContextMenu(menuItem);
                 menuItem.IsChecked = false;
-
-                ObservableCollection<Control> oldItemsSource = null;
-                var newItemsSource = new ObservableCollection<Control>();
-                if (menuItem.Items.Count > 0)
-                {
-                  oldItemsSource = new ObservableCollection<Control>((ObservableCollection<Control>)menuItem.ItemsSource);
-
-                  foreach (Control itemsSource in oldItemsSource)
-                  {
-                    if (itemsSource is MenuItem)
-                    {
-                      var newMenuItem = new MenuItem
-                      {
-                        Header = ((MenuItem)itemsSource).Header,
-                        Command = ((MenuItem)itemsSource).Command,
-                      };
-                      newItemsSource.Add(newMenuItem);
-                    }
-                    else if (itemsSource is Separator)
-                    {
-                      newItemsSource.Add(new Separator());
-                    }
-                    else
-                    {
-                      newItemsSource.Add(itemsSource);
-                    }
-                  }
-                }
-                menuItem.ContextMenu.ItemsSource = newItemsSource;
 
                 speedMenuItems.Add(menuItem);
                 menuItem.AddHandler(PreviewMouseLeftButtonDownEvent,
                                     new MouseButtonEventHandler(SpeedMenuItem_MouseLeftButtonDown), true);
                 menuItem.AddHandler(PreviewMouseLeftButtonUpEvent,
                                     new MouseButtonEventHandler(SpeedMenuItem_MouseLeftButtonUp), true);
-                menuItem.ContextMenu.Closed += SpeedButtonContextMenuClosed;
                 menuItem.Checked += SpeedButtonCheckedChange;
                 // Raised so the command's watchers re-evaluate and the new copy's IsCheckable and
                 // Command are brought up to date.
@@ -1176,6 +1096,9 @@ namespace SolveRex.UserControls
       var newItemsSource = new ObservableCollection<Control>();
       if (menuItem.Items.Count > 0)
       {
+        // Sub-items are rebuilt as new MenuItems because a MenuItem cannot sit in two logical
+        // trees at once. Only Header and Command are copied, so CommandParameter and Icon are
+        // dropped.
         foreach (Control itemsSource in new ObservableCollection<Control>((ObservableCollection<Control>)menuItem.ItemsSource))
         {
           if (itemsSource is MenuItem)
@@ -1254,49 +1177,13 @@ namespace SolveRex.UserControls
           // call below still corrects placement either way.
           if (HiddenButton.Visibility == System.Windows.Visibility.Collapsed)
           {
-            speedMenuItem.ContextMenu = new ContextMenu
-            {
-              Resources =
-                ((System.Windows.Controls.ContextMenu)this.Resources["SpeedMenuContextStyle"]).Resources,
-              Style =
-                ((System.Windows.Controls.ContextMenu)this.Resources["SpeedMenuContextStyle"]).Style
-            };
+            SetSpeedButtonContextMenu(speedMenuItem);
             speedMenuItem.IsChecked = false;
-
-            ObservableCollection<Control> oldItemsSource = null;
-            var newItemsSource = new ObservableCollection<Control>();
-            if (speedMenuItem.Items.Count > 0)
-            {
-              oldItemsSource = new ObservableCollection<Control>((ObservableCollection<Control>)speedMenuItem.ItemsSource);
-
-              foreach (Control itemsSource in oldItemsSource)
-              {
-                if (itemsSource is MenuItem)
-                {
-                  var newMenuItem = new MenuItem
-                  {
-                    Header = ((MenuItem)itemsSource).Header,
-                    Command = ((MenuItem)itemsSource).Command,
-                  };
-                  newItemsSource.Add(newMenuItem);
-                }
-                else if (itemsSource is Separator)
-                {
-                  newItemsSource.Add(new Separator());
-                }
-                else
-                {
-                  newItemsSource.Add(itemsSource);
-                }
-              }
-            }
-            speedMenuItem.ContextMenu.ItemsSource = newItemsSource;
 
             speedMenuItems.Add(speedMenuItem);
             speedMenuItem.AddHandler(PreviewMouseLeftButtonDownEvent, new MouseButtonEventHandler(SpeedMenuItem_MouseLeftButtonDown), true);
             speedMenuItem.AddHandler(PreviewMouseLeftButtonUpEvent, new MouseButtonEventHandler(SpeedMenuItem_MouseLeftButtonUp), true);
             
-            speedMenuItem.ContextMenu.Closed += SpeedButtonContextMenuClosed;
             speedMenuItem.Checked += SpeedButtonCheckedChange;
             // The index is the item's place in CustomMenuItems order, which matches
             // GetCustomMenuItems order since both are built from MenuItems.
