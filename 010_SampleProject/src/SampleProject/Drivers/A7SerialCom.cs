@@ -224,16 +224,9 @@ namespace SampleProject.Drivers
                 var port = PanatermManager.Instance.PortList[serialOptions.Port];
                 lock (port)
                 {
-                    if (!PanatermManager.Instance.PortList[serialOptions.Port].IsOpen)
+                    if (!OpenPortIfClosed(command))
                     {
-                        if (!PanatermManager.Instance.PortList[serialOptions.Port].Open(serialOptions.Port, serialOptions.Baundrate, serialOptions.DataBit, serialOptions.ParityBit, serialOptions.StopBit))
-                        {
-                            command.Result = CommandResultTypes.Another;
-                            return false;
-                        }
-
-                        // HW_PROTOCTLで弾かれるので
-                        Thread.Sleep(2000);
+                        return false;
                     }
 
                     // Allows three attempts in total. The counter only drops on a checksum failure
@@ -335,16 +328,9 @@ namespace SampleProject.Drivers
                             if (isCommandErrorAsSendError)
                             {
                                 Close(false);
-                                if (!PanatermManager.Instance.PortList[serialOptions.Port].IsOpen)
+                                if (!OpenPortIfClosed(command))
                                 {
-                                    if (!PanatermManager.Instance.PortList[serialOptions.Port].Open(serialOptions.Port, serialOptions.Baundrate, serialOptions.DataBit, serialOptions.ParityBit, serialOptions.StopBit))
-                                    {
-                                        command.Result = CommandResultTypes.Another;
-                                        return false;
-                                    }
-
-                                    // HW_PROTOCTLで弾かれるので
-                                    Thread.Sleep(2000);
+                                    return false;
                                 }
                             }
                             continue;
@@ -493,6 +479,26 @@ namespace SampleProject.Drivers
                 Close();
                 return false;
             }
+        }
+
+        /// <summary>
+        /// Opens the port when it is closed. When it cannot be opened, command.Result is Another
+        /// and false is returned.
+        /// </summary>
+        private bool OpenPortIfClosed(CommandBase command)
+        {
+            if (!PanatermManager.Instance.PortList[serialOptions.Port].IsOpen)
+            {
+                if (!PanatermManager.Instance.PortList[serialOptions.Port].Open(serialOptions.Port, serialOptions.Baundrate, serialOptions.DataBit, serialOptions.ParityBit, serialOptions.StopBit))
+                {
+                    command.Result = CommandResultTypes.Another;
+                    return false;
+                }
+
+                // HW_PROTOCTLで弾かれるので
+                Thread.Sleep(2000);
+            }
+            return true;
         }
 
         /// <summary>
