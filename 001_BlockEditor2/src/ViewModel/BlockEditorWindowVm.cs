@@ -1431,6 +1431,21 @@ namespace BlockEditor2.ViewModel
 
         private async void SaveCommandExec()
         {
+            string fileName = AskSaveFileName();
+            if (fileName == null) return;
+
+            this.ShowSplashDialog(Resources.MagSaveFile);
+
+            BlockEditorManager.Instance.SaveParams(fileName);
+
+            await this.CloseSplashDialogForWait();
+        }
+
+        /// <summary>
+        /// Asks for the file to save to; null when the dialog is cancelled.
+        /// </summary>
+        private string AskSaveFileName()
+        {
             SaveFileDialog dialog = new SaveFileDialog();
 
             // The default file name is the current local time, for example 20240102153000.
@@ -1438,14 +1453,7 @@ namespace BlockEditor2.ViewModel
             dialog.FileName = dateTime;
 
             dialog.Filter = "PANATERM ver.7 Parameter Data File|*.prm7";
-            var ret = dialog.ShowDialog();
-            if (ret != true) return;
-
-            this.ShowSplashDialog(Resources.MagSaveFile);
-
-            BlockEditorManager.Instance.SaveParams(dialog.FileName);
-
-            await this.CloseSplashDialogForWait();
+            return dialog.ShowDialog() == true ? dialog.FileName : null;
         }
 
         private bool CanSaveCommandExec()
@@ -1455,13 +1463,11 @@ namespace BlockEditor2.ViewModel
 
         private bool SaveFileOnClosing()
         {
-            SaveFileDialog dialog = new SaveFileDialog();
-            dialog.FileName = string.Format("{0:yyyyMMddHHmmss}", DateTime.Now);
-            dialog.Filter = "PANATERM ver.7 Parameter Data File|*.prm7";
-            if (dialog.ShowDialog() != true) return false;
+            string fileName = AskSaveFileName();
+            if (fileName == null) return false;
 
             this.ShowSplashDialog(Resources.MagSaveFile);
-            BlockEditorManager.Instance.SaveParams(dialog.FileName);
+            BlockEditorManager.Instance.SaveParams(fileName);
             this.CloseSplashDialog();
             return true;
         }
