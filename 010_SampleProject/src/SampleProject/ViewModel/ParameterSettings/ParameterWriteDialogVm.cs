@@ -514,6 +514,29 @@ namespace SampleProject.ViewModel.ParameterSettings
         }
 
         /// <summary>
+        /// In a group, one writable amp is enough to allow writing. The loop stops at the first
+        /// amp that allows it.
+        /// </summary>
+        private void UpdateCanWritePr32to55()
+        {
+            foreach (var amp in DriveModules[DeviceNames[SelectedSettingDeviceIndex]])
+            {
+                if (SeriesInfo.Instance.IsEtherCATTypeServoAmp(amp.ProductNo))
+                {
+                    CanWritePr32to55 = GetEtherCatState(amp) == EtherCatState.Init;
+                }
+                else
+                {
+                    CanWritePr32to55 = true;
+                }
+                if (CanWritePr32to55)
+                {
+                    break;
+                }
+            }
+        }
+
+        /// <summary>
         /// サーボアンプの状態を取得
         /// </summary>
         /// <param name="sender"></param>
@@ -528,23 +551,7 @@ namespace SampleProject.ViewModel.ParameterSettings
             {
                 return;
             }
-            foreach (var amp in DriveModules[DeviceNames[SelectedSettingDeviceIndex]])
-            {
-                if (SeriesInfo.Instance.IsEtherCATTypeServoAmp(amp.ProductNo))
-                {
-                    CanWritePr32to55 = GetEtherCatState(amp) == EtherCatState.Init;
-                }
-                else
-                {
-                    CanWritePr32to55 = true;
-                }
-                // In a group, one writable amp is enough to allow writing. The loop stops at the
-                // first amp that allows it.
-                if (CanWritePr32to55)
-                {
-                    break;
-                }
-            }
+            UpdateCanWritePr32to55();
             // The lists are rebuilt only when writability flips. That rebuild clears the user's
             // ticks in "All".
             if (oldvalue != CanWritePr32to55)
@@ -561,22 +568,7 @@ namespace SampleProject.ViewModel.ParameterSettings
             DifferenceParameters = Devices[DeviceNames[deviceIndex]];
             OnPropertyChanged(nameof(SelectedSettingDeviceIndex));
             OnPropertyChanged(() => DifferenceParameters);
-            // Like polling, this loop stops at the first amp that allows writing.
-            foreach (var amp in DriveModules[DeviceNames[SelectedSettingDeviceIndex]])
-            {
-                if (SeriesInfo.Instance.IsEtherCATTypeServoAmp(amp.ProductNo))
-                {
-                    CanWritePr32to55 = GetEtherCatState(amp) == EtherCatState.Init;
-                }
-                else
-                {
-                    CanWritePr32to55 = true;
-                }
-                if (CanWritePr32to55)
-                {
-                    break;
-                }
-            }
+            UpdateCanWritePr32to55();
             if (Devices[DeviceNames[SelectedSettingDeviceIndex]].Count == 0)
             {
                 IsExitWriteParameter = false;
