@@ -186,6 +186,7 @@ Public Class FreqSeries
 
             Case Else ' through
                 For i = 0 To Length - 1
+                    Me.freq(i) = i / Me.ts / Length
                     Me.data(i) = New Complex(1, 0)
                 Next
 
@@ -271,7 +272,7 @@ Public Class FreqSeries
                 Return i
             End If
         Next
-        Return freq(Length / 2 - 1)
+        Return Length / 2 - 1
     End Function
 
     Public Function gmax(start_i As Integer, finish_i As Integer) As Double
