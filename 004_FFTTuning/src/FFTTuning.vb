@@ -232,6 +232,7 @@ Public Class FFTTuning
         Dim np As New NotchPattern(Me.sel_num, load_response.dim_pz, pole_max)
 
         Dim best_nsn As Integer = 0
+        Dim chosen_nsn As Integer = 0
         Dim best_tf_idx As Integer = 0
         Dim fomin As Integer = 0
         Dim ftrysm() As Integer
@@ -295,18 +296,17 @@ Public Class FFTTuning
                     If k = 0 Then
                         ffp = 1
                     ElseIf k Mod 2 = 0 Then
-                        ' Band edges come from the public fp_num and fz_num arrays, which this
-                        ' class writes only in the constructor and in debug_out, not from fs4.
-                        ffp = Me.fp_num(k / 2 - 1)
+                        ' Band edges come from the fp_num and fz_num arrays of fs4.
+                        ffp = fs4.fp_num(k / 2 - 1)
                     Else
-                        ffp = Me.fz_num((k - 1) / 2)
+                        ffp = fs4.fz_num((k - 1) / 2)
                     End If
                     If k = 2 * fs4.dim_pz Then
                         ffy1 = (Length / 4) - 1
                     ElseIf k Mod 2 = 0 Then
-                        ffy1 = Me.fz_num(k / 2)
+                        ffy1 = fs4.fz_num(k / 2)
                     Else
-                        ffy1 = Me.fp_num((k - 1) / 2)
+                        ffy1 = fs4.fp_num((k - 1) / 2)
                     End If
 
                     Dim nyquist_gain As Double
@@ -535,6 +535,7 @@ Public Class FFTTuning
             If fomin <= ftry Then
                 fomin = ftry
                 best_tf_idx = i
+                chosen_nsn = best_nsn
             Else
                 ' tf_set is tried in ascending order. The search stops at the first tf whose
                 ' capped bin falls below the best so far, and an equal bin moves the choice to the
@@ -544,6 +545,7 @@ Public Class FFTTuning
         Next
 
         '    backward 
+        best_nsn = chosen_nsn
         debug_out(0, load_response, 0.0, 0.0, 0.0, 0.0, 0, np)
 
         '   if kvp is stable, move to positive gain direction.
