@@ -6,8 +6,8 @@ Public Class SimMotorDll
     ''' </summary>
     Dim notchWidth() As Double = {0.5, 0.5946035575, 0.7071067812, 0.8408964153, 1, 1.189207115, 1.414213562, 1.681792831, 2, 2.37841423, 2.828427125, 3.363585661, 4, 4.75682846, 5.656854249, 6.727171322, 8, 9.51365692, 11.3137085, 13.45434264, 16}
     ''' <summary>
-    ''' This is a class field, so the gain-switch counter carries over between sub-steps and between
-    ''' calls. SimMotorExecute never resets it.
+    ''' This is a class field, so the gain-switch counter carries over between sub-steps.
+    ''' SimMotorExecute resets it at the start of each call.
     ''' </summary>
     Dim gsTimer As Integer = 0
 
@@ -21,6 +21,7 @@ Public Class SimMotorDll
         Dim posiError_prev, posiError_FB As Double
         Dim iGainSel As Integer = 0
         Dim gainSel_changed As Boolean = False
+        gsTimer = 0
 
         Dim Ts As Double
 
