@@ -311,8 +311,9 @@ Partial Public Class SimMotorForm
         '小数点をピリオドとする
         Dim ci As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         ' CDbl and CInt below parse with the current culture, so en-US makes the period the
-        ' decimal mark. The saved culture is put back once the loop ends.
+        ' decimal mark. The saved culture is put back when reading ends, also after an error.
         Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
+        Try
         ' The file is read as UTF-16 little-endian text (Encoding.Unicode).
         Dim csv As String() = System.IO.File.ReadAllLines(filename, System.Text.Encoding.Unicode)
 
@@ -324,7 +325,7 @@ Partial Public Class SimMotorForm
             ''２次元配列のコンマ区切でない元から格納
             csv_row = csv(row).Split(","c)
             ''コメントチェック
-            If (csv_row(0)(0) = "#") Then    'コメントならnext
+            If (csv_row(0).StartsWith("#", StringComparison.Ordinal)) Then    'コメントならnext
                 Continue For
             End If
 
@@ -412,8 +413,14 @@ Partial Public Class SimMotorForm
             End Select
 
         Next row
-
-        Threading.Thread.CurrentThread.CurrentCulture = ci
+        Catch ex As Exception
+            MessageBox.Show(My.Resources.WaveGraphFileCantOpen, _
+                            My.Resources.WaveGraphFileSelectFault, _
+                            MessageBoxButtons.OK, MessageBoxIcon.Stop)
+            Exit Sub
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = ci
+        End Try
 
         ' Series 4 is not one of the four named from fdName. Its points are cleared before
         ' InitForm runs.
