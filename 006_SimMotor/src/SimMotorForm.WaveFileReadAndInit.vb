@@ -16,6 +16,7 @@ Partial Public Class SimMotorForm
         Dim ci As CultureInfo
         ci = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
+        Try
 
         '波形データチャート登録
         Dim csvData As String()
@@ -38,7 +39,7 @@ Partial Public Class SimMotorForm
         For idx = 0 To csvData.Length - 1
             Dim str_line() As String
             str_line = csvData(idx).Split(",")
-            If str_line(0)(0) = "#" Then
+            If str_line(0) = "" OrElse str_line(0)(0) = "#" Then
                 '何もしない
             Else
                 ' Keys match the first column exactly. The empty Case branches keep these rows out
@@ -230,7 +231,9 @@ Partial Public Class SimMotorForm
 
         End If
 
-        System.Threading.Thread.CurrentThread.CurrentCulture = ci
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = ci
+        End Try
 
         'Spectrumグラフの初期化
         ChartWave.Series(8).Points.Clear()
