@@ -101,8 +101,8 @@ Partial Public Class SimMotorForm
                 Dim encoder As Double
                 If EGRCheckBox.Checked = True Then 'エンコーダ量表示ON(シミュレーションデータを表示)
                     encoder = m_prSim.GetData(0, 8)
-                    ' A value taken from the parameter must be nonzero. Typed values only need to
-                    ' be non-negative, so 0 is accepted there.
+                    ' A value taken from the parameter must be nonzero. Typed values must be
+                    ' positive, so 0 is rejected there as well.
                     If encoder = 0 Then
                         MessageBox.Show(My.Resources.ParameterSettingFault5Message, _
                         My.Resources.ParameterSettingFault5, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -111,7 +111,7 @@ Partial Public Class SimMotorForm
                 Else
                     Try
                         encoder = Convert.ToDouble(EGRTextBox.Text)
-                        If encoder < 0 Then
+                        If encoder <= 0 Then
                             MessageBox.Show(My.Resources.ParameterSettingFault5Message, _
                             My.Resources.ParameterSettingFault5, MessageBoxButtons.OK, MessageBoxIcon.Error)
                             er = True
