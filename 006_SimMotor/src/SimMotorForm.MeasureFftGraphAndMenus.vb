@@ -122,7 +122,7 @@ Partial Public Class SimMotorForm
         ' Success needs a seen step start and a final sample inside the band. On failure st is 0,
         ' while rms keeps its computed value.
         If std_time >= 0 And wd.GetData(2, i) >= -coin And wd.GetData(2, i) <= coin Then
-            st = st_time
+            st = Math.Max(st_time, 0)
             ret = True
         Else
             st = 0
@@ -352,7 +352,7 @@ Partial Public Class SimMotorForm
                 FFTLoadLabel1.Text = My.Resources.MeasurementFFTGainMargin & " = "
                 'VER2.2.1.0 修正 start
                 If gm_s >= 1000 Then
-                    FFTSimLabel1.Text = "Sim = " & My.Resources.SimulationPhaseMarginFault
+                    FFTSimLabel1.Text = "Sim = " & My.Resources.SimulationFFTGainMarginFault
                 Else
                     FFTSimLabel1.Text = gm_s.ToString("Sim = ##0.0[dB];Sim = -##0.0[dB]")
                 End If
@@ -708,6 +708,7 @@ Partial Public Class SimMotorForm
                 SelectChart.SaveImage(fName, fFormat)
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     '
