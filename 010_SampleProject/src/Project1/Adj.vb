@@ -51,7 +51,7 @@ Module Adj
             adj.Ctl(w).Fmt = tmp
             ' An error in any record returns False with Cnt still 0, so ADJ_Ctrl then matches
             ' nothing.
-            If uty.UTY_ErrBox(rm.GetString("adj_adj_ADJOpen_UpperLower").ToString & fname) Then Exit Function
+            If uty.UTY_ErrBox(rm.GetString("adj_adj_ADJOpen_UpperLower").ToString & fname) Then fp.Close() : fp.Dispose() : Exit Function
             ' Ctl holds indexes 0 to 50, so reading stops after the 51st entry even without END.
             w = CType(w + 1, Short) : If w > 50 Then Exit Do
         Loop
@@ -77,7 +77,7 @@ Module Adj
                 Exit Sub
             End If
         Next j
-        MsgBox("adj_adj_ADJ_Ctrl_NoCtrl")
+        MsgBox(rm.GetString("adj_adj_ADJ_Ctrl_NoCtrl"))
     End Sub
 End Module
 End Namespace
