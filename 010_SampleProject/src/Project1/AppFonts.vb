@@ -12,13 +12,14 @@ Namespace Project1
         Private ReadOnly _fonts As New ConcurrentDictionary(Of (Single, Boolean), Font)
 
         Private Function CreateFont(size As Single, bold As Boolean) As Font
-            Dim baseF As Font = SystemFonts.MessageBoxFont
+            Using baseF As Font = SystemFonts.MessageBoxFont
 
-            If bold Then
-                Return New Font(baseF.FontFamily, size, FontStyle.Bold, GraphicsUnit.Point, 128)
-            Else
-                Return New Font(baseF.FontFamily, size, FontStyle.Regular, GraphicsUnit.Point, 128)
-            End If
+                If bold Then
+                    Return New Font(baseF.FontFamily, size, FontStyle.Bold, GraphicsUnit.Point, 128)
+                Else
+                    Return New Font(baseF.FontFamily, size, FontStyle.Regular, GraphicsUnit.Point, 128)
+                End If
+            End Using
         End Function
 
         Private Function AppFont(size As Single, Optional bold As Boolean = False) As Font
@@ -45,7 +46,10 @@ Namespace Project1
             Return AppFont(sz, bold)
         End Function
         Public Function MenuFont(Optional bold As Boolean = False) As Font
-            Dim sz = SystemFonts.MenuFont.Size
+            Dim sz As Single
+            Using mf As Font = SystemFonts.MenuFont
+                sz = mf.Size
+            End Using
             Return AppFont(sz, bold)
         End Function
         ''' <summary>
