@@ -268,7 +268,7 @@ TOP_READ:
             Next
             GLB_FitGain2Step5OptionCount = 0
             ReDim GLB_FitGain2Step5Option(GLB_FitGain2Step5OptionCount)
-            GLB_FitGain2Step5Option.Initialize()
+            GLB_FitGain2Step5Option(0).Initialize()
             GLB_FG_UpdateParaCount = 0
             GLB_FG_UpdatePara = New List(Of GainTuningParameter)
             GLB_FitGainTwoStageTorqueFilterCount = 0
