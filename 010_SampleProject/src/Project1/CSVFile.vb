@@ -372,7 +372,7 @@ Partial Module CsvFil
                             GLB_WaveMC_ForCheckReference.sample_time = CShort(GetItem(mj))
                         Case 3
                             ' A missing or non-numeric limit falls back to 255.
-                            If IsNumeric(GetItem(mj)) Then
+                            If mj <= UBound(GetItem, 1) AndAlso IsNumeric(GetItem(mj)) Then
                                 GLB_WaveMC_ForCheckReference.sample_limit = CShort(GetItem(mj))
                             Else
                                 GLB_WaveMC_ForCheckReference.sample_limit = 255
