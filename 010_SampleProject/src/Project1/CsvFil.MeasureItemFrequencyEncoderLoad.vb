@@ -65,6 +65,8 @@ Partial Module CsvFil
                 Exit Function
             End If
             If fil.GetSheetNemeList() = False Then
+                fil.Close()
+                fil.Dispose()
                 Exit Function
             End If
         Else
@@ -372,7 +374,7 @@ READ:
             ' untrimmed.
             line = Trim(ary(0))
             'コメント行の場合、次の行を読み込む
-            If line.Substring(0, 1) = "#" Then
+            If line.StartsWith("#", StringComparison.Ordinal) Then
                 If sr.getEof = True Then
                     ary = New String() {"CSV END"}
                     Exit Try
