@@ -72,11 +72,15 @@ Partial Module CsvFil
         End If
 
         If XlsParser.GetSheetNemeList = False Then
+            XlsParser.Close()
+            XlsParser.Dispose()
             Return False
         End If
 
         If Err.Number Then
             FrmLog.log("CSVFIL - CSVFILE LoadName NG - " & FName, 4)
+            XlsParser.Close()
+            XlsParser.Dispose()
             Return False
         Else
             FrmLog.log("CSVFIL - CSVFILE LoadName OK - " & FName, 4)
@@ -265,11 +269,15 @@ Partial Module CsvFil
         End If
 
         If XlsParser.GetSheetNemeList = False Then
+            XlsParser.Close()
+            XlsParser.Dispose()
             Exit Function
         End If
 
         If Err.Number Then
             FrmLog.log(GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_NG").ToString() & FName, 4)
+            XlsParser.Close()
+            XlsParser.Dispose()
         Else
             FrmLog.log(GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_OK").ToString() & FName, 4)
             '   エンコーダの初期化
