@@ -113,7 +113,11 @@ Partial Module CsvFil
             If tpf.XLSOpen(FName) = False Then Exit Function
 
             Version = tpf.DllName + " Ver." + tpf.DllVer
-            If tpf.GetSheetNemeList = False Then Exit Function
+            If tpf.GetSheetNemeList = False Then
+                tpf.Close()
+                tpf.Dispose()
+                Exit Function
+            End If
         Else
             ' The encoding comes from the EncordName resource when EncordChange is set, otherwise
             ' UTF-16.
@@ -225,7 +229,7 @@ Partial Module CsvFil
                         GLB0.GLB_ErrorExplanationMain(NoOffset0).Dispose(NoOffset1) = ReadBuffer(3)
                     End If
                 Case 2
-                    safestrPara(ReadBuffer, 1)
+                    safestrPara(ReadBuffer, 2)
                     NoOffset0 = NoOffset0 + 1
                     ReDim Preserve GLB0.GLB_ErrorBitDefinition(NoOffset0)
                     GLB0.GLB_ErrorBitDefinition(NoOffset0).Bit = CInt(ReadBuffer(0))
