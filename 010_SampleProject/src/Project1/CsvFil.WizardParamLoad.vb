@@ -101,7 +101,7 @@ Partial Module CsvFil
 
             GLB_WizardStringCount = 0
             ReDim GLB_WizardString(GLB_WizardStringCount)
-            Call GLB_WizardString.Initialize()
+            Call GLB_WizardString(GLB_WizardStringCount).Initialize()
 
             GLB_WizardEncoderTypeCount = 0
             ReDim GLB_WizardEncoderType(GLB_WizardEncoderTypeCount)
