@@ -74,6 +74,7 @@ Partial Module CsvFil
             Else
                 Data = GetDiscernmentPinAssign(sr)
                 If Data(0) <> "PinData" Then
+                    Cursor.Current = Cursors.Default
                     Exit Function
                 End If
                 Group = Data(0)
@@ -450,7 +451,7 @@ Partial Module CsvFil
     '-------------------------------------------------------------------------------
     Private Function GetDiscernmentPinAssign(ByRef sr As StreamReaderEx) As String()
         ' Returns all comma-split fields of the next non-comment line, with only the first field
-        ' trimmed. Lines whose first field starts with "#" are skipped.
+        ' trimmed. Lines whose first field starts with "#", and blank lines, are skipped.
         Dim stRec() As String
 
         Try
@@ -464,7 +465,7 @@ Partial Module CsvFil
                 stRec = Split(sr.LineInput, ",")
                 stRec(0) = Trim(stRec(0))    'トリム
                 '最初の文字がコメントの場合
-                If stRec(0).Substring(0, 1) = "#" Then
+                If stRec(0).StartsWith("#") OrElse (stRec.Length = 1 AndAlso stRec(0) = "") Then
                     'ファイルを最後まで読み込んでいない場合
                     If sr.getEof() = False Then
                         Continue While
