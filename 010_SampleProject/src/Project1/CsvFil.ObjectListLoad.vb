@@ -148,7 +148,7 @@ Partial Module CsvFil
 
         Catch exp As Exception
 
-            FIL_CSVLoadObjList = False
+            Return False
 
         Finally
 
