@@ -183,7 +183,7 @@ Partial Module CsvFil
                             ' branch.
                             If Trim(BufArry(0)).Length > 0 Then
                                 LoadGetBlockOperationData(BufArry, i, DataTypeFlag)
-                            ElseIf DataTypeFlag = "CUSTOM_PARAMETER_MESSAGE" Or DataTypeFlag = "TASK_PARAMETER_MESSAGE" _
+                            ElseIf (DataTypeFlag = "CUSTOM_PARAMETER_MESSAGE" Or DataTypeFlag = "TASK_PARAMETER_MESSAGE") _
                                     AndAlso BufArry(0) = "" AndAlso BufArry(1) = "" AndAlso BufArry(3) <> "" Then
 
                                 LoadGetBlockOperationData(BufArry, i, DataTypeFlag)
@@ -203,6 +203,7 @@ Partial Module CsvFil
             CSV_GetBlockOperationFactorData = True
 
         Catch ex As Exception
+            FrmLog.log(GLB15.rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_NG").ToString() + FName + " " + ex.ToString(), 4)
             Return False
         Finally
 
