@@ -259,9 +259,10 @@ CSV_GetMasterGain_end:
                     MsgBox(rm.GetString("ReadingFailed").ToString(), , rm.GetString("ReadError"))
                 End If
             End If
-            ' Exceptions fall through to return False without a message.
+            ' Exceptions are logged and fall through to return False without a message box.
             Return Load_Err
         Catch ex As Exception
+            Call FrmLog.log(ex.ToString(), 4)
         End Try
         Return False
     End Function
