@@ -562,7 +562,7 @@ Partial Module CsvFil
             FIL_CSVLoadObjList_Gantry = True
 
         Catch ex As Exception
-            FIL_CSVLoadObjList_Gantry = False
+            Return False
         Finally
             If IsNothing(csrfile) = False Then
                 csrfile.Close()
