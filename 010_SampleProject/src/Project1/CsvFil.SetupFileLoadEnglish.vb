@@ -76,7 +76,11 @@ Partial Module CsvFil
             parseField = New XlsFieldParser
             ' Returns False without a log entry. The wait cursor has not been set yet.
             If parseField.XLSOpen(FName) = False Then Return False
-            If parseField.GetSheetNemeList() = False Then Return False
+            If parseField.GetSheetNemeList() = False Then
+                parseField.Close()
+                parseField.Dispose()
+                Return False
+            End If
         Else
 
             ' The CSV encoding comes from the resource string EncordName, not from the file.
