@@ -75,10 +75,14 @@ Partial Module CsvFil
             sr = New XlsFieldParser()
 
             If sr.XLSOpen(FName) = False Then
+                sr.Close()
+                sr.Dispose()
                 Exit Function
             End If
 
             If sr.GetSheetNemeList = False Then
+                sr.Close()
+                sr.Dispose()
                 Exit Function
             End If
         Else
@@ -326,7 +330,9 @@ Err_tom:
             Glb0.GLB_TreeParameterXCount = GetItem.Length
             ' MaxParaIX only grows and holds the widest row seen so far.
             If MaxParaIX < Glb0.GLB_TreeParameterXCount Then
+                Dim OldMax As Integer = MaxParaIX
                 MaxParaIX = Glb0.GLB_TreeParameterXCount
+                If Glb0.GLB_TreeParameterYCount > 0 Then WidenTreeParameter(OldMax)
             End If
             ' The first row of a load starts a new table.
             If Glb0.GLB_TreeParameterYCount = 0 Then
@@ -361,6 +367,23 @@ Err_tom:
             i = wi
         End Try
 
+    End Sub
+
+    Private Sub WidenTreeParameter(ByVal OldMax As Integer)
+        Dim Old As Object = Glb0.GLB_TreeParameter
+        Dim x As Integer
+        Dim y As Integer
+        ReDim Glb0.GLB_TreeParameter(MaxParaIX + 1, Glb0.GLB_TreeParameterYCount - 1)
+        If Old Is Nothing Then Exit Sub
+        For y = 0 To Math.Min(UBound(Old, 2), Glb0.GLB_TreeParameterYCount - 1)
+            For x = 0 To MaxParaIX
+                Glb0.GLB_TreeParameter(x, y) = ""
+            Next
+            For x = 0 To OldMax - 1
+                Glb0.GLB_TreeParameter(x, y) = Old(x, y)
+            Next
+            Glb0.GLB_TreeParameter(MaxParaIX, y) = Old(OldMax, y)
+        Next
     End Sub
 
     '************************************************************
@@ -486,11 +509,12 @@ Err_tom:
                     End If
                 End While
             End If
+            wi = GetItem.Length
 
         Catch ex As Exception
             wi = 0
         Finally
-            ' wi is never set above its default, so i is always 0 after this call.
+            ' wi holds the field count of a processed row, and 0 after an error.
             i = wi
         End Try
     End Sub
