@@ -468,7 +468,7 @@ Partial Module CsvFil
                         Case Else
                             ' j2 moves on only after a minor value, so at most three pairs are
                             ' stored. An empty field ends the list early.
-                            If j2 > 2 Or GetItem(j) = "" Then Exit For
+                            If j2 > 2 OrElse GetItem(j) = "" Then Exit For
                             If j Mod 2 > 0 Then
                                 ' Replacing "0x" with "&H" lets Val read hex text, so "0x12"
                                 ' becomes 18. Plain decimal text is accepted too.
