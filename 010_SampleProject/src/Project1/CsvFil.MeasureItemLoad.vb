@@ -53,6 +53,8 @@ Partial Module CsvFil
                 Exit Function
             End If
             If Parser.GetSheetNemeList = False Then
+                Parser.Close()
+                Parser.Dispose()
                 Exit Function
             End If
         Else
