@@ -338,10 +338,10 @@ Module CsvFil
                                 FrmLog.log(rm.GetString("CSVFIL_CSVFIL_GetCmd_Cmd").ToString & str_Line, 1)
                                 Exit Do
 
-                            ElseIf IsNumeric(strPara(0)) And IsNumeric(strPara(1)) Then
+                            ElseIf IsNumeric(strPara(0)) AndAlso strPara.Length > 1 AndAlso IsNumeric(strPara(1)) Then
                                 FrmLog.log(rm.GetString("CSVFIL_CSVFIL_GetCmd_Cmd").ToString & str_Line, 1)
                                 Exit Do
-                            ElseIf strPara(0).IndexOf("h") >= 0 And strPara(1).IndexOf("h") >= 0 Then
+                            ElseIf strPara(0).IndexOf("h") >= 0 AndAlso strPara.Length > 1 AndAlso strPara(1).IndexOf("h") >= 0 Then
                                 FrmLog.log(rm.GetString("CSVFIL_CSVFIL_GetCmd_Cmd").ToString & str_Line, 1)
                                 Exit Do
                             Else
