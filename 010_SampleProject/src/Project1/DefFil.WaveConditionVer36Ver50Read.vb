@@ -161,9 +161,9 @@ Partial Module DefFil
         ' applied.
         For Irf = LBound(WGD.GLB_WaveMC.MesReq) To UBound(WGD.GLB_WaveMC.MesReq)
             If Irf < wavtmp Then
-                ' temp is indexed by signal number, so MesNo must lie within 0 to 255.
-                temp(WGD.GLB_WaveMC.MesNo(Irf)) = -DEFFIL_GetVal(sr)
-                FrmGraph.SldYOff(WGD.GLB_WaveMC.MesNo(Irf)).Value = 0
+                ' temp is indexed by slot, matching the restore loop below.
+                temp(Irf) = -DEFFIL_GetVal(sr)
+                FrmGraph.SldYOff(Irf).Value = 0
             Else
                 DEFFIL_GetVal(sr)
             End If
@@ -223,7 +223,7 @@ Partial Module DefFil
                 WGD.GLB_WaveMCRef_LastUseIndex = RefNo
             End If
         End If
-        WGD.GLB_WaveMCRef(WGD.GLB_WaveMCRef_LastUseIndex).SokuteiNum = wavtmp
+        WGD.GLB_WaveMCRef(RefNo).SokuteiNum = wavtmp
         ' The same per-slot layout as the main block applies, and every slot is consumed whether
         ' active or not.
         For Irf = LBound(WGD.GLB_WaveMC.MesReq) To UBound(WGD.GLB_WaveMC.MesReq)
