@@ -129,6 +129,7 @@ Partial Module DefFil
         FIL_SaveName = False
 
         WRTfp = FIL_OpenDef(FName, DispName, 1)
+        If WRTfp Is Nothing Then Exit Function
         ' FIL_OpenDef was given a progress count of 1, matching this single section.
         FIL_PutDef(WRTfp, "DEBUG STATE", 0, 0, EncordChange)
         FIL_CloseDef(WRTfp)
