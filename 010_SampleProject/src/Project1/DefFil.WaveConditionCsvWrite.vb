@@ -43,9 +43,9 @@ Partial Module DefFil
 
         TempS = ""
         For Ct = LBound(GLB_WaveMC.MesNo) To UBound(GLB_WaveMC.MesNo)
-            If TempS <> "" Then TempS = TempS & ","
+            If Ct > LBound(GLB_WaveMC.MesNo) Then TempS = TempS & ","
             ' Slots 0 to DspCt-1 are written as a prefix, whichever positions the MesReq flags
-            ' hold. Later slots stay empty but still get their separator once TempS is non-empty.
+            ' hold. Later slots stay empty but still get their separator.
             If Ct < DspCt Then
                 TempS = TempS & GLB_WaveMC.MesNo(Ct)
             End If
@@ -65,7 +65,7 @@ Partial Module DefFil
         TempX = MAXITEMNUM - 3
         ' In A6 mode the sampling row also carries GLB_SampleLimit.
         If GLB_SaveMode_WGD = AmpMode.A6 Then
-            sw.PrintLine("WAVE GRAPH SAMPLING" & "," & Temp & "," & GLB_WaveMC.sample_time & "," & GLB_SampleLimit & "".PadRight(TempX, ","c))
+            sw.PrintLine("WAVE GRAPH SAMPLING" & "," & Temp & "," & GLB_WaveMC.sample_time & "," & GLB_SampleLimit & "".PadRight(TempX - 1, ","c))
         Else
             sw.PrintLine("WAVE GRAPH SAMPLING" & "," & Temp & "," & GLB_WaveMC.sample_time & "".PadRight(TempX, ","c))
         End If
@@ -74,7 +74,7 @@ Partial Module DefFil
         ' In A6 mode the trigger row also carries the averaging setting.
         If GLB_SaveMode_WGD = AmpMode.A6 Then
             sw.PrintLine("WAVE GRAPH TRIGERSET" & "," & GLB_WaveMC.triger_position & "," & GLB_WaveMC.single_triger _
-                              & "," & GLB_WaveMC.triger_condition & "," & GLB_WaveMC.triger_averageing & "".PadRight(TempX, ","c))
+                              & "," & GLB_WaveMC.triger_condition & "," & GLB_WaveMC.triger_averageing & "".PadRight(TempX - 1, ","c))
         Else
             sw.PrintLine("WAVE GRAPH TRIGERSET" & "," & GLB_WaveMC.triger_position & "," & GLB_WaveMC.single_triger _
                           & "," & GLB_WaveMC.triger_condition & "".PadRight(TempX, ","c))
@@ -90,7 +90,7 @@ Partial Module DefFil
 
         TempS = ""
         For Ct = LBound(WGDAT) To UBound(WGDAT)
-            If TempS <> "" Then TempS = TempS & ","
+            If Ct > LBound(WGDAT) Then TempS = TempS & ","
             If Ct < DspCt Then
                 TempS = TempS & WGDAT(Ct).RangeIdx
             End If
@@ -104,7 +104,7 @@ Partial Module DefFil
 
         TempS = ""
         For Ct = LBound(WGDAT) To UBound(WGDAT)
-            If TempS <> "" Then TempS = TempS & ","
+            If Ct > LBound(WGDAT) Then TempS = TempS & ","
             If Ct < DspCt Then
                 TempS = TempS & WGDAT(Ct).OffY
             End If
@@ -123,7 +123,7 @@ Partial Module DefFil
 
         TempS = ""
         For Ct = LBound(WGDAT) To UBound(WGDAT)
-            If TempS <> "" Then TempS = TempS & ","
+            If Ct > LBound(WGDAT) Then TempS = TempS & ","
             If Ct < DspCt Then
                 TempS = TempS & WGDAT(Ct).ChkDsp
             End If
@@ -137,7 +137,7 @@ Partial Module DefFil
 
         TempS = ""
         For Ct = LBound(WGDAT) To UBound(WGDAT)
-            If TempS <> "" Then TempS = TempS & ","
+            If Ct > LBound(WGDAT) Then TempS = TempS & ","
             If Ct < DspCt Then
                 TempS = TempS & WGDAT(Ct).ColPlot
             End If
@@ -151,7 +151,7 @@ Partial Module DefFil
 
         TempS = ""
         For Ct = LBound(WGDAT) To UBound(WGDAT)
-            If TempS <> "" Then TempS = TempS & ","
+            If Ct > LBound(WGDAT) Then TempS = TempS & ","
             If Ct < DspCt Then
                 TempS = TempS & WGDAT(Ct).Thick
             End If
@@ -295,7 +295,7 @@ Partial Module DefFil
 
             TempX = MAXITEMNUM - 3
             If GLB_SaveMode_WGD = AmpMode.A6 Then
-                sw.PrintLine("WAVE GRAPH STATUS SAMPLING" & "," & Temp & "," & GLB_WaveMC.sample_time & "," & GLB_SampleLimit & "".PadRight(TempX, ","c))
+                sw.PrintLine("WAVE GRAPH STATUS SAMPLING" & "," & Temp & "," & GLB_WaveMC.sample_time & "," & GLB_SampleLimit & "".PadRight(TempX - 1, ","c))
             Else
                 sw.PrintLine("WAVE GRAPH STATUS SAMPLING" & "," & Temp & "," & GLB_WaveMC.sample_time & "".PadRight(TempX, ","c))
             End If
@@ -303,7 +303,7 @@ Partial Module DefFil
             TempX = MAXITEMNUM - 4
             If GLB_SaveMode_WGD = AmpMode.A6 Then
                 sw.PrintLine("WAVE GRAPH STATUS TRIGERSET" & "," & GLB_WaveMC.triger_position & "," & GLB_WaveMC.single_triger _
-                                      & "," & GLB_WaveMC.triger_condition & "," & GLB_WaveMC.triger_averageing & "".PadRight(TempX, ","c))
+                                      & "," & GLB_WaveMC.triger_condition & "," & GLB_WaveMC.triger_averageing & "".PadRight(TempX - 1, ","c))
             Else
                 sw.PrintLine("WAVE GRAPH STATUS TRIGERSET" & "," & GLB_WaveMC.triger_position & "," & GLB_WaveMC.single_triger _
                                       & "," & GLB_WaveMC.triger_condition & "".PadRight(TempX, ","c))
