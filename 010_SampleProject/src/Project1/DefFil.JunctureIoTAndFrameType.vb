@@ -67,13 +67,15 @@ Partial Module DefFil
 
         Cursor.Current = Cursors.WaitCursor
 
-        GLB_MaxItem = 19456
-        Call FIL_PutDef(w, "PARA TYPE", 0, GLB_MaxItem - 1, EncordChange)
+        Try
+            GLB_MaxItem = 19456
+            Call FIL_PutDef(w, "PARA TYPE", 0, GLB_MaxItem - 1, EncordChange)
+        Finally
+            'モデル定義ファイルのクローズ
+            Call FIL_CloseDef(w)
 
-        'モデル定義ファイルのクローズ
-        Call FIL_CloseDef(w)
-
-        Cursor.Current = Cursors.Default
+            Cursor.Current = Cursors.Default
+        End Try
 
         ''書込み終了
         'ｴﾗｰ処理
