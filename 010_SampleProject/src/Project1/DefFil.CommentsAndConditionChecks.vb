@@ -621,6 +621,12 @@ Partial Module DefFil
             FIL_SaveStringList = True
 
         Catch ex As Exception
+            If filno IsNot Nothing Then
+                Try
+                    Call FIL_CloseCsv(filno, "")
+                Catch
+                End Try
+            End If
             MsgBox(Cmd & " : " & ErrorToString(), MsgBoxStyle.OkOnly, rm.GetString("uty_uty_UTY_UTY_ErrBox_error").ToString)
             FIL_SaveStringList = False
         Finally
@@ -652,10 +658,12 @@ Partial Module DefFil
         ' decides whether to quit before writing.
         If UTY_ErrBox(Data) Then Exit Function
         Call CSV_Write_FrqSmoothing(filno, Smoothing)
+        Data = rm.GetString("CSVFIL_CSVFIL_Auto_SaveData_Write").ToString
+        ' The close clears Err, so a write error is checked before it.
+        Dim WrFailed As Boolean = UTY_ErrBox(Data)
 
         FIL_CloseCsv(filno, "")
-        Data = rm.GetString("CSVFIL_CSVFIL_Auto_SaveData_Write").ToString
-        If UTY_ErrBox(Data) Then Exit Function
+        If WrFailed OrElse UTY_ErrBox(Data) Then Exit Function
 
         FIL_SaveFrequencySetting = True
 
@@ -677,9 +685,8 @@ Partial Module DefFil
         ' PadRight on an empty string with width 2 gives ",,", so a smoothing of 5 writes "FREQ
         ' SMOOTHING,5,," with four fields.
         sw.PrintLine("FREQ SMOOTHING," & CStr(Smoothing) & "".PadRight(Hedder, ","c))
-        ' Write errors are passed over by Resume Next and then cleared here, so the caller's check
-        ' after closing sees none of them.
-        Err.Clear()
+        ' Write errors are passed over by Resume Next; the last one stays in Err for the caller's
+        ' check.
     End Sub
 
 
