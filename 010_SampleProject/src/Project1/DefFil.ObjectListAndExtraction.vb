@@ -34,13 +34,14 @@ Partial Module DefFil
         Dim msg As String = ""
 
         FIL_SaveObjList = False
+        Dim sw As StreamWriterEx = Nothing
 
         Try
 
             ' msg is set before each step so the error box names the step that failed.
             msg = rm.GetString("DEFFIL_DEFFIL_FIL_SavePara_Open")
             '　CSV書き込み用にオープン
-            Dim sw As StreamWriterEx = FIL_OpenObjCsv(FName, DispName, 4, CommentFlg)
+            sw = FIL_OpenObjCsv(FName, DispName, 4, CommentFlg)
 
             '　カーソルセット
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -89,6 +90,7 @@ Partial Module DefFil
 
 
         Catch ex As Exception
+            If sw IsNot Nothing Then sw.Close()
             MsgBox(msg + " : " + ErrorToString(), vbOKOnly, rm.GetString("uty_uty_UTY_UTY_ErrBox_error").ToString)
             FIL_SaveObjList = False
         Finally
@@ -339,6 +341,7 @@ Partial Module DefFil
             End If
 
         Catch ex As Exception
+            MsgBox(rm.GetString("ReadingFailed").ToString & " : " & ex.Message, vbOKOnly, rm.GetString("ReadError"))
 
         End Try
 
@@ -391,6 +394,7 @@ Partial Module DefFil
 
             FIL_ReadDefaultObj = True
         Catch ex As Exception
+            MsgBox(rm.GetString("ReadingFailed").ToString & " : " & ex.Message, vbOKOnly, rm.GetString("ReadError"))
 
         End Try
 
