@@ -249,7 +249,7 @@ Partial Module DefFil
 
     Private Sub GetFREQGRAPHCONDITION(ByRef sr As StreamReaderEx, ByRef i As Short, Optional ByRef Write As Boolean = True)
         If Write Then
-            If CheckAndSkip(sr, GLB_DEFFIL_SkipFrqCnd, 6) Then
+            If CheckAndSkip(sr, GLB_DEFFIL_SkipFrqCnd, 7) Then
                 Exit Sub
             End If
             FileRD.Pnt = DEFFIL_GetVal(sr)
@@ -268,7 +268,7 @@ Partial Module DefFil
             FileRefRD.KisyuCode = FileRD.KisyuCode
             FileRefRD.Mode = FileRD.Mode
         Else
-            If CheckAndSkip(sr, GLB_DEFFIL_SkipFrqCnd, 6) Then
+            If CheckAndSkip(sr, GLB_DEFFIL_SkipFrqCnd, 7) Then
                 Exit Sub
             End If
             DEFFIL_GetVal(sr)
@@ -367,6 +367,8 @@ Partial Module DefFil
             Call FrmGraph.SetChkDsp(5, 0)
         Else
             CheckAndSkip(sr, True, 6)
+            DEFFIL_GetVal(sr)
+            DEFFIL_GetVal(sr)
             DEFFIL_GetVal(sr)
             DEFFIL_GetVal(sr)
             DEFFIL_GetVal(sr)
