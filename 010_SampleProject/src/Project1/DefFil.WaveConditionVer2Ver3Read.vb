@@ -210,8 +210,9 @@ Partial Module DefFil
             WGD.GLB_WaveMC.MesReq(5) = DEFFIL_GetVal(sr)    '5
 
 
-            ' VER3 has no sample_time entry. The value after sample_unit goes to
-            ' FrmGraph.CsvReadSldValue instead.
+            ' The value after sample_unit goes to
+            ' FrmGraph.CsvReadSldValue.
+            WGD.GLB_WaveMC.sample_time = DEFFIL_GetVal(sr)
             WGD.GLB_WaveMC.sample_unit = DEFFIL_GetVal(sr)
             FrmGraph.CsvReadSldValue = DEFFIL_GetVal(sr)
 
