@@ -245,6 +245,8 @@ Partial Module DefFil
 
             If CheckAndSkip(sr, GLB_DEFFIL_SkipWavDat, 35) = 0 Then
 
+                Call DEFFIL_GetStr(sr)
+
                 If GLB_DEFFIL_WavRefLoading Then
 
                     For Year = LBound(GLB_WaveMC.MesReq, 1) To UBound(GLB_WaveMC.MesReq, 1)
