@@ -368,10 +368,9 @@ ITEMLOOP2:
                 Glb0.GLB_ComSpeed(j) = CInt(DEFFIL_GetVal(sr))
             Next
         Else
-            ' The count is stored even when Write is False, because it decides how many speed
+            ' The count is read even when Write is False, because it decides how many speed
             ' values follow. A count of zero or less reads none.
-            Glb0.GLB_ComSpeedCnt = CInt(DEFFIL_GetVal(sr))
-            For j = 0 To Glb0.GLB_ComSpeedCnt - 1
+            For j = 0 To CInt(DEFFIL_GetVal(sr)) - 1
                 DEFFIL_GetVal(sr)
             Next
         End If
@@ -519,10 +518,14 @@ ITEMLOOP2:
     ' 備考        : 
     '******************************************************************************
     Private Sub GetSTEPCOMMENT(ByRef sr As StreamReaderEx, ByRef i As Short, Optional ByRef Write As Boolean = True)
-        ' Write is not consulted. Whenever the check returns 0, the comment is stored, even in a
-        ' skip-only pass.
+        ' Whenever the check returns 0, the comment is consumed, and it is stored only when
+        ' Write is True.
         If CheckAndSkip_WithSharp(sr, GLB_DEFFIL_SkipPrm, 1) = 0 Then
-            Glb0.GLB_Comment(EnumMKINK.STEP2, i) = DEFFIL_GetStr_WithSharp(sr)
+            If Write Then
+                Glb0.GLB_Comment(EnumMKINK.STEP2, i) = DEFFIL_GetStr_WithSharp(sr)
+            Else
+                DEFFIL_GetStr_WithSharp(sr)
+            End If
         End If
     End Sub
 
