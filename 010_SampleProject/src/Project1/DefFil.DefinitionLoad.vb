@@ -197,7 +197,7 @@ RefileBlock:
                                                 GetMODEL(DefFileDt, BlockNumber, True)
                                             Case "CPU VER"
                                                 GetCPUVER(DefFileDt, BlockNumber, True)
-                                            Case "GetPARTICULAR APPLICATION"
+                                            Case "PARTICULAR APPLICATION"
                                                 GetPARTICULARAPPLICATION(DefFileDt, BlockNumber, True)
                                             Case "VERSION"
                                                 GetVERSION(DefFileDt, BlockNumber, True)
