@@ -289,13 +289,13 @@ Module Fil
 
 		Dim RBuf(10) As Byte
 		' The encoding only affects character reads. Read(RBuf, 0, 10) takes raw bytes 0 to 9.
-		bin = New BinaryReader(File.Open(FName, FileMode.Open), System.Text.Encoding.GetEncoding("UTF-16"))
+		bin = New BinaryReader(File.Open(FName, FileMode.Open, FileAccess.Read), System.Text.Encoding.GetEncoding("UTF-16"))
 		bin.Read(RBuf, 0, 10)
 
 		If UTY_ErrBox(rm.GetString("readIDTFile").ToString) Then Exit Function
 
 		r = RBuf(8)
-		RD.BuI = Val(Chr(r))
+		RD.BuI = Val(Chr(r)) And (Not 4)
 		' Byte 8 is an ASCII digit, '0' (48) plus flags. '0' has bit 2 clear, so bit 2 of the byte
 		' is bit 2 of the digit value, e.g. '5' (53) has it set.
 		If (r And 4) = 4 Then
@@ -517,7 +517,7 @@ Public Class StreamReaderEx
 	End Function
 
 	Public Function input(ByRef sr As Object, ByRef value As String) As Boolean
-		input(value)
+		Return input(value)
 	End Function
 
 	''' <summary>
