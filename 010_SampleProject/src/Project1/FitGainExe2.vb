@@ -537,12 +537,17 @@ Public Class FitGainExe2
             If Me.fg_list(idx).Suspend Then
                 Me.fg_list.RemoveAt(idx)
 
-                Me.ChkState = Me.fg_list(idx - 1).GetStatus()
-                Me.o_data.data = Me.fg_list(idx - 1)
-                Me.o_data.rigidity = Me.fg_list(idx - 1).at_rigidity
-                Me.o_data.mode = Me.fg_list(idx - 1).at_mode
-                Me.o_data.response = Me.fg_list(idx - 1).at_response
-                Me.o_data.res_pattern = Me.fg_list(idx - 1).at_res_pattern
+                If idx > 0 Then
+                    Me.ChkState = Me.fg_list(idx - 1).GetStatus()
+                    Me.o_data.data = Me.fg_list(idx - 1)
+                    Me.o_data.rigidity = Me.fg_list(idx - 1).at_rigidity
+                    Me.o_data.mode = Me.fg_list(idx - 1).at_mode
+                    Me.o_data.response = Me.fg_list(idx - 1).at_response
+                    Me.o_data.res_pattern = Me.fg_list(idx - 1).at_res_pattern
+                Else
+                    Me.ChkState = FG.Status.NONE
+                    Me.o_data.Initialize()
+                End If
 
             End If
             ' The list is always left in sort_rigidity order for review.
