@@ -223,7 +223,6 @@ Friend Class FrmAadj
         '一度resize(AutoSize = False)が実行されたら（タブ切り替え時含む）、AutoSize = Trueとする
         rtn = True
         If flgAutoSized(dvgCurrentIndex) = False Then
-            flgAutoSized(dvgCurrentIndex) = True
             rtn = False
         End If
 
@@ -517,6 +516,7 @@ Friend Class FrmAadj
             .Visible = True                         'for hidden font width considerations
             dvgColWidth += dvgCValue.Width          '//10.01.27
         End With
+        flgAutoSized(dvgCurrentIndex) = True
 
         ' This count must use the same rules as the fill loop (Attrib -1 skipped; bit 8 skipped
         ' below user level 2). Otherwise GridDataIndex2 would run past RowCount - 1 or leave blank
@@ -729,7 +729,7 @@ Friend Class FrmAadj
                         dvgData.Rows(GridDataIndex2).Cells("dvgCKigou_" & dvgCurrentIndex).ToolTipText = dvgCKigou.ToolTipText
                         dvgData.Rows(GridDataIndex2).Cells("dvgCMin_" & dvgCurrentIndex).ToolTipText = dvgCMin.ToolTipText
                         dvgData.Rows(GridDataIndex2).Cells("dvgCValue_" & dvgCurrentIndex).ToolTipText = dvgCValue.ToolTipText
-                        dvgData.Rows(GridDataIndex2).Cells("dvgCUnit_" & dvgCurrentIndex).ToolTipText = dvgCNo.ToolTipText
+                        dvgData.Rows(GridDataIndex2).Cells("dvgCUnit_" & dvgCurrentIndex).ToolTipText = dvgCUnit.ToolTipText
 
                         '20120612
                         '画面表示にかかわるデータが変更になったらGridPoolData値も変更すべし
@@ -779,6 +779,7 @@ Friend Class FrmAadj
         Dim V_Scale As Double
         Dim V_MMF As Double
         Dim ch_prm As Change_Parameter = Change_Parameter.None
+        Dim anySuccess As Boolean = False
         Dim TAssort As Object
         Dim TNo As Object
 
@@ -796,6 +797,7 @@ Friend Class FrmAadj
                     ' CngPmtVal takes its arguments ByRef, so the cell contents are written back
                     ' from the variables afterwards.
                     ch_prm = CngPmtVal(TAssort, TNo, GetTruthValue(V_MMF, V_Scale))
+                    If ch_prm = Change_Parameter.Success Then anySuccess = True
                     dvgData.Rows(ax).Cells("dvgCNo_" & Ya).Value = TNo
                     dvgData.Rows(ax).Cells("dvgCAssortment_" & Ya).Value = TAssort
 
@@ -812,6 +814,7 @@ Friend Class FrmAadj
                 TAssort = dvgData.Rows(ax).Cells("dvgCNo_" & Ya).Value
 
                 ch_prm = CngPmtVal(TNo, TAssort, V_MMF)
+                If ch_prm = Change_Parameter.Success Then anySuccess = True
                 dvgData.Rows(ax).Cells("dvgCNo_" & Ya).Value = TAssort
                 dvgData.Rows(ax).Cells("dvgCAssortment_" & Ya).Value = TNo
 
@@ -821,9 +824,9 @@ Friend Class FrmAadj
             End If
         Next
 
-        ' ch_prm is overwritten for every row, so FrmPara is told to refresh only when the last
-        ' row handled ended in Success.
-        If ch_prm = Change_Parameter.Success Then
+        ' ch_prm is overwritten for every row, so FrmPara is told to refresh when any row handled
+        ' ended in Success.
+        If anySuccess Then
             If UTY_IsLoad("FrmPara") Then
                 FrmPara.UpdOnePara(rm.GetString("FrmAadj_Timer1_Tick_Value"))
             End If
@@ -846,7 +849,7 @@ Friend Class FrmAadj
 
         ' When GLB_Port is on, the parameter is read again from the drive before comparing, as a
         ' system parameter if bit 8 is set. Otherwise the pooled grid value stands in as the
-        ' stored value.
+        ' stored value of the selected row.
         If GLB_Port Then
             If PMT_ChkAtr(assortment, paraNo, 8) Then
                 MSDA_RecvOneSysPara(assortment, paraNo)
@@ -856,7 +859,9 @@ Friend Class FrmAadj
         Else
             'At local testing environment must be compare reciving value.
             'I need do not know it because of too compilicated control source.
-            GLB_user_data(assortment, paraNo) = GridPoolData
+            If IsPoolRow(assortment, paraNo) Then
+                GLB_user_data(assortment, paraNo) = GridPoolData
+            End If
         End If
 
         ' Only a changed value whose attribute has neither the 384 bits nor bit 8 is written. The
@@ -898,6 +903,15 @@ Friend Class FrmAadj
             End If
         End If
 
+    End Function
+    Private Function IsPoolRow(ByVal assortment As Short, ByVal paraNo As Short) As Boolean
+        Dim Ya As Integer = dvgDataIndex
+        For Each r As DataGridViewRow In dvgData.Rows
+            If r.Selected Then
+                Return CInt(r.Cells("dvgCAssortment_" & Ya).Value) = assortment AndAlso CInt(r.Cells("dvgCNo_" & Ya).Value) = paraNo
+            End If
+        Next
+        Return False
     End Function
     Private Enum Change_Parameter
         Failure = 0
@@ -1223,7 +1237,11 @@ Friend Class FrmAadj
                 Case Chr(Keys.Escape)
                     ' Escape puts back the value held in GLB_user_data for this row's assortment
                     ' and number.
-                    dvgData.CurrentCell.Value = GLB_user_data(dvgData.CurrentRow.Cells("dvgCAssortment_" & Ya).Value, dvgData.CurrentRow.Cells("dvgCNo_" & Ya).Value)
+                    If IsNumeric(dvgData.CurrentRow.Cells("dvgCScale_" & Ya).Value) Then
+                        dvgData.CurrentCell.Value = GetScalingValue(GLB_user_data(dvgData.CurrentRow.Cells("dvgCAssortment_" & Ya).Value, dvgData.CurrentRow.Cells("dvgCNo_" & Ya).Value), dvgData.CurrentRow.Cells("dvgCScale_" & Ya).Value)
+                    Else
+                        dvgData.CurrentCell.Value = GLB_user_data(dvgData.CurrentRow.Cells("dvgCAssortment_" & Ya).Value, dvgData.CurrentRow.Cells("dvgCNo_" & Ya).Value)
+                    End If
 
             End Select
         End If
