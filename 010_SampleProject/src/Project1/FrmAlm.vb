@@ -164,13 +164,20 @@ Friend Class FrmAlm
                 If z <= 2 Then
                     If fOnline Then
 
+                        Dim fRecv As Boolean = False
                         If ComErrorSerial = False Then
                             '履歴情報の読み込み
-                            If msdZ_cmd.MSDZ_RecvErrInfo(GLB_cmdSysParam, CShort(z + 1)) = False Then ConnectErrorSerial()
+                            If msdZ_cmd.MSDZ_RecvErrInfo(GLB_cmdSysParam, CShort(z + 1)) Then
+                                fRecv = True
+                            Else
+                                ConnectErrorSerial()
+                            End If
                         End If
-                        For j As Integer = 0 To Glb0.GLB_ErrorAdditionalInformation.Length - 1
-                            PT4Data(j, z + 2) = Format(Glb0.GLB_ErrorAdditionalInformation(j).Value, Glb0.GLB_ErrorAdditionalInformation(j).Format)
-                        Next
+                        If fRecv Then
+                            For j As Integer = 0 To Glb0.GLB_ErrorAdditionalInformation.Length - 1
+                                PT4Data(j, z + 2) = Format(Glb0.GLB_ErrorAdditionalInformation(j).Value, Glb0.GLB_ErrorAdditionalInformation(j).Format)
+                            Next
+                        End If
                     Else
                         ' Offline history values sit in three 35-slot blocks after
                         ' GLB_user_data(22, 0), which records the newest block. With 1 stored,
@@ -424,6 +431,7 @@ Friend Class FrmAlm
 
         If Timer1.Enabled Then Timer1.Enabled = False
         If TimScrCap.Enabled Then TimScrCap.Enabled = False
+        RemoveHandler Panaterm.MnuFil.DropDownOpening, AddressOf MnuFil_Click
         ' Clears the status-bar message this form set on a communication error.
         If ComErrorSerial Then
             Panaterm.UpdStat("")
@@ -891,6 +899,10 @@ Friend Class FrmAlm
                                     Exit For
                                 End If
                             Next m
+                            If m >= Glb0.GLB_WarningExplanation.Length Then
+                                dgvWarning.Rows(num_error).Cells("dgvWarningCol1").Value = GLB15.rm.GetString("FrmAlm_FrmAlm_NotDefinedWarning").ToString()
+                                dgvWarning.Rows(num_error).Cells("dgvWarningCol2").Value = uty.UTY_Hex2(err_bit)
+                            End If
                             num_error = num_error + 1
                         End If
                     End If
@@ -1257,6 +1269,7 @@ Friend Class FrmAlm
             Dim eWidth As Integer = CInt((dgvWarningCasus.Width - SystemInformation.VerticalScrollBarWidth) / 2 - SystemInformation.Border3DSize.Width)
             dgvWarningCasus.Columns("dgvWarningCasusCol1").Width = eWidth
             dgvWarningCasus.Columns("dgvWarningCasusCol2").Width = eWidth
+            dgvWarningCasus.AutoResizeRows()
         End If
     End Sub
 
