@@ -574,6 +574,10 @@ Partial Public Class FrmAssign
         Else
             GetGridINData(False, False)
             GetGridOUTData(False, False)
+            ReDim GridDataIN(0)
+            GridDataIN(0).Initialize()
+            ReDim GridDataOUT(0)
+            GridDataOUT(0).Initialize()
         End If
 
         ' From here on the grid builders subtract one more blank row.
@@ -2932,10 +2936,20 @@ Partial Public Class FrmAssign
                 ' With a port open, the drive parameters are received first as the base. Otherwise
                 ' the master data is read from file.
                 If com.GLB_Port <> 0 Then
-                    If Not PrmZyuShin(False) Then Exit Sub
+                    If Not PrmZyuShin(False) Then
+                        Glb0.GLB_CpuVer = CType(BakCpuVer.Clone(), Glb0.VerType())
+                        Glb0.GLB_CpuVerExt = CType(BakCpuVerExt.Clone(), Glb0.VerTypeExt())
+                        Glb0.GLB_MotModel = BakMotModel.Clone()
+                        Exit Sub
+                    End If
                     fUser = True
                 Else
-                    If Not CsvFil.CSV_GetMasterData(True, False, 0, True, False) Then Exit Sub
+                    If Not CsvFil.CSV_GetMasterData(True, False, 0, True, False) Then
+                        Glb0.GLB_CpuVer = CType(BakCpuVer.Clone(), Glb0.VerType())
+                        Glb0.GLB_CpuVerExt = CType(BakCpuVerExt.Clone(), Glb0.VerTypeExt())
+                        Glb0.GLB_MotModel = BakMotModel.Clone()
+                        Exit Sub
+                    End If
                     fUser = False
                 End If
 
@@ -2976,7 +2990,8 @@ Partial Public Class FrmAssign
 #Region "パラメータファイル保存 CmdPrmHoZon_Click()"
     ''' <summary>
     ''' Asks for a comment and a file name, then writes the parameter file. Returns the chosen path,
-    ''' or "" when a dialog was cancelled or an exception was shown.
+    ''' or "" when a dialog was cancelled, overwriting was declined, no file was written or an
+    ''' exception was shown.
     ''' </summary>
     Private Function CmdPrmHoZon_Click() As String
         Dim strFileName As String = ""
@@ -2989,7 +3004,10 @@ Partial Public Class FrmAssign
 
             strFileName = Fil.FIL_SelectFile("prm", "write", Fil.F_FILTER_PRM)
             If strFileName = "" Then Exit Try
-            If DefFil.FIL_SaveYame(strFileName) Then Exit Try
+            If DefFil.FIL_SaveYame(strFileName) Then
+                strFileName = ""
+                Exit Try
+            End If
 
             working(rm.GetString("DEFFIL_DEFFIL_FIL_PutDef_FileWrite"), True)
 
@@ -2997,15 +3015,19 @@ Partial Public Class FrmAssign
             ' write and restored afterwards, and also in Catch.
             If rm.GetString("EncordName").ToString <> "UTF-16" Then
                 System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en-US", False)
-                ' Only names ending in "prm5" are written. Any other name is returned without a
-                ' file being written.
+                ' Only names ending in "prm5" are written. For any other name no file is
+                ' written and "" is returned.
                 If Strings.Right(strFileName, 4) = "prm5" Then
                     Glb1.Void = CsvFil.FIL_SaveDataFile(strFileName, "Data", True, 0)
+                Else
+                    strFileName = ""
                 End If
                 System.Threading.Thread.CurrentThread.CurrentUICulture = GLB15.culture
             Else
                 If Strings.Right(strFileName, 4) = "prm5" Then
                     Glb1.Void = CsvFil.FIL_SaveDataFile(strFileName, "Data", False, 0)
+                Else
+                    strFileName = ""
                 End If
             End If
 
@@ -3013,6 +3035,7 @@ Partial Public Class FrmAssign
         Catch ex As Exception
             System.Threading.Thread.CurrentThread.CurrentUICulture = GLB15.culture
             MsgBox(ex.ToString)
+            strFileName = ""
         Finally
             CmdPrmHoZon_Click = strFileName
         End Try
