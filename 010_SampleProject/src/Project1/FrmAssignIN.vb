@@ -222,7 +222,7 @@ Public Class FrmAssignIN
 
     Private Sub dvgInpData_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dvgInpData.KeyDown
         If StopFlg = False AndAlso LoadFlg = True Then
-            Dim r As Integer = dvgInpData.SelectedCells.Item(2).ColumnIndex
+            Dim r As Integer = If(dvgInpData.SelectedCells.Count > 2, dvgInpData.SelectedCells.Item(2).ColumnIndex, -1)
             Select Case e.KeyCode
                 Case Keys.Left
                     MoveFlg = True
