@@ -209,8 +209,8 @@ Partial Public Class FrmAssignOUT
     Private Sub dvgInpData_KeyDown(sender As Object, e As KeyEventArgs) Handles dvgInpData.KeyDown
         If Me.StopFlg = False AndAlso Me.LoadFlg Then
             ' Reading Item(2) needs at least three selected cells, which is normally one per
-            ' column. Fewer cells throw here, because this handler has no Try.
-            Dim pos = Me.dvgInpData.SelectedCells.Item(2).ColumnIndex
+            ' column. With fewer cells, -1 is used instead, because this handler has no Try.
+            Dim pos = If(Me.dvgInpData.SelectedCells.Count > 2, Me.dvgInpData.SelectedCells.Item(2).ColumnIndex, -1)
 
             Select Case e.KeyCode
                 Case Keys.Left
