@@ -32,12 +32,13 @@ Friend Class FrmAuto
         If msd_cmd.MSD_check(emg, rm.GetString("FrmAuto_FrmAuto_CmdEepW_Click_Write").ToString) = False Then Exit Sub
         ' Disabling the button keeps a second click from starting another write while this one
         ' runs.
+        Dim eepEnabled As Boolean = TbEEP.Enabled
         TbEEP.Enabled = False
         Dim EEP As FrmEEP
         EEP = New FrmEEP
         EEP.Exec("/USER/明示的に書込", False)
         EEP.Dispose()
-        TbEEP.Enabled = True
+        TbEEP.Enabled = eepEnabled
     End Sub
 
 
@@ -445,10 +446,12 @@ Friend Class FrmAuto
         ypos = size.Height * 0.6 - size.Height * 1.4
 
         Dim i As Short
+        Dim brush1 As New System.Drawing.SolidBrush(System.Drawing.Color.Black)
         For i = 0 To 7
             ypos = ypos + size.Height * 1.4 '1.4はYについての行間
-            pg.DrawString(auto_msg(i), Font1, New System.Drawing.SolidBrush(System.Drawing.Color.Black), CType(x_axis, Single), CType(ypos, Single))
+            pg.DrawString(auto_msg(i), Font1, brush1, CType(x_axis, Single), CType(ypos, Single))
         Next i
+        brush1.Dispose()
         Font1.Dispose()
         pg.Dispose()
     End Sub
