@@ -147,9 +147,9 @@ Friend Class FrmAxis
             Exit Function
         ElseIf Ret = Axis Then
             CheckAxis = True
-        ElseIf ReturnVal = 0 Then
+        ElseIf Ret = 0 Then
             ReturnVal = MSDA_cmd.ValidAxis(Axis, 0)
-            If ReturnVal <> -1 Then
+            If ReturnVal = Axis Then
                 CheckAxis = True
             End If
         End If
