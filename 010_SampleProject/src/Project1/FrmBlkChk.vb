@@ -72,7 +72,7 @@ Friend Class FrmBlkChk
                 Next i
                 pos = 0
                 code = 0
-                For i As Integer = .min_data To num
+                For i As Integer = .min_data To .max_data
                     code = System.Array.IndexOf(temp, i)
                     ' Numbers with no Input entry get a placeholder, so positions stay in step
                     ' with values.
@@ -90,7 +90,7 @@ Friend Class FrmBlkChk
         Return item
     End Function
     Private Sub CbSelect_SelectedValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CbSelect.SelectedValueChanged
-        CurrentPara = CbSelect.SelectedIndex
+        CurrentPara = CbSelect.SelectedIndex + GLB0.GLB_ParaMenu(GLB0.GLB_BlockOpeParameter(0).Assort, GLB0.GLB_BlockOpeParameter(0).No).min_data
         If CurrentPara = GLB_BlockEditC.blk Then
             CmdOk.Enabled = False
         Else
