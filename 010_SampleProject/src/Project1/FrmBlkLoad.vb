@@ -252,6 +252,7 @@ Partial Friend Class FrmBlkLoad
 			End If
 
 		Catch ex As Exception
+			MsgBox(rm.GetString("ReadingFailed").ToString(), MsgBoxStyle.OkOnly, rm.GetString("ReadError"))
 		Finally
 			If OptDrv_Enabled = True Or Rtn = False Then
 				GLB_CpuVer = CType(TmpVer.Clone, VerType())
