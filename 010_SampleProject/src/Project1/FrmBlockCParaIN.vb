@@ -87,8 +87,7 @@ Public Class FrmBlockCParaIN
 		'画面を表示します
 		Me.ShowDialog()
 
-		' Only Cancel leaves the caller's Value untouched. Any other result copies p_value back,
-		' even if packing failed and p_value still holds the input.
+		' Only Cancel leaves the caller's Value untouched. Any other result copies p_value back.
 		Select Case Me.DialogResult
 			Case System.Windows.Forms.DialogResult.Cancel
 			Case Else
@@ -331,13 +330,16 @@ Public Class FrmBlockCParaIN
 
         '動作中でない場合
         If ((StopFlg = False) And (LoadFlg = True)) Then
-            ' ExchgToCPara catches its own exceptions, so Close always runs once the flags allow
-            ' it.
+            ' ExchgToCPara catches its own exceptions. Close runs only when it reports success;
+            ' otherwise the dialog stays open.
             Try
                 ' 値を内部保持コマンドに反映
-                ' exceptionが発生しても表示は終了する
-                ExchgToCPara()
-                MyBase.Close()
+                ' exceptionが発生した場合は表示を継続する
+                If ExchgToCPara() = False Then
+                    MyBase.Close()
+                Else
+                    Me.DialogResult = System.Windows.Forms.DialogResult.None
+                End If
             Catch ex As Exception
 
             End Try
@@ -384,8 +386,7 @@ Public Class FrmBlockCParaIN
             p_value = CType(Value64, Integer)
 
         Catch ex As Exception
-            ' True means failure. CmdOk_Click does not read the result, and the dialog closes
-            ' either way.
+            ' True means failure. CmdOk_Click then keeps the dialog open.
             ret = True
         End Try
 		Return ret
