@@ -301,6 +301,7 @@ Partial Friend Class FrmBlockEditor
                     ' If the mutex is not obtained within one second, nothing is written and no
                     ' message is shown.
                     If myMutex.WaitOne(1000, False) Then
+                        Try
                         'ページ単位にデータ書込み
                         If rm.GetString("EncordName").ToString() <> "UTF-16" Then
                             Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en-US", False)
@@ -309,6 +310,9 @@ Partial Friend Class FrmBlockEditor
                         Else
                             FIL_SaveObjList(filename, m_ObjMoniIndex, rbuf, GLB_GP_Para, 6)
                         End If
+                        Finally
+                            myMutex.ReleaseMutex()
+                        End Try
                     End If
                 Finally
                     myMutex.Close()
