@@ -362,8 +362,8 @@ Partial Friend Class FrmBlockEditor
             Else
                 If uty.UTY_IsLoad("FrmBlockCParaIN") = False Then
                     Dim frm As New FrmBlockCParaIN
-                    ret = FrmBlockCParaIN.Exec(NewValue2, SendRowC)
-                    FrmBlockCParaIN.Dispose()
+                    ret = frm.Exec(NewValue2, SendRowC)
+                    frm.Dispose()
                 Else
                     SendRowC = (-1)
                     Exit Sub '多重起動ではロジカリーに全く逆の事をしている・・・
@@ -574,7 +574,7 @@ Partial Friend Class FrmBlockEditor
 
         ' Only a drop of exactly one file is accepted, which is why DragDrop can use files(0)
         ' alone.
-        If e.Data.GetData(DataFormats.FileDrop).Length = 1 Then
+        If e.Data.GetDataPresent(DataFormats.FileDrop) AndAlso e.Data.GetData(DataFormats.FileDrop).Length = 1 Then
             e.Effect = DragDropEffects.All
         Else
             e.Effect = DragDropEffects.None
