@@ -74,6 +74,7 @@ Public Class FrmBlockIN
 
         ' P_code_sel is a list position, not a command code.
         CmbCommand.SelectedIndex = P_code_sel
+        p_PoolSelect = CInt(CmbCommand.SelectedValue)
 
     End Sub
 
@@ -365,7 +366,7 @@ Public Class FrmBlockIN
         Try
             ' データセット（上位データ作成）
             Code = CmbCommand.SelectedValue
-            nowbitsize = CommandIN(i).size
+            nowbitsize = CommandIN(CmbCommand.SelectedIndex).size
             ' コード分シフト
             tmpCodedata = Code << (BIT_MAX - nowbitsize)
             dataset_c = dataset_c + tmpCodedata
@@ -396,7 +397,8 @@ Public Class FrmBlockIN
                     dataset = dataset And Maxdata
                     ' コード分シフト
                     dataset_s = (BIT_MAX - (nowbitsize - BIT_MAX))
-                    dataset_d = dataset_d + (dataset << dataset_s)
+                    dataset_c = dataset_c + ((dataset << dataset_s) >> BIT_MAX)
+                    dataset_d = dataset_d + ((dataset << dataset_s) And &HFFFFFFFFL)
                 Else
                     ' 上位データセット
                     ' 最大値計算用（上位）
@@ -548,6 +550,8 @@ Public Class FrmBlockIN
         If TypeOf (e.Control) Is DataGridViewTextBoxEditingControl Then
             If dgvEdit.CurrentCell.ColumnIndex = dgvEdit.Columns(1).Index Then
                 m_EditingControl = CType(e.Control, DataGridViewTextBoxEditingControl)
+                RemoveHandler m_EditingControl.KeyPress, AddressOf m_EditingControl_KeyPress
+                RemoveHandler m_EditingControl.PreviewKeyDown, AddressOf m_EditingControl_PreviewKeyDown
                 AddHandler m_EditingControl.KeyPress, AddressOf m_EditingControl_KeyPress
                 AddHandler m_EditingControl.PreviewKeyDown, AddressOf m_EditingControl_PreviewKeyDown
             End If
