@@ -1951,7 +1951,7 @@ Exit_Try:
                         Next JJ
                     End If
 
-                    If (Me.P_DispSig.pinExIO) Then
+                    If (Me.P_DispSig.pinExIO) AndAlso (Not Me.GridDataEI Is Nothing) Then
                         ' After the loop completes, JJ equals GridDataLI.Length, so the extension
                         ' rows start right after the logical rows. When logical signals are off,
                         ' JJ is still 0.
@@ -2322,7 +2322,7 @@ Exit_Try:
                         Next JJ
                     End If
 
-                    If (Me.P_DispSig.pinExIO) Then
+                    If (Me.P_DispSig.pinExIO) AndAlso (Not Me.GridDataEO Is Nothing) Then
                         i = JJ
                         For JJ = 0 To GridDataEO.Length - 1
                             With Me.dvgExpDataLO.Rows(JJ + i)
