@@ -83,6 +83,7 @@ Partial Friend Class FrmDtrDiag
         ' Moving up by half the font size puts the text roughly centred on Y, and 2 pixels to the
         ' right of x.
         g.DrawString(str, font, System.Drawing.Brushes.Black, CSng(x + 2), CSng(Y - (font.Size / 2)))
+        If TypeName(Dev) = "Bitmap" Then g.Dispose()
     End Sub
 
     '********************************************************************************
@@ -98,7 +99,10 @@ Partial Friend Class FrmDtrDiag
         End If
 
         ' Widths and heights are scaled as well, because the scaling is purely multiplicative.
-        g.FillEllipse(New System.Drawing.SolidBrush(Col), grpX(target.pos_left), grpY(target.pos_top), grpX(target.pos_right - target.pos_left), grpY(target.pos_bottom - target.pos_top))
+        Dim brush As New System.Drawing.SolidBrush(Col)
+        g.FillEllipse(brush, grpX(target.pos_left), grpY(target.pos_top), grpX(target.pos_right - target.pos_left), grpY(target.pos_bottom - target.pos_top))
+        brush.Dispose()
+        If TypeName(Dev) = "Bitmap" Then g.Dispose()
 
     End Sub
     '********************************************************************************
@@ -115,6 +119,8 @@ Partial Friend Class FrmDtrDiag
         pen.Width = wid
 
         g.DrawEllipse(pen, grpX(target.pos_left), grpY(target.pos_top), grpX(target.pos_right - target.pos_left), grpY(target.pos_bottom - target.pos_top))
+        pen.Dispose()
+        If TypeName(Dev) = "Bitmap" Then g.Dispose()
     End Sub
     '********************************************************************************
     '　四角描画  DrawSquareFill (Coordinate利用,座標変換)
@@ -127,7 +133,10 @@ Partial Friend Class FrmDtrDiag
             g = Dev.Graphics
         End If
 
-        g.FillRectangle(New System.Drawing.SolidBrush(Col), grpX(target.pos_left), grpY(target.pos_top), grpX(target.pos_right - target.pos_left), grpY(target.pos_bottom - target.pos_top))
+        Dim brush As New System.Drawing.SolidBrush(Col)
+        g.FillRectangle(brush, grpX(target.pos_left), grpY(target.pos_top), grpX(target.pos_right - target.pos_left), grpY(target.pos_bottom - target.pos_top))
+        brush.Dispose()
+        If TypeName(Dev) = "Bitmap" Then g.Dispose()
     End Sub
     '********************************************************************************
     '　四角描画  DrawSquare (Coordinate利用,座標変換)
@@ -144,6 +153,8 @@ Partial Friend Class FrmDtrDiag
         pen.Width = wid
 
         g.DrawRectangle(pen, grpX(target.pos_left), grpY(target.pos_top), grpX(target.pos_right - target.pos_left), grpY(target.pos_bottom - target.pos_top))
+        pen.Dispose()
+        If TypeName(Dev) = "Bitmap" Then g.Dispose()
     End Sub
 
     '座標変換関数
@@ -369,6 +380,7 @@ Partial Friend Class FrmDtrDiag
             ' flipped back and nothing is sent.
             If MSDA_RecvOnePara(6, 97) = False Then
                 rbtnEnable.Checked = Not rbtnEnable.Checked
+                rbtnDisable.Checked = Not rbtnEnable.Checked
                 MsgBox(GLB15.rm.GetString("bit16UserParaFailed").ToString, MsgBoxStyle.OkOnly, GLB15.rm.GetString("ParameterReception").ToString)
                 Exit Try
             End If
@@ -405,6 +417,10 @@ Partial Friend Class FrmDtrDiag
             '入出力診断 'はだめ.('ボタンで有効無効が切替わってしまう)
             SetActiveCtrl(fActiveFunc)
         Catch ex As Exception
+            rbtnEnable.Checked = fActiveFunc
+            rbtnDisable.Checked = Not fActiveFunc
+            SetActiveCtrl(fActiveFunc)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
         End Try
 
         If rbtnEnable.Checked = False Then
@@ -431,6 +447,7 @@ Partial Friend Class FrmDtrDiag
 
         For i = 0 To pnlSliderList.Length - 1
             '背景描画.
+            If PicSliderBitmap(i) Is Nothing = False Then PicSliderBitmap(i).Dispose()
             PicSliderBitmap(i) = New Bitmap(pnlSliderList(i).Width, pnlSliderList(i).Height)
 
             'スライダー部分描画.
