@@ -149,6 +149,9 @@ Partial Friend Class FrmDtrDiag
         ' must release them as well.
         myFont.Dispose()
         pen.Dispose()
+        If TypeName(pic) = "Bitmap" Then
+            g.Dispose()
+        End If
     End Sub
 
     '===============================================
