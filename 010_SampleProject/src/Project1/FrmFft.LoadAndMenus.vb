@@ -259,15 +259,19 @@ Partial Friend Class FrmFft
 		mtx = New Mutex(False, Application.ProductName & "USerFCS")
 		Try
 			If mtx.WaitOne(1000, False) Then
-				Dim userCondFile As String = m_UserCondFile
-				' A missing file is created from the current settings, otherwise the saved
-				' settings are loaded. This has to come after the Glb1.RD defaults so that loaded
-				' values win.
-				If Not My.Computer.FileSystem.FileExists(userCondFile) Then
-					Fil_SaveFile_FCS(True)
-				Else
-					Fil_LoadFile_FCS(userCondFile)
-				End If
+				Try
+					Dim userCondFile As String = m_UserCondFile
+					' A missing file is created from the current settings, otherwise the saved
+					' settings are loaded. This has to come after the Glb1.RD defaults so that loaded
+					' values win.
+					If Not My.Computer.FileSystem.FileExists(userCondFile) Then
+						Fil_SaveFile_FCS(True)
+					Else
+						Fil_LoadFile_FCS(userCondFile)
+					End If
+				Finally
+					mtx.ReleaseMutex()
+				End Try
 			End If
 		Finally
 			mtx.Close()
@@ -304,10 +308,14 @@ Partial Friend Class FrmFft
 			TimScrCap.Enabled = False
 		End If
 		' On timeout the save is skipped, but the window is still hidden and the bitmaps released.
-		Dim mtx As Mutex = New Mutex(False, Application.ProductName & "USerFGS")
+		Dim mtx As Mutex = New Mutex(False, Application.ProductName & "USerFCS")
 		Try
 			If mtx.WaitOne(1000, False) Then
-				Fil_SaveFile_FCS(False)
+				Try
+					Fil_SaveFile_FCS(False)
+				Finally
+					mtx.ReleaseMutex()
+				End Try
 			End If
 		Finally
 			mtx.Close()
