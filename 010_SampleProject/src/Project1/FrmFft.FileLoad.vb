@@ -188,7 +188,7 @@ Partial Class FrmFft
 			Try
 				If Not Fil_ConditionCheck(FName) Then Exit Function ' @@@ Ret = FALSE
 
-				If FileRD.Mode = 3 Or wFileRefRD.Mode = 3 Then
+				If FileRD.Mode = 3 Or FileRefRD.Mode = 3 Then
 					MsgBox(rm.GetString("ReadingFailed").ToString, , rm.GetString("ReadError"))
 					Exit Function
 				End If
@@ -341,7 +341,7 @@ Partial Class FrmFft
 		End If
 
 		' Exactly one dropped file is accepted.
-		If e.Data.GetData(System.Windows.Forms.DataFormats.FileDrop).Length = 1 Then
+		If e.Data.GetDataPresent(System.Windows.Forms.DataFormats.FileDrop) AndAlso e.Data.GetData(System.Windows.Forms.DataFormats.FileDrop).Length = 1 Then
 			e.Effect = System.Windows.Forms.DragDropEffects.All
 		Else
 			e.Effect = System.Windows.Forms.DragDropEffects.None
@@ -578,9 +578,15 @@ Partial Class FrmFft
             FileRefRD.Initialize()
 
             For i = 0 To 4106
-                FileRefRD.RBuf(i) = RefRD.RBuf(i)
-                FileRefRD.IBuf(i) = RefRD.IBuf(i)
-                FileRefRD.OBuf(i) = RefRD.OBuf(i)
+                If RefRD.RBuf IsNot Nothing Then
+                    FileRefRD.RBuf(i) = RefRD.RBuf(i)
+                End If
+                If RefRD.IBuf IsNot Nothing Then
+                    FileRefRD.IBuf(i) = RefRD.IBuf(i)
+                End If
+                If RefRD.OBuf IsNot Nothing Then
+                    FileRefRD.OBuf(i) = RefRD.OBuf(i)
+                End If
             Next i
 
             SaveCtrl(FileFV)
