@@ -640,10 +640,10 @@ Friend Class FrmFFTGain
 
             For n = 0 To GLB_FftTuningOutputParameterCount - 1
                 With GLB_FftTuningOutputParameter(n)
-                    ' The cell value times Scaling is rounded to an integer with Math.Round, which
-                    ' rounds halves to even. For example, 12.5 × 10 gives 125, and 0.25 × 10 gives
+                    ' The cell value, already scaled, is rounded to an integer with Math.Round, which
+                    ' rounds halves to even. For example, 125 gives 125, and 2.5 gives
                     ' 2.
-                    CngPmtVal(.Bunrui, .No, Math.Round(OutputParam.Rows(n).Cells(0).Value * .Scaling, 0))
+                    CngPmtVal(.Bunrui, .No, Math.Round(OutputParam.Rows(n).Cells(0).Value, 0))
                 End With
             Next
 
