@@ -48,10 +48,10 @@ Partial Friend Class FrmFft
             If unitAmp = "" Then unitAmp = rm.GetString("FrmFFT_FrmFFT_LblAmp_Unit_0").ToString
             If unitOff = "" Then unitOff = rm.GetString("FrmFFT_FrmFFT_LblOff_Unit_0").ToString
 
-            ' The unit is joined into the custom numeric format string, so characters such as "%",
-            ' "0", "#" or "." in it act as format specifiers rather than literal text.
-            LblAmp.Text = RD.Amp.ToString("0" & unitAmp)
-            LblOff.Text = RD.Off.ToString("0" & unitOff)
+            ' The unit is appended as plain text after the formatted value, so characters such as
+            ' "%", "0", "#" or "." in it are shown literally.
+            LblAmp.Text = RD.Amp.ToString("0") & unitAmp
+            LblOff.Text = RD.Off.ToString("0") & unitOff
         Else
             ' In every mode other than 0, the amplitude label shows Trq instead of Amp, and the
             ' unit is appended as plain text.
