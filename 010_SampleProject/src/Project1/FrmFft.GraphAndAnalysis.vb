@@ -125,6 +125,7 @@ Partial Friend Class FrmFft
         Dim gx As Graphics
         gx = Graphics.FromImage(Picture1Bitmap)
         gx.Clear(Color.White)
+        gx.Dispose()
 
         LblSmp.Visible = ConditionIsReady
         LblAmp.Visible = ConditionIsReady
@@ -195,6 +196,7 @@ Partial Friend Class FrmFft
         Dim gx As Graphics
         gx = Graphics.FromImage(Picture1Bitmap)
         gx.Clear(Color.White)
+        gx.Dispose()
 
         LblSmp.Visible = ConditionIsReady
         LblAmp.Visible = ConditionIsReady
