@@ -444,6 +444,7 @@ Partial Friend Class FrmFft
                     ' The snapshot taken at MouseDown is restored first so the previous rubber
                     ' band is erased.
                     gr.DrawImage(Picture1Bitmap_boxback, New Rectangle(0, 0, PicGrp.Width, PicGrp.Height), 0, 0, Picture1Bitmap_boxback.Width, CInt(BufY), GraphicsUnit.Pixel)
+                    gr.Dispose()
                     ' A box is drawn only when the drag goes down-right or up-left. This matches
                     ' the zoom-in and zoom-out cases in MouseUp.
                     If (CurMouseDownX < x And CurMouseDownY < Y) Or (CurMouseDownX > x And CurMouseDownY > Y) Then
@@ -479,6 +480,7 @@ Partial Friend Class FrmFft
                 ' The clean background is restored before the cursor is drawn, so the previous
                 ' cursor lines disappear.
                 gr2.DrawImage(Picture1Bitmap_bak, New Rectangle(0, 0, PicGrp.Width, PicGrp.Height), 0, 0, Picture1Bitmap_bak.Width, CInt(BufY3), GraphicsUnit.Pixel)
+                gr2.Dispose()
                 Grp.DrawCursor(Picture1Bitmap, GGD)
 
                 Grp.DrawCursorValue(Picture1Bitmap, GGD)
@@ -547,6 +549,7 @@ Partial Friend Class FrmFft
                     Dim gr As Graphics = Graphics.FromImage(Picture1Bitmap)
                     Dim BufY As Double = PicGrp.Height()
                     gr.DrawImage(Picture1Bitmap_boxback, New Rectangle(0, 0, PicGrp.Width, PicGrp.Height), 0, 0, Picture1Bitmap_boxback.Width, CInt(BufY), GraphicsUnit.Pixel)
+                    gr.Dispose()
                     PicGrp.Invalidate()
 
                     ' A down-right drag zooms in and an up-left drag zooms out, by 5 per pixel of
