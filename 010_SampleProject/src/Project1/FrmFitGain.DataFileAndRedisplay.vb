@@ -20,7 +20,7 @@ Partial Friend Class FrmFitGain
     Public Function FIL_SaveFitGainDataFile(ByRef p_FName As String, ByRef p_DispName As String, ByRef p_EncordChange As Boolean) As Boolean
         Dim bRet As Boolean = False
         Dim strMsg As String
-        Dim sw As StreamWriterEx
+        Dim sw As StreamWriterEx = Nothing
 
         Try
 
@@ -77,6 +77,9 @@ Partial Friend Class FrmFitGain
         Catch ex As Exception
             ' Finally still runs after this, so the cursor reset and the result box also happen on
             ' an exception.
+            If sw IsNot Nothing Then
+                sw.Close()
+            End If
             FIL_SaveFitGainDataFile = False
             Exit Function
 
@@ -349,6 +352,7 @@ Partial Friend Class FrmFitGain
                     Next sts
 
                 Catch ex As Exception
+                    Throw
                 End Try
 
             Case m_FitGainExtractionCondition
@@ -396,12 +400,15 @@ Partial Friend Class FrmFitGain
                             Try
                                 sbuf.Length = 0
                                 sbuf.Append(result.Rigidity)
+                                itemcnt += 1
                                 sbuf.Append(",")
                                 sbuf.Append(result.Mode)
+                                itemcnt += 1
 
                                 For Each dItem In result.Data
                                     sbuf.Append(",")
                                     sbuf.Append(dItem)
+                                    itemcnt += 1
                                 Next
 
                             Catch ex As Exception
@@ -677,14 +684,14 @@ Partial Friend Class FrmFitGain
                 dgvStep2.Rows(i).Visible = False
             End If
         Next
-        ' This scans GLB_FitGainStep1(3) from the end for the first No at or below the current
+        ' This scans GLB_FitGainStep1(3) from the end for the first No below the current
         ' rigidity. If none matches, InitRigidity is unchanged. The pattern is then rebuilt from
         ' the new initial values.
         If status = FG.Status.DOWN Then
             ' 限界になった場合は1つ前の剛性に変更
             With GLB_FitGainStep1(3)
                 For i As Integer = .input.Length - 1 To 0 Step -1
-                    If .input(i).No <= move_pattern.at_rigidity Then
+                    If .input(i).No < move_pattern.at_rigidity Then
                         InitRigidity = .input(i).No
                         Exit For
                     End If
