@@ -511,6 +511,8 @@ Partial Friend Class FrmFitGain
         Else
             MnuHoZon.Enabled = False
             MnuTenSou.Enabled = False
+            MnuFitGainPrmSouShin.Enabled = False
+            MnuEepromKakiKomi.Enabled = False
         End If
     End Sub
 
