@@ -341,7 +341,7 @@ Partial Class FrmFitGain
             cha.AxisX.Minimum = Glb0.GLB_FitGainStep1(4).min - 1
             cha.AxisX.Maximum = Glb0.GLB_FitGainStep1(4).max + 1
 
-            cha.CursorX.Interval = 10
+            cha.CursorX.Interval = 1
 
             md_chart.ChartAreas.Add(cha)
 
@@ -652,6 +652,7 @@ Partial Class FrmFitGain
                 Dim txt1 As String = rm.GetString("FrmFitGain_BtnStepBack_STEP3").ToString
                 Dim txt2 As String = "よろしいですか？"
                 If Not uty.UTY_Sure(txt1, txt2) Or m_StatusStep = StatusStep.None Then
+                    StopFlg = False
                     Exit Sub
                 End If
 
