@@ -281,10 +281,11 @@ Partial Friend Class FrmFitGain
             ' entirely.
             If dgvFitGainMap.Columns(col).HasDefaultCellStyle Then Continue For '初期化済み
             For row = 0 To dgvFitGainMap.RowCount - 1
-                ' Recommended cells and cells above the range keep their values and are not
-                ' remeasured.
+                ' Recommended cells, cells above the range and unavailable cells keep their values
+                ' and are not remeasured.
                 If dgvFitGainMap.Rows(row).Cells(col).InheritedStyle.BackColor <> m_RecommendBackColor AndAlso _
-                   dgvFitGainMap.Rows(row).Cells(col).InheritedStyle.BackColor <> m_OverBackColor Then
+                   dgvFitGainMap.Rows(row).Cells(col).InheritedStyle.BackColor <> m_OverBackColor AndAlso _
+                   dgvFitGainMap.Rows(row).Cells(col).InheritedStyle.BackColor <> m_UnavailableBackColor Then
                     'おすすめとその上は除外
                     dgvFitGainMap.Rows(row).Cells(col).Value = ""
                     dgvFitGainMap.Rows(row).Cells(col).Style = Nothing
@@ -644,6 +645,7 @@ Partial Friend Class FrmFitGain
     Private Sub Step4_Save_Click_Sub()
         Dim filename As String
         Dim mtxSave As Mutex
+        Dim hasLock As Boolean = False
 
         Try
             filename = FIL_SelectFile("fit", "write", F_FILTER_FIT)
@@ -663,7 +665,8 @@ Partial Friend Class FrmFitGain
         Try
 
             'ミューテックス獲得のリクエストを送信する
-            If mtxSave.WaitOne(1000, False) Then
+            hasLock = mtxSave.WaitOne(1000, False)
+            If hasLock Then
                 'データファイル書き込み
                 Dim f As String
                 If rm.GetString("EncordName").ToString <> "UTF-16" Then
@@ -679,6 +682,7 @@ Partial Friend Class FrmFitGain
                 End If
             End If
         Finally
+            If hasLock Then mtxSave.ReleaseMutex()
             'ミューテックスを閉じる
             mtxSave.Close()
         End Try
