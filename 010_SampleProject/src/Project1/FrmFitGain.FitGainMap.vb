@@ -712,8 +712,8 @@ Partial Friend Class FrmFitGain
         '   目盛情報はChartクラスから取得できるので、初期化して表示する。
         If e.Axis.AxisName = AxisName.X Then                                                        ' X軸の場合
             If Not e.ChartArea.AxisX.ScaleView.IsZoomed Then                                        ' Zoom解除の場合
-                ' After the zoom is cleared, the X axis goes back to a tick at every unit.
-                e.ChartArea.AxisX.Interval = 1
+                ' After the zoom is cleared, the X axis goes back to its default tick interval.
+                e.ChartArea.AxisX.Interval = 2.0
             End If
         End If
     End Sub
