@@ -478,7 +478,7 @@ Partial Friend Class FrmFitGain2
                             Step3_ActSet = settingNo
                             Exit For
                         Else
-                            If InputListStep2(settingNo).Acc < 1000 Then
+                            If InputListStep2(settingNo).Acc < 1000 AndAlso settingNo < InputListStep2.Count - 1 Then
                                 Step3_ActSet = settingNo + 1
                                 Exit For
                             End If
