@@ -50,11 +50,13 @@ Partial Friend Class FrmFitGain2
         SelAt = fg_result_md.at_list.FindIndex(AddressOf eql_rigidity_and_mode_and_res_pattern) 'パラメータ決定
         Dim fg_report As New List(Of Double)
         If SelAt >= 0 Then
-            ' Only values GetFixedIndexData could compute are added, so fg_report can be shorter
-            ' than the display count.
+            ' Values GetFixedIndexData cannot compute are added as NaN, so each value keeps its
+            ' display column.
             For i As Integer = 0 To Glb0.GLB_FitGain2Step5DisplayCount - 1 'データを取得する
                 If GetFixedIndexData(fg_result_md.at_list(SelAt), i, R) Then
                     fg_report.Add(R)
+                Else
+                    fg_report.Add(Double.NaN)
                 End If
             Next i
             If fg_result_md.at_list(SelAt).GetStatus <> FG.Status.OK Then
@@ -81,7 +83,11 @@ Partial Friend Class FrmFitGain2
             Try
                 ' If fg_report has fewer values than columns, the index raises and the catch
                 ' leaves the cell blank.
-                dgvStep5.Rows(IY).Cells(j).Value = Format(fg_report(j - dgvCIndex1.Index), dgvStep5_Index_format(j - dgvCIndex1.Index))
+                If Double.IsNaN(fg_report(j - dgvCIndex1.Index)) Then
+                    dgvStep5.Rows(IY).Cells(j).Value = ""
+                Else
+                    dgvStep5.Rows(IY).Cells(j).Value = Format(fg_report(j - dgvCIndex1.Index), dgvStep5_Index_format(j - dgvCIndex1.Index))
+                End If
             Catch ex As Exception
                 dgvStep5.Rows(IY).Cells(j).Value = ""
             End Try
