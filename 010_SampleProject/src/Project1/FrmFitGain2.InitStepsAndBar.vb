@@ -541,7 +541,7 @@ Partial Friend Class FrmFitGain2
 
         'グラフでの座標初期化
         Dim dx As Integer = -1
-        Dim dy As Integer = Me.pnlStep3_Waku1.Top + Me.pnlStep3_Waku1.Height * 8 \ 10
+        Dim dy As Integer = Me.pnlStep3_Waku1.Height * 8 \ 10
         ' After the trim, Width \ MaxCount equals bw again, so each bar is bw - 1 wide on a bw
         ' pitch. With bw 42, the lefts are -1, 41, 83 ... and each width is 41.
         Dim dw As Integer = Me.pnlStep3_Waku1.Width \ MaxCount - 1
