@@ -216,7 +216,7 @@ Partial Friend Class FrmFitGain2
 					stmp = rm.GetString("FrmFitGain_BtnStepNext_Step3_SkipMsg").ToString
 					strMessage = "よろしいですか？"
 
-					If UTY_Sure(stmp, strMessage) = False Or GLB_FG_StepCondition = FG_StepCondition.None Then Exit Sub
+					If UTY_Sure(stmp, strMessage) = False Or GLB_FG_StepCondition = FG_StepCondition.None Then StopFlg = False : Exit Sub
 				End If
 				RealtimeRecvFlg = False
 				' For the same reason, Step 4 measurement objects and progress display are reset
