@@ -294,9 +294,8 @@ Partial Friend Class FrmFitGain2
             Exit Sub
         End If
 
-        ' The saved value is an Integer, so a fractional filter time is rounded on restore, for
-        ' example CInt(2.5) = 2.
-        Dim old_Step3Fir = CInt(Step3Fir)                ' 前の値を退避
+        ' The saved value keeps the filter time as it was, fractional part included.
+        Dim old_Step3Fir = Step3Fir                ' 前の値を退避
 
         Dim NowInputTmp As Comp_Value
         ' The snapshot lets the Catch put back every field of NowInput, not just the filter time.
