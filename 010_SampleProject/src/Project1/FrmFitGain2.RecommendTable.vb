@@ -42,6 +42,7 @@ Partial Friend Class FrmFitGain2
                 cobStep5_LimCond(lngj).SelectedIndex = fg_choice_ExtCond(index).Datalist(lngj).RestCond
 
                 cobStep5_Index(lngj).SelectedIndex = fg_choice_ExtCond(index).Datalist(lngj).Index
+                cobStep5_Index_Sub(lngj, False)
             Next
             ReDispFitGain_Step5(1 = 1)
 
