@@ -475,21 +475,23 @@ Partial Friend Class FrmFitGain2
         ' The named mutex is shared by every running process of this product, so saves from them
         ' are serialised. After one second of waiting, the save is dropped without a message.
         Mtx = New Mutex(False, Application.ProductName & "USerFGC")
+        Dim locked As Boolean = False
         Try
-            If Mtx.WaitOne(1000, False) = False Then
+            locked = Mtx.WaitOne(1000, False)
+            If locked = False Then
                 Exit Sub
             End If
             '書き込み
             If (rm.GetString("EncordName").ToString() <> "UTF-16") Then
                 Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-US", False)
-                FIL_FGDataSaveFunction(fn, "FitGain2Data", True)
+                Step5Saved = FIL_FGDataSaveFunction(fn, "FitGain2Data", True)
                 Thread.CurrentThread.CurrentUICulture = culture
             Else
-                FIL_FGDataSaveFunction(fn, "FitGain2Data", False)
+                Step5Saved = FIL_FGDataSaveFunction(fn, "FitGain2Data", False)
             End If
         Finally
+            If locked Then Mtx.ReleaseMutex()
             Mtx.Close()
-            Step5Saved = True
         End Try
     End Sub
     Private Sub btnStep2_OFF_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnStep2_OFF.Click,
