@@ -305,6 +305,7 @@ Partial Friend Class FrmFitGain2
     Private Sub FrmFitGain2_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' One bitmap, sized from picStep2_Slider, is shared by all three slider panels. It is
         ' rebuilt on every activation.
+        If PicSliderBitmap IsNot Nothing Then PicSliderBitmap.Dispose()
         PicSliderBitmap = New Bitmap(Me.picStep2_Slider.Width, Me.picStep2_Slider.Height)
         Disp_Slider(PicSliderBitmap)
     End Sub
@@ -379,6 +380,7 @@ Partial Friend Class FrmFitGain2
         If TypeName(pic) = "Bitmap" Then
             Dim bg As Graphics
             bg = Graphics.FromImage(pic)
+            bg.Dispose()
         Else
             Dim bg As Graphics = pic.Graphics
         End If
@@ -463,7 +465,10 @@ Partial Friend Class FrmFitGain2
             gra = (Dev.Graphics)
         End If
 
-        gra.FillPolygon(New SolidBrush(Col), points, System.Drawing.Drawing2D.FillMode.Winding)
+        Using br As New SolidBrush(Col)
+            gra.FillPolygon(br, points, System.Drawing.Drawing2D.FillMode.Winding)
+        End Using
+        If TypeName(Dev) = "Bitmap" Then gra.Dispose()
 
     End Sub
 
@@ -474,7 +479,10 @@ Partial Friend Class FrmFitGain2
         Else
             gra = (Dev.Graphics)
         End If
-        gra.FillRectangle(New SolidBrush(Col), grpX(x), grpY(Y), grpX(xx - x), grpY(yy - Y))
+        Using br As New SolidBrush(Col)
+            gra.FillRectangle(br, grpX(x), grpY(Y), grpX(xx - x), grpY(yy - Y))
+        End Using
+        If TypeName(Dev) = "Bitmap" Then gra.Dispose()
 
     End Sub
 
