@@ -523,7 +523,7 @@ Partial Friend Class FrmFitGain2
 
     End Sub
     Private Function FIL_FGDataSaveFunction(ByRef p_FName As String, ByRef p_DispName As String, ByRef p_EncordChange As Boolean) As Boolean
-        Dim sw As StreamWriterEx
+        Dim sw As StreamWriterEx = Nothing
         Dim RstCnt As Integer
         Dim err_msg As String
         Dim ret_bool As Boolean = False
@@ -668,6 +668,9 @@ Partial Friend Class FrmFitGain2
             ret_bool = True
         Catch ex As Exception
             ret_bool = False
+            If sw IsNot Nothing Then
+                sw.Close()
+            End If
         Finally
             ' Finally runs on every path, including the early Exit Try after the open check, so
             ' the cursor is always restored and the write status is always checked.
