@@ -601,7 +601,10 @@ Friend Class FrmFitGain2Load
 
             Dim wp As WizardPara() = {GLB_FitGain2StartPara}
 
-            MSDA_SendUserParaAndReboot(wp)
+            If MSDA_SendUserParaAndReboot(wp) = False Then
+                MessageBox.Show(rm.GetString("FrmWizard_RebootErrorMsg"), rm.GetString("Welvarex_AmpResetMsgBox_Cap"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Return ret
+            End If
             Call WriteEEPROM()
 
             If GLB_OK = 0 Then 'cancel
@@ -798,7 +801,7 @@ Friend Class FrmFitGain2Load
                 Call SelectModePanel.Monitor(com_state)
                 Exit Select
             Case FGPanelName.SelectActionPanel
-                Call SelectModePanel.Monitor(com_state)
+                Call SelectActionPanel.Monitor(com_state)
                 Exit Select
             Case FGPanelName.DriverReset
                 Call DriveResetMonitor(com_state)
