@@ -513,6 +513,8 @@ Public Class FrmFitGain2Option
 
         If dgvOption.Rows(RowIx).Cells("dgvCKind").Value = m_OptionKindDepthMargin Then
             n_depth = chkbuf
+            ChkCellColorChange(CDec(CDbl(dgvOption.Rows(RowIx).Cells("dgvCRecomm").Value)), CDec(chkbuf), RowIx)
+            Return
 
         Else
             assort = Glb0.GLB_FitGain2Step5Option(Index).Assortment
