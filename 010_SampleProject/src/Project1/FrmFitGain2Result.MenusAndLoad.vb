@@ -243,6 +243,7 @@ Partial Public Class FrmFitGain2Result
                 If GLB_FitGain2Step5Count >= 0 Then
                     Me.dgvStep5.Rows(GLB_FitGain2Step5Count).Cells("dgvCSelect").Value = True
                 End If
+                Call Step5_Send_Click_Sub()
             Else
                 Call Step5_Send_Click_Sub()
             End If
