@@ -722,7 +722,7 @@ Partial Public Class FrmFitGain2Result
         ' Recomputes every limit from the current time and overshoot spinners, rebuilds the result
         ' lists, and then reapplies the current preset.
         For nS5Loop As Integer = 0 To GLB_FitGain2Step5Count - 1
-            For nCLoop As Integer = 0 To 3
+            For nCLoop As Integer = 0 To Math.Min(3, GLB_FitGain2Step5(nS5Loop).Condition.Length - 1)
                 ' The entry is copied out, updated and stored back, so the change reaches the list
                 ' even if the element is a value type.
                 Dim setExtCond As Glb0.Load_FG_EXTCOND = fg_choice_ExtCond(nS5Loop).Datalist(nCLoop)
