@@ -346,10 +346,10 @@ Partial Public Class FrmFitGain2Result
                 If CBool(.Rows(i).Cells("dgvCSelect").Value) = True Then
                     sel_rigidity = CInt(.Rows(i).Cells("dgvCRigidity").Value)
                     sel_mode = CInt(.Rows(i).Cells("dgvCMode").Value)
-                    ' The pattern cell holds the response times the scale; dividing and truncating
+                    ' The pattern cell holds the response times the scale; dividing and rounding
                     ' gives the raw value. Example: scale 0.5 and cell 10 give 20. The message
                     ' multiplies it back.
-                    sel_response = CInt(Math.Truncate(.Rows(i).Cells("dgvCPattern").Value / res_col))
+                    sel_response = CInt(Math.Round(.Rows(i).Cells("dgvCPattern").Value / res_col))
                     Exit For
                 End If
             Next
@@ -485,6 +485,7 @@ Partial Public Class FrmFitGain2Result
 
         ' Notch values are matched by position to the NF/NW/ND parameters above. A parameter with
         ' no matching notch entry throws, is skipped and keeps its old user value.
+        If sel_index < 0 Then Exit Sub
         Dim in_notch As Integer() = CType(fg_result_md.at_list(sel_index).dataNotch.notch.Clone, Integer())
 
         For i As Integer = 0 To SelectedPara.Count - 1
