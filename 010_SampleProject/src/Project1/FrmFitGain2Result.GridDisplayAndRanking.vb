@@ -557,7 +557,7 @@ Partial Public Class FrmFitGain2Result
                 ' With no limit condition (cond 0), RestVal serves as a step and the value is
                 ' snapped to a multiple of it. A zero step leaves the value as measured.
                 If cond = 0 AndAlso val <> 0 Then
-                    dt = val * Math.Round(Math.Floor(dt + val / 2) / val)
+                    dt = val * Math.Floor((dt + val / 2) / val)
                 End If
 
                 ret = True
@@ -635,7 +635,7 @@ Partial Public Class FrmFitGain2Result
                 End Select
 
                 If val <> 0 Then
-                    dt = val * Math.Round(Math.Floor(dt + val / 2) / val)
+                    dt = val * Math.Floor((dt + val / 2) / val)
                 End If
 
                 ret = True
