@@ -491,9 +491,9 @@ Partial Class FrmGadj
     ''' </summary>
     Private Sub dvgParam_2_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dvgParam_2.CellClick
         If e.RowIndex < 0 Then Exit Sub '見出しの場合は処理を抜ける
-        If dvgParam_1.RowCount = 0 Then Exit Sub
-        If dvgParam_1.CurrentCell Is Nothing Then Exit Sub 'セルの選択がない場合は処理を抜ける
-        If dvgParam_1.CurrentCell.RowIndex < 0 Then Exit Sub
+        If dvgParam_2.RowCount = 0 Then Exit Sub
+        If dvgParam_2.CurrentCell Is Nothing Then Exit Sub 'セルの選択がない場合は処理を抜ける
+        If dvgParam_2.CurrentCell.RowIndex < 0 Then Exit Sub
         If StopFlg Then Exit Sub
         If Not LoadFlg Then Exit Sub
 
@@ -511,7 +511,7 @@ Partial Class FrmGadj
 
                     Dim Msg As String
 
-                    Msg = Replace(GLB15.rm.GetString("FrmGadj_Seishin_Set_Kakunin").ToString, "%NO%", dvgParam_1.Rows(e.RowIndex).Cells(0).Value)
+                    Msg = Replace(GLB15.rm.GetString("FrmGadj_Seishin_Set_Kakunin").ToString, "%NO%", dvgParam_2.Rows(e.RowIndex).Cells(0).Value)
                     Msg = Replace(Msg, "%VALUE%", lblShindou.Text)                           '20130510 '振動除去値
 
                     ' Cleared before the confirmation box, so only a resume during the prompt
@@ -550,7 +550,7 @@ Partial Class FrmGadj
 
                     Dim Msg As String
 
-                    Msg = Replace(GLB15.rm.GetString("FrmGadj_Seishin_Clear_Kakunin").ToString, "%NO%", dvgParam_1.Rows(e.RowIndex).Cells(0).Value)
+                    Msg = Replace(GLB15.rm.GetString("FrmGadj_Seishin_Clear_Kakunin").ToString, "%NO%", dvgParam_2.Rows(e.RowIndex).Cells(0).Value)
                     com.ComResume = False
                     Select Case MsgBox(Msg, MsgBoxStyle.OkCancel)
 
