@@ -134,6 +134,8 @@ Partial Friend Class FrmGadj
                 _CmdMode_2.Enabled = True
             End If
         Catch ex As Exception
+            sender.Checked = False
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
