@@ -184,7 +184,7 @@ Partial Friend Class FrmGadj
         '左の起点
         nLeft_Base = -1
         '上の起点（コントロールの８割の高さに配置）
-        nTop_Base = _PnlWaku_1.Top + _PnlWaku_1.Height * 8 / 10
+        nTop_Base = _PnlWaku_1.Height * 8 / 10
         'Barの横幅（コンテナの横幅／枚数）
         nWidth_Base = _PnlWaku_1.Width / monster_kazu - 1
         'Barの高さ（コンテナの1/5高さ）
@@ -336,9 +336,9 @@ Partial Friend Class FrmGadj
         '剛性設定から速度周波数を逆引き
         For i = LBound(GLB_RealtimeAutoTuningGainTable) To UBound(GLB_RealtimeAutoTuningGainTable)
             If GLB_RealtimeAutoTuningGainTable(i).RigiditySetting = txtGousei_value_disp Then
-                ' The table is indexed by the rigidity value, not by i, which relies on the same
-                ' rule; if no entry matches, the label keeps its previous text.
-                lblOutou.Text = Format(GetScalingValue(GLB_RealtimeAutoTuningGainTable(txtGousei_value_disp).SpeedFrequency, (GLB_RealtimeAutoTuningSpeedFormat.Scale)), GLB_RealtimeAutoTuningSpeedFormat.Format)
+                ' The matched entry i supplies the frequency; if no entry matches, the label keeps
+                ' its previous text.
+                lblOutou.Text = Format(GetScalingValue(GLB_RealtimeAutoTuningGainTable(i).SpeedFrequency, (GLB_RealtimeAutoTuningSpeedFormat.Scale)), GLB_RealtimeAutoTuningSpeedFormat.Format)
             End If
         Next i
     End Sub
