@@ -208,11 +208,12 @@ Partial Friend Class FrmGadj
                         If GLB_RealtimeAutoTuningParameter(i).Kind = m_CobKind(j) Then
 
                             '-- ComboBox反映 --
-                            If (GLB_user_data(AsmNo, No) <= GLB_ParaMenu(AsmNo, No).max_data) Then
+                            If (GLB_user_data(AsmNo, No) <= GLB_ParaMenu(AsmNo, No).max_data) _
+                                And (GLB_user_data(AsmNo, No) >= GLB_ParaMenu(AsmNo, No).min_data) Then
                                 ' The combo index is the value less min_data. For example,
-                                ' min_data 1 and a value of 3 select index 2. A value above
-                                ' max_data leaves the selection as it was, but it still counts as
-                                ' shown.
+                                ' min_data 1 and a value of 3 select index 2. A value outside
+                                ' min_data to max_data leaves the selection as it was, but it
+                                ' still counts as shown.
                                 cobParam(j).SelectedIndex = GLB_user_data(AsmNo, No) - GLB_ParaMenu(AsmNo, No).min_data
                             End If
                             bViewFlg = True
