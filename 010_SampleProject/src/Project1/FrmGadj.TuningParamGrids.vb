@@ -69,9 +69,9 @@ Partial Class FrmGadj
                         para.DecimalPlaces = CStr(0)
                     Else
                         para.InputType = Glb0.GLB_ParaMenu(paraAssort, paraNo).InputType
+                        para.IncreaseValue = Glb0.GLB_ParaMenu(paraAssort, paraNo).IncreaseValue
+                        para.DecimalPlaces = Glb0.GLB_ParaMenu(paraAssort, paraNo).DecimalPlaces
                     End If
-                    para.IncreaseValue = Glb0.GLB_ParaMenu(paraAssort, paraNo).IncreaseValue
-                    para.DecimalPlaces = Glb0.GLB_ParaMenu(paraAssort, paraNo).DecimalPlaces
                     para.Unit = Glb0.GLB_ParaMenu(paraAssort, paraNo).Unit
                     Select Case kind
                         Case 0
