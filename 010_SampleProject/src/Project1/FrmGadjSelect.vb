@@ -195,7 +195,7 @@ Friend Class FrmGadjSelect
             Me.Custom_List.Rows(i).Cells(2).ReadOnly = False
             Dim idx As Integer = cal_data_sub(GLB_RealtimeAutoTuningCustomBitDef(i).BitNo, GLB_RealtimeAutoTuningCustomBitDef(i).BitNumber)
             ' The field value is used directly as the index of its choice.
-            If GLB_RealtimeAutoTuningCustomBitDef(i).ComboItems.Length > idx Then
+            If combocell.Items.Count > idx Then
                 Me.Custom_List.Rows(i).Cells(2).Value = GLB_RealtimeAutoTuningCustomBitDef(i).ComboItems(idx)
             Else
                 Me.Custom_List.Rows(i).Cells(2).Value = GLB_RealtimeAutoTuningCustomBitDef(i).ComboItems(0)
