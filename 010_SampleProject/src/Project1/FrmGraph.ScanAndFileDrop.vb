@@ -320,6 +320,7 @@ Partial Friend Class FrmGraph
                             End If
                         End If
                     Else
+                        DefFil.GLB_DEFFIL_WavDatCheckReference = False
                         Exit Sub
                     End If
                     DefFil.GLB_DEFFIL_WavDatCheckReference = False
@@ -349,6 +350,7 @@ Partial Friend Class FrmGraph
                             End If
                         End If
                     Else
+                        DefFil.GLB_DEFFIL_WavDatCheckReference = False
                         Exit Sub
                     End If
                     DefFil.GLB_DEFFIL_WavDatCheckReference = False
@@ -411,7 +413,7 @@ Partial Friend Class FrmGraph
             Exit Sub
         End If
 
-        If e.Data.GetData(DataFormats.FileDrop).Length = 1 Then
+        If e.Data.GetDataPresent(DataFormats.FileDrop) AndAlso e.Data.GetData(DataFormats.FileDrop).Length = 1 Then
             e.Effect = DragDropEffects.All
         Else
             e.Effect = DragDropEffects.None
