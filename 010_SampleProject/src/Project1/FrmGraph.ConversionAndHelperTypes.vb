@@ -85,7 +85,7 @@ Partial Friend Class FrmGraph
                     For k = LBound(GLB_WaveMCRef(l).MesNo) To UBound(GLB_WaveMCRef(l).MesNo)
                         If GLB_GrpMsrItm(i).ShingouNo = GLB_WaveMCRef(l).MesNo(k) Then
                             Dim m As Integer
-                            For m = LBound(WGDAT(k).NamaGraph) To UBound(WGDAT(k).NamaGraph)
+                            For m = LBound(WGDATRef(l, k).NamaGraph) To UBound(WGDATRef(l, k).NamaGraph)
                                 If SCaleOutput = True Then
                                     WGDATRef(l, k).Graph(m) = Round(CInt(WGDATRef(l, k).NamaGraph(m)) * ScaleSize, MidpointRounding.AwayFromZero)
                                 Else
