@@ -187,10 +187,12 @@ Partial Friend Class FrmGraph
 
             'バックグラウンドで呼ばれると複数起動してしまうのでMutex
             Dim mu As New Threading.Mutex(False, Application.ProductName & "USerWGC")
+            Dim owned As Boolean = False
             Try
                 ' If another instance holds the mutex for more than one second, the save is
                 ' skipped. The form is still hidden and its bitmaps are still disposed.
-                If mu.WaitOne(1000, False) Then
+                owned = mu.WaitOne(1000, False)
+                If owned Then
 
                     Dim ii As Short
                     Dim j As Short
@@ -211,6 +213,7 @@ Partial Friend Class FrmGraph
                     End If
                 End If
             Finally
+                If owned Then mu.ReleaseMutex()
                 mu.Close()
             End Try
 
@@ -274,7 +277,7 @@ Partial Friend Class FrmGraph
                         WGD.WGDAT(j).HakeiPrint = False
                         ' The count grows so that it covers item i. For example, a count of 2 at
                         ' i=5 becomes 6.
-                        If GLB_GrpMsrItmCount < i Then
+                        If GLB_GrpMsrItmCount <= i Then
                             GLB_GrpMsrItmCount = i + 1
                         End If
 
@@ -287,7 +290,7 @@ Partial Friend Class FrmGraph
                     For j = LBound(WGD.GLB_WaveMCRef(k).MesNo) To UBound(WGD.GLB_WaveMCRef(k).MesNo)
                         If (WGD.GLB_WaveMCRef(k).MesNo(j) = GLB_GrpMsrItm(i).ShingouNo And WGD.WGDATRef(k, j).DataValid = True) Then
                             WGD.WGDATRef(k, j).HakeiPrint = False
-                            If GLB_GrpMsrItmCount < i Then
+                            If GLB_GrpMsrItmCount <= i Then
                                 GLB_GrpMsrItmCount = i + 1
                             End If
                             Exit For
@@ -399,7 +402,7 @@ Partial Friend Class FrmGraph
                     bol1 = True
 
                     For itm = LBound(Glb0.GLB_GrpMsrItm) To UBound(Glb0.GLB_GrpMsrItm)
-                        If (Glb0.GLB_GrpMsrItm(itm).ShingouNo = WGD.GLB_WaveMCRef(0).MesNo(cnt)) Then
+                        If (Glb0.GLB_GrpMsrItm(itm).ShingouNo = WGD.GLB_WaveMCRef(WGD.GLB_WaveMCRef_LastUseIndex).MesNo(cnt)) Then
                             Call RefDataIsValid(WGD.GLB_WaveMCRef_LastUseIndex, cnt, itm, bol1)
                             WGD.WGDATRef(WGD.GLB_WaveMCRef_LastUseIndex, cnt).ChkDsp = 0
                             Exit For
@@ -503,7 +506,7 @@ Partial Friend Class FrmGraph
     End Sub
 
     Private Sub HScrCur_Scroll_Renamed(ByRef Index As Short, ByVal newScrollValue As Integer)
-        HScrCur_Change(0, Index)
+        HScrCur_Change(Index, newScrollValue)
     End Sub
 
     Private Sub HScrCur_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
