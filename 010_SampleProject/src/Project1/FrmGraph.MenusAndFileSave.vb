@@ -592,6 +592,7 @@ EventExitSub:
                 WGD.GLB_WaveMC_ForCheckReference.Initialize()
                 GLB_DEFFIL_WavDatCheckReference = True                      'GLB_WaveMC_ForCheckReferenceのデータをロードする
                 If Not DefFil.FIL_LoadWaveData(TmpPath) Then
+                    GLB_DEFFIL_WavDatCheckReference = False
                     GoTo EventExitSub                                                                              '指定したファイルを読み込めない場合はキャンセル
                 End If
 
