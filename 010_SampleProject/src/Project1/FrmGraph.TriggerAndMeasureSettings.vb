@@ -252,12 +252,16 @@ Partial Friend Class FrmGraph
         pMeasure_Select = Not SW
 
         For i = 0 To Measuring_Select.RowCount - 1
+            Dim OldFont As System.Drawing.Font = Measuring_Select.Rows(i).Cells(0).Style.Font
             If pMeasure_Select Then
                 Measuring_Select.Rows(i).Cells(0).Style.Font = New System.Drawing.Font(Measuring_Select.Font.FontFamily, Measuring_Select.Font.Size, System.Drawing.FontStyle.Underline)
                 Measuring_Select.Rows(i).Cells(0).Style.ForeColor = System.Drawing.Color.MediumBlue
             Else
                 Measuring_Select.Rows(i).Cells(0).Style.Font = New System.Drawing.Font(Measuring_Select.Font.FontFamily, Measuring_Select.Font.Size, System.Drawing.FontStyle.Regular)
                 Measuring_Select.Rows(i).Cells(0).Style.ForeColor = System.Drawing.Color.Black
+            End If
+            If OldFont IsNot Nothing AndAlso OldFont IsNot Measuring_Select.Font Then
+                OldFont.Dispose()
             End If
         Next
         ' Each time the grid is unlocked, column 0 is locked again so that only the setting
