@@ -188,6 +188,8 @@ Partial Friend Class FrmGraph
                         ' Only whether this is above -1 matters below. It marks that the packed
                         ' word was read.
                         WgdPostn = i
+                    Else
+                        Exit Function
                     End If
                 End If
 
@@ -370,6 +372,14 @@ Partial Friend Class FrmGraph
                 Void = ReadGraph()
 
                 COM_UnLock(4)
+
+                If Void = 0 Then
+                    Panaterm.UpdStat(rm.GetString("CommunicationError").ToString)
+                    Void = MSDA_Lock(0)
+                    pInTransmitting = False
+                    working(False, False)
+                    Exit Sub
+                End If
 
                 If ChkProhibition.Checked = True Then
                     'サンプリング禁止モードチェックあり
