@@ -253,6 +253,10 @@ Partial Friend Class FrmGraph
                 For idx = LBound(WGD.GLB_WaveMCRef(dbg).MesNo) To UBound(WGD.GLB_WaveMCRef(dbg).MesNo)
                     If WGD.GLB_WaveMCRef(dbg).MesNo(idx) = objectIdx And WGD.WGDATRef(dbg, idx).DataValid Then
                         ChangeYRange(WGD.WGDATRef(dbg, idx), objectIdx, WGD.WGDATRef(dbg, idx).RangeIdx, False, False)
+                        If Drawed = False Then
+                            Dataset = WGD.WGDATRef(dbg, idx).RangeMin
+                            DatasetMax = WGD.WGDATRef(dbg, idx).RangeMax
+                        End If
                         Drawed = True
                         If Dataset > WGD.WGDATRef(dbg, idx).RangeMin Then Dataset = WGD.WGDATRef(dbg, idx).RangeMin
                         If DatasetMax < WGD.WGDATRef(dbg, idx).RangeMax Then DatasetMax = WGD.WGDATRef(dbg, idx).RangeMax
@@ -272,6 +276,11 @@ Partial Friend Class FrmGraph
             End If
             VScr(1).Maximum = CType(-Dataset, Int16)
             VScr(1).Minimum = CType(-DatasetMax, Int16)
+            If VScrValue(objectIdx).Value1 > VScr(1).Maximum Then
+                VScrValue(objectIdx).Value1 = VScr(1).Maximum
+            ElseIf VScrValue(objectIdx).Value1 < VScr(1).Minimum Then
+                VScrValue(objectIdx).Value1 = VScr(1).Minimum
+            End If
 
             ' With no selected text, the vertical bars are left unchanged.
             If SelectObject.Text = "" Then Drawed = False
@@ -378,6 +387,7 @@ Partial Friend Class FrmGraph
         Try
 
             AddHandler PRD.pdoc.PrintPage, AddressOf pdoc_PrintPage
+            AddHandler PRD.pdoc.EndPrint, AddressOf pdoc_EndPrint
             PRD.pdoc.DefaultPageSettings.Landscape = False
             fEndPage = False
             PRD.pdoc.Print()
@@ -390,6 +400,7 @@ Partial Friend Class FrmGraph
             MessageBox.Show(ex.Message, GLB15.rm.GetString("WaveFormGraphic").ToString())
         Finally
             RemoveHandler PRD.pdoc.PrintPage, AddressOf pdoc_PrintPage
+            RemoveHandler PRD.pdoc.EndPrint, AddressOf pdoc_EndPrint
         End Try
     End Sub
     Private Sub pdoc_PrintPage(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
