@@ -82,7 +82,7 @@ Partial Friend Class FrmGraph
         Call DefFil.SetMatchFrameType(Glb0.MatchFrameCtrl.WaveFormGraphics, wfgMatchFrame)
       Else
         ' When CheckDiff reports a difference, the snapshots taken above are put back and ExitStat
-        ' is cleared. The function still returns "cond".
+        ' is cleared. The function then returns "cancel".
         If FileName.Contains("\Sumple_") Then
           If DiffReadSmpl.CheckDiff() Then
             '選択サンプリングに読めるデータがない
@@ -100,7 +100,7 @@ Partial Friend Class FrmGraph
           End If
         End If
 
-        OmakaseYomiKomi = Extentions
+        If ExitStat <> 0 Then OmakaseYomiKomi = Extentions
 
       End If
     End If
@@ -423,7 +423,7 @@ Partial Friend Class FrmGraph
     ' returning.
     On Error Resume Next
     Dim rtn As Boolean = False
-    If Me.ActiveControl.Name = "level" Then
+    If Me.ActiveControl IsNot Nothing AndAlso Me.ActiveControl.Name = "level" Then
       rtn = True
     End If
     Call Err.Clear()
