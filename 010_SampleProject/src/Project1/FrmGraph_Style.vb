@@ -562,9 +562,9 @@ Partial Friend Class FrmGraph
         End If
         If RtnVal = True Then
             BName = GLB_Comment(1, 0)
-            Call ShelterParaComment(GLB_Comment_Back, GLB_Comment)
             Sts = True
         End If
+        Call ShelterParaComment(GLB_Comment_Back, GLB_Comment)
         GetFileComment = Sts
 
     End Function
