@@ -235,9 +235,10 @@ Friend Class FrmIchiran
                     layout_Renamed.CurrentCell = layout_Renamed.Item(layout_Renamed.CurrentCell.ColumnIndex, layout_Renamed.CurrentCell.RowIndex - 1)
                 End If
             Case Chr(Keys.Escape)
-                ' This only restores the display. The value is still committed on leaving the
-                ' cell, now equal to the stored one.
+                ' This restores the display and discards the typed text. The value is still
+                ' committed on leaving the cell, now equal to the stored one.
                 layout_Renamed.CurrentCell.Value = CStr(GLB_user_data(PrmNo \ 256, PrmNo Mod 256))
+                EditBuf = ""
         End Select
 
     End Sub
