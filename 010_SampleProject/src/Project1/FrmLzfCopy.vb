@@ -80,6 +80,7 @@ Friend Class FrmLzfCopy
 	End Sub
 	
 	Private Sub FrmLzfCopy_FormClosed(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+		If PVT_Fname <> "" Then PVT_Canceled = False
 		Me.Hide()
 	End Sub
 	
