@@ -27,7 +27,7 @@ Friend Class FrmLzfDataInst
 				End If
 			End If
 			
-			If Not GLB_InstFin.MD_File And Not GLB_InstFin.AD_Folder Then
+			If Not GLB_InstFin.MD_File And Not GLB_InstFin.MD_Folder Then
 				If MakeFolder(GLB_CopyMyDocuPath, PathType.Folder) = False Then
 					Exit Try
 				End If
@@ -208,7 +208,8 @@ Cnt3:
 		
 		'ファイル数		------------
 		Max = -1
-		Do Until GLB_MD_FileListCount = -1
+		Do Until GLB_InstFin.MD_File = True
+			If GLB_MD_FileListCount = -1 Then Exit Do
 			Max = GLB_MD_FileListCount
 			Exit Do
 		Loop
