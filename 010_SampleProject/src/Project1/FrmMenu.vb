@@ -229,15 +229,10 @@ Friend Class FrmMenu
 		Frame1.Text = rm.GetString(ctlName & ".Text", GLB15.culture)
 		ToolTip1.SetToolTip(Frame1, rm.GetString(ctlName & ".ToolTip", GLB15.culture))
 		Dim ii As Integer
-		For ii = 0 To 29
-			' Each slot is tried on its own, so one failing index does not stop the rest of the
-			' buttons.
-			Try
-				ctlName = CmdGo(ii).Name
-				CmdGo(ii).Text = rm.GetString(ctlName & ".Text", GLB15.culture)
-				ToolTip1.SetToolTip(CmdGo(ii), rm.GetString(ctlName & ".ToolTip", GLB15.culture))
-			Catch ex As Exception
-			End Try
+		For ii = 0 To CmdGo.Length - 1
+			ctlName = CmdGo(ii).Name
+			CmdGo(ii).Text = rm.GetString(ctlName & ".Text", GLB15.culture)
+			ToolTip1.SetToolTip(CmdGo(ii), rm.GetString(ctlName & ".ToolTip", GLB15.culture))
 		Next
 		ctlName = Frame2.Name
 		Frame2.Text = rm.GetString(ctlName & ".Text", GLB15.culture)
