@@ -460,6 +460,7 @@ Friend Class FrmMoni
                                      CSng(rm.GetObject("SmallFont").size), _
                                      FontStyle.Regular, _
                                      GraphicsUnit.Point, 128)
+        Dim alarmBrush As New System.Drawing.SolidBrush(Color.DarkBlue)
         Dim i, j As Short
         j = 0
         g.Clear(BackColor)
@@ -468,11 +469,14 @@ Friend Class FrmMoni
             ' and j counts the drawn lines.
             If (GLB_Alart And bit(i)) <> 0 Then
                 g.DrawString(GLB_BitName(10, i), normalFont, _
-                                New System.Drawing.SolidBrush(Color.DarkBlue), _
-                                (VB6.TwipsToPixelsX(0.5)), (VB6.TwipsToPixelsY(j)))
+                                alarmBrush, _
+                                (VB6.TwipsToPixelsX(0.5)), (j * normalFont.Height))
                 j = j + 1
             End If
         Next
+        alarmBrush.Dispose()
+        normalFont.Dispose()
+        g.Dispose()
         Call PicAlart_Update()
 
     End Sub
@@ -485,6 +489,7 @@ Friend Class FrmMoni
                                      CSng(rm.GetObject("SmallFont").size), _
                                      FontStyle.Regular, _
                                      GraphicsUnit.Point, 128)
+        Dim blackBrush As New System.Drawing.SolidBrush(Color.Black)
         Dim GroupPage As Short
         Dim i As Short
 
@@ -504,24 +509,28 @@ Friend Class FrmMoni
             ' Each row is 18 px high with a 6 px top margin, so row 3 is drawn at y = 60.
             If (GLB_InData And bit(GroupPage + i)) Then
                 g.DrawString(InNameH(GroupPage + i), normalFont, _
-                                New System.Drawing.SolidBrush(Color.Black), _
+                                blackBrush, _
                                     12, (i * (12 + 6) + 6))
             Else
                 g.DrawString(InNameL(GroupPage + i), normalFont, _
-                                New System.Drawing.SolidBrush(Color.Black), _
+                                blackBrush, _
                                     12, (i * (12 + 6) + 6))
             End If
 
             If (GLB_OutData And bit(GroupPage + i)) Then
                 g2.DrawString(OutNameH(GroupPage + i), normalFont, _
-                                New System.Drawing.SolidBrush(Color.Black), _
+                                blackBrush, _
                                     12, (i * (12 + 6) + 6))
             Else
                 g2.DrawString(OutNameL(GroupPage + i), normalFont, _
-                                New System.Drawing.SolidBrush(Color.Black), _
+                                blackBrush, _
                                     12, (i * (12 + 6) + 6))
             End If
         Next i
+        blackBrush.Dispose()
+        normalFont.Dispose()
+        g.Dispose()
+        g2.Dispose()
         Call Picture1_Update()
         Call Picture2_Update()
 
@@ -535,6 +544,7 @@ Friend Class FrmMoni
                                      FontStyle.Regular, _
                                      GraphicsUnit.Point, 128)
 
+        Dim statBrush As New System.Drawing.SolidBrush(Color.Black)
         Dim i, j As Short
         g.Clear(BackColor)
         For i = 0 To 15
@@ -542,15 +552,18 @@ Friend Class FrmMoni
             ' is 19 px with a 7 px margin.
             If (GLB_AbsoStat And bit(j)) Then
                 g.DrawString(GLB_AbsoNameH(j), normalFont, _
-                                New System.Drawing.SolidBrush(Color.Black), _
+                                statBrush, _
                                     12, (i * (12 + 7) + 7))
             Else
                 g.DrawString(GLB_AbsoNameL(j), normalFont, _
-                                New System.Drawing.SolidBrush(Color.Black), _
+                                statBrush, _
                                     12, (i * (12 + 7) + 7))
             End If
             j = j + 1
         Next
+        statBrush.Dispose()
+        normalFont.Dispose()
+        g.Dispose()
         Call PicAbsoStat_Update()
 
     End Sub
