@@ -336,10 +336,10 @@ GetData2Exit:
             End With
             Windows.Forms.Cursor.Current = Windows.Forms.Cursors.WaitCursor
             GetItem = GetDiscernment(r)
-            If Err.Number <> 0 Then GoTo LableExit
+            If Err.Number <> 0 Then GoTo CsvGetDataExit
             If GetItem <> m_MonFileIndex Then
                 ' Jumping out of the Try still runs Finally, so the reader is closed.
-                GoTo LableExit
+                GoTo CsvGetDataExit
             End If
 
             ' Defaults are set before reading, so a file without a MONITOR SELECTION block still
