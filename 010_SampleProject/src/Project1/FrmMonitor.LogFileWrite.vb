@@ -288,13 +288,13 @@ Partial Friend Class FrmMonitor
 		'エンコーダ種類追加
 		If GlbVer.GLB_DefEncName <> "" Then
 			line = "#" & GlbVer.GLB_DefEncName & "(" & GlbVer.GLB_DefEncPpr & ")"
-		End If
 		procCount = CInt(ItemCount - 1)
 		If procCount <= 0 Then
 			procCount = 0
 		End If
 		'書き込み
 		sw.PrintLine(line & "".PadRight(procCount, ","))
+		End If
 		
 		'2023/09/08 計装スケール
 		If GlbVer.GLB_DefScaleEnabled = True Then
@@ -567,7 +567,7 @@ NextIndex:
 		idx = NoFrom - 1
 		sw = FIL_OpenCsv(idx, m_DateCount)
 		' Exit Function leaves the result False.
-		If uty.UTY_ErrBox(rm.GetString("FrmMonitor_FrmMonitor_SaveDataFileModel_Open").ToString) <> 0 Then Exit Function
+		If uty.UTY_ErrBox(rm.GetString("FrmMonitor_FrmMonitor_SaveDataFileModel_Open").ToString) <> 0 Then Call FIL_CloseCsv(sw, m_DateCount) : Exit Function
 		
 		Cursor.Current = Cursors.WaitCursor
 		
@@ -575,7 +575,7 @@ NextIndex:
 		Call FIL_PutCsv(sw, p_DispName, NoFrom, NoTo, True, m_DateCount)
 		
 		Cursor.Current = Cursors.Default
-		If uty.UTY_ErrBox(rm.GetString("FrmMonitor_FrmMonitor_SaveDataFileModel_Write").ToString) <> 0 Then Exit Function
+		If uty.UTY_ErrBox(rm.GetString("FrmMonitor_FrmMonitor_SaveDataFileModel_Write").ToString) <> 0 Then Call FIL_CloseCsv(sw, m_DateCount) : Exit Function
 		
 		SaveDataFileModel = True
 	End Function
