@@ -155,9 +155,9 @@ Partial Friend Class FrmMonitor
                 For i2 As Integer = 0 To GLB_PinAssign.Length - 1
                     Select Case GLB_PinAssign(i2).CommunicationKind
                         Case m_InpCode1
-                            GridDataDI(iMaxGridCount).Initialize()       'セットPinNo の初期化
                             If GLB_PinAssign(i2).NoSetFlg Then
                             Else
+                                GridDataDI(iMaxGridCount).Initialize()       'セットPinNo の初期化
                                 With GridDataDI(iMaxGridCount)
                                     .PinNo = GLB_PinAssign(i2).PinNo
                                     .DispPinNo = GLB_PinAssign(i2).DispPinNo
@@ -191,9 +191,9 @@ Partial Friend Class FrmMonitor
             For i2 As Integer = 0 To GLB_CN8_PinAssign.Length - 1
                 Select Case GLB_CN8_PinAssign(i2).CommunicationKind
                     Case m_InpCode1
-                        GridDataDI(iMaxGridCount).Initialize()       'セットPinNo の初期化
                         If GLB_CN8_PinAssign(i2).NoSetFlg Then
                         Else
+                            GridDataDI(iMaxGridCount).Initialize()       'セットPinNo の初期化
                             With GridDataDI(iMaxGridCount)
                                 .PinNo = GLB_CN8_PinAssign(i2).PinNo
                                 .DispPinNo = GLB_CN8_PinAssign(i2).DispPinNo
