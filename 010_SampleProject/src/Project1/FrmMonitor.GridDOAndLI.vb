@@ -120,11 +120,10 @@ Partial Friend Class FrmMonitor
                         For i = 0 To pinLength
                             s = Glb0.GLB_PinAssign_Press(i).CommunicationKind
                             If s = m_ExpCode1 Then
-                                ' The slot is reset before the NoSetFlg test, but w_Data advances
-                                ' only for set pins. An unset pin's reset slot is therefore
-                                ' overwritten by the next set pin.
-                                GridDataDO(w_Data).Initialize()
+                                ' The slot is reset only for set pins, and w_Data advances only
+                                ' for set pins.
                                 If Not Glb0.GLB_PinAssign_Press(i).NoSetFlg Then
+                                    GridDataDO(w_Data).Initialize()
                                     With GridDataDO(w_Data)
                                         .PinNo = Glb0.GLB_PinAssign_Press(i).PinNo
                                         .DispPinNo = Glb0.GLB_PinAssign_Press(i).DispPinNo
@@ -157,8 +156,8 @@ Partial Friend Class FrmMonitor
                         For i = 0 To pinLength
                             s = Glb0.GLB_PinAssign(i).CommunicationKind
                             If s = m_ExpCode1 Then
-                                GridDataDO(w_Data).Initialize()
                                 If Not Glb0.GLB_PinAssign(i).NoSetFlg Then
+                                    GridDataDO(w_Data).Initialize()
                                     With GridDataDO(w_Data)
                                         .PinNo = Glb0.GLB_PinAssign(i).PinNo
                                         .DispPinNo = Glb0.GLB_PinAssign(i).DispPinNo
@@ -191,8 +190,8 @@ Partial Friend Class FrmMonitor
                 For i = 0 To Glb0.GLB_CN8_PinAssign.Length - 1
                     Dim strKind As String = Glb0.GLB_CN8_PinAssign(i).CommunicationKind
                     If strKind = m_ExpCode1 Then
-                        GridDataDO(w_Data).Initialize()
                         If Not Glb0.GLB_CN8_PinAssign(i).NoSetFlg Then
+                            GridDataDO(w_Data).Initialize()
                             With GridDataDO(w_Data)
                                 .PinNo = Glb0.GLB_CN8_PinAssign(i).PinNo
                                 .DispPinNo = Glb0.GLB_CN8_PinAssign(i).DispPinNo
@@ -460,7 +459,7 @@ ExitProc:
                         dvgInpDataLI.Width = j + 22
                     Else
                         With dvgInpDataLI
-                            If w_DataCount > cc OrElse w_DataCount < cc Then
+                            If w_DataCount <> .RowCount Then
                                 .RowCount = w_DataCount
                             End If
                         End With
@@ -572,10 +571,10 @@ ExitProc:
                 ' or the index runs past the array and the method returns False.
                 For i = 0 To Glb0.GLB_LogicalSignal.Length - 1
                     If Glb0.GLB_LogicalSignal(i).CommunicationKind = m_InpCode4 Then
-                        ' Reset happens before the NoSetFlg test; unset entries do not advance
-                        ' w_Data, so the next set entry reuses the slot.
-                        GridDataLI(w_Data).Initialize()
+                        ' Reset happens only for set entries; unset entries do not advance
+                        ' w_Data.
                         If Not Glb0.GLB_LogicalSignal(i).NoSetFlg Then
+                            GridDataLI(w_Data).Initialize()
                             With GridDataLI(w_Data)
                                 ' Unlike DO rows, LI rows do not copy DispPinNo, DispSetPinNo,
                                 ' AssignConnector or the Value fields.
