@@ -50,8 +50,8 @@ Partial Friend Class FrmMonitor
 
             For i As Integer = 0 To Glb0.GLB_ExtSignalCount - 1
                 If Glb0.GLB_ExtSignal(i).CommunicationKind = m_InpCode4 Then
-                    GridDataEI(j).Initialize() 'クラスの初期化
                     If Not Glb0.GLB_ExtSignal(i).NoSetFlg Then
+                        GridDataEI(j).Initialize() 'クラスの初期化
                         GridDataEI(j).PinNo = Glb0.GLB_ExtSignal(i).PinNo
                         GridDataEI(j).NoSetFlg = Glb0.GLB_ExtSignal(i).NoSetFlg
                         GridDataEI(j).CommunicationKind = Glb0.GLB_ExtSignal(i).CommunicationKind
@@ -104,7 +104,7 @@ Partial Friend Class FrmMonitor
                     ' and a bit in it. Pins 1 to 8 use value 34, bits 0 to 7; pins 9 to 16 use
                     ' value 35, and so on. A multiple of 8 stays in the lower value at bit 7. For
                     ' example, pin 9 reads value 35 bit 0, and pin 8 reads value 34 bit 7. Pin
-                    ' numbers 64 and above reach Case Else and always show as off.
+                    ' numbers above 64 always show as off.
                     Select Case .Cells("dvgCIPinNoLI").Value \ 8 'インデックス
                         Case 0
                             kihon = Glb0.GLB_Amplifier(34).Value
@@ -149,6 +149,10 @@ Partial Friend Class FrmMonitor
                                 kihon = Glb0.GLB_Amplifier(41).Value
                             Else
                                 kihon = Glb0.GLB_Amplifier(40).Value
+                            End If
+                        Case 8
+                            If .Cells("dvgCIPinNoLI").Value Mod 8 = 0 Then
+                                kihon = Glb0.GLB_Amplifier(41).Value
                             End If
                         Case Else
                             kihon = 0
@@ -249,7 +253,7 @@ Partial Friend Class FrmMonitor
 
             ' GridDataLO can still hold the previous call's entries here. GetGridLODataObject
             ' exits without touching it when no logical output is set.
-            If GridDataLO IsNot Nothing AndAlso GridDataLO(i).PinNo >= 0 Then
+            If RtnVal AndAlso GridDataLO IsNot Nothing AndAlso GridDataLO(i).PinNo >= 0 Then
 
                 'ピン数取得
 
@@ -509,8 +513,8 @@ Partial Friend Class FrmMonitor
 
             For i As Integer = 0 To Glb0.GLB_ExtSignalCount - 1
                 If Glb0.GLB_ExtSignal(i).CommunicationKind = m_ExpCode4 Then
-                    GridDataEO(j).Initialize() 'クラスの初期化
                     If Glb0.GLB_ExtSignal(i).NoSetFlg = False Then
+                        GridDataEO(j).Initialize() 'クラスの初期化
                         GridDataEO(j).PinNo = Glb0.GLB_ExtSignal(i).PinNo
                         GridDataEO(j).NoSetFlg = Glb0.GLB_ExtSignal(i).NoSetFlg
                         GridDataEO(j).CommunicationKind = Glb0.GLB_ExtSignal(i).CommunicationKind
@@ -609,6 +613,10 @@ Partial Friend Class FrmMonitor
                                 KIHON = Glb0.GLB_Amplifier(41).Value
                             Else
                                 KIHON = Glb0.GLB_Amplifier(40).Value
+                            End If
+                        Case 8
+                            If .Cells("dvgCIPinNoLO").Value Mod 8 = 0 Then
+                                KIHON = Glb0.GLB_Amplifier(41).Value
                             End If
                         Case Else
                             KIHON = 0
