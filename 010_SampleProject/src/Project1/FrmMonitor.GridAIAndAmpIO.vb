@@ -168,7 +168,7 @@ Partial Friend Class FrmMonitor
                     dvgInpDataAI.Width = DgvWidth + 22
                 Else
                     With dvgInpDataAI
-                        If GridDataAI.Length > Point OrElse GridDataAI.Length < Point Then .RowCount = GridDataAI.Length
+                        If .RowCount <> GridDataAI.Length Then .RowCount = GridDataAI.Length
                     End With
                 End If
 
@@ -465,7 +465,7 @@ Partial Friend Class FrmMonitor
                         dvgVoltagePI.Width = DgvWidth + 22
                     Else
                         With dvgVoltagePI
-                            If GridDataCommandment.Length > Point OrElse GridDataCommandment.Length < Point Then .RowCount = GridDataCommandment.Length
+                            If .RowCount <> GridDataCommandment.Length Then .RowCount = GridDataCommandment.Length
                         End With
                     End If
 
