@@ -132,6 +132,9 @@ Partial Friend Class FrmMonitor
                             End If
                         End If
 
+                        If TimeNo <= 0 Then
+                            Return
+                        End If
                         TcmdPlay.Checked = True
                         ChangeTcmdPlay(eTcmdPlayIcon.Teishi)
                         m_ReturnStartFlg = True
