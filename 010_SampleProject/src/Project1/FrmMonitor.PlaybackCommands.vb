@@ -109,9 +109,10 @@ Partial Friend Class FrmMonitor
                             KugiriFonamew = DirFNamew.Length
                             If Strings.Left(Strings.Right(DirFNamew, 9), 1) = "-" And _
                             IsNumeric(Strings.Left(Strings.Right(DirFNamew, 8), 3)) Then
-                                file_name = Strings.Left(file_name, KugiriFonamew - (KugiriFonamew - KugiriFleftcntw + 3 + 2)) + ".mon5"
+                                file_name = Strings.Left(file_name, KugiriFonamew - (KugiriFonamew - KugiriFleftcntw + 3 + 1)) + ".mon5"
+                                KugiriFleftcntw = file_name.ToUpper.IndexOf(".MON5")
                             End If
-                            If Strings.Left(fLogDirectory(fi), KugiriFonamew - (fOname - Fleftcnt + 3 + 2)) = Strings.Left(file_name, KugiriFleftcntw - 1) Then
+                            If Strings.Left(fLogDirectory(fi), fOname - (fOname - Fleftcnt + 3 + 2)) = Strings.Left(file_name, KugiriFleftcntw - 1) Then
 
                                 'ファイルが存在する。その状態で上書きをたらsecはい
 
@@ -222,8 +223,7 @@ Partial Friend Class FrmMonitor
                 Dim LowHexValue As Long = 0
                 ' Pin numbers 1 to 8 read register 26, 9 to 16 read register 27, and so on up to
                 ' 32. A multiple of 8 stays in the lower register. For example, pin 8 reads
-                ' register 26 and pin 9 reads register 27. Pin numbers of 56 and above fall to
-                ' Case Else and read as low.
+                ' register 26 and pin 9 reads register 27. Pin numbers above 56 read as low.
                 Select Case CheckBitNo \ 8
                     Case 0
                         LowHexValue = GLB_Amplifier(26).Value
@@ -262,6 +262,12 @@ Partial Friend Class FrmMonitor
                             LowHexValue = GLB_Amplifier(32).Value
                         Else
                             LowHexValue = GLB_Amplifier(31).Value
+                        End If
+                    Case 7
+                        If CheckBitNo Mod 8 > 0 Then
+                            LowHexValue = 0
+                        Else
+                            LowHexValue = GLB_Amplifier(32).Value
                         End If
                     Case Else
                         LowHexValue = 0
@@ -381,7 +387,7 @@ Partial Friend Class FrmMonitor
                     Dim fLogDirectory As String() = System.IO.Directory.GetFiles(file_name.Remove(fLast))
 
                     '一番目のカッコ
-                    If file_name.ToUpper.IndexOf(".MON5") = 0 Then
+                    If file_name.ToUpper.IndexOf(".MON5") = -1 Then
                         MsgBox(rm.GetString("FrmMonitor_FrmMonitor_FileKindNG").ToString)
                         TcmdPlay.Checked = False
                         Exit Function
