@@ -22,7 +22,7 @@ Partial Friend Class FrmMonitor
         '　　　　　：False      -> 異常
         '******************************************************************************
 
-        Dim sw As StreamWriterEx
+        Dim sw As StreamWriterEx = Nothing
         ' The file lives under the application-data ini folder with the .moc5 extension.
         Dim strFile As String = "ini\" & p_FName & ".moc5"
         Dim strFullPath As String = uty.UTY_AppDataFullPath(strFile).ToString
@@ -55,6 +55,7 @@ Partial Friend Class FrmMonitor
             '*** クローズ ***
             Call FIL_CloseCsv(sw, 0, 5)
             Call FIL_CloseCsv(sw, 1, 13)
+            sw = Nothing
 
             'Csvファイル書込失敗
             strErr = rm.GetString("CSVFIL_CSVFIL_Assign_SaveData_Write").ToString()
@@ -65,6 +66,10 @@ Partial Friend Class FrmMonitor
             FIL_SaveAssignDataFile = True
         Catch ex As Exception
             FIL_SaveAssignDataFile = False
+            If sw IsNot Nothing Then
+                Call FIL_CloseCsv(sw, 1, 13)
+                sw = Nothing
+            End If
         Finally
             Cursor.Current = Cursors.Default
             strErr = rm.GetString("CSVFIL_CSVFIL_Assign_SaveData_Write").ToString()
