@@ -470,6 +470,8 @@ Partial Friend Class FrmMonitor
                     PlaySetStopFlg = buf_PlaySetStopFlg
                 End If
             End If
+
+            StopFlg = False
         End If
 
     End Sub
