@@ -108,9 +108,9 @@ Partial Friend Class FrmMonitor
             Case "m_SetData3"
                 Return m_SetData3_Redim + 1
             Case "m_HighLow"
-                ' The count scales the bound by 57. For example, a recorded bound of 2 gives 2 *
-                ' 57 + 1 = 115.
-                Return m_HighLow_Redim * 57 + 1
+                ' The count is 57 rows times the recorded bound plus one, so callers get the last
+                ' column as count \ 57 - 1. For example, a recorded bound of 2 gives 57 * 3 = 171.
+                Return (m_HighLow_Redim + 1) * 57
             Case "m_GetData1HighLow"
                 Return m_GetData1HighLow_Redim + 1
             Case "m_GetData2HighLow"
