@@ -336,6 +336,7 @@ Partial Friend Class FrmMonitor
         muAps = New System.Threading.Mutex(False, Application.ProductName & "USerWGC")
         Try
             If muAps.WaitOne(1000, False) Then
+                Try
                 ' When the resource encoding is not UTF-16, the UI culture is set to en-US just
                 ' for the save and True is passed. Afterwards the culture is set back to the value
                 ' held in culture.
@@ -347,6 +348,9 @@ Partial Friend Class FrmMonitor
                     FIL_SaveAssignDataFile(m_UsrFileName, m_MonFileIndex, False)
                 End If
 
+                Finally
+                    muAps.ReleaseMutex()
+                End Try
             End If
         Finally
             muAps.Close()
