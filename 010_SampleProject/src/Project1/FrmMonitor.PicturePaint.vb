@@ -110,7 +110,7 @@ Partial Friend Class FrmMonitor
                     End If
                     '■Highは15単位の幅にする
                     m_Data1Width = 0
-                    ' Only tested for > 0 below, so a pin with no samples draws nothing.
+                    ' Compared with the first visible offset below, so a pin with no visible samples draws nothing.
                     m_Data1BasePointX = m_Data1Count * m_WidthBasePoint
                     m_BasePoint = 30
                     m_HeightPoint = m_HeightData1Point_L
@@ -162,7 +162,7 @@ Partial Friend Class FrmMonitor
 
             Dim OldTime As Integer = -1
 
-            If m_Data1BasePointX > 0 Then
+            If m_Data1BasePointX > i11 Then
                 '■無条件(前移動)で書く
 
                 'ON書き
@@ -352,7 +352,7 @@ Partial Friend Class FrmMonitor
                             m_Data1BasePointX = m_Data1BasePointX - m_WidthUpPoint
                             VerticalLinePaint(picgraph, m_HeightPoint, m_Data1Width)
                             picgraph.DrawString(i * 10 + m_StartPlotNo, m_ScaleFont, Brushes.Black, m_Data1Width + 2, 0)
-                        Loop While i <> WidthDataList \ 10
+                        Loop While i > WidthDataList \ 10
 
                         '一番最後
                         Dim WorkData() As GridHighLow
