@@ -264,6 +264,10 @@ Partial Friend Class FrmMonitor
                                             Else
                                                 wB = GLB_Amplifier(31).Value
                                             End If
+                                        Case 7
+                                            If CDbl(wString) Mod 8 = 0 Then
+                                                wB = GLB_Amplifier(32).Value
+                                            End If
                                         Case Else
                                             wB = 0
                                     End Select
@@ -306,12 +310,31 @@ Partial Friend Class FrmMonitor
                                     ' margin is one more when the level itself changed, because
                                     ' that change accounts for one transition.
                                     w_Count = 0
-                                    If m_Data1Count - 1 <= GetDummyArrayUbound("m_GetData1HighLow") Then
+                                    Dim wHasPrev As Boolean = False
+                                    Dim wPrevHorL As Integer = 0
+                                    Select Case j
+                                        Case 0
+                                            If m_Data1Count > 0 AndAlso m_Data1Count - 1 <= GetDummyArrayUbound("m_GetData1HighLow") Then
+                                                wHasPrev = True
+                                                wPrevHorL = m_GetData1HighLow(CInt(m_Data1Count - 1)).HorL
+                                            End If
+                                        Case 1
+                                            If m_Data2Count > 0 AndAlso m_Data2Count - 1 <= GetDummyArrayUbound("m_GetData2HighLow") Then
+                                                wHasPrev = True
+                                                wPrevHorL = m_GetData2HighLow(CInt(m_Data2Count - 1)).HorL
+                                            End If
+                                        Case 2
+                                            If m_Data3Count > 0 AndAlso m_Data3Count - 1 <= GetDummyArrayUbound("m_GetData3HighLow") Then
+                                                wHasPrev = True
+                                                wPrevHorL = m_GetData3HighLow(CInt(m_Data3Count - 1)).HorL
+                                            End If
+                                    End Select
+                                    If Not wHasPrev Then
                                         If wGridCount + 1 < IntervalCount Then
                                             w_Count = 2
                                         End If
                                     Else
-                                        If w_HighLow <> m_GetData1HighLow(CInt(m_Data1Count - 1)).HorL Then
+                                        If w_HighLow <> wPrevHorL Then
                                             If wGridCount + 1 < IntervalCount Then
                                                 w_Count = 2
                                             End If
