@@ -164,7 +164,7 @@ Partial Friend Class FrmMonitor
             tmrRefresh.Enabled = False
             'No.253 ﾄﾗﾌﾞﾙ№066対処 その4 ADDSTRT
             If Me.Picture1.Image Is Nothing = False Then
-                Me.picgraph.DrawImage(Me.Picture1.Image, Me.Picture1.Width, Me.Picture1.Height)
+                Me.picgraph.DrawImage(Me.Picture1.Image, 0, 0)
                 SubPicture1_Paint(Me.Picture1, Me.picgraph)
                 fDelayMon = False
             End If
@@ -400,8 +400,9 @@ Partial Friend Class FrmMonitor
                             ' Pins are packed eight to an entry from GLB_Amplifier(26) up, counted
                             ' from 1. Pin n uses entry 26 + (n - 1) \ 8 and bit (n - 1) Mod 8. For
                             ' example pin 10 gives quotient 1 and remainder 2, so entry 27, bit 1.
-                            ' Pin 8 gives remainder 0, so entry 26, bit 7. From pin 56 the
-                            ' quotient is 7, so the level always reads as 0.
+                            ' Pin 8 gives remainder 0, so entry 26, bit 7. Pin 56 gives
+                            ' quotient 7 and remainder 0, so entry 32, bit 7. Past pin 56 the
+                            ' level always reads as 0.
                             Select Case GetUsePinNo \ 8
                                 Case 0
                                     inpInput = GLB_Amplifier(26).Value
@@ -440,6 +441,10 @@ Partial Friend Class FrmMonitor
                                         inpInput = GLB_Amplifier(32).Value
                                     Else
                                         inpInput = GLB_Amplifier(31).Value
+                                    End If
+                                Case 7
+                                    If GetUsePinNo Mod 8 = 0 Then
+                                        inpInput = GLB_Amplifier(32).Value
                                     End If
                                 Case Else
                                     inpInput = 0
@@ -737,6 +742,7 @@ Partial Friend Class FrmMonitor
                 End Select
             End If
         Catch ex As Exception
+            MsgBox(rm.GetString("FrmMonitor_FrmMonitor_SendAmpIOSeparation_Err_Anything").ToString, , rm.GetString("FrmMonitor_FrmMonitor_SendAmpIOSeparation_Err_Title").ToString)
         End Try
     End Sub
 
@@ -767,11 +773,12 @@ Partial Friend Class FrmMonitor
     'を可能とする
     '================================================================
     Private Sub dvgPinData_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles dvgPinData.EditingControlShowing
-        ' This applies only to the combo in column dvgCPin. A handler is attached each time such
-        ' an editor is shown.
+        ' This applies only to the combo in column dvgCPin. Any earlier handler is removed before
+        ' one is attached, so the editor carries a single handler.
         If TypeOf e.Control Is DataGridViewComboBoxEditingControl AndAlso CType(sender, DataGridView).CurrentCell.OwningColumn.Name = "dvgCPin" Then
             dvgPinDataShingouNameComboBox = CType(e.Control, DataGridViewComboBoxEditingControl)
 
+            RemoveHandler dvgPinDataShingouNameComboBox.SelectedIndexChanged, AddressOf dvgPinDataShingouNameComboBox_SelectedIndexChanged
             AddHandler dvgPinDataShingouNameComboBox.SelectedIndexChanged, AddressOf dvgPinDataShingouNameComboBox_SelectedIndexChanged
         End If
     End Sub
