@@ -427,8 +427,8 @@ l999:
             End If
         End Try
 
-        Cursor.Current = Cursors.Default
 l999:
+        Cursor.Current = Cursors.Default
     End Function
 
 End Class
