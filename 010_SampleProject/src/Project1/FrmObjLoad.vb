@@ -66,6 +66,7 @@ Friend Class FrmObjLoad
 
         Catch ex As Exception
             LoadOk = False
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, rm.GetString("ReadError"))
         Finally
             If Not ret Then Me.Enabled = True
         End Try
@@ -209,8 +210,9 @@ Friend Class FrmObjLoad
             End If
         Catch ex As Exception
 
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, rm.GetString("ReadError"))
         Finally
-            ' Runs on every exit path, including swallowed exceptions.
+            ' Runs on every exit path, including caught exceptions.
             If OptDrv_Enabled Or ret = False Then
                 GLB_CpuVer = verBak.Clone()
                 GLB_CpuVerExt = verExtBak.Clone()
