@@ -191,8 +191,10 @@ Friend Class FrmObjectMonitor
 
         '抽出リスト処理
         Dim UserMutex As New Threading.Mutex(False, Application.ProductName & "USerODS")
+        Dim userOwned As Boolean = False
         Try
-            If UserMutex.WaitOne(1000, False) Then
+            userOwned = UserMutex.WaitOne(1000, False)
+            If userOwned Then
                 Dim userExt As String = m_UserExtractionFile
                 If My.Computer.FileSystem.FileExists(userExt) Then
                     If DefFil.FIL_LoadExtraction(userExt) Then
@@ -203,6 +205,7 @@ Friend Class FrmObjectMonitor
                 End If
             End If
         Finally
+            If userOwned Then UserMutex.ReleaseMutex()
             UserMutex.Close()
         End Try
         TimScrCap.Enabled = False
@@ -611,10 +614,12 @@ PhaseChk:
                 outList(0) = dpFile
                 outList(1) = dvgData.Columns("dvgCMain").HeaderText + "," + dvgData.Columns("dvgCSub").HeaderText + "," + dvgData.Columns("dvgCName").HeaderText + "," + dvgData.Columns("dvgCValue").HeaderText + "," + dvgData.Columns("dvgCAssort").HeaderText + "," + dvgData.Columns("dvgCNo").HeaderText
                 Dim EmlMutex As New Threading.Mutex(False, Application.ProductName & "USerPRC")
+                Dim emlOwned As Boolean = False
                 Try
                     ' The save is skipped silently if another copy of the application holds the
                     ' mutex for more than one second.
-                    If EmlMutex.WaitOne(1000, False) Then
+                    emlOwned = EmlMutex.WaitOne(1000, False)
+                    If emlOwned Then
                         If rm.GetString("EncordName").ToString <> "UTF-16" Then
                             ' When the resources are not UTF-16, the save runs under the en-US UI
                             ' culture, which is set back to the application culture right after.
@@ -626,6 +631,7 @@ PhaseChk:
                         End If
                     End If
                 Finally
+                    If emlOwned Then EmlMutex.ReleaseMutex()
                     EmlMutex.Close()
                 End Try
             End If
@@ -737,10 +743,12 @@ PhaseChk:
         SetExtractionObj("Write")
 
         Dim UserODSMutex As New Threading.Mutex(False, Application.ProductName & "USerWGC")
+        Dim odsOwned As Boolean = False
         ' The radix index (0 Bin, 1 Dec, 2 Hex) is handed to FrmOdsEEP.
         Dim WriValue As Integer = TSCmbExchg.SelectedIndex    'DEC,HEXの表示をDEC or HEXで記憶
         Try
-            If UserODSMutex.WaitOne(1000, False) Then
+            odsOwned = UserODSMutex.WaitOne(1000, False)
+            If odsOwned Then
                 If rm.GetString("EncordName").ToString <> "UTF-16" Then
                     Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en-US", False)
                     DefFil.FIL_SaveExtraction(m_UserExtractionFile, "ObjectData", True)
@@ -750,6 +758,7 @@ PhaseChk:
                 End If
             End If
         Finally
+            If odsOwned Then UserODSMutex.ReleaseMutex()
             UserODSMutex.Close()
         End Try
         Dim OE1 As New FrmOdsEEP
@@ -2619,7 +2628,7 @@ PhaseChk:
             Exit Sub
         End If
         ' Exactly one dropped file is accepted.
-        If e.Data.GetData(DataFormats.FileDrop).Length = 1 Then
+        If e.Data.GetDataPresent(DataFormats.FileDrop) AndAlso e.Data.GetData(DataFormats.FileDrop).Length = 1 Then
             e.Effect = DragDropEffects.All
         Else
             e.Effect = DragDropEffects.None
@@ -2685,6 +2694,7 @@ PhaseChk:
             'オンライン時にファイルを開いても、元データに戻さず表示されるため、失敗した時のみ下記の確認を行う
 
         Catch ex As Exception
+            MsgBox(rm.GetString("ReadingFailed").ToString, 0 + 0, rm.GetString("ReadError"))
         Finally
             '取得した初期化バージョンを戻す
             If fOnline = True Or resultRead = False Then
