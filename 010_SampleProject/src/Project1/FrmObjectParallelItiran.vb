@@ -222,6 +222,7 @@ Friend Class FrmObjectParallelItiran
 			ReDim GridData(0)
 			CmdSave.Enabled = False
         Else
+            CmdSave.Enabled = True
             ' Slot 0 is reserved for the header. Slots 1..n hold the rows, so 3 differences give
             ' SaveStrList(0 To 3).
             ReDim SaveStrList(0 To gGridDataMax + 1)
@@ -430,16 +431,20 @@ Friend Class FrmObjectParallelItiran
         Dim m As New System.Threading.Mutex(False, Application.ProductName & "USerPRC")
         Try
             If m.WaitOne(1000, False) Then
-                'CSVファイル出力
-                If rm.GetString("EncordName").ToString <> "UTF-16" Then
-                    ' When the encoding is not UTF-16, the write runs under the en-US UI culture,
-                    ' and `culture` is restored after it.
-                    Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en-US", False)
-                    DefFil.FIL_SaveStringList(FName, m_ParaCompareIndex, Save1, SaveStrList)
-                    Threading.Thread.CurrentThread.CurrentUICulture = culture
-                Else
-                    DefFil.FIL_SaveStringList(FName, m_ParaCompareIndex, Save1, SaveStrList)
-                End If
+                Try
+                    'CSVファイル出力
+                    If rm.GetString("EncordName").ToString <> "UTF-16" Then
+                        ' When the encoding is not UTF-16, the write runs under the en-US UI culture,
+                        ' and `culture` is restored after it.
+                        Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en-US", False)
+                        DefFil.FIL_SaveStringList(FName, m_ParaCompareIndex, Save1, SaveStrList)
+                        Threading.Thread.CurrentThread.CurrentUICulture = culture
+                    Else
+                        DefFil.FIL_SaveStringList(FName, m_ParaCompareIndex, Save1, SaveStrList)
+                    End If
+                Finally
+                    m.ReleaseMutex()
+                End Try
             End If
         Finally
             m.Close()
@@ -495,7 +500,7 @@ Friend Class FrmObjectParallelItiran
             FName = files(0)
 
             '拡張子のチェック
-            If System.IO.Path.GetExtension(FName) <> ".csv" Then
+            If System.IO.Path.GetExtension(FName).ToLower <> ".csv" Then
                 MsgBox(rm.GetString("DEFFIL_DEFFIL_FIL_LoadWaveCond_different"), MsgBoxStyle.OkOnly, rm.GetString("ReadError"))
                 Exit Sub
             End If
@@ -700,7 +705,7 @@ TAG_DEF:
                             start += 2
                         End If
                     Case 2  '2個目以降
-                        treatment_name += GetItem(i)
+                        treatment_name += "," & GetItem(i)
                         Index = treatment_name.LastIndexOf("""")
                         If Index >= 0 Then
                             treatment_name = treatment_name.Remove(Index, 1)
