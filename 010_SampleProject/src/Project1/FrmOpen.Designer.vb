@@ -55,6 +55,7 @@ Partial Class FrmOpen
         '
         'Timer1
         '
+        Me.Timer1.Enabled = True
         Me.Timer1.Interval = 2000
         '
         'LblServo
