@@ -127,7 +127,7 @@ Partial Friend Class FrmPara
             Exit Sub
         End If
         ' Only a drop of exactly one file is accepted; several files get no drop effect.
-        If e.Data.GetData(System.Windows.Forms.DataFormats.FileDrop).Length = 1 Then
+        If e.Data.GetDataPresent(System.Windows.Forms.DataFormats.FileDrop) AndAlso e.Data.GetData(System.Windows.Forms.DataFormats.FileDrop).Length = 1 Then
             e.Effect = System.Windows.Forms.DragDropEffects.All
         Else
             e.Effect = System.Windows.Forms.DragDropEffects.None
