@@ -56,6 +56,9 @@ Partial Friend Class FrmPara
                 ' Exit Sub inside Try still runs Finally, so the grid and controls are unlocked
                 ' again.
                 If PrmZyuShin(False) = False Then        '実機のデータを読む
+					GLB_CpuVer = CType(bakCpuVer.Clone, VerType())
+					GLB_CpuVerExt = CType(bakCpuVerExt.Clone, VerTypeExt())
+					GLB_MotModel = bakmoter.Clone
 					Exit Sub
 				End If
 				fByPass = True  '最終手段のファイル読み込みでも上手くいかない場合を考慮してONにしておく
@@ -142,9 +145,10 @@ Partial Friend Class FrmPara
 			End If
 			
 			Call EnabledSwitch(False)
-			Call PrmZyuShin(True)
-			Call PMT_SetUserUse(True)
-			Call PMT_SetStat(EnumParaSource.psdriver, "", "")
+			If PrmZyuShin(True) = True Then
+				Call PMT_SetUserUse(True)
+				Call PMT_SetStat(EnumParaSource.psdriver, "", "")
+			End If
 			Call RepaintPA()
 			Call GetGridData(True, False, -1)
 			
