@@ -283,6 +283,7 @@ Partial Friend Class FrmPara
 					IsInputMode = False
 				End If
 
+				Try
 				If cbxRangeOut.Checked = False Then
 					'表示倍率がある場合
 					If IsNumeric(dgr.Cells("dvgCScale").Value) = True Then
@@ -307,6 +308,8 @@ Partial Friend Class FrmPara
 						dgr.Cells("dvgCValue").Value = Get_CmbItemFromGLB_user_data(dgr.Cells("dvgCAssortment").Value, dgr.Cells("dvgCNo").Value)
 					End If
 				End If
+				Catch
+				End Try
 				dgr.Cells("dvgCFrontProtect").Value = pmt_Renamed.PMT_ChkAtr(dgr.Cells("dvgCAssortment").Value, dgr.Cells("dvgCNo").Value, 1)
 
 				If (dgr.Cells("dvgCValue").ReadOnly = True) Then
@@ -602,6 +605,11 @@ Partial Friend Class FrmPara
 				End If
 			Else
 				' Offline protection changes clear GLB_ParaSyncSys, not GLB_ParaSync.
+				If CBool(V) Then
+					GLB_ParaMenu(i \ 256, i Mod 256).Attrib = GLB_ParaMenu(i \ 256, i Mod 256).Attrib Or 1S
+				Else
+					GLB_ParaMenu(i \ 256, i Mod 256).Attrib = GLB_ParaMenu(i \ 256, i Mod 256).Attrib And (Not 1S)
+				End If
 				GLB_ParaSyncSys = False
 			End If
 		End If
