@@ -98,11 +98,13 @@ Partial Friend Class FrmPara
             For ti_SetCsv_Y = 0 To GLB_TreeViewYCount - 1
 
                 '文字列配列をクリアにする。（追加対策）
-                For ti_SetCsv_Z = 0 To GLB_SetItemZCount
-                    For ti_SetCsv_X = 0 To GLB_SetItemXCount
-                        GLB_SetItem(ti_SetCsv_Z, ti_SetCsv_X, ti_SetCsv_Work) = ""
+                If ti_SetCsv_Work <= GLB_SetItemYCount Then
+                    For ti_SetCsv_Z = 0 To GLB_SetItemZCount
+                        For ti_SetCsv_X = 0 To GLB_SetItemXCount
+                            GLB_SetItem(ti_SetCsv_Z, ti_SetCsv_X, ti_SetCsv_Work) = ""
+                        Next
                     Next
-                Next
+                End If
 
                 Select Case (GLB_TreeView(0, ti_SetCsv_Y))
                     Case "T"
@@ -318,6 +320,15 @@ Partial Friend Class FrmPara
                     ElseIf Trim(GLB_TreeView(4, wintIndex)) <> "" Then
                         'F1
                         If wintF1 = -1 Then
+                            'F0がブランクの時、“NoData”をセット
+                            If (wintNP = -1) Then
+                                If Trim(GLB_TreeView(2, wintIndex)) <> "" Then
+                                    trvFile.Nodes.Add(GLB_TreeView(2, wintIndex))
+                                Else
+                                    trvFile.Nodes.Add("NoData")
+                                End If
+                                wintNP = wintNP + 1
+                            End If
 
                             wDr = trvFile.Nodes(wintNP)
                             If Trim(GLB_TreeView(3, wintIndex)) <> "" Then
