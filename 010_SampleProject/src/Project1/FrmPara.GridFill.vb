@@ -371,7 +371,7 @@ Partial Friend Class FrmPara
         Dim wTmp As Integer
 
         wTmp = 0
-        If IsNothing(GridData(wTmp).assortment) And IsNothing(GridData(wTmp).no) And IsNothing(GridData(wTmp).Name) And IsNothing(GridData(wTmp).max_data) And IsNothing(GridData(wTmp).min_data) And IsNothing(GridData(wTmp).Value) And IsNothing(GridData(wTmp).IndexNo) Then
+        If GridData.Length = 0 OrElse (IsNothing(GridData(wTmp).assortment) And IsNothing(GridData(wTmp).no) And IsNothing(GridData(wTmp).Name) And IsNothing(GridData(wTmp).max_data) And IsNothing(GridData(wTmp).min_data) And IsNothing(GridData(wTmp).Value) And IsNothing(GridData(wTmp).IndexNo)) Then
             Exit Function
         End If
 
@@ -798,14 +798,14 @@ Partial Friend Class FrmPara
 
                     dvgData.Rows(wRow).Cells("dvgCAssortment").ToolTipText = dvgCAssortment.ToolTipText
                     dvgData.Rows(wRow).Cells("dvgCNo").ToolTipText = dvgCNo.ToolTipText
-                    dvgData.Rows(wRow).Cells("dvgCFrontProtect").ToolTipText = dvgCNo.ToolTipText
+                    dvgData.Rows(wRow).Cells("dvgCFrontProtect").ToolTipText = dvgCFrontProtect.ToolTipText
                     dvgData.Rows(wRow).Cells("dvgCName").ToolTipText = dvgCName.ToolTipText
                     dvgData.Rows(wRow).Cells("dvgCMin_Max").ToolTipText = dvgCMin_Max.ToolTipText
                     dvgData.Rows(wRow).Cells("dvgCMax").ToolTipText = dvgCMax.ToolTipText
                     dvgData.Rows(wRow).Cells("dvgCKigou").ToolTipText = dvgCKigou.ToolTipText
                     dvgData.Rows(wRow).Cells("dvgCMin").ToolTipText = dvgCMin.ToolTipText
                     dvgData.Rows(wRow).Cells("dvgCValue").ToolTipText = dvgCValue.ToolTipText
-                    dvgData.Rows(wRow).Cells("dvgCUnit").ToolTipText = dvgCNo.ToolTipText
+                    dvgData.Rows(wRow).Cells("dvgCUnit").ToolTipText = dvgCUnit.ToolTipText
                     ' GridPoolData is left unchanged if p_SelectRow is beyond the shown rows.
                     If p_SelectRow = -1 Then
                         If wRow = 0 Then
