@@ -174,6 +174,7 @@ Partial Friend Class FrmPara
                                                     ' clamped in GLB_user_data stay clamped.
                                                     If MSD_SendUserPara(Para) = False Then
                                                         Call MsgBox(rm.GetString("FrmPara_FrmPara_MnuUsrPrmSouShin_Click_16BitFailed").ToString(), MsgBoxStyle.OkOnly, rm.GetString("FrmPara_FrmPara_MnuSysPrmSouShin_Click_Send").ToString())
+                                                        Call working("", False)
                                                         Exit Sub
                                                     Else
                                                         ModFlag = True
@@ -190,6 +191,7 @@ Partial Friend Class FrmPara
                         If Idx > -1 Then
                             If MSD_SendUserPara(Para) = False Then
                                 Call MsgBox(rm.GetString("FrmPara_FrmPara_MnuUsrPrmSouShin_Click_16BitFailed").ToString(), MsgBoxStyle.OkOnly, rm.GetString("FrmPara_FrmPara_MnuSysPrmSouShin_Click_Send").ToString())
+                                Call working("", False)
                                 Exit Sub
                             Else
                                 ModFlag = True
@@ -214,6 +216,7 @@ Partial Friend Class FrmPara
                                 GLB_ParaSync = True
                             End If
                         Else
+                            Call working("", False)
                             Exit Sub
                         End If
                     End If
@@ -310,6 +313,7 @@ Partial Friend Class FrmPara
                             Call MsgBox(rm.GetString("bit16UserParaFailed").ToString(), MsgBoxStyle.OkOnly, rm.GetString("ParameterReception").ToString())
                         End If
                     End If
+                    Call working("", False)
                 End If
 
                 If dvgData.RowCount > 0 Then
