@@ -46,7 +46,9 @@ Friend Class FrmParaParallelItiran
     '-----------------------------------------------
     Public Sub Exec()
         FromSeriesMei = GLB_SeriesMei
+        GridData = Nothing
         Call MakeGridData()
+        If GridData Is Nothing Then Exit Sub
         ' With no difference, only a message is shown and the form never opens.
         If GridData.Length <= 0 Then
             MsgBox(rm.GetString("FrmParaParallelItiran_FrmParaParallelItiran_NoVariation").ToString)
@@ -304,6 +306,7 @@ Friend Class FrmParaParallelItiran
         intCount = GridData.Length - 1
         If intCount < 0 Then
             ReDim GridData(0)
+            dvgData.Rows.Clear()
             ' With no rows there is nothing to save.
             CmdSave.Enabled = False
         Else
@@ -363,6 +366,7 @@ Friend Class FrmParaParallelItiran
         'データをセット
         intCount = GridData.Length - 1
         For iRow = 0 To intCount Step 1
+            If GridData(iRow).assortment Is Nothing Then Exit For
             ' Padded to the column widths, so assortment "5" shows as "05" and no "7" as "007".
             dvgData.Rows(iRow).Cells("dvgCAssortment").Value = GridData(iRow).assortment.PadLeft(2, "0")
             dvgData.Rows(iRow).Cells("dvgCNo").Value = GridData(iRow).no.PadLeft(3, "0")
@@ -588,6 +592,7 @@ Friend Class FrmParaParallelItiran
                     process = m_ParaCompareIndex
                     Call DefFil.FIL_SaveStringList(FILENAME, process, BUF, SaveStrList)
                 End If
+                m.ReleaseMutex()
             End If
 
         Finally
@@ -752,6 +757,7 @@ Friend Class FrmParaParallelItiran
             ' keeps the previous rows.
             GridData = GridC.ToArray
             Call GetGridData()  'グリッドデータを表画面に表示する
+            If Not SaveStrList Is Nothing Then SaveStrList(0) = GetHeaderStr()
             FIL_LoadStringList = True   'すべて終わり
         Catch ex As Exception
             FrmLog.log(rm.GetString("CSVFIL_CSVFIL_FIL_LoadName_NG") & FName, 4)   'ログに記載
@@ -814,7 +820,7 @@ Friend Class FrmParaParallelItiran
     Private Sub GetHeader(ByRef GetItem() As String, ByRef SeriesMei As String, ByRef FileName As String)
         ' Field 1 is the series name, and the file name starts at field 2. A name starting with a
         ' quote loses its first and last quote. While no closing quote is found, the following
-        ' fields are appended with no separator. An unquoted name is taken as is. Finally hands
+        ' fields are appended with the comma restored. An unquoted name is taken as is. Finally hands
         ' back whatever was built, even after an error.
         Dim i, j, LastQuote As Integer
         Dim buf As String = ""
@@ -845,7 +851,7 @@ Friend Class FrmParaParallelItiran
                             j += 2
                         End If
                     Case 2 'ファイル名のスペース対応
-                        buf &= GetItem(i)
+                        buf &= "," & GetItem(i)
                         LastQuote = buf.LastIndexOf("""")
                         If LastQuote >= 0 Then
                             buf = buf.Remove(LastQuote, 1)
