@@ -201,8 +201,11 @@ Partial Friend Class FrmPinCodeSetting
         Dim Val As String = NewPINCode.Text
         Dim i As Integer
         ' Keeps only the leading run of ASCII digits and letters and drops everything from the
-        ' first other character onward. The three flags are set here and are cleared only by
-        ' ok_Click.
+        ' first other character onward. The three flags are recomputed here from the current
+        ' text and are also cleared by ok_Click.
+        PVT_PINCodeNum = False
+        PVT_PINCodeLit = False
+        PVT_PINCodeBig = False
         For i = 0 To Val.Length - 1
             If Val(i) >= "0"c AndAlso Val(i) <= "9"c Then
                 PVT_PINCodeNum = True
