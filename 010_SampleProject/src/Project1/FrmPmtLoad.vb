@@ -74,15 +74,15 @@ Friend Class FrmPmtLoad
 
     Private Function OkDefault(ByVal OptDrv_Enabled As Boolean) As Boolean
         OkDefault = False
+        ' 2018.06.05 LeftStation設定配列・構造体クローン化 ここから
+        Dim GLB_CpuVer = DirectCast(Glb0.GLB_CpuVer.Clone(), VerType())
+        Dim GLB_CpuVerExt = DirectCast(Glb0.GLB_CpuVerExt.Clone(), VerTypeExt())
+        Dim GLB_MotModel = Glb0.GLB_MotModel.Clone()
+        ' 2018.06.05 LeftStation設定配列・構造体クローン化 ここまで
         Try
             Dim IsCommNotUse As Boolean
             Dim b_RsltSt As Boolean
 
-            ' 2018.06.05 LeftStation設定配列・構造体クローン化 ここから
-            Dim GLB_CpuVer = DirectCast(Glb0.GLB_CpuVer.Clone(), VerType())
-            Dim GLB_CpuVerExt = DirectCast(Glb0.GLB_CpuVerExt.Clone(), VerTypeExt())
-            Dim GLB_MotModel = Glb0.GLB_MotModel.Clone()
-            ' 2018.06.05 LeftStation設定配列・構造体クローン化 ここまで
 
             For i As Integer = 0 To 2        'FFT DBバージョン取得
                 Glb0.GLB_CpuVer(i).Initialize()
@@ -98,7 +98,12 @@ Friend Class FrmPmtLoad
 
             Dim ComType As Boolean
             If OptDrv_Enabled Then
-                If MSD_RecvPara(False) = False Then Exit Function
+                If MSD_RecvPara(False) = False Then
+                    Glb0.GLB_CpuVer = DirectCast(GLB_CpuVer.Clone(), VerType())
+                    Glb0.GLB_CpuVerExt = DirectCast(GLB_CpuVerExt.Clone(), VerTypeExt())
+                    Glb0.GLB_MotModel = GLB_MotModel.Clone()
+                    Exit Function
+                End If
                 ComType = False
                 IsCommNotUse = True
             Else
@@ -140,17 +145,21 @@ Friend Class FrmPmtLoad
 
             OkDefault = True
         Catch ex As Exception
+            Glb0.GLB_CpuVer = DirectCast(GLB_CpuVer.Clone(), VerType())
+            Glb0.GLB_CpuVerExt = DirectCast(GLB_CpuVerExt.Clone(), VerTypeExt())
+            Glb0.GLB_MotModel = GLB_MotModel.Clone()
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, rm.GetString(("ReadError").ToString))
         End Try
     End Function
 
     Private Function OkFile(ByVal OptDrv_Enabled As Boolean) As Boolean
         OkFile = False
+        Dim GLB_CpuVer = DirectCast(Glb0.GLB_CpuVer.Clone(), VerType())
+        Dim GLB_CpuVerExt = DirectCast(Glb0.GLB_CpuVerExt.Clone(), VerTypeExt())
+        Dim GLB_MotModel = Glb0.GLB_MotModel.Clone()
         Try
             Dim SelFile As String
             Dim b_RsltSt As Boolean
-            Dim GLB_CpuVer = DirectCast(Glb0.GLB_CpuVer.Clone(), VerType())
-            Dim GLB_CpuVerExt = DirectCast(Glb0.GLB_CpuVerExt.Clone(), VerTypeExt())
-            Dim GLB_MotModel = Glb0.GLB_MotModel.Clone()
             Dim obj As New FrmPrmSel
             SelFile = obj.Exec("prm", "prm", "パラメータファイル", PrmSelDefault.MyDocu)
             obj.Dispose()
@@ -175,15 +184,15 @@ Friend Class FrmPmtLoad
             GLB_RangeOut = False
 
             If OptDrv_Enabled = True Then
-                If MSD_RecvPara(False) = False Then Exit Function
+                b_RsltSt = MSD_RecvPara(False)
             Else
                 ' Without a drive, master data is loaded first so that the parameter file is read
                 ' against the model's data.
-                If CSV_GetMasterData(True, False, 0, True, False) = False Then Exit Function
+                b_RsltSt = CSV_GetMasterData(True, False, 0, True, False)
             End If
 
             'プログラムスコープ 2003/02/13
-            b_RsltSt = PMT_Load_Para(SelFile, Glb0.GLB_Model, True, False)
+            If b_RsltSt Then b_RsltSt = PMT_Load_Para(SelFile, Glb0.GLB_Model, True, False)
 
             If OptDrv_Enabled OrElse b_RsltSt = False Then              ' 2018.06.14 TestAutoCommand([2] ﾊﾟﾗﾒｰﾀﾌｧｲﾙ操作) 対応
                 ' 2018.06.05 LeftStation設定配列・構造体クローン化 ここから
@@ -204,6 +213,10 @@ Friend Class FrmPmtLoad
             OkFile = True
 Exit_OkFile:
         Catch ex As Exception
+            Glb0.GLB_CpuVer = DirectCast(GLB_CpuVer.Clone(), VerType())
+            Glb0.GLB_CpuVerExt = DirectCast(GLB_CpuVerExt.Clone(), VerTypeExt())
+            Glb0.GLB_MotModel = GLB_MotModel.Clone()
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, rm.GetString(("ReadError").ToString))
         End Try
     End Function
 
