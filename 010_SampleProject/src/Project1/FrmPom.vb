@@ -310,12 +310,13 @@ Partial Friend Class FrmPom
         For s = 0 To 15
             If (Alart And bit(s)) Then
                 'XP対応
-                Call g.DrawString(GLB_BitName(10, s), MySmallFont, New SolidBrush(System.Drawing.Color.Black), CSng(12), CSng(7 + s * 19))
+                Call g.DrawString(GLB_BitName(10, s), MySmallFont, System.Drawing.Brushes.Black, CSng(12), CSng(7 + s * 19))
                 bp += 1
             End If
         Next s
 
         'XP対応
+        g.Dispose()
         PicAlart_Update()
         MySmallFont.Dispose()
 
@@ -353,18 +354,20 @@ Partial Friend Class FrmPom
         ' Rows are at y = 6 + s*18.
         For s = 0 To 15
             If PosInData And bit(base + s) Then
-                pic1.DrawString(GLB_PosInNameH(base + s), MySmallFont, New SolidBrush(System.Drawing.Color.Black), CSng(12), CSng(6 + s * 18))
+                pic1.DrawString(GLB_PosInNameH(base + s), MySmallFont, System.Drawing.Brushes.Black, CSng(12), CSng(6 + s * 18))
             Else
-                pic1.DrawString(GLB_PosInNameL(base + s), MySmallFont, New SolidBrush(System.Drawing.Color.Black), CSng(12), CSng(6 + s * 18))
+                pic1.DrawString(GLB_PosInNameL(base + s), MySmallFont, System.Drawing.Brushes.Black, CSng(12), CSng(6 + s * 18))
             End If
             If PosOutData And bit(base + s) Then
-                pic2.DrawString(GLB_PosOutNameH(base + s), MySmallFont, New SolidBrush(System.Drawing.Color.Black), CSng(12), CSng(6 + s * 18))
+                pic2.DrawString(GLB_PosOutNameH(base + s), MySmallFont, System.Drawing.Brushes.Black, CSng(12), CSng(6 + s * 18))
             Else
-                pic2.DrawString(GLB_PosOutNameL(base + s), MySmallFont, New SolidBrush(System.Drawing.Color.Black), CSng(12), CSng(6 + s * 18))
+                pic2.DrawString(GLB_PosOutNameL(base + s), MySmallFont, System.Drawing.Brushes.Black, CSng(12), CSng(6 + s * 18))
             End If
         Next s
 
         'XP対応
+        pic1.Dispose()
+        pic2.Dispose()
         Picture1_Update()
         Picture2_Update()
         MySmallFont.Dispose()
