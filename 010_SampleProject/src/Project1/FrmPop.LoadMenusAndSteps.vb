@@ -279,7 +279,7 @@ Partial Friend Class FrmPop
 				
 			Case ("PosPrm32")
 				
-				param_num = VScrPrm.Value + LastIndexedPrm
+				param_num = VScrPrm32.Value + LastIndexedPrm32
 				hexBit = New FrmHexBit
 				BitValue = hexBit.Exec(param_num, TabStrip1.SelectedTab.Name)
 				hexBit.Dispose()
@@ -293,6 +293,11 @@ Partial Friend Class FrmPop
 	
 	Private Sub TimReShow_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TimReShow.Tick
 		TimReShow.Enabled = False
+		If TabStrip1.SelectedTab.Name = "PosPrm32" Then
+			TxtPVal32(LastIndexedPrm32).Value = uty.fRound(PVT_HexBitValue, CInt(TxtPVal32(LastIndexedPrm32).Minimum), CInt(TxtPVal32(LastIndexedPrm32).Maximum))
+			PrmFocus32(LastIndexedPrm32)
+			Exit Sub
+		End If
 		' The value is limited to the control's own Minimum and Maximum before it is assigned.
 		TxtPVal(LastIndexedPrm).Value = uty.fRound(PVT_HexBitValue, CInt(TxtPVal(LastIndexedPrm).Minimum), CInt(TxtPVal(LastIndexedPrm).Maximum))
 		PrmFocus(LastIndexedPrm)
@@ -532,9 +537,8 @@ EDP:
 		If IsNumeric(TxtPos(idx).Text) = True Then
 			pos = CDec(TxtPos(idx).Text)
 		Else
-			' When the text is not numeric, the Pos already in ScrStep is used. SendOneStp passes
-			' zero here.
-			pos = ScrStep.Pos
+			' When the text is not numeric, the step's previous Pos is kept.
+			pos = PrvStep.Pos
 		End If
 		
 		' Position is clamped to GLB_PositionMin..GLB_PositionMax as a Decimal before conversion.
