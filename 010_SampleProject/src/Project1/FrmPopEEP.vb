@@ -185,6 +185,7 @@ Friend Class FrmPopEEP
             Else
                 MsgBox(rm.GetString("CommunicationResumeError"))
             End If
+            GLB_OK = 0
         Else
             ' Lock 64 spans both the write and the read-back. Unlock must use the same value.
             Call com.COM_Lock(64)
