@@ -59,7 +59,7 @@ Partial Class FrmPopPrn
         'CmdOk
         '
         Me.CmdOk.CausesValidation = False
-        Me.CmdOk.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.CmdOk.DialogResult = System.Windows.Forms.DialogResult.None
         resources.ApplyResources(Me.CmdOk, "CmdOk")
         Me.CmdOk.Name = "CmdOk"
         Me.ToolTip1.SetToolTip(Me.CmdOk, resources.GetString("CmdOk.ToolTip"))
