@@ -160,7 +160,7 @@ Private Sub Ok232(ByRef fClose As Boolean) '(Ok:ui)
     Catch ex As Exception
         Call COM_Close()
         Me.Close()
-        fClose = True
+        fClose = Not (GLB_OK = 0 AndAlso PVT_ComBroken)
     End Try
 End Sub
 'イベントプロシージャ Ok232() 終わり
@@ -213,8 +213,8 @@ Private Sub Ok485(ByRef fClose As Boolean) '(Ok:ui)
         Exit Sub
     Catch ex As Exception
         Call COM_Close()
-        fClose = True
         Me.Close()
+        fClose = Not (GLB_OK = 0 AndAlso PVT_ComBroken)
     End Try
 End Sub
 'イベントプロシージャ Ok485() 終わり
