@@ -466,6 +466,7 @@ Partial Friend Class FrmPortCom
             Dim sel As ModAmpInfo.SelectAmpInfo = Nothing
             PVT_TrdRet = ModAmpInfo.GetSelectAmpInfo(CByte(PVT_TrdAmpIdx), sel, PVT_WifiAmpInfo(PVT_TrdAmpIdx))
         Catch ex As Exception
+            PVT_TrdRet = False
             Thread.CurrentThread.Abort()
         End Try
     End Sub
@@ -494,6 +495,10 @@ Partial Friend Class FrmPortCom
             ModAmpInfo.GetWifiAmpInfo(PVT_WifiAmpInfo)
 
             If PVT_WifiAmpInfo Is Nothing Then
+                If GLB_Baud <> 0 Then
+                    PTM = GLB_Baud
+                    Panaterm.SetHeartBeat(True)
+                End If
                 Exit Sub
             End If
             iRowMx = PVT_WifiAmpInfo.Length - 1
@@ -1179,6 +1184,7 @@ Partial Friend Class FrmPortCom
         Dim c As Double = 0.0
         Dim ex_IPAddr As String = ""
         Dim tmp_CurrCommType As EnumCommType = GLB_CurrCommType
+        Dim vRestored As Boolean = False
         Dim aSeriesName As String = ""
         Dim aProductNo As String = ""
 
@@ -1304,10 +1310,13 @@ Partial Friend Class FrmPortCom
             ' Close returns and FormClosing reads these globals.
             GLB_CommType = GLB_CurrCommType
             GLB_CurrCommType = tmp_CurrCommType
+            vRestored = True
             Me.Close()
         Finally
-            GLB_CommType = GLB_CurrCommType
-            GLB_CurrCommType = tmp_CurrCommType
+            If Not vRestored Then
+                GLB_CommType = GLB_CurrCommType
+                GLB_CurrCommType = tmp_CurrCommType
+            End If
         End Try
     End Sub
     Private Sub CmdUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdUpdate.Click
@@ -1332,13 +1341,13 @@ Partial Friend Class FrmPortCom
                 Exit Sub
             End If
             'キャッシュ情報を更新
-            If GLB_CommType = EnumCommType.useusb Then
+            If GLB_CommType = EnumCommType.useusb AndAlso Not PVT_aListSelectAmpInfo Is Nothing Then
                 For i = 0 To PVT_aListSelectAmpInfo.Length - 1
                     If PVT_aListSelectAmpInfo(i).Status = ModAmpInfo.AmpStatus.stsAlreadyConneted Then
                         PVT_aListSelectAmpInfo(i).Status = ModAmpInfo.AmpStatus.stsOk
                     End If
                 Next
-            ElseIf GLB_CommType = EnumCommType.usewifi Then
+            ElseIf GLB_CommType = EnumCommType.usewifi AndAlso Not PVT_aListWifiAmpInfo Is Nothing Then
                 For i = 0 To PVT_aListWifiAmpInfo.Length - 1
                     If PVT_aListWifiAmpInfo(i).Status = ModAmpInfo.AmpStatus.stsAlreadyConneted Then
                         PVT_aListWifiAmpInfo(i).Status = ModAmpInfo.AmpStatus.stsOk
@@ -1563,6 +1572,7 @@ Partial Friend Class FrmPortCom
         Dim aliveMotSerialNo As String = ""
         Dim c As Double = 0.0   'コメ速度保存
         Dim CommType As EnumCommType = GLB_CurrCommType
+        Dim vRestored As Boolean = False
 
         If PTM Then
             c = PTM
@@ -1633,10 +1643,13 @@ Partial Friend Class FrmPortCom
             End If
             GLB_CommType = GLB_CurrCommType
             GLB_CurrCommType = CommType
+            vRestored = True
             Me.Close()
         Finally
-            GLB_CommType = GLB_CurrCommType
-            GLB_CurrCommType = CommType
+            If Not vRestored Then
+                GLB_CommType = GLB_CurrCommType
+                GLB_CurrCommType = CommType
+            End If
         End Try
 
     End Sub
