@@ -439,7 +439,7 @@ End Function
             ' Already-connected amps are still listed, in grey, so the user can see them; ret
             ' stays True.
             Case &HE0000004UL
-                aSelectAmpInfo.AmpNo = CByte(axis)
+                aSelectAmpInfo.AmpNo = AmpNo
                 aSelectAmpInfo.AmpSeriesName = GLB15.rm.GetString("FrmPortUsb_FrmPortUsb_AlreadyConnected").ToString()
                 aSelectAmpInfo.AmpProductNo = ""
                 aSelectAmpInfo.AmpSerialNo = ""
@@ -584,9 +584,10 @@ End Function
 
         Catch ex As Exception
             COM_Close()
-            ' After an exception the form closes anyway rather than rescanning.
-            fClose = True
+            ' After an exception the form is closed rather than rescanned, unless the close is
+            ' refused.
             Me.Close()
+            fClose = (Me.DialogResult <> System.Windows.Forms.DialogResult.None)
         End Try
 
     End Sub
