@@ -136,9 +136,9 @@ Friend Class FrmRem
             If System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(TBuf(i)) > ByteMAX Then
                 ByteWork = System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(TBuf(i)) - ByteMAX
                 Di = 0
+                Dim WorkStr As String = TBuf(i)
                 Do
                     Di = Di + 1
-                    Dim WorkStr As String = TBuf(i)
                     Dim LastChr As String = Strings.Right(WorkStr, 1)
                     If ByteWork <= System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(LastChr) Then Exit Do
                     ByteWork = ByteWork - System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(LastChr)
