@@ -345,13 +345,16 @@ Partial Friend Class FrmRtexCom
         normalCnvt01 = Graphics.FromImage(PicCyclelMonitor_Normal)
         DrawCircleFill(PicCyclelMonitor_Normal, Me.picCycleMon.Width, Me.picCycleMon.Height, Color.Blue)
         DrawCircle(PicCyclelMonitor_Normal, Me.picCycleMon.Width, Me.picCycleMon.Height, Color.Black)
+        normalCnvt01.Dispose()
         'Bitmap作製、警告閾値越え＆エラー状態(赤色)
         PicCyclelMonitor_Warn = New Bitmap(Me.picCycleMon.Width, Me.picCycleMon.Height)
         Dim warnCnvt01 As Graphics
         warnCnvt01 = Graphics.FromImage(PicCyclelMonitor_Warn)
         DrawCircleFill(PicCyclelMonitor_Warn, Me.picCycleMon.Width, Me.picCycleMon.Height, Color.Red)
         DrawCircle(PicCyclelMonitor_Warn, Me.picCycleMon.Width, Me.picCycleMon.Height, Color.Black)
+        warnCnvt01.Dispose()
         ' The lamp starts as the blue bitmap. Invalidate forces a repaint so it shows at once.
+        PicCyclelMonitor.Dispose()
         PicCyclelMonitor = PicCyclelMonitor_Normal
         picCycleMon.Invalidate()
 
@@ -427,7 +430,13 @@ Partial Friend Class FrmRtexCom
         PenInfo.Width = 2
         ' The box is shrunk by the pen width so the outline fits. For example, a 24×24 picture
         ' gives a 22×22 ellipse at the origin. Fill and outline use the same box so they line up.
-        CnvtByRef.FillEllipse(New SolidBrush(Col), 0, 0, Width - PenInfo.Width, Height - PenInfo.Width)
+        Using BrushInfo As New SolidBrush(Col)
+            CnvtByRef.FillEllipse(BrushInfo, 0, 0, Width - PenInfo.Width, Height - PenInfo.Width)
+        End Using
+        PenInfo.Dispose()
+        If CStr(TypeName(Dev)) = "Bitmap" Then
+            CnvtByRef.Dispose()
+        End If
     End Sub
     '==========================================================================================
     '	機能	:	円の描画(輪郭のみ)サブ
@@ -543,6 +552,7 @@ Partial Friend Class FrmRtexCom
 
             StopFlg = False
         Catch ex As Exception
+            StopFlg = False
 
         End Try
 
@@ -710,6 +720,8 @@ Partial Friend Class FrmRtexCom
             ActivateTimReDisp()
 
         Catch ex As Exception
+            StopFlg = False
+            CmdUpdVal.Enabled = True
 
         End Try
 
