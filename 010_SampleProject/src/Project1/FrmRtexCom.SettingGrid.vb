@@ -319,7 +319,7 @@ Partial Friend Class FrmRtexCom
                             For j = 0 To .Input.Length - 1
                                 txt = .Input(j).Name
                                 idx = Integer.Parse(.Input(j).SetValue)
-                                If idx < max Or idx > min Then
+                                If idx >= min AndAlso idx <= max Then
                                     dt.Rows.Add(txt)
                                 End If
                             Next
