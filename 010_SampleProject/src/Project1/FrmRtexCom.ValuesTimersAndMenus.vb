@@ -617,7 +617,7 @@ Partial Friend Class FrmRtexCom
             ' Only when the grid was disabled is it re-enabled and row dgvSelRow reselected, with
             ' the update button kept off for code and title rows. If the grid was already enabled,
             ' the update button is turned off.
-            If Not dgvSetting.Enabled And dgvSetting.RowCount >= dgvSelRow AndAlso dgvSelRow >= 0 Then
+            If Not dgvSetting.Enabled And dgvSetting.RowCount > dgvSelRow AndAlso dgvSelRow >= 0 Then
                 dgvSetting.Enabled = True
                 dgvSetting.Rows(dgvSelRow).Selected = True
                 SelectSet()
@@ -698,6 +698,7 @@ Partial Friend Class FrmRtexCom
 
         If Not tyuu Then
             Try
+                tyuu = True
                 EnabledSwitch(False)
 
                 Call SendRTEXPara(GLB_RTEX_Para, True)
@@ -714,6 +715,7 @@ Partial Friend Class FrmRtexCom
 
         If Not Sen Then
             Try
+                Sen = True
                 Call WriteToEEP()
             Catch ex As Exception
             Finally
