@@ -34,7 +34,7 @@ Partial Friend Class FrmRtexCom
                     FrmRtexCom.StopFlg = False Then
                         ' Copies the editor text into the cell before raising CmdUpd, so the
                         ' handler reads the typed value.
-                        Me.Rows(CurrentRow.Index).Cells(FrmRtexCom.ColItem.Value).Value = Me.EditingControl.Text
+                        If Me.EditingControl IsNot Nothing Then Me.Rows(CurrentRow.Index).Cells(FrmRtexCom.ColItem.Value).Value = Me.EditingControl.Text
                         RaiseEvent CmdUpd()
                     End If
                 End If
@@ -302,9 +302,11 @@ Partial Friend Class FrmRtexCom
                         Else
                             '元の値に戻す
                             GLB_user_data(Assort, No) = dwBitVal
+                            Exit Try
                         End If
                     Else
                         GLB_user_data(Assort, No) = dwBitVal
+                        Exit Try
                     End If
 
                 Else
@@ -325,16 +327,18 @@ Partial Friend Class FrmRtexCom
                         Else
                             '元の値に戻す
                             GLB_user_data(Assort, No) = dwBitVal
+                            Exit Try
                         End If
                     Else
                         GLB_user_data(Assort, No) = dwBitVal
+                        Exit Try
                     End If
 
                 End If
             End If
 
-            ' Also reached when offline (nothing sent), when the write is declined, and when the
-            ' send fails. Only a receive failure or an exception returns False.
+            ' Also reached when offline (nothing sent). A receive failure, a declined write, a
+            ' failed send or an exception returns False.
             ChgParaBitOne = True
 
         Catch ex As Exception
