@@ -439,6 +439,7 @@ Partial Friend Class Panaterm
         m_strMessage = "ObjectMonitor," & GLB_BlockVersion.ToString
 
         Dim mt = New System.Threading.Mutex(False, "PANATERM BlockEditor2USerPRC")
+        Dim owned As Boolean = False
         Try
             ' HeartBeat_WIFI doubles as a 1000 ms wait for the named mutex, which other processes
             ' can hold too. On timeout the file is not written, yet the function still returns
@@ -446,6 +447,7 @@ Partial Friend Class Panaterm
             If (mt.WaitOne(HeartBeat_WIFI, False) = False) Then
                 Exit Try
             End If
+            owned = True
             '------------------------------------------------
             ' Windows7対応のエンコード設定
             ' En指定の場合、エンコードを変更する
@@ -460,6 +462,7 @@ Partial Friend Class Panaterm
                 FIL_SaveObjList(path, m_strMessage, x_csvReadName, GLB_GP_Para, 6)
             End If
         Finally
+            If owned Then mt.ReleaseMutex()
             mt.Close()
         End Try
         bRet = True
