@@ -282,10 +282,10 @@ Partial Friend Class FrmMonitor
                     StrKind = GLB_PinAssign_Press(I).CommunicationKind
                     IndexNo = StrKind.IndexOf(m_InpCode3)
                     If IndexNo.ToString >= 0 Then
-                        ' Slot PointCount is cleared before NoSetFlg is checked. A skipped entry
-                        ' therefore clears the slot that the next kept entry overwrites.
-                        GridDataAI(PointCount).Initialize()
+                        ' Slot PointCount is cleared only for a kept entry, so a skipped last
+                        ' entry does not reach past the array.
                         If GLB_PinAssign_Press(I).NoSetFlg = False Then
+                            GridDataAI(PointCount).Initialize()
                             'ピン割付不要の内部信号は除外
                             With GridDataAI(PointCount)
                                 .PinNo = GLB_PinAssign_Press(I).PinNo
@@ -315,8 +315,8 @@ Partial Friend Class FrmMonitor
                     StrKind = GLB_PinAssign(I).CommunicationKind
                     IndexNo = StrKind.IndexOf(m_InpCode3)
                     If IndexNo.ToString >= 0 Then
-                        GridDataAI(PointCount).Initialize()
                         If GLB_PinAssign(I).NoSetFlg = False Then
+                            GridDataAI(PointCount).Initialize()
                             'ピン割付不要の内部信号は除外
                             With GridDataAI(PointCount)
                                 .PinNo = GLB_PinAssign(I).PinNo

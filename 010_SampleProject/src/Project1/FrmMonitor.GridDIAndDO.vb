@@ -116,12 +116,11 @@ Partial Friend Class FrmMonitor
                 For i2 As Integer = 0 To GLB_PinAssign_Press.Length - 1
                     Select Case GLB_PinAssign_Press(i2).CommunicationKind
                         Case m_InpCode1
-                            GridDataDI(iMaxGridCount).Initialize()       'セットPinNo の初期化
-                            ' Entries flagged NoSetFlg are neither copied nor counted. The write
-                            ' index stays put, so the slot just initialised is reused by the next
-                            ' DI entry.
+                            ' Entries flagged NoSetFlg are neither copied nor counted, and their
+                            ' slot is not initialised, so the write index stays within the array.
                             If GLB_PinAssign_Press(i2).NoSetFlg Then
                             Else
+                                GridDataDI(iMaxGridCount).Initialize()       'セットPinNo の初期化
                                 With GridDataDI(iMaxGridCount)
                                     .PinNo = GLB_PinAssign_Press(i2).PinNo
                                     .DispPinNo = GLB_PinAssign_Press(i2).DispPinNo

@@ -438,10 +438,10 @@ Partial Friend Class FrmMonitor
             For i As Integer = 0 To Glb0.GLB_LogicalSignal.Length - 1
                 If Glb0.GLB_LogicalSignal(i).CommunicationKind = m_ExpCode4 Then
 
-                    ' クラスの初期化
-                    GridDataLO(j).Initialize()
-
                     If Glb0.GLB_LogicalSignal(i).NoSetFlg = False Then
+
+                        ' クラスの初期化
+                        GridDataLO(j).Initialize()
 
                         GridDataLO(j).PinNo = CType(Glb0.GLB_LogicalSignal(i).PinNo, Integer)
                         GridDataLO(j).NoSetFlg = Glb0.GLB_LogicalSignal(i).NoSetFlg
