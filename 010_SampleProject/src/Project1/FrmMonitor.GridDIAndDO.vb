@@ -262,8 +262,8 @@ Partial Friend Class FrmMonitor
                 If data.Cells("dvgCIConnectorDI").Value = AssignConnector.CN5 Then
                     ' ires is taken as 1-based: pins 1 to 8 read word 26, 9 to 16 read word 27,
                     ' and so on, so the word is 26 + (ires - 1) \ 8. A multiple of 8 belongs to
-                    ' the lower word, which is why each case checks ires Mod 8. Only 1 to 55 reach
-                    ' a word; 56 and above fall to Case Else and always show as off.
+                    ' the lower word, which is why each case checks ires Mod 8. Only 1 to 56 reach
+                    ' a word; above 56 they fall to Case Else and always show as off.
                     Select Case ires \ 8
                         Case 0
                             ValueList = GLB_Amplifier(26).Value
@@ -302,6 +302,10 @@ Partial Friend Class FrmMonitor
                                 ValueList = GLB_Amplifier(32).Value
                             Else
                                 ValueList = GLB_Amplifier(31).Value
+                            End If
+                        Case 7
+                            If (ires Mod 8) = 0 Then
+                                ValueList = GLB_Amplifier(32).Value
                             End If
                         Case Else
                             ValueList = 0

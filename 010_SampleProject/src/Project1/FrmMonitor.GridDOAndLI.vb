@@ -299,8 +299,11 @@ ExitProc:
                                 Else
                                     w_LiInf = Glb0.GLB_Amplifier(31).Value
                                 End If
-                            ' A quotient of 7 or more, that is pin 56 and above, leaves w_LiInf at
-                            ' 0, so such a pin always shows as off.
+                            Case 7
+                                If w_PinNo Mod 8 = 0 Then
+                                    w_LiInf = Glb0.GLB_Amplifier(32).Value
+                                End If
+                            ' Above pin 56 w_LiInf stays 0, so such a pin always shows as off.
                             Case Else
                                 w_LiInf = 0
                         End Select
