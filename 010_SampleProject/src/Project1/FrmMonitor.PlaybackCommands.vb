@@ -89,7 +89,7 @@ Partial Friend Class FrmMonitor
             For fi = 0 To fLogDirectory.Length - 1
                 Fleftcnt = fLogDirectory(fi).ToUpper.IndexOf(".MON5")
 
-                If Fleftcnt = 0 Then
+                If Fleftcnt = -1 Then
 
                 Else
                     fOname = fLogDirectory(fi).Length
