@@ -1,5 +1,6 @@
 Imports System
 Imports System.Reflection
+Imports System.Runtime.Serialization
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -89,4 +90,41 @@ Public Class MonitorJobTests
         Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_RecvOnePara", c, n)))
         Return UserData(c, n)
     End Function
+End Class
+
+' The monitor's (item 2) DI table (FrmMonitor.GetGridDIDataObject), built from the pin assignment as the DI grid shows it.
+<Collection("drive")>
+Public Class MonitorGridTests
+    ' Pins 1 and 2 are assigned, pin 3 is not: its row is left out and the table holds the two others, both from the
+    ' plain assignment and from the signal-conversion one.
+    <Fact>
+    Public Sub TheDITableHoldsTheAssignedPinsWhenTheLastPinIsUnassigned()
+        Dim pins As Array = Array.CreateInstance(App.Type("Glb0+PinAssign"), 3)
+        For i As Integer = 0 To 2
+            Dim pin As ValueType = CType(pins.GetValue(i), ValueType)
+            pin.GetType().GetField("PinNo").SetValue(pin, i + 1)
+            pin.GetType().GetField("DispPinNo").SetValue(pin, CStr(i + 1))
+            pin.GetType().GetField("CommunicationKind").SetValue(pin, "DI")
+            pin.GetType().GetField("NoSetFlg").SetValue(pin, i = 2)
+            pins.SetValue(pin, i)
+        Next
+        Dim glb As Type = App.Type("Glb0")
+        glb.GetField("GLB_PinAssign").SetValue(Nothing, pins)
+        glb.GetField("GLB_PinAssign_Press").SetValue(Nothing, pins)
+        glb.GetField("GLB_CN8_PinAssign").SetValue(Nothing, Array.CreateInstance(App.Type("Glb0+PinAssign"), 0))
+        ' The form's own table build without its window.
+        Dim frm As Object = FormatterServices.GetUninitializedObject(App.Type("FrmMonitor"))
+        GC.SuppressFinalize(frm)
+        Dim build As MethodInfo = frm.GetType().GetMethod("GetGridDIDataObject", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Try
+            For Each conv As Integer In {0, 1}
+                App.Set("Glb0", "GLB_SignalConvCount", conv)
+                Assert.True(CBool(build.Invoke(frm, Nothing)))
+                Dim table As Array = CType(frm.GetType().GetField("GridDataDI", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), Array)
+                Assert.Equal({1, 2}, From row As Object In table Select CInt(row.GetType().GetField("PinNo").GetValue(row)))
+            Next
+        Finally
+            App.Set("Glb0", "GLB_SignalConvCount", 0)
+        End Try
+    End Sub
 End Class
