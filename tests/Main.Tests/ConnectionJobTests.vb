@@ -1,0 +1,67 @@
+Imports System
+Imports System.Reflection
+Imports System.Runtime.Serialization
+Imports System.Text
+Imports System.Windows.Forms
+Imports Xunit
+
+' The axis dialog (FrmAxis, settings item 0) against the drive stand-in over RS-232, and the comment
+' dialog (FrmRem) that the parameter and pin assignment saves ask for a file's comment in.
+<Collection("drive")>
+Public Class ConnectionJobTests
+    Implements IDisposable
+
+    Public Sub New()
+        UseDriveOnUsb()
+        App.Set("Glb0", "GLB_ComEnable", 0)      ' UseRs232C
+        App.Set("Glb0", "GLB_CommType", 1)       ' use232
+        App.Set("Glb0", "GLB_Model", 26)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        App.Call("com", "COM_Close")
+        App.Set("Glb0", "GLB_ComEnable", 1)
+        App.Set("Glb0", "GLB_CommType", 4)
+    End Sub
+
+    Private Sub SetAxisAddress(address As Integer)
+        Dim data = DirectCast(App.Get("Glb0", "GLB_user_data"), Double(,))
+        data(5, 31) = address
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_SendOnePara", 5S, 31S)))
+    End Sub
+
+    ' FrmAxis's OK checks the chosen axis (CheckAxis) before it talks to it. The drive on the RS-232 port
+    ' answers ID 0 with its own axis address (Pr5.31): only that axis is accepted, as the scan lists only it.
+    <Fact>
+    Public Sub TheAxisDialogAcceptsOnlyTheAxisTheDriveAnswersAs()
+        Assert.True(CBool(App.Call("com", "COM_Open", 1, 9600, False)))
+        Dim t As Type = App.Type("FrmAxis")
+        Dim f As Object = FormatterServices.GetUninitializedObject(t)    ' its constructor would open the main window
+        GC.SuppressFinalize(f)
+        Dim check As MethodInfo = t.GetMethod("CheckAxis", BindingFlags.Instance Or BindingFlags.NonPublic)
+        SetAxisAddress(3)
+        Try
+            Assert.True(CBool(check.Invoke(f, {3S})))
+            Assert.False(CBool(check.Invoke(f, {0S})))
+            Assert.False(CBool(check.Invoke(f, {5S})))
+        Finally
+            SetAxisAddress(0)
+        End Try
+        Assert.True(CBool(check.Invoke(f, {0S})))
+    End Sub
+
+    ' A comment line longer than 200 Shift_JIS bytes is cut from its end to at most 200 bytes, character by
+    ' character: here one single-byte character and one double-byte one go, and no more.
+    <Fact>
+    Public Sub ACommentLineOverTheLimitIsCutToTheLimit()
+        LoadStrings()
+        Dim sjis As Encoding = Encoding.GetEncoding("Shift_JIS")
+        Dim line As String = New String("a"c, 190) & New String(ChrW(&H3042), 6) & "b"      ' 190 + 12 + 1 = 203 bytes
+        Using dialog = CType(Activator.CreateInstance(App.Type("FrmRem"), True), Form)
+            Dim box = DirectCast(dialog.GetType().GetField("TxtCmt").GetValue(dialog), TextBox())(0)
+            box.Text = "first" & vbCrLf & line
+            Assert.Equal({"first", New String("a"c, 190) & New String(ChrW(&H3042), 5)}, box.Lines)
+            Assert.Equal(200, sjis.GetByteCount(box.Lines(1)))
+        End Using
+    End Sub
+End Class
