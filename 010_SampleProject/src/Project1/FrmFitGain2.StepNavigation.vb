@@ -68,14 +68,14 @@ Partial Friend Class FrmFitGain2
 
 				' On cancel, or if the wizard was reset while the dialog was open, nothing below
 				' runs and the step stays the same.
-				If UTY_Sure(FitMsg, strTitle) = False Or GLB_FG_StepCondition = FG_StepCondition.None Then Exit Sub
+				If UTY_Sure(FitMsg, strTitle) = False Or GLB_FG_StepCondition = FG_StepCondition.None Then StopFlg = False : Exit Sub
 
 				chkStep2_Start.Tag = False
 
 			Case FG_StepCondition.Step3
 
 				strTitle = "よろしいですか？"
-				If UTY_Sure(FitMsg, strTitle) = False Or GLB_FG_StepCondition = FG_StepCondition.None Then Exit Sub
+				If UTY_Sure(FitMsg, strTitle) = False Or GLB_FG_StepCondition = FG_StepCondition.None Then StopFlg = False : Exit Sub
 
 				SetRigidityAndMode(InitRigidity, InitMode, SelectResponse)
 
@@ -89,7 +89,7 @@ Partial Friend Class FrmFitGain2
 
 			Case FG_StepCondition.Step4
 				strTitle = "よろしいですか？"
-				If UTY_Sure(FitMsg, strTitle) = False Or GLB_FG_StepCondition = FG_StepCondition.None Then Exit Sub
+				If UTY_Sure(FitMsg, strTitle) = False Or GLB_FG_StepCondition = FG_StepCondition.None Then StopFlg = False : Exit Sub
 
 				If Step4ActSelect = Step4ActSelectType.Outside Then
 					rbStep4_Inside.Checked = True
@@ -184,7 +184,7 @@ Partial Friend Class FrmFitGain2
 					FitMsg = Replace(FitMsg, "%VEL%", Step3Input.V_max.ToString(), , , CompareMethod.Binary)
 					FitMsg = Replace(FitMsg, "%VEL_UNIT%", GLB_TesJogSetting(0).Unit, , , CompareMethod.Binary)
 					FitTitle = "よろしいですか？"
-					If UTY_Sure(FitMsg, FitTitle) = False Or GLB_FG_StepCondition = FG_StepCondition.None Then Exit Sub
+					If UTY_Sure(FitMsg, FitTitle) = False Or GLB_FG_StepCondition = FG_StepCondition.None Then StopFlg = False : Exit Sub
 
 					Step2EndFlg = True
 
