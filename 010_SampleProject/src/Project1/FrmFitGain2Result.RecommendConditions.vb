@@ -483,6 +483,7 @@ Partial Public Class FrmFitGain2Result
 
 
                     cob_Index(npon_loop).SelectedIndex = fg_choice_ExtCond(index).Datalist(npon_loop).Index
+                    cob_Index_Sub(npon_loop, False)
 
                 Next npon_loop
                 ReDispFitGain_Step5(True)
