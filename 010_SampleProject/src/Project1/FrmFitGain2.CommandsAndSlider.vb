@@ -329,6 +329,7 @@ Partial Friend Class FrmFitGain2
 
     Private Sub IniPnlStep()
 
+        If PicSliderBitmap IsNot Nothing Then PicSliderBitmap.Dispose()
         PicSliderBitmap = New Bitmap(Me.picStep2_Slider.Width, Me.picStep2_Slider.Height)
         Disp_Slider(PicSliderBitmap)
 

@@ -63,6 +63,7 @@ Partial Friend Class FrmFitGain2
                     End If
                     ' A new bitmap is made each tick at the panel's current size, so the slider
                     ' follows any resize.
+                    If PicSliderBitmap IsNot Nothing Then PicSliderBitmap.Dispose()
                     PicSliderBitmap = New Bitmap(Me.picStep2_Slider.Width, Me.picStep2_Slider.Height)
                     Call Disp_Slider(PicSliderBitmap)
                     ' The maximum and minimum have just been widened to g_TesMax and g_TesMin. The
@@ -149,6 +150,7 @@ Partial Friend Class FrmFitGain2
                 If lblMin_Text > g_TesMin Then
                     lblMin_Text = g_TesMin
                 End If
+                If PicSliderBitmap IsNot Nothing Then PicSliderBitmap.Dispose()
                 PicSliderBitmap = New Bitmap(Me.picStep2_Slider.Width, Me.picStep2_Slider.Height)
                 Call Disp_Slider(PicSliderBitmap)
                 If (lblMax_Text < lblNow_Text) OrElse (lblMin_Text > lblNow_Text) Then
