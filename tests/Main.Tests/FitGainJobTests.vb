@@ -56,4 +56,20 @@ Public Class FitGainJobTests
         Assert.Equal(1, CInt(first.GetType().GetField("Ext").GetValue(first)))                ' maximum: 1, as GetRecommData reads it
         Assert.Equal(1, CInt(first.GetType().GetField("Sort").GetValue(first)))               ' ascending: 1, as SortRecommData ranks it
     End Sub
+
+    ' Fit gain 2 stopped while its first check still runs: Finish drops that check, and with it
+    ' the only one, the run ends with nothing measured.
+    <Fact>
+    Public Sub FitGain2StoppedDuringItsFirstCheckFinishesEmpty()
+        Dim dir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ini", "def", "LV1", "en")
+        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadAutoGainTuningData", Path.Combine(dir, "AutoGainTuning.XLS"))))
+        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadFitGain2Data", Path.Combine(dir, "FitGain2.XLS"))))
+        ' position 10, 3 trials, stiffness 13, level 1, mode 1, no adaptive filter, 2000 ms, no detection
+        Dim t As Type = Assembly.Load("Project1").GetType("Project1.FitGainExe2", True)
+        Dim exe As Object = Activator.CreateInstance(t, 10, 3, 13, 1, 1, 0, 2000, CByte(0), True)
+        Dim list = DirectCast(t.GetField("fg_list", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(exe), IList)
+        list(0).GetType().GetMethod("Execute").Invoke(list(0), Nothing)   ' the first check starts its trials
+        t.GetMethod("Finish").Invoke(exe, Nothing)
+        Assert.Equal(0, list.Count)
+    End Sub
 End Class
