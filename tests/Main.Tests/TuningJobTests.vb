@@ -96,7 +96,7 @@ Public Class TuningJobTests
 
     ' Step 2's acceptance (SetStep3_ActSet, the check of InputActionCheck) on a round's last trial record as step 2
     ' saves it (DataSaveFunc): a setting is taken only when the record carries the load's friction estimates.
-    Private Function Step2Accepts(chk As Object) As Boolean
+    Private Function Step2Accepts(chk As Object, Optional torqueLimit As Integer = 100, Optional acc As Integer = 1000) As Boolean
         For Each p As Short() In {New Short() {0, 4}, New Short() {6, 7}, New Short() {6, 8}, New Short() {6, 10}}
             Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_RecvOneParaAtr", p(0), p(1), True)))   ' the LC parameters' ranges
         Next
@@ -105,12 +105,12 @@ Public Class TuningJobTests
         Dim frm As Object = Runtime.Serialization.FormatterServices.GetUninitializedObject(t)   ' its step 2 state, without its window
         GC.SuppressFinalize(frm)
         Dim input As ValueType = DirectCast(NewOf("FrmFitGain2+Comp_Value"), ValueType)
-        input.GetType().GetField("Acc").SetValue(input, 1000) : input.GetType().GetField("V_max").SetValue(input, 3000)
+        input.GetType().GetField("Acc").SetValue(input, acc) : input.GetType().GetField("V_max").SetValue(input, 3000)
         Dim inertia As ValueType = DirectCast(NewOf("FrmFitGain2+LCPara"), ValueType)
         inertia.GetType().GetField("No").SetValue(inertia, 4)                                    ' Pr0.04, the first LC row
         Dim rows As New Collections.Generic.List(Of Collections.Generic.List(Of Double))
         For Each field As (String, Object) In New (String, Object)() {("NowInput", input), ("LS_inertia", inertia), ("move_pattern", chk),
-                ("Limit_Trq_Max", 100), ("MesResultCount", -1), ("MesInertiaResult", rows),
+                ("Limit_Trq_Max", torqueLimit), ("MesResultCount", -1), ("MesInertiaResult", rows),
                 ("InputListStep2", Activator.CreateInstance(GetType(Collections.Generic.List(Of )).MakeGenericType(input.GetType())))}
             t.GetField(field.Item1, F).SetValue(frm, field.Item2)
         Next
@@ -132,5 +132,16 @@ Public Class TuningJobTests
         Assert.Equal(50.0, UserData()(4, 31))        ' the range reached the drive
         Assert.True(soft > 100 AndAlso stiff < 100, soft & " ms at 13, " & stiff & " ms at 18")
         Assert.True(Step2Accepts(chk))
+    End Sub
+
+    ' Step 2's only setting, at an acceleration below 1000, needs more torque than the limit allows:
+    ' it is refused, as no setting fits.
+    <Fact>
+    Public Sub FitGain2Step2RefusesItsOnlySettingOverTheTorqueLimit()
+        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadAutoGainTuningData", DefFile("AutoGainTuning.XLS"))))
+        Assert.True(CBool(App.Call("CsvFil", "FIL_LoadFitGain2Data", DefFile("FitGain2.XLS"))))
+        Dim chk As Object = Nothing
+        SettlingOfRound(50, 18, chk)
+        Assert.False(Step2Accepts(chk, 0, 500))
     End Sub
 End Class
