@@ -608,6 +608,7 @@ Friend Class FrmObjectParallelItiran
             GridData = vList.ToArray()        'ﾌｧｲﾙから一覧表を得る
 
             GetGridData()
+            If Not SaveStrList Is Nothing Then SaveStrList(0) = GetHeaderStr()
 
             FIL_LoadStringList = True
 
