@@ -310,6 +310,7 @@ Friend Class FrmParaParallelItiran
             ' With no rows there is nothing to save.
             CmdSave.Enabled = False
         Else
+            CmdSave.Enabled = True
             ' One extra slot is reserved. Index 0 holds the header, filled in at load. With 3 rows
             ' the array holds indexes 0 to 3.
             ReDim SaveStrList(intCount + 1)
