@@ -657,8 +657,7 @@ Friend Class FrmParaParallelItiran
             FileNam = fs(0)
 
             Dim Ext = System.IO.Path.GetExtension(FileNam)
-            ' The compare is case-sensitive, so a ".CSV" extension is rejected.
-            If Ext <> ".csv" Then
+            If Ext.ToLower <> ".csv" Then
                 MsgBox(GLB15.rm.GetString("DEFFIL_DEFFIL_FIL_LoadWaveCond_different"), MsgBoxStyle.OkOnly, GLB15.rm.GetString("ReadError"))
                 Exit Sub
             End If
