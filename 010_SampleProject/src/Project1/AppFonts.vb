@@ -42,7 +42,10 @@ Namespace Project1
         Public Function MiddleFont(Optional bold As Boolean = False) As Font
             ' The size follows the system setting. If it matches a fixed size here, that instance
             ' is shared.
-            Dim sz = SystemFonts.DefaultFont.Size
+            Dim sz As Single
+            Using df As Font = SystemFonts.DefaultFont
+                sz = df.Size
+            End Using
             Return AppFont(sz, bold)
         End Function
         Public Function MenuFont(Optional bold As Boolean = False) As Font
@@ -91,10 +94,16 @@ Namespace Project1
             Return AppFont(sz, bold)
         End Function
         Public Function OffSet(tCulture As CultureInfo) As Single
-            Dim defaultFontSize As Single = SystemFonts.DefaultFont.Size
-            Dim menuFontSize As Single = SystemFonts.DefaultFont.Size
+            Dim defaultFontSize As Single
+            Using df As Font = SystemFonts.DefaultFont
+                defaultFontSize = df.Size
+            End Using
+            Dim menuFontSize As Single = defaultFontSize
             Thread.CurrentThread.CurrentCulture = tCulture
-            Dim toffSet As Single = SystemFonts.DefaultFont.Size
+            Dim toffSet As Single
+            Using tf As Font = SystemFonts.DefaultFont
+                toffSet = tf.Size
+            End Using
             ' The thread is left on GLB15.culture, not on the culture it had on entry.
             Thread.CurrentThread.CurrentCulture = GLB15.culture
 
