@@ -64,6 +64,8 @@ Partial Module CsvFil
                 Exit Function
             End If
             If reader.GetSheetNemeList = False Then
+                reader.Close()
+                reader.Dispose()
                 Exit Function
             End If
         Else

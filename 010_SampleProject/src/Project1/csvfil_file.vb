@@ -48,6 +48,8 @@ Partial Module CsvFil
                 Return FIL_CSVLoadNameComment
             End If
             If FieldParser.GetSheetNemeList = False Then
+                FieldParser.Close()
+                FieldParser.Dispose()
                 Return FIL_CSVLoadNameComment
             End If
         Else
