@@ -487,9 +487,8 @@ Public Class StreamReaderEx
 		Dim res As String
 
 		res = ReadLine()
-		' VB treats "" as equal to Nothing, so an empty line also sets the eof flag, not only the
-		' end of the stream.
-		If res = Nothing Then
+		' Only the end of the stream sets the eof flag; an empty line comes back as "".
+		If res Is Nothing Then
 			eof = True
 			res = ""
 		End If
