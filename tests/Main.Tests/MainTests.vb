@@ -161,3 +161,75 @@ Public Class JunctureTests
         End Try
     End Sub
 End Class
+
+' The readers of CsvFil and Fil on small files of their own formats: the FFT screen's frequency settings
+' (FIL_CSVLoadFrequencySetting), the parameter value section of a definition file (FIL_CSVLoadName) and the
+' FFT data file that FIL_SaveFile writes and FIL_LoadFile reads back.
+<Collection("drive")>
+Public Class CsvFilReaderTests
+    Private Shared Function TempFile(extension As String) As String
+        Return Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & extension)
+    End Function
+
+    <Fact>
+    Public Sub AFrequencySettingsFileWithABlankLineStillGivesTheSmoothingAfterIt()
+        LoadStrings()
+        Dim name As String = TempFile(".csv")
+        File.WriteAllText(name, "Frequency setting" & vbCrLf & vbCrLf & "FREQ SMOOTHING,3" & vbCrLf & "CSV END" & vbCrLf)
+        Try
+            Dim args() As Object = {name, 0}
+            Assert.True(CBool(App.Call("CsvFil", "FIL_CSVLoadFrequencySetting", args)))
+            Assert.Equal(3, CInt(args(1)))
+        Finally
+            File.Delete(name)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AParameterValueRowWiderThanTheRowsBeforeItKeepsThemAll()
+        LoadStrings()
+        Dim name As String = TempFile(".csv")
+        File.WriteAllText(name, "ParameterValue" & vbCrLf &
+                          "0,0,Rotational direction,1,0,1,0,0,COMBO,,,,0: CW,1: CCW" & vbCrLf &
+                          "0,1,Control mode,2,0,0,0,0,COMBO,,,,0: Position,1: Velocity,2: Torque" & New String(","c, 60) & "end" & vbCrLf &
+                          "CSV END" & vbCrLf)
+        Try
+            App.Set("Glb0", "GLB_TreeParameterYCount", 0)
+            Assert.True(CBool(App.Call("CsvFil", "FIL_CSVLoadName", name, False, True, 4S)))
+            Assert.Equal(2, CInt(App.Get("Glb0", "GLB_TreeParameterYCount")))
+            Dim table = DirectCast(App.Get("Glb0", "GLB_TreeParameter"), String(,))
+            Assert.Equal("Rotational direction", table(2, 0))
+            Assert.Equal("1: CCW", table(13, 0))
+            Assert.Equal("Control mode", table(2, 1))
+        Finally
+            File.Delete(name)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnFftDataFileSavedWithFceGivesBackItsMeasuringModeAndFce()
+        LoadStrings()
+        Dim name As String = TempFile(".fcd5")
+        Dim rd As ValueType = CType(Activator.CreateInstance(App.Type("Glb1+RcvDat")), ValueType)
+        rd.GetType().GetMethod("Initialize").Invoke(rd, Nothing)
+        Dim fields As Type = rd.GetType()
+        fields.GetField("BuI").SetValue(rd, 1S)
+        fields.GetField("Fce").SetValue(rd, 1S)
+        fields.GetField("Smp").SetValue(rd, 2S)
+        fields.GetField("Pnt").SetValue(rd, 2)
+        App.Set("Glb1", "GLB_Points", 2)
+        Try
+            Dim save() As Object = {rd, name}
+            Assert.NotEqual(0, CInt(App.Call("Fil", "FIL_SaveFile", save)))
+            Dim back As ValueType = CType(Activator.CreateInstance(fields), ValueType)
+            fields.GetMethod("Initialize").Invoke(back, Nothing)
+            Dim load() As Object = {back, name}
+            Assert.NotEqual(0, CInt(App.Call("Fil", "FIL_LoadFile", load)))
+            Assert.Equal(1S, CShort(fields.GetField("BuI").GetValue(load(0))))
+            Assert.Equal(1S, CShort(fields.GetField("Fce").GetValue(load(0))))
+            Assert.Equal(2S, CShort(fields.GetField("Smp").GetValue(load(0))))
+        Finally
+            File.Delete(name)
+        End Try
+    End Sub
+End Class
