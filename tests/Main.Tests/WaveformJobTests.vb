@@ -1,4 +1,7 @@
 Imports System
+Imports System.Reflection
+Imports System.Runtime.Serialization
+Imports System.Windows.Forms
 Imports Xunit
 
 ' Waveform graphic (item 4): a digital signal chosen in the signal select stays chosen through a measurement's setup,
@@ -55,5 +58,25 @@ Public Class WaveformJobTests
         Assert.True(CBool(Field(Item(16), "Selected")))
         Assert.Equal(1S, CShort(Field(Item(16), "Ch")))    ' the package's channel, after motor speed's
         Assert.False(CBool(Field(Item(17), "Selected")))
+    End Sub
+    ' The cursor bars (FrmGraph.HScrCur_Scroll): dragging the second cursor's bar moves the second cursor, not the first.
+    <Fact>
+    Public Sub DraggingTheSecondCursorsBarMovesTheSecondCursor()
+        Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+        Dim t As Type = App.Type("FrmGraph")
+        Dim frm As Object = FormatterServices.GetUninitializedObject(t)    ' its constructor would open the main window
+        App.Set("GLB15", "JPNCulture", New Globalization.CultureInfo("ja-JP", False))    ' as the start sets it
+        Dim bars() As HScrollBar = {New HScrollBar With {.Maximum = 1023}, New HScrollBar With {.Maximum = 1023}}
+        t.GetField("HScrCur", Flags).SetValue(frm, bars)
+        t.GetField("Picture1Bitmap", Flags).SetValue(frm, New Drawing.Bitmap(1144, 615))
+        t.GetField("Picture1Bitmap_back", Flags).SetValue(frm, New Drawing.Bitmap(1144, 615))
+        t.GetProperty("Picture1", Flags).SetValue(frm, New PictureBox())
+        t.GetProperty("ChkCsr", Flags).SetValue(frm, New CheckBox())
+        bars(0).Value = 100
+        bars(1).Value = 300
+        Dim scroll As New ScrollEventArgs(ScrollEventType.ThumbTrack, 300)
+        t.GetMethod("HScrCur_Scroll", Flags).Invoke(frm, {bars(1), scroll})
+        Dim cursors As Array = CType(App.Get("WGD", "WGCS"), Array)
+        Assert.Equal(300S, CShort(Field(cursors.GetValue(1), "XPosition")))
     End Sub
 End Class
