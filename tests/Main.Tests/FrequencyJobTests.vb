@@ -1,6 +1,8 @@
 Imports System
 Imports System.IO
 Imports System.Reflection
+Imports System.Runtime.Serialization
+Imports System.Windows.Forms
 Imports Xunit
 
 ' Frequency response (item 6), troubleshooting (item 11) and the link's status rule, against the drive stand-in.
@@ -93,5 +95,25 @@ Public Class FrequencyJobTests
         Assert.Equal(-1S, CShort(App.Call("com", "COM_DriverAccess", 0S, 0S, 5S, 0S, 13S, -1S, 0S, CShort(&HFF))))
         Assert.Equal(0S, CShort(App.Call("com", "COM_DriverAccess", 3S, 0S, 5S, 0S, 5S, -1S, 0S, CShort(&HFF))))
         Assert.Equal(CByte(&H80), CByte(App.Call("com", "COM_GetErr", CByte(0))))
+    End Sub
+    ' The measured conditions (FrmFft.RefreshCondition, mode 0): the amplitude and offset are shown as numbers followed by
+    ' their units, as the program's strings name them.
+    <Fact>
+    Public Sub TheAmplitudeAndOffsetAreShownWithTheirUnits()
+        Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+        Dim t As Type = App.Type("FrmFft")
+        Dim frm As Object = FormatterServices.GetUninitializedObject(t)    ' its constructor would open the main window
+        For Each name As String In {"LblSmp", "LblAmp", "LblOff", "LblFce", "_Lbl1_0"}
+            t.GetProperty(name, Flags).SetValue(frm, New Label())
+        Next
+        Dim rd As ValueType = CType(App.Get("Glb1", "RD"), ValueType)
+        For Each f In {("Mode", CObj(0S)), ("Smp", CObj(1S)), ("Amp", CObj(200)), ("Off", CObj(30))}
+            rd.GetType().GetField(f.Item1).SetValue(rd, f.Item2)
+        Next
+        App.Set("Glb1", "RD", rd)
+        t.GetMethod("RefreshCondition", Flags).Invoke(frm, {False})
+        Dim rm = DirectCast(App.Get("GLB15", "rm"), Resources.ResourceManager)
+        Assert.Equal("200" & rm.GetString("FrmFFT_FrmFFT_LblAmp_Unit_0"), CType(t.GetProperty("LblAmp", Flags).GetValue(frm), Label).Text)
+        Assert.Equal("30" & rm.GetString("FrmFFT_FrmFFT_LblOff_Unit_0"), CType(t.GetProperty("LblOff", Flags).GetValue(frm), Label).Text)
     End Sub
 End Class
