@@ -241,7 +241,8 @@ Cnt2:
 		
 		'フォルダ数		------------
 		Max = -1
-		Do Until GLB_MD_FolderListCount = -1
+		Do Until GLB_InstFin.MD_Folder = True
+			If GLB_MD_FolderListCount = -1 Then Exit Do
 			Max = GLB_MD_FolderListCount
 			Exit Do
 		Loop
