@@ -464,6 +464,10 @@ Partial Friend Class FrmRtexCom
         PenInfo = New Pen(Col)
         PenInfo.Width = 2
         CnvtByRef.DrawEllipse(PenInfo, 0, 0, Width - PenInfo.Width, Height - PenInfo.Width)
+        PenInfo.Dispose()
+        If CStr(TypeName(Dev)) = "Bitmap" Then
+            CnvtByRef.Dispose()
+        End If
     End Sub
 #End Region
 
