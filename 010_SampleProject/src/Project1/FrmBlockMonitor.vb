@@ -1330,8 +1330,8 @@ Exit_Try:
                 For ii = 0 To GLB_PinAssign.Length - 1
                     Select Case GLB_PinAssign(ii).CommunicationKind
                         Case m_InpCode1
-                            GridDataDI(jj).Initialize()
                             If GLB_PinAssign(ii).NoSetFlg = False Then
+                                GridDataDI(jj).Initialize()
                                 With GridDataDI(jj)
                                     .PinNo = GLB_PinAssign(ii).PinNo
                                     .DispPinNo = GLB_PinAssign(ii).DispPinNo
@@ -1364,8 +1364,8 @@ Exit_Try:
                 For ii = 0 To GLB_CN8_PinAssign.Length - 1
                     Select Case GLB_CN8_PinAssign(ii).CommunicationKind
                         Case m_InpCode1
-                            GridDataDI(jj).Initialize()
                             If GLB_CN8_PinAssign(ii).NoSetFlg = False Then
+                                GridDataDI(jj).Initialize()
                                 With GridDataDI(jj)
                                     .PinNo = GLB_CN8_PinAssign(ii).PinNo
                                     .DispPinNo = GLB_CN8_PinAssign(ii).DispPinNo
@@ -1674,8 +1674,8 @@ Exit_Try:
                 For ii = 0 To GLB_PinAssign.Length - 1
                     Select Case GLB_PinAssign(ii).CommunicationKind
                         Case m_ExpCode1
-                            GridDataDO(jj).Initialize()
                             If GLB_PinAssign(ii).NoSetFlg = False Then
+                                GridDataDO(jj).Initialize()
                                 With GridDataDO(jj)
                                     .PinNo = GLB_PinAssign(ii).PinNo
                                     .DispPinNo = GLB_PinAssign(ii).DispPinNo
@@ -1708,8 +1708,8 @@ Exit_Try:
                 For ii = 0 To GLB_CN8_PinAssign.Length - 1
                     Select Case GLB_CN8_PinAssign(ii).CommunicationKind
                         Case m_ExpCode1
-                            GridDataDO(jj).Initialize()
                             If GLB_CN8_PinAssign(ii).NoSetFlg = False Then
+                                GridDataDO(jj).Initialize()
                                 With GridDataDO(jj)
                                     .PinNo = GLB_CN8_PinAssign(ii).PinNo
                                     .DispPinNo = GLB_CN8_PinAssign(ii).DispPinNo
@@ -2013,8 +2013,8 @@ Exit_Try:
             For ii = 0 To GLB_LogicalSignal.Length - 1
                 Select Case GLB_LogicalSignal(ii).CommunicationKind
                     Case m_InpCode4
-                        GridDataLI(jj).Initialize()
                         If GLB_LogicalSignal(ii).NoSetFlg = False Then
+                            GridDataLI(jj).Initialize()
                             With GridDataLI(jj)
                                 .PinNo = GLB_LogicalSignal(ii).PinNo
                                 .NoSetFlg = GLB_LogicalSignal(ii).NoSetFlg
@@ -2073,8 +2073,8 @@ Exit_Try:
             For ii = 0 To max_Ext
                 Select Case GLB_ExtSignal(ii).CommunicationKind
                     Case m_InpCode4
-                        GridDataEI(jj).Initialize()
                         If GLB_ExtSignal(ii).NoSetFlg = False Then
+                            GridDataEI(jj).Initialize()
                             With GridDataEI(jj)
                                 .PinNo = GLB_ExtSignal(ii).PinNo
                                 .NoSetFlg = GLB_ExtSignal(ii).NoSetFlg
@@ -2382,8 +2382,8 @@ Exit_Try:
             For ii = 0 To GLB_LogicalSignal.Length - 1
                 Select Case GLB_LogicalSignal(ii).CommunicationKind
                     Case m_ExpCode4
-                        GridDataLO(jj).Initialize()
                         If GLB_LogicalSignal(ii).NoSetFlg = False Then
+                            GridDataLO(jj).Initialize()
                             With GridDataLO(jj)
                                 .PinNo = GLB_LogicalSignal(ii).PinNo
                                 .NoSetFlg = GLB_LogicalSignal(ii).NoSetFlg
@@ -2438,8 +2438,8 @@ Exit_Try:
             For ii = 0 To max_Ext
                 Select Case GLB_ExtSignal(ii).CommunicationKind
                     Case m_ExpCode4
-                        GridDataEO(jj).Initialize()
                         If GLB_ExtSignal(ii).NoSetFlg = False Then
+                            GridDataEO(jj).Initialize()
                             With GridDataEO(jj)
                                 .PinNo = GLB_ExtSignal(ii).PinNo
                                 .NoSetFlg = GLB_ExtSignal(ii).NoSetFlg
