@@ -301,10 +301,12 @@ Public Class FreqSeries
 
     ''' <summary>
     ''' Returns the bin before the first one at or above f: with 1 Hz spacing, 10.5 gives 10 and 10
-    ''' gives 9. Returns 0 when f ≤ freq(1) or beyond the lowest quarter.
+    ''' gives 9. Returns 0 when f ≤ freq(1), and the quarter's top bin when f is beyond the lowest
+    ''' quarter.
     ''' </summary>
     Public Function get_i(f As Double) As Integer
         Dim fi As Integer = 0
+        If f > freq(Me.Length / 4 - 1) Then fi = Me.Length / 4 - 1
         For i As Integer = 1 To Me.Length / 4 - 1
             If freq(i) >= f Then
                 fi = i - 1
