@@ -80,4 +80,25 @@ Public Class SimMotorDllTests
         Assert.True(fd.GetData(0, 8000) < -20, "far above the loop bandwidth the gain has fallen")
     End Sub
 
+    <Fact>
+    Public Sub SecondRunWithGainSwitchingRepeatsTheFirst()
+        Dim pr As Parameters = DefaultParameters()
+        pr.SetData(1, 15, 5)                    ' mode 5: first gains after pr(1,16) steps below pr(1,17) - pr(1,18)
+        Dim sim As New SimMotorDll()
+        Dim runs(1) As WaveData
+        For r As Integer = 0 To 1
+            runs(r) = New WaveData(TU, 4, 1024)
+            For i As Integer = 1 To 400
+                runs(r).SetData(3, i, 10)
+            Next
+            Dim fd As New FFTData(TU, 16)
+            fd.SetTp(4)
+            sim.SimMotorExecute(runs(r), fd, pr, 10000, 10000, 250, -1, 0)
+        Next
+
+        For i As Integer = 0 To 1023
+            Assert.Equal(runs(0).GetData(0, i), runs(1).GetData(0, i))
+        Next
+    End Sub
+
 End Class
