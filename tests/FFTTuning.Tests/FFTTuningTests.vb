@@ -44,4 +44,13 @@ Public Class FFTTuningTests
         Assert.Equal(0, tf.best_notch_f1)
     End Sub
 
+    <Fact>
+    Public Sub CutoffOfAFlatResponseIsTheLastBin()
+        Dim impulse(4095) As Double
+        impulse(0) = 4096.0                                             ' the fft scales by 1/Length
+        Dim fs As New Global.FFTTuning.FreqSeries(impulse, 0.0000833)    ' 0 dB on every bin
+
+        Assert.Equal(2047, fs.cutoff_i())
+    End Sub
+
 End Class
