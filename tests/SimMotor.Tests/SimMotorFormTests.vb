@@ -132,4 +132,46 @@ Public Class SimMotorFormTests
         Assert.Equal(320, Grid(1))
         Assert.Equal(11D, DirectCast(Member("RTATStiffnessNumericUpDown"), NumericUpDown).Value)
     End Sub
+    <Fact>
+    Public Sub BlankLinesInAWaveFileAreSkipped()
+        WriteWaveFile()
+        Dim lines As New List(Of String)(IO.File.ReadAllLines(file, Encoding.Unicode))
+        lines.Insert(7, "")
+        IO.File.WriteAllLines(file, lines, Encoding.Unicode)
+        Dim ci As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            GetType(SimMotor.SimMotorForm).GetMethod("WaveParaFileRead", Flags).Invoke(form, New Object() {file})
+
+            Assert.Equal("de-DE", Threading.Thread.CurrentThread.CurrentCulture.Name)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = ci
+        End Try
+        Assert.Equal(20.5, DirectCast(Member("m_wdLoad"), WaveData).GetData(0, 2))
+        Assert.Equal(300, DirectCast(Member("m_prLoad"), Parameters).GetData(0, 4))
+    End Sub
+
+    <Fact>
+    Public Sub BlankLinesInAFrequencyFileAreSkipped()
+        Dim fcp As String = Path.ChangeExtension(file, ".fcp5")
+        Dim sb As New StringBuilder()
+        sb.AppendLine("Frequency characteristics")
+        sb.AppendLine("MODEL,,AMP-T1")
+        sb.AppendLine("")
+        sb.AppendLine("FREQ GRAPH CONDITION,2,1")
+        sb.AppendLine("FFT GRAPH DATA,1,10,-1.5,-20")
+        sb.AppendLine("")
+        sb.AppendLine("FFT GRAPH DATA,2,20,-6.5,-80")
+        sb.AppendLine("CSV END")
+        IO.File.WriteAllText(fcp, sb.ToString(), Encoding.Unicode)
+        Try
+            GetType(SimMotor.SimMotorForm).GetMethod("WaveParaFileRead", Flags).Invoke(form, New Object() {fcp})
+        Finally
+            IO.File.Delete(fcp)
+        End Try
+
+        Dim fd As FFTData = DirectCast(Member("m_fdLoad"), FFTData)
+        Assert.Equal(-6.5, fd.GetData(0, 1))
+        Assert.Equal(-80.0, fd.GetData(1, 1))
+    End Sub
 End Class
