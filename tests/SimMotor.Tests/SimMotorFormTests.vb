@@ -174,4 +174,11 @@ Public Class SimMotorFormTests
         Assert.Equal(-6.5, fd.GetData(0, 1))
         Assert.Equal(-80.0, fd.GetData(1, 1))
     End Sub
+    <Fact>
+    Public Sub ResponseInsideTheInPositionRangeSettlesAtOnce()
+        DirectCast(Member("CoinTextBox"), TextBox).Text = "1000"
+        Click("SimButton")
+
+        Assert.Matches("^Sim = 0[.,]0\[ms\]$", DirectCast(Member("SettlingSimLabel"), Label).Text)
+    End Sub
 End Class
