@@ -22,6 +22,15 @@ Namespace Project1
             End Using
         End Function
 
+        ''' <summary>
+        ''' The size of a font that SystemFonts made for this call; the font itself is released.
+        ''' </summary>
+        Private Function SystemFontSize(f As Font) As Single
+            Using f
+                Return f.Size
+            End Using
+        End Function
+
         Private Function AppFont(size As Single, Optional bold As Boolean = False) As Font
             Return _fonts.GetOrAdd(
                            (size, bold),
@@ -42,17 +51,11 @@ Namespace Project1
         Public Function MiddleFont(Optional bold As Boolean = False) As Font
             ' The size follows the system setting. If it matches a fixed size here, that instance
             ' is shared.
-            Dim sz As Single
-            Using df As Font = SystemFonts.DefaultFont
-                sz = df.Size
-            End Using
+            Dim sz = SystemFontSize(SystemFonts.DefaultFont)
             Return AppFont(sz, bold)
         End Function
         Public Function MenuFont(Optional bold As Boolean = False) As Font
-            Dim sz As Single
-            Using mf As Font = SystemFonts.MenuFont
-                sz = mf.Size
-            End Using
+            Dim sz = SystemFontSize(SystemFonts.MenuFont)
             Return AppFont(sz, bold)
         End Function
         ''' <summary>
@@ -94,16 +97,10 @@ Namespace Project1
             Return AppFont(sz, bold)
         End Function
         Public Function OffSet(tCulture As CultureInfo) As Single
-            Dim defaultFontSize As Single
-            Using df As Font = SystemFonts.DefaultFont
-                defaultFontSize = df.Size
-            End Using
+            Dim defaultFontSize As Single = SystemFontSize(SystemFonts.DefaultFont)
             Dim menuFontSize As Single = defaultFontSize
             Thread.CurrentThread.CurrentCulture = tCulture
-            Dim toffSet As Single
-            Using tf As Font = SystemFonts.DefaultFont
-                toffSet = tf.Size
-            End Using
+            Dim toffSet As Single = SystemFontSize(SystemFonts.DefaultFont)
             ' The thread is left on GLB15.culture, not on the culture it had on entry.
             Thread.CurrentThread.CurrentCulture = GLB15.culture
 
