@@ -294,6 +294,16 @@ Partial Friend Class FrmPara
                 Case "N"
                     If cmbTheme.SelectedIndex <> wintT Then Continue For
 
+                    'F0がブランクの時、“NoData”をセット (the first F1 or F2 row with no F0 row before it)
+                    If (wintNP = -1) And (Trim(GLB_TreeView(3, wintIndex)) <> "" Or Trim(GLB_TreeView(4, wintIndex)) <> "") Then
+                        If Trim(GLB_TreeView(2, wintIndex)) <> "" Then
+                            trvFile.Nodes.Add(GLB_TreeView(2, wintIndex))
+                        Else
+                            trvFile.Nodes.Add("NoData")
+                        End If
+                        wintNP = wintNP + 1
+                    End If
+
                     'Ｆ0(T)
                     If Trim(GLB_TreeView(2, wintIndex)) <> "" And Trim(GLB_TreeView(3, wintIndex)) = "" And Trim(GLB_TreeView(4, wintIndex)) = "" Then
                         trvFile.Nodes.Add(GLB_TreeView(2, wintIndex))
@@ -302,16 +312,6 @@ Partial Friend Class FrmPara
                         wintF1 = -1
                         'Ｆ1
                     ElseIf Trim(GLB_TreeView(3, wintIndex)) <> "" And Trim(GLB_TreeView(4, wintIndex)) = "" Then
-                        'F0がブランクの時、“NoData”をセット
-                        If (wintNP = -1) Then
-                            If Trim(GLB_TreeView(2, wintIndex)) <> "" Then
-                                trvFile.Nodes.Add(GLB_TreeView(2, wintIndex))
-                            Else
-                                trvFile.Nodes.Add("NoData")
-                            End If
-                            wintNP = wintNP + 1
-                        End If
-
                         wDr = trvFile.Nodes(wintNP)
 
                         wDr.Nodes.Add(GLB_TreeView(3, wintIndex))
@@ -320,16 +320,6 @@ Partial Friend Class FrmPara
                     ElseIf Trim(GLB_TreeView(4, wintIndex)) <> "" Then
                         'F1
                         If wintF1 = -1 Then
-                            'F0がブランクの時、“NoData”をセット
-                            If (wintNP = -1) Then
-                                If Trim(GLB_TreeView(2, wintIndex)) <> "" Then
-                                    trvFile.Nodes.Add(GLB_TreeView(2, wintIndex))
-                                Else
-                                    trvFile.Nodes.Add("NoData")
-                                End If
-                                wintNP = wintNP + 1
-                            End If
-
                             wDr = trvFile.Nodes(wintNP)
                             If Trim(GLB_TreeView(3, wintIndex)) <> "" Then
                                 wDr.Nodes.Add(GLB_TreeView(3, wintIndex))
