@@ -305,6 +305,14 @@ Partial Friend Class FrmFitGain2
     Private Sub FrmFitGain2_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' One bitmap, sized from picStep2_Slider, is shared by all three slider panels. It is
         ' rebuilt on every activation.
+        RenewSliderBitmap()
+    End Sub
+
+    ''' <summary>
+    ''' Replaces the shared slider bitmap with a new one at picStep2_Slider's current size,
+    ''' releasing the old one, and draws the sliders on it.
+    ''' </summary>
+    Private Sub RenewSliderBitmap()
         If PicSliderBitmap IsNot Nothing Then PicSliderBitmap.Dispose()
         PicSliderBitmap = New Bitmap(Me.picStep2_Slider.Width, Me.picStep2_Slider.Height)
         Disp_Slider(PicSliderBitmap)
@@ -329,9 +337,7 @@ Partial Friend Class FrmFitGain2
 
     Private Sub IniPnlStep()
 
-        If PicSliderBitmap IsNot Nothing Then PicSliderBitmap.Dispose()
-        PicSliderBitmap = New Bitmap(Me.picStep2_Slider.Width, Me.picStep2_Slider.Height)
-        Disp_Slider(PicSliderBitmap)
+        RenewSliderBitmap()
 
         returnflg = False
         startPos = 0

@@ -522,9 +522,7 @@ Partial Friend Class FrmFitGain2
             g_TesMax = 0
             g_TesMin = 0
             'スライダーバーを再描画
-            If PicSliderBitmap IsNot Nothing Then PicSliderBitmap.Dispose()
-            PicSliderBitmap = New Bitmap(picStep2_Slider.Width, picStep2_Slider.Height)
-            Disp_Slider(PicSliderBitmap)
+            RenewSliderBitmap()
             trd_InReserveCommand = trdReserveCommand.SrvOff
         End If
         '----------------------------------------

@@ -63,9 +63,7 @@ Partial Friend Class FrmFitGain2
                     End If
                     ' A new bitmap is made each tick at the panel's current size, so the slider
                     ' follows any resize.
-                    If PicSliderBitmap IsNot Nothing Then PicSliderBitmap.Dispose()
-                    PicSliderBitmap = New Bitmap(Me.picStep2_Slider.Width, Me.picStep2_Slider.Height)
-                    Call Disp_Slider(PicSliderBitmap)
+                    RenewSliderBitmap()
                     ' The maximum and minimum have just been widened to g_TesMax and g_TesMin. The
                     ' current value can still lie outside them, and when it does, CmdOn_Click is
                     ' invoked with no sender instead of the normal step handling.
@@ -150,9 +148,7 @@ Partial Friend Class FrmFitGain2
                 If lblMin_Text > g_TesMin Then
                     lblMin_Text = g_TesMin
                 End If
-                If PicSliderBitmap IsNot Nothing Then PicSliderBitmap.Dispose()
-                PicSliderBitmap = New Bitmap(Me.picStep2_Slider.Width, Me.picStep2_Slider.Height)
-                Call Disp_Slider(PicSliderBitmap)
+                RenewSliderBitmap()
                 If (lblMax_Text < lblNow_Text) OrElse (lblMin_Text > lblNow_Text) Then
                     Call CmdOn_Click(Nothing, New System.EventArgs())
                 Else
