@@ -610,6 +610,7 @@ Exit_Function:
         TimMsg.Enabled = False
         Static fExec As Boolean = False
         If fExec Then Exit Sub
+        fExec = True
 
         Dim msg As String
         Dim Title As String
@@ -640,10 +641,10 @@ Exit_Function:
         ' The error is cleared before the box is shown, so an error detected while the modal box
         ' is open is kept for a later message.
         DetecComtErr = ComErrType.NotSet
-        fExec = False
         If msg <> "" Then
             MessageBox.Show(Me, msg, Title)
         End If
+        fExec = False
     End Sub
     Private Sub PicCycleMon_Paint(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.PaintEventArgs)
         If PicCyclelMonitor IsNot Nothing Then
