@@ -2122,7 +2122,10 @@ out_cmdon_click:
             grp = Dev.Graphics
         End If
 
-        grp.FillPolygon(New System.Drawing.SolidBrush(Col), p, System.Drawing.Drawing2D.FillMode.Winding)
+        Using br As New System.Drawing.SolidBrush(Col)
+            grp.FillPolygon(br, p, System.Drawing.Drawing2D.FillMode.Winding)
+        End Using
+        If TypeName(Dev) = "Bitmap" Then grp.Dispose()
 
     End Sub
     ''' <summary>
@@ -2139,7 +2142,10 @@ out_cmdon_click:
             grp = Dev.Graphics
         End If
 
-        grp.FillRectangle(New System.Drawing.SolidBrush(Col), grpX(x), grpY(Y), grpX(xx - x), grpY(yy - Y))
+        Using br As New System.Drawing.SolidBrush(Col)
+            grp.FillRectangle(br, grpX(x), grpY(Y), grpX(xx - x), grpY(yy - Y))
+        End Using
+        If TypeName(Dev) = "Bitmap" Then grp.Dispose()
 
     End Sub
     Private Sub DrawBox(ByRef Dev As Object, ByRef x As Double, ByRef Y As Double, ByRef xx As Double, ByRef yy As Double, ByRef Col As Integer)
@@ -2292,6 +2298,7 @@ out_cmdon_click:
                 End If
 
                 '----- ずらし値を準備 -----
+                If PicSliderBitmap IsNot Nothing Then PicSliderBitmap.Dispose()
                 PicSliderBitmap = New Bitmap(PicSlider.Width, PicSlider.Height)
 
                 'ズレを作成して表示
@@ -2388,6 +2395,7 @@ Wait_End:
                 End If
 
                 '----- ずらし値を準備 -----
+                If PicSliderBitmap IsNot Nothing Then PicSliderBitmap.Dispose()
                 PicSliderBitmap = New Bitmap(PicSlider.Width, PicSlider.Height)
 
                 'ズレを作成して表示
