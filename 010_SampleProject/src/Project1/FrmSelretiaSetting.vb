@@ -2327,6 +2327,7 @@ Public Class FrmSelretiaSetting
         DrawSankaku(pic, CrsP - 7, CrsY - 10, CrsP + 7, CrsY, Color.Red)
 
         pn.Dispose()
+        If TypeName(pic) = "Bitmap" Then g.Dispose()
     End Sub
 #End Region
 #Region "矢印をかく"
@@ -2367,7 +2368,10 @@ Public Class FrmSelretiaSetting
                 g = Dev.Graphics
         End Select
 
-        g.FillPolygon(New SolidBrush(Col), d, Drawing2D.FillMode.Winding)
+        Using br As New SolidBrush(Col)
+            g.FillPolygon(br, d, Drawing2D.FillMode.Winding)
+        End Using
+        If TypeName(Dev) = "Bitmap" Then g.Dispose()
     End Sub
     Private Sub DrawBox2(ByRef Dev As Object, ByRef x As Double, ByRef Y As Double, ByRef xx As Double, ByRef yy As Double, ByRef Col As Color)
         Dim g As Graphics
@@ -2379,7 +2383,10 @@ Public Class FrmSelretiaSetting
                 g = Dev.Graphics
         End Select
 
-        g.FillRectangle(New SolidBrush(Col), grpX(x), grpY(Y), grpX(xx - x), grpY(yy - Y))
+        Using br As New SolidBrush(Col)
+            g.FillRectangle(br, grpX(x), grpY(Y), grpX(xx - x), grpY(yy - Y))
+        End Using
+        If TypeName(Dev) = "Bitmap" Then g.Dispose()
 
     End Sub
     Private Sub DrawBox(ByRef Dev As Object, ByRef x As Double, ByRef Y As Double, ByRef xx As Double, ByRef yy As Double, ByRef Col As Integer)
@@ -2619,6 +2626,7 @@ Public Class FrmSelretiaSetting
                     Me.txtMin.Text = Me.g_TesMin
                 End If
 
+                If Me.PicSliderBitmap IsNot Nothing Then Me.PicSliderBitmap.Dispose()
                 Me.PicSliderBitmap = New System.Drawing.Bitmap(Me.PicSlider.Width, Me.PicSlider.Height)
                 Disp_Slider(Me.PicSliderBitmap)
                 Me.PicSlider.Invalidate()
@@ -2648,6 +2656,7 @@ Public Class FrmSelretiaSetting
                 If Val(txtMin.Text) > Me.g_TesMin Then
                     Me.txtMin.Text = Me.g_TesMin
                 End If
+                If Me.PicSliderBitmap IsNot Nothing Then Me.PicSliderBitmap.Dispose()
                 Me.PicSliderBitmap = New System.Drawing.Bitmap(Me.PicSlider.Width, Me.PicSlider.Height)
                 Disp_Slider(Me.PicSliderBitmap)
                 Me.PicSlider.Invalidate()
@@ -2755,7 +2764,7 @@ Public Class FrmSelretiaSetting
             Scaling = GLB_TesJogSetting(0).Scaling
             ScalingValue = OverSpeedCoefficient * Me.dvgJogSetting_Value(0, 2)     '2倍値　Double value
 
-            Me.dvgProtectSetting.Item(2, 0).Value = GetTruthValue(ScalingValue, Scaling)
+            Me.dvgProtectSetting.Item(2, 0).Value = ScalingValue
             Me.dvgProtectSetting.Item(2, 0).ReadOnly = True
 
         Else
