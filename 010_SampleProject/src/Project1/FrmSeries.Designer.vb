@@ -291,7 +291,8 @@ Partial Class FrmSeries
 		'
 		'FrmSeries
 		'
-		Me.AcceptButton = Me.CmdCancel
+		Me.AcceptButton = Me.CmdApp
+		Me.CancelButton = Me.CmdCancel
 		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
 		resources.ApplyResources(Me, "$this")
 		Me.Controls.Add(Me.tlpSeries)
