@@ -20,6 +20,7 @@ Friend Partial Class FrmSokuTei
     Dim AboidData() As Double
     Dim Flag_2DOF As Boolean = False
     Dim Flag_TrqN As Boolean = False
+    Dim AboidSaved As Integer = 0
 
     Public Sub New()
         MyBase.New()
@@ -109,7 +110,7 @@ Friend Partial Class FrmSokuTei
         Para(0).Assortment = CStr(IX)
         Para(0).No = CStr(IY)
         Para(0).Min_Data = GLB0.GLB_ParaMenu(IX, IY).min_data
-        Para(0).Min_Data = GLB0.GLB_ParaMenu(IX, IY).max_data
+        Para(0).Max_Data = GLB0.GLB_ParaMenu(IX, IY).max_data
         pci = IX * 256 + IY
         ' Parameters with attribute &H80 or &H100 are never written. SysParaRead reports the same
         ' pair as not enabled.
@@ -174,7 +175,7 @@ Friend Partial Class FrmSokuTei
         Para(0).Assortment = CStr(IX)
         Para(0).No = CStr(IY)
         Para(0).Min_Data = GLB0.GLB_ParaMenu(IX, IY).min_data
-        Para(0).Min_Data = GLB0.GLB_ParaMenu(IX, IY).max_data
+        Para(0).Max_Data = GLB0.GLB_ParaMenu(IX, IY).max_data
 
         If GLB_Port Then
             If PMT_ChkAtr(pci, &H8S) Then
@@ -439,7 +440,7 @@ Friend Partial Class FrmSokuTei
     Private Function AboidInvalidityPara() As Boolean
         Dim ret As Boolean = False
         Dim i As Integer
-
+        AboidSaved = 0
 
         For i = 0 To GLB_FftTuningAboidParameterCount - 1
             With GLB_FftTuningAboidParameter(i)
@@ -454,6 +455,7 @@ Friend Partial Class FrmSokuTei
                     ' The current drive value is re-read and saved before it is overwritten.
                     ' TurnBackInvalidityPara restores it by the same index i.
                     AboidData(i) = GLB0.GLB_user_data(.Assort, .No)
+                    AboidSaved = i + 1
                     GLB0.GLB_user_data(.Assort, .No) = .Value
                     ' The first failed read or write stops the loop. Entries after it keep their
                     ' drive values.
@@ -475,7 +477,7 @@ Friend Partial Class FrmSokuTei
         Dim i As Integer
 
 
-        For i = 0 To GLB_FftTuningAboidParameterCount - 1
+        For i = 0 To AboidSaved - 1
             With GLB_FftTuningAboidParameter(i)
                 ' The condition must match AboidInvalidityPara exactly, so that only entries saved
                 ' there are written back from AboidData.
@@ -782,18 +784,20 @@ Friend Partial Class FrmSokuTei
         FrmLog.log("Start", 1)
 
         If MSD_check(True, rm.GetString("FrequencyMeasure").ToString) = False Then
+            TimHstMnt.Enabled = True
             Exit Sub
         End If
 
         If COM_IsLock() Then
             MsgBox(rm.GetString("FrmSokuTei_FrmSokuTei_CmdZiKkou_Click_Comm").ToString, , rm.GetString("FrequencyMeasure").ToString)
             TxtAmp_Focus()
+            TimHstMnt.Enabled = True
             Return
         End If
 
         ' The auto servo-on choice is written to the drive just before each run. FormClosed
         ' restores the original value.
-        If ChkAuto.Visible Then
+        If ChkAuto.Visible AndAlso AutoSrvOn = False Then
             AutoServoOnParameter = ChkAuto.Checked
         End If
 
