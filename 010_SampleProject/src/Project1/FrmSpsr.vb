@@ -539,6 +539,11 @@ Public Class FrmSpsr
                 Send_Command = True
             End If
         Catch ex As Exception
+            Disp_Err(rm.GetString("msd_cmd_msd_cmd_Fail", culture), &H80)
+            m_ReserveCommand = ReserveCommand.None
+            m_StatusSenni = StatusSenni.None
+            trd_InReserveCommand = trdReserveCommand.SrvOff
+            trd_err_spsr = True
         Finally
             ' This runs even after an exception. Timer1 reads the last error byte here.
             trd_OutErrByt = ErrByt
@@ -862,13 +867,18 @@ Public Class FrmSpsr
         '画像を描く
         With g
             '背景色で塗りつぶす
-            .FillRectangle(New SolidBrush(Me.BackColor), dest.GetBounds(GraphicsUnit.Pixel))
+            Using br As New SolidBrush(Me.BackColor)
+                .FillRectangle(br, dest.GetBounds(GraphicsUnit.Pixel))
+            End Using
             '回転の中心を設定
             m.Translate(hypotenuse, 0)
             m.Rotate(Degree)
             .Transform = m
             '画像の描画
             .DrawImage(img, New Point(0, 0))
+            img.Dispose()
+            m.Dispose()
+            g.Dispose()
             Return dest
         End With
     End Function
