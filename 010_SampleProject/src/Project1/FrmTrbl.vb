@@ -477,6 +477,8 @@ Friend Class FrmTrbl
             TimScrCap.Enabled = False
         End If
 
+        RemoveHandler Panaterm.MnuFil.DropDownOpening, AddressOf MnuFil_Click
+
         Me.Visible = False
 
         logMsg = "FrmTrblUnload-E"
@@ -832,7 +834,7 @@ Friend Class FrmTrbl
 
         '最後に選択した行の選択Set
         If Trbl_Grid_3.RowCount > 0 Then
-            i = 1
+            i = 3
             If (m_Trbl_Grid_Error_SelectCell(i).Col = -1 Or m_Trbl_Grid_Error_SelectCell(i).Row = -1) And Trbl_Grid_3.RowCount > 0 Then
                 m_Trbl_Grid_Error_SelectCell(i).Col = 0
                 m_Trbl_Grid_Error_SelectCell(i).Row = 0
