@@ -104,7 +104,7 @@ Friend Class FrmType
             Panaterm.UpdCaption()
 
             If GLB_CommType = EnumCommType.notuse Then
-                If isOk And Not CSV_GetMasterData(False, True, 0, True, False) Then
+                If isOk AndAlso Not CSV_GetMasterData(False, True, 0, True, False) Then
 
                     MsgBox(rm.GetString("FrmType_FrmType_CmdOk_Click_CsvNotSelect").ToString & vbCrLf & Replace(rm.GetString("FrmType_FrmType_CmdOk_Click_File").ToString, "%FILE%", GLB_SeriesMei), , rm.GetString("FrmType_FrmType_CmdOk_Click_CsvSelect").ToString)
                     Exit Sub
