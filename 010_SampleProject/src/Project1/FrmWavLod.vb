@@ -243,9 +243,9 @@ Friend Class FrmWavLod
             End If
         End If
 
-        ' In reference mode the string already starts with "toref", so this message can appear
-        ' only in measure mode.
-        If PVT_LoadItem = "" Then
+        ' In reference mode the string starts with "toref", so "toref" alone means nothing was
+        ' chosen.
+        If PVT_LoadItem = "" OrElse PVT_LoadItem = "toref" Then
             'なにも選択されてない場合のメッセージの表示
             MsgBox(rm.GetString("FrmWavLod_FrmWavLod_CmdOk_Click_ReadItem").ToString, (MsgBoxStyle.OkOnly), rm.GetString("FrmWavLod_FrmWavLod_CmdOk_Click_ReadGra").ToString)
 
