@@ -564,6 +564,10 @@ Friend Class FrmWizard
 
                 '■ 7.  アンプのパラメータ取得
                 If Not msd_cmd.MSD_RecvPara(False) Then
+                    '取得前のGLB_CpuVerに戻す
+                    GLB_CpuVer = old_CpuVer.Clone
+                    GLB_CpuVerExt = old_CpuVerExt.Clone
+                    GLB_MotModel = old_MotModel.Clone
                     Exit Function
                 End If
 
@@ -2770,7 +2774,7 @@ Friend Class FrmWizard
                 usc.nud2LimPosVal.Minimum = nud2Lim_minv
                 usc.nud2LimPosVal.Maximum = nud2Lim_maxv
 
-                GetNumericUpDownFormat(GLB_ParaMenu(.use_para(1).assortment, .use_para(1).no), _
+                GetNumericUpDownFormat(GLB_ParaMenu(.use_para(2).assortment, .use_para(2).no), _
                                             usc.nud2LimNegVal.DecimalPlaces, usc.nud2LimNegVal.Increment)
 
 
