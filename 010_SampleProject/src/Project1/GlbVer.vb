@@ -90,7 +90,7 @@ Public Module GlbVer
                 '* (ワイルドカード)対応
                 Dim strDir As String = Path.GetDirectoryName(strLine)
                 Dim strFileName As String = Path.GetFileName(strLine)
-                Dim filePath() As String = Directory.GetFiles(strDir, strFileName)
+                Dim filePath() As String = If(Directory.Exists(strDir), Directory.GetFiles(strDir, strFileName), New String() {})
                 For Each stmp As String In filePath
                     s_path = stmp
                     ' Find returns Nothing when no match, and Nothing = "" is True in VB. So a
@@ -201,9 +201,11 @@ SLP:
                                 GLB15.rm.GetString("defFileLanguage").ToString())
                             GoTo SLP
                         End If
-                        strPath = Replace(strPath, Mid(strPath, sList(j - 1), sList(j) - sList(j - 1) + 1),
-                            Environment.ExpandEnvironmentVariables(Mid(strPath, sList(j - 1), sList(j) - sList(j - 1) + 1)))
-                        GoTo SLP
+                        If Environment.ExpandEnvironmentVariables(s1) <> s1 Then
+                            strPath = Replace(strPath, Mid(strPath, sList(j - 1), sList(j) - sList(j - 1) + 1),
+                                Environment.ExpandEnvironmentVariables(Mid(strPath, sList(j - 1), sList(j) - sList(j - 1) + 1)))
+                            GoTo SLP
+                        End If
                     End If
                 Next j
             End If
