@@ -130,6 +130,7 @@ ErrExit:
 			Void = MSDA_cmd.MSDA_Lock(False)
 			Exit Function
 		End If
+		Void = MSDA_cmd.MSDA_Lock(False)
 
 	End Function
 
@@ -546,7 +547,7 @@ MSDA6_trans_graph32_Err:
 					' becomes "0" and the loop goes on.
 					If (com.COM_Err(&H8) = False) Then GoTo ErrExit2
 					Glb0.GLB_GP_Para(Paras(Idx)).Value = "0"
-					Glb0.GLB_ParaMenu(intIX, intIY).Attrib = -1
+					Glb0.GLB_ParaMenu(Glb0.GLB_GP_Para(Paras(Idx)).Assort, Glb0.GLB_GP_Para(Paras(Idx)).No).Attrib = -1
 				End If
 			Next Idx
 		Else
@@ -845,6 +846,8 @@ ErrExit2:
 			value = define.UTY_BtoL(com.rcv_buf(4), com.rcv_buf(3), com.rcv_buf(2), com.rcv_buf(1))
 			Void = MSDA_cmd.MSDA_Lock(False)
 			MSDA6_ChkInitComp = True
+		Else
+			Void = MSDA_cmd.MSDA_Lock(False)
 		End If
 	End Function
 
@@ -884,6 +887,8 @@ ErrExit2:
 			Next
 			Void = MSDA_cmd.MSDA_Lock(False)
 			MSDA6_GetSubCpuErrInfo = True
+		Else
+			Void = MSDA_cmd.MSDA_Lock(False)
 		End If
 	End Function
 
