@@ -522,7 +522,7 @@ Partial Module MSDA_cmd
         '   返送値=COM_OK:通信OK,COM_NG:通信異常
 
         ' 排他チェック
-        If Not MSDA_Lock(True) Then Exit Function
+        If Not MSDA_Lock(True) Then Return False
 
         Dim resp As Boolean
         Dim N As Short
@@ -584,6 +584,8 @@ Partial Module MSDA_cmd
             If N <> 0 Or Not resp Then
                 MSDA_SendUserParaAndReboot = False
             End If
+        Else
+            MSDA_SendUserParaAndReboot = False
         End If
 
         Void = MSDA_Lock(False)
