@@ -47,7 +47,7 @@ Partial Module MSDA_cmd
                     buf_pt = buf_pt + 4
                     Pop32s(lp1 * 8 + lp2).Upper = UTY_BtoL(rcv_buf(buf_pt + 3), rcv_buf(buf_pt + 2), rcv_buf(buf_pt + 1), rcv_buf(buf_pt))
                     buf_pt = buf_pt + 4
-                    Pop32s(lp1 * 8 + lp2).Attrib = UTY_BtoL(rcv_buf(buf_pt + 3), rcv_buf(buf_pt + 2), rcv_buf(buf_pt + 1), rcv_buf(buf_pt))
+                    Pop32s(lp1 * 8 + lp2).Attrib = UTY_BtoL(0, 0, rcv_buf(buf_pt + 1), rcv_buf(buf_pt))
                     buf_pt = buf_pt + 2
                 Next
             End If
