@@ -291,6 +291,7 @@ ErrorHandler:
         com.send_buf(0) = CByte(pa)
         com.send_buf(1) = CByte(ps)
 
+        Try
         Select Case index
             Case WifiParaIndex.idxSSID
                 Dim bytArr As Byte()
@@ -534,6 +535,10 @@ ErrorHandler:
             Case Else
                 Exit Select
         End Select
+        Catch
+            Void = MSDA_Lock(False)
+            Throw
+        End Try
 
         Panaterm.UpdStat(rm.GetString("MSDA_cmd_MSDA_cmd_EEPWrite").ToString)
 
