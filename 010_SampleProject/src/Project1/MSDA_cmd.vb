@@ -173,7 +173,7 @@ Partial Module MSDA_cmd
         d_cmd = 9
         d_mode = 8
         d_N = 0
-        d_RN = 29
+        d_RN = 31
         If COM_DriverAccess(d_axis, d_cmd, d_mode, d_N, d_RN, -1, 0, &H38) = -1 Then
             Dim data As Byte
             Dim i As Short
@@ -430,7 +430,7 @@ Partial Module MSDA_cmd
                 PopSteps(page * 8 + pcnt).Acc = (rcv_buf(idx) \ &H40S) And &H3S
                 idx = idx + 1
                 PopSteps(page * 8 + pcnt).Blk = (rcv_buf(idx) \ &H80S) And &H1S
-                PopSteps(page * 8 + pcnt).PosMod = (rcv_buf(idx) \ &H1S) And &HFS
+                PopSteps(page * 8 + pcnt).PosMod = (rcv_buf(idx) \ &H1S) And &H7FS
                 idx = idx + 1
                 idx = idx + 1
 
@@ -584,6 +584,7 @@ RECVPOP16_ERR:
             i = i + 1
         Loop
 TXOK:
+        Void = MSDA_Lock(False)
     End Function
 End Module
 End Namespace
