@@ -60,6 +60,7 @@ Class CalcDampingFreq
         If 0 < count Then
             Fweight = Math.Pow(2, count)
         End If
+        Ftemp = 0
         Fvalue = 0
     End Sub
 
