@@ -285,7 +285,7 @@ Module ModAmpInfo
         End If
 
         '1軸/マルチチェック追加　2013/04/13
-        en = GetAxisTypeCheck(CShort(ret), kishumei, typ)
+        en = en AndAlso GetAxisTypeCheck(CShort(ret), kishumei, typ)
         GLB0.GLB_AmpType = typ
 
         ' MOT機番読込
@@ -357,6 +357,9 @@ Module ModAmpInfo
             com.GLB_Port = bufPort
             com.GLB_Baud = bufbaud
         Else
+            com.COM_Close()
+            com.GLB_Port = bufPort
+            com.GLB_Baud = bufbaud
             aSelectAmpInfo.Status = AmpStatus.stsNotFound
         End If
         GoTo LblExit
@@ -546,6 +549,7 @@ ErrExit:
                             End If
                         End If
                     Else
+                        Glb1.Void = MSDA_cmd.MSDA_SendLock(axis_no, 0)
                         GoTo ErrExit1
                     End If
                 Else
@@ -554,6 +558,8 @@ ErrExit:
                 ' The lock taken for the query is released once the status has been read.
                 Glb1.Void = MSDA_cmd.MSDA_SendLock(axis_no, 0)
                 GelMultiAxisInfo = True
+            Else
+                Glb1.Void = MSDA_cmd.MSDA_SendLock(axis_no, 0)
             End If
         End If
 ErrExit1:
@@ -582,7 +588,9 @@ ErrExit1:
                     ' entry in place.
                     If PVT_IpAddrArray.Contains(broadInfo(i).AmpIPAddr) Then
                         Dim idx As Integer = PVT_IpAddrArray.IndexOf(broadInfo(i).AmpIPAddr)
+                        Dim port As UShort = aWifiAmpInfo(idx).AmpPort
                         aWifiAmpInfo(idx) = broadInfo(i)
+                        aWifiAmpInfo(idx).AmpPort = port
                     Else
                         ' cnt starts at -1, so the first ReDim Preserve cuts the caller's array
                         ' down to one element and entries from an earlier list are lost. If the
@@ -657,12 +665,12 @@ ErrExit1:
                                     Exit Do
                                 End If
                                 dataLen = broadStr.IndexOf("##", startPos) - startPos
-                                dataCnt = dataCnt + 1
-                                ReDim Preserve PVT_BroadData(dataCnt)
-                                PVT_BroadData(dataCnt) = broadStr.Substring(startPos, dataLen)
                                 If dataLen > 0 Then
-                                    startPos = pos + 2
+                                    dataCnt = dataCnt + 1
+                                    ReDim Preserve PVT_BroadData(dataCnt)
+                                    PVT_BroadData(dataCnt) = broadStr.Substring(startPos, dataLen)
                                 End If
+                                startPos = pos + 2
                             Loop
                         End If
                     Catch ex As Exception
