@@ -119,7 +119,7 @@ Module ModMonitor
             '----------------------------------------------------------------------------
             '   モニタコマンドの総送受信データ数とサンプリング時間をチェック
             '----------------------------------------------------------------------------
-            If (MonitorSize > SamplingTimeReal) Then
+            If (MonitorSize > 1.0) Then
                 GLB_MonitorCmbEnable(cnt) = False
             Else
                 GLB_MonitorCmbEnable(cnt) = True
