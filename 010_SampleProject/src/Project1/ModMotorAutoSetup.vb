@@ -701,9 +701,9 @@ Module ModMotorAutoSetup
     Private Function SetFuncEnable(setFlg As Boolean) As Boolean
         SetFuncEnable = False
 
-        ' Parameter (18,44) is sent once before the bit is changed, and the changed value is sent
-        ' afterwards.
-        If Not MSDA_cmd.MSDA_SendOneParaForSelretia(18, 44) Then
+        ' Parameter (18,44) is read from the drive before the bit is changed, and the changed value
+        ' is sent afterwards.
+        If Not MSDA_cmd.MSDA_RecvOneParaForSelretia(18, 44) Then
             Exit Function
         End If
 
@@ -762,12 +762,14 @@ Module ModMotorAutoSetup
 
     Public Function GetFFTData_Sub(fftParameter As MotorAutoSetup.Model.FFTParameter) As Boolean
         GetFFTData_Sub = False
-        ' The counter is Static and persists across calls and transfers; it returns to 0 only when
-        ' a transfer completes.
+        ' The counter is Static and persists across calls; it returns to 0 when a transfer
+        ' completes, and when a new measurement starts with no data yet (a transfer that was
+        ' aborted or cancelled partway leaves it where it stopped).
         Static recvblock As Integer = 0
+        If fftParameter.FFTdatas.Count = 0 Then recvblock = 0
 
         ' The transfer call runs before the Aborted test, so one block is still exchanged on an
-        ' aborted run. An aborted run returns False and leaves the counter where it stopped.
+        ' aborted run. An aborted run returns False.
         If MSDA_cmd.MSDA_TransmittingFFTdata(fftParameter, recvblock) AndAlso fftParameter.NowStatus() <> MotorAutoSetup.Model.FFTParameter.Status.Aborted Then
             ' The block counter moves on only once the current block has been requested; other
             ' statuses re-read the same block.
@@ -932,8 +934,8 @@ Module ModMotorAutoSetup
                             Dim name As String = String.Empty
                             Dim unit As String = String.Empty
 
-                            Dim hw As Integer = GLB_MotorAutoSetupParameter(num).Assortment
-                            Dim hx As Integer = GLB_MotorAutoSetupParameter(num).No
+                            Dim hw As Integer = num
+                            Dim hx As Integer = no
 
                             Dim increasevalue As Double
                             Dim decimalplaces As Integer
