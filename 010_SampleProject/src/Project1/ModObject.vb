@@ -30,7 +30,7 @@ Module ModObject
             Dim ass As Integer = GLB_GP_Para(index).Assort
             Dim no As Integer = GLB_GP_Para(index).No
             Dim tempVal As Integer, inputVal As Integer
-            tempVal = CInt(GLB_GP_Para(index).Value)
+            If IsNumeric(GLB_GP_Para(index).Value) Then tempVal = CInt(GLB_GP_Para(index).Value) Else tempVal = CInt(GLB_user_data(ass, no))
             inputVal = nValue
             ' A write is attempted only when PTM is non-zero; otherwise nothing is read or written
             ' and the function returns its initial False.
@@ -276,6 +276,7 @@ Module ModObject
                             GLB_user_data(Menu1, Menu2) = backupData
                             If MSDA_SendOneGpPara(CShort(Menu1), CShort(Menu2), False) = True Then
                                 MSDA_RecvOneGpPara(CShort(Menu1), CShort(Menu2), False)
+                                function_return_value = True
                             Else
                                 MsgBox(rm.GetString("ModObject_AmpReset_Failed_Msg"), MsgBoxStyle.OkOnly, rm.GetString("FrmObjectMonitor_MnuObjSouShin_Click_Send"))
                             End If
