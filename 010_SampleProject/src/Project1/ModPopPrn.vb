@@ -427,9 +427,9 @@ Module ModPopPrn
                 POP_PrintPageStp(ev.Graphics, prinPage, prinStepFrom, prinStepto)
                 prinCount += 32
                 ' The step section ends when 32 rows per page have covered the requested range or
-                ' the whole step table. For example, StepFrom=0 and StepTo=40 give a range of 41,
+                ' reached the end of the step table. For example, StepFrom=0 and StepTo=40 give a range of 41,
                 ' so page 0 (count 32) continues and page 1 (count 64) ends.
-                If prinCount >= prinStepto - prinStepFrom + 1 Or prinCount >= GLB_PopStepCount Then
+                If prinCount >= prinStepto - prinStepFrom + 1 Or prinStepFrom + prinCount >= GLB_PopStepCount Then
                     prinCount = 0
                     prinPage = 0
                     If print_pop16 Then
