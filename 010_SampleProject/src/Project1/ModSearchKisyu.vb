@@ -103,13 +103,16 @@ RETURNX:
         End If
         'prm5ファイルのオープン
         Dim sr As StreamReaderEx = New StreamReaderEx(FName, System.Text.Encoding.GetEncoding(rm.GetString("EncordName").ToString))
-        If DefFil.DEFFIL_GetStr(sr) <> "Data" Then
-            rtn = False
-        Else
-            rtn = True
-        End If
-        sr.Close()
-        Call sr.Dispose()
+        Try
+            If DefFil.DEFFIL_GetStr(sr) <> "Data" Then
+                rtn = False
+            Else
+                rtn = True
+            End If
+        Finally
+            sr.Close()
+            Call sr.Dispose()
+        End Try
 
 RETX:
         Return (rtn)
