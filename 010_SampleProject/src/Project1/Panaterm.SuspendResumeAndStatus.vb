@@ -370,8 +370,8 @@ Partial Friend Class Panaterm
         Static Counter As Integer = 0
         Static FlgReTry As Boolean = False
         ' The timer is stopped before each attempt and restarted only when an attempt fails. A
-        ' successful resume, a forced offline, or an exception caught below leaves it stopped, so
-        ' retrying ends in each of these cases.
+        ' successful resume or a forced offline leaves it stopped, so
+        ' retrying ends in either case.
         ComRetry.Enabled = False            '一旦ストップ
         ' The forced-offline flag is checked before any send. It is cleared here so the offline
         ' sequence runs once per request.
@@ -403,6 +403,7 @@ Partial Friend Class Panaterm
                 ComRetry.Enabled = True
             End If
         Catch ex As Exception
+            ComRetry.Enabled = True
         End Try
     End Sub
 
