@@ -192,7 +192,7 @@ Partial Friend Class Panaterm
             End If
 
         Catch ex As Exception
-            'Do Nothing
+            MsgBox(ex.Message)
         End Try
     End Sub
 
