@@ -186,11 +186,10 @@ Partial Friend Class Panaterm
                     ElseIf uty.UTY_IsLoad("FrmFitGain2Result") Then
                         FormShow(My.Forms.FrmFitGain2Result)
                         My.Forms.FrmFitGain2Result.Activate()
+                    ElseIf uty.UTY_IsLoad("FrmFitGain2Load") Then
+                        FormShow(My.Forms.FrmFitGain2Load)
+                        My.Forms.FrmFitGain2Load.Activate()
                     Else
-                        If uty.UTY_IsLoad("FrmFitGain2Load") Then
-                            FormShow(My.Forms.FrmFitGain2Load)
-                            My.Forms.FrmFitGain2Load.Activate()
-                        End If
                         ' Offline, only the result screen can open. It needs the FitGain2 check to
                         ' return 1 and the function data load to succeed.
                         If com.PTM = 0 Then
