@@ -264,6 +264,7 @@ Namespace Project1
             Dim sComExpMsg As String
             Dim sFitGainExpMsg As String
             Dim ret As Integer = -1
+            MnuHyouji_Click_FitGain2_DispChk = -1
             Dim mode As Integer
             Dim stet As Boolean
             Dim sFName = ""
