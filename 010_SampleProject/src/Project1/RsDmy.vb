@@ -30,8 +30,10 @@ Module RsDmy
         Do
             sr.input(str1)
         Loop While Left(str1, 1) = "#"
-        ' Every field is hex text. The &H prefix makes Val read it as hex, so "0A" gives 10.
+        ' Every field is hex text. The &H prefix makes Val read it as hex, so "0A" gives 10. A
+        ' missing field (end of file) or one that is not hex is an error for the caller.
         str1 = "&H" & str1
+        If Not IsNumeric(str1) Then Throw New FormatException(str1)
         GetVal = Val(str1)
     End Function
 
@@ -361,7 +363,7 @@ Module RsDmy
                     com.rcv_buf(i) = PktBuf2(i + 3)
                 Next
                 If Rcvsize <> PktBuf2(0) Then
-                    com.rcv_buf(Rcvsize - 1) = PktBuf2(Rcvsize + 2)
+                    com.rcv_buf(Rcvsize - 1) = PktBuf2(Math.Min(CShort(PktBuf2(0)), Rcvsize) + 2)
                 End If
             Else
                 kk = 0
@@ -511,7 +513,7 @@ Module RsDmy
             If i = 2 Then
                 Exit Function
             End If
-            Void = Shell("notepad ..\comtest\COMTEST" & DName & "\R" & file, AppWinStyle.NormalFocus)
+            Void = Shell("notepad """ & UTY_AppDataFullPath("..\comtest\COMTEST" & DName & "\R" & file) & """", AppWinStyle.NormalFocus)
             i = MsgBox(rm.GetString("RsDmy_RsDmy_LoadRcvBlk_Press").ToString, MsgBoxStyle.OkCancel)
         Loop While (i <> 2)
         If i = 2 Then Exit Function
@@ -527,6 +529,11 @@ Module RsDmy
         For j = 0 To size - 1
             com.rcv_buf(j) = CByte(GetVal(fd))
         Next
+        If Err.Number <> 0 Then
+            fd.Close()
+            fd.Dispose()
+            Exit Function
+        End If
         fd.Close()
         fd.Dispose()
         LoadRcvBlk = CType(1, Short)
@@ -808,7 +815,7 @@ Module RsDmy
                     com.t_rcv_buf(i) = PktBuf2(i + 3)
                 Next
                 If Rcvsize <> PktBuf2(0) Then
-                    com.t_rcv_buf(Rcvsize - 1) = PktBuf2(Rcvsize + 2)
+                    com.t_rcv_buf(Rcvsize - 1) = PktBuf2(Math.Min(CShort(PktBuf2(0)), Rcvsize) + 2)
                 End If
             Else
                 kk = 0
@@ -938,7 +945,7 @@ Module RsDmy
             If i = 2 Then
                 Exit Function
             End If
-            Void = Shell("notepad ..\comtest\COMTEST" & DName & "\R" & file, AppWinStyle.NormalFocus)
+            Void = Shell("notepad """ & UTY_AppDataFullPath("..\comtest\COMTEST" & DName & "\R" & file) & """", AppWinStyle.NormalFocus)
             i = MsgBox(rm.GetString("RsDmy_RsDmy_LoadRcvBlk_Press").ToString, MsgBoxStyle.OkCancel)
         Loop While (i <> 2)
         If i = 2 Then Exit Function
@@ -950,6 +957,11 @@ Module RsDmy
         For j = 0 To size - 1
             com.t_rcv_buf(j) = CByte(GetVal(fd))
         Next
+        If Err.Number <> 0 Then
+            fd.Close()
+            fd.Dispose()
+            Exit Function
+        End If
         fd.Close()
         fd.Dispose()
         t_LoadRcvBlk = CType(1, Short)
