@@ -135,8 +135,8 @@ Public Class UsbWatcher
                     ' On insertion the PnP entity can still be queried for name and service; on
                     ' removal only the IDs from the event are available.
                     If e.NewEvent.ClassPath.ClassName = "__InstanceCreationEvent" Then
-                        Dim moc As ManagementObjectCollection =
-                            New ManagementObjectSearcher("SELECT * FROM Win32_PnPEntity WHERE DeviceID=" & Dependent).Get()
+                        Using searcher As New ManagementObjectSearcher("SELECT * FROM Win32_PnPEntity WHERE DeviceID=" & Dependent)
+                        Using moc As ManagementObjectCollection = searcher.Get()
 
                         If moc IsNot Nothing AndAlso moc.Count > 0 Then
                             For Each obj In moc
@@ -157,6 +157,8 @@ Public Class UsbWatcher
                                 deviceList.Add(usbInfo)
                             Next
                         End If
+                        End Using
+                        End Using
                     Else
                         usbInfo = Nothing
                         usbInfo.Antecedent = Antecedent
@@ -192,10 +194,12 @@ Public Class UsbWatcher
         If insertWatcher IsNot Nothing Then
             ' Each watcher is set to Nothing after Stop, so repeated calls do nothing.
             insertWatcher.Stop()
+            insertWatcher.Dispose()
             insertWatcher = Nothing
         End If
         If removeWatcher IsNot Nothing Then
             removeWatcher.Stop()
+            removeWatcher.Dispose()
             removeWatcher = Nothing
         End If
     End Sub
