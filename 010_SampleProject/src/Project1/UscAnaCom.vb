@@ -637,6 +637,7 @@ Public Class UscAnaCom
 
         bl.Dispose()
         bk.Dispose()
+        sf.Dispose()
     End Sub
 
     Private Sub picGraph_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles picGraph.Resize
