@@ -20,6 +20,7 @@ Public Class UscEleGear2
 
     Private EncoderResolution As Integer    'エンコーダ分解能
     Private ScaleRatio As Decimal           'プロファイル一覧のスケール値
+    Private m_DefineOK As Boolean           'True:文字列設定成功
 
     Public Sub New(ByRef no As Integer, ByRef fOnline As Boolean, ByRef encoder As Integer, ByRef scale As Decimal)
 
@@ -28,7 +29,8 @@ Public Class UscEleGear2
         m_PanelNo = no  '自身を特定する為の番号を取得
 
         ' On failure EncoderResolution and ScaleRatio stay 0.
-        If SetDefine() = True Then
+        m_DefineOK = SetDefine()
+        If m_DefineOK = True Then
             EncoderResolution = encoder
             ScaleRatio = scale
             LoadFlg = False
@@ -101,7 +103,7 @@ Public Class UscEleGear2
     'モニタリング関数
     Public Sub Monitor(ByRef fOnline As Boolean, ByRef encoder As Integer, ByRef scale As Decimal)
         ' A page whose strings failed to load stays hidden and never stores new values.
-        If tlpStep.Visible = True Then
+        If m_DefineOK = True Then
             ' ScaleRatio is stored before CalcRatio because CalcRatio also runs CalcRpm. A
             ' scale-only change needs just the rpm, and no change raises no event.
             If EncoderResolution <> encoder Then
