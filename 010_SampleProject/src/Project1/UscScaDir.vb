@@ -181,7 +181,7 @@ Public Class UscScaDir
                 If (fOnline) Then
 
                     lblMon1Val.Text = CStr(GLB_Amplifier(Mon1No).Value - lblMon1Val.Tag)
-                    If (Mon2No > 0) Then
+                    If (Mon2No >= 0) Then
                         lblMon2Val.Text = CStr(GLB_Amplifier(Mon2No).Value - lblMon2Val.Tag)
                     End If
 
