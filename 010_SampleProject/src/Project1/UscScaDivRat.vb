@@ -213,21 +213,22 @@ Public Class UscScaDivRat
 
     Public Sub Monitor(ByRef fOnline As Boolean, ByRef encoder As Integer)
         If tlpStep.Visible Then
-            If Mon1No < 0 Then Exit Sub
-            If fOnline Then
-                lblMon1Val.Text = Glb0.GLB_Amplifier(Mon1No).Value - lblMon1Val.Tag
-                If Mon2No > 0 Then lblMon2Val.Text = Glb0.GLB_Amplifier(Mon2No).Value - lblMon2Val.Tag
-            End If
-
-            If Panel4.Visible <> fOnline Then
-                Panel4.Visible = fOnline
-                Me.Panel4.Refresh()
-            End If
             ' The ratio depends on the encoder resolution, so it is recomputed when that value
             ' changes.
             If EncoderResolution <> encoder Then
                 EncoderResolution = encoder
                 Call CalcRatio()
+            End If
+
+            If Mon1No < 0 Then Exit Sub
+            If fOnline Then
+                lblMon1Val.Text = Glb0.GLB_Amplifier(Mon1No).Value - lblMon1Val.Tag
+                If Mon2No >= 0 Then lblMon2Val.Text = Glb0.GLB_Amplifier(Mon2No).Value - lblMon2Val.Tag
+            End If
+
+            If Panel4.Visible <> fOnline Then
+                Panel4.Visible = fOnline
+                Me.Panel4.Refresh()
             End If
         End If
     End Sub
