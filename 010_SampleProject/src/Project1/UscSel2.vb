@@ -68,8 +68,8 @@ Public Class UscSel2
 
         Me.m_PanelNo = no
 
+        InitControl()
         If SetPanelDefine() <> False Then
-            InitControl()
             ret = SetDefine()
         End If
 
