@@ -137,7 +137,9 @@ Public Class UscSel2Mon
                 sPath = GLB_GetImgFilePath(ImageName(i))
                 ' An empty path leaves the picture blank instead of failing.
                 If (sPath <> "") Then
-                    pbl(i).Image = Image.FromFile(sPath)
+                    Using img As Image = Image.FromFile(sPath)
+                        pbl(i).Image = New Bitmap(img)
+                    End Using
                 End If
             Next
             ' After the loop i equals m_memmax + 1 (2 for two choices), so sel_name(2) holds the
@@ -172,7 +174,7 @@ Public Class UscSel2Mon
             SetDefine = True
 
         Catch ex As Exception
-
+            System.Diagnostics.Trace.TraceError(ex.ToString())
         End Try
 
     End Function
