@@ -275,7 +275,11 @@ Public Class UscSel3Mon
                 file = GLB_GetImgFilePath(f(i))
                 ' An empty path leaves the current image in place.
                 If file <> "" Then
-                    pbl(i).Image = Image.FromFile(file)
+                    Dim old As Image = pbl(i).Image
+                    Using img As Image = Image.FromFile(file)
+                        pbl(i).Image = New Bitmap(img)
+                    End Using
+                    If old IsNot Nothing Then old.Dispose()
                 End If
             Next
 
