@@ -142,7 +142,7 @@ Public Class UscSel4
 
         ' An index past the last button, or a button that is not visible, falls back to the first
         ' button.
-        If index <= m_memmax AndAlso rbl(index).Visible = True Then
+        If rbl IsNot Nothing AndAlso index >= 0 AndAlso index <= m_memmax AndAlso rbl(index).Visible = True Then
             rbl(index).Checked = True
         Else
             If RadioButton1.Visible = True Then RadioButton1.Checked = True
@@ -220,6 +220,16 @@ Public Class UscSel4
             Next
         End If
 
+    End Sub
+
+    ' 破棄時にイメージを解放する
+    Private Sub UscSel4_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If pbl Is Nothing Then Exit Sub
+        For Each pb As PictureBox In pbl
+            If pb IsNot Nothing AndAlso pb.Image IsNot Nothing Then
+                pb.Image.Dispose()
+            End If
+        Next
     End Sub
 
 End Class
