@@ -159,7 +159,9 @@ Public Class UscTorVelLim
             Dim PicPath As String = Glb0.GLB_GetImgFilePath(ImageName)
             If PicPath <> "" Then
                 'イメージ設定
-                PictureBox3.Image = Image.FromFile(PicPath)
+                Using img As Image = Image.FromFile(PicPath)
+                    PictureBox3.Image = New Bitmap(img)
+                End Using
             End If
             ' Any exception skips this line, so the layout is hidden.
             SetDefine = True
