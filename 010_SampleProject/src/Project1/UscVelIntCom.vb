@@ -52,7 +52,11 @@ Public Class UscVelIntCom
                 
                 '表示内容を更新
                 If imagePath <> "" Then
+                    Dim oldImage As Image = PictureBox3.Image
                     PictureBox3.Image = Image.FromFile(imagePath)
+                    If oldImage IsNot Nothing Then
+                        oldImage.Dispose()
+                    End If
                 End If
                 m_VelComType = Value
             End If
