@@ -83,6 +83,7 @@ Partial Module WGD
         g.DrawString("[s]", font1, New SolidBrush(Color.Black), grpX(WGD.StartLine + 1002), grpY(WGD.TopLine + 5))
         font1.Dispose()
         pen1.Dispose()
+        If TypeName(PRD.Dev) = "Bitmap" Then g.Dispose()
     End Sub
     ' Y方向目盛り表示
     ''' <summary>
@@ -120,10 +121,13 @@ Partial Module WGD
                 End If
                 ' Raising the label by a third of the text height brings it roughly level with its
                 ' tick.
-                g.DrawString(Format((i - WGD.OffY) * WGD.ScaleY, strFormat), Font1, New SolidBrush(UTY_IntToColor(WGD.ColPlot)), grpX(WGD.ScalePosX), grpY(WGD.CentLine - 50 * i) - sf.Height / 3)
+                Using brScale As New SolidBrush(UTY_IntToColor(WGD.ColPlot))
+                    g.DrawString(Format((i - WGD.OffY) * WGD.ScaleY, strFormat), Font1, brScale, grpX(WGD.ScalePosX), grpY(WGD.CentLine - 50 * i) - sf.Height / 3)
+                End Using
             Next
-            Font1.Dispose()
         End If
+        Font1.Dispose()
+        If TypeName(PRD.Dev) = "Bitmap" Then g.Dispose()
     End Sub
     ''' <summary>
     ''' データのフォントサイズを算出します
@@ -173,6 +177,7 @@ Partial Module WGD
                 Exit For
             End If
         Next
+        If TypeName(Dev) = "Bitmap" Then g.Dispose()
         ' Mono's MeasureString reports at least 2 px of height even for the smallest sizes, so a
         ' small graph may find no fit: the smallest size tried is used then.
         If GetFontSize = 0 Then GetFontSize = 0.1
