@@ -224,6 +224,10 @@ Partial Module WGD
                 End If
             End If
         Next i
+
+        If TypeName(PRD.Dev) = "Bitmap" Then
+            graphics_obj.Dispose()
+        End If
     End Sub
 
     '-----------------------<< Draw X-Scale string >>--------------------------------------------------------
@@ -293,6 +297,10 @@ Partial Module WGD
             ' Errors are shown in a message box instead of being raised; the font and brush are
             ' disposed on both paths.
             System.Windows.Forms.MessageBox.Show(ex.ToString(), rm.GetString("WaveFormGraphic").ToString())
+        Finally
+            If TypeName(PRD.Dev) = "Bitmap" Then
+                graphics_obj.Dispose()
+            End If
         End Try
     End Sub
 
