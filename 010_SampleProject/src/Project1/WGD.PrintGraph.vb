@@ -168,9 +168,9 @@ Partial Module WGD
                         If GLB_GrpMsrItm(itm).ShingouNo = GLB_WaveMC.MesNo(ch) And GLB_GrpMsrItm(itm).Selected And GLB_GrpMsrItm(itm).Visible And GLB_GrpMsrItm(itm).Syurui = GrpMsrItmSyurui.AnalogSignal Then
                             Plot(prDev, WGDAT(ch), PrintOption, GLB_GrpMsrItm(itm).Smoothing)
                         End If
-                        ' digNo counts every selected digital item seen so far, visible or not,
+                        ' digNo counts every selected and visible digital item seen so far,
                         ' and is passed to PlotDigital as the row number of a matching signal.
-                        If GLB_GrpMsrItm(itm).Syurui = GrpMsrItmSyurui.DigitalSignal And GLB_GrpMsrItm(itm).Selected Then
+                        If GLB_GrpMsrItm(itm).Syurui = GrpMsrItmSyurui.DigitalSignal And GLB_GrpMsrItm(itm).Selected And GLB_GrpMsrItm(itm).Visible Then
                             digNo += 1
                         End If
                         If GLB_GrpMsrItm(itm).ShingouNo = GLB_WaveMC.MesNo(ch) And GLB_GrpMsrItm(itm).Selected And GLB_GrpMsrItm(itm).Visible And GLB_GrpMsrItm(itm).Syurui = GrpMsrItmSyurui.DigitalSignal Then
@@ -187,7 +187,7 @@ Partial Module WGD
                             If GLB_GrpMsrItm(itm).ShingouNo = GLB_WaveMCRef(refNo).MesNo(ch) And GLB_GrpMsrItm(itm).Selected And GLB_GrpMsrItm(itm).Visible And GLB_GrpMsrItm(itm).Syurui = GrpMsrItmSyurui.AnalogSignal Then
                                 Plot(prDev, WGDATRef(refNo, ch), PrintOption, GLB_GrpMsrItm(itm).Smoothing)
                             End If
-                            If GLB_GrpMsrItm(itm).Syurui = GrpMsrItmSyurui.DigitalSignal And GLB_GrpMsrItm(itm).Selected Then
+                            If GLB_GrpMsrItm(itm).Syurui = GrpMsrItmSyurui.DigitalSignal And GLB_GrpMsrItm(itm).Selected And GLB_GrpMsrItm(itm).Visible Then
                                 digNo += 1
                             End If
                             If GLB_GrpMsrItm(itm).ShingouNo = GLB_WaveMCRef(refNo).MesNo(ch) And GLB_GrpMsrItm(itm).Selected And GLB_GrpMsrItm(itm).Visible And GLB_GrpMsrItm(itm).Syurui = GrpMsrItmSyurui.DigitalSignal Then
@@ -201,6 +201,7 @@ Partial Module WGD
             ' The cursor is drawn with the geometry of WGDAT(0), so channel 0 must exist.
             DrawCursor(prDev, WGDAT(0), WGCS, True)
             wakuPen.Color = uty.UTY_IntToColor(frame(0).ColFlame)
+        End If
 
             frame(0).StartLine -= GraphOffX
             frame(0).EndLine -= GraphOffX
@@ -215,6 +216,7 @@ Partial Module WGD
                 Next
             Next
 
+        If DrawAll Then
             If digCnt = 0 Then
                 curY += frame(0).TopLine
                 G.DrawRectangle(Pens.Red, 0, grpY(PV_PrintCursor.gridstartP), CSng(Dev.PageSettings.PrintableArea.Width), grpY(frame(0).TopLine))
@@ -243,6 +245,7 @@ Partial Module WGD
             ' The page number is reset on every call before the page text is drawn.
             Page_Cnt = 0
             DrawPageText(prDev)
+        End If
 
             frame(0).BotLine -= GraphOffset
             frame(0).TopLine -= GraphOffset
@@ -261,7 +264,7 @@ Partial Module WGD
             Next
 
             PRD.PRD_Close(prDev)
-        End If
+            wakuPen.Dispose()
     End Sub
 
     ''' <summary>
