@@ -76,7 +76,7 @@ Partial Module WGD
         ' height, beside it. The sub table always has 6 rows against 4 or 5 here, so Y comes back
         ' holding its bottom.
         LineW = Y
-        ' The return value is the trigger table's right edge, and SubTrigGrid shifts CurrentX by
+        ' The return value is the trigger table's right edge, and SubTrigGrid moves CurrentX to
         ' it.
         TrgPrint2 = TrigGrid(PRD, x, Y)
         PRD.CurrentY = Line
@@ -207,7 +207,7 @@ Partial Module WGD
             fh = sus_Font.GetHeight(PRD.Dev.Graphics) / 4
             ' K keeps the table's top Y for the borders drawn after the loop.
             K = PRD.CurrentY
-            PRD.CurrentX = PRD.CurrentX + linewid
+            PRD.CurrentX = linewid
             Dim Max As SizeF
             Max = grp.MeasureString(rm.GetString("DEFFIL_DEFFIL_PutWAVEGRAPHCONDITIONVER5_Triggerobject"), sus_Font)
             ' The label column width comes from the "Trigger object" label. Both value columns use
