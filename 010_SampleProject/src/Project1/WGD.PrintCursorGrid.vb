@@ -412,14 +412,16 @@ Partial Module WGD
                                  AndAlso GLB_GrpMsrItm(sNo).Selected = True _
                                  AndAlso GLB_GrpMsrItm(sNo).Syurui = GrpMsrItmSyurui.AnalogSignal _
                                  AndAlso CurSokuteiPrint(refN, sNo) = False Then
-                    Dim FlgValid As Boolean '有効データ
-                    Dim FlgDsp As Boolean   '表示
+                    Dim FlgValid As Boolean = False '有効データ
+                    Dim FlgDsp As Boolean = False   '表示
+                    Dim DatNo As Integer = 0
                     '波形情報取得
                     If refN = 0 Then
                         '現在波形処理
                         For mNo = LBound(GLB_WaveMC.MesNo) To UBound(GLB_WaveMC.MesNo)
                             If GLB_WaveMC.MesNo(mNo) = GLB_GrpMsrItm(sNo).ShingouNo Then
                                 FlgValid = WGDAT(mNo).DataValid
+                                DatNo = mNo
                                 FlgDsp = CBool(WGDAT(mNo).ChkDsp)
                                 Exit For
                             End If
@@ -430,6 +432,7 @@ Partial Module WGD
                         For mNo = LBound(GLB_WaveMCRef(refN - 1).MesNo) To UBound(GLB_WaveMCRef(refN - 1).MesNo)
                             If GLB_WaveMCRef(refN - 1).MesNo(mNo) = GLB_GrpMsrItm(sNo).ShingouNo Then
                                 FlgValid = WGDATRef(refN - 1, mNo).DataValid
+                                DatNo = mNo
                                 FlgDsp = CBool(WGDATRef(refN - 1, mNo).ChkDsp)
                                 Exit For
                             End If
@@ -456,21 +459,21 @@ Partial Module WGD
                                                          grpY(PRD.CurrentY))
                                 End If
                             Else
-                                ' wkmcNo counts every item that passed the outer filter, printed
-                                ' or not. It selects the WGDAT/WGDATRef entry whose colour and
+                                ' DatNo is the index where the item's signal was found. It
+                                ' selects the WGDAT/WGDATRef entry whose colour and
                                 ' width draw the legend line.
                                 If refN = 0 Then
-                                    WkPen = New Pen(uty.UTY_IntToColor(WGDAT(wkmcNo).ColPlot))
+                                    WkPen = New Pen(uty.UTY_IntToColor(WGDAT(DatNo).ColPlot))
                                     ' Pen width is one fifth of LineWidth. Example: LineWidth 10
                                     ' gives a width of 2.
-                                    WkPen.Width = WGDAT(wkmcNo).LineWidth / 5
+                                    WkPen.Width = WGDAT(DatNo).LineWidth / 5
                                     'Style
-                                    DataLineStyle(PRD, WGDAT(wkmcNo))
+                                    DataLineStyle(PRD, WGDAT(DatNo))
                                 Else
-                                    WkPen = New Pen(uty.UTY_IntToColor(WGDATRef(refN - 1, wkmcNo).ColPlot))
-                                    WkPen.Width = WGDATRef(refN - 1, wkmcNo).LineWidth / 5
+                                    WkPen = New Pen(uty.UTY_IntToColor(WGDATRef(refN - 1, DatNo).ColPlot))
+                                    WkPen.Width = WGDATRef(refN - 1, DatNo).LineWidth / 5
                                     'Style
-                                    DataLineStyle(PRD, WGDATRef(refN - 1, wkmcNo))
+                                    DataLineStyle(PRD, WGDATRef(refN - 1, DatNo))
                                 End If
 
                                 ' The legend line sits 2 * spaHei below the row's text position
@@ -478,6 +481,7 @@ Partial Module WGD
                                 GrapHGrid.DrawLine(WkPen, grpX(PRD.CurrentX), grpY(PRD.CurrentY + PV_PrintCursor.spaHei * 2),
                                                    grpX(PRD.CurrentX + PV_PrintCursor.gridWidCol),
                                                    grpY(PRD.CurrentY + PV_PrintCursor.spaHei * 2))
+                                WkPen.Dispose()
                             End If
 
 
