@@ -240,6 +240,7 @@ Partial Module WGD
             PRDObj.DrawRectangle(MyPen, grpX(WGD.StartLine), grpY(WGD.TopLine), grpX(WGD.EndLine - WGD.StartLine), grpY(WGD.BotLine - WGD.TopLine))
         End If
         MyPen.Dispose()
+        If TypeName(PRD.Dev) = "Bitmap" Then PRDObj.Dispose()
 
     End Sub
 
@@ -311,6 +312,7 @@ Partial Module WGD
             PRDObj.DrawRectangle(mypen, grpX(WGD.StartLine), grpY(WGD.TopLine), grpX(WGD.EndLine - WGD.StartLine), grpY(WGD.BotLine - WGD.TopLine))
         End If
         mypen.Dispose()
+        If TypeName(PRD.Dev) = "Bitmap" Then PRDObj.Dispose()
 
     End Sub
 
@@ -368,6 +370,7 @@ Partial Module WGD
             End If
         Next
         Mypen.Dispose()
+        If TypeName(Dev) = "Bitmap" Then PrDevObj.Dispose()
 
     End Sub
 
@@ -423,6 +426,7 @@ Partial Module WGD
             End If
         Next
         Mypen.Dispose()
+        If TypeName(Dev) = "Bitmap" Then PrDevObj.Dispose()
     End Sub
 
     Private Sub DrawDigitalYScale(ByRef PRD As PRDev, ByRef WGD As WavGrpDat, ByRef DigitalNum As Short)
@@ -451,6 +455,7 @@ Partial Module WGD
             End If
         Next
         Myfont.Dispose()
+        If TypeName(PRD.Dev) = "Bitmap" Then PrDevObj.Dispose()
 
     End Sub
 
