@@ -66,6 +66,9 @@ Public Class XlsFieldParser
 
         ' A Static local keeps its value across calls on the same instance.
         Static excelDriveVerType As EnumExcelDriverType = EnumExcelDriverType.no_read
+        If excelDriveVerType = EnumExcelDriverType.readerr Then
+            excelDriveVerType = EnumExcelDriverType.no_read
+        End If
         If XlsFil.FIL_XLSOpen(FName, Me.objConnection, Me.DriverName, Me.DriverVersion, excelDriveVerType) Then 'OLEDB Open
 
             result = True
