@@ -235,7 +235,7 @@ Module define
         End If
         ' The FFT library only needs to be at least GLB_VersionFFT; newer versions pass.
         If Version < GLB_VersionFFT Then
-            MsgBox(Replace(GLB15.rm.GetString("define_define_DLL_Check_FFTVer").ToString, "%VER%", Version) + Replace(GLB15.rm.GetString("define_define_DLL_Check_exit").ToString, "%VER%", GLB_VersionPTM), , GLB15.rm.GetString("define_define_DLL_Check_environment").ToString)
+            MsgBox(Replace(GLB15.rm.GetString("define_define_DLL_Check_FFTVer").ToString, "%VER%", Version) + Replace(GLB15.rm.GetString("define_define_DLL_Check_exit").ToString, "%VER%", GLB_VersionFFT), , GLB15.rm.GetString("define_define_DLL_Check_environment").ToString)
             VerGood = False
         End If
 
