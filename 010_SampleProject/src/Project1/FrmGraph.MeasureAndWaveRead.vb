@@ -408,14 +408,14 @@ GetDataMeasureFail:
     Public Sub DataIsValid(ByRef GrpDatIndex As Short, ByRef GrpMsrItmIndex As Short, ByRef SW As Boolean)
         Dim bool_dummy As Boolean = True
         Dim ref_dummy As Short = 0
-        ' A reference index of -1 marks live data rather than a reference trace.
-        Call WGD_SetDataValid(ref_dummy, GrpDatIndex, SW, -1)
         ' While a reference file is loading, the change goes to the last used reference instead,
         ' and the live menu flags are left as they are.
         If GLB_DEFFIL_WavRefLoading = True Then
             Call RefDataIsValid(GLB_WaveMCRef_LastUseIndex, GrpDatIndex, GrpMsrItmIndex, SW)
             Exit Sub
         End If
+        ' A reference index of -1 marks live data rather than a reference trace.
+        Call WGD_SetDataValid(ref_dummy, GrpDatIndex, SW, -1)
 
         ' The display flag follows Visible alone. The plot and thick flags also need SW, so an
         ' item that is not visible always has all three False.
