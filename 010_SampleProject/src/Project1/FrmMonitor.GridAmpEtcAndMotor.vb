@@ -76,12 +76,13 @@ Partial Friend Class FrmMonitor
 
             ' 拡張エンコーダ
             If fDispExtMonitor Then
-                Num = Num + m_ExtEnkodaCount
+                Num = m_EnkodaCount + m_ExtEnkodaCount - 1
+                If Num < 0 Then Num = 0
                 ' Preserve keeps the base channels and the extended entries follow them. For
                 ' example, 4 base and 3 extended give Num = 6 and indices 4 to 6.
                 ReDim Preserve GridDataEnkoda(Num)
 
-                For i = m_EnkodaCount To Num
+                For i = m_EnkodaCount To m_EnkodaCount + m_ExtEnkodaCount - 1
                     '設定値を取得
                     Dim sNo As Integer = Glb0.GLB_GetExtScaleSelectionHensuNo(m_EnkodaKey, i - m_EnkodaCount)
                     With GridDataEnkoda(i)
@@ -530,12 +531,13 @@ Partial Friend Class FrmMonitor
 
             ' 拡張エンコーダ
             If fDispExtMonitor Then
-                Num = Num + m_ExtMoTorCount
+                Num = m_MoTorCount + m_ExtMoTorCount - 1
+                If Num < 0 Then Num = 0
                 ' The extended motor entries follow the base entries in the same way as the
                 ' extended encoder entries.
                 ReDim Preserve GridDataMoTor(Num)
 
-                For i As Integer = m_MoTorCount To Num
+                For i As Integer = m_MoTorCount To m_MoTorCount + m_ExtMoTorCount - 1
                     '設定値を取得
                     Dim sNo As Integer = Glb0.GLB_GetExtScaleSelectionHensuNo(m_MoTorKey, i - m_MoTorCount)
                     With GridDataMoTor(i)
@@ -702,6 +704,7 @@ Partial Friend Class FrmMonitor
             ' The Int16 counter limits this table to 32768 entries as well.
             For j As Int16 = 0 To CType(GLB_WarningExplanation.Length - 1, Int16)
                 If GLB_WarningExplanation(j).No = No Then
+                    fUndefined = False
                     Message = GLB_WarningExplanation(j).Name
                     Exit For
                 End If
