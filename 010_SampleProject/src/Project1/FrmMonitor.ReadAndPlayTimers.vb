@@ -73,7 +73,7 @@ Partial Friend Class FrmMonitor
             '<< 前回のアンプデータ取り込み > 通信エラー >>
             If ComErrFlg Then
                 fzPressEnable = fPressEnable '現在値格納
-                If CheckPressEnable() = False Then Exit Sub
+                If CheckPressEnable() = False Then GetDateStopFlg = False : Exit Sub
                 GetAmpData()
                 ' True only when the write-enable state changed across the reconnect. That forces
                 ' the full grid rebuild below.
@@ -87,7 +87,7 @@ Partial Friend Class FrmMonitor
 
         ' Checked again because the read and DoEvents can take long enough for the form to be
         ' hidden.
-        If Me.Visible = False Then tmrGetDate.Enabled = False : Exit Sub
+        If Me.Visible = False Then tmrGetDate.Enabled = False : GetDateStopFlg = False : Exit Sub
 
         CheckExtMonitor()
 
@@ -468,7 +468,7 @@ Partial Friend Class FrmMonitor
                 cmbSpeed = GetTcmbSpeed() \ 1
             End If
             '<< フォーム終了中？ >>
-            If Me.Visible = False Then tmrPlaySet.Enabled = False : Exit Sub
+            If Me.Visible = False Then tmrPlaySet.Enabled = False : PlaySetStopFlg = False : Exit Sub
             If m_ReturnFlg > 0 Then
 
                 ' Rewind stops when m_TimeNo reaches TimePlayGoNo. Play is re-enabled and rewind
