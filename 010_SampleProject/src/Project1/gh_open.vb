@@ -25,6 +25,7 @@ Module gh_open
   Public comment_data As String
 
   Dim graph_temp_data(1000) As Short
+  Dim ex_in_ptr As StreamReaderEx
 
   Public Function gh_fileopen(ByRef f_name As Object, ByRef MC As WGD.MesCond) As Short
 
@@ -37,7 +38,7 @@ Module gh_open
     Dim io_ptr = New StreamReaderEx(CStr(f_name), System.Text.Encoding.GetEncoding("UTF-16"))
     Dim mes_tmp As String = GLB15.rm.GetString("ReadingGraphData").ToString()
     ' A nonzero UTY_ErrBox result aborts the open with 0.
-    If UTY_ErrBox(mes_tmp) <> 0 Then Return 0 'デ-タ読み込み中のエラー処理
+    If UTY_ErrBox(mes_tmp) <> 0 Then io_ptr.Close() : Return 0 'デ-タ読み込み中のエラー処理
     Dim pchar As Object = io_ptr.InputString(1, 1)
     io_ptr.Close()
     Dim gh_fileread As Short
@@ -94,13 +95,13 @@ x_read_end:
     Dim io_ptr = New StreamReaderEx(CStr(f_name), System.Text.Encoding.GetEncoding("UTF-16"))
     Dim mes_tmp As String
     mes_tmp = GLB15.rm.GetString("ReadingGraphData").ToString()
-    If UTY_ErrBox(mes_tmp) <> 0 Then GoTo x_read_end
+    If UTY_ErrBox(mes_tmp) <> 0 Then io_ptr.Close() : GoTo x_read_end
     io_ptr.input(1, temp_ptr)
     day_data = io_ptr.InputString(1, 15)
     io_ptr.input(1, temp_ptr)
     io_ptr.input(1, temp_ptr)
     mes_tmp = GLB15.rm.GetString("ReadingGraphData").ToString()
-    If UTY_ErrBox(mes_tmp) <> 0 Then GoTo x_read_end
+    If UTY_ErrBox(mes_tmp) <> 0 Then io_ptr.Close() : GoTo x_read_end
 
     io_ptr.InputString(1, 2)
     head_char = io_ptr.InputString(1, 1)
@@ -116,7 +117,7 @@ x_read_end:
     End If
 
     mes_tmp = GLB15.rm.GetString("ReadingGraphData").ToString()
-    If UTY_ErrBox(mes_tmp) <> 0 Then GoTo x_read_end
+    If UTY_ErrBox(mes_tmp) <> 0 Then io_ptr.Close() : GoTo x_read_end
 
     ' Each parameter line is "p <letter> <value>". The two 2-character reads skip "p " and the
     ' letter with its space, so values load by position and must stay in the writer's order 0 to
@@ -130,7 +131,7 @@ x_read_end:
     io_ptr.input(1, temp_ptr)
 
     mes_tmp = GLB15.rm.GetString("ReadingGraphData").ToString()
-    If UTY_ErrBox(mes_tmp) <> 0 Then GoTo x_read_end
+    If UTY_ErrBox(mes_tmp) <> 0 Then io_ptr.Close() : GoTo x_read_end
 
 
     parameter_set(MC)
@@ -186,7 +187,7 @@ x_read_end:
       End If
 
       mes_tmp = GLB15.rm.GetString("ReadingGraphData").ToString()
-      If UTY_ErrBox(mes_tmp) <> 0 Then GoTo x_read_end
+      If UTY_ErrBox(mes_tmp) <> 0 Then io_ptr.Close() : GoTo x_read_end
 
     Next
 
@@ -234,8 +235,8 @@ x_read_end:
 
     End Select
 
-    ' This replaces the sample_time that parameter_set derived from the same index earlier.
-    MC.sample_time = gh_scale(x_Time_range)
+    ' This replaces the sample_time that parameter_set derived from the time range index earlier.
+    MC.sample_time = gh_scale(X_m_scale)
 
     mes_tmp = GLB15.rm.GetString("ReadingGraphData").ToString()
     If UTY_ErrBox(mes_tmp) <> 0 Then GoTo x_read_end
@@ -258,6 +259,7 @@ x_read_end:
 
     Dim io_ptr = New StreamReaderEx(CStr(f_name), System.Text.Encoding.GetEncoding("UTF-16"))
     Dim temp_buf As String = Nothing
+    ex_in_ptr = io_ptr
 
     MC.MesReq(0) = False
     MC.MesReq(WGD.SPEED) = False
@@ -271,6 +273,8 @@ x_read_end:
     If StrComp(ex_load, "0") <> 0 Then MC.MesReq(WGD.CURRENT) = True : MC.mes_item = 1
     ' mes_item ends at the last channel found present.
     If StrComp(ex_load, "0") <> 0 Then MC.MesReq(WGD.D_ERROR) = True : MC.mes_item = 2
+    ex_in_ptr = Nothing
+    io_ptr.ReadLine() ' the rest of the header line
 
     ' Every row holds all four channels in the writer's column order, for exactly 500 rows.
     For ft = 0 To 499 Step 1
@@ -323,7 +327,7 @@ x_read_end:
     ' Reads at most 31 characters for one field. Leading delimiters are skipped, spaces and
     ' control characters are dropped, and "" is returned if no field ends within the limit.
     For it_next = 0 To 30
-      in_char = InputString(1, 1)
+      in_char = If(ex_in_ptr Is Nothing, InputString(1, 1), ex_in_ptr.InputString(1, 1))
       If (in_char = """"c) Or (in_char = ","c) Or (in_char = ControlChars.Lf) Or (in_char = ControlChars.Cr) Then
         If kankma_bl = True Then
           ex_load = get_ptr
@@ -350,13 +354,13 @@ next_char:
             ByRef MC As WGD.MesCond) As Short
 
     If GLB_Protocol = 1 Then
-      x_ghwrite(f_name, MC)
+      gh_filewrite = x_ghwrite(f_name, MC)
     Else
-      ex_ghwrite(f_name, MC)
+      gh_filewrite = ex_ghwrite(f_name, MC)
     End If
 
-    ' True is -1 as a Short. The chosen writer's result is not passed on.
-    gh_filewrite = True
+    ' True is -1 as a Short. The chosen writer's result is passed on.
+    If gh_filewrite <> 0 Then gh_filewrite = True
 
   End Function
 
@@ -380,7 +384,7 @@ next_char:
 
     Dim mes_tmp As String
     mes_tmp = GLB15.rm.GetString("WritingGraphicData").ToString()
-    If UTY_ErrBox(mes_tmp) <> 0 Then Exit Function
+    If UTY_ErrBox(mes_tmp) <> 0 Then io_ptr.Close() : Exit Function
 
     io_ptr.PrintLine("# time data")
     io_ptr.PrintLine(day_data)
@@ -419,7 +423,7 @@ next_char:
     End Select
 
     mes_tmp = GLB15.rm.GetString("WritingGraphicData").ToString()
-    If UTY_ErrBox(mes_tmp) <> 0 Then Exit Function
+    If UTY_ErrBox(mes_tmp) <> 0 Then io_ptr.Close() : Exit Function
 
     it_data = 0
     For it_scale = 0 To it_max Step 1
@@ -460,7 +464,7 @@ next_char:
       Ihx.IHX_WriteOneLine(io_ptr, msd_out)
 
       mes_tmp = GLB15.rm.GetString("WritingGraphicData").ToString()
-      If UTY_ErrBox(mes_tmp) <> 0 Then Exit Function
+      If UTY_ErrBox(mes_tmp) <> 0 Then io_ptr.Close() : Exit Function
 
     Next
 
@@ -492,7 +496,7 @@ next_char:
     ex_ghwrite = 0
 
     Dim mes_tmp As String = GLB15.rm.GetString("WritingGraphicData").ToString()
-    If UTY_ErrBox(mes_tmp) <> 0 Then Exit Function
+    If UTY_ErrBox(mes_tmp) <> 0 Then io_ptr.Close() : Exit Function
 
     ' A channel not requested is written as a bare 0 in the header, which ex_gh_read reads back as
     ' absent. All four data columns are written regardless.
@@ -527,7 +531,7 @@ next_char:
       io_ptr.PrintLine(2, za)
 
       mes_tmp = GLB15.rm.GetString("WritingGraphicData").ToString()
-      If UTY_ErrBox(mes_tmp) <> 0 Then Exit Function
+      If UTY_ErrBox(mes_tmp) <> 0 Then io_ptr.Close() : Exit Function
 
       it_for = it_for + 1
     Loop Until it_for > 499
