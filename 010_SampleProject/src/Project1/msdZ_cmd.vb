@@ -296,7 +296,7 @@ Module msdZ_cmd
                 ' The label is cleared first so the empty-text test below can detect a failed
                 ' lookup.
                 Panaterm.lblComStatus.Text = ""
-                If Not GLB_ErrorExplanationSub Is Nothing Then
+                If Not GLB_ErrorExplanationMain Is Nothing Then
                     If GetErrData("main", errorNo, 0, ws1, ws2) Then
                         Panaterm.lblComStatus.Text = ws1
                     End If
@@ -917,7 +917,7 @@ Module msdZ_cmd
             send_buf(1) = CByte(Mode) 'Reboot
 
             '通信
-            If COM_DriverAccess(d_axis, d_cmd, d_mode, d_N, d_RN, -1, 0, &HFF) <> -1 Then Exit Function
+            If COM_DriverAccess(d_axis, d_cmd, d_mode, d_N, d_RN, -1, 0, &HFF) <> -1 Then Void = MSDA_Lock(False) : Exit Function
         Next
 
         '応答チェック
