@@ -488,17 +488,17 @@ Module msd_cmd
 
       Call com.COM_SetTimeEepWrite()
 
-      ' Each element overwrites ret, so the value returned is the result for the last element
-      ' only. An empty array skips the loop and returns False.
+      ' ret stays True only while every element's write succeeds. An empty array skips the loop
+      ' and returns False.
       For i = 0 To tPara.Length - 1
         With tPara(i)
 
           ' Attribute bit &H8 selects the system-parameter EEPROM write. Without it, the single
           ' group-parameter write is used. MSD_RecvOneParaAtr uses the same attribute test.
           If (PMT_ChkAtr(CShort(.assortment), CShort(.no), &H8) = True) Then
-            ret = MSDA_EepromOneSys(CShort(.assortment), CShort(.no))
+            ret = MSDA_EepromOneSys(CShort(.assortment), CShort(.no)) And (i = 0 OrElse ret)
           Else
-            ret = MSDA_EepromOne(CShort(.assortment), CShort(.no))
+            ret = MSDA_EepromOne(CShort(.assortment), CShort(.no)) And (i = 0 OrElse ret)
           End If
 
         End With
