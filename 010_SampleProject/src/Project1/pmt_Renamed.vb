@@ -359,6 +359,7 @@ Module pmt_Renamed
             For i = 0 To 255
                 ' The number is two upper-case hex digits, so i = 10 gives "0A".
                 fn = FName & Right("00" & Hex(i), 2) & "." & Ext
+                If Not System.IO.File.Exists(fn) Then Exit For
                 If PMT_Load(fn, GLB_Model, False) = False Then Exit For
             Next
         End If
@@ -893,7 +894,7 @@ Module pmt_Renamed
 
         sum = 0
         For i = s_no To e_no - 1
-            sum = (sum + GLB_user_data(i \ 256, i Mod 256)) And &HFFFFS
+            sum = (sum + GLB_user_data(i \ 256, i Mod 256)) And &HFFFF
         Next
         If sum And &H8000S Then
             PMT_CalChkSum = Int(sum - 65536)
@@ -1458,6 +1459,7 @@ Module pmt_Renamed
             prinEndPage = 1
         End If
 
+        prinStartPage = 0
         prinPage = 0
 
         prinMode = ""
