@@ -433,7 +433,7 @@ Partial Friend Class FrmPop
     End Sub
 
     Private Sub VScrPrm_Scroll_Renamed(ByVal newScrollValue As Integer)
-        VScrPrm_Change(0)
+        VScrPrm_Change(newScrollValue)
     End Sub
 
     Private Sub SetPrmScr(ByRef V As Short)
