@@ -52,9 +52,8 @@ Public Class A4DefFile
         Static stat As READSTATUS = READSTATUS.FILE_HEADER
         Dim outstr() As String
 
-        ' An empty line throws here, which ends the whole read through the catch in
-        ' ReadFileStream.
-        If line_txt.First() <> "#" Then
+        ' An empty line is skipped and counts as success.
+        If Not String.IsNullOrEmpty(line_txt) AndAlso line_txt.First() <> "#" Then
             outstr = Split(line_txt, ",")
             If InStr(outstr(0), "PARA MENU") > 0 Then
                 stat = READSTATUS.PARA_MENU
@@ -64,7 +63,7 @@ Public Class A4DefFile
                 ' DATA lines outside a PARA MENU section are skipped and still count as success.
                 If stat = READSTATUS.PARA_MENU Then
                     line_txt = line_txt.Replace(" ", "")
-                    line_txt = line_txt.Replace("\t", "")
+                    line_txt = line_txt.Replace(vbTab, "")
                     outstr = Split(line_txt, ",")
                     ' Needs exactly seven fields once spaces are removed. Field 1 is the number
                     ' and fields 3 and 4 are the limits, so "DATA,100,a,0,500,b,c" gives 100 with
@@ -98,7 +97,7 @@ Public Class A4DefFile
                 Select Case stat
                     Case READSTATUS.ENCODER_COMBO
                         ' Field 2 is the numeric value and field 1, trimmed, is its label.
-                        If (outstr.Length >= 3) And IsNumeric(outstr(2)) Then
+                        If (outstr.Length >= 3) AndAlso IsNumeric(outstr(2)) Then
                             Dim tmp_txt As String
                             tmp_txt = Trim(outstr(1))
 
