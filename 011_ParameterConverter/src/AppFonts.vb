@@ -15,10 +15,11 @@ Friend Module AppFonts
     ''' 指定したサイズ/太字のフォントを生成する共通処理
     ''' </summary>
     Private Function CreateFont(size As Single, bold As Boolean) As Font
-        Dim baseFont = SystemFonts.MessageBoxFont
-        Return If(bold,
-                  New Font(baseFont.FontFamily, size, FontStyle.Bold, GraphicsUnit.Point, 128),
-                  New Font(baseFont.FontFamily, size, FontStyle.Regular, GraphicsUnit.Point, 128))
+        Using baseFont = SystemFonts.MessageBoxFont
+            Return If(bold,
+                      New Font(baseFont.FontFamily, size, FontStyle.Bold, GraphicsUnit.Point, 128),
+                      New Font(baseFont.FontFamily, size, FontStyle.Regular, GraphicsUnit.Point, 128))
+        End Using
     End Function
 
     ''' <summary>
