@@ -46,7 +46,7 @@ Partial Class MyApplication
         Try
             Dim mySubKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(REG_PATH_PANATERM, True)
             If mySubKey Is Nothing Then
-                Microsoft.Win32.Registry.CurrentUser.CreateSubKey(REG_PATH_PANATERM)
+                Microsoft.Win32.Registry.CurrentUser.CreateSubKey(REG_PATH_PANATERM).Close()
                 mySubKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(REG_PATH_PANATERM, True)
             End If
 
@@ -111,7 +111,7 @@ Partial Class MyApplication
         System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(culture_name, False)
         Dim mySubKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(REG_PATH_PANATERM, True)
         If mySubKey Is Nothing Then
-            Microsoft.Win32.Registry.CurrentUser.CreateSubKey(REG_PATH_PANATERM)
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey(REG_PATH_PANATERM).Close()
             mySubKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(REG_PATH_PANATERM, True)
         End If
 
