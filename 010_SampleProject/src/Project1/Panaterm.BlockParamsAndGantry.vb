@@ -79,7 +79,7 @@ Partial Friend Class Panaterm
                             Exit For
                         End If
 
-                        If lCode = GLB_PinDiSelection(1, lLoop).ValueA Then
+                        If lCode = GLB_PinDiSelection(0, lLoop).ValueA Then
                             strKekka = rm.GetString("FrmAssign_FrmAssign_GetGridINData2_A_CONN")
                         Else
                             strKekka = rm.GetString("FrmAssign_FrmAssign_GetGridINData2_B_CONN")
