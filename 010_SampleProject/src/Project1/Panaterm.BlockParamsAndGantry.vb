@@ -442,10 +442,9 @@ Partial Friend Class Panaterm
         Dim owned As Boolean = False
         Try
             ' HeartBeat_WIFI doubles as a 1000 ms wait for the named mutex, which other processes
-            ' can hold too. On timeout the file is not written, yet the function still returns
-            ' True.
+            ' can hold too. On timeout the file is not written and the function returns False.
             If (mt.WaitOne(HeartBeat_WIFI, False) = False) Then
-                Exit Try
+                Return False
             End If
             owned = True
             '------------------------------------------------
