@@ -144,4 +144,34 @@ Public Class TuningJobTests
         SettlingOfRound(50, 18, chk)
         Assert.False(Step2Accepts(chk, 0, 500))
     End Sub
+
+    ' The gain window's automatic damping frequency (DampingFreqAutoSet): switched off and on again,
+    ' it starts its average afresh. Here the drive reads back 190 when the new run's first estimate,
+    ' 200, comes in; the average of the run before must not weigh in.
+    <Fact>
+    Public Sub DampingFrequencyStartsItsAverageAfreshWhenSwitchedOnAgain()
+        Const F As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        Dim t As Type = App.Type("FrmGadj")
+        Dim gadj As Object = Runtime.Serialization.FormatterServices.GetUninitializedObject(t)   ' its state, without its window
+        GC.SuppressFinalize(gadj)
+        Dim freq As Object = NewOf("CalcDampingFreq", 2, 0, 0)
+        Dim list As Object = Activator.CreateInstance(GetType(Collections.Generic.List(Of )).MakeGenericType(freq.GetType()))
+        list.Add(freq)
+        t.GetField("DFreqList", F).SetValue(gadj, list)
+        Dim autoSet As Reflection.MethodInfo = t.GetMethod("DampingFreqAutoSet", F)
+        Dim paras As Object = Activator.CreateInstance(GetType(Collections.Generic.List(Of )).MakeGenericType(App.Type("Glb0+Para")))
+        Dim kept As Double = UserData()(2, 0)
+        Try
+            freq.Initialize(1)                         ' switched on, as StartFreqAuto does
+            autoSet.Invoke(gadj, {100.0, paras})
+            autoSet.Invoke(gadj, {110.0, paras})
+            Assert.Equal(105.0, UserData()(2, 0))
+            freq.Initialize(1)                         ' off and on again
+            UserData()(2, 0) = 190
+            autoSet.Invoke(gadj, {200.0, paras})
+            Assert.Equal(200.0, UserData()(2, 0))
+        Finally
+            UserData()(2, 0) = kept
+        End Try
+    End Sub
 End Class
