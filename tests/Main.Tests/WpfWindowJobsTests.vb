@@ -34,6 +34,35 @@ Public Class WpfWindowJobsTests
         Assert.Equal(10000, p.ParamsDic(34 * 256 + 46))
     End Sub
 
+    ' Item 26, save: while another holder keeps the editor's file lock past the wait, nothing is
+    ' written, and the save says so, so the editor keeps its data marked unsaved.
+    <Fact>
+    Public Sub BlockEditor2SaveWhileTheFileLockIsHeldReportsFailure()
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetBlockEditorData", "")))
+        Dim main As Object = Activator.CreateInstance(Assembly.Load("Project1").GetType("Project1.Panaterm", True), True)
+        Dim p As New BlockEditor2.Model.Params()
+        Assert.Equal(0, CInt(main.OpenBlockParams_Sub(p, "DefaultPath")))
+        Dim name As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".obj5")
+        Dim held As New Threading.ManualResetEvent(False), release As New Threading.ManualResetEvent(False)
+        Dim holder As New Threading.Thread(Sub()
+                                               Using lock As New Threading.Mutex(False, "PANATERM BlockEditor2USerPRC")
+                                                   lock.WaitOne()
+                                                   held.Set()
+                                                   release.WaitOne()
+                                                   lock.ReleaseMutex()
+                                               End Using
+                                           End Sub)
+        holder.Start()
+        held.WaitOne()
+        Try
+            Assert.False(CBool(main.SaveBlockParams_Sub(p, name)))
+            Assert.False(File.Exists(name))
+        Finally
+            release.Set()
+            holder.Join()
+        End Try
+    End Sub
+
     ' Item 27: the start dialog's search finds both drives on USB, the series' gantry information
     ' marks them as gantry drives, and the objects the gantry pages read are in the series' list.
     <Fact>
