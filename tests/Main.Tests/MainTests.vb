@@ -233,3 +233,21 @@ Public Class CsvFilReaderTests
         End Try
     End Sub
 End Class
+
+' The version list's paths from the INI's [VersionSetting] (GlbVer.ConvertEnvPath, as SetVersion reads each entry).
+<Collection("drive")>
+Public Class VersionSettingTests
+    ' A %name% that is no environment variable stays as written and the names after it are still expanded (before,
+    ' the rescan never ended and the start hung).
+    <Fact>
+    Public Sub APercentNameThatIsNoEnvironmentVariableIsLeftAsWritten()
+        LoadStrings()
+        App.Set("Glb0", "GLB_SeriesMei", "LV1")
+        Environment.SetEnvironmentVariable("MAIN_TESTS_DIR", "v4")
+        Dim args() As Object = {"%MAIN_TESTS_NO_SUCH_NAME%\%MAIN_TESTS_DIR%\a.csv"}
+        Dim t As New Threading.Thread(Sub() App.Call("GlbVer", "ConvertEnvPath", args)) With {.IsBackground = True}
+        t.Start()
+        Assert.True(t.Join(5000))
+        Assert.EndsWith("%MAIN_TESTS_NO_SUCH_NAME%\v4\a.csv", CStr(args(0)))
+    End Sub
+End Class
