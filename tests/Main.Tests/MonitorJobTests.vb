@@ -128,3 +128,32 @@ Public Class MonitorGridTests
         End Try
     End Sub
 End Class
+
+' The monitor's (item 2) sampling periods over RS-232 (ModMonitor.CheckTcmbSpeed): a period is offered when the
+' monitor commands' data fit into it at the link's rate.
+<Collection("drive")>
+Public Class MonitorSamplingTests
+    ' At 9600 baud (1200 data/s) one period's 173 data take about 144 ms: 100 ms is not offered, 200 ms and 1 s are.
+    <Fact>
+    Public Sub OnlySamplingPeriodsTheMonitorCommandsFitIntoAreOffered()
+        Dim table = DirectCast(App.Get("Glb2", "GLB_MonitorCmb"), Array)
+        Dim periods() As String = {"100", "200", "1000"}
+        For i As Integer = 0 To periods.Length - 1
+            Dim entry As ValueType = CType(table.GetValue(0, i), ValueType)
+            entry.GetType().GetField("Name").SetValue(entry, periods(i))
+            entry.GetType().GetField("Cmnt").SetValue(entry, periods(i) & " ms")
+            table.SetValue(entry, 0, i)
+        Next
+        App.Set("Glb0", "GLB_CommType", 1)       ' use232
+        App.Set("com", "GLB_Baud", 9600)
+        Try
+            Dim args() As Object = {False, False, False}
+            Assert.True(CBool(App.Call("ModMonitor", "CheckTcmbSpeed", args)))
+            Dim enabled = DirectCast(App.Get("Glb2", "GLB_MonitorCmbEnable"), Boolean())
+            Assert.Equal({False, True, True}, enabled.Take(3).ToArray())
+        Finally
+            Array.Clear(table, 0, table.Length)
+            App.Set("Glb0", "GLB_CommType", 4)
+        End Try
+    End Sub
+End Class
