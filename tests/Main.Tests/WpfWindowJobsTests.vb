@@ -94,4 +94,34 @@ Public Class WpfWindowJobsTests
         Assert.False(CBool(App.Call("pmt_Renamed", "PMT_ChkAtr", 16S, 3S, 128S)))
         Assert.True(CBool(App.Call("ModMotorAutoSetup", "IsRequiredParameter")))
     End Sub
+
+    ' Item 28, linear auto setup: the enable bit of Pr18.44 is set for the run and cleared after it on the value
+    ' the drive holds, so the drive's other bits stay as they were whatever the local copy holds.
+    <Fact>
+    Public Sub LinearAutoSetupKeepsTheDrivesOtherBitsOfItsEnableParameter()
+        OpenDriveOnUsb()
+        Dim data = DirectCast(App.Get("Glb0", "GLB_user_data"), Double(,))
+        data(18, 44) = 5
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_SendOneParaForSelretia", 18S, 44S)))
+        data(18, 44) = &H100                     ' a local copy the drive no longer holds
+        Assert.True(CBool(App.Call("ModMotorAutoSetup", "ExeLinearAutoSetup_Sub", New MotorAutoSetup.Model.LinearAutoSetupData())))
+        data(18, 44) = 0
+        Assert.True(CBool(App.Call("MSDA_cmd", "MSDA_RecvOneParaForSelretia", 18S, 44S)))
+        Assert.Equal(5.0, data(18, 44))
+    End Sub
+
+    ' Item 28, current loop measurement: a frequency response transfer cancelled after three blocks leaves the
+    ' next measurement reading from its first block.
+    <Fact>
+    Public Sub AnFftTransferCancelledPartwayLeavesTheNextOneStartingAtItsFirstBlock()
+        OpenDriveOnUsb()
+        Dim fft As New MotorAutoSetup.Model.FFTParameter()
+        For i As Integer = 1 To 3
+            Assert.True(CBool(App.Call("ModMotorAutoSetup", "GetFFTData_Sub", fft)))
+        Next
+        Assert.Equal(129, fft.FFTdatas(128).Index)
+        fft.InitFftData()                        ' the next measurement, as MeasureFFT starts it
+        Assert.True(CBool(App.Call("ModMotorAutoSetup", "GetFFTData_Sub", fft)))
+        Assert.Equal(1, fft.FFTdatas(0).Index)
+    End Sub
 End Class
