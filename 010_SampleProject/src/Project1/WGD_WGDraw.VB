@@ -105,6 +105,7 @@ Partial Module WGD
                 Exit For
             End If
         Next
+        G.Dispose()
         WGD(0).YUnitPosX = WGD(0).StartLine - 125
         DrawDigitalYScale(device, WGD(0), NumDigitalShingou)
 #End Region
