@@ -100,6 +100,7 @@ Module PRD
         '印刷情報設定　end
 
         PRD.WBPixel = g.VisibleClipBounds.Width
+        If TypeName(Dev) = "Bitmap" Then g.Dispose()
 
         PRD.CurrentX = 1
         PRD.CurrentY = 1
