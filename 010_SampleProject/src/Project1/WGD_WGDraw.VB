@@ -149,7 +149,7 @@ Partial Module WGD
                                     End If
                                 End If
                             End If
-                            If GLB_GrpMsrItm(j).Syurui = GrpMsrItmSyurui.DigitalSignal AndAlso GLB_GrpMsrItm(j).Selected = True Then i2 += 1
+                            If GLB_GrpMsrItm(j).Syurui = GrpMsrItmSyurui.DigitalSignal AndAlso GLB_GrpMsrItm(j).Selected = True AndAlso GLB_GrpMsrItm(j).Visible = True Then i2 += 1
                             ' 表示デジタルを波形の追加
                             If GLB_GrpMsrItm(j).ShingouNo = GLB_WaveMC.MesNo(ii) Then
                                 If GLB_GrpMsrItm(j).Selected = True AndAlso GLB_GrpMsrItm(j).Visible = True Then
@@ -176,7 +176,7 @@ Partial Module WGD
                                         End If
                                     End If
                                 End If
-                                If GLB_GrpMsrItm(j).Syurui = GrpMsrItmSyurui.DigitalSignal AndAlso GLB_GrpMsrItm(j).Selected = True Then i2 += 1
+                                If GLB_GrpMsrItm(j).Syurui = GrpMsrItmSyurui.DigitalSignal AndAlso GLB_GrpMsrItm(j).Selected = True AndAlso GLB_GrpMsrItm(j).Visible = True Then i2 += 1
                                 If GLB_GrpMsrItm(j).ShingouNo = GLB_WaveMCRef(Idx4Color).MesNo(ii) Then
                                     If GLB_GrpMsrItm(j).Selected = True AndAlso GLB_GrpMsrItm(j).Visible = True Then
                                         If GLB_GrpMsrItm(j).Syurui = GrpMsrItmSyurui.DigitalSignal Then
