@@ -80,8 +80,9 @@ Partial Module WGD
             End If
         Next
         sf = g.MeasureString("[", font1)
-        g.DrawString("[s]", font1, New SolidBrush(Color.Black), grpX(WGD.StartLine + 1002), grpY(WGD.TopLine + 5))
+        g.DrawString("[s]", font1, br, grpX(WGD.StartLine + 1002), grpY(WGD.TopLine + 5))
         font1.Dispose()
+        br.Dispose()
         pen1.Dispose()
         If TypeName(PRD.Dev) = "Bitmap" Then g.Dispose()
     End Sub
@@ -104,7 +105,9 @@ Partial Module WGD
         End If
         ' ユニット表示
         Dim sf As SizeF = g.MeasureString(WGD.YUnit, Font1)
-        g.DrawString(WGD.YUnit, Font1, New SolidBrush(UTY_IntToColor(WGD.ColPlot)), grpX(WGD.YUnitPosX), grpY(WGD.YUnitPosY))
+        Using brUnit As New SolidBrush(UTY_IntToColor(WGD.ColPlot))
+            g.DrawString(WGD.YUnit, Font1, brUnit, grpX(WGD.YUnitPosX), grpY(WGD.YUnitPosY))
+        End Using
         ' Y スケール表示
         If WGD.ScaleDispSw <> 0 Then
             sf = g.MeasureString("0", Font1)

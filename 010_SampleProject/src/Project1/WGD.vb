@@ -234,7 +234,7 @@ Partial Module WGD
 
         If TypeName(PRD.Dev) = "Bitmap" Then
             'y軸の現在値の上を黒塗り
-            PRDObj.FillRectangle(New SolidBrush(Color.Black), grpX(WGD.StartLine - 10), grpY(WGD.BotLine),
+            PRDObj.FillRectangle(Brushes.Black, grpX(WGD.StartLine - 10), grpY(WGD.BotLine),
                                    grpX(WGD.EndLine + 5 - (WGD.StartLine - 10)), grpY(WGD.BotLine - 20 - WGD.BotLine))
 
             PRDObj.DrawRectangle(MyPen, grpX(WGD.StartLine), grpY(WGD.TopLine), grpX(WGD.EndLine - WGD.StartLine), grpY(WGD.BotLine - WGD.TopLine))
@@ -307,7 +307,7 @@ Partial Module WGD
         mypen.Width = tempWidth
 
         If TypeName(PRD.Dev) = "Bitmap" Then
-            PRDObj.FillRectangle(New SolidBrush(Color.Black), grpX(WGD.StartLine - 10), grpY(WGD.BotLine),
+            PRDObj.FillRectangle(Brushes.Black, grpX(WGD.StartLine - 10), grpY(WGD.BotLine),
                                    grpX(WGD.EndLine + 5 - (WGD.StartLine - 10)), grpY(WGD.BotLine - 20 - WGD.BotLine))
             PRDObj.DrawRectangle(mypen, grpX(WGD.StartLine), grpY(WGD.TopLine), grpX(WGD.EndLine - WGD.StartLine), grpY(WGD.BotLine - WGD.TopLine))
         End If
@@ -446,13 +446,15 @@ Partial Module WGD
         ' DigitalNum entries. The label is centred on its row line.
         For i = 1 To DigitalNum
             TextSize = PrDevObj.MeasureString(WGD.DigitalTitle(i - 1), Myfont)
+            Dim brTitle As New SolidBrush(uty.UTY_IntToColor(WGD.DigitalColPlot(i - 1)))
             If TypeName(PRD.Dev) = "Bitmap" Then
-                PrDevObj.DrawString(WGD.DigitalTitle(i - 1), Myfont, New SolidBrush(uty.UTY_IntToColor(WGD.DigitalColPlot(i - 1))),
+                PrDevObj.DrawString(WGD.DigitalTitle(i - 1), Myfont, brTitle,
                                     grpX(WGD.YUnitPosX), grpY(WGD.TopLine + WGD.Analog2DigitalHeight + WGD.DigitalOneHeight * i) - TextSize.Height / 2)
             Else
-                PrDevObj.DrawString(WGD.DigitalTitle(i - 1), Myfont, New SolidBrush(uty.UTY_IntToColor(WGD.DigitalColPlot(i - 1))),
+                PrDevObj.DrawString(WGD.DigitalTitle(i - 1), Myfont, brTitle,
                                     grpX(WGD.YUnitPosX), grpY(WGD.TopLine + WGD.Analog2DigitalHeight + (WGD.DigitalOneHeight * i) / dudy_rate) - TextSize.Height / 2)
             End If
+            brTitle.Dispose()
         Next
         Myfont.Dispose()
         If TypeName(PRD.Dev) = "Bitmap" Then PrDevObj.Dispose()
