@@ -63,9 +63,10 @@ Public Class UscScaDivRat
         InitControl()
 
         '### 定義設定 ###
-        If Not SetDefine() Then
+        m_DefineOK = SetDefine()
+        If Not m_DefineOK Then
             ' When the definitions are missing the page shows nothing, and Monitor does nothing
-            ' because it checks tlpStep.Visible.
+            ' because it checks m_DefineOK.
             tlpStep.Visible = False
             Exit Sub
         Else
@@ -212,7 +213,7 @@ Public Class UscScaDivRat
 #Region "PUBLIC OPERATION"
 
     Public Sub Monitor(ByRef fOnline As Boolean, ByRef encoder As Integer)
-        If tlpStep.Visible Then
+        If m_DefineOK Then
             ' The ratio depends on the encoder resolution, so it is recomputed when that value
             ' changes.
             If EncoderResolution <> encoder Then
@@ -367,6 +368,7 @@ Public Class UscScaDivRat
     Private EncoderResolution As Integer
     Private Mon1No As Integer
     Private Mon2No As Integer
+    Private m_DefineOK As Boolean           'True:文字列設定成功
 
     Public LoadFlg As Boolean
 
