@@ -130,9 +130,11 @@ Public Class UscSel2
                     '画像設定
                     s = Glb0.GLB_GetImgFilePath(ImageName(i))
                     If s <> "" Then
-                        ' An empty path leaves the picture blank. FromFile keeps the file open
-                        ' while the image lives.
-                        pbl(i).Image = System.Drawing.Image.FromFile(s)
+                        ' An empty path leaves the picture blank. A copy is shown, so the file
+                        ' is not kept open.
+                        Using img As Image = System.Drawing.Image.FromFile(s)
+                            pbl(i).Image = New Bitmap(img)
+                        End Using
                     End If
                 End If
 
