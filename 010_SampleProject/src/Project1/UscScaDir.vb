@@ -169,7 +169,11 @@ Public Class UscScaDir
             If (imgName.Length <= no) Then Exit For
             path = GLB_GetImgFilePath(imgName(no))
             If (path <> "") Then
-                pbl(no).Image = Image.FromFile(path)
+                Dim old As Image = pbl(no).Image
+                Using img As Image = Image.FromFile(path)
+                    pbl(no).Image = New Bitmap(img)
+                End Using
+                If old IsNot Nothing Then old.Dispose()
             End If
         Next
     End Sub
