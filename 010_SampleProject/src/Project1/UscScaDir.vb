@@ -157,6 +157,7 @@ Public Class UscScaDir
 
             fn = True
         Catch ex As Exception
+            System.Diagnostics.Trace.TraceError(ex.ToString())
         End Try
         Return fn
     End Function

@@ -152,7 +152,7 @@ Public Class UscSel2
             ret = True
 
         Catch ex As Exception
-
+            System.Diagnostics.Trace.TraceError(ex.ToString())
         End Try
 
         ' Any exception gives False, but texts already set stay.

@@ -126,7 +126,7 @@ Public Class UscSel4
             SetDefine = True
 
         Catch ex As Exception
-
+            System.Diagnostics.Trace.TraceError(ex.ToString())
         End Try
 
     End Function

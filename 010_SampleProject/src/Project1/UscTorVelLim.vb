@@ -167,7 +167,7 @@ Public Class UscTorVelLim
             SetDefine = True
 
         Catch ex As Exception
-
+            System.Diagnostics.Trace.TraceError(ex.ToString())
         End Try
 
     End Function
