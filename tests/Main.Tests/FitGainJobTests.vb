@@ -72,4 +72,23 @@ Public Class FitGainJobTests
         t.GetMethod("Finish").Invoke(exe, Nothing)
         Assert.Equal(0, list.Count)
     End Sub
+
+    ' Fit gain 2's start (FrmFitGain2Load.SaveCheck) sends its parameter and restarts the drive: a value the
+    ' drive refuses (Pr3.02 takes 10-2000) is reported as not written, so the window says so.
+    <Fact>
+    Public Sub ARefusedValueOfTheSendAndRestartIsReportedAsNotWritten()
+        Dim paras As Array = Array.CreateInstance(App.Type("Glb0+WizardPara"), 1)
+        Dim p As ValueType = CType(paras.GetValue(0), ValueType)
+        p.GetType().GetField("assortment").SetValue(p, 3)
+        p.GetType().GetField("no").SetValue(p, 2)
+        paras.SetValue(p, 0)
+        Dim data = DirectCast(App.Get("Glb0", "GLB_user_data"), Double(,))
+        Dim old As Double = data(3, 2)
+        data(3, 2) = 5000
+        Try
+            Assert.False(CBool(App.Call("MSDA_cmd", "MSDA_SendUserParaAndReboot", paras)))
+        Finally
+            data(3, 2) = old
+        End Try
+    End Sub
 End Class
