@@ -354,7 +354,7 @@ Module pmt_Renamed
 
         sts = False
         fn = FName & "." & Ext
-        If PMT_Load(fn, GLB_Model, False, EncordChange) = True Then
+        If System.IO.File.Exists(fn) AndAlso PMT_Load(fn, GLB_Model, False, EncordChange) = True Then
             sts = True
             For i = 0 To 255
                 ' The number is two upper-case hex digits, so i = 10 gives "0A".
