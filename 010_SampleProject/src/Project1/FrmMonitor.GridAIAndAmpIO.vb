@@ -533,12 +533,13 @@ Partial Friend Class FrmMonitor
             If fDispExtMonitor = True Then
                 ' The array grows to m_CommandmentCount + m_ExtCommandmentCount elements. ReDim
                 ' Preserve keeps the standard entries.
-                Point += m_ExtCommandmentCount
+                Point = m_CommandmentCount + m_ExtCommandmentCount - 1
+                If Point < 0 Then Point = 0
                 ReDim Preserve GridDataCommandment(Point)
 
                 ' The extended lookup is zero-based, so J - m_CommandmentCount runs from 0 to
                 ' m_ExtCommandmentCount - 1.
-                For J = m_CommandmentCount To Point
+                For J = m_CommandmentCount To m_CommandmentCount + m_ExtCommandmentCount - 1
                     AmplifierNo = GLB_GetExtScaleSelectionHensuNo(m_CommandmentKey, J - m_CommandmentCount)
                     With GridDataCommandment(J)
                         .Code = ""
