@@ -53,8 +53,8 @@ Public Class A5DefFile
 
         read_file_line = True
 
-        ' An empty line throws here, which ends the read through the handler in ReadFileStream.
-        If line_txt.First() = "#" Then
+        ' An empty line is skipped like a comment.
+        If String.IsNullOrEmpty(line_txt) OrElse line_txt.First() = "#" Then
             Exit Function
         End If
         Dim txts() As String = Split(line_txt, ",")
