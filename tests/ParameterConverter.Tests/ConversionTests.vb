@@ -77,4 +77,24 @@ Public Class ConversionTests
         Assert.Throws(Of ApplicationException)(Function() a4.GetParamValue(200))
     End Sub
 
+    ' Both definitions with a blank line between two entries, as an editor leaves one: the entry after it is read too.
+    <Fact>
+    Public Sub ABlankLineInADefinitionKeepsTheEntriesAfterIt()
+        Dim a4 As New A4DefFile()
+        Using sr As New TextFieldParser(New StringReader("PARA MENU" & vbCrLf & "DATA,1,a,0,10,b,c" & vbCrLf & vbCrLf & "DATA,2,a,0,20,b,c" & vbCrLf & "END" & vbCrLf))
+            Assert.True(a4.ReadFileStream(sr))
+        End Using
+        Dim min, max As Integer
+        Assert.True(a4.GetParamLimit(2, min, max))
+        Assert.Equal(20, max)
+
+        Dim a5 As New A5DefFile()
+        Using sr As New TextFieldParser(New StringReader("PARTICULAR APPLICATION" & vbCrLf & "0,1,5,Gain" & vbCrLf & vbCrLf & "0,2,7,Filter" & vbCrLf & "END" & vbCrLf))
+            Assert.True(a5.ReadFileStream(sr))
+        End Using
+        Dim value As Integer, name As String = Nothing
+        Assert.NotEqual(-1, a5.GetDefValue(0, 2, value, name))
+        Assert.Equal(7, value)
+    End Sub
+
 End Class
