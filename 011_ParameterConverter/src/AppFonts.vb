@@ -53,7 +53,9 @@ Friend Module AppFonts
     ''' <returns>フォント</returns>
     Public Function MiddleFont(Optional bold As Boolean = False) As Font
         ' Size comes from DefaultFont while the family comes from MessageBoxFont.
-        Return AppFont(SystemFonts.DefaultFont.Size, bold)
+        Using defaultFont = SystemFonts.DefaultFont
+            Return AppFont(defaultFont.Size, bold)
+        End Using
     End Function
 
 End Module
