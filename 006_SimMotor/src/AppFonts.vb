@@ -4,12 +4,13 @@ Friend Module AppFonts
     Private ReadOnly _fonts As New ConcurrentDictionary(Of (Single, Boolean), Font)
 
     Private Function CreateFont(size As Single, bold As Boolean) As Font
-        Dim baseFont = SystemFonts.MessageBoxFont
-        If bold Then
-            Return New Font(baseFont.FontFamily, size, FontStyle.Bold, GraphicsUnit.Point, 128)
-        Else
-            Return New Font(baseFont.FontFamily, size, FontStyle.Regular, GraphicsUnit.Point, 128)
-        End If
+        Using baseFont = SystemFonts.MessageBoxFont
+            If bold Then
+                Return New Font(baseFont.FontFamily, size, FontStyle.Bold, GraphicsUnit.Point, 128)
+            Else
+                Return New Font(baseFont.FontFamily, size, FontStyle.Regular, GraphicsUnit.Point, 128)
+            End If
+        End Using
     End Function
 
     Private Function AppFont(size As Single, Optional bold As Boolean = False) As Font
@@ -27,11 +28,15 @@ Friend Module AppFonts
 
     Public Function MiddleFont(Optional bold As Boolean = False) As Font
         ' One point below the system default, e.g. 9 pt gives 8 pt.
-        Return AppFont(SystemFonts.DefaultFont.Size - 1, bold)
+        Using defaultFont = SystemFonts.DefaultFont
+            Return AppFont(defaultFont.Size - 1, bold)
+        End Using
     End Function
 
     Public Function TitleFont(Optional bold As Boolean = False) As Font
-        Return AppFont(SystemFonts.DefaultFont.Size, bold)
+        Using defaultFont = SystemFonts.DefaultFont
+            Return AppFont(defaultFont.Size, bold)
+        End Using
     End Function
 
 End Module
