@@ -127,6 +127,23 @@ Public Class MonitorGridTests
             App.Set("Glb0", "GLB_SignalConvCount", 0)
         End Try
     End Sub
+
+    ' The high/low row of the warning code (set number 21, FrmMonitor.GetHighLowMessage) for a warning the table
+    ' knows: its name with the code after it in brackets, as the error row shows a known error.
+    <Fact>
+    Public Sub AKnownWarningShowsItsNameWithTheCodeInBrackets()
+        LoadStrings()
+        Dim table As Array = Array.CreateInstance(App.Type("Glb0+strErrorExplanationMain"), 1)
+        Dim entry As ValueType = CType(table.GetValue(0), ValueType)
+        entry.GetType().GetField("No").SetValue(entry, &H90)
+        entry.GetType().GetField("Name").SetValue(entry, "Overload warning")
+        table.SetValue(entry, 0)
+        App.Type("Glb0").GetField("GLB_WarningExplanation").SetValue(Nothing, table)
+        Dim frm As Object = FormatterServices.GetUninitializedObject(App.Type("FrmMonitor"))
+        GC.SuppressFinalize(frm)
+        Dim message As MethodInfo = frm.GetType().GetMethod("GetHighLowMessage", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Assert.Equal("Overload warning(90)", message.Invoke(frm, New Object() {21, &H90}))
+    End Sub
 End Class
 
 ' The monitor's (item 2) sampling periods over RS-232 (ModMonitor.CheckTcmbSpeed): a period is offered when the
