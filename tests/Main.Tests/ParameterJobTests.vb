@@ -74,4 +74,17 @@ Public Class ParameterJobTests
             Assert.StartsWith("1,0,600,650", saved(1))
         End Using
     End Sub
+
+    ' Parameters read from defaults (PMT_LoadDefaultPara, as FrmPmtLoad reads them) for the shipped model of LV1,
+    ' which has neither follow-on files nor a file for the CPU's version: the model file's values stay loaded.
+    <Fact>
+    Public Sub DefaultParametersKeepTheModelFileValues()
+        UseSeriesDefinition()
+        App.Set("GLB15", "culture", Globalization.CultureInfo.CurrentUICulture)
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetMasterData", True, False, 0S, True, False)))
+        App.Set("Glb0", "GLB_Model", 26)
+        Assert.True(CBool(App.Call("pmt_Renamed", "PMT_LoadDefaultPara", "LV1A05SD____", False)))
+        Assert.True(DirectCast(App.Get("Glb0", "GLB_user_use"), Boolean(,))(1, 0))
+        Assert.Equal(480.0, DirectCast(App.Get("Glb0", "GLB_user_data"), Double(,))(1, 0))   ' Pr1.00 in LV1A05SD____.prm5
+    End Sub
 End Class
