@@ -149,6 +149,7 @@ Partial Friend Class FrmFitGain2
         End If
         eeprom.Dispose()
 
+        RemoveHandler Panaterm.MnuFil.DropDownOpening, AddressOf MnuFil_Click
 
         Me.Visible = False
 

@@ -11,6 +11,7 @@ Partial Friend Class FrmGadj
         If Timer2.Enabled Then Timer2.Enabled = False
         If TimReDisp.Enabled Then TimReDisp.Enabled = False
         If TimScrCap.Enabled Then TimScrCap.Enabled = False
+        RemoveHandler Panaterm.MnuFil.DropDownOpening, AddressOf Me.MnuFil_Click
         '自動チェック、応答レベル自動設定の停止
         If ChkAuto.Checked AndAlso com.GLB_Port Then Send_AutoCheckStop()
     End Sub
