@@ -671,6 +671,10 @@ Friend Class FrmWizard
 
                 '▼7.  アンプのパラメータ収集
                 If Not msd_cmd.MSD_RecvPara(False) Then
+                    '取得前のGLB_CpuVerに戻す
+                    GLB_CpuVer = old_CpuVer.Clone
+                    GLB_CpuVerExt = old_CpuVerExt.Clone
+                    GLB_MotModel = old_MotModel.Clone
                     Exit Function
                 End If
 
@@ -679,6 +683,10 @@ Friend Class FrmWizard
 
                 '◇ 6.  パラメーターマスタファイル読込 ------------------
                 If Not CSV_GetMasterData(True, False, 0, True, False) Then
+                    '取得前のGLB_CpuVerに戻す
+                    GLB_CpuVer = old_CpuVer.Clone
+                    GLB_CpuVerExt = old_CpuVerExt.Clone
+                    GLB_MotModel = old_MotModel.Clone
                     Exit Function
                 End If
 
