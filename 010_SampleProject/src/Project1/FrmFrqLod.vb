@@ -207,9 +207,9 @@ Friend Class FrmFrqLod
             If Me.ChkLoadMode(3).CheckState Then Me.PVT_LoadItem = Me.PVT_LoadItem & " " & "parameter"
         End If
 
-        ' This can happen only in measurement mode, because reference mode always adds "toref".
-        ' The dialog stays open.
-        If Me.PVT_LoadItem = "" Then
+        ' In reference mode the string starts with " toref", so " toref" alone means nothing was
+        ' chosen. The dialog stays open.
+        If Me.PVT_LoadItem = "" OrElse Me.PVT_LoadItem = " toref" Then
             MsgBox(GLB15.rm.GetString("FrmFrqLod_FrmFrqLod_CmdOk_Click_SetItem"), MsgBoxStyle.OkOnly, GLB15.rm.GetString("FrmFrqLod_FrmFrqLod_CmdOk_Click_SetFrequency"))
             Exit Sub
         End If
