@@ -162,9 +162,15 @@ Partial Friend Class FrmGadj
                                                  , CInt(dvgData.CurrentRow.Cells("dvgCNo").Value))
 
             Case vbEscape
-                ' Escape puts the stored raw value back into the cell.
-                dvgData.CurrentCell.Value = GLB_user_data(CInt(dvgData.CurrentRow.Cells("dvgCAssortment").Value) _
-                                                          , CInt(dvgData.CurrentRow.Cells("dvgCNo").Value))
+                ' Escape puts the stored value back into the cell in its displayed form.
+                If IsNumeric(dvgData.CurrentRow.Cells("dvgCScale").Value) Then
+                    dvgData.CurrentCell.Value = GetScalingValue(GLB_user_data(CInt(dvgData.CurrentRow.Cells("dvgCAssortment").Value) _
+                                                              , CInt(dvgData.CurrentRow.Cells("dvgCNo").Value)), CDbl(dvgData.CurrentRow.Cells("dvgCScale").Value))
+                Else
+                    dvgData.CurrentCell.Value = Get_CmbItemFromGLB_user_data(CInt(dvgData.CurrentRow.Cells("dvgCAssortment").Value) _
+                                                              , CInt(dvgData.CurrentRow.Cells("dvgCNo").Value))
+                End If
+                EditBuf = ""
         End Select
 
     End Sub
