@@ -309,7 +309,7 @@ Partial Friend Class FrmPop
     End Sub
     '
     Private Sub VScrPrm32_Scroll_Renamed(ByVal newScrollValue As Integer)
-        VScrPrm32_Change(0)
+        VScrPrm32_Change(newScrollValue)
     End Sub
     '
     Private Sub SetPrmScr32(ByRef V As Short)

@@ -106,7 +106,7 @@ Partial Friend Class FrmPop
 	End Sub
 
 	Private Sub VScrStep_Scroll_Renamed(ByVal newScrollValue As Integer)
-		Call VScrStep_Change(0)
+		Call VScrStep_Change(newScrollValue)
 		VScrStep.Focus()
 		Call FocusToLastFocusedStp()
 	End Sub
