@@ -54,6 +54,41 @@ Public Class ParameterJobTests
         Assert.False(Protect())
     End Sub
 
+    ' Escape while typing in a value cell (FrmPara.dvgData_KeyPress): the cell gets the stored value back as the grid
+    ' shows it, scaled (600 at 0.1 is 60) or as its list item, and the typed digits are dropped.
+    <Fact>
+    Public Sub EscapePutsTheStoredValueBackAsTheGridShowsIt()
+        Dim o As ValueType = CType(Menu().GetValue(1, 0), ValueType)
+        o.GetType().GetField("Input").SetValue(o, New String() {"0: Off", "1: On"})
+        Menu().SetValue(o, 1, 0)
+        Dim data As Array = CType(App.Get("Glb0", "GLB_user_data"), Array)
+        Dim old As Object = data.GetValue(1, 0)
+        Dim para As Object = FormatterServices.GetUninitializedObject(App.Type("FrmPara"))
+        GC.SuppressFinalize(para)
+        Dim grid As DataGridView = CType(Activator.CreateInstance(App.Type("DataGridViewEx2")), DataGridView)
+        For Each name As String In {"dvgCValue", "dvgCScale", "dvgCAssortment", "dvgCNo"}
+            grid.Columns.Add(name, name)
+        Next
+        grid.Rows.Add("6", "0.1", "1", "0")
+        grid.CurrentCell = grid.Rows(0).Cells(0)
+        para.GetType().GetProperty("dvgData", Instance).SetValue(para, grid)
+        Dim press As MethodInfo = para.GetType().GetMethod("dvgData_KeyPress", Instance)
+        Dim buffer As FieldInfo = para.GetType().GetField("EditBuf", Instance)
+        Try
+            data.SetValue(600.0, 1, 0)
+            buffer.SetValue(para, "6")
+            press.Invoke(para, New Object() {grid, New KeyPressEventArgs(ChrW(27))})
+            Assert.Equal(60.0, CDbl(grid.CurrentCell.Value), 6)
+            Assert.Equal("", CStr(buffer.GetValue(para)))
+            grid.Rows(0).Cells(1).Value = "COMBO"
+            data.SetValue(1.0, 1, 0)
+            press.Invoke(para, New Object() {grid, New KeyPressEventArgs(ChrW(27))})
+            Assert.Equal("1: On", CStr(grid.CurrentCell.Value))
+        Finally
+            data.SetValue(old, 1, 0)
+        End Try
+    End Sub
+
     ' A compare list saved as the list's Save writes it (DefFil.FIL_SaveStringList) and dropped on the list again
     ' (FIL_LoadStringList): the compared file's name comes back as saved, comma and all, and the next save has
     ' its header line.
