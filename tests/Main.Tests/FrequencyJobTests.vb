@@ -87,6 +87,33 @@ Public Class FrequencyJobTests
         End Try
     End Sub
 
+    ' The RTEX grid's refresh (FrmTrbl.DispRtexComErr) after the life grid kept a selection: the RTEX grid still gets
+    ' its first cell selected, and remembers it in its own slot.
+    <Fact>
+    Public Sub TheRtexGridSelectsItsFirstCellAfterTheLifeGridKeptOne()
+        Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+        Dim t As Type = App.Type("FrmTrbl")
+        Dim frm As Object = FormatterServices.GetUninitializedObject(t)    ' its constructor would open the main window
+        Dim grid As DataGridView = CType(Activator.CreateInstance(App.Type("DataGridViewEx")), DataGridView)
+        grid.Name = "Trbl_Grid_3"
+        grid.ColumnCount = 4
+        t.GetProperty("Trbl_Grid_3", Flags).SetValue(frm, grid)
+        App.Set("Glb0", "GLB_RtexComErrInfo", Array.CreateInstance(App.Type("Glb0+strLifeAssessmentInformation"), 2))
+        App.Set("Glb0", "GLB_RtexComErrInfoCount", 1S)
+        Dim slot As Type = t.GetNestedType("SelectCell", Flags)
+        Dim cells As Array = Array.CreateInstance(slot, 4)
+        For i As Integer = 0 To 3
+            Dim c As ValueType = CType(cells.GetValue(i), ValueType)
+            slot.GetField("Col", Flags).SetValue(c, If(i = 1, 0S, -1S))    ' the life grid (slot 1) kept cell (0,0)
+            slot.GetField("Row", Flags).SetValue(c, If(i = 1, 0S, -1S))
+            cells.SetValue(c, i)
+        Next
+        t.GetField("m_Trbl_Grid_Error_SelectCell", Flags).SetValue(frm, cells)
+        t.GetMethod("DispRtexComErr", Flags).Invoke(frm, Nothing)
+        Assert.True(grid.Rows(0).Cells(0).Selected)
+        Assert.Equal(0S, CShort(slot.GetField("Row", Flags).GetValue(cells.GetValue(3))))
+    End Sub
+
     ' Over RS-232 a failed exchange leaves rcv_buf as it was: its status is no reply, not a byte of the last reply.
     <Fact>
     Public Sub AFailedExchangeReportsNoReplyNotTheLastReplysByte()
