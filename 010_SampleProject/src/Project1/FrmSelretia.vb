@@ -2028,6 +2028,7 @@ out_cmdon_click:
 
         If TypeName(pic) = "Bitmap" Then              'Bitmapの場合
             Dim grp As Graphics = Graphics.FromImage(pic)
+            grp.Dispose()
         Else
             Dim grp As Graphics = pic.Graphics
         End If
