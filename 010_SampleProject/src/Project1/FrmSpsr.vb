@@ -777,6 +777,7 @@ Public Class FrmSpsr
                     lblMotor.Text = CStr(g_TeuMotor)
                     Dim img As Image
                     img = Rotate(ImageDial.Images(CheckImage.Up), GetDegree(GLB_StepNowValue))
+                    If PictureBack.BackgroundImage IsNot Nothing Then PictureBack.BackgroundImage.Dispose()
                     PictureBack.BackgroundImage = img
 
                 Case ReserveCommand.SrvOn
@@ -785,6 +786,7 @@ Public Class FrmSpsr
                     lblMotor.Text = CStr(g_TeuMotor)
                     Dim img As Image
                     img = Rotate(ImageDial.Images(CheckImage.Down), GetDegree(GLB_StepNowValue))
+                    If PictureFront.BackgroundImage IsNot Nothing Then PictureFront.BackgroundImage.Dispose()
                     PictureFront.BackgroundImage = img
                     ' A search counts as finished when bit &H8 is clear. The buttons then return
                     ' to servo on.
@@ -798,6 +800,7 @@ Public Class FrmSpsr
 
                     Dim img As Image
                     img = Rotate(ImageDial.Images(CheckImage.Down), GetDegree(GLB_StepNowValue))
+                    If PictureFront.BackgroundImage IsNot Nothing Then PictureFront.BackgroundImage.Dispose()
                     PictureFront.BackgroundImage = img
                     ' Wait lasts as long as bit &H8 is set in the last result.
                     If (ErrByt And &H8) = 0 Then
@@ -877,6 +880,7 @@ Public Class FrmSpsr
             '画像の描画
             .DrawImage(img, New Point(0, 0))
             img.Dispose()
+            Source.Dispose()
             m.Dispose()
             g.Dispose()
             Return dest
