@@ -124,4 +124,38 @@ Public Class TrialRunJobTests
             Assert.Equal(2.0 * speed, CDbl(row.GetType().GetField("Value").GetValue(row)) * CDbl(row.GetType().GetField("Scaling").GetValue(row)), 6)
         Next
     End Sub
+
+    ' The auto set box checked with a jog speed shown at a scaling other than 1 (0.1: a jog speed of 300 shows as 30):
+    ' the protection row shows twice the speed as shown, as typing the speed does.
+    <Fact>
+    Public Sub TrialRunAutoSetFollowsTheJogSpeedAsShownAtAnyScaling()
+        UseSeriesDefinition()
+        Assert.True(CBool(App.Call("CsvFil", "CSV_GetTrialRunData")))
+        Dim jogs = DirectCast(App.Get("Glb0", "GLB_TesJogSetting"), Array)
+        Dim jog0 As ValueType = CType(jogs.GetValue(0), ValueType)    ' not Object: Visual Basic would copy the box
+        Dim scaling As FieldInfo = jog0.GetType().GetField("Scaling")
+        Dim old As Object = scaling.GetValue(jog0)
+        scaling.SetValue(jog0, 0.1)
+        jogs.SetValue(jog0, 0)
+        Try
+            Dim t As Type = App.Type("FrmSelretiaSetting")
+            Dim f As Object = FormatterServices.GetUninitializedObject(t)
+            GC.SuppressFinalize(f)
+            Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+            Dim jog = CType(Activator.CreateInstance(App.Type("DataGridViewEx")), DataGridView)
+            Dim protect = CType(Activator.CreateInstance(App.Type("DataGridViewEx")), DataGridView)
+            jog.ColumnCount = 5
+            protect.ColumnCount = 7
+            t.GetProperty("dvgJogSetting", Flags).SetValue(f, jog)
+            t.GetProperty("dvgProtectSetting", Flags).SetValue(f, protect)
+            t.GetProperty("ChkAutoOverSpeed", Flags).SetValue(f, New CheckBox)
+            t.GetMethod("DispJogSetting", Flags).Invoke(f, Nothing)
+            t.GetMethod("DispProtectSetting", Flags).Invoke(f, Nothing)
+            CType(t.GetProperty("ChkAutoOverSpeed", Flags).GetValue(f), CheckBox).Checked = True
+            Assert.Equal(2 * CDbl(jog(2, 0).Value), CDbl(protect(2, 0).Value), 6)
+        Finally
+            scaling.SetValue(jog0, old)
+            jogs.SetValue(jog0, 0)
+        End Try
+    End Sub
 End Class
