@@ -387,11 +387,17 @@ Exit_Function:
             '****************************************************************
             If fOnline Then
                 ' Online, the master data comes from the connected drive; offline it comes from
-                ' the master CSV. Either failure ends the read with the globals still cleared, and
-                ' only the Finally refresh runs.
-                If msd_cmd.MSD_RecvPara(False) = False Then Exit Sub
+                ' the master CSV. Either failure ends the read with the saved versions and motor
+                ' model restored.
+                fRtn = msd_cmd.MSD_RecvPara(False)
             Else
-                If CSV_GetMasterData(True, False, 0, True, False) = False Then Exit Sub
+                fRtn = CSV_GetMasterData(True, False, 0, True, False)
+            End If
+            If fRtn = False Then
+                GLB_CpuVer = CType(cpuver.Clone, VerType())
+                GLB_CpuVerExt = CType(cpuverext.Clone, VerTypeExt())
+                GLB_MotModel = dMot.Clone
+                Exit Sub
             End If
 
             fRtn = PMT_Load_Para(FileNam, GLB_Model, True, False)
@@ -449,7 +455,12 @@ Exit_Function:
             GLB_RangeOut = False
 
             If fOnline Then
-                If msd_cmd.MSD_RecvPara(False) = False Then Exit Sub
+                If msd_cmd.MSD_RecvPara(False) = False Then
+                    GLB_CpuVer = CType(cpuver.Clone, VerType())
+                    GLB_CpuVerExt = CType(cpuverext.Clone, VerTypeExt())
+                    GLB_MotModel = dMot.Clone
+                    Exit Sub
+                End If
                 flgMot = False
                 flgRemote = True
             Else
