@@ -684,7 +684,7 @@ ErrExit2:
 				No = Glb0.GLB_GP_Para(Paras(Idx)).No
 				com.send_buf(6 * Idx) = Assort
 				com.send_buf(6 * Idx + 1) = No
-				Void = define.UTY_LtoB(CInt(Math.Min(Math.Max(Glb0.GLB_user_data(Assort, No), -2147483648.0#), 2147483647.0#)), com.send_buf(6 * Idx + 5), com.send_buf(6 * Idx + 4), com.send_buf(6 * Idx + 3), com.send_buf(6 * Idx + 2))
+				Void = define.UTY_LtoB(UTY_ClampToInt(Glb0.GLB_user_data(Assort, No)), com.send_buf(6 * Idx + 5), com.send_buf(6 * Idx + 4), com.send_buf(6 * Idx + 3), com.send_buf(6 * Idx + 2))
 			Else
 				com.send_buf(6 * Idx) = &HFFS
 				com.send_buf(6 * Idx + 1) = &HFFS

@@ -87,7 +87,6 @@ Partial Module MSDA_cmd
         Dim assort As Integer
         Dim no As Integer
         Dim fLock As Boolean = True
-        Dim d As Double
         ' If the lock cannot be taken, nothing is sent and False is returned. Once taken, the lock
         ' is released at the end whatever the result.
         If Not MSDA_Lock(fLock) Then Exit Function
@@ -116,10 +115,7 @@ Partial Module MSDA_cmd
                 com.send_buf(6 * i + 1) = no
                 ' UTY_LtoB receives the slot bytes from offset 5 down to 2. The receive routines
                 ' pass bytes to UTY_BtoL in the same order.
-                d = GLB_user_data(assort, no)
-                If d > 2147483647.0# Then d = 2147483647.0# '引数の値は、Intの最大最小を超えるので制限する
-                If d < -2147483648.0# Then d = -2147483648.0#
-                Void = UTY_LtoB(CInt(d), _
+                Void = UTY_LtoB(UTY_ClampToInt(GLB_user_data(assort, no)), _
                                 com.send_buf(6 * i + 5), _
                                 com.send_buf(6 * i + 4), _
                                 com.send_buf(6 * i + 3), _
@@ -232,7 +228,6 @@ CONTI1:
         Dim rtn As Short
         Dim i As Short
         Dim fLock As Boolean = True
-        Dim d As Double
         If Not MSDA_Lock(fLock) Then Exit Function
         com.d_axis = GLB_axis_no
         com.d_cmd = 7
@@ -255,10 +250,7 @@ CONTI1:
                 ' CByte throws OverflowException if assortment or no falls outside 0 to 255.
                 com.send_buf(6 * i) = CByte(list(i).assortment)
                 com.send_buf(6 * i + 1) = CByte(list(i).no)
-                d = GLB_user_data(CInt(list(i).assortment), CInt(list(i).no))
-                If d > 2147483647.0# Then d = 2147483647.0# '引数の値は、Intの最大最小を超えるので制限する
-                If d < -2147483648.0# Then d = -2147483648.0#
-                Void = UTY_LtoB(CInt(d), _
+                Void = UTY_LtoB(UTY_ClampToInt(GLB_user_data(CInt(list(i).assortment), CInt(list(i).no))), _
                                 com.send_buf(6 * i + 5), _
                                 com.send_buf(6 * i + 4), _
                                 com.send_buf(6 * i + 3), _

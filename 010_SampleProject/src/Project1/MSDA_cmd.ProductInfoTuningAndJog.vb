@@ -588,7 +588,7 @@ Partial Module MSDA_cmd
                     ' A parameter that matches attribute mask &H180 is sent as an empty slot
                     ' (&HFF, &HFF, value 0), the same as a slot with no entry.
                     If Not (PMT_ChkAtr(Paras(i).assortment, Paras(i).no, &H180S)) Then
-                        Void = define.UTY_LtoB(Math.Min(Math.Max(GLB_user_data(Paras(i).assortment, Paras(i).no), -2147483648.0#), 2147483647.0#), t_send_buf(6 * i + 5), t_send_buf(6 * i + 4), t_send_buf(6 * i + 3), t_send_buf(6 * i + 2))
+                        Void = define.UTY_LtoB(UTY_ClampToInt(GLB_user_data(Paras(i).assortment, Paras(i).no)), t_send_buf(6 * i + 5), t_send_buf(6 * i + 4), t_send_buf(6 * i + 3), t_send_buf(6 * i + 2))
                     Else
                         t_send_buf(6 * i) = &HFFS
                         t_send_buf(6 * i + 1) = &HFFS

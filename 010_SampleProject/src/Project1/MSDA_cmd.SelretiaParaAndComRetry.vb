@@ -45,7 +45,7 @@ Partial Module MSDA_cmd
                 ' A parameter that PMT_ChkAtr flags with 384 is sent like an empty slot, as
                 ' &HFF/&HFF with value 0.
                 If Not PMT_ChkAtr(Paras(I).assortment, Paras(I).no, 384) Then
-                    Void = UTY_LtoB(Math.Min(Math.Max(GLB_user_data(Paras(I).assortment, Paras(I).no), -2147483648.0#), 2147483647.0#), t_send_buf(6 * I + 5), t_send_buf(6 * I + 4), t_send_buf(6 * I + 3), t_send_buf(6 * I + 2))
+                    Void = UTY_LtoB(UTY_ClampToInt(GLB_user_data(Paras(I).assortment, Paras(I).no)), t_send_buf(6 * I + 5), t_send_buf(6 * I + 4), t_send_buf(6 * I + 3), t_send_buf(6 * I + 2))
                 Else
                     t_send_buf(6 * I) = &HFF
                     t_send_buf(6 * I + 1) = &HFF
@@ -547,7 +547,7 @@ Partial Module MSDA_cmd
                     Assort1 = Paras(parai + N2).assortment
                     No1 = Paras(parai + N2).no
                     If Not PMT_ChkAtr(Assort1, No1, 384) Then
-                        Data1 = Math.Min(Math.Max(GLB_user_data(Assort1, No1), -2147483648.0#), 2147483647.0#)
+                        Data1 = UTY_ClampToInt(GLB_user_data(Assort1, No1))
                     Else
                         Assort1 = &HFF
                         No1 = &HFF

@@ -219,7 +219,7 @@ ErrorHandler:
                 ' Entries for which PMT_ChkAtr(..., 384) is True go out as the empty key &HFF,
                 ' &HFF with value zero. They take a slot but are not written.
                 If PMT_ChkAtr(Paras(j).assortment, Paras(j).no, 384) = False Then
-                    Void = UTY_LtoB(CInt(Math.Min(Math.Max(GLB_user_data(Paras(j).assortment, Paras(j).no), -2147483648.0#), 2147483647.0#)), com.send_buf(6 * j + 5), com.send_buf(6 * j + 4), com.send_buf(6 * j + 3), com.send_buf(6 * j + 2))
+                    Void = UTY_LtoB(UTY_ClampToInt(GLB_user_data(Paras(j).assortment, Paras(j).no)), com.send_buf(6 * j + 5), com.send_buf(6 * j + 4), com.send_buf(6 * j + 3), com.send_buf(6 * j + 2))
                 Else
                     com.send_buf(6 * j) = &HFF
                     com.send_buf(6 * j + 1) = &HFF

@@ -148,6 +148,10 @@ Module define
     Function UTY_LtoB(ByVal L As Integer, ByRef a As Byte, ByRef B As Byte, ByRef c As Byte, ByRef D As Byte) As Short
         Return FFT2.FFT_Methods.UTY_LtoB(L, a, B, c, D)
     End Function
+    ''' <summary>A stored parameter value limited to the 32-bit range that UTY_LtoB sends.</summary>
+    Function UTY_ClampToInt(ByVal D As Double) As Integer
+        Return CInt(Math.Min(Math.Max(D, Integer.MinValue), Integer.MaxValue))
+    End Function
     ''' <summary>The 64-bit value in the 8 bytes from Buf on, least significant first, as the drive sends it.</summary>
     Function I64_BufToDecimal(ByRef Buf As Byte) As Long
         Return System.Runtime.CompilerServices.Unsafe.ReadUnaligned(Of Long)(Buf)
