@@ -387,22 +387,15 @@ Exit_Function:
             '****************************************************************
             If fOnline Then
                 ' Online, the master data comes from the connected drive; offline it comes from
-                ' the master CSV. Either failure ends the read with the saved versions and motor
-                ' model restored.
+                ' the master CSV. Either failure skips the file load.
                 fRtn = msd_cmd.MSD_RecvPara(False)
             Else
                 fRtn = CSV_GetMasterData(True, False, 0, True, False)
             End If
-            If fRtn = False Then
-                GLB_CpuVer = CType(cpuver.Clone, VerType())
-                GLB_CpuVerExt = CType(cpuverext.Clone, VerTypeExt())
-                GLB_MotModel = dMot.Clone
-                Exit Sub
-            End If
 
-            fRtn = PMT_Load_Para(FileNam, GLB_Model, True, False)
+            If fRtn Then fRtn = PMT_Load_Para(FileNam, GLB_Model, True, False)
 
-            ' Online, or after a failed load, the saved versions and motor model are restored.
+            ' Online, or after a failed read or load, the saved versions and motor model are restored.
             ' Only a successful offline load keeps the versions taken from the file.
             If fOnline Or (fRtn = False) Then
                 GLB_CpuVer = CType(cpuver.Clone, VerType())

@@ -670,29 +670,18 @@ Friend Class FrmWizard
                 ' ★ドライバからダウンロードする
 
                 '▼7.  アンプのパラメータ収集
-                If Not msd_cmd.MSD_RecvPara(False) Then
-                    '取得前のGLB_CpuVerに戻す
-                    GLB_CpuVer = old_CpuVer.Clone
-                    GLB_CpuVerExt = old_CpuVerExt.Clone
-                    GLB_MotModel = old_MotModel.Clone
-                    Exit Function
-                End If
+                LoadParaStatus = msd_cmd.MSD_RecvPara(False)
 
             Else
                 ''' ★ファイルからダウンロードする
 
                 '◇ 6.  パラメーターマスタファイル読込 ------------------
-                If Not CSV_GetMasterData(True, False, 0, True, False) Then
-                    '取得前のGLB_CpuVerに戻す
-                    GLB_CpuVer = old_CpuVer.Clone
-                    GLB_CpuVerExt = old_CpuVerExt.Clone
-                    GLB_MotModel = old_MotModel.Clone
-                    Exit Function
-                End If
+                LoadParaStatus = CSV_GetMasterData(True, False, 0, True, False)
 
             End If
 
-            LoadParaStatus = PMT_Load_Para(DrvFileName, GLB_Model, True, False)
+            ' A failed read skips the file load; the versions and motor model are then restored below.
+            If LoadParaStatus Then LoadParaStatus = PMT_Load_Para(DrvFileName, GLB_Model, True, False)
 
             If fOnline OrElse Not LoadParaStatus Then
                 '取得前のGLB_CpuVerに戻す
