@@ -25,7 +25,6 @@ Module gh_open
   Public comment_data As String
 
   Dim graph_temp_data(1000) As Short
-  Dim ex_in_ptr As StreamReaderEx
 
   Public Function gh_fileopen(ByRef f_name As Object, ByRef MC As WGD.MesCond) As Short
 
@@ -259,7 +258,6 @@ x_read_end:
 
     Dim io_ptr = New StreamReaderEx(CStr(f_name), System.Text.Encoding.GetEncoding("UTF-16"))
     Dim temp_buf As String = Nothing
-    ex_in_ptr = io_ptr
 
     MC.MesReq(0) = False
     MC.MesReq(WGD.SPEED) = False
@@ -268,12 +266,11 @@ x_read_end:
 
     ' Each ex_load call consumes one header field, in the order ex_ghwrite writes them. A skipped
     ' channel is written as "0", so any other field marks that channel as present.
-    If StrComp(ex_load, "0") <> 0 Then MC.MesReq(0) = True
-    If StrComp(ex_load, "0") <> 0 Then MC.MesReq(WGD.SPEED) = True : MC.mes_item = 0
-    If StrComp(ex_load, "0") <> 0 Then MC.MesReq(WGD.CURRENT) = True : MC.mes_item = 1
+    If StrComp(ex_load(io_ptr), "0") <> 0 Then MC.MesReq(0) = True
+    If StrComp(ex_load(io_ptr), "0") <> 0 Then MC.MesReq(WGD.SPEED) = True : MC.mes_item = 0
+    If StrComp(ex_load(io_ptr), "0") <> 0 Then MC.MesReq(WGD.CURRENT) = True : MC.mes_item = 1
     ' mes_item ends at the last channel found present.
-    If StrComp(ex_load, "0") <> 0 Then MC.MesReq(WGD.D_ERROR) = True : MC.mes_item = 2
-    ex_in_ptr = Nothing
+    If StrComp(ex_load(io_ptr), "0") <> 0 Then MC.MesReq(WGD.D_ERROR) = True : MC.mes_item = 2
     io_ptr.ReadLine() ' the rest of the header line
 
     ' Every row holds all four channels in the writer's column order, for exactly 500 rows.
@@ -315,7 +312,7 @@ x_read_end:
   End Function
 
 
-  Public Function ex_load() As String
+  Public Function ex_load(ByVal in_ptr As StreamReaderEx) As String
 
     Dim kankma_bl, in_char As Object
     Dim get_ptr As String
@@ -327,7 +324,7 @@ x_read_end:
     ' Reads at most 31 characters for one field. Leading delimiters are skipped, spaces and
     ' control characters are dropped, and "" is returned if no field ends within the limit.
     For it_next = 0 To 30
-      in_char = If(ex_in_ptr Is Nothing, InputString(1, 1), ex_in_ptr.InputString(1, 1))
+      in_char = in_ptr.InputString(1, 1)
       If (in_char = """"c) Or (in_char = ","c) Or (in_char = ControlChars.Lf) Or (in_char = ControlChars.Cr) Then
         If kankma_bl = True Then
           ex_load = get_ptr
