@@ -356,7 +356,7 @@ namespace Gantry.ViewModel
                 }
                 else
                 {
-                    var gearRatioString = Math.Round((double)gearRatio, 4, MidpointRounding.AwayFromZero);
+                    var gearRatioString = Math.Round(gearRatio, 4, MidpointRounding.AwayFromZero);
                     return gearRatioString.ToString();
                 }
             }
@@ -405,7 +405,7 @@ namespace Gantry.ViewModel
                 }
                 else
                 {
-                    var gearRatioString = Math.Round((double)gearRatio, 4, MidpointRounding.AwayFromZero);
+                    var gearRatioString = Math.Round(gearRatio, 4, MidpointRounding.AwayFromZero);
                     return gearRatioString.ToString();
                 }
             }

@@ -64,7 +64,7 @@ namespace Gantry.View.Dialogs
             IntPtr hWnd = new WindowInteropHelper(this).Handle;
             // The existing extended styles are read and then OR-ed with the new flag, so every
             // other extended style is kept.
-            int exStyle = (int)NativeMethods.GetWindowLong(hWnd, GWLEXSTYLE);
+            int exStyle = NativeMethods.GetWindowLong(hWnd, GWLEXSTYLE);
 
             // 最小化ボタン非表示
             NativeMethods.SetWindowLong(hWnd, GWLEXSTYLE, exStyle | WSEXDLGMODALFRAME);

@@ -606,10 +606,10 @@ namespace Gantry.ViewModel.Pages
                 // Online uses the amp's gear ratio. Offline uses the dialog's numerator and
                 // denominator. Both are rounded to 4 places, with halves rounded away from zero.
                 var gearRatioY1 = ConnectType == GantryStartDialogVm.ConnectTypes.Online
-                ? Math.Round((double)GantryManager.Instance.Axis1.GearRatio, 4, MidpointRounding.AwayFromZero)
+                ? Math.Round(GantryManager.Instance.Axis1.GearRatio, 4, MidpointRounding.AwayFromZero)
                 : Math.Round((double)GantryTableDialogGearRatioY1Numerator / GantryTableDialogGearRatioY1Denominator, 4, MidpointRounding.AwayFromZero);
                 var gearRatioY2 = ConnectType == GantryStartDialogVm.ConnectTypes.Online
-                    ? Math.Round((double)GantryManager.Instance.Axis2.GearRatio, 4, MidpointRounding.AwayFromZero)
+                    ? Math.Round(GantryManager.Instance.Axis2.GearRatio, 4, MidpointRounding.AwayFromZero)
                     : Math.Round((double)GantryTableDialogGearRatioY2Numerator / GantryTableDialogGearRatioY2Denominator, 4, MidpointRounding.AwayFromZero);
                 // Opens in append mode, so choosing an existing file adds a header and rows after
                 // its contents.

@@ -194,7 +194,7 @@ namespace Gantry.ViewModel.Pages
         {
             get
             {
-                double gearRatioStr = (double)GearRatio;
+                double gearRatioStr = GearRatio;
                 // The same 0.001 to 8000 range gates conversion, and the same range gates the
                 // actual-coordinate display in SetGantryParameters.
                 if (gearRatioStr < 0.001) {
