@@ -459,8 +459,8 @@ namespace MotorAutoSetup.Model
                     magnificationCurRspGain = geinCalMag;
                     // Integer arithmetic here truncates, and the earlier 32767 clamp does not
                     // apply to these reassigned values.
-                    curPropGainCaluMag = curPropGainCalu * (int)(magnificationCurRspGain) / 100;
-                    curInteGainCaluMag = curInteGainCalu * (int)(magnificationCurRspGain) / 100;
+                    curPropGainCaluMag = curPropGainCalu * magnificationCurRspGain / 100;
+                    curInteGainCaluMag = curInteGainCalu * magnificationCurRspGain / 100;
                 }
                 //ラジエーションチェック
                 {
