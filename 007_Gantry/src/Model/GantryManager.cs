@@ -273,9 +273,9 @@ namespace Gantry.Model
                 // blank field shifts later columns left.
                 var valueList = FileHelper.ReadSeparatedFile(path, '\n');
 
-                bool isFind_1 = false;
-                bool isFind_2 = false;
-                bool isFind_3 = false;
+                bool isHeaderFound = false;
+                bool isVersionFound = false;
+                bool isBodyFound = false;
                 // Search Header
                 for (int i = 0; i < valueList.Count; i++)
                 {
@@ -291,15 +291,15 @@ namespace Gantry.Model
                     }
 
                     // Search Header.
-                    if (isFind_1 == false)
+                    if (isHeaderFound == false)
                     {
                         if (columns[0] == "Header")
                         {
-                            isFind_1 = true;
+                            isHeaderFound = true;
                         }
                     }
                     // Find File Version Number.
-                    else if (isFind_2 == false)
+                    else if (isVersionFound == false)
                     {
                         if (columns[0] == "FILE VERSION")
                         {
@@ -311,16 +311,16 @@ namespace Gantry.Model
                             }
                             else
                             {
-                                isFind_2 = true;
+                                isVersionFound = true;
                             }
                         }
                     }
                     // Find body.
-                    else if (isFind_3 == false)
+                    else if (isBodyFound == false)
                     {
                         if (columns[0] == "Body")
                         {
-                            isFind_3 = true;
+                            isBodyFound = true;
                         }
                     }
                     else //読み込み処理

@@ -1772,11 +1772,11 @@ namespace Gantry.ViewModel
             // gives 249000. The step must be positive, the count between 1 and 250, and the end no
             // larger than int.MaxValue. When they are not, only a message is shown and the values
             // already set are kept.
-            long temp = (long)(adjustmentPage.GantryTableDialogStepValueCommand * (adjustmentPage.GantryTableDialogCountValue - 1)) + adjustmentPage.GantryTableDialogStartPositionCommand;
+            long endPosition = (long)(adjustmentPage.GantryTableDialogStepValueCommand * (adjustmentPage.GantryTableDialogCountValue - 1)) + adjustmentPage.GantryTableDialogStartPositionCommand;
 			if (adjustmentPage.GantryTableDialogStepValueCommand <= 0
                || (adjustmentPage.GantryTableDialogCountValue == 0)
                || (adjustmentPage.GantryTableDialogCountValue >= 251)
-               || (temp > int.MaxValue) ) 
+               || (endPosition > int.MaxValue) ) 
             {
                 ShowMessageDialog(Gantry.Properties.Resources.MsgErrorFailedReadParameter, MessageDialog.MessageTypes.Ok);
             }

@@ -1846,7 +1846,7 @@ namespace Gantry.ViewModel.Pages
                     return false;
                 }
                 //1回の移動量をMaxDelta以内に分割する
-                int delta_;
+                int moveDelta;
                 // Splits a move into chunks no larger than MaxDelta in either direction. Example:
                 // with MaxDelta 300, -700 becomes -300, -300, -100. GetAdjustmentPreventingCauses
                 // keeps WarmUpDelta and SearchStep at or below MaxDelta.
@@ -1854,34 +1854,34 @@ namespace Gantry.ViewModel.Pages
                 {
                     if (delta > MaxDelta)
                     {
-                        delta_ = MaxDelta;
+                        moveDelta = MaxDelta;
                         delta -= MaxDelta;
                     }
                     else
                     {
-                        delta_ = delta;
+                        moveDelta = delta;
                         delta = 0;
                     }
                 }
                 else if (delta < -MaxDelta)
                 {
-                    delta_ = -MaxDelta;
+                    moveDelta = -MaxDelta;
                     delta += MaxDelta;
                 }
                 else
                 {
-                    delta_ = delta;
+                    moveDelta = delta;
                     delta = 0;
                 }
 
                 //Y1軸を移動させています（Move）
-                var result1 = GantryManager.Instance.TestRun1.Move(delta_);
+                var result1 = GantryManager.Instance.TestRun1.Move(moveDelta);
                 if (!result1)
                 {
                     return false;
                 }
                 //Y2軸を移動させています（Move）
-                var result2 = GantryManager.Instance.TestRun2.Move(delta_);
+                var result2 = GantryManager.Instance.TestRun2.Move(moveDelta);
                 if (!result2)
                 {
                     return false;

@@ -745,11 +745,11 @@ namespace Gantry.ViewModel.Pages
                         var aItem = new AdjustmentItem();
 
                         var ret = await adjustmentPage.MinTorqueScanPhaseGm1(aItem, false);
-                        bool ret1 = ret.Item1;
+                        bool isScanOk = ret.Item1;
                         int index = ret.Item2;
                         if (abortReq) { return; }
 
-                        if (!ret1)
+                        if (!isScanOk)
                         {
                             GantryManager.Instance.TestRun1.ServoOff();
                             GantryManager.Instance.TestRun2.ServoOff();

@@ -194,17 +194,17 @@ namespace Gantry.ViewModel.Pages
         {
             get
             {
-                double gearRatioStr = GearRatio;
+                double ratio = GearRatio;
                 // The same 0.001 to 8000 range gates conversion, and the same range gates the
                 // actual-coordinate display in SetGantryParameters.
-                if (gearRatioStr < 0.001) {
+                if (ratio < 0.001) {
                     return Properties.Resources.TooLittle;
                 }
-                if (gearRatioStr > 8000) {
+                if (ratio > 8000) {
                     return Properties.Resources.TooLarge;
                 }
 
-                return Math.Round(gearRatioStr, 4).ToString();
+                return Math.Round(ratio, 4).ToString();
             }
         }
 
