@@ -35,16 +35,13 @@ namespace Gantry.Model
                 string mainIndex;    //Index         OD Addrの0x****の示す箇所
                 string subIndex;     //Sub-Index     OD Addrの0x**の示す箇所
                 string data;
-                string appendx;
 
                 //インデックスとサブインデックスの文字列をつくる
                 mainIndex = string.Format("{0:X04}h", ObjectMainNo);
                 subIndex = string.Format("{0:X02}h", ObjectSubNo);
 
                 data = string.IsNullOrEmpty(ObjectName) ? "For manufacturer's use" : ObjectName;
-                appendx = mainIndex + "-" + subIndex + " " + data;
-
-                return appendx;
+                return mainIndex + "-" + subIndex + " " + data;
             }
         }
 
