@@ -464,7 +464,7 @@ namespace MotorAutoSetup.Model
                 }
                 //ラジエーションチェック
                 {
-                    int tmpCou = 0;
+                    int smallSampleCount = 0;
                     // Each sample within ±200 is counted, and a sample of exactly 0 meets both
                     // conditions so it is counted twice. If more than half the samples look this
                     // small, the measurement is rejected.
@@ -472,14 +472,14 @@ namespace MotorAutoSetup.Model
                     {
                         if (OriginalOutput[i] >= 0 && OriginalOutput[i] < 200)
                         {
-                            tmpCou++;
+                            smallSampleCount++;
                         }
                         if (OriginalOutput[i] >= -200 && OriginalOutput[i] <= 0)
                         {
-                            tmpCou++;
+                            smallSampleCount++;
                         }
                     }
-                    if (tmpCou > DataNum / 2)
+                    if (smallSampleCount > DataNum / 2)
                     {
                         curPropGain = 0;
                         curInteGain = 0;

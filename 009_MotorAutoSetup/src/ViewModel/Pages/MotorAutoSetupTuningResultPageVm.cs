@@ -120,9 +120,9 @@ namespace MotorAutoSetup.ViewModel.Pages
             // ColumnDataSourceList always holds one column for the live drive plus one per entry
             // in MASFileList. A size mismatch therefore means files were added or removed, so the
             // columns must be rebuilt. For example, 3 files give 4 columns.
-            var db = MotorAutoSetupManager.Instance.ColumnDataSourceList.Count;
-            var fb = MotorAutoSetupManager.Instance.MASFileList.Count + 1;
-            if (db != fb)
+            var columnCount = MotorAutoSetupManager.Instance.ColumnDataSourceList.Count;
+            var expectedColumnCount = MotorAutoSetupManager.Instance.MASFileList.Count + 1;
+            if (columnCount != expectedColumnCount)
             {
                 this.InitializeDataGrid();
                 //DataGrid用のデータを作り直したときは、Parameter差分フラグを更新する
