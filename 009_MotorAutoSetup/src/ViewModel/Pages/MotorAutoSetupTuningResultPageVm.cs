@@ -381,19 +381,16 @@ namespace MotorAutoSetup.ViewModel.Pages
                 if (cp == null)
                 {
                     if (pc.Assort == 9 && pc.No == 2) {
-                        var d = CreateRowItemForLimitedParameter(pc, ConvertibleParameter.MotorType.Linear);
-                        this.MASDataGridRowItems.Add(d);
+                        this.MASDataGridRowItems.Add(CreateRowItemForLimitedParameter(pc, ConvertibleParameter.MotorType.Linear));
                         continue;
                     }
 
                     if (pc.Assort == 9 && pc.No == 3) {
-                        var d = CreateRowItemForLimitedParameter(pc, ConvertibleParameter.MotorType.Rotary);
-                        this.MASDataGridRowItems.Add(d);
+                        this.MASDataGridRowItems.Add(CreateRowItemForLimitedParameter(pc, ConvertibleParameter.MotorType.Rotary));
                         continue;
                     }
 
-                    var dd = CreateRowItemForNormalParameter(pc);
-                    this.MASDataGridRowItems.Add(dd);
+                    this.MASDataGridRowItems.Add(CreateRowItemForNormalParameter(pc));
 
                     continue;
                 }
