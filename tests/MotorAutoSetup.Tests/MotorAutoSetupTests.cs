@@ -11,7 +11,7 @@ using Xunit;
 
 namespace MotorAutoSetup.Tests
 {
-    /// <summary>Step 2 runs through the host's callbacks (job 3).</summary>
+    /// <summary>Step 2 runs through the host's callbacks.</summary>
     public class ServoAmpTuningTests
     {
         [Fact]
@@ -58,7 +58,7 @@ namespace MotorAutoSetup.Tests
         }
     }
 
-    /// <summary>Checks before tuning and the limits of step 1 (job 2).</summary>
+    /// <summary>Checks before tuning and the limits of step 1.</summary>
     public class ServoAmpRuleTests
     {
         [Fact]
@@ -118,7 +118,7 @@ namespace MotorAutoSetup.Tests
         }
     }
 
-    /// <summary>Setup data files (job 5).</summary>
+    /// <summary>Setup data files.</summary>
     public class MASFileIOTests
     {
         [Fact]

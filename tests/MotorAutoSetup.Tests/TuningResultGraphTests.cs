@@ -4,7 +4,7 @@ using Xunit;
 
 namespace MotorAutoSetup.Tests
 {
-    /// <summary>The tuning results graph follows the checked columns (job 4).</summary>
+    /// <summary>The tuning results graph follows the checked columns.</summary>
     public class TuningResultGraphTests
     {
         [Fact]
