@@ -30,8 +30,7 @@ namespace BlockEditor2.Model
                 // store 0xFF.
                 if (value == 0xFF) return;
                 // Example: value 0x70 with First 0x12345678 gives 0x70345678.
-                UInt32 tmp = (Convert.ToUInt32(value & 0xFF) << 24) | (First & 0x00FFFFFF);
-                First = tmp;
+                First = (Convert.ToUInt32(value & 0xFF) << 24) | (First & 0x00FFFFFF);
             }
         }
         /// <summary>
@@ -48,8 +47,7 @@ namespace BlockEditor2.Model
             {
                 // Only the low 4 bits of value are kept; a larger value is truncated, not
                 // rejected.
-                UInt32 tmp = Convert.ToUInt32((value & 0x0F) << 20) | (First & 0xFF0FFFFF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x0F) << 20) | (First & 0xFF0FFFFF);
             }
         }
         public byte Arg1_H
@@ -60,8 +58,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x03) << 22) | (First & 0xFF3FFFFF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x03) << 22) | (First & 0xFF3FFFFF);
             }
         }
         public byte Arg1_L
@@ -72,8 +69,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x03) << 20) | (First & 0xFFCFFFFF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x03) << 20) | (First & 0xFFCFFFFF);
             }
         }
         /// <summary>
@@ -87,8 +83,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x0F) << 16) | (First & 0xFFF0FFFF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x0F) << 16) | (First & 0xFFF0FFFF);
             }
         }
         public byte Arg2_H
@@ -99,8 +94,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x03) << 18) | (First & 0xFFF3FFFF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x03) << 18) | (First & 0xFFF3FFFF);
             }
         }
         public byte Arg2_L
@@ -111,8 +105,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x03) << 16) | (First & 0xFFFCFFFF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x03) << 16) | (First & 0xFFFCFFFF);
             }
         }
         /// <summary>
@@ -127,8 +120,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x03FF) << 10) | (First & 0xFFF003FF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x03FF) << 10) | (First & 0xFFF003FF);
             }
         }
         /// <summary>
@@ -142,8 +134,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x0F) << 12) | (First & 0xFFFF0FFF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x0F) << 12) | (First & 0xFFFF0FFF);
             }
         }
         public byte Arg3_H
@@ -154,8 +145,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x03) << 14) | (First & 0xFFFF3FFF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x03) << 14) | (First & 0xFFFF3FFF);
             }
         }
         public byte Arg3_L
@@ -166,8 +156,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x03) << 12) | (First & 0xFFFFCFFF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x03) << 12) | (First & 0xFFFFCFFF);
             }
         }
         /// <summary>
@@ -181,8 +170,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x03) << 10) | (First & 0xFFFFF3FF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x03) << 10) | (First & 0xFFFFF3FF);
             }
         }
         /// <summary>
@@ -196,8 +184,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x03) << 8) | (First & 0xFFFFFCFF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x03) << 8) | (First & 0xFFFFFCFF);
             }
         }
         public byte Arg5_H
@@ -208,8 +195,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x01) << 9) | (First & 0xFFFFFDFF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x01) << 9) | (First & 0xFFFFFDFF);
             }
         }
         public byte Arg5_L
@@ -220,8 +206,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x01) << 8) | (First & 0xFFFFFEFF);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0x01) << 8) | (First & 0xFFFFFEFF);
             }
         }
         /// <summary>
@@ -235,8 +220,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0xFF) << 0) | (First & 0xFFFFFF00);
-                First = tmp;
+                First = Convert.ToUInt32((value & 0xFF) << 0) | (First & 0xFFFFFF00);
             }
         }
         /// <summary>
@@ -261,8 +245,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0xFF) << 0) | (Second & 0xFFFFFF00);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0xFF) << 0) | (Second & 0xFFFFFF00);
             }
         }
         public byte Arg7_Byte1
@@ -273,8 +256,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0xFF) << 8) | (Second & 0xFFFF00FF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0xFF) << 8) | (Second & 0xFFFF00FF);
             }
         }
         public byte Arg7_Byte2
@@ -285,8 +267,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0xFF) << 16) | (Second & 0xFF00FFFF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0xFF) << 16) | (Second & 0xFF00FFFF);
             }
         }
         public byte Arg7_Byte3
@@ -297,8 +278,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = (Convert.ToUInt32(value & 0xFF) << 24) | (Second & 0x00FFFFFF);
-                Second = tmp;
+                Second = (Convert.ToUInt32(value & 0xFF) << 24) | (Second & 0x00FFFFFF);
             }
         }
         /// <summary>
@@ -312,8 +292,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x03) << 24) | (Second & 0xFCFFFFFF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x03) << 24) | (Second & 0xFCFFFFFF);
             }
         }
         /// <summary>
@@ -327,8 +306,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x03) << 26) | (Second & 0xF3FFFFFF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x03) << 26) | (Second & 0xF3FFFFFF);
             }
         }
         /// <summary>
@@ -342,8 +320,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 0) | (Second & 0xFFFEFFFE);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 0) | (Second & 0xFFFEFFFE);
             }
         }
         /// <summary>
@@ -358,8 +335,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 1) | (Second & 0xFFFDFFFD);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 1) | (Second & 0xFFFDFFFD);
             }
         }
 
@@ -371,8 +347,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 2) | (Second & 0xFFFBFFFB);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 2) | (Second & 0xFFFBFFFB);
             }
         }
         public UInt32 Arg7_Byte0_Bit3_and_Byte2_Bit3
@@ -383,8 +358,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 3) | (Second & 0xFFF7FFF7);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 3) | (Second & 0xFFF7FFF7);
             }
         }
         public UInt32 Arg7_Byte0_Bit4_and_Byte2_Bit4
@@ -395,8 +369,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 4) | (Second & 0xFFEFFFEF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 4) | (Second & 0xFFEFFFEF);
             }
         }
         public UInt32 Arg7_Byte0_Bit5_and_Byte2_Bit5
@@ -407,8 +380,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 5) | (Second & 0xFFDFFFDF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 5) | (Second & 0xFFDFFFDF);
             }
         }
         public UInt32 Arg7_Byte0_Bit6_and_Byte2_Bit6
@@ -419,8 +391,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 6) | (Second & 0xFFBFFFBF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 6) | (Second & 0xFFBFFFBF);
             }
         }
         public UInt32 Arg7_Byte0_Bit7_and_Byte2_Bit7
@@ -431,8 +402,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 7) | (Second & 0xFF7FFF7F);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 7) | (Second & 0xFF7FFF7F);
             }
         }
 
@@ -448,8 +418,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 8) | (Second & 0xFEFFFEFF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 8) | (Second & 0xFEFFFEFF);
             }
         }
 
@@ -461,8 +430,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 9) | (Second & 0xFDFFFDFF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 9) | (Second & 0xFDFFFDFF);
             }
         }
         public UInt32 Arg7_Byte1_Bit2_and_ByUte3_Bit2
@@ -473,8 +441,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 10) | (Second & 0xFBFFFBFF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 10) | (Second & 0xFBFFFBFF);
             }
         }
         public UInt32 Arg7_Byte1_Bit3_and_Byte3_Bit3
@@ -485,8 +452,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 11) | (Second & 0xF7FFF7FF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 11) | (Second & 0xF7FFF7FF);
             }
         }
         public UInt32 Arg7_Byte1_Bit4_and_Byte3_Bit4
@@ -497,8 +463,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 12) | (Second & 0xEFFFEFFF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 12) | (Second & 0xEFFFEFFF);
             }
         }
         public UInt32 Arg7_Byte1_Bit5_and_Byte3_Bit5
@@ -509,8 +474,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 13) | (Second & 0xDFFFDFFF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 13) | (Second & 0xDFFFDFFF);
             }
         }
         public UInt32 Arg7_Byte1_Bit6_and_Byte3_Bit6
@@ -521,8 +485,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 14) | (Second & 0xBFFFBFFF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 14) | (Second & 0xBFFFBFFF);
             }
         }
         public UInt32 Arg7_Byte1_Bit7_and_Byte3_Bit7
@@ -533,8 +496,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                UInt32 tmp = Convert.ToUInt32((value & 0x00010001) << 15) | (Second & 0x7FFF7FFF);
-                Second = tmp;
+                Second = Convert.ToUInt32((value & 0x00010001) << 15) | (Second & 0x7FFF7FFF);
             }
         }
 
@@ -557,8 +519,7 @@ namespace BlockEditor2.Model
         /// </summary>
         public void ForceUpdateCode(byte code)
         {
-            UInt32 tmp = (Convert.ToUInt32(code & 0xFF) << 24) | (First & 0x00FFFFFF);
-            First = tmp;
+            First = (Convert.ToUInt32(code & 0xFF) << 24) | (First & 0x00FFFFFF);
         }
 
         /// <summary>
