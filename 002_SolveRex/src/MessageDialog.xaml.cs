@@ -323,7 +323,7 @@ namespace SolveRex
             int style = GetWindowLong(hwnd, GWLEXSTYLE);
             // Reads the extended style first and ORs the flag in, so the styles WPF already set
             // are kept.
-            SetWindowLong(hwnd, GWLEXSTYLE, (style | (int)WSEXDLGMODALFRAME));
+            SetWindowLong(hwnd, GWLEXSTYLE, (style | WSEXDLGMODALFRAME));
 
             // wParam 1 clears the big icon and 0 the small one; sending null for both removes the
             // icon WPF would show in the title bar.
