@@ -63,8 +63,7 @@ namespace BlockEditor2.View
 
         public virtual MessageBoxResult ShowMessageDialog(string message, MessageDialog.MessageTypes type)
         {
-            MessageBoxResult result = MessageDialog.ShowDialog(type, message, this, MessageDialog.DefaultButton.Button1, "", MessageDialog.MessageBoxIcon.None, 0);
-            return result;
+            return MessageDialog.ShowDialog(type, message, this, MessageDialog.DefaultButton.Button1, "", MessageDialog.MessageBoxIcon.None, 0);
         }
 
         /// <summary>

@@ -458,8 +458,7 @@ namespace BlockEditor2.ViewModel.Pages
                 return x;
             });
             // An empty range (count 0) yields 0 and no error.
-            var a = validate(item.Block);
-            switch (a)
+            switch (validate(item.Block))
             {
                 case -1:
                     // Error
@@ -485,8 +484,7 @@ namespace BlockEditor2.ViewModel.Pages
         public static bool GetWarning(BlockItem item)
         {
             // Any nonempty error text counts as a warning.
-            var c = GetBlockCountTo15Error(item);
-            return (c != string.Empty);
+            return (GetBlockCountTo15Error(item) != string.Empty);
         }
 
         #endregion Static Methods

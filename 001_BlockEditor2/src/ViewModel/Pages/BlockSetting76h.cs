@@ -471,8 +471,7 @@ namespace BlockEditor2.ViewModel.Pages
                 return x;
             });
             // An empty watch range (count 0) yields 0 and so no error.
-            var a = validate(item.Block, 0);
-            switch (a)
+            switch (validate(item.Block, 0))
             {
                 case -1:
                     // Error
@@ -495,8 +494,7 @@ namespace BlockEditor2.ViewModel.Pages
         public static bool GetWarning(BlockItem item)
         {
             // Any nonempty error text counts as a warning.
-            var c = GetBlockCountTo15Error(item);
-            return (c != string.Empty);
+            return (GetBlockCountTo15Error(item) != string.Empty);
         }
 
         /// <summary>
