@@ -113,8 +113,7 @@ namespace SolveRex.CustomControls
             double x = Math.Abs(e.TotalManipulation.Translation.X);
 
             // ダブルタップで移動量が少なかった場合通知
-            bool iz = (y <= DoubleTapTranslationRange && x <= DoubleTapTranslationRange);
-            if(iz)
+            if(y <= DoubleTapTranslationRange && x <= DoubleTapTranslationRange)
             {
                 if (isDoubleTap)
                 {
