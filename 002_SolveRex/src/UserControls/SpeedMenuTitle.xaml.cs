@@ -765,8 +765,8 @@ namespace SolveRex.UserControls
 
     private void HiddenButtonItem_MouseLeftButtonDown(object sender, MouseButtonEventArgs e)
     {
-      var elapsedTime = sender as UIElement;
-      elapsedTime.CaptureMouse();
+      var item = sender as UIElement;
+      item.CaptureMouse();
     }
 
     /// <summary>
