@@ -318,7 +318,7 @@ namespace BlockEditor2.ViewModel.Pages {
             // Acceleration presets start at address 16, so Arg2 of 3 reads address 19.
             int address = item.Block.Arg2 + 16;
             int t = BlockEditorManager.Instance.Params.GetParameterValue(area, address);
-            double acel = GetActualSpeed(item);
+            double speed = GetActualSpeed(item);
             // Parameter 56 selects the multiplier; unlisted gains fall back to 1.0 the same as 10.
             int gain = BlockEditorManager.Instance.Params.GetParameterValue(60, 56);
             int co = 3000;
@@ -339,7 +339,7 @@ namespace BlockEditor2.ViewModel.Pages {
                     p = 1.0; break;
             }
             // For example t = 300, speed 1000 and gain 10 give 300 * 1000 * 1.0 / 3000 = 100 ms.
-            return t * acel * p / co;
+            return t * speed * p / co;
         }
         private static string GetActualAccelerationTimeWarningString(BlockItem item) {
             // The time is zero whenever either the preset time or the speed is zero, so a zero
@@ -355,7 +355,7 @@ namespace BlockEditor2.ViewModel.Pages {
             // Deceleration presets start at address 32, and gain comes from parameter 57, not 56.
             int address = item.Block.Arg3 + 32;  // 0x20
             int t = BlockEditorManager.Instance.Params.GetParameterValue(area, address);
-            double acel = GetActualSpeed(item);
+            double speed = GetActualSpeed(item);
             int gain = BlockEditorManager.Instance.Params.GetParameterValue(60, 57);
             int co = 3000;
             double p = 1.0;
@@ -374,7 +374,7 @@ namespace BlockEditor2.ViewModel.Pages {
                 default:
                     p = 1.0; break;
             }
-            return t * acel * p / co;
+            return t * speed * p / co;
         }
         private static string GetActualDecelerationTimeWarningString(BlockItem item) {
             if (!GetActualDecelerationTime(item).Equals(0)) {
