@@ -399,20 +399,20 @@ namespace SolveRex.CustomControls
         /// </summary>
         private List<DependencyObject> GetDependencyObjectListFromVisualTree(DependencyObject startObject, Type type)
         {
-            List<DependencyObject> _lo = new List<DependencyObject>();
+            List<DependencyObject> ancestors = new List<DependencyObject>();
 
             DependencyObject parent = startObject;
             while (parent != null)
             {
                 if (type.IsInstanceOfType(parent))
                 {
-                    _lo.Add(parent);
+                    ancestors.Add(parent);
                 }
 
                 parent = VisualTreeHelper.GetParent(parent);
             }
 
-            return _lo;
+            return ancestors;
         }
 
         private void PopupControlTimer_Tick(object sender, EventArgs e)
