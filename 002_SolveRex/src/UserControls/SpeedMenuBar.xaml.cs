@@ -513,10 +513,9 @@ namespace SolveRex.UserControls
 
                 // Set Position
                 var pt = new Point();
-                var tmp = item.TranslatePoint(new Point(), this).X;
                 // The ghost is placed 16 pixels right of the item's left edge and at half the
                 // control's height.
-                pt.X = tmp + 16;
+                pt.X = item.TranslatePoint(new Point(), this).X + 16;
                 pt.Y = Height/2;
                 dragGhost.Position = pt;
 
