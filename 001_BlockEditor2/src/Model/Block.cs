@@ -320,7 +320,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 0) | (Second & 0xFFFEFFFE);
+                Second = ((value & 0x00010001) << 0) | (Second & 0xFFFEFFFE);
             }
         }
         /// <summary>
@@ -335,7 +335,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 1) | (Second & 0xFFFDFFFD);
+                Second = ((value & 0x00010001) << 1) | (Second & 0xFFFDFFFD);
             }
         }
 
@@ -347,7 +347,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 2) | (Second & 0xFFFBFFFB);
+                Second = ((value & 0x00010001) << 2) | (Second & 0xFFFBFFFB);
             }
         }
         public UInt32 Arg7_Byte0_Bit3_and_Byte2_Bit3
@@ -358,7 +358,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 3) | (Second & 0xFFF7FFF7);
+                Second = ((value & 0x00010001) << 3) | (Second & 0xFFF7FFF7);
             }
         }
         public UInt32 Arg7_Byte0_Bit4_and_Byte2_Bit4
@@ -369,7 +369,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 4) | (Second & 0xFFEFFFEF);
+                Second = ((value & 0x00010001) << 4) | (Second & 0xFFEFFFEF);
             }
         }
         public UInt32 Arg7_Byte0_Bit5_and_Byte2_Bit5
@@ -380,7 +380,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 5) | (Second & 0xFFDFFFDF);
+                Second = ((value & 0x00010001) << 5) | (Second & 0xFFDFFFDF);
             }
         }
         public UInt32 Arg7_Byte0_Bit6_and_Byte2_Bit6
@@ -391,7 +391,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 6) | (Second & 0xFFBFFFBF);
+                Second = ((value & 0x00010001) << 6) | (Second & 0xFFBFFFBF);
             }
         }
         public UInt32 Arg7_Byte0_Bit7_and_Byte2_Bit7
@@ -402,7 +402,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 7) | (Second & 0xFF7FFF7F);
+                Second = ((value & 0x00010001) << 7) | (Second & 0xFF7FFF7F);
             }
         }
 
@@ -418,7 +418,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 8) | (Second & 0xFEFFFEFF);
+                Second = ((value & 0x00010001) << 8) | (Second & 0xFEFFFEFF);
             }
         }
 
@@ -430,7 +430,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 9) | (Second & 0xFDFFFDFF);
+                Second = ((value & 0x00010001) << 9) | (Second & 0xFDFFFDFF);
             }
         }
         public UInt32 Arg7_Byte1_Bit2_and_ByUte3_Bit2
@@ -441,7 +441,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 10) | (Second & 0xFBFFFBFF);
+                Second = ((value & 0x00010001) << 10) | (Second & 0xFBFFFBFF);
             }
         }
         public UInt32 Arg7_Byte1_Bit3_and_Byte3_Bit3
@@ -452,7 +452,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 11) | (Second & 0xF7FFF7FF);
+                Second = ((value & 0x00010001) << 11) | (Second & 0xF7FFF7FF);
             }
         }
         public UInt32 Arg7_Byte1_Bit4_and_Byte3_Bit4
@@ -463,7 +463,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 12) | (Second & 0xEFFFEFFF);
+                Second = ((value & 0x00010001) << 12) | (Second & 0xEFFFEFFF);
             }
         }
         public UInt32 Arg7_Byte1_Bit5_and_Byte3_Bit5
@@ -474,7 +474,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 13) | (Second & 0xDFFFDFFF);
+                Second = ((value & 0x00010001) << 13) | (Second & 0xDFFFDFFF);
             }
         }
         public UInt32 Arg7_Byte1_Bit6_and_Byte3_Bit6
@@ -485,7 +485,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 14) | (Second & 0xBFFFBFFF);
+                Second = ((value & 0x00010001) << 14) | (Second & 0xBFFFBFFF);
             }
         }
         public UInt32 Arg7_Byte1_Bit7_and_Byte3_Bit7
@@ -496,7 +496,7 @@ namespace BlockEditor2.Model
             }
             set
             {
-                Second = Convert.ToUInt32((value & 0x00010001) << 15) | (Second & 0x7FFF7FFF);
+                Second = ((value & 0x00010001) << 15) | (Second & 0x7FFF7FFF);
             }
         }
 
