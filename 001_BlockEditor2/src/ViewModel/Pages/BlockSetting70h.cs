@@ -167,14 +167,14 @@ namespace BlockEditor2.ViewModel.Pages
             {
                 // Setting the same byte value does nothing and records no undo step. Values
                 // outside 0..255 keep only their low byte.
-                if (currentItem.Block.Arg7_Byte1 == (byte)Convert.ToInt32(value))
+                if (currentItem.Block.Arg7_Byte1 == (byte)value)
                 {
                     return;
                 }
                 UndoManager.Instance.Do(currentItem);
                 // Unlike the other setters, this one and TimeUint do not call ParameterChanged on
                 // the item.
-                currentItem.Block.Arg7_Byte1 = (byte)Convert.ToInt32(value);
+                currentItem.Block.Arg7_Byte1 = (byte)value;
                 OnPropertyChanged(() => TimeValue);
                 OnPropertyChanged(() => ActualTimeValue);
             }

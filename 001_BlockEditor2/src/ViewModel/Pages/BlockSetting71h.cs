@@ -146,13 +146,13 @@ namespace BlockEditor2.ViewModel.Pages
             {
                 // Setting the same value returns early, so no undo entry is recorded. Only the low
                 // 8 bits of the value are stored.
-                if (currentItem.Block.Arg7_Byte0 == (byte)Convert.ToInt32(value))
+                if (currentItem.Block.Arg7_Byte0 == (byte)value)
                 {
                     return;
                 }
 
                 UndoManager.Instance.Do(currentItem);
-                currentItem.Block.Arg7_Byte0 = (byte)Convert.ToInt32(value);
+                currentItem.Block.Arg7_Byte0 = (byte)value;
                 OnPropertyChanged(() => TimeValue);
                 OnPropertyChanged(() => ActualTimeValue);
             }

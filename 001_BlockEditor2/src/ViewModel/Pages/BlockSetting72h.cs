@@ -143,13 +143,13 @@ namespace BlockEditor2.ViewModel.Pages
             {
                 // Setting the same value returns early, so no undo entry is recorded. The cast to
                 // byte keeps only the low 8 bits, for example 300 becomes 44.
-                if (currentItem.Block.Arg7_Byte0 == (byte)Convert.ToInt32(value))
+                if (currentItem.Block.Arg7_Byte0 == (byte)value)
                 {
                     return;
                 }
 
                 UndoManager.Instance.Do(currentItem);
-                currentItem.Block.Arg7_Byte0 = (byte)Convert.ToInt32(value);
+                currentItem.Block.Arg7_Byte0 = (byte)value;
                 OnPropertyChanged(() => TimeValueTRUE);
                 // The converted display is derived from the raw time value, so it is refreshed
                 // too.

@@ -181,12 +181,12 @@ namespace BlockEditor2.ViewModel.Pages
             {
                 // This is a no-op when the byte would not change, which avoids an empty undo step;
                 // values above 255 wrap when truncated.
-                if (this.currentItem.Block.Arg7_Byte0 == (byte)Convert.ToInt32(value))
+                if (this.currentItem.Block.Arg7_Byte0 == (byte)value)
                 {
                     return;
                 }
                 UndoManager.Instance.Do(this.currentItem);
-                this.currentItem.Block.Arg7_Byte0 = (byte)Convert.ToInt32(value);
+                this.currentItem.Block.Arg7_Byte0 = (byte)value;
                 this.OnPropertyChanged(() => this.TimeValueTRUE);
                 this.OnPropertyChanged(() => this.ActualTimeValueTRUE);
             }
@@ -239,12 +239,12 @@ namespace BlockEditor2.ViewModel.Pages
             get { return Convert.ToInt32(this.currentItem.Block.Arg7_Byte1); }
             set
             {
-                if (this.currentItem.Block.Arg7_Byte1 == (byte)Convert.ToInt32(value))
+                if (this.currentItem.Block.Arg7_Byte1 == (byte)value)
                 {
                     return;
                 }
                 UndoManager.Instance.Do(this.currentItem);
-                this.currentItem.Block.Arg7_Byte1 = (byte)Convert.ToInt32(value);
+                this.currentItem.Block.Arg7_Byte1 = (byte)value;
                 this.OnPropertyChanged(() => this.TimeValueFALSE);
                 this.OnPropertyChanged(() => this.ActualTimeValueFALSE);
             }

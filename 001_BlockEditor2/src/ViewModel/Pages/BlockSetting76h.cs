@@ -182,12 +182,12 @@ namespace BlockEditor2.ViewModel.Pages
             {
                 // Comparing the truncated byte skips the undo entry when the stored value would
                 // not change; values above 255 wrap, so 256 compares equal to 0.
-                if (this.currentItem.Block.Arg7_Byte0 == (byte)Convert.ToInt32(value))
+                if (this.currentItem.Block.Arg7_Byte0 == (byte)value)
                 {
                     return;
                 }
                 UndoManager.Instance.Do(this.currentItem);
-                this.currentItem.Block.Arg7_Byte0 = (byte)Convert.ToInt32(value);
+                this.currentItem.Block.Arg7_Byte0 = (byte)value;
                 // Timer values and units, unlike the logic fields, do not call ParameterChanged on
                 // the item.
                 this.OnPropertyChanged(() => this.TimeValueTRUE);
@@ -245,12 +245,12 @@ namespace BlockEditor2.ViewModel.Pages
             get { return Convert.ToInt32(this.currentItem.Block.Arg7_Byte1); }
             set
             {
-                if (this.currentItem.Block.Arg7_Byte1 == (byte)Convert.ToInt32(value))
+                if (this.currentItem.Block.Arg7_Byte1 == (byte)value)
                 {
                     return;
                 }
                 UndoManager.Instance.Do(this.currentItem);
-                this.currentItem.Block.Arg7_Byte1 = (byte)Convert.ToInt32(value);
+                this.currentItem.Block.Arg7_Byte1 = (byte)value;
                 this.OnPropertyChanged(() => this.TimeValueFALSE);
                 this.OnPropertyChanged(() => this.ActualTimeValueFALSE);
             }
