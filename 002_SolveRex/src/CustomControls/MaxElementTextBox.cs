@@ -49,10 +49,9 @@ namespace SolveRex.CustomControls
             if (e.Key == Key.Return)
             {
                 //バインディングエラーによってソースがクリアされたのならセットし直す (初期値)
-                var e2 = BindingOperations.GetBindingExpression(this, TextProperty);
                 // Enter pushes the current text to the binding source right away, whatever the
                 // binding's update trigger is.
-                e2?.UpdateSource();
+                BindingOperations.GetBindingExpression(this, TextProperty)?.UpdateSource();
             }
 
             //Returnキー押下時に指定したイベントを発生させる
@@ -76,8 +75,7 @@ namespace SolveRex.CustomControls
                 isLostKeyboardFocusLockFlag = true;
 
                 //バインディングエラーによってソースがクリアされたのならセットし直す (検証時)
-                var e2 = BindingOperations.GetBindingExpression(this, TextProperty);
-                e2?.UpdateSource();
+                BindingOperations.GetBindingExpression(this, TextProperty)?.UpdateSource();
 
                 isLostKeyboardFocusLockFlag = false;
             }
