@@ -50,10 +50,9 @@ namespace BlockEditor2.ViewModel
                 return "End";
             }
 
-            int cnt = now;
             var blocks = BlockEditorManager.Instance.Params.Blocks;
 
-            var item = new BlockItem(blocks[cnt]);
+            var item = new BlockItem(blocks[now]);
 
             return (now+1).ToString() + " : ["+ item.TypeString+"]";
 

@@ -119,8 +119,7 @@ namespace BlockEditor2.ViewModel
 
             get
             {
-                var val = parameter.Value;
-                var index = parameter.Config.ParameterSelectionItemsValue.IndexOf(val);
+                var index = parameter.Config.ParameterSelectionItemsValue.IndexOf(parameter.Value);
                 // If the current value is not one of the choice values, the index is -1 and this
                 // indexer throws.
                 return ParameterSelectionItems[index];
