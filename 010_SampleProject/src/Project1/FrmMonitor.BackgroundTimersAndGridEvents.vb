@@ -337,7 +337,7 @@ Partial Friend Class FrmMonitor
                     'ﾄﾗﾌﾞﾙ№021 ADDSTRT
                     If dvgPinData.RowCount > 0 Then
                         'ﾄﾗﾌﾞﾙ№021 ADDEND
-                        'ADD Issue No.117.118(グラフ) OUTPUTSTOP開始時,正しいPINNOの色を取得すよう修正 2010/05/20
+                        'OUTPUTSTOP開始時,正しいPINNOの色を取得すよう修正
                         Dim getArrayFlg As Boolean = False
                         GetUsePinNo = ""
                         ' With m_ResetFlg set, the live pin level is always read. Without it, a
@@ -352,7 +352,6 @@ Partial Friend Class FrmMonitor
                                     If m_GetData1HighLow(0).HorL = -1 Then
                                         GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value 'ﾄﾗﾌﾞﾙ№021
                                         GetUsePinNo = GetHighLowPinNo(GetHighLow)
-                                    'ADD Issue No.117.118(グラフ) 2010/05/20
                                     ElseIf GetDummyArrayLength("m_GetData1HighLow") - 1 >= lngpaint \ 15 Then
                                         halfunit = m_GetData1HighLow(lngpaint \ 15).HorL
                                         getArrayFlg = True
@@ -360,13 +359,10 @@ Partial Friend Class FrmMonitor
                                         GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value 'ﾄﾗﾌﾞﾙ№021
                                         GetUsePinNo = GetHighLowPinNo(GetHighLow)
                                     End If
-                                    'ADD Issue No.117.118(グラフ) 2010/05/20
                                 Case 1 ' データ(2)
-                                    'ADD Issue No.117.118(グラフ) 2010/05/20
                                     If m_GetData2HighLow(0).HorL = -1 Then
                                         GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value 'ﾄﾗﾌﾞﾙ№021
                                         GetUsePinNo = GetHighLowPinNo(GetHighLow)
-                                    'ADD Issue No.117.118(グラフ) 2010/05/20
                                     ElseIf GetDummyArrayLength("m_GetData2HighLow") - 1 >= lngpaint \ 15 Then
                                         halfunit = m_GetData2HighLow(lngpaint \ 15).HorL
                                         getArrayFlg = True
@@ -374,13 +370,10 @@ Partial Friend Class FrmMonitor
                                         GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value 'ﾄﾗﾌﾞﾙ№021
                                         GetUsePinNo = GetHighLowPinNo(GetHighLow)
                                     End If
-                                    'ADD Issue No.117.118(グラフ) 2010/05/20
                                 Case 2 ' データ(3)
-                                    'ADD Issue No.117.118(グラフ) 2010/05/20
                                     If m_GetData3HighLow(0).HorL = -1 Then
                                         GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value 'ﾄﾗﾌﾞﾙ№021
                                         GetUsePinNo = GetHighLowPinNo(GetHighLow)
-                                    'ADD Issue No.117.118(グラフ) 2010/05/20
                                     ElseIf GetDummyArrayLength("m_GetData3HighLow") - 1 >= lngpaint \ 15 Then
                                         halfunit = m_GetData3HighLow(lngpaint \ 15).HorL
                                         getArrayFlg = True
@@ -388,7 +381,6 @@ Partial Friend Class FrmMonitor
                                         GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value 'ﾄﾗﾌﾞﾙ№021
                                         GetUsePinNo = GetHighLowPinNo(GetHighLow)
                                     End If
-                                    'ADD Issue No.117.118(グラフ) 2010/05/20
                                 Case Else
                             End Select
                         End If
