@@ -74,7 +74,7 @@ Partial Friend Class FrmFitGain
     ''' which stays Nothing until an instance is assigned.
     ''' </summary>
     Private FrmFitGainSelect As FrmFitGainSelect                                'MT-ByR40-006 FitGainの選択指定を行うフォーム
-    Private FrmFitGainEnd As FrmFitGainEnd                                      '#402439 FitGain完了フォームを表示
+    Private FrmFitGainEnd As FrmFitGainEnd                                      'FitGain完了フォームを表示
 
     ''' <summary>
     ''' There are four step panels, pnlStep1 to pnlStep4, so counting from 0 the last step index is

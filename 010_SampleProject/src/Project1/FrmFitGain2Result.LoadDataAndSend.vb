@@ -6,7 +6,6 @@ Partial Public Class FrmFitGain2Result
     Inherits System.Windows.Forms.Form
 
 
-    '#5219
     Private Sub dgvStep5_CellValueChanged( _
     ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) _
     Handles dgvStep5.CellValueChanged
@@ -320,7 +319,6 @@ Partial Public Class FrmFitGain2Result
     End Function
 
 
-    '#5219
     Private Function Step5_Send_Click_Sub() As Boolean
 
         Step5_Send_Click_Sub = False
@@ -455,7 +453,6 @@ Partial Public Class FrmFitGain2Result
         Call CngPmtVal(GLB_FitGain2Step1(8).assortment, GLB_FitGain2Step1(8).no, response, _
                        GLB_user_data(GLB_FitGain2Step1(8).assortment, GLB_FitGain2Step1(8).no))
 
-        '#5221
         If mode = 0 Then
             Call CngPmtVal(GLB_FitGain2Step1(4).assortment, GLB_FitGain2Step1(4).no, mode, _
                            GLB_user_data(GLB_FitGain2Step1(4).assortment, GLB_FitGain2Step1(4).no))
@@ -475,7 +472,7 @@ Partial Public Class FrmFitGain2Result
         For i As Integer = 0 To GLB_FitGain2ParameterCount - 1
             If GLB_FitGain2Parameter(i).recv = True Then
                 Select Case GLB_FitGain2Parameter(i).Kind
-                    Case "NF", "NW", "ND"       '#5219,#5227
+                    Case "NF", "NW", "ND"
                         FG_p.assortment = CStr(GLB_FitGain2Parameter(i).assortment)
                         FG_p.no = CStr(GLB_FitGain2Parameter(i).no)
                         SelectedPara.Add(FG_p)

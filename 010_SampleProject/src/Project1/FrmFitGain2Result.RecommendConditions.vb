@@ -377,7 +377,7 @@ Partial Public Class FrmFitGain2Result
                 str_format = "#"
             ElseIf next_data.Key < GLB_RealtimeAutoTuningCommandFormatCount _
                 AndAlso (GLB_FitGain2Step5Display(next_list).ExtNo = 2 _
-                         Or GLB_FitGain2Step5Display(next_list).ExtNo = 4) Then ' 追加 revise No.153 20170713
+                         Or GLB_FitGain2Step5Display(next_list).ExtNo = 4) Then
 
                 If InStr(str_format, ".") <= 0 Then
                     str_format &= ".0#"

@@ -14,7 +14,6 @@ Partial Friend Class FrmMonitor
 
 
     Private Function MakeGraph_BackGround(ByVal p_ThisHighLow As Integer, ByRef p_PreviousHighLow As Integer, ByRef p_LoopCount As Integer) As Boolean
-        'No.253 ﾄﾗﾌﾞﾙ№020 ADDSTRT その1
         MakeGraph_BackGround = False
 
         ' p_LoopCount is used as the grid row index, and an empty grid returns False.
@@ -22,9 +21,7 @@ Partial Friend Class FrmMonitor
         ' A row showing NoSelect returns True without touching p_PreviousHighLow.
         If (dvgPinData.Rows.Item(p_LoopCount).Cells(0).Value = rm.GetString("FrmMonitor_FrmMonitor_NoSelect").ToString) Then
             MakeGraph_BackGround = True
-            'No.288 ﾄﾗﾌﾞﾙ№071対処 その8 ADDSTRT
         Else
-            'No.253 ﾄﾗﾌﾞﾙ№020 ADDEND その1
             Try
                 ' Negative values match neither case, so p_PreviousHighLow keeps its value.
                 Select Case p_ThisHighLow
@@ -44,7 +41,6 @@ Partial Friend Class FrmMonitor
             End Try
         End If
     End Function
-    'No.253 ADDSTRT その1
     '=============================================================================
     'ProcName           : SideLinePaint
     'Function           : 横線描写
@@ -58,7 +54,6 @@ Partial Friend Class FrmMonitor
     '
     'Create             : 2012/04/18 (旧版ComMonitor.frmから)
     'Update History     :
-    '                   : 2015/03/13 ﾄﾗﾌﾞﾙ№020 対処
     '=============================================================================
     Private Sub SideLinePaint(ByVal picgraph As Graphics, ByVal p_StartPoint As Long, ByVal p_ChartTop As Long)
         ' This draws a dashed line of 3-pixel dashes and 3-pixel gaps. The end point starts at 3
@@ -71,12 +66,10 @@ Partial Friend Class FrmMonitor
         Do While m_LastLinePoint <= Picture1.Width
             picgraph.DrawLine(m_ChartAxis_Scale, m_StartLinePoint, p_ChartTop, m_LastLinePoint, p_ChartTop)
 
-            m_StartLinePoint = m_LastLinePoint + 3 'ﾄﾗﾌﾞﾙ№020 対処 2015/03/13
-            m_LastLinePoint = m_StartLinePoint + 3 'ﾄﾗﾌﾞﾙ№020 対処 2015/03/13
+            m_StartLinePoint = m_LastLinePoint + 3
+            m_LastLinePoint = m_StartLinePoint + 3
         Loop
     End Sub
-    'No.253 ADDEND その1
-    'No.253 対処×１ ADDSTRT
     '=============================================================================
     'ProcName           : VerticalLinePaint
     'Function           : 縦線描写
@@ -90,7 +83,6 @@ Partial Friend Class FrmMonitor
     '
     'Create             : 2012/04/18 (旧版ComMonitor.frmから)
     'Update History     :
-    '                   : 2015/03/13 ﾄﾗﾌﾞﾙ№020 対処
     '=============================================================================
     Private Sub VerticalLinePaint(ByVal picgraph As Graphics, ByVal p_StartPoint As Long, ByVal p_ChartLeft As Long)
 
@@ -102,12 +94,11 @@ Partial Friend Class FrmMonitor
         Do While m_LastLinePoint <= Picture1.Height
             picgraph.DrawLine(m_ChartAxis_Scale, p_ChartLeft, m_StartLinePoint, p_ChartLeft, m_LastLinePoint)
 
-            m_StartLinePoint = m_LastLinePoint + 3 'ﾄﾗﾌﾞﾙ№020 対処 2015/03/13
-            m_LastLinePoint = m_StartLinePoint + 3 'ﾄﾗﾌﾞﾙ№020 対処 2015/03/13
+            m_StartLinePoint = m_LastLinePoint + 3
+            m_LastLinePoint = m_StartLinePoint + 3
         Loop
 
     End Sub
-    'No.253 対処×１ ADDEND
 
     Private Sub scbPicture1_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles scbPicture1.Scroll
         ' StopFlg keeps the guarded handlers from running inside each other.
@@ -126,7 +117,6 @@ Partial Friend Class FrmMonitor
         SubPicture1_Refresh()
         StopFlg = False
     End Sub
-    'ADD【No.164】 Start 2014/10/21
     '=============================================================================
     'ProcName           : SubPicture1_Refresh
     'Function           : ピクチャーボックス再表示処理
@@ -162,13 +152,11 @@ Partial Friend Class FrmMonitor
             ' This is one-shot: the timer is disabled before drawing, so each SubPicture1_Refresh
             ' gives one redraw. fDelayMon is cleared only when an image exists.
             tmrRefresh.Enabled = False
-            'No.253 ﾄﾗﾌﾞﾙ№066対処 その4 ADDSTRT
             If Me.Picture1.Image Is Nothing = False Then
                 Me.picgraph.DrawImage(Me.Picture1.Image, 0, 0)
                 SubPicture1_Paint(Me.Picture1, Me.picgraph)
                 fDelayMon = False
             End If
-            'No.253 ﾄﾗﾌﾞﾙ№066対処 その4 ADDEND
         End If
 
     End Sub
@@ -249,7 +237,6 @@ Partial Friend Class FrmMonitor
             Exit Sub
         End If
         '102 - 06 2014 / 03 / 10 Add End - - - - - 
-        'ADD【No.189】 Start 2014/11/13
         If Me.ListSetFlg Then
             '102 - 22 2014 / 03 / 10 Add Start - - - - -
             ListSetFlg = False
@@ -269,12 +256,10 @@ Partial Friend Class FrmMonitor
                 ' In replay mode every path below exits with RePlayFlg False and no sample is
                 ' taken.
                 If fSaisei = True Then
-                    'No.73 ﾄﾗﾌﾞﾙ№029対処 その8 ADDSTRT
                     If TcmdStop.Enabled = True AndAlso (TimePlace = ePlace.Left Or TimePlace = ePlace.Right) Then
                         RePlayFlg = False
                         Exit Sub
                     End If
-                    'No.73 ﾄﾗﾌﾞﾙ№029対処 その8 ADDEND
                     If Me.TcmdPlay.Checked = False Then
                         RePlayFlg = False
                         Exit Sub
@@ -282,11 +267,9 @@ Partial Friend Class FrmMonitor
                 End If
                 Dim saivd As Boolean
                 saivd = fSaisei
-                'No.70 ﾄﾗﾌﾞﾙ№003対処 ADDSTRT
                 If Me.TcmdMode.Text = rm.GetString("FrmMonitor_FrmMonitor_ToolBer_MonitorStop").ToString Then fSaisei = saivd : RePlayFlg = False : Exit Sub
                 'Mod Feb 23 2015 STRT
                 If Me.TcmdMode.Text = rm.GetString("FrmMonitor_FrmMonitor_ToolBer_OutPutStop").ToString Then fSaisei = saivd : RePlayFlg = False : Exit Sub
-                'No.70 ﾄﾗﾌﾞﾙ№003対処 ADDEND
                 If RePlayFlg Then
                     RePlayFlg = False
                     Exit Sub
@@ -297,11 +280,9 @@ Partial Friend Class FrmMonitor
             End If
         End If
 
-        'No.50 ﾄﾗﾌﾞﾙ№012対処 ADDSTRT
 
         If CheckPaintNo() Then Exit Sub
         SetPaintNo()
-        'No.50 ﾄﾗﾌﾞﾙ№012対処 ADDSTRT
         Dim lngPaintLp As Long = 0
         Dim lngAryVal As Integer = 0
         Dim HorL As Integer
@@ -334,9 +315,7 @@ Partial Friend Class FrmMonitor
                 ' m_WidthBasePoint = 30 give lngAryVal = 90, which is six steps with indexes 0 to
                 ' 5. Any part of m_WidthBasePoint below a full 15 adds no step.
                 For lngPaintLp = 15 To lngAryVal Step 15
-                    'ﾄﾗﾌﾞﾙ№021 ADDSTRT
                     If dvgPinData.RowCount > 0 Then
-                        'ﾄﾗﾌﾞﾙ№021 ADDEND
                         'OUTPUTSTOP開始時,正しいPINNOの色を取得すよう修正
                         Dim getArrayFlg As Boolean = False
                         GetUsePinNo = ""
@@ -344,41 +323,41 @@ Partial Friend Class FrmMonitor
                         ' stored level is reused for indexes the history array already covers. The
                         ' exception is when element 0 holds the -1 marker written on a pin change.
                         If m_ResetFlg Then
-                            GetHighLow = dvgPinData.Rows(NowData_Height).Cells(0).Value        'ﾄﾗﾌﾞﾙ№021
+                            GetHighLow = dvgPinData.Rows(NowData_Height).Cells(0).Value
                             GetUsePinNo = GetHighLowPinNo(GetHighLow)
                         Else
                             Select Case NowData_Height
                                 Case 0 ' データ(1)
                                     If m_GetData1HighLow(0).HorL = -1 Then
-                                        GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value 'ﾄﾗﾌﾞﾙ№021
+                                        GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value
                                         GetUsePinNo = GetHighLowPinNo(GetHighLow)
                                     ElseIf GetDummyArrayLength("m_GetData1HighLow") - 1 >= lngpaint \ 15 Then
                                         halfunit = m_GetData1HighLow(lngpaint \ 15).HorL
                                         getArrayFlg = True
                                     Else
-                                        GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value 'ﾄﾗﾌﾞﾙ№021
+                                        GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value
                                         GetUsePinNo = GetHighLowPinNo(GetHighLow)
                                     End If
                                 Case 1 ' データ(2)
                                     If m_GetData2HighLow(0).HorL = -1 Then
-                                        GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value 'ﾄﾗﾌﾞﾙ№021
+                                        GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value
                                         GetUsePinNo = GetHighLowPinNo(GetHighLow)
                                     ElseIf GetDummyArrayLength("m_GetData2HighLow") - 1 >= lngpaint \ 15 Then
                                         halfunit = m_GetData2HighLow(lngpaint \ 15).HorL
                                         getArrayFlg = True
                                     Else
-                                        GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value 'ﾄﾗﾌﾞﾙ№021
+                                        GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value
                                         GetUsePinNo = GetHighLowPinNo(GetHighLow)
                                     End If
                                 Case 2 ' データ(3)
                                     If m_GetData3HighLow(0).HorL = -1 Then
-                                        GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value 'ﾄﾗﾌﾞﾙ№021
+                                        GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value
                                         GetUsePinNo = GetHighLowPinNo(GetHighLow)
                                     ElseIf GetDummyArrayLength("m_GetData3HighLow") - 1 >= lngpaint \ 15 Then
                                         halfunit = m_GetData3HighLow(lngpaint \ 15).HorL
                                         getArrayFlg = True
                                     Else
-                                        GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value 'ﾄﾗﾌﾞﾙ№021
+                                        GetHighLow = dvgPinData.Rows.Item(NowData_Height).Cells(0).Value
                                         GetUsePinNo = GetHighLowPinNo(GetHighLow)
                                     End If
                                 Case Else
@@ -461,7 +440,7 @@ Partial Friend Class FrmMonitor
                         ' An empty grid ends the whole pass here. The grid values and m_ResetFlg
                         ' at the end are then not updated.
                         Exit Sub
-                    End If                                                              'ﾄﾗﾌﾞﾙ№021
+                    End If
                     ' Live levels are only 0 or 1, but a stored level can be -1.
                     ' MakeGraph_BackGround ignores -1, so HorL keeps the previous step's level.
                     If halfunit >= 1 Then
@@ -487,22 +466,18 @@ Partial Friend Class FrmMonitor
                                 m_HighLow(ZeroToTwentySeven, lngDataCount).InSideName = .InSideName
                                 m_HighLow(ZeroToTwentySeven, lngDataCount).HighLow = .HighLow
                                 m_HighLow(ZeroToTwentySeven, lngDataCount).Value = .Value
-                                'No.257 ADDSTRT その4
                                 Select Case ZeroToTwentySeven
                                     ' Only these two entries carry a message. All others get an
                                     ' empty string, so no entry is left Nothing.
                                     Case enumMon.TwentyOneDammy, enumMon.TwentyTwoDammy
-                                        'No.257 対処×１２ ADDSTRT
                                         m_HighLow(ZeroToTwentySeven, lngDataCount).Message = GetHighLowMessage(ZeroToTwentySeven, .Value)
                                         If IsNothing(m_HighLow(ZeroToTwentySeven, lngDataCount).Message) Then
                                             'アラームが0番でも表示
                                             m_HighLow(ZeroToTwentySeven, lngDataCount).Message = ""
                                         End If
-                                        'No.257 対処×１２ ADDEND
                                     Case Else
                                         m_HighLow(ZeroToTwentySeven, lngDataCount).Message = ""
                                 End Select
-                                'No.257 ADDEND その4
                             End With
                         Next ZeroToTwentySeven
                     End If

@@ -130,7 +130,6 @@ Partial Friend Class FrmMonitor
                 GetGridPinData(False, False)
             End If
         Else
-            '2014/04/23 bug 0018494 -
             Call GetGridAmpPIDataObject()
             Call GetGridAmpDODataObject()
             Call GetGridAmpEtcDataObject()
@@ -146,7 +145,6 @@ Partial Friend Class FrmMonitor
             Call GetGridMotorDataSet()
             Call GetGridAmpAIDataSet()
         End If
-        '2014/04/23 bug 0018494 +
 
 
         '<< Grid 単位系 ：Bit形式表示　>>
@@ -251,7 +249,7 @@ Partial Friend Class FrmMonitor
             m_Data3Count = 0
             ClearPaintNo()
             Call SubPicture1_Refresh()
-            PinSetStopFlg = False  '2014/01/21 Bug 0014508
+            PinSetStopFlg = False
             m_RecPage += 1
         End If
         'Add 2014/12/03 Bug:18482 End
@@ -425,7 +423,7 @@ Partial Friend Class FrmMonitor
         m_Data2Count += 1
         m_Data3Count += 1
         Call SubPicture1_Refresh()
-        PinSetStopFlg = False  '2014/01/21 Bug 0014502
+        PinSetStopFlg = False
 
     End Sub
 
@@ -600,7 +598,6 @@ Partial Friend Class FrmMonitor
                     GetGridPinData(False, False)
                 End If
             Else
-                '2014/04/23 bug 0018494 -
                 Call GetGridAmpPIDataObject()
                 Call GetGridAmpDODataObject()
                 Call GetGridAmpEtcDataObject()
@@ -615,7 +612,6 @@ Partial Friend Class FrmMonitor
                 Call GetGridLODataSet()
                 Call GetGridMotorDataSet()
                 Call GetGridAmpAIDataSet()
-                '2014/04/23 bug 0018494 +
             End If
             GetInformationByte(True)
 
@@ -706,7 +702,7 @@ Partial Friend Class FrmMonitor
             If Me.dtpTime.Enabled = True Then
                 Me.ScrTime.Enabled = True
             End If
-            PlaySetStopFlg = False   '2014/01/21 Bug 0014502
+            PlaySetStopFlg = False
         End If
     End Sub
 

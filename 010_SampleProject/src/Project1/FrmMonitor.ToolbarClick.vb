@@ -44,9 +44,9 @@ Partial Friend Class FrmMonitor
                     tmrPinSet.Enabled = False
                     tmrGetDate.Enabled = False
                     tmrPlaySet.Enabled = False
-                    '2013.05.29 BUG NO.44 無償化対応：管理者権限のない人でも使えるようにする↓
+                    '無償化対応：管理者権限のない人でも使えるようにする↓
                     If TcmdStart_GO() = True Then
-                        '2013.05.29 BUG NO.44 無償化対応：管理者権限のない人でも使えるようにする↑
+                        '無償化対応：管理者権限のない人でも使えるようにする↑
                         ToolBer_Set(1)
                         'データグリッドをReadOnlyに変更 2010.03.19
                         dvgPinData_ReadOnlyF = True
@@ -55,12 +55,12 @@ Partial Friend Class FrmMonitor
                         dvgPinData.Rows(0).Cells(0).ReadOnly = True
                         dvgPinData.Rows(1).Cells(0).ReadOnly = True
                         dvgPinData.Rows(2).Cells(0).ReadOnly = True
-                        '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
+                        'マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
                         tmrPinSet.Enabled = CheckOnline()
                         ' Live timers run only while CheckOnline reports online; it is called once
                         ' for each timer.
                         tmrGetDate.Enabled = CheckOnline()
-                        '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
+                        'マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
                         '2014.09.18のスクリーンショット取得連続実行時強制終了対応 ADD START
                         tmrPlaySet.Enabled = False
                         '2014.09.18のスクリーンショット取得連続実行時強制終了対応 ADD START
@@ -80,10 +80,10 @@ Partial Friend Class FrmMonitor
                             tmrGetDate.Enabled = False
                             '2013/3/4
                         Else
-                            '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
+                            'マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
                             tmrPinSet.Enabled = CheckOnline()
                             tmrGetDate.Enabled = CheckOnline()
-                            '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
+                            'マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
                         End If
                         '2014.09.18のスクリーンショット取得連続実行時強制終了対応 ADD START
                         tmrPlaySet.Enabled = False
@@ -120,10 +120,10 @@ Partial Friend Class FrmMonitor
                                 Else
                                     m_ReturnFlg = 0				'巻き戻し中フラグ（0:巻き戻し中じゃない  1～:n 倍速）
                                     m_AdvanceFlg = 0        '早送りフラグ（0:早送りなし		2~:n 倍速）
-                                    '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
+                                    'マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
                                     tmrPinSet.Enabled = CheckOnline()
                                     tmrGetDate.Enabled = CheckOnline()
-                                    '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
+                                    'マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
                                     tmrPlaySet.Enabled = False
                                     Return
                                 End If
@@ -212,10 +212,10 @@ Partial Friend Class FrmMonitor
                                     Else
                                         m_ReturnFlg = 0				'巻き戻し中フラグ（0:巻き戻し中じゃない  1～:n 倍速）
                                         m_AdvanceFlg = 0        '早送りフラグ（0:早送りなし		2~:n 倍速）
-                                        '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
+                                        'マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
                                         tmrPinSet.Enabled = CheckOnline()
                                         tmrGetDate.Enabled = CheckOnline()
-                                        '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
+                                        'マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
                                         tmrPlaySet.Enabled = False
                                         Return
                                     End If
@@ -324,10 +324,10 @@ Partial Friend Class FrmMonitor
                                         dvgPinData.Rows(0).Cells(0).ReadOnly = True
                                         dvgPinData.Rows(1).Cells(0).ReadOnly = True
                                         dvgPinData.Rows(2).Cells(0).ReadOnly = True
-                                        '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
+                                        'マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
                                         tmrPinSet.Enabled = CheckOnline()
                                         tmrGetDate.Enabled = CheckOnline()
-                                        '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
+                                        'マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
                                         tmrPlaySet.Enabled = False
                                     End If
                                 Else            '右側なら、それなりの倍率で４コマ再生
@@ -409,10 +409,10 @@ Partial Friend Class FrmMonitor
                                     dvgPinData.Rows(0).Cells(0).ReadOnly = True
                                     dvgPinData.Rows(1).Cells(0).ReadOnly = True
                                     dvgPinData.Rows(2).Cells(0).ReadOnly = True
-                                    '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
+                                    'マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
                                     tmrPinSet.Enabled = CheckOnline()
                                     tmrGetDate.Enabled = CheckOnline()
-                                    '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
+                                    'マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
                                     tmrPlaySet.Enabled = False
                                 End If
                             End If
@@ -486,10 +486,10 @@ Partial Friend Class FrmMonitor
                                     Else
                                         m_ReturnFlg = 0				'巻き戻し中フラグ（0:巻き戻し中じゃない  1～:n 倍速）
                                         m_AdvanceFlg = 0        '早送りフラグ（0:早送りなし		2~:n 倍速）
-                                        '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
+                                        'マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
                                         tmrPinSet.Enabled = CheckOnline()
                                         tmrGetDate.Enabled = CheckOnline()
-                                        '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
+                                        'マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
                                         tmrPlaySet.Enabled = False
                                         Return
                                     End If
@@ -530,10 +530,10 @@ Partial Friend Class FrmMonitor
                                     dvgPinData.Rows(0).Cells(0).ReadOnly = True
                                     dvgPinData.Rows(1).Cells(0).ReadOnly = True
                                     dvgPinData.Rows(2).Cells(0).ReadOnly = True
-                                    '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
+                                    'マシンテーブル画面でドライバ異常だとモニタを開始しない。↓
                                     tmrPinSet.Enabled = CheckOnline()
                                     tmrGetDate.Enabled = CheckOnline()
-                                    '2013.06.18 BUG NO.35 マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
+                                    'マシンテーブル画面でドライバ異常だとモニタを開始しない。↑
                                     tmrPlaySet.Enabled = False
                                 End If
                             Else
@@ -684,7 +684,7 @@ Partial Friend Class FrmMonitor
                     tmrPlaySet.Enabled = False
                     If TcmdStop_GO() = True Then
                         ToolBer_Set(5)
-                        '2013/3/2　条件監視設定変更（再設計） ADD NO.52
+                        '条件監視設定変更（再設計）
                         ' 2013.11.14
                         ChkMatchFrameType(GLB_KiSyuMei, MatchFrameCtrl.Monitor)
                     End If
