@@ -568,11 +568,11 @@ Partial Friend Class FrmFitGain2
         ' round away from zero. The same magnitude goes to the positive and the negative
         ' parameter.
         f = Math.Round(f * 1 / 3.0, MidpointRounding.AwayFromZero)
-        LS_dfTrqP.Value = CInt(Math.Round(GetTruthValue(CDbl(f), GetScale(LS_dfTrqP.Assortment, LS_dfTrqP.No))))
+        LS_dfTrqP.Value = CInt(Math.Round(GetTruthValue(f, GetScale(LS_dfTrqP.Assortment, LS_dfTrqP.No))))
         LS_dfTrqP.Value = RangeInsideParaValue(LS_dfTrqP.Assortment, LS_dfTrqP.No,
                                                    LS_dfTrqP.Value)
 
-        LS_dfTrqN.Value = CInt(Math.Round(GetTruthValue(-CDbl(f), GetScale(LS_dfTrqN.Assortment, LS_dfTrqN.No))))
+        LS_dfTrqN.Value = CInt(Math.Round(GetTruthValue(-f, GetScale(LS_dfTrqN.Assortment, LS_dfTrqN.No))))
         LS_dfTrqN.Value = RangeInsideParaValue(LS_dfTrqN.Assortment, LS_dfTrqN.No,
                                                    LS_dfTrqN.Value)
 

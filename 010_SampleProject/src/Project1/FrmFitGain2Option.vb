@@ -608,7 +608,7 @@ Public Class FrmFitGain2Option
                             Call working(buff, SW)      'working OK 表示
                         Else
                             '変更に失敗しました。
-                            Glb0.GLB_user_data(IX, IY) = CInt(buf)
+                            Glb0.GLB_user_data(IX, IY) = buf
                             buff = GLB15.rm.GetString("FrmPara_FrmPara_CngPmtVal_Fail").ToString
 
                             SW = False
@@ -616,7 +616,7 @@ Public Class FrmFitGain2Option
                         End If
                     Else
                         '変更に失敗しました。
-                        Glb0.GLB_user_data(IX, IY) = CInt(buf)
+                        Glb0.GLB_user_data(IX, IY) = buf
                         buff = GLB15.rm.GetString("FrmPara_FrmPara_CngPmtVal_Fail").ToString
                         SW = False
                         Call working(buff, SW)

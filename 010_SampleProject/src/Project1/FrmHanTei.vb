@@ -168,11 +168,11 @@ ComChk:
                 Me.Baud = CInt(GLB_ComJuncture(2))
                 If ChkBaud(CShort(Me.Port), Me.Baud) Then Void = FIL_SaveJuncture(Me.Port, Me.Baud) : Exit Sub
                 For j = 1 To GLB_MaxPort
-                    If j <> CShort(Me.Port) Then If ChkBaud(CShort(j), Me.Baud) Then Me.Port = CUShort(j) : Void = FIL_SaveJuncture(Me.Port, Me.Baud) : Exit Sub
+                    If j <> CShort(Me.Port) Then If ChkBaud(j, Me.Baud) Then Me.Port = CUShort(j) : Void = FIL_SaveJuncture(Me.Port, Me.Baud) : Exit Sub
                 Next
             Else
                 For j = 1 To GLB_MaxPort
-                    If ChkBaud(CShort(j), Me.Baud) Then Me.Port = CUShort(j) : Void = FIL_SaveJuncture(Me.Port, Me.Baud) : Exit Sub
+                    If ChkBaud(j, Me.Baud) Then Me.Port = CUShort(j) : Void = FIL_SaveJuncture(Me.Port, Me.Baud) : Exit Sub
                 Next
             End If
         End If
