@@ -292,7 +292,7 @@ Partial Friend Class FrmMonitor
         Dim lngpaint As Long = 0
         Dim NowData_Height As Integer = 0
         Dim lngDataCount As Long = 0
-        Dim ZeroToTwentySeven As Integer = 0
+        Dim AmplifierNo As Integer = 0
         For NowData_Height = 0 To 2
             Select Case NowData_Height
                 Case 0 ' データ(1)
@@ -455,31 +455,31 @@ Partial Friend Class FrmMonitor
                     ' it as it was.
                     If GetDummyArrayLength("m_HighLow") \ 57 - 1 < lngDataCount Then
                         RedimPreserveDummy("m_HighLow", 56, CInt(lngDataCount))
-                        For ZeroToTwentySeven = CInt(enumMon.ZeroDammy) To 55
-                            With GLB_Amplifier(ZeroToTwentySeven)
-                                m_HighLow(ZeroToTwentySeven, lngDataCount).No = .No
+                        For AmplifierNo = CInt(enumMon.ZeroDammy) To 55
+                            With GLB_Amplifier(AmplifierNo)
+                                m_HighLow(AmplifierNo, lngDataCount).No = .No
                                 '.InSideName　高低アラーム時は、アラーム名称
-                                m_HighLow(ZeroToTwentySeven, lngDataCount).Name = .Name
-                                m_HighLow(ZeroToTwentySeven, lngDataCount).Code = .Code
-                                m_HighLow(ZeroToTwentySeven, lngDataCount).Unit = .Unit
-                                m_HighLow(ZeroToTwentySeven, lngDataCount).Size = .Size
-                                m_HighLow(ZeroToTwentySeven, lngDataCount).InSideName = .InSideName
-                                m_HighLow(ZeroToTwentySeven, lngDataCount).HighLow = .HighLow
-                                m_HighLow(ZeroToTwentySeven, lngDataCount).Value = .Value
-                                Select Case ZeroToTwentySeven
+                                m_HighLow(AmplifierNo, lngDataCount).Name = .Name
+                                m_HighLow(AmplifierNo, lngDataCount).Code = .Code
+                                m_HighLow(AmplifierNo, lngDataCount).Unit = .Unit
+                                m_HighLow(AmplifierNo, lngDataCount).Size = .Size
+                                m_HighLow(AmplifierNo, lngDataCount).InSideName = .InSideName
+                                m_HighLow(AmplifierNo, lngDataCount).HighLow = .HighLow
+                                m_HighLow(AmplifierNo, lngDataCount).Value = .Value
+                                Select Case AmplifierNo
                                     ' Only these two entries carry a message. All others get an
                                     ' empty string, so no entry is left Nothing.
                                     Case enumMon.TwentyOneDammy, enumMon.TwentyTwoDammy
-                                        m_HighLow(ZeroToTwentySeven, lngDataCount).Message = GetHighLowMessage(ZeroToTwentySeven, .Value)
-                                        If IsNothing(m_HighLow(ZeroToTwentySeven, lngDataCount).Message) Then
+                                        m_HighLow(AmplifierNo, lngDataCount).Message = GetHighLowMessage(AmplifierNo, .Value)
+                                        If IsNothing(m_HighLow(AmplifierNo, lngDataCount).Message) Then
                                             'アラームが0番でも表示
-                                            m_HighLow(ZeroToTwentySeven, lngDataCount).Message = ""
+                                            m_HighLow(AmplifierNo, lngDataCount).Message = ""
                                         End If
                                     Case Else
-                                        m_HighLow(ZeroToTwentySeven, lngDataCount).Message = ""
+                                        m_HighLow(AmplifierNo, lngDataCount).Message = ""
                                 End Select
                             End With
-                        Next ZeroToTwentySeven
+                        Next AmplifierNo
                     End If
 
                     Select Case NowData_Height
