@@ -61,13 +61,13 @@ Partial Friend Class FrmMonitor
         ' The loop stops once a dash end would pass Picture1.Width, so the line ends within 6
         ' pixels of the edge.
         m_StartLinePoint = p_StartPoint
-        m_LastLinePoint = 0 + 3
+        m_LastLinePoint = 0 + m_LineInterval
 
         Do While m_LastLinePoint <= Picture1.Width
             picgraph.DrawLine(m_ChartAxis_Scale, m_StartLinePoint, p_ChartTop, m_LastLinePoint, p_ChartTop)
 
-            m_StartLinePoint = m_LastLinePoint + 3
-            m_LastLinePoint = m_StartLinePoint + 3
+            m_StartLinePoint = m_LastLinePoint + m_LineInterval
+            m_LastLinePoint = m_StartLinePoint + m_LineInterval
         Loop
     End Sub
     '=============================================================================
@@ -89,13 +89,13 @@ Partial Friend Class FrmMonitor
         ' This is the same dash pattern, bounded by Picture1.Height. It shares m_StartLinePoint
         ' and m_LastLinePoint with SideLinePaint, so the two must not run at the same time.
         m_StartLinePoint = p_StartPoint
-        m_LastLinePoint = 0 + 3
+        m_LastLinePoint = 0 + m_LineInterval
 
         Do While m_LastLinePoint <= Picture1.Height
             picgraph.DrawLine(m_ChartAxis_Scale, p_ChartLeft, m_StartLinePoint, p_ChartLeft, m_LastLinePoint)
 
-            m_StartLinePoint = m_LastLinePoint + 3
-            m_LastLinePoint = m_StartLinePoint + 3
+            m_StartLinePoint = m_LastLinePoint + m_LineInterval
+            m_LastLinePoint = m_StartLinePoint + m_LineInterval
         Loop
 
     End Sub
