@@ -542,8 +542,8 @@ Partial Friend Class FrmFitGain
         Dim msg As String
         Dim Rigidity As Integer = -1
         Dim Mode As Integer = -1
-        Dim buf1 As Integer
-        Dim buf2 As Integer
+        Dim oldValue As Integer
+        Dim newValue As Integer
         'dgvStep4からユーザーが選択した剛性とモードを取得
         With dgvStep4
             ' Only the first checked row is used; with none checked both stay -1 and nothing is
@@ -568,17 +568,17 @@ Partial Friend Class FrmFitGain
                 'パラメータ送信
                 With GLB_FitGainStep1(3)
                     ' The current drive value is read first and passed along with the new value.
-                    buf1 = CInt(GLB_user_data(.assortment, .no))
-                    buf2 = Rigidity
-                    Call CngPmtVal(.assortment, .no, buf2, buf1)
+                    oldValue = CInt(GLB_user_data(.assortment, .no))
+                    newValue = Rigidity
+                    Call CngPmtVal(.assortment, .no, newValue, oldValue)
                     '剛性変更してみて実際に読み込まれた値をtxtGouseiに代入
                     '（現在の値を取り出している）
                     txtGousei_Value = CInt(GLB_user_data(.assortment, .no))
                 End With
                 With GLB_FitGainStep1(4)
-                    buf1 = CInt(GLB_user_data(.assortment, .no))
-                    buf2 = Mode
-                    Call CngPmtVal(.assortment, .no, buf2, buf1)
+                    oldValue = CInt(GLB_user_data(.assortment, .no))
+                    newValue = Mode
+                    Call CngPmtVal(.assortment, .no, newValue, oldValue)
                 End With
             End If
         End If
