@@ -149,8 +149,6 @@ Partial Class FrmDtrDiag
     ''' <remarks></remarks>
     Private Function InitDiagnosisPara() As Boolean
 
-        Dim rtn As Boolean = False
-
         Dim Index As Integer = 0I
 
         Dim indexer As Integer = 0I
@@ -222,9 +220,7 @@ Partial Class FrmDtrDiag
 
         ' Any exception leaves fEnd False, so the function returns False and the arrays keep
         ' whatever was built before the failure.
-        rtn = fEnd
-
-        Return rtn
+        Return fEnd
 
     End Function
 

@@ -533,19 +533,13 @@ Partial Friend Class FrmFitGain2
     End Sub
 
     Private Function grpX(ByVal x As Double) As Single
-        Dim ret As Single
-
         ' ScaleX is set to 1 in IniPnlStep, so coordinates pass through unscaled unless it is
         ' changed.
-        ret = ScaleX * CSng(x)
-        Return ret
+        Return ScaleX * CSng(x)
     End Function
 
     Private Function grpY(ByVal y As Double) As Single
-        Dim ret As Single
-
-        ret = ScaleY * CSng(y)
-        Return ret
+        Return ScaleY * CSng(y)
     End Function
 
     Private Sub CngPmtVal(ByVal IX As Integer, ByVal IY As Integer, ByRef V As Double, ByRef oV As Double)

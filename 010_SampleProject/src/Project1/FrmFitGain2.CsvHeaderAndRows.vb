@@ -149,8 +149,6 @@ Partial Friend Class FrmFitGain2
     ''' above the "ACCEL INDEX" label of the data rows.
     ''' </summary>
     Private Function SetAccelIndexName() As String
-        Dim ret As String
-
         Dim Buff As New System.Text.StringBuilder
         Buff.Length = 0
         Buff.Append("#")
@@ -164,8 +162,7 @@ Partial Friend Class FrmFitGain2
         Buff.Append(",")
         Buff.Append(rm.GetString("CSVFIL_CSVFIL_FitGain2_FitGainDataLastHeader"))
 
-        ret = Buff.ToString
-        Return ret
+        Return Buff.ToString
 
     End Function
     ''' <summary>
@@ -173,7 +170,6 @@ Partial Friend Class FrmFitGain2
     ''' T_FIR, Acc. Only T_FIR is rescaled. oldInput is read and never changed.
     ''' </summary>
     Private Function SetAccelIndexData(ByRef oldInput As Comp_Value) As String
-        Dim ret As String
         Dim Buff As New System.Text.StringBuilder
         Dim buf2 As String = ""
         Dim scale As Double
@@ -203,8 +199,7 @@ Partial Friend Class FrmFitGain2
         Buff.Append(oldInput.Acc)
 
 
-        ret = Buff.ToString
-        Return ret
+        Return Buff.ToString
     End Function
 
     ''' <summary>
@@ -213,8 +208,6 @@ Partial Friend Class FrmFitGain2
     ''' PARAMETER" group.
     ''' </summary>
     Private Function SetIndexAndParameterName() As String
-        Dim ret As String
-
         Dim Buff As New System.Text.StringBuilder
         Buff.Length = 0
         Buff.Append("#")
@@ -244,8 +237,7 @@ Partial Friend Class FrmFitGain2
         Buff.Append(",")
         Buff.Append(rm.GetString("FrmTrbl_FrmTrbl_Status"))
 
-        ret = Buff.ToString
-        Return ret
+        Return Buff.ToString
     End Function
 
     ''' <summary>

@@ -583,7 +583,6 @@ Partial Friend Class FrmGadj
     ''' <returns>センタリングの連番の設定項目名（連結）</returns>
     ''' <remarks></remarks>
     Private Function GetFreqAutoName() As String
-        Dim rtn As String
         Dim i As Integer
         Dim sb As New System.Text.StringBuilder
         ' Joins the DispName of every auto-set parameter with ", ". No such parameter gives an
@@ -598,8 +597,7 @@ Partial Friend Class FrmGadj
         If sb.Length > 2 Then
             sb.Remove(sb.Length - 2, 2)
         End If
-        rtn = sb.ToString
-        Return rtn
+        Return sb.ToString
     End Function
 End Class
 End Namespace

@@ -128,9 +128,7 @@ Partial Friend Class FrmGraph
         ''' いずれかの項目に差異がある場合、True
         ''' </summary>
         Function CheckDiff() As Boolean
-            Dim ret As Boolean
-            ret = Cycle Or Time Or Limit
-            Return ret
+            Return Cycle Or Time Or Limit
         End Function
 
     End Structure
