@@ -703,9 +703,9 @@ Partial Friend Class FrmFft
 
         ' Format "#" prints no leading zero, so a value of 0 shows as an empty number and 0.5 with
         ' "#.0" shows as ".5".
-        LblFrq.Text = (10 ^ GGD.XBuf(hh)).ToString("#") & CStr(" ") & rm.GetString("FrmFFT_FrmFFT_LblFrq_Unit").ToString()
-        LblGin.Text = GGD.YBuf(hh).ToString("#.0") & CStr(" ") & rm.GetString("FrmFFT_FrmFFT_LblGin_Unit").ToString()
-        LblPas.Text = PGD.YBuf(hh).ToString("#.0") & CStr(" ") & rm.GetString("FrmFFT_FrmFFT_LblPas_Unit").ToString()
+        LblFrq.Text = (10 ^ GGD.XBuf(hh)).ToString("#") & " " & rm.GetString("FrmFFT_FrmFFT_LblFrq_Unit").ToString()
+        LblGin.Text = GGD.YBuf(hh).ToString("#.0") & " " & rm.GetString("FrmFFT_FrmFFT_LblGin_Unit").ToString()
+        LblPas.Text = PGD.YBuf(hh).ToString("#.0") & " " & rm.GetString("FrmFFT_FrmFFT_LblPas_Unit").ToString()
     End Sub
 
     Private Sub HScrCsr_Change(ByVal newScrollValue As Integer)

@@ -583,7 +583,7 @@ Friend Class FrmMoni
                     Exit For
                 End If
             Next
-            LblAlmMsgNow.ForeColor = Color.FromArgb(CType(192, Integer), CType(0, Integer), CType(0, Integer))
+            LblAlmMsgNow.ForeColor = Color.FromArgb(192, 0, 0)
         Else
             LblAlmMsgNow.Text = rm.GetString("FrmAlm_FrmAlm_PicAlmMsgNow_NormalAction").ToString
             LblAlmMsgNow.ForeColor = SystemColors.WindowText

@@ -720,7 +720,7 @@ Partial Friend Class FrmMonitor
                     m_ReturnFlg = 0
                 Case "TcmdInfo"
                     Dim strFName As String
-                    Dim insdir As String = CStr("ini\def\")
+                    Dim insdir As String = "ini\def\"
                     ' The help file name is looked up under ini\def\ and resolved to a full path
                     ' before opening.
                     strFName = insdir + GLB_GetInfoFilePath(InfoFile.Monitor, True)
