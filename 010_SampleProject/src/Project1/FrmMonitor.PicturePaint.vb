@@ -192,7 +192,7 @@ Partial Friend Class FrmMonitor
                     Select Case j
                         Case 0
                             Do While m_GroupFlg01 = True
-                                If (CBool(m_GroupFlg01) = True) Then
+                                If (m_GroupFlg01 = True) Then
                                     '最後の一つ手前の場合は2つ取り出す
                                     If (j2 + m_WidthBasePoint) \ m_WidthBasePoint > m_Data1Count Then
                                         m_SetData1(k11).Count = 2
@@ -205,7 +205,7 @@ Partial Friend Class FrmMonitor
                             Loop
                         Case 1
                             Do While m_GroupFlg02 = True
-                                If (CBool(m_GroupFlg02) = True) Then
+                                If (m_GroupFlg02 = True) Then
                                     '最後の一つ手前の場合は2つ取り出す
                                     If (j2 + m_WidthBasePoint) \ m_WidthBasePoint > m_Data2Count Then
                                         m_SetData2(k11).Count = 2
@@ -218,7 +218,7 @@ Partial Friend Class FrmMonitor
                             Loop
                         Case 2
                             Do While m_GroupFlg03 = True
-                                If (CBool(m_GroupFlg03) = True) Then
+                                If (m_GroupFlg03 = True) Then
                                     '最後の一つ手前の場合は2つ取り出す
                                     If (j2 + m_WidthBasePoint) \ m_WidthBasePoint > m_Data3Count Then
                                         m_SetData3(k11).Count = 2
