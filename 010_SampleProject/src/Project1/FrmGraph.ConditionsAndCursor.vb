@@ -341,8 +341,8 @@ Partial Friend Class FrmGraph
     End Sub
 
     Public Sub SanSyouTenSou_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SanSyouTenSou.Click
-        Dim bol1 As Boolean
-        Dim bol2 As Boolean
+        Dim isValid As Boolean
+        Dim hasValidData As Boolean
         Dim itm As Short
         Dim cnt As Short
         Dim i As Short
@@ -353,16 +353,16 @@ Partial Friend Class FrmGraph
             Exit Sub
         End If
 
-        bol2 = False
+        hasValidData = False
 
         For cnt = LBound(WGD.WGDAT) To UBound(WGD.WGDAT)
             If WGD.WGDAT(cnt).DataValid = True Then
-                bol2 = True
+                hasValidData = True
                 Exit For
             End If
         Next cnt
 
-        If bol2 = True Then
+        If hasValidData = True Then
             Call SaveRange()
             '参照波形への移動
             '参照波形空きを検索
@@ -399,11 +399,11 @@ Partial Friend Class FrmGraph
                 If (cnt < WGD.GLB_WaveMCRef(WGD.GLB_WaveMCRef_LastUseIndex).SokuteiNum) Then
                     WGD.GLB_WaveMCRef(WGD.GLB_WaveMCRef_LastUseIndex).MesReq(cnt) = True
                     WGD.GLB_WaveMCRef(WGD.GLB_WaveMCRef_LastUseIndex).MesNo(cnt) = WGD.GLB_WaveMC.MesNo(cnt)
-                    bol1 = True
+                    isValid = True
 
                     For itm = LBound(Glb0.GLB_GrpMsrItm) To UBound(Glb0.GLB_GrpMsrItm)
                         If (Glb0.GLB_GrpMsrItm(itm).ShingouNo = WGD.GLB_WaveMCRef(WGD.GLB_WaveMCRef_LastUseIndex).MesNo(cnt)) Then
-                            Call RefDataIsValid(WGD.GLB_WaveMCRef_LastUseIndex, cnt, itm, bol1)
+                            Call RefDataIsValid(WGD.GLB_WaveMCRef_LastUseIndex, cnt, itm, isValid)
                             WGD.WGDATRef(WGD.GLB_WaveMCRef_LastUseIndex, cnt).ChkDsp = 0
                             Exit For
                         End If
