@@ -727,7 +727,6 @@ Err_tom:
     '   Note:       
     '   Buffer:   
     '   History:    2009/03/01  インターフェイス仕様書V1.06作成に際し、変更履歴を作成しました
-    '   Delete No.038
     '************************************************************
     Private Sub GetSTEPCOMMENT(ByRef sr() As String, ByRef i As Short, Optional ByRef Write As Boolean = True)
 
@@ -745,7 +744,6 @@ Err_tom:
     '   Note:       
     '   Buffer:   
     '   History:    2009/03/01  インターフェイス仕様書V1.06作成に際し、変更履歴を作成しました
-    '   Delete No.038
     '************************************************************
     Private Sub GetOBJCOMMENT(ByRef sr() As String, ByRef i As Short, Optional ByRef Write As Boolean = True, Optional ByVal CommentFlg As Short = 4)
 

@@ -569,7 +569,7 @@ Partial Module CsvFil
                         Next i
                         Glb0.GLB_FitGain2Step5OptionCount += 1
                     Case "FitGainUpdateParameter"
-                        Dim FgSvcValue As New Glb0.GainTuningParameter '20220330 #273
+                        Dim FgSvcValue As New Glb0.GainTuningParameter
                         FgSvcValue.Initialize()
                         For i = 0 To cntlen
                             Select Case i
@@ -690,7 +690,7 @@ Partial Module CsvFil
                             End Select
                         Next i
                         Glb0.GLB_FitGain2StartStepNameCount += 1
-                    Case "FitGainStart" '20230120 #395
+                    Case "FitGainStart"
                         If IsNumeric(GetItem(0)) = True Then '番号が数字だったら新規
                             ReDim Preserve Glb0.GLB_FitGainStart(Glb0.GLB_FitGainStartCount)
                             Glb0.GLB_FitGainStart(Glb0.GLB_FitGainStartCount).Initialize()
@@ -729,7 +729,7 @@ Partial Module CsvFil
                                 End If
                             End If
                         End If
-                    Case "FitGainStartPara" '20220325 #273
+                    Case "FitGainStartPara"
                         ' Every row fills the same shared record, so each one overwrites the
                         ' previous values. resetf is only ever set to True here.
                         For i = 0 To cntlen

@@ -334,7 +334,7 @@ Partial Module CsvFil
         If Write Then
             s = CSVFIL_GetDiscernment(sr, strBlockVersionFile)
             FrmLog.log(rm.GetString("CSVFIL_CSVFIL_GetDataDiscernment_Groupe").ToString & s, 1)
-        Else    '2015/07/15 Ver1.5.7.2 - 4.6 v4.9.3.0 不具合票No.164 マージ
+        Else
             s = CSVFIL_GetDiscernment(sr, strBlockVersionFile)
             FrmLog.log(rm.GetString("CSVFIL_CSVFIL_GetDataDiscernment_Groupe").ToString & s, 1)
         End If

@@ -92,7 +92,7 @@ Friend Class FrmAadj
         Dim MdlFullPath As String
         Dim ResFullPath As String
 
-        'Quick Help path  #990
+        'Quick Help path
         ResFullPath = "help\" & rm.GetString("defFileLanguage").ToString & "AnalogInputAdj.pdf"
         MdlFullPath = UTY_AppFullPath(ResFullPath)
         If System.IO.File.Exists(MdlFullPath) Then              'PDFヘルプファイル指定時
@@ -759,11 +759,11 @@ Friend Class FrmAadj
         Dim attr As Short
         Result = MSD_SendAIAutoAdjustment(axino, Ya, attr)
         If Result Then
-            If (attr And 1) <> 0 Then      ' KARIBUN Protection Phase4 #4
+            If (attr And 1) <> 0 Then      ' KARIBUN Protection Phase4
                 MsgBox(rm.GetString("FrmAadj_Auto_OtherUsedError").ToString, , rm.GetString("FrmAadj_AutoError").ToString)
                 Exit Sub
             Else
-                Timer1.Enabled = True     'Cpu Reset's Time Consuming Response#4
+                Timer1.Enabled = True     'Cpu Reset's Time Consuming Response
             End If
         End If
 
@@ -890,14 +890,14 @@ Friend Class FrmAadj
                         CngPmtVal = Change_Parameter.Success
                     Else
                         Call working(rm.GetString("FrmPara_FrmPara_CngPmtVal_Fail").ToString, False)
-                        MsgBox(rm.GetString("WritingEEPROM_ErrorMsg")) '//TB-0008 Writing again #45
+                        MsgBox(rm.GetString("WritingEEPROM_ErrorMsg")) '//Writing again
                         CngPmtVal = Change_Parameter.Failure
                     End If
                 Else
                     ' On a failed send the parameter is read back from the drive and the result
                     ' stays None, so Send carries on with the next row.
                     MSDA_RecvOnePara(assortment, paraNo)
-                    MsgBox(rm.GetString("FrmPara_FrmPara_MnuUsrPrmSouShin_Click_16BitFailed")) '//TB-0009 Minimal error for setting range# 7
+                    MsgBox(rm.GetString("FrmPara_FrmPara_MnuUsrPrmSouShin_Click_16BitFailed")) '//Minimal error for setting range
                     Call working(rm.GetString("FrmPara_FrmPara_CngPmtVal_Fail").ToString, False)
                 End If
             End If
@@ -926,7 +926,7 @@ Friend Class FrmAadj
         Dim ax As Integer
         Dim Ya As Integer = dvgDataIndex
         Dim ch_prm As Change_Parameter
-        Dim Temp As Integer                             'V4.50.p Code Fix #1
+        Dim Temp As Integer
         Dim c1 As Object
         Dim c2 As Object
         Dim c3 As Object
@@ -944,7 +944,6 @@ Friend Class FrmAadj
 
                 If ch_prm = Change_Parameter.Failure Then Exit Sub
             Else
-                'V4.50.p Code Fix #1/ To_Temp
                 Temp = Get_GLB_user_dataFromCmbItem(dvgData.Rows(ax).Cells("dvgCAssortment_" & Ya).Value, dvgData.Rows(ax).Cells("dvgCNo_" & Ya).Value, dvgData.Rows(ax).Cells("dvgCValue_" & Ya).Value)
                 c1 = dvgData.Rows(ax).Cells("dvgCAssortment_" & Ya).Value
                 c2 = dvgData.Rows(ax).Cells("dvgCNo_" & Ya).Value
@@ -973,7 +972,7 @@ Friend Class FrmAadj
         If PMT_ChkAtr(assortment, no, 384) = False AndAlso _
             PMT_ChkAtr(assortment, no, 8) = False Then
             If MSDA_EepromOne(assortment, no) = False Then
-                MsgBox(rm.GetString("WritingEEPROM_ErrorMsg"))  '//TB-0008 Writing again #45
+                MsgBox(rm.GetString("WritingEEPROM_ErrorMsg"))  '//Writing again
                 CngPmtValEep = Change_Parameter.Failure
             Else
                 GLB_PrevUserData(GLB_axis_no, assortment, no) = CInt(GLB_user_data(assortment, no))
@@ -1162,7 +1161,7 @@ Friend Class FrmAadj
             Case System.Windows.Forms.Keys.Tab
                 ' Tab handling works from the first selected row, with Shift+Tab going back and
                 ' Tab going forward.
-                For ax = 0 To dvgData.RowCount - 1 '//Fix Mantis #04382
+                For ax = 0 To dvgData.RowCount - 1
                     If dvgData.Rows(ax).Selected Then
                         If e.Shift Then 'Unable to go to the previous Tab card with Key operation only
                             ' Shift+Tab on the first row leaves the grid. On other rows it selects
@@ -1361,7 +1360,7 @@ Friend Class FrmAadj
         If Panaterm.IsCloseGoing(Timer1) = False Then
             If ErrorClose = False Then
 
-                'Cpu Reset's Time Consuming Response#4
+                'Cpu Reset's Time Consuming Response
                 If COM_IsLock() Then
                     Timer1.Interval = 3000
                     Timer1.Enabled = True

@@ -149,7 +149,7 @@ Partial Public Class FrmAssign
     Private Const m_ExpCode As String = "DO"
 
     'ピンチェックエラー文字列格納用
-    Private m_InvalidatyCode As String  '2017/10/03 SQAA-006 無効
+    Private m_InvalidatyCode As String  '無効
     Private m_NotDefined As String      '2018/01/30 RMH 対応
 
     'ファイル用
@@ -247,7 +247,7 @@ Partial Public Class FrmAssign
         StopFlg = True
 
         Me.tbInfo.Image = Me.ImageList1.Images.Item(2)
-        '2017/10/03 SQAA-006 無効
+        '無効
         m_InvalidatyCode = rm.GetString("FrmAssign_FrmAssign_m_InvalidatyCode").ToString
         '2018/01/30 RMH 対応 Start
         m_NotDefined = rm.GetString("FrmMonitor_FrmMonitor_NotDefined").ToString
@@ -808,7 +808,7 @@ Partial Public Class FrmAssign
             ' after showing its own message box, and that returns this handler early.
             fInputCheck = InputErrorCheck()
             If fInputCheck = False Then Exit Sub
-            fInputCheck = OutputErrorCheck() '2017/10/03 SQAA-006 再作成
+            fInputCheck = OutputErrorCheck() '再作成
             If fInputCheck = False Then Exit Sub
 
             ' The settings file is written before the drive or parameter file is touched. A failed
@@ -988,7 +988,7 @@ Partial Public Class FrmAssign
                     DuplicateErrMsgBox(NameReason, , NamePinNo)
                     Exit Function
                 End If
-                '2017/10/03 SQAA-006 無効
+                '無効
                 If CommunicationKind(class_cnt) <> m_InvalidatyCode Then
                     '----- 重複チェック -----
                     wkPinNo = AlreadySet.FindIndex(class_cnt, CommunicationKind(class_cnt))
@@ -1183,7 +1183,7 @@ Partial Public Class FrmAssign
             End If
             '----- 位置付、速度、トルクの設定の違いチェック -----
             For class_cnt = 0 To 2
-                '2017/10/03 SQAA-006 無効
+                '無効
                 If CommunicationKind(class_cnt) <> m_InvalidatyCode Then
                     ' Passing -1 as the column makes this lookup separate from the per-column
                     ' duplicate check above. A hit fails with the message for a sign used with
