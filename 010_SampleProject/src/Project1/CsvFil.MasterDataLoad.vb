@@ -143,7 +143,7 @@ Partial Module CsvFil
                                         Glb0.GLB_ParaMenu(sm1, sm2).min_data < -32768)) AndAlso _
                                        ((Glb0.GLB_ParaMenu(sm1, sm2).Attrib And &H8000S) = 0) Then
 
-                                        Glb0.GLB_ParaMenu(sm1, sm2).Attrib = CShort(Glb0.GLB_ParaMenu(sm1, sm2).Attrib Or &H8000S) 'データは32bitだがCSVは16bit
+                                        Glb0.GLB_ParaMenu(sm1, sm2).Attrib = Glb0.GLB_ParaMenu(sm1, sm2).Attrib Or &H8000S 'データは32bitだがCSVは16bit
                                     End If
                                 End If
                             Else

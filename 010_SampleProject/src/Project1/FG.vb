@@ -484,7 +484,7 @@ Namespace Project1
                     ElseIf GLB_FitGainParameter(num).Kind = "PS" Then
                         c_val = Me.atpara_position
                     ElseIf IsNumeric(GLB_FitGainParameter(num).def) Then
-                        c_val = CInt(GLB_FitGainParameter(num).def)
+                        c_val = GLB_FitGainParameter(num).def
                     Else
                         c_val = 0
                     End If

@@ -323,7 +323,7 @@ Public Class FitGainChk2
                 AutoParam.MeasureMode = Glb0.E_MeasureMode.Initialization
                 ' Only a nonzero result refreshes the stored data and resets the notch baseline.
                 ' The state returns to INIT either way.
-                If MSDA_cmd.MSDA_AutoTuning(AutoParam, CType(fg_paras.ToArray, Glb0.Para())) <> 0 Then
+                If MSDA_cmd.MSDA_AutoTuning(AutoParam, fg_paras.ToArray) <> 0 Then
                     Call SetOldData() ' データ更新
                     ' A one-element array differs in length from the notch data unless that also
                     ' has one element. The first Check_Notch after re-init then takes a new
@@ -379,8 +379,8 @@ Public Class FitGainChk2
                     ' as two are pending. Any leftover goes out in the final flush below.
                     If paralist.Count >= 2 Then
                         '一旦クリアする
-                        If MSDA_cmd.MSDA_SendUserPara(CType(paralist.ToArray, Glb0.Para())) Then
-                            If Not MSDA_cmd.MSDA_RecvUserPara(CType(paralist.ToArray, Glb0.Para()), True) Then GoTo end_proc
+                        If MSDA_cmd.MSDA_SendUserPara(paralist.ToArray) Then
+                            If Not MSDA_cmd.MSDA_RecvUserPara(paralist.ToArray, True) Then GoTo end_proc
                             For index2 = 0 To paralist.Count - 1
                                 If GLB_user_data(CInt(paralist(index2).assortment), CInt(paralist(index2).no)) <> oldlist(index2) Then GoTo end_proc
                             Next
@@ -407,8 +407,8 @@ Public Class FitGainChk2
                     ' by one. Entries must be sorted by ascending order for each order group to go
                     ' out together. An order-0 entry also forces a flush, even of an empty list.
                     If index <> GLB_FitGain2Parameter(paraindex).order Then
-                        If MSDA_cmd.MSDA_SendUserPara(CType(paralist.ToArray, Glb0.Para())) Then
-                            If Not MSDA_cmd.MSDA_RecvUserPara(CType(paralist.ToArray, Glb0.Para()), True) Then GoTo end_proc
+                        If MSDA_cmd.MSDA_SendUserPara(paralist.ToArray) Then
+                            If Not MSDA_cmd.MSDA_RecvUserPara(paralist.ToArray, True) Then GoTo end_proc
                             For index2 = 0 To paralist.Count - 1
                                 If GLB_user_data(CInt(paralist(index2).assortment), CInt(paralist(index2).no)) <> oldlist(index2) Then GoTo end_proc
                             Next
@@ -452,8 +452,8 @@ Public Class FitGainChk2
                 End If
             Next
             If paralist.Count > 0 Then
-                If MSDA_cmd.MSDA_SendUserPara(CType(paralist.ToArray, Glb0.Para())) Then
-                    If Not MSDA_cmd.MSDA_RecvUserPara(CType(paralist.ToArray, Glb0.Para()), True) Then GoTo end_proc
+                If MSDA_cmd.MSDA_SendUserPara(paralist.ToArray) Then
+                    If Not MSDA_cmd.MSDA_RecvUserPara(paralist.ToArray, True) Then GoTo end_proc
                     For index2 = 0 To paralist.Count - 1
                         If GLB_user_data(CInt(paralist(index2).assortment), CInt(paralist(index2).no)) <> oldlist(index2) Then GoTo end_proc
                     Next
@@ -628,7 +628,7 @@ end_proc:
     End Function
     Private Function down_check() As Boolean
         down_check = False
-        Dim rs As Integer = CInt(para_data("RS"))
+        Dim rs As Integer = para_data("RS")
         ' The drive lowered rigidity below the requested value. The lowered value is kept in
         ' at_rigidity_last and shown in box3.
         If rs >= 0 AndAlso rs < atpara_rigidity Then
@@ -660,7 +660,7 @@ end_proc:
         If paralist.Count > 0 Then
             ' The receive result is not checked, so the list always has GLB_FG_UpdateParaCount
             ' entries taken from GLB_user_data as it stands.
-            Call MSDA_cmd.MSDA_RecvUserPara(CType(paralist.ToArray, Glb0.Para()), True)
+            Call MSDA_cmd.MSDA_RecvUserPara(paralist.ToArray, True)
             paralist.Clear()
         End If
 
@@ -689,7 +689,7 @@ end_proc:
         Next
         AutoParam.MeasureMode = 0
         ' Succeeds only when the call returns -1, as in InitPara.
-        If 0 = (Not MSDA_cmd.MSDA_AutoTuning(AutoParam, CType(fg_paras.ToArray, Glb0.Para()))) Then
+        If 0 = (Not MSDA_cmd.MSDA_AutoTuning(AutoParam, fg_paras.ToArray)) Then
             Holding = True
         End If
     End Function

@@ -547,7 +547,7 @@ Friend Class FrmAlm
 
         ' While the port is locked nothing is read and the result is False. Timer1_Tick checks the
         ' lock itself first, so this is not reported as a communication failure.
-        If Not CBool(COM_IsLock()) Then
+        If Not COM_IsLock() Then
             '****アラーム情報の読み込み
             '初期エラーのモードによって読み込み方が代わる
             Dim flagAlarmErrChangeStatus As Boolean
@@ -655,7 +655,7 @@ Friend Class FrmAlm
             System.Windows.Forms.Application.DoEvents()
             If Panaterm.IsCloseGoing(Timer1) OrElse ErrorClose Then Exit Sub
 
-            If CBool(COM_IsLock()) Then
+            If COM_IsLock() Then
                 ' A locked port is retried after 500 ms without being treated as an error.
                 Timer1.Interval = 500
                 Timer1.Enabled = True

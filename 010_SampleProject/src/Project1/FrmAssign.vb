@@ -530,7 +530,7 @@ Partial Public Class FrmAssign
                     If Not GLB_PinAssign(i).ParamAssortment = -1 And Not GLB_PinAssign(i).ParamNo = -1 Then
                         n = GLB_PinAssign(i).ParamAssortment
                         s = GLB_PinAssign(i).ParamNo
-                        t = CInt(GLB_PinAssign(i).Value)
+                        t = GLB_PinAssign(i).Value
                         ' This local copy is what the parameter-file save and the EEPROM write
                         ' start from. It is written before any send is attempted.
                         GLB_user_data(n, s) = t

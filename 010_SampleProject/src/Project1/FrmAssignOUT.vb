@@ -718,7 +718,7 @@ Partial Public Class FrmAssignOUT
                         ' Splits the width left after a 24-pixel allowance into thirds, with 120
                         ' as the floor. For example, a width of 420 gives 132 per column, and a
                         ' width of 300 gives 92, which is raised to 120.
-                        .Width = CInt((Me.dvgInpData.Width - 24) \ 3)
+                        .Width = (Me.dvgInpData.Width - 24) \ 3
                         If .Width < dvgInpData_Min.dvgCIPosition Then
                             .Width = dvgInpData_Min.dvgCIPosition
                         End If
@@ -730,7 +730,7 @@ Partial Public Class FrmAssignOUT
                     With dvgCISpeed
                         .HeaderText = Glb0.GLB_PinInfomation.SpeedTitle
                         .MinimumWidth = dvgInpData_Min.min
-                        .Width = CInt((Me.dvgInpData.Width - 24) \ 3)
+                        .Width = (Me.dvgInpData.Width - 24) \ 3
                         If .Width < dvgInpData_Min.dvgCISeed Then
                             .Width = dvgInpData_Min.dvgCISeed
                         End If
@@ -742,7 +742,7 @@ Partial Public Class FrmAssignOUT
                     With dvgCIToruku
                         .HeaderText = Glb0.GLB_PinInfomation.TorukuTitle
                         .MinimumWidth = dvgInpData_Min.min
-                        .Width = CInt((Me.dvgInpData.Width - 24) \ 3)
+                        .Width = (Me.dvgInpData.Width - 24) \ 3
                         If .Width < dvgInpData_Min.dvgCIToruku Then
                             .Width = dvgInpData_Min.dvgCIToruku
                         End If

@@ -151,7 +151,7 @@ Partial Friend Class FrmBlkLoad
 		' or the load fails, so the loaded file only sets them when offline.
 		TmpVer = CType(GLB_CpuVer.Clone, VerType())
 		TmpVerExt = CType(GLB_CpuVerExt.Clone, VerTypeExt())
-		TmpMotModel = CType(GLB_MotModel.Clone, MotType)
+		TmpMotModel = GLB_MotModel.Clone
 		If OptDrv_Enabled Then
 			If msd_cmd.MSD_RecvGPParaBE() = False Then       ' ドライバから読み込み
 				Exit Function
@@ -193,7 +193,7 @@ Partial Friend Class FrmBlkLoad
 
 		TmpVer = CType(GLB_CpuVer.Clone, VerType())
 		TmpVerExt = CType(GLB_CpuVerExt.Clone, VerTypeExt())
-		TmpMotModel = CType(GLB_MotModel.Clone, MotType)
+		TmpMotModel = GLB_MotModel.Clone
 		Try
 			Dim FilTmp As String = ""
 			' This is reset before the file dialog. If communication resumes while the dialog is

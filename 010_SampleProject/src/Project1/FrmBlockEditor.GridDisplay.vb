@@ -572,7 +572,7 @@ Partial Friend Class FrmBlockEditor
                     bitsize = CLng(2 ^ .bitsize - 1)
                     sign_bitlimit = CLng(2 ^ (.bitsize - 1))
                     '‚±‚±‚»
-                    If (CLng(min) < 0) Then
+                    If (min < 0) Then
                         If (shiftsize > BIT_MAX) Then
                             ' Past BIT_MAX bits, the field position is counted again from the top
                             ' of Value_D.

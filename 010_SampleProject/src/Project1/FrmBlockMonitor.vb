@@ -856,7 +856,7 @@ Exit_Try:
             ' tick does not talk to the drive while the form or the port is shutting down.
             System.Windows.Forms.Application.DoEvents()
             '　終了処理中の場合は更新を停止する
-            If (Panaterm.IsCloseGoing(TimGetDate) = True) OrElse (ErrorClose = True) OrElse (CBool(com.COM_IsLock()) = True) Then
+            If (Panaterm.IsCloseGoing(TimGetDate) = True) OrElse (ErrorClose = True) OrElse (com.COM_IsLock() = True) Then
                 ' Leaving here keeps the timer off. Polling does not resume on its own after a
                 ' close, an error close or a port lock.
                 Exit Sub
@@ -1886,7 +1886,7 @@ Exit_Try:
                         With dvgInpDataLI
                             dvgInpDataLI.Enabled = True
                             If InxPin(1) > RowHeight_LI Or InxPin(1) < RowHeight_LI Then
-                                dvgInpDataLI.RowCount = CInt(InxPin(1))
+                                dvgInpDataLI.RowCount = InxPin(1)
                             End If
                             dvgInpDataLI.ColumnHeadersHeight = m_RowsHeight
                             dvgInpDataLI.ColumnHeadersDefaultCellStyle = m_ColumnHeadersStyle
@@ -1915,10 +1915,10 @@ Exit_Try:
                             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                             If .Visible = True Then Width += .Width
                         End With
-                        dvgInpDataLI.Width = CInt(Width) + 22
+                        dvgInpDataLI.Width = Width + 22
                     Else
                         If ((InxPin(1) > RowHeight_LI) OrElse (InxPin(1) < RowHeight_LI)) Then
-                            dvgInpDataLI.RowCount = CInt(InxPin(1))
+                            dvgInpDataLI.RowCount = InxPin(1)
                         End If
                     End If
 
@@ -2258,7 +2258,7 @@ Exit_Try:
                         With Me.dvgExpDataLO
                             Me.dvgExpDataLO.Enabled = True
                             If (InxPin(1) > RowHeight_LO) OrElse (InxPin(1) < RowHeight_LO) Then
-                                Me.dvgExpDataLO.RowCount = CInt(InxPin(1))
+                                Me.dvgExpDataLO.RowCount = InxPin(1)
                             End If
                             Me.dvgExpDataLO.ColumnHeadersHeight = m_RowsHeight
                             Me.dvgExpDataLO.ColumnHeadersDefaultCellStyle = Me.m_ColumnHeadersStyle
@@ -2287,10 +2287,10 @@ Exit_Try:
                             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                             If .Visible = True Then Width += .Width
                         End With
-                        Me.dvgExpDataLO.Width = CInt(Width) + 22
+                        Me.dvgExpDataLO.Width = Width + 22
                     Else
                         If (InxPin(1) > RowHeight_LO) OrElse (InxPin(1) < RowHeight_LO) Then
-                            Me.dvgExpDataLO.RowCount = CInt(InxPin(1))
+                            Me.dvgExpDataLO.RowCount = InxPin(1)
                         End If
                     End If
 

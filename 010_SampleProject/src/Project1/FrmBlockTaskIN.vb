@@ -248,8 +248,8 @@ Public Class FrmBlockTaskIN
                         wmax = GLB_TaskOpeCommand(j).max
                         If wmin < Int32.MinValue Then wmin = Int32.MinValue
                         If wmax > Int32.MaxValue Then wmin = Int32.MaxValue
-                        nud.Minimum = CInt(wmin)
-                        nud.Maximum = CInt(wmax)
+                        nud.Minimum = wmin
+                        nud.Maximum = wmax
 
                         rw.Cells(ColItemP.TaskNo) = nud
                         If rw.Cells.Count > rw.DataGridView.ColumnCount Then rw.Cells.RemoveAt(ColItemP.TaskNo + 1) ' Mono inserts the cell rather than replacing it
