@@ -17,7 +17,7 @@ Partial Module DefFil
 
         ' This is set before the name is checked, so it is 2 even when the name is empty or
         ' rejected.
-        PVT_WavVersion = 2
+        PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer2
 
         FIL_LoadWaveCondComment = False
 
@@ -58,7 +58,7 @@ Partial Module DefFil
 
         Dim ReData As Boolean
 
-        PVT_WavVersion = 2
+        PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer2
 
         FIL_LoadWaveDataComment = False
 
@@ -90,7 +90,7 @@ Partial Module DefFil
 
         Dim ReData As Boolean
 
-        PVT_WavVersion = 2
+        PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer2
 
         FIL_LoadWaveDataParaComment = False
 

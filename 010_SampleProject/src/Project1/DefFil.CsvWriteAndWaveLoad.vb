@@ -353,7 +353,7 @@ Partial Module DefFil
         FIL_LoadWaveCond = False
 
         ' Reset before each load so a value left by an earlier file does not carry over.
-        PVT_WavVersion = 2
+        PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer2
 
         ' An empty name returns False before any state is touched.
         If FName = "" Then Exit Function
@@ -442,7 +442,7 @@ Partial Module DefFil
 
         FIL_LoadWaveData = False
 
-        PVT_WavVersion = 2
+        PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer2
 
 
         ' An empty name skips everything, and rslt keeps its default False, so False is returned.
@@ -533,7 +533,7 @@ Partial Module DefFil
 
         FIL_LoadWaveDataPara = False
 
-        PVT_WavVersion = 2
+        PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer2
 
         If FName = "" Then Exit Function
 

@@ -367,7 +367,7 @@ Partial Module DefFil
         On Error Resume Next
 
         ' The wave format version is set before any section is written.
-        PVT_WavVersion = 5
+        PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer5
 
         FIL_SaveWaveData = False
 
@@ -441,7 +441,7 @@ Partial Module DefFil
 
         On Error Resume Next
 
-        PVT_WavVersion = 5
+        PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer5
 
         FIL_SaveWaveDataPara = False
 

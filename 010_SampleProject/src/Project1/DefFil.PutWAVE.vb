@@ -13,10 +13,10 @@ Partial Module DefFil
 		' Versions 5 and 2 return after their own writer so this layout is never added after
 		' theirs. Any other value, including 0 before it is set, falls through to the six-channel
 		' layout below.
-		If PVT_WavVersion = 5 Then
+		If PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer5 Then
 			PutWAVEGRAPHCONDITIONVER5(sw, i)
 			Return
-		ElseIf PVT_WavVersion = 2 Then
+		ElseIf PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer2 Then
 			PutWAVEGRAPHCONDITIONVER2(sw, i)
 			Return
 		End If

@@ -99,7 +99,7 @@ Partial Module DefFil
     End Sub
 
     Private Sub PutWAVEGRAPHDATA(ByRef sw As StreamWriterEx, ByRef i As Short)
-        If PVT_WavVersion = 5 Then
+        If PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer5 Then
             PutWAVEGRAPHDATAVER5(sw, i)
             Return
         End If

@@ -19,7 +19,7 @@ Partial Module DefFil
         Dim sw As StreamWriterEx
         Const PVarMax As Short = 15
 
-        PVT_WavVersion = 5
+        PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer5
 
         FIL_SaveWaveCond = False
         ' An empty name returns False without creating a file or touching the status bar.
@@ -56,7 +56,7 @@ Partial Module DefFil
     'Waveform check information save (version 5)
     Function FIL_SaveWaveCondUser(ByRef FName As String, ByRef DispName As String, ByRef EncordChange As Boolean) As Boolean
 
-        PVT_WavVersion = 5
+        PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer5
 
         On Error Resume Next
 

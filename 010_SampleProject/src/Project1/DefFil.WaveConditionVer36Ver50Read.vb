@@ -262,13 +262,13 @@ Partial Module DefFil
         ' Version 4 files use the Ver3.6 reader. Version 2 picks its target from
         ' GLB_DEFFIL_WavRefLoading.
         Select Case PVT_WavVersion
-            Case 5
+            Case EnumWaveFileVersion.GCTONE_DatVer5
                 GetWAVEGRAPHCONDITION_VER50(sr, i, Write)
-            Case 4
+            Case EnumWaveFileVersion.GCTONE_DatVer4
                 GetWAVEGRAPHCONDITION_VER36(sr, i, Write)
-            Case 3
+            Case EnumWaveFileVersion.GCTONE_DatVer3
                 GetWAVEGRAPHCONDITION_VER3(sr, i, Write)
-            Case 2
+            Case EnumWaveFileVersion.GCTONE_DatVer2
                 If GLB_DEFFIL_WavRefLoading = True Then
                     GetWAVEGRAPHCONDITION_VER2_ToRef(sr, i, Write)
                 Else

@@ -170,7 +170,7 @@ Partial Module DefFil
     Private Sub PutWAVEGRAPHSTATUS(ByRef sw As StreamWriterEx, ByRef i As Short)
         ' Version 5 uses the detailed layout, and any other value writes the older fixed layout
         ' below.
-        If PVT_WavVersion = 5 Then
+        If PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer5 Then
             PutWAVEGRAPHSTATUSVER5(sw, i)
         Else
             PutValLine(sw, WGD.GLB_WaveMC.sample_unit, GLB15.rm.GetString("DEFFIL_DEFFIL_PutWAVEGRAPHCONDITIONVER2_UnitSampling").ToString) 'unit is us

@@ -24,7 +24,7 @@ Partial Module DefFil
 
         ' Version 5 files have their own layout. Any other version number is read with the older
         ' twelve-value layout below.
-        If PVT_WavVersion = 5 Then
+        If PVT_WavVersion = EnumWaveFileVersion.GCTONE_DatVer5 Then
             GetWAVEGRAPHSTATUS_VER50(sr, i, Write)
             Exit Sub
         End If
