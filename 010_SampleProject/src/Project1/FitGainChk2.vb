@@ -687,7 +687,7 @@ end_proc:
             If GLB_FitGain2Parameter(index).recv AndAlso fg_paras.Count < 8 Then fg_paras.Add(para)
 
         Next
-        AutoParam.MeasureMode = 0
+        AutoParam.MeasureMode = Glb0.E_MeasureMode.Initialization
         ' Succeeds only when the call returns -1, as in InitPara.
         If 0 = (Not MSDA_cmd.MSDA_AutoTuning(AutoParam, fg_paras.ToArray)) Then
             Holding = True

@@ -1194,7 +1194,7 @@ Exit_Try:
                                 ' The grid width is the sum of the visible column widths plus 22
                                 ' for the vertical scroll bar. With all four columns visible that
                                 ' is 90 + 35 + 170 + 70 + 22 = 387.
-                                dvgInpDataDI.Width = Width + 22
+                                dvgInpDataDI.Width = Width + m_ScrollWidth
                             Else
 
                                 If Me.GridDataDI.Length > RowHeight_DI Or Me.GridDataDI.Length < RowHeight_DI Then
@@ -1562,7 +1562,7 @@ Exit_Try:
                                     .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                                     If .Visible = True Then Width += .Width
                                 End With
-                                Me.dvgExpDataDO.Width = Width + 22
+                                Me.dvgExpDataDO.Width = Width + m_ScrollWidth
                             Else
                                 If Me.GridDataDO.Length > RowHeight_DO Or Me.GridDataDO.Length < RowHeight_DO Then
                                     Me.dvgExpDataDO.RowCount = Me.GridDataDO.Length
@@ -1915,7 +1915,7 @@ Exit_Try:
                             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                             If .Visible = True Then Width += .Width
                         End With
-                        dvgInpDataLI.Width = Width + 22
+                        dvgInpDataLI.Width = Width + m_ScrollWidth
                     Else
                         If ((InxPin(1) > RowHeight_LI) OrElse (InxPin(1) < RowHeight_LI)) Then
                             dvgInpDataLI.RowCount = InxPin(1)
@@ -2287,7 +2287,7 @@ Exit_Try:
                             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                             If .Visible = True Then Width += .Width
                         End With
-                        Me.dvgExpDataLO.Width = Width + 22
+                        Me.dvgExpDataLO.Width = Width + m_ScrollWidth
                     Else
                         If (InxPin(1) > RowHeight_LO) OrElse (InxPin(1) < RowHeight_LO) Then
                             Me.dvgExpDataLO.RowCount = InxPin(1)
