@@ -468,8 +468,8 @@ Err_tom:
             Else
                 Dim mainidxi As Integer
                 Dim subidxi As Integer
-                Dim tmp1 As Integer = HexStrToInt(Sr.MainIndex)
-                Dim tmp2 As Integer = HexStrToInt(Sr.SubIndex)
+                Dim rowMainIndex As Integer = HexStrToInt(Sr.MainIndex)
+                Dim rowSubIndex As Integer = HexStrToInt(Sr.SubIndex)
 
                 ' Forward scan. When an entry with a larger index is reached, the cursor steps
                 ' back one so the next row starts from the same entry; the current row is then
@@ -479,8 +479,8 @@ Err_tom:
 
                     mainidxi = HexStrToInt(Glb0.GLB_GP_Para(ovj_val).MainIndex)
                     subidxi = HexStrToInt(Glb0.GLB_GP_Para(ovj_val).SubIndex)
-                    If mainidxi = tmp1 Then
-                        If subidxi = tmp2 Then
+                    If mainidxi = rowMainIndex Then
+                        If subidxi = rowSubIndex Then
                             ' Indexes match but Assort or No differ, so the entry is marked "-"
                             ' and the row's value is not used.
                             If Glb0.GLB_GP_Para(ovj_val).Assort = Sr.Assort AndAlso Glb0.GLB_GP_Para(ovj_val).No = Sr.No Then
@@ -497,13 +497,13 @@ Err_tom:
                                 Glb0.GLB_GP_Para(ovj_val).Value = "-"
                             End If
                             Exit While
-                        ElseIf subidxi > tmp2 Then
+                        ElseIf subidxi > rowSubIndex Then
 
                             ovj_val = ovj_val - 1
                             Exit While
 
                         End If
-                    ElseIf mainidxi > tmp1 Then
+                    ElseIf mainidxi > rowMainIndex Then
                         ovj_val = ovj_val - 1
                         Exit While
                     End If

@@ -104,7 +104,7 @@ Partial Module DefFil
     Private Sub GetWAVEGRAPHCONDITION_VER50(ByRef sr As StreamReaderEx, ByRef i As Short, Optional ByRef Write As Boolean = True)
         Dim temp(255) As Integer
         Dim wavtmp As Short
-        Dim tmp1 As Short, tmp2 As Short
+        Dim offX As Short, multX As Short
         Dim Irf As Short, i2 As Short
         If CheckAndSkip(sr, GLB_DEFFIL_SkipWavCnd, &H87S) Then Exit Sub
         If CheckAndSkip(sr, GLB_DEFFIL_WavRefLoading, &H87S) Then Exit Sub
@@ -176,14 +176,14 @@ Partial Module DefFil
                 DEFFIL_GetVal(sr)
             End If
         Next Irf
-        tmp1 = DEFFIL_GetVal(sr)
-        tmp2 = DEFFIL_GetVal(sr)
+        offX = DEFFIL_GetVal(sr)
+        multX = DEFFIL_GetVal(sr)
         ' Only active slots take the X offset and multiplier. Inactive slots keep their previous
         ' values.
         For Irf = LBound(WGD.WGDAT) To UBound(WGD.WGDAT)
             If Irf < wavtmp Then
-                WGD.WGDAT(Irf).OffX = tmp1
-                WGD.WGDAT(Irf).MultX = tmp2
+                WGD.WGDAT(Irf).OffX = offX
+                WGD.WGDAT(Irf).MultX = multX
             End If
         Next Irf
         FrmGraph.HScr(0).Value = DEFFIL_GetVal(sr)
