@@ -1173,13 +1173,11 @@ Public Class FitGainExe2
     ''' </summary>
     Public Function Holding() As Boolean
         Dim chk As FitGainChk2 = New FitGainChk2(Me.m_position, Me.m_count, Me.now_rigidity, Me.m_level, Me.m_mode, Me.m_adaptive, Me.now_mestime, Me.m_detection, False)
-        Dim ret As Boolean = chk.Holding()
-        Return ret
+        Return chk.Holding()
     End Function
     Public Function Holding(ByVal detection As Byte) As Boolean
         Dim chk As FitGainChk2 = New FitGainChk2(Me.m_position, Me.m_count, Me.now_rigidity, Me.m_level, Me.m_mode, Me.m_adaptive, Me.now_mestime, detection, False)
-        Dim ret As Boolean = chk.Holding()
-        Return ret
+        Return chk.Holding()
     End Function
 
     ''' <summary>
