@@ -97,9 +97,9 @@ Partial Friend Class FrmBlockEditor
 	''' </summary>
 	Dim GridDataBCE() As FrmBlockEditor.GridPara
 	Dim GridDataPCE() As FrmBlockEditor.GridPara
-	Dim GridDataBP() As FrmBlockEditor.GridPara '40<tr-3183>
-	Dim GridDataTP() As FrmBlockEditor.GridPara '40<tr-3183>
-	Dim GridDataCP() As FrmBlockEditor.GridPara '40<tr-3183>
+	Dim GridDataBP() As FrmBlockEditor.GridPara '40
+	Dim GridDataTP() As FrmBlockEditor.GridPara '40
+	Dim GridDataCP() As FrmBlockEditor.GridPara '40
 	Dim GridDataGP() As FrmBlockEditor.GridPara
 
 	' 上位変数定義
