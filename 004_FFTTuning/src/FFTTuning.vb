@@ -75,8 +75,7 @@ Public Class FFTTuning
     End Sub
 
     Public Shared Function GetVersion() As String
-        Dim v As String = My.Application.Info.Version.ToString
-        Return v
+        Return My.Application.Info.Version.ToString
     End Function
 
     ''' <summary>
