@@ -308,23 +308,23 @@ Public Class FFTTuning
                         ffy1 = fs4.fp_num((k - 1) / 2)
                     End If
 
-                    Dim nyquist_gain As Double
+                    Dim load_phase As Double
                     If k Mod 2 = 0 Then
-                        nyquist_gain = -90.0
+                        load_phase = -90.0
                     Else
-                        nyquist_gain = 0.0
+                        load_phase = 0.0
                     End If
                     ' Only the filter and notch phases are read from data. Even bands take the
                     ' load phase as -90 degrees and odd bands take it as 0.
                     Dim fs1_nyq As Double = fs1.data(ffp).phase()
                     Dim fs2_nyq As Double = fs2.data(ffp).phase()
                     Dim fs3_nyq As Double = fs3.data(ffp).phase()
-                    Dim ph_total_ffp As Double = nyquist_gain + fs1_nyq + fs2_nyq + fs3_nyq
+                    Dim ph_total_ffp As Double = load_phase + fs1_nyq + fs2_nyq + fs3_nyq
 
                     fs1_nyq = fs1.data(ffy1).phase()
                     fs2_nyq = fs2.data(ffy1).phase()
                     fs3_nyq = fs3.data(ffy1).phase()
-                    Dim ph_total_ffy1 As Double = nyquist_gain + fs1_nyq + fs2_nyq + fs3_nyq
+                    Dim ph_total_ffy1 As Double = load_phase + fs1_nyq + fs2_nyq + fs3_nyq
 
                     '   <8> find lowest freq. that has gain above "gmini"
                     Dim analysis_state As Integer
@@ -346,7 +346,7 @@ Public Class FFTTuning
                             fs1_nyq = fs1.data(qq).phase()
                             fs2_nyq = fs2.data(qq).phase()
                             fs3_nyq = fs3.data(qq).phase()
-                            Dim phq As Double = nyquist_gain + fs1_nyq + fs2_nyq + fs3_nyq
+                            Dim phq As Double = load_phase + fs1_nyq + fs2_nyq + fs3_nyq
                             If phq < -175.0 Then
                                 ' This keeps the last bin before the crossing, but never below the
                                 ' band's lower edge ffp.
