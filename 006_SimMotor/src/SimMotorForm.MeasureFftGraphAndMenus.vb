@@ -163,7 +163,7 @@ Partial Public Class SimMotorForm
         ChartFFT.Titles("Title").Text = graphTitle2
 
         '初期画面描画(空白のグラフのプロット)
-        '2016.07.15 Add Start #772
+        '2016.07.15 Add Start
         For i = 0 To fdName.Count() - 1
             ' Only the first fdName.Count series are cleared and hidden from the legend.
             ChartFFT.Series.Item(i).Points.Clear()
@@ -293,7 +293,7 @@ Partial Public Class SimMotorForm
                 .IsVisibleInLegend = True
             End With
 
-            '2016.07.15 Add btn start #772
+            '2016.07.15 Add btn start
             '位相補助ライン追加
             If (ChartFFT.Series(4).Points.Count = 0) Then
                 ' Series 4 is bound with the sim phase frequencies and empty Y values, and drawn
@@ -303,7 +303,7 @@ Partial Public Class SimMotorForm
                 ChartFFT.Series(4).Points.DataBindXY(gfreq, dummy)
                 ChartFFT.Series(4).Color = Color.Transparent
             End If
-            '2016.07.15 Add btn end #772
+            '2016.07.15 Add btn end
         End If
 
         'FFTパラメータの測定
