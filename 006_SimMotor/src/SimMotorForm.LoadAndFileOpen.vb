@@ -228,7 +228,7 @@ Partial Public Class SimMotorForm
                                        "|FrequencyCharacteristicsFile(*.fcp5)|*.fcp5"
         ' FilterIndex is 1-based, so tab 0 selects the wave filter and tab 1 the frequency filter.
         ' The tab order must match the filter order.
-        Me.OpenWaveFileDialog.FilterIndex = CInt(Me.WaveTabControl.SelectedIndex) + 1
+        Me.OpenWaveFileDialog.FilterIndex = Me.WaveTabControl.SelectedIndex + 1
         Me.OpenWaveFileDialog.Title = My.Resources.OpenWaveFileDialogTitle
         Me.OpenWaveFileDialog.RestoreDirectory = True
         Me.OpenWaveFileDialog.CheckFileExists = True
