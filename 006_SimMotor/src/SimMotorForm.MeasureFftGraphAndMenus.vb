@@ -684,9 +684,9 @@ Partial Public Class SimMotorForm
             fType = ""
             ' Builds description|pattern pairs for the five SaveKind rows, joined by | with no
             ' trailing one.
-            For i As Integer = 0 To 4
+            For i As Integer = 0 To SAVEKIND_NOMAX
                 fType = fType + SaveKind(i, 0) + "|" + SaveKind(i, 1)
-                If i <> 4 Then
+                If i <> SAVEKIND_NOMAX Then
                     fType = fType + "|"
                 End If
             Next
