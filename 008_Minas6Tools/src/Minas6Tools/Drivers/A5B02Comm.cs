@@ -594,7 +594,7 @@ namespace Minas6Tools.Drivers
         /// <returns>true:正常終了、false:異常終了</returns>
         public bool GetControlMode(out int value)
         {
-            if (!GetParameter(0x00, (int)0x01, out value))
+            if (!GetParameter(0x00, 0x01, out value))
             {
                 value = -1;
                 return false;
