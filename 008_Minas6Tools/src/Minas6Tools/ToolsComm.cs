@@ -156,8 +156,7 @@ namespace Minas6Tools
             // returns false.
             if (target.Id.Equals(Myself.Id))
             {
-                var result = CloseDeviceRequest?.Invoke(target, dev) ?? false;
-                return result;
+                return CloseDeviceRequest?.Invoke(target, dev) ?? false;
             }
 
             try

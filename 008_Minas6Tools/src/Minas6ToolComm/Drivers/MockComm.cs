@@ -115,8 +115,7 @@ namespace Minas6ToolComm.Drivers
             var values = new List<int>();
             for (var i = 0; i < count; i++)
             {
-                var v = i;
-                values.Add(v);
+                values.Add(i);
             }
 
             gantryParameters.StartPosition = start;

@@ -719,22 +719,20 @@ namespace Minas6Tools.Drivers
             // with value 0.
             if (assort <= 5)
             {
-                if (GetParameter(assort, no, out int tempValue) == false)
+                if (GetParameter(assort, no, out value) == false)
                 {
                     value = 0;
                     return false;
                 }
-                value = tempValue;
                 return true;
             }
             if (assort >= 34 && assort <= 45)
             {
-                if (GetObject(assort, no, out int tempValue) == false)
+                if (GetObject(assort, no, out value) == false)
                 {
                     value = 0;
                     return false;
                 }
-                value = tempValue;
                 return true;
             }
             value = 0;
