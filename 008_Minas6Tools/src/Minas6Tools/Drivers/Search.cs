@@ -66,7 +66,7 @@ namespace Minas6Tools.Drivers
                     comm.SendCommand(comReadAmpNickName);
 
                     // エンコーダ位置取得
-                    comm.GetEncoderData(out var status, out var encPosition, out var singleTurnData, out var multiTurnData);
+                    comm.GetEncoderData(out var encoderID, out var encoderStatus, out var singleTurnData, out var multiTurnData);
 
                     // ファーム情報取得
                     comm.GetAmpVersion(0, 0, out var cpu1Version);
