@@ -26,10 +26,10 @@ Partial Class MyApplication
             'Net Framework Version の取得
             strBuf = System.Reflection.Assembly.GetExecutingAssembly.ImageRuntimeVersion()
             ' Val reads only the leading number, so "v4.0.30319" becomes 4.
-            Dim verVB As Double = CDbl(Microsoft.VisualBasic.Val(strBuf.Replace("v", "")))
-            Dim verRunTime As Double = CDbl(Microsoft.VisualBasic.Val(System.Runtime.InteropServices.RuntimeEnvironment.GetSystemVersion.Replace("v", "")))
+            Dim verVB As Double = Microsoft.VisualBasic.Val(strBuf.Replace("v", ""))
+            Dim verRunTime As Double = Microsoft.VisualBasic.Val(System.Runtime.InteropServices.RuntimeEnvironment.GetSystemVersion.Replace("v", ""))
             'バージョン比較Version
-            If CDbl(verVB) > CDbl(verRunTime) Then
+            If verVB > verRunTime Then
                 ' インストールされている環境バージョンが必要なバージョンに追い付かない場合
                 Dim msg As String = "".ToString & _
                     ".NET Framework RunTime ver." & strBuf & "Not installed !".ToString
