@@ -21,7 +21,7 @@ Public Class FrmType
             ' With one file the dialog is skipped and that file is chosen. With none, False is
             ' returned without showing it.
             If List1.Items.Count = 1 Then
-                Form1.def_name = List1.SelectedItem.ToString
+                FrmMain.def_name = List1.SelectedItem.ToString
                 rtn_ret = True
                 Me.Close()
             Else
@@ -40,7 +40,7 @@ Public Class FrmType
     ''' </summary>
     Private Sub CmdOK_Click(sender As Object, e As EventArgs) Handles CmdOK.Click
         If List1.SelectedIndex <> -1 Then
-            Form1.def_name = List1.SelectedItem.ToString
+            FrmMain.def_name = List1.SelectedItem.ToString
         End If
     End Sub
 End Class

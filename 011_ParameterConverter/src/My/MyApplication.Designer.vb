@@ -13,7 +13,7 @@ Namespace My
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = Global.ParameterConverter.Form1
+            Me.MainForm = Global.ParameterConverter.FrmMain
         End Sub
     End Class
 End Namespace

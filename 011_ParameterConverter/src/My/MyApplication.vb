@@ -9,7 +9,7 @@ Partial Class MyApplication
     Public m_a5_def_file As A5DefFile = New A5DefFile()
     Public m_a5_param_file As A5ParamFile = New A5ParamFile()
 
-    Public m_form2 As Form1
+    Public m_form2 As FrmMain
 
 
 #Region "スタートアップ処理"
@@ -78,27 +78,27 @@ Partial Class MyApplication
 
     ''' <summary>
     ''' Resources are read when a form is built, so a new form is created under the new culture.
-    ''' Form1 and m_form2 take turns.
+    ''' FrmMain and m_form2 take turns.
     ''' </summary>
     Public Sub ReStartForm(culture_name As String)
         SetUICulture(culture_name)
 
         If m_form2 Is Nothing Then
-            m_form2 = New Form1()
-            m_form2.Location = My.Forms.Form1.Location
+            m_form2 = New FrmMain()
+            m_form2.Location = My.Forms.FrmMain.Location
             ' The new form is shown before the old one closes, because the application ends once
             ' all forms are closed.
             m_form2.Show()
 
-            My.Forms.Form1.Close()
-            My.Forms.Form1.Dispose()
+            My.Forms.FrmMain.Close()
+            My.Forms.FrmMain.Dispose()
 
-            ' With the default instance set to Nothing, the next My.Forms.Form1 access builds a
+            ' With the default instance set to Nothing, the next My.Forms.FrmMain access builds a
             ' fresh form under the current culture.
-            My.Forms.Form1 = Nothing
+            My.Forms.FrmMain = Nothing
         Else
-            My.Forms.Form1.Location = m_form2.Location
-            My.Forms.Form1.Show()
+            My.Forms.FrmMain.Location = m_form2.Location
+            My.Forms.FrmMain.Show()
 
             m_form2.Close()
             m_form2.Dispose()

@@ -5,7 +5,7 @@ Imports Microsoft.VisualBasic.FileIO
 ''' Main form: takes the series definition chosen in FrmType, opens an old-series parameter file,
 ''' converts it with the new series' definition, saves the .fin and shows it in FrmResult.
 ''' </summary>
-Public Class Form1
+Public Class FrmMain
 
     ''' <summary>
     ''' Name of the chosen definition: def\&lt;name&gt;.def holds the old series' limits and encoders,
@@ -14,7 +14,7 @@ Public Class Form1
     ''' </summary>
     Public Shared def_name As String
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FrmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Font = AppFonts.MiddleFont(False)
         Dim culture_name As String = System.Threading.Thread.CurrentThread.CurrentUICulture.Name
         MnuEnglish.Checked = culture_name.StartsWith("en-")

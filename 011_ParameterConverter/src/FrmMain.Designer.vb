@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class Form1
+Partial Class FrmMain
     Inherits System.Windows.Forms.Form
 
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -100,7 +100,7 @@ Partial Class Form1
         Me.LblStatus.Location = New System.Drawing.Point(12, 190)
         Me.LblStatus.Size = New System.Drawing.Size(418, 22)
         '
-        'Form1
+        'FrmMain
         '
         Me.ClientSize = New System.Drawing.Size(444, 225)
         Me.Controls.Add(Me.LblStatus)
@@ -115,7 +115,7 @@ Partial Class Form1
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MainMenuStrip = Me.MenuStrip1
         Me.MaximizeBox = False
-        Me.Name = "Form1"
+        Me.Name = "FrmMain"
         Me.Text = "Parameter Converter"
         Me.MenuStrip1.ResumeLayout(False)
         Me.MenuStrip1.PerformLayout()
