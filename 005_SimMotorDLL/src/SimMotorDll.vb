@@ -359,12 +359,12 @@ Public Class SimMotorDll
         End If
 
         Dim w As Double
-        Dim resultVal, ftmp, cos As Complex
+        Dim resultVal, ftmp, oneStepDelay As Complex
 
         For i As Integer = 0 To fd.GetNum - 1
             w = fd.GetFreq(i)
             ' This factor is e^(-jωTs), a one-step delay, applied once per loop level.
-            cos = New Complex(Math.Cos(2.0 * Math.PI * w * Ts), -Math.Sin(2.0 * Math.PI * w * Ts))
+            oneStepDelay = New Complex(Math.Cos(2.0 * Math.PI * w * Ts), -Math.Sin(2.0 * Math.PI * w * Ts))
 
             ' GetTp \ 2 sets how much of the chain is included. At 0 only the plant is used. At 1
             ' the velocity open loop is added, at 2 the velocity loop is closed, at 3 the position
@@ -380,7 +380,7 @@ Public Class SimMotorDll
                 resultVal.mul(pos_notch_loop2.GetResponse(w))
                 resultVal.mul(pos_notch_loop3.GetResponse(w))
                 resultVal.mul(current_delay.GetResponse(w))
-                resultVal.mul(cos)
+                resultVal.mul(oneStepDelay)
                 resultVal.mul(vel_lowpass.GetResponse(w))
             End If
 
@@ -400,7 +400,7 @@ Public Class SimMotorDll
             If fd.GetTp \ 2 >= 3 Then
                 resultVal.mul(pos_pdff.GetResponse(w))
                 resultVal.mul(gainSel.GetResponse(w))
-                resultVal.mul(cos)
+                resultVal.mul(oneStepDelay)
 
             End If
 
