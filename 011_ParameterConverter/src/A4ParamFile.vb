@@ -38,8 +38,7 @@ Public Class A4ParamFile
         Dim ret As Boolean = True
         Try
             While Not sr.EndOfData
-                Dim tmp_txt = sr.ReadLine()
-                If Not read_file_line(tmp_txt) Then
+                If Not read_file_line(sr.ReadLine()) Then
                     ret = False
                 End If
             End While

@@ -3,11 +3,9 @@ Public Class FrmResult
         Me.CmbClass.Items.Clear()
         ' Only classes 0 to 15 are probed, and only those with entries are listed.
         For i As Integer = 0 To 15
-            Dim tmp_txt As String
             If My.Application.m_a5_param_file.get_classification_para_nomax(i) <> -1 Then
 
-                tmp_txt = My.Resources.Header_Class & " " & i
-                CmbClass.Items.Add(tmp_txt)
+                CmbClass.Items.Add(My.Resources.Header_Class & " " & i)
             End If
         Next
         If CmbClass.Items.Count <= 0 Then
