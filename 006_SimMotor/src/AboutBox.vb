@@ -1,6 +1,6 @@
 Public NotInheritable Class AboutBox
 
-    Private Sub AboutBox1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub AboutBox_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Set the title of the form.
         Dim applicationTitle As String
         ' An empty assembly title falls back to the assembly name without its extension.

@@ -1,6 +1,6 @@
 Public NotInheritable Class AboutBox
 
-    Private Sub AboutBox1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub AboutBox_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' アセンブリ情報をフォームに設定します。
         If My.Application.Info.Title <> "" Then
             Me.Text = My.Application.Info.Title
