@@ -205,7 +205,7 @@ namespace Minas6Tools.Drivers
             }
             // The last received byte carries the error code. When bit 0x80 is set, the command is
             // marked as an error response, but the data section is still parsed.
-            command.ErrorResultCode = response[Convert.ToUInt16(command.RecieveDataSize) - 1];
+            command.ErrorResultCode = response[command.RecieveDataSize - 1];
             bool isErrorResponse = (command.ErrorResultCode & 0x80) == 0x80;
             if (isErrorResponse)
             {
@@ -640,7 +640,7 @@ namespace Minas6Tools.Drivers
             GCHandle recvHandle = GCHandle.Alloc(buffer, GCHandleType.Pinned);
             try
             {
-                uint ret = NativeMethods.PTUDL_SndCmdAndRcvRsp(handle, Convert.ToUInt16(command.SendDataSize), sendHandle.AddrOfPinnedObject(), Convert.ToUInt16(command.RecieveDataSize), recvHandle.AddrOfPinnedObject());
+                uint ret = NativeMethods.PTUDL_SndCmdAndRcvRsp(handle, command.SendDataSize, sendHandle.AddrOfPinnedObject(), command.RecieveDataSize, recvHandle.AddrOfPinnedObject());
                 if (ret == 0)
                 {
                     command.Result = CommandResultTypes.OkResponse;

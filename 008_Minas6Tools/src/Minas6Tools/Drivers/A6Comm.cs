@@ -899,7 +899,7 @@ namespace Minas6Tools.Drivers
                                 handle,
                                 command.SendDataSize,
                                 sendHandle.AddrOfPinnedObject(),
-                                (ushort)command.RecieveDataSize,
+                                command.RecieveDataSize,
                                 receiveHandle.AddrOfPinnedObject()) == 0)
                 {
                     command.Result = CommandResultTypes.OkResponse;
