@@ -36,40 +36,51 @@ namespace SampleProject.ViewModel.SettingCommon
     /// <summary>
     /// Shared contract for setting pages, covering search, hex input, setting checks and
     /// post-render work.
+    /// 文字列検索・16進数表示切替を行うための対象ページ内でのインターフェース
     /// </summary>
     public interface ISettingPage
     {
         /// <summary>
         /// Pageのデータコンテキストを更新したときのイベント
+        /// ページ内の他の箇所で虫眼鏡ボタンによる更新が行われた場合に発生する
         /// </summary>
         event EventHandler UpdatePageDataContextChangedHandler;
 
         /// <summary>
+        /// 検索をサポートしているかどうか
         /// Read-only here, so callers cannot switch search on or off through this interface.
         /// </summary>
         bool IsEnableSearch { get; }
         /// <summary>
         /// 検索語
+        /// 検索文字列
         /// </summary>
         string SearchWord { get; set; }
 
         /// <summary>
         /// 16進数入力モードか
+        /// 16進数表示をサポートしているかどうか
         /// </summary>
         bool IsHexInputMode { get; set; }
 
         /// <summary>
         /// 検索語を更新する
+        /// 検索文字がヘッダに表示されている。変更されたら呼び出す。<br/>
+        /// 虫眼鏡ボタンクリック時や新しいページが開かれたときはエラーを表示したくないため<br/>
+        /// 検索に失敗したときはエラーを表示する
         /// </summary>
         void UpdateSearchWord(string searchWord);
 
         /// <summary>
         /// 設定値チェック処理
+        /// Lets the page report whether its current settings pass its checks.
         /// </summary>
         bool CheckSetting();
         /// <summary>
         /// ページ表示切替時(ParameterDataGridの設定が終わった後)に呼び出されるレンダリング後の処理
         /// パラメータレイアウトの関係で、ParameterDataGridの内部的な処理が終わった後に処理したいものを書く
+        /// Called once the page content has been rendered, so work needing the visual tree can run
+        /// here.
         /// </summary>
         void ContentRendered();
     }
