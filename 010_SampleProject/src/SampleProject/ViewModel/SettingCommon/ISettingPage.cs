@@ -4,6 +4,8 @@ namespace SampleProject.ViewModel.SettingCommon
 {
     /// <summary>
     /// 比較モード
+    /// What a page compares its values against: another column, the default values, or the default
+    /// values of the typical model.
     /// </summary>
     public enum ComparisonMode
     {
@@ -18,18 +20,39 @@ namespace SampleProject.ViewModel.SettingCommon
 
     /// <summary>
     /// 比較のタイプ
+    /// Each comparison target has a plain form and a filtered form, so a caller chooses both the
+    /// target and whether to apply the filter.
     /// </summary>
     public enum ComparisonType
     {
         /// <summary>
         /// Every mode except None appears here twice, once plain and once WithFilter.
+        /// 比較なし
         /// </summary>
         None,
+        /// <summary>
+        /// 全体と列間パラメータの比較
+        /// </summary>
         DiffOtherColumnParameter,
+        /// <summary>
+        /// 全体と列間パラメータの比較、フィルター適用
+        /// </summary>
         DiffOtherColumnParameterWithFilter,
+        /// <summary>
+        /// 全体とモデル適合パラメータの比較
+        /// </summary>
         DiffFactoryDefaultValue,
+        /// <summary>
+        /// 全体とモデル適合パラメータの比較、フィルター適用
+        /// </summary>
         DiffFactoryDefaultValueWithFilter,
+        /// <summary>
+        /// 全体と代表値パラメータの比較
+        /// </summary>
         DiffFactoryDefaultValueOfTypicalModel,
+        /// <summary>
+        /// 全体と代表値パラメータの比較、フィルター適用
+        /// </summary>
         DiffFactoryDefaultValueWithFilterOfTypicalModel,
     }
 
