@@ -5,6 +5,8 @@ namespace SampleProject.ViewModel.ParameterSettings
     /// <summary>
     /// Contract for parameter pages that keep favourites. InitParameterDataGridItems reloads the
     /// favourites and SaveFavorite stores them.
+    /// Contract for a parameter settings page holding a parameter grid with favourites and an
+    /// out-of-range option.
     /// </summary>
     public interface IParameterSettingPage
     {
