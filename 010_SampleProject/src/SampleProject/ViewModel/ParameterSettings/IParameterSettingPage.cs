@@ -28,6 +28,8 @@ namespace SampleProject.ViewModel.ParameterSettings
 
     /// <summary>
     /// プログラム電卓キーパッドサポートクラスのインターフェース
+    /// Link between a parameter grid and the programmer keypad, exposing the parameter selected in
+    /// the numeric box.
     /// </summary>
     internal interface IProgrammerKeypad
     {
