@@ -20,7 +20,7 @@ namespace SampleProject.View.BlockPatternSetting
         /// </summary>
         private void Page_Loaded(object sender, RoutedEventArgs e)
         {
-            var window = TreeHelper.FindVisualParent<Window>(this) as Window;
+            var window = TreeHelper.FindVisualParent<Window>(this);
             // Without a Window ancestor, no minimum size is applied.
             if (window == null) return;
             window.MinWidth = 900.0;

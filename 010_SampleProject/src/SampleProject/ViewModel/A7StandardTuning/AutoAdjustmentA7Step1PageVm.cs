@@ -568,7 +568,7 @@ namespace SampleProject.ViewModel.A7StandardTuning
                 {
                     // Here the smaller of AdjustAcceleration and parameter 0x10/13 is taken, the
                     // same cap as the jog-speed check, and max speed is tested against it.
-                    adjAcce = Pref.AdjustAcceleration < param_13.Value ? (short)Pref.AdjustAcceleration : (short)param_13.Value;
+                    adjAcce = Pref.AdjustAcceleration < param_13.Value ? Pref.AdjustAcceleration : (short)param_13.Value;
                 }
                 return !Pref.UseUpperController && Pref.MaxSpeed > adjAcce;
             }

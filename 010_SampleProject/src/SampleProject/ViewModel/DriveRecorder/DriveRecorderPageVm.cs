@@ -446,9 +446,9 @@ namespace SampleProject.ViewModel.DriveRecorder
                         WaveGraphList[tabIndex].PlotData.UpdateAxisY(
                             yAxisTag,
                             OxyColor.FromRgb(
-                                (byte)data.LineColor.R,
-                                (byte)data.LineColor.G,
-                                (byte)data.LineColor.B));
+                                data.LineColor.R,
+                                data.LineColor.G,
+                                data.LineColor.B));
 
                         // Set color to graph plot data
                         LineSeries line = WaveGraphList[tabIndex].PlotData.GetLine(
@@ -457,9 +457,9 @@ namespace SampleProject.ViewModel.DriveRecorder
                         if (line != null)
                         {
                             line.Color = OxyColor.FromRgb(
-                                (byte)data.LineColor.R,
-                                (byte)data.LineColor.G,
-                                (byte)data.LineColor.B);
+                                data.LineColor.R,
+                                data.LineColor.G,
+                                data.LineColor.B);
                         }
                     }
                     else
@@ -470,9 +470,9 @@ namespace SampleProject.ViewModel.DriveRecorder
                         if (line != null)
                         {
                             line.Color = OxyColor.FromRgb(
-                                (byte)data.LineColor.R,
-                                (byte)data.LineColor.G,
-                                (byte)data.LineColor.B);
+                                data.LineColor.R,
+                                data.LineColor.G,
+                                data.LineColor.B);
                         }
                     }
                 }

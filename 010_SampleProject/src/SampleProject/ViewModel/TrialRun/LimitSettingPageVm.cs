@@ -394,7 +394,7 @@ namespace SampleProject.ViewModel.TrialRun
                     if (this.TargetDevice.LinearAmpType != Motor.MotorType.Rotary &&
                         this.TargetDevice.JogSpeedMax < 500)
                     {
-                        return (int)this.TargetDevice.JogSpeedMax;
+                        return this.TargetDevice.JogSpeedMax;
                     }
                     else
                     {

@@ -87,9 +87,9 @@ namespace SampleProject.ViewModel.TroubleShooting
 
                 // A missing parameter counts as 0, which selects the zero branch below rather than
                 // dividing by zero.
-                long lowVoltageMonitorIndexVal = (LowVoltageMonitorIndex1 == null) ? 0 : (long)LowVoltageMonitorIndex1.Value;
+                long lowVoltageMonitorIndexVal = (LowVoltageMonitorIndex1 == null) ? 0 : LowVoltageMonitorIndex1.Value;
 
-                long lowVoltageMonitorVal = (LowVoltageMonitor1 == null) ? 0 : (long)LowVoltageMonitor1.Value;
+                long lowVoltageMonitorVal = (LowVoltageMonitor1 == null) ? 0 : LowVoltageMonitor1.Value;
 
                 if (lowVoltageMonitorIndexVal != 0)
                 {
@@ -114,9 +114,9 @@ namespace SampleProject.ViewModel.TroubleShooting
                 var LowVoltageFlag1 = ampInfo.Parameters.Where(x => x.Assrotment == 18 && x.No == 25)?.FirstOrDefault();
                 var LowVoltageFlag2 = ampInfo.Parameters.Where(x => x.Assrotment == 20 && x.No == 39)?.FirstOrDefault();
 
-                long lowVoltageFlag1Val = (LowVoltageFlag1 == null) ? 0 : (long)LowVoltageFlag1.Value;
+                long lowVoltageFlag1Val = (LowVoltageFlag1 == null) ? 0 : LowVoltageFlag1.Value;
 
-                long lowVoltageFlag2Val = (LowVoltageFlag2 == null) ? 0 : (long)LowVoltageFlag2.Value;
+                long lowVoltageFlag2Val = (LowVoltageFlag2 == null) ? 0 : LowVoltageFlag2.Value;
 
                 if (lowVoltageFlag1Val != 0)
                 {
