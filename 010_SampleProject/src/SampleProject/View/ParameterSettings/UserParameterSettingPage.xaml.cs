@@ -439,9 +439,7 @@ namespace SampleProject.View.ParameterSettings
 
             // The template is parsed from XAML text, so the binding paths and the StaticResource
             // lookups inside it are resolved only when it is used.
-            DataTemplate dt = (DataTemplate)XamlReader.Load(XmlReader.Create(new System.IO.StringReader(sb.ToString())));
-
-            return dt;
+            return (DataTemplate)XamlReader.Load(XmlReader.Create(new System.IO.StringReader(sb.ToString())));
         }
 
         /// <summary>
@@ -568,8 +566,7 @@ namespace SampleProject.View.ParameterSettings
             sb.Append($"</WrapPanel> ");
             sb.Append(@"</DataTemplate> ");
 
-            DataTemplate dt = (DataTemplate)XamlReader.Load(XmlReader.Create(new System.IO.StringReader(sb.ToString())));
-            return dt;
+            return (DataTemplate)XamlReader.Load(XmlReader.Create(new System.IO.StringReader(sb.ToString())));
         }
 
         private DataTemplate CreateNullTemplate()
@@ -583,8 +580,7 @@ namespace SampleProject.View.ParameterSettings
             sb.Append($"<Border Background='LightGray' /> ");
             sb.Append(@"</DataTemplate> ");
 
-            DataTemplate dt = (DataTemplate)XamlReader.Load(XmlReader.Create(new System.IO.StringReader(sb.ToString())));
-            return dt;
+            return (DataTemplate)XamlReader.Load(XmlReader.Create(new System.IO.StringReader(sb.ToString())));
         }
         /// <summary>
         /// サイズを変更する

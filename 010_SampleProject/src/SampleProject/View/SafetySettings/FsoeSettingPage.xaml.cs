@@ -367,8 +367,7 @@ namespace SampleProject.View.SafetySettings
             sb.Append("</DataTemplate> ");
 
             var xmlReader = XmlReader.Create(new System.IO.StringReader(sb.ToString()));
-            DataTemplate dataTemplate = (DataTemplate)XamlReader.Load(xmlReader);
-            return dataTemplate;
+            return (DataTemplate)XamlReader.Load(xmlReader);
         }
 
         private void Grid_SizeChanged(object sender, SizeChangedEventArgs e)

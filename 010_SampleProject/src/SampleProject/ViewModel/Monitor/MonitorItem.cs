@@ -736,8 +736,7 @@ namespace SampleProject.ViewModel.Monitor
             {
                 return null;
             }
-            var pinInfo = pinInfoList.FirstOrDefault(checker);
-            return pinInfo;
+            return pinInfoList.FirstOrDefault(checker);
         }
 
         private string DisplayAnalogSignal()
