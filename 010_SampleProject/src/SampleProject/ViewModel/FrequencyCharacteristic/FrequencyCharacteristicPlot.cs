@@ -62,7 +62,7 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
                     /*********************************************
                      * カーソル表示オフのときの処理
                      *********************************************/
-                    LineAnnotation1.X = -10000;
+                    LineAnnotation1.X = HideCursorPosX;
                     // The cursor is hidden by moving it to -10000, off the axis, which never
                     // reaches below 0.1. Its position is kept so turning the cursor back on
                     // restores it.
@@ -390,7 +390,7 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
         public void HideResonanceCursor()
         {
             // -10000 lies below the axis absolute minimum of 0.1, so both lines go off-chart.
-            ShowResonanceCursor(-10000, -10000);
+            ShowResonanceCursor(HideCursorPosX, HideCursorPosX);
         }
 
         /// <summary>
@@ -436,7 +436,7 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
                 ClipByYAxis = false,
                 Color = OxyColor.FromRgb(0, 128, 0),
                 Tag = "lineAnnotation1",
-                X = -10000,
+                X = HideCursorPosX,
                 TextOrientation = AnnotationTextOrientation.Horizontal,
             };
 
@@ -487,7 +487,7 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
                 TextHorizontalAlignment = OxyPlot.HorizontalAlignment.Left,
                 TextLinePosition = 1,
                 TextPadding = 8,
-                X = -10000,
+                X = HideCursorPosX,
             });
 
             PlotModel.Annotations.Add(new LineAnnotation()
@@ -500,7 +500,7 @@ namespace SampleProject.ViewModel.FrequencyCharacteristic
                 TextHorizontalAlignment = OxyPlot.HorizontalAlignment.Right,
                 TextLinePosition = 1,
                 TextPadding = 8,
-                X = -10000,
+                X = HideCursorPosX,
             });
         }
 
