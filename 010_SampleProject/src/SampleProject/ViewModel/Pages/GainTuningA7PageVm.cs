@@ -1067,7 +1067,7 @@ namespace SampleProject.ViewModel.Pages
             PanatermManager.Instance.PresetParameterFavariteDatas.Clear();
 
             // お気に入り登録されているパラメータを抽出
-            var tmpList1 = new List<Parameter>();
+            var favoriteParameters = new List<Parameter>();
             foreach (var item in PanatermManager.Instance.EditDevices)
             {
                 foreach (var p in item.Parameters)
@@ -1077,22 +1077,22 @@ namespace SampleProject.ViewModel.Pages
                     // and Name.
                     if (PanatermManager.Instance.FavoriteUserParameterIds.Where(x => x.Equals(p)).Count() != 0)
                     {
-                        if (tmpList1.Where(x => x.Equals(p)).Count() == 0)
+                        if (favoriteParameters.Where(x => x.Equals(p)).Count() == 0)
                         {
-                            tmpList1.Add(p);
+                            favoriteParameters.Add(p);
                         }
                     }
                     if (PanatermManager.Instance.IsMakerMode)
                     {
-                        if (!tmpList1.Any(x => x.Id == p.Id && x.Name == p.Name) && PanatermManager.Instance.FavoriteSystemParameterIds.Any(x => x.Equals(p)))
+                        if (!favoriteParameters.Any(x => x.Id == p.Id && x.Name == p.Name) && PanatermManager.Instance.FavoriteSystemParameterIds.Any(x => x.Equals(p)))
                         {
-                            tmpList1.Add(p);
+                            favoriteParameters.Add(p);
                         }
                     }
                 }
             }
             // Favorites are kept in ascending Id order.
-            tmpList1.Sort((a, b) => a.Id - b.Id);
+            favoriteParameters.Sort((a, b) => a.Id - b.Id);
 
             // 全パラメータ
             PanatermManager.Instance.PresetParameterDefaultDatas.Clear();
@@ -1100,30 +1100,30 @@ namespace SampleProject.ViewModel.Pages
 
             if (selectedAmp != null)
             {
-                List<Parameter> tmpList2;
+                List<Parameter> allParameters;
                 if (PanatermManager.Instance.IsMakerMode)
                 {
                     // The full-parameter preset leaves out parameters for manufacturer use,
                     // bit-field entries (FromBit != -1) and kind FixedParameterAssortment. Outside
                     // maker mode it also leaves out kinds above MaxUserParameterAssortment.
-                    tmpList2 = selectedAmp.Childs[0].SettingParameters.Where(x => x.Name != Resources.ForManufacturerUse && x.FromBit == -1 && x.Assrotment != FixedParameterAssortment).ToList();
+                    allParameters = selectedAmp.Childs[0].SettingParameters.Where(x => x.Name != Resources.ForManufacturerUse && x.FromBit == -1 && x.Assrotment != FixedParameterAssortment).ToList();
                 }
                 else
                 {
-                    tmpList2 = selectedAmp.Childs[0].SettingParameters.Where(x => x.Name != Resources.ForManufacturerUse && x.FromBit == -1 && x.Assrotment <= MaxUserParameterAssortment && x.Assrotment != FixedParameterAssortment).ToList();
+                    allParameters = selectedAmp.Childs[0].SettingParameters.Where(x => x.Name != Resources.ForManufacturerUse && x.FromBit == -1 && x.Assrotment <= MaxUserParameterAssortment && x.Assrotment != FixedParameterAssortment).ToList();
                 }
 
                 // 除外対象のパラメータを取り除く
-                IEnumerable<Parameter> params1 = tmpList2.Where(x => ExcludedDefaultPresetParameterIds.Contains(x.Id));
-                tmpList2 = tmpList2.Except(params1).ToList();
+                IEnumerable<Parameter> excludedParameters = allParameters.Where(x => ExcludedDefaultPresetParameterIds.Contains(x.Id));
+                allParameters = allParameters.Except(excludedParameters).ToList();
 
 
                 // With no selected drive the default preset stays empty. Shown then falls back to
                 // an empty name and an empty parameter list.
-                PanatermManager.Instance.PresetParameterDefaultDatas.Add(Resources.AllParameters, tmpList2);
+                PanatermManager.Instance.PresetParameterDefaultDatas.Add(Resources.AllParameters, allParameters);
             }
 
-            PanatermManager.Instance.PresetParameterFavariteDatas.Add(parameterPresetFavariteDatasTitle, tmpList1);
+            PanatermManager.Instance.PresetParameterFavariteDatas.Add(parameterPresetFavariteDatasTitle, favoriteParameters);
         }
         #endregion
 
