@@ -1355,29 +1355,29 @@ namespace SampleProject.ViewModel.A7StandardTuning
             A7TuningModel.Instance.Target.WriteParameterToRAM(0x02, 0x43, Pref.WaitTime);
             A7TuningModel.Instance.Target.WriteParameterToRAM(0x02, 0x49, Pref.StabilityMargin);
 
-            long tmpValue;
-            long tmpValue2;
+            long currentValue1;
+            long currentValue2;
             // パラメータからビット値をリストに変換
-            bool currentReadResult = A7TuningModel.Instance.Target.ReadParameter(0x02, 0x4B, out tmpValue) & A7TuningModel.Instance.Target.ReadParameter(0x02, 0x4C, out tmpValue2);
+            bool currentReadResult = A7TuningModel.Instance.Target.ReadParameter(0x02, 0x4B, out currentValue1) & A7TuningModel.Instance.Target.ReadParameter(0x02, 0x4C, out currentValue2);
             if (!currentReadResult)
             {
                 // 失敗したらエラー
                 MessageDialog.ShowDialog(MessageDialog.MessageTypes.Error, string.Format(Properties.Resources.MsgErrorReadParameters, A7TuningModel.Instance.Target.DisplayName), App.Current.MainWindow);
                 return false;
             }
-            bool[] tmpList1 = new bool[] { Pref.IsPrefixMovement, Pref.IsReturnMovement };
+            bool[] movementBits = new bool[] { Pref.IsPrefixMovement, Pref.IsReturnMovement };
             // Mask 65532 (0xFFFC) keeps every bit except bits 0 and 1, then ORs in pre-movement as
             // bit 0 and return movement as bit 1.
-            long newValue1 = ConvertBitParamListToParamValue(tmpValue, 65532, tmpList1);
+            long newValue1 = ConvertBitParamListToParamValue(currentValue1, 65532, movementBits);
             // ビット値をパラメータに書き込み 
             A7TuningModel.Instance.Target.WriteParameterToRAM(0x02, 0x4B, newValue1);
 
-            bool[] tmpList2 = new bool[] { Pref.IsInertiaRate, Pref.IsUnbalancedLoad, Pref.IsDynamicFriction, Pref.IsViscousFriction,
+            bool[] adjustmentTargetBits = new bool[] { Pref.IsInertiaRate, Pref.IsUnbalancedLoad, Pref.IsDynamicFriction, Pref.IsViscousFriction,
                                            Pref.IsRTAT, Pref.IsRTATFF, Pref.IsNotchFilter, Pref.IsDamping1Filter, Pref.IsDamping2Filter, Pref.IsLoadChangeRestraint };
             // Mask 64512 (0xFC00) clears bits 0–9 for the ten targets. The bit order here differs
             // from the order of the checks: bit 6 is the notch filter and bit 9 is load-change
             // restraint.
-            long newValue2 = ConvertBitParamListToParamValue(tmpValue2, 64512, tmpList2);
+            long newValue2 = ConvertBitParamListToParamValue(currentValue2, 64512, adjustmentTargetBits);
             // ビット値をパラメータに書き込み 
             A7TuningModel.Instance.Target.WriteParameterToRAM(0x02, 0x4C, newValue2);
 
