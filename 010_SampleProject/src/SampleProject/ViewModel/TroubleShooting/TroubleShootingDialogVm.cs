@@ -227,7 +227,7 @@ namespace SampleProject.ViewModel.TroubleShooting
             OnPropertyChanged(() => IsVisSafetyCheckErrorInfo);
             OnPropertyChanged(() => IsVisConnectionErrorPage);
 
-            if (CheckOfflineOrUsbBPMode())
+            if (CheckOnlineAndNotUsbBPMode())
             {
                 IsSelectNonRotaionCause = true;
                 IsSelectLifeAssesment = false;
@@ -266,7 +266,7 @@ namespace SampleProject.ViewModel.TroubleShooting
         private void CheckTabVisibility()
         {
             // 未接続 Life Assesment のみ表示
-            if (CheckOfflineOrUsbBPMode())
+            if (CheckOnlineAndNotUsbBPMode())
             {
                 isVisNonRotaionCause = true;
                 isVisLifeAssesment = true;
@@ -391,9 +391,9 @@ namespace SampleProject.ViewModel.TroubleShooting
         }
         /// <summary>
         /// Returns true only when the amplifier exists, is online, is not in offline mode and is
-        /// not USB BP; the name states the opposite condition.
+        /// not USB BP.
         /// </summary>
-        private bool CheckOfflineOrUsbBPMode()
+        private bool CheckOnlineAndNotUsbBPMode()
         {
             if (amp == null)
             {
