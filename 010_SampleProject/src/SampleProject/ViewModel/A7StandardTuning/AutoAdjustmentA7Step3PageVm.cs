@@ -473,15 +473,15 @@ public class AutoAdjustmentA7Step3PageVm : A7StepPageVmBase
     /// <returns>リセットに成功したかどうか</returns>
     private bool ResetParams()
     {
-        // Despite its name, ngResult is true when the reset succeeded, and that value is passed
+        // isResetSuccess is true when the reset succeeded, and that value is passed
         // back as the result.
-        bool ngResult = A7TuningModel.Instance.ResetDiffParams();
-        if (!ngResult)
+        bool isResetSuccess = A7TuningModel.Instance.ResetDiffParams();
+        if (!isResetSuccess)
         {
             MessageDialog.ShowDialog(MessageDialog.MessageTypes.Information, Properties.Resources.MsgErrorWriteRam, Application.Current.MainWindow);
         }
 
-        return ngResult;
+        return isResetSuccess;
     }
 
     /// <summary>
