@@ -137,7 +137,7 @@ namespace SampleProject.Drivers
             var recvHandle = System.Runtime.InteropServices.GCHandle.Alloc(recvData, System.Runtime.InteropServices.GCHandleType.Pinned);
             try
             {
-                UInt32 result = NativeMethods.PTUDL_SndCmdAndRcvRsp(new IntPtr(ConnectionHandle), (ushort)command.SendDataSize,
+                UInt32 result = NativeMethods.PTUDL_SndCmdAndRcvRsp(new IntPtr(ConnectionHandle), command.SendDataSize,
                     sendHandle.AddrOfPinnedObject(), (ushort)(command.RecieveDataSize + command.HeaderSize), recvHandle.AddrOfPinnedObject());
                 if (result == (uint)ComUsbResult.PTUDL_ER_OK)
                 {

@@ -41,7 +41,7 @@ namespace SampleProject.Drivers
             // Each preset is skipped when its parameter id is absent from the list, so partial
             // lists are accepted.
             var dp1 = parameters.FirstOrDefault(p => p.Id == 34055000);
-            if (dp1 != null) { dp1.Value = (int)(0x00800000); }//直結デューティーモード固定
+            if (dp1 != null) { dp1.Value = 0x00800000; }//直結デューティーモード固定
             var dp2 = parameters.FirstOrDefault(p => p.Id == 34056000);
             if (dp2 != null) { dp2.Value = 1; }//トルク制御固定
             var dp3 = parameters.FirstOrDefault(p => p.Id == 16051000);
