@@ -119,7 +119,7 @@ namespace SampleProject.Model.Device
                 }
                 else
                 {
-                    ((A6Motor)motor).AxisNo = 0;
+                    motor.AxisNo = 0;
                     Childs.Add(motor);
                 }
             }
@@ -138,7 +138,7 @@ namespace SampleProject.Model.Device
                     }
                     else
                     {
-                        ((A6Motor)motor).AxisNo = (byte)(motorNum);
+                        motor.AxisNo = (byte)(motorNum);
                         Childs.Add(motor);
                     }
                 }
@@ -199,7 +199,7 @@ namespace SampleProject.Model.Device
                 }
                 else
                 {
-                    ((A6Motor)motor).AxisNo = 0;
+                    motor.AxisNo = 0;
                     Childs.Add(motor);
                 }
             }
@@ -215,7 +215,7 @@ namespace SampleProject.Model.Device
                     }
                     else
                     {
-                        ((A6Motor)motor).AxisNo = (byte)(motorNum);
+                        motor.AxisNo = (byte)(motorNum);
                         Childs.Add(motor);
                     }
                 }
@@ -335,7 +335,7 @@ namespace SampleProject.Model.Device
                 }
                 else
                 {
-                    ((A6Motor)motor).AxisNo = 0;
+                    motor.AxisNo = 0;
                     Childs.Add(motor);
                 }
             }
@@ -351,7 +351,7 @@ namespace SampleProject.Model.Device
                     }
                     else
                     {
-                        ((A6Motor)motor).AxisNo = (byte)(motorNum);
+                        motor.AxisNo = (byte)(motorNum);
                         Childs.Add(motor);
                     }
                 }

@@ -880,7 +880,7 @@ namespace SampleProject.Model.Device
 			ComApplyWhiteNoise comApplyWhiteNoise = new ComApplyWhiteNoise(FftApplyMode.ConfirmProgress, (FftMeasureMode)this.FrequencyParameter.MeasurementMode, this.FrequencyParameter);
 			if (base.Comm.SendCommand(comApplyWhiteNoise))
 			{
-				status = (FFTStatus)comApplyWhiteNoise.Status;
+				status = comApplyWhiteNoise.Status;
 				rate = comApplyWhiteNoise.ProgressRate;
 				fftErrorFactor = FftErrorFactor.Normal;
 				// While the UI is waiting, finished, or in servo-off wait, the polled status is

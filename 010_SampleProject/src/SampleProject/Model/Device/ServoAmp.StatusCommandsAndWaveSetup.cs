@@ -299,7 +299,7 @@ namespace SampleProject.Model.Device
                                 continue;
                             }
                             // A missing (null) word is shown as 0.
-                            AlarmAndWarnings.AlarmList[alarmCount].IncidentalItemList[itemCountA].Value = (long)(amp.IncidentalInformations[itemCountB] ?? 0);
+                            AlarmAndWarnings.AlarmList[alarmCount].IncidentalItemList[itemCountA].Value = amp.IncidentalInformations[itemCountB] ?? 0;
                             itemCountA = itemCountA + 1;
                             itemCountB = itemCountB + 1;
                         }
@@ -769,12 +769,12 @@ namespace SampleProject.Model.Device
                                     // The clamped value is still compared against the old value by
                                     // the caller only through ret, which is set to true even if
                                     // the clamp brings it back to the old value.
-                                    value = (long)ampPara.Max;
+                                    value = ampPara.Max;
                                     outOfRangeFlag = true;
                                 }
                                 else if (ampPara.Min > value)//Max Min範囲外なら、Min値適用　本来は内部保持値を表示するのが正しい
                                 {
-                                    value = (long)ampPara.Min;
+                                    value = ampPara.Min;
                                     outOfRangeFlag = true;
                                 }
                             }

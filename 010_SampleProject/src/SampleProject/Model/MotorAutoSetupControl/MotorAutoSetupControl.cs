@@ -922,7 +922,7 @@ namespace SampleProject.Model.MotorAutoSetupControl
                         string[] enumItems = roomPara.InputType == InputTypes.ENUM ? roomPara.SelectItems : null;
                         string paramName = roomPara.Name;
                         string paramUnit = roomPara.Unit;
-                        double paramIncreaseValue = (double)roomPara.IncreaseValue;
+                        double paramIncreaseValue = roomPara.IncreaseValue;
                         int? paramDecimalPlaces = roomPara.DecimalPlaces;
                         int paramAssort = roomPara.Assrotment;
                         int paramNo = roomPara.No;
