@@ -556,7 +556,7 @@ namespace SampleProject.Model.WaveGraphic
             {
               // A digital slot whose id is not in the signal database for this product is written
               // as -1, so the reader never meets an unknown id there.
-              WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[digitalCh])).FirstOrDefault<WaveGraphItem>();
+              WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => x.Id == (int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[digitalCh])).FirstOrDefault<WaveGraphItem>();
               int? signalNo;
               if (waveGraphItem != null)
                 signalNo = new int?((int) waveGraphicParameterForPolymorphism.DigitalSignalPackageParameter.DataType[digitalCh]);
@@ -663,7 +663,7 @@ namespace SampleProject.Model.WaveGraphic
         {
           double value = dataList[key][index].Value;
           double scaling = 1.0;
-          WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) key)).FirstOrDefault<WaveGraphItem>();
+          WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => x.Id == (int) key)).FirstOrDefault<WaveGraphItem>();
           // Values are stored divided by the database scaling, and the reader multiplies by it
           // again. With scaling 0.1, a value of 5 is written as 50 and read back as 5. Ids not in
           // the database are written unscaled.
@@ -733,7 +733,7 @@ namespace SampleProject.Model.WaveGraphic
           // e.g. "000".
           parameter.WaveGraphicParameterName = string.Format(Resources.PresetCondition, (object) $"{grouping.index:d3}", (object) Path.GetFileName(filePath));
           parameter.SeriesName = SeriesInfo.Instance.GetSeriesName(productId);
-          ((List<WaveGraphicParameter>) presetSettings).Add(parameter);
+          presetSettings.Add(parameter);
         }
       }
     }
@@ -844,7 +844,7 @@ namespace SampleProject.Model.WaveGraphic
         if (short.TryParse(signalNos[index], out data))
         {
           short chData = data;
-          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData && (int) item.Size != 1)).FirstOrDefault<WaveGraphItem>() != null && (int) chData != -1 && (int) chData != WaveGraphicMeasurementParameter.DigitalSignal)
+          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => item.Id == (int) chData && item.Size != 1)).FirstOrDefault<WaveGraphItem>() != null && (int) chData != -1 && (int) chData != WaveGraphicMeasurementParameter.DigitalSignal)
             ++analogChCount;
         }
         else
@@ -853,14 +853,14 @@ namespace SampleProject.Model.WaveGraphic
           return false;
         }
       }
-      if ((int) waveGraphicParameter.MeasurementParameter.ChNum < analogChCount)
+      if (waveGraphicParameter.MeasurementParameter.ChNum < analogChCount)
       {
         waveGraphicParameter.MeasurementParameter.ChNum = analogChCount;
         waveGraphicParameter.MeasurementParameter.Channels = new ushort[analogChCount];
         for (int index = 0; index < analogChCount; ++index)
           waveGraphicParameter.MeasurementParameter.Channels[index] = (ushort) byte.MaxValue;
       }
-      int chNum = (int) waveGraphicParameter.MeasurementParameter.ChNum;
+      int chNum = waveGraphicParameter.MeasurementParameter.ChNum;
       int digitalChCount = WaveGraphicDigitalSignalPackageParameter.ChannelCount;
       // Field count after the header must be ChNum + 16. One fewer analog slot is also accepted:
       // with ChNum 8, a row of 24 or 23 values passes.
@@ -881,7 +881,7 @@ namespace SampleProject.Model.WaveGraphic
           short chData = data;
           // Ids -1 and 60 are accepted even when the database has no entry for them. -1 is stored
           // as 255.
-          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == (int) chData)).FirstOrDefault<WaveGraphItem>() == null && (int) chData != -1 && (int) chData != WaveGraphicMeasurementParameter.DigitalSignal)
+          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => item.Id == (int) chData)).FirstOrDefault<WaveGraphItem>() == null && (int) chData != -1 && (int) chData != WaveGraphicMeasurementParameter.DigitalSignal)
           {
             P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目にDBに存在しないIDが含まれる ID:{chData}");
             return false;
@@ -899,7 +899,7 @@ namespace SampleProject.Model.WaveGraphic
         int result;
         if (int.TryParse(signalNos[index + 1 + chNum], out result))
         {
-          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == result)).FirstOrDefault<WaveGraphItem>() == null && result != -1 && result != WaveGraphicMeasurementParameter.DigitalSignal)
+          if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => item.Id == result)).FirstOrDefault<WaveGraphItem>() == null && result != -1 && result != WaveGraphicMeasurementParameter.DigitalSignal)
           {
             P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目にDBに存在しないIDが含まれる ID:{result}");
             return false;
@@ -1001,13 +1001,13 @@ namespace SampleProject.Model.WaveGraphic
         // The level is checked against the width of the target signal: a 1-bit signal allows only
         // 0 or 1, and a 16-bit signal allows the short range. A target not found in the database
         // is rejected.
-        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) trgTarget1)).FirstOrDefault<WaveGraphItem>();
+        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => x.Id == (int) trgTarget1)).FirstOrDefault<WaveGraphItem>();
         if (waveGraphItem == null)
         {
           P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + subSetAFields[3]));
           return false;
         }
-        if ((int) waveGraphItem.Size == 1 && trgLevels1 != 0 && trgLevels1 != 1 || (int) waveGraphItem.Size == 16 && (trgLevels1 < (int) short.MinValue || trgLevels1 > (int) short.MaxValue))
+        if (waveGraphItem.Size == 1 && trgLevels1 != 0 && trgLevels1 != 1 || waveGraphItem.Size == 16 && (trgLevels1 < (int) short.MinValue || trgLevels1 > (int) short.MaxValue))
         {
           P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ1LevelにParseできない " + subSetAFields[3]));
           return false;
@@ -1052,13 +1052,13 @@ namespace SampleProject.Model.WaveGraphic
       int trgLevels2;
       if (int.TryParse(subSetBFields[3], out trgLevels2))
       {
-        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) trgTarget2)).FirstOrDefault<WaveGraphItem>();
+        WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => x.Id == (int) trgTarget2)).FirstOrDefault<WaveGraphItem>();
         if (waveGraphItem == null)
         {
           P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + subSetBFields[3]));
           return false;
         }
-        if ((int) waveGraphItem.Size == 1 && trgLevels2 != 0 && trgLevels2 != 1 || (int) waveGraphItem.Size == 16 && (trgLevels2 < (int) short.MinValue || trgLevels2 > (int) short.MaxValue))
+        if (waveGraphItem.Size == 1 && trgLevels2 != 0 && trgLevels2 != 1 || waveGraphItem.Size == 16 && (trgLevels2 < (int) short.MinValue || trgLevels2 > (int) short.MaxValue))
         {
           P7Log.Print(P7LogTypes.Abnormal, (object) ("トリガ2LevelにParseできない " + subSetBFields[3]));
           return false;
@@ -1107,14 +1107,14 @@ namespace SampleProject.Model.WaveGraphic
           return false;
         }
         int column = 0;
-        for (int chNum = 0; chNum < (int) measurementParameter.ChNum; ++chNum)
+        for (int chNum = 0; chNum < measurementParameter.ChNum; ++chNum)
         {
           if (measurementParameter.IsUsed(chNum))
           {
             ushort channel = measurementParameter.Channels[chNum];
             if (!waveDatas.ContainsKey(channel))
               waveDatas.Add(channel, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
-            WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (d => (int) d.Id == (int) channel)).FirstOrDefault<WaveGraphItem>();
+            WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (d => d.Id == (int) channel)).FirstOrDefault<WaveGraphItem>();
             // Id 60 may be missing from the database; its values are then kept with scaling 1.
             if (waveGraphItem == null && (int) channel != WaveGraphicMeasurementParameter.DigitalSignal)
             {
@@ -1231,7 +1231,7 @@ namespace SampleProject.Model.WaveGraphic
             displayValue = valueParameter.DisplayValue;
             inputType = valueParameter.InputType;
           }
-          ((List<WaveGraphicData.LightParameter>) lightParameters).Add(new WaveGraphicData.LightParameter(Parameter.GetId(assortment, no), assortment, no, unit, name, false, true)
+          lightParameters.Add(new WaveGraphicData.LightParameter(Parameter.GetId(assortment, no), assortment, no, unit, name, false, true)
           {
             DisplayValue = displayValue,
             Value = value,
@@ -1339,7 +1339,7 @@ namespace SampleProject.Model.WaveGraphic
           double minimum = 0.0;
           double maximum = 0.0;
           if (double.TryParse(strArray[2], out minimum) && double.TryParse(strArray[3], out maximum))
-            ((List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) yRangeInfo).Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(minimum, maximum, true), minimum, maximum));
+            yRangeInfo.Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(minimum, maximum, true), minimum, maximum));
           else
             return false;
         }
@@ -1473,7 +1473,7 @@ namespace SampleProject.Model.WaveGraphic
         if (!(seriesName != preset.SeriesName))
         {
           WaveGraphicParameter target = preset;
-          string[] signalNos = new string[(int) target.MeasurementParameter.ChNum + WaveGraphicDigitalSignalPackageParameter.ChannelCount];
+          string[] signalNos = new string[target.MeasurementParameter.ChNum + WaveGraphicDigitalSignalPackageParameter.ChannelCount];
           string[] samplingFields = new string[2];
           string[] triggerSetFields = new string[2];
           string[] subSetAFields = new string[4];
@@ -1483,7 +1483,7 @@ namespace SampleProject.Model.WaveGraphic
             switch (section)
             {
               case 0:
-                for (int chNum = 0; chNum < (int) target.MeasurementParameter.ChNum; ++chNum)
+                for (int chNum = 0; chNum < target.MeasurementParameter.ChNum; ++chNum)
                 {
                   int? signalNo;
                   if (!target.MeasurementParameter.IsUsed(chNum))
@@ -1495,7 +1495,7 @@ namespace SampleProject.Model.WaveGraphic
                 int digitalCh = 0;
                 while (digitalCh < WaveGraphicDigitalSignalPackageParameter.ChannelCount)
                 {
-                  WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => (int) x.Id == (int) target.DigitalSignalPackageParameter.DataType[digitalCh])).FirstOrDefault<WaveGraphItem>();
+                  WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (x => x.Id == (int) target.DigitalSignalPackageParameter.DataType[digitalCh])).FirstOrDefault<WaveGraphItem>();
                   int? signalNo;
                   if (waveGraphItem != null)
                     signalNo = new int?((int) target.DigitalSignalPackageParameter.DataType[digitalCh]);
@@ -1560,7 +1560,7 @@ namespace SampleProject.Model.WaveGraphic
       WaveGraphicMeasurementParameter measurementParameter = saveMeasurementData.WaveGraphicData.WaveGraphicParameter.MeasurementParameter;
       // The X range comes from the analog plot when at least one used channel is analog, and
       // otherwise from the digital plot.
-      for (byte chNum = 0; (int) chNum < (int) measurementParameter.ChNum; ++chNum)
+      for (byte chNum = 0; (int) chNum < measurementParameter.ChNum; ++chNum)
       {
         if (measurementParameter.IsUsed(chNum) && !measurementParameter.IsDigitalCh(chNum))
         {
@@ -1595,7 +1595,7 @@ namespace SampleProject.Model.WaveGraphic
       }
       if (hasAnalogCh)
       {
-        for (byte chNum = 0; (int) chNum < (int) measurementParameter.ChNum; ++chNum)
+        for (byte chNum = 0; (int) chNum < measurementParameter.ChNum; ++chNum)
         {
           if (measurementParameter.IsUsed(chNum) && !measurementParameter.IsDigitalCh(chNum))
           {
@@ -1848,7 +1848,7 @@ namespace SampleProject.Model.WaveGraphic
           };
           displayValue = valueParameter.DisplayValue;
         }
-        ((List<WaveGraphicData.LightParameter>) lightParameters).Add(new WaveGraphicData.LightParameter(Parameter.GetId(assortment, no), assortment, no, unit, name, false, true)
+        lightParameters.Add(new WaveGraphicData.LightParameter(Parameter.GetId(assortment, no), assortment, no, unit, name, false, true)
         {
           DisplayValue = displayValue,
           Value = value
@@ -1914,7 +1914,7 @@ namespace SampleProject.Model.WaveGraphic
         return false;
       }
       string[] signalNos = signalNoLine.Split(',');
-      int chNum = (int) waveGraphicParameter.MeasurementParameter.ChNum;
+      int chNum = waveGraphicParameter.MeasurementParameter.ChNum;
       int digitalChCount = 16;
       // Legacy signal rows must have exactly ChNum + 16 fields, the header included.
       if (((IEnumerable<string>) signalNos).Count<string>() != chNum + digitalChCount)
@@ -1939,7 +1939,7 @@ namespace SampleProject.Model.WaveGraphic
         {
           if (int.TryParse(signalNos[index], out signalId))
           {
-            if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => (int) item.Id == signalId)).FirstOrDefault<WaveGraphItem>() == null && signalId != WaveGraphicMeasurementParameter.DigitalSignal)
+            if (waveGraphitemDb.Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (item => item.Id == signalId)).FirstOrDefault<WaveGraphItem>() == null && signalId != WaveGraphicMeasurementParameter.DigitalSignal)
             {
               P7Log.Print(P7LogTypes.Abnormal, (object) $"DBに存在しない項目 ID:{signalId}");
               return false;
@@ -2165,7 +2165,7 @@ namespace SampleProject.Model.WaveGraphic
         }
         int offsetCount = 0;
         List<double> offsets = new List<double>();
-        for (int index = 0; index < offsetFields.Length && offsetCount < usedAnalogChNum && index < (int) waveGraphicParameter.MeasurementParameter.ChNum; ++index)
+        for (int index = 0; index < offsetFields.Length && offsetCount < usedAnalogChNum && index < waveGraphicParameter.MeasurementParameter.ChNum; ++index)
         {
           switch (waveGraphicParameter.MeasurementParameter.Channels[index])
           {
@@ -2192,7 +2192,7 @@ namespace SampleProject.Model.WaveGraphic
         }
         int rangeCount = 0;
         List<int> rangeIndexes = new List<int>();
-        for (int index = 0; index < rangeFields.Length && rangeCount < usedAnalogChNum && index < (int) waveGraphicParameter.MeasurementParameter.ChNum; ++index)
+        for (int index = 0; index < rangeFields.Length && rangeCount < usedAnalogChNum && index < waveGraphicParameter.MeasurementParameter.ChNum; ++index)
         {
           switch (waveGraphicParameter.MeasurementParameter.Channels[index])
           {
@@ -2236,12 +2236,12 @@ namespace SampleProject.Model.WaveGraphic
         }
         int analogIndex = 0;
         yRangeInfoList = new List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>();
-        for (int index = 0; index < (int) waveGraphicParameter.MeasurementParameter.ChNum && analogIndex < offsets.Count; ++index)
+        for (int index = 0; index < waveGraphicParameter.MeasurementParameter.ChNum && analogIndex < offsets.Count; ++index)
         {
           ushort channel = waveGraphicParameter.MeasurementParameter.Channels[index];
           if ((int) channel != WaveGraphicMeasurementParameter.DigitalSignal && (int) channel != (int) byte.MaxValue)
           {
-            WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (a => (int) a.Id == (int) channel)).FirstOrDefault<WaveGraphItem>();
+            WaveGraphItem waveGraphItem = ((IEnumerable<WaveGraphItem>) waveGraphitemDb).Where<WaveGraphItem>((Func<WaveGraphItem, bool>) (a => a.Id == (int) channel)).FirstOrDefault<WaveGraphItem>();
             if (waveGraphItem == null)
             {
               P7Log.Print(P7LogTypes.Abnormal, (object) $"測定項目が取得できない {channel}");
@@ -2250,10 +2250,10 @@ namespace SampleProject.Model.WaveGraphic
             // A unit is one fifth of the table value, and the axis covers ±5 units around the
             // offset. With a table value of 1 and offset 0, the range is -1..1; with offset 1, it
             // is -1.2..0.8.
-            double unit = (double) (decimal.ToDouble(rangeTable[rangeIndexes[analogIndex]]) / 5.0);
+            double unit = decimal.ToDouble(rangeTable[rangeIndexes[analogIndex]]) / 5.0;
             double maximum = (5.0 - offsets[analogIndex]) * unit;
             double minimum = (-5.0 - offsets[analogIndex]) * unit;
-            ((List<WaveGraphicMeasurementGraphItem.AxisRangeInfo>) yRangeInfoList).Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(minimum, maximum, true), minimum, maximum));
+            yRangeInfoList.Add(new WaveGraphicMeasurementGraphItem.AxisRangeInfo(WgdFileIO.CheckRangeData(minimum, maximum, true), minimum, maximum));
             ++analogIndex;
           }
         }
