@@ -243,9 +243,7 @@ namespace SampleProject.Utility
             val1 = long.TryParse(cpuVer.Item1, out val1) ? val1 : 0;
             val2 = long.TryParse(cpuVer.Item2, out val2) ? val2 : 0;
 
-            var val = new Tuple<string, string>(string.Format("0x{0:X2}", val1), string.Format("0x{0:X2}", val2));
-
-            return val;
+            return new Tuple<string, string>(string.Format("0x{0:X2}", val1), string.Format("0x{0:X2}", val2));
         }
     }
 }

@@ -43,10 +43,7 @@ namespace SampleProject.Model.AITuning
                 // 評価値が一致しなくなったら
                 if (!d.Y.Equals(maxYValue))
                 {
-                    // 返却用
-                    int retVal = ((int)d.X) + 1;
-
-                    return retVal;
+                    return ((int)d.X) + 1;
                 }
             }
 

@@ -55,8 +55,7 @@ namespace SampleProject.Model.AITuning
 
 		public static double CalcAnalogInputLSBToVoltage(double lsbValue)
 		{
-			var v = lsbValue / VoltageToLsb;
-			return v;
+			return lsbValue / VoltageToLsb;
 		}
 	}
 }

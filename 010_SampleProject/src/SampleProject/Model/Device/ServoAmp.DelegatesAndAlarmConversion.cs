@@ -220,10 +220,7 @@ namespace SampleProject.Model.Device
                 SendParameter = WaveGraphicParameter.BootParameter
             };
             cmd.SendParameter.Mode = WaveGraphicMode.Write;
-            var result = Comm != null && Comm.SendCommand(cmd);
-
-
-            return result;
+            return Comm != null && Comm.SendCommand(cmd);
         }
 
         /// <summary>
@@ -237,10 +234,7 @@ namespace SampleProject.Model.Device
                 SendParameter = WaveGraphicParameter.DigitalSignalPackageParameter
             };
             cmd.SendParameter.Mode = WaveGraphicMode.Write;
-            var result = Comm != null && Comm.SendCommand(cmd);
-
-
-            return result;
+            return Comm != null && Comm.SendCommand(cmd);
         }
 
         /// <summary>
