@@ -160,7 +160,7 @@ namespace SampleProject.Model.BlockEditor
                 // Invoke runs synchronously on the UI thread, so this method blocks until the
                 // editor has been notified.
                 BlockEditorManager.Instance.NotifyAmpState(connectionState);
-                //他のイベント処理があるかもしれないので、即時実行#2165
+                //他のイベント処理があるかもしれないので、即時実行
             });
         }
         #endregion
