@@ -54,10 +54,10 @@ namespace SampleProject.Model.Device
 			this.AlarmAndWarnings = new AlarmAndWarningsInfo(this.alarmListLength, this.simultaneousAlarmListLength);
 			this.AmpInfo = new A7AmpInfo(new Func<ICom>(base.GetCom), new Func<string>(this.GetProductNo));
 			this.DriveRecorder = new DriveRecorder.DriveRecorder(new Func<ICom>(base.GetCom), new Func<string>(this.GetProductNo), new Func<int>(this.GetSequenceNo), new Func<string>(this.GetProductNo), new Func<Parameter, long, ParameterWriteResult>(this.WriteParameterToRAMAndROMSingle));
-			ICom com2 = base.Comm;
-			if (com2 != null)
+			ICom comm = base.Comm;
+			if (comm != null)
 			{
-				com2.ConnectionChanged += new Action<object, int>(this.OnConnectionChaned);
+				comm.ConnectionChanged += new Action<object, int>(this.OnConnectionChaned);
 			}
 			this.CreateReloadParameterFilter();
 		}
@@ -447,10 +447,10 @@ namespace SampleProject.Model.Device
 				A7SerialCom comm;
 				if ((comm = (base.Comm as A7SerialCom)) != null)
 				{
-					A7SerialCom comm2;
-					if ((comm2 = (servoAmp.Comm as A7SerialCom)) != null && comm.EncryptLib != null)
+					A7SerialCom newComm;
+					if ((newComm = (servoAmp.Comm as A7SerialCom)) != null && comm.EncryptLib != null)
 					{
-						comm2.EncryptLib = comm.EncryptLib;
+						newComm.EncryptLib = comm.EncryptLib;
 					}
 				}
 				base.Comm = servoAmp.Comm;
@@ -470,12 +470,12 @@ namespace SampleProject.Model.Device
 					foreach (Motor motor in base.Childs)
 					{
 						motor.Comm = base.Comm;
-						int num = 0;
+						int retryCount = 0;
 						// Each motor gets up to RetryMax extra attempts. A motor that never
 						// updates is left as it is, and nothing is reported.
-						while (num < ServoAmp.RetryMax && !motor.UpdateForOnline())
+						while (retryCount < ServoAmp.RetryMax && !motor.UpdateForOnline())
 						{
-							num++;
+							retryCount++;
 						}
 					}
 					return;
@@ -1356,11 +1356,11 @@ namespace SampleProject.Model.Device
 				{
 					return false;
 				}
-				bool flag = false;
+				bool sent = false;
 				if (WelvarexManager.Instance.GetExecutionRight(this))
 				{
 					ComAmpEmbeded cmd = new ComAmpEmbeded();
-					flag = (base.Comm != null && base.Comm.SendCommand(cmd));
+					sent = (base.Comm != null && base.Comm.SendCommand(cmd));
 					WelvarexManager.Instance.ReleaseExecutionRight(this);
 				}
 				A7SerialCom comm;
@@ -1368,7 +1368,7 @@ namespace SampleProject.Model.Device
 				{
 					this.ExecuteUnauthReq(comm);
 				}
-				if (!flag)
+				if (!sent)
 				{
 					return false;
 				}
@@ -1376,10 +1376,10 @@ namespace SampleProject.Model.Device
 			catch (Exception ex)
 			{
 				P7Log.Print(P7LogTypes.Exception, ex.Message, 1);
-				A7SerialCom comm2;
-				if ((comm2 = (base.Comm as A7SerialCom)) != null && comm2.EncryptLib != null)
+				A7SerialCom comm;
+				if ((comm = (base.Comm as A7SerialCom)) != null && comm.EncryptLib != null)
 				{
-					this.ExecuteUnauthReq(comm2);
+					this.ExecuteUnauthReq(comm);
 				}
 				return false;
 			}
@@ -1850,7 +1850,7 @@ namespace SampleProject.Model.Device
 		/// </summary>
 		private bool ExecAuthenticateAmp(A7SerialCom comm)
 		{
-			byte[] array2 = null;
+			byte[] answer = null;
 			if (comm.EncryptLib != null)
 			{
 				this.ExecuteUnauthReq(comm);
@@ -1877,46 +1877,46 @@ namespace SampleProject.Model.Device
 				}
 				return false;
 			}
-			byte[] array = new byte[comChallengeRequest.ChallengeResponseDataSize];
-			Array.Copy(comChallengeRequest.ChallengeResponse, array, comChallengeRequest.ChallengeResponseDataSize);
+			byte[] challenge = new byte[comChallengeRequest.ChallengeResponseDataSize];
+			Array.Copy(comChallengeRequest.ChallengeResponse, challenge, comChallengeRequest.ChallengeResponseDataSize);
 			EncryptDllClass encryptDllClass = new EncryptDllClass();
 			string keyProductNo = SeriesInfo.Instance.GetProductNoOrDefault(this.ProductNo);
-			uint num = encryptDllClass.CRYPT_SetID(keyProductNo);
-			if (num != 0U)
+			uint setIdResult = encryptDllClass.CRYPT_SetID(keyProductNo);
+			if (setIdResult != 0U)
 			{
-				P7Log.Print(P7LogTypes.Abnormal, string.Format("鍵ID設定NG; エラーコード{0}", num), 1);
+				P7Log.Print(P7LogTypes.Abnormal, string.Format("鍵ID設定NG; エラーコード{0}", setIdResult), 1);
 				return false;
 			}
 			List<string> list = new List<string>();
 			// Only the first 64 challenge bytes are logged, so a long challenge does not flood the
 			// log.
-			for (int i = 0; i < array.Length && i < 64; i++)
+			for (int i = 0; i < challenge.Length && i < 64; i++)
 			{
-				list.Add(array[i].ToString());
+				list.Add(challenge[i].ToString());
 			}
 			P7Log.Print(P7LogTypes.Normal, "CRYPT_CharengeReqCmd()入力データ:" + string.Join(",", list), 1);
-			uint num2 = encryptDllClass.CRYPT_CharengeReqCmd(ref array, ref array2);
+			uint challengeResult = encryptDllClass.CRYPT_CharengeReqCmd(ref challenge, ref answer);
 			list.Clear();
-			for (int j = 0; j < array2.Length; j++)
+			for (int j = 0; j < answer.Length; j++)
 			{
-				list.Add(array2[j].ToString());
+				list.Add(answer[j].ToString());
 			}
 			P7Log.Print(P7LogTypes.Normal, "CRYPT_CharengeReqCmd()出力データ:" + string.Join(",", list), 1);
-			if (num2 != 0U)
+			if (challengeResult != 0U)
 			{
 				// Library return codes 1 to 3 do not abort, and the auth request is still sent.
 				// Only codes above 3 fail the handshake.
-				if (num2 > 3U)
+				if (challengeResult > 3U)
 				{
-					P7Log.Print(P7LogTypes.Abnormal, "チャレンジ要求NG 戻り値:" + num2.ToString(), 1);
+					P7Log.Print(P7LogTypes.Abnormal, "チャレンジ要求NG 戻り値:" + challengeResult.ToString(), 1);
 					return false;
 				}
 			}
 			else
 			{
-				P7Log.Print(P7LogTypes.Normal, "チャレンジ要求OK:" + num2.ToString(), 1);
+				P7Log.Print(P7LogTypes.Normal, "チャレンジ要求OK:" + challengeResult.ToString(), 1);
 			}
-			ComAuthReq comAuthReq = new ComAuthReq(array2);
+			ComAuthReq comAuthReq = new ComAuthReq(answer);
 			if (!(base.Comm != null && base.Comm.SendCommand(comAuthReq)))
 			{
 				// The security code checked here is the one from the challenge request, not from
@@ -1982,39 +1982,39 @@ namespace SampleProject.Model.Device
 				// and 18 s. The counter is a field because each retry re-enters this method
 				// through AuthenticateAmp. A success resets it to zero. A fourth failure resets
 				// it, shows the dialog and goes offline.
-				int num = this.challengeReqRetryCount;
-				if (num == 0)
+				int retryCount = this.challengeReqRetryCount;
+				if (retryCount == 0)
 				{
 					Thread.Sleep(6000);
 					this.challengeReqRetryCount++;
-					bool flag = this.AuthenticateAmp();
-					if (flag)
+					bool authenticated = this.AuthenticateAmp();
+					if (authenticated)
 					{
 						this.challengeReqRetryCount = 0;
 					}
-					return flag;
+					return authenticated;
 				}
-				if (num == 1)
+				if (retryCount == 1)
 				{
 					Thread.Sleep(12000);
 					this.challengeReqRetryCount++;
-					bool flag2 = this.AuthenticateAmp();
-					if (flag2)
+					bool authenticated = this.AuthenticateAmp();
+					if (authenticated)
 					{
 						this.challengeReqRetryCount = 0;
 					}
-					return flag2;
+					return authenticated;
 				}
-				if (num == 2)
+				if (retryCount == 2)
 				{
 					Thread.Sleep(18000);
 					this.challengeReqRetryCount++;
-					bool flag3 = this.AuthenticateAmp();
-					if (flag3)
+					bool authenticated = this.AuthenticateAmp();
+					if (authenticated)
 					{
 						this.challengeReqRetryCount = 0;
 					}
-					return flag3;
+					return authenticated;
 				}
 				this.challengeReqRetryCount = 0;
 				Application.Current.Dispatcher.Invoke(delegate()
