@@ -238,12 +238,12 @@ namespace SampleProject.Utility
                 }
             }
 
-            long val1, val2;
+            long major, minor;
             // A part that is not a plain integer is written as 0.
-            val1 = long.TryParse(cpuVer.Item1, out val1) ? val1 : 0;
-            val2 = long.TryParse(cpuVer.Item2, out val2) ? val2 : 0;
+            major = long.TryParse(cpuVer.Item1, out major) ? major : 0;
+            minor = long.TryParse(cpuVer.Item2, out minor) ? minor : 0;
 
-            return new Tuple<string, string>(string.Format("0x{0:X2}", val1), string.Format("0x{0:X2}", val2));
+            return new Tuple<string, string>(string.Format("0x{0:X2}", major), string.Format("0x{0:X2}", minor));
         }
     }
 }

@@ -64,12 +64,12 @@ namespace SampleProject.Model.AITuning
         {
             // The range defaults come from the amp's parameter 4/0x1F. If that parameter is
             // missing, the range, minimum and maximum stay at 0.
-            var dummy = amp.Childs[0].SettingParameters.FirstOrDefault(p => p.Assrotment == 0x04 && p.No == 0x1F);
-            if (dummy != null)
+            var stabilizationRangeParameter = amp.Childs[0].SettingParameters.FirstOrDefault(p => p.Assrotment == 0x04 && p.No == 0x1F);
+            if (stabilizationRangeParameter != null)
             {
-                this.StabilizationRange = (int)dummy.Value;
-                this.StabilizationRangeMin = (int)dummy.Min;
-                this.StabilizationRangeMax = (int)dummy.Max;
+                this.StabilizationRange = (int)stabilizationRangeParameter.Value;
+                this.StabilizationRangeMin = (int)stabilizationRangeParameter.Min;
+                this.StabilizationRangeMax = (int)stabilizationRangeParameter.Max;
             }
 
             this.InitParamTuneSettings(amp.Childs[0]);

@@ -2477,8 +2477,8 @@ namespace SampleProject.Model.WaveGraphic
         return true;
       // Y ranges count as valid only when max >= min and the span divided by 10 is a whole number:
       // 0..50 passes, 0..25 fails.
-      double num = Math.Abs(max - min) / 10.0;
-      return num == (double) (int) num;
+      double step = Math.Abs(max - min) / 10.0;
+      return step == (double) (int) step;
     }
 
     private static void ConvertParameterDB(
