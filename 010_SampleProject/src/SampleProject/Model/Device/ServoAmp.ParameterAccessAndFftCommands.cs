@@ -443,20 +443,20 @@ namespace SampleProject.Model.Device
         /// <returns>表示値とハードの間で変更があったパラメータを表示値で更新したリスト </returns>
         public List<(int no, long value)> GetModifiedParameters(ref bool isNeedReboot)
         {
-            bool isEtherCATOpSatate = false;
+            bool isEtherCATInitState = false;
             if (SeriesInfo.Instance.IsEtherCATTypeServoAmp(ProductNo))
             {
                 GetEtherCatState();
-                // Despite the name, this flag is true only in the EtherCAT Init state. Object
+                // This flag is true only in the EtherCAT Init state. Object
                 // parameters are collected only then, and never for non-EtherCAT amps.
-                isEtherCATOpSatate = EtherCatState == EtherCatState.Init ? true : false;
+                isEtherCATInitState = EtherCatState == EtherCatState.Init ? true : false;
             }
             // modifiedList is a shared field. It is cleared on every call and returned as the same
             // instance, so a caller holding an earlier result sees it change.
             modifiedList.Clear();
             foreach (Parameter setting in Childs[0].SettingParameters)
             {
-                if (isEtherCATOpSatate == false && setting.ParameterType == ParameterType.OBJECT)
+                if (isEtherCATInitState == false && setting.ParameterType == ParameterType.OBJECT)
                 {
                     continue;
                 }
