@@ -302,8 +302,7 @@ namespace SampleProject.Model.Device
             else
                 value = value | bit6;   // サーボOFFにしたい場合は加算する
             // The value is written to both RAM and ROM, so the setting survives a power cycle.
-            SampleProject.Types.Enums.ParameterWriteResult result = WriteParameterToRAMAndROMSingle(18, 31, value);
-            return result == SampleProject.Types.Enums.ParameterWriteResult.Ok;
+            return WriteParameterToRAMAndROMSingle(18, 31, value) == SampleProject.Types.Enums.ParameterWriteResult.Ok;
         }
 
         /// <summary>
@@ -323,8 +322,7 @@ namespace SampleProject.Model.Device
                 value = value | bit10; // サーボONにしたい場合は加算する
             else
                 value = value & ~bit10;   // サーボOFFにしたい場合は減算する
-            SampleProject.Types.Enums.ParameterWriteResult result = WriteParameterToRAMAndROMSingle(18, 5, value);
-            return result == SampleProject.Types.Enums.ParameterWriteResult.Ok;
+            return WriteParameterToRAMAndROMSingle(18, 5, value) == SampleProject.Types.Enums.ParameterWriteResult.Ok;
         }
 
         /// <summary>

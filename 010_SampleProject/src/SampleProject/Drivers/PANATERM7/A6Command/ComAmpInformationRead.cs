@@ -126,18 +126,15 @@ namespace SampleProject.Drivers.PANATERM7.A6Command
                 // become Int64 from their first 8 bytes. All are little-endian and sign-extended.
                 if (size <= 2)
                 {
-                    short tmp = BitConverter.ToInt16(rData, 0);
-                    this.ResponseData.Add(tmp);
+                    this.ResponseData.Add(BitConverter.ToInt16(rData, 0));
                 }
                 else if (size <= 4)
                 {
-                    int tmp = BitConverter.ToInt32(rData, 0);
-                    this.ResponseData.Add(tmp);
+                    this.ResponseData.Add(BitConverter.ToInt32(rData, 0));
                 }
                 else
                 {
-                    long tmp = BitConverter.ToInt64(rData, 0);
-                    this.ResponseData.Add(tmp);
+                    this.ResponseData.Add(BitConverter.ToInt64(rData, 0));
                 }
 
                 // The offset advances by the full declared width, so later fields line up even
