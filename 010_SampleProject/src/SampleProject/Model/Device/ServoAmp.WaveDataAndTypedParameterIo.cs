@@ -256,14 +256,14 @@ namespace SampleProject.Model.Device
                     ushort channelCode = WaveGraphicParameter.MeasurementParameter.Channels[i];
 
                     // サンプリング対象がない場合は除外
-                    if (channelCode != 255)
+                    if (channelCode != WaveGraphicMeasurementParameter.UnUsed)
                     {
                         waveGraphicData.DataList.Add(channelCode, new List<WaveGraphicMeasurementGraphItem.MeasurementData>());
 
                         double scaling = 0d;
                         // Channel code 60 is taken unscaled, with a factor of 1, and is not looked
                         // up in the DB items.
-                        if (channelCode == 60)
+                        if (channelCode == WaveGraphicMeasurementParameter.DigitalSignal)
                         {
                             scaling = 1d;
                         }

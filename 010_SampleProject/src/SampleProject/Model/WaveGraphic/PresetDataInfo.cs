@@ -283,10 +283,10 @@ namespace SampleProject.Model.WaveGraphic
         {
             // 60 is exempt because the digital-signal channel is kept even when no wave item has
             // that id. 255 marks the channel as unassigned, which matches the 0xFF defaults.
-            if (!waveGraphItems.Any(x => x.Id == channelNo) && channelNo != 60)
+            if (!waveGraphItems.Any(x => x.Id == channelNo) && channelNo != WaveGraphicMeasurementParameter.DigitalSignal)
             {
                 // 存在しない場合は未割り当て
-                return 255;
+                return WaveGraphicMeasurementParameter.UnUsed;
             }
 
             // An A6 target gets the 16-bit command position deviation code (5) in place of the
@@ -307,14 +307,14 @@ namespace SampleProject.Model.WaveGraphic
         {
             // Any channel set to 60 counts as a digital signal. The check reads the channels after
             // they have been mapped, not the source values.
-            return this.Channel0 == 60
-                    || this.Channel1 == 60
-                    || this.Channel2 == 60
-                    || this.Channel3 == 60
-                    || this.Channel4 == 60
-                    || this.Channel5 == 60
-                    || this.Channel6 == 60
-                    || this.Channel7 == 60;
+            return this.Channel0 == WaveGraphicMeasurementParameter.DigitalSignal
+                    || this.Channel1 == WaveGraphicMeasurementParameter.DigitalSignal
+                    || this.Channel2 == WaveGraphicMeasurementParameter.DigitalSignal
+                    || this.Channel3 == WaveGraphicMeasurementParameter.DigitalSignal
+                    || this.Channel4 == WaveGraphicMeasurementParameter.DigitalSignal
+                    || this.Channel5 == WaveGraphicMeasurementParameter.DigitalSignal
+                    || this.Channel6 == WaveGraphicMeasurementParameter.DigitalSignal
+                    || this.Channel7 == WaveGraphicMeasurementParameter.DigitalSignal;
         }
     }
 }
