@@ -242,7 +242,7 @@ namespace SampleProject.Model.AITuning
                 // the nearest count. Example: 1.5 becomes Math.Round(3999.9), which is 4000. The
                 // stored volt value and the integer range are both updated, so reading either one
                 // gives the same setting.
-                this.StabilizationRange = (int)(Math.Round(value * 2666.6));
+                this.StabilizationRange = (int)(Math.Round(value * AITuningSensorSetting.VoltageToLsb));
             }
         }
 
