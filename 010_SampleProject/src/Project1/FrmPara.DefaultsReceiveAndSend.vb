@@ -511,14 +511,14 @@ Partial Friend Class FrmPara
             Comment.Enabled = SW
             Recv.Enabled = bool And SW
             Send.Enabled = bool And SW
-            Sends.Enabled = bool And SW       'No.A02 ADD 2010.06.30
+            Sends.Enabled = bool And SW
             Print.Enabled = SW
             tbExit.Enabled = SW
             ' The sync flags are read only at a state change. A send sets them while the screen is
             ' disabled, and the closing EnabledSwitch(True) then enables the store buttons to
             ' match.
             EEP.Enabled = GLB_ParaSync And SW
-            EEPs.Enabled = GLB_ParaSyncSys And SW     'No.A02 ADD 2010.06.30
+            EEPs.Enabled = GLB_ParaSyncSys And SW
 
             ScreenCap.Enabled = SW
             Parallel.Enabled = SW

@@ -290,7 +290,7 @@ Partial Friend Class FrmRtexCom
 
                     ret = .Name & " " & .Unit
                     Exit For
-                ElseIf (Value <> 0) And .CCode = Value Then   '#1028
+                ElseIf (Value <> 0) And .CCode = Value Then
 
                     ret = .Name & " " & .Unit
                     Exit For
