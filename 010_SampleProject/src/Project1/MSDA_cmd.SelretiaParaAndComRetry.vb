@@ -173,7 +173,7 @@ Partial Module MSDA_cmd
             For I = 0 To UBound(Paras)
                 ' If the block read fails, each entry is read singly together with its attribute.
                 ' This loop walks all of Paras, not only the first 8.
-                resp = CBool(MSDA_RecvOneParaAtrForSelretia(Paras(I).assortment, Paras(I).no))
+                resp = MSDA_RecvOneParaAtrForSelretia(Paras(I).assortment, Paras(I).no)
                 If resp = False Then     '受信不可能なパラメータは処理せず
 
                     ' Only error 8 is tolerated here. The entry keeps the caller's min and max and
@@ -491,7 +491,7 @@ Partial Module MSDA_cmd
             resp = b_COM_DriverAccess(axis, cmd, mode, N, RN, sdn, rsts, t)
             If Not resp Then Exit Function
 
-            If Not CBool(t_COM_Err(&HFF)) Then
+            If Not t_COM_Err(&HFF) Then
                 ' BlkNo is taken from receive bytes 1 and 2, and only when t_COM_Err(&HFF) is not
                 ' set.
                 BlkNo = UTY_BtoS(b_rcv_buf(2), b_rcv_buf(1))

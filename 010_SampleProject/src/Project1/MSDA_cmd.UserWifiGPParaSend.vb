@@ -155,7 +155,7 @@ Partial Module MSDA_cmd
             For CurPara = 0 To 256
                 GLB_SelretiaDoEvents()
 
-                If Check_GLB_ParaMenu_Attrib(CInt(CurPage), CInt(CurPara)) Then
+                If Check_GLB_ParaMenu_Attrib(CInt(CurPage), CurPara) Then
                     ParaCount = ParaCount + 1
                     to_set(ParaCount).assortment = GLB_ParaMenu(CurPage, CurPara).assortment
                     to_set(ParaCount).no = GLB_ParaMenu(CurPage, CurPara).no
@@ -181,7 +181,7 @@ Partial Module MSDA_cmd
                 End If
             End If
 
-            FrmLog.log(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendUserPara_Page").ToString & CShort(CurPage) & rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendUserPara_Recive").ToString & CShort(Recive_Length), 1)
+            FrmLog.log(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendUserPara_Page").ToString & CurPage & rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_SendUserPara_Recive").ToString & Recive_Length, 1)
         Next CurPage
 
         ret = True

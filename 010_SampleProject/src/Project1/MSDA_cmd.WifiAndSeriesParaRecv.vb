@@ -63,15 +63,15 @@ Partial Module MSDA_cmd
                     ' Each reply record is 16 bytes long. Bytes 0 and 1 echo the group and number,
                     ' and data sits in bytes 2 to 5. A record whose echo does not match is
                     ' skipped.
-                    If rcv_buf(CShort(idx * 16)) = &H12 And CInt(rcv_buf(CShort(idx * 16 + CInt(1)))) = idx + 69 Then
+                    If rcv_buf(CShort(idx * 16)) = &H12 And CInt(rcv_buf(CShort(idx * 16 + 1))) = idx + 69 Then
                         For k = 1 To 4
 
                             ' Zero bytes are dropped here, including any in the middle of the
                             ' text.
                             If Not rcv_buf(CShort(idx * 16 + 1 + k)) = 0 Then
                                 j = j + 1
-                                ReDim Preserve Para_RcvText(CInt(j))
-                                Para_RcvText(CInt(j)) = rcv_buf(CShort(idx * 16 + 1 + k))
+                                ReDim Preserve Para_RcvText(j)
+                                Para_RcvText(j) = rcv_buf(CShort(idx * 16 + 1 + k))
 
                             End If
                         Next
@@ -101,13 +101,13 @@ Partial Module MSDA_cmd
 
                 Dim idx As Integer
                 For idx = 0 To 7
-                    If rcv_buf(CShort(idx * 16)) = &H12 And CInt(rcv_buf(CShort(idx * 16 + CInt(1)))) = idx + 91 Then
+                    If rcv_buf(CShort(idx * 16)) = &H12 And CInt(rcv_buf(CShort(idx * 16 + 1))) = idx + 91 Then
                         ' Unlike the SSID, the password keeps zero bytes, so all 32 positions
                         ' reach DecyData_buf in order.
                         For k = 1 To 4
                             j = j + 1
-                            ReDim Preserve Para_RcvText(CInt(j))
-                            Para_RcvText(CInt(j)) = rcv_buf(CShort(idx * 16 + 1 + k))
+                            ReDim Preserve Para_RcvText(j)
+                            Para_RcvText(j) = rcv_buf(CShort(idx * 16 + 1 + k))
                         Next
                     End If
                 Next idx
@@ -263,13 +263,13 @@ Partial Module MSDA_cmd
 
                 Dim idx As Integer
                 For idx = 0 To 1
-                    If rcv_buf(CShort(idx * 16)) = &H12 And CInt(rcv_buf(CShort(idx * 16 + CInt(1)))) = idx + 77 Then
+                    If rcv_buf(CShort(idx * 16)) = &H12 And CInt(rcv_buf(CShort(idx * 16 + 1))) = idx + 77 Then
                         For k = 1 To 4
 
                             If Not rcv_buf(CShort(idx * 16 + 1 + k)) = 0 Then
                                 j = j + 1
-                                ReDim Preserve Para_RcvText(CInt(j))
-                                Para_RcvText(CInt(j)) = rcv_buf(CShort(idx * 16 + 1 + k))
+                                ReDim Preserve Para_RcvText(j)
+                                Para_RcvText(j) = rcv_buf(CShort(idx * 16 + 1 + k))
 
                             End If
                         Next
@@ -299,12 +299,12 @@ Partial Module MSDA_cmd
 
                 Dim idx As Integer
                 For idx = 0 To 3
-                    If rcv_buf(CShort(idx * 16)) = &H12 And CInt(rcv_buf(CShort(idx * 16 + CInt(1)))) = idx + 99 Then
+                    If rcv_buf(CShort(idx * 16)) = &H12 And CInt(rcv_buf(CShort(idx * 16 + 1))) = idx + 99 Then
                         ' Zero bytes are kept so PinCode_buf receives all 16 positions.
                         For k = 1 To 4
                             j = j + 1
-                            ReDim Preserve Para_RcvText(CInt(j))
-                            Para_RcvText(CInt(j)) = rcv_buf(CShort(idx * 16 + 1 + k))
+                            ReDim Preserve Para_RcvText(j)
+                            Para_RcvText(j) = rcv_buf(CShort(idx * 16 + 1 + k))
 
                         Next
                     End If
