@@ -175,7 +175,7 @@ Partial Module WGD
         ' Draws the comment box under the graph and advances the ByRef Y past it so the caller can
         ' continue below. When morePage is False the block starts at TopWright * 2, otherwise at
         ' WGD.BotLine.
-        Dim Graphics1 As System.Drawing.Graphics = CType(PRD.Dev, Object).Graphics
+        Dim Graphics1 As System.Drawing.Graphics = PRD.Dev.Graphics
         Dim sb1 As New System.Drawing.SolidBrush(System.Drawing.Color.Black)
         Dim ft As New Font(PRD.Fontname, PRD.Fontsize, FontStyle.Regular)
         Dim topp As Short

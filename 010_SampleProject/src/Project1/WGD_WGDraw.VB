@@ -377,7 +377,7 @@ Partial Module WGD
             If fPrint Then
                 GetDigitalHeight = CType(((WGD(0).DigitalOneHeight * NumDigitalShingou) / div) + WGD(0).DigitalLastHeight + WGD(0).Analog2DigitalHeight, Short)
             Else
-                GetDigitalHeight = CType((WGD(0).DigitalOneHeight * NumDigitalShingou) + WGD(0).DigitalLastHeight + WGD(0).Analog2DigitalHeight, Short)
+                GetDigitalHeight = (WGD(0).DigitalOneHeight * NumDigitalShingou) + WGD(0).DigitalLastHeight + WGD(0).Analog2DigitalHeight
             End If
         End If
 

@@ -1642,7 +1642,7 @@ Module pmt_Renamed
                 For IY = p_IY To &HFF
 
 
-                    prnNum = CInt(IX) * 256 + CInt(IY)
+                    prnNum = IX * 256 + IY
                     If GLB_UserLevel < 2 Then
                         ' &HF00 + &HFF is class 15, number &HFF, the last entry printed below user
                         ' level 2. The first entry past it pads the page with blank rows and ends
