@@ -300,7 +300,7 @@ Partial Friend Class FrmPara
                                         ' Substring below cuts off.
                                         For jx = 0 To (wUnitText.Length - 1)
                                             ' キャラクタ変換チェック
-                                            If Integer.TryParse(wUnitText.Substring(0, CInt(jx + 1)), wCBuffer) = False Then
+                                            If Integer.TryParse(wUnitText.Substring(0, jx + 1), wCBuffer) = False Then
                                                 If wUnitText.Substring(jx, 1) <> DecimalSeparator Then
                                                     'Numerics Chrではない場合
                                                     Exit For
@@ -313,7 +313,7 @@ Partial Friend Class FrmPara
                                         Next jx
 
                                         'Unit文字列から数値を抽出
-                                        wUnitText = wUnitText.Substring(CInt(jx))
+                                        wUnitText = wUnitText.Substring(jx)
                                         wUnitText = (wTempUnit * (10 ^ (-wDecimalPlaces))).ToString() & wUnitText
                                     End If
 
@@ -622,11 +622,11 @@ Partial Friend Class FrmPara
                             If IsNumeric(GridData(jx).DecimalPlaces) Then
                                 wInt = CInt(GridData(jx).DecimalPlaces)
                                 wFormat = wFormat & "."
-                                wFormat = wFormat.PadRight(CInt(wInt + 3), "0"c)
+                                wFormat = wFormat.PadRight(wInt + 3, "0"c)
                             ElseIf InStr(GridData(jx).IncreaseValue, DecimalSeparator) > 0 Then
                                 wInt = GridData(jx).IncreaseValue.Length - InStr(GridData(jx).IncreaseValue, DecimalSeparator)
                                 wFormat = wFormat & "."
-                                wFormat = wFormat.PadRight(CInt(wInt + 3), "0"c)
+                                wFormat = wFormat.PadRight(wInt + 3, "0"c)
                             Else
                                 wInt = 0
                             End If
@@ -681,13 +681,13 @@ Partial Friend Class FrmPara
                                 wCChkNumeric.DecimalPlaces = CInt(GridData(jx).DecimalPlaces)
 
                                 wFormat = wFormat & "."
-                                wFormat = wFormat.PadRight(CInt(wCChkNumeric.DecimalPlaces + 3), "0"c)
+                                wFormat = wFormat.PadRight(wCChkNumeric.DecimalPlaces + 3, "0"c)
 
                             ElseIf InStr(GridData(jx).IncreaseValue, DecimalSeparator) > 0 Then
                                 wCChkNumeric.DecimalPlaces = GridData(jx).IncreaseValue.Length - InStr(GridData(jx).IncreaseValue, DecimalSeparator)
 
                                 wFormat = wFormat & "."
-                                wFormat = wFormat.PadRight(CInt(wCChkNumeric.DecimalPlaces + 3), "0"c)
+                                wFormat = wFormat.PadRight(wCChkNumeric.DecimalPlaces + 3, "0"c)
 
                             Else
                                 wCChkNumeric.DecimalPlaces = 0

@@ -278,7 +278,7 @@ Friend Class FrmParaParallelItiran
                         ' From is always the current user data and To is the file or amp value, in
                         ' both modes.
                         PARA_V.ValueF = CInt(GLB_user_data(i, j))
-                        PARA_V.ValueT = CInt(GLB_UserDataParallel(i, j))
+                        PARA_V.ValueT = GLB_UserDataParallel(i, j)
                         PARA_V.IncreaseValue = GLB_ParaMenu(i, j).IncreaseValue
                         PARA_V.DecimalPlaces = GLB_ParaMenu(i, j).DecimalPlaces
                         PARA_V.Visble = x   'L2,L1,L0(0,1,2)

@@ -175,7 +175,7 @@ Partial Friend Class FrmPom
         Timer1.Enabled = True
 
         '通信中ならタイマーインターバルを延長して終わり
-        If CBool(COM_IsLock()) Then
+        If COM_IsLock() Then
             LblWork.Text = rm.GetString("FrmAlm_FrmAlm_Timer1_Tick_Kuromaru").ToString
             LblWork.Refresh()
             Timer1.Interval = 200

@@ -80,7 +80,7 @@ Friend Class FrmPopPrn
 				' On a failed check the boxes already hold corrected values; the dialog stays open
 				' and Param is discarded.
 				If StepNoIsOk = False Then
-                    MsgBox(CStr(rm.GetString("FrmPopPrn_FrmPopPrn_CmdOk_Click_adjusted")) & vbCrLf & CStr(rm.GetString("FrmPopPrn_FrmPopPrn_CmdOk_Click_Again")), , CStr(rm.GetString("FrmPopPrn_FrmPopPrn_CmdOk_Click_Print")))
+                    MsgBox(rm.GetString("FrmPopPrn_FrmPopPrn_CmdOk_Click_adjusted") & vbCrLf & rm.GetString("FrmPopPrn_FrmPopPrn_CmdOk_Click_Again"), , rm.GetString("FrmPopPrn_FrmPopPrn_CmdOk_Click_Print"))
 					Exit Sub
 				End If
                 ' "&H" makes Val read the box as hex, e.g. "1F" gives 31.

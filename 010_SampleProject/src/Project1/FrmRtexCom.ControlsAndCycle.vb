@@ -47,7 +47,7 @@ Partial Friend Class FrmRtexCom
 
             ' 5 % of the grid width, for example 600 px gives 30 px. The row headers are hidden
             ' just below.
-            .RowHeadersWidth = CType(.Width * 5, Integer) \ 100
+            .RowHeadersWidth = (.Width * 5) \ 100
             .RowHeadersVisible = False
 
             .Columns(ColItem.Index).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -280,7 +280,7 @@ Partial Friend Class FrmRtexCom
         CycleFormat = "0.".PadRight(5, "0"c)
 
         ' One slot per CycleDataIs member. ReDim takes the upper bound, hence Length - 1.
-        ReDim CycleData(CInt(System.Enum.GetNames(GetType(CycleDataIs)).Length - 1))
+        ReDim CycleData(System.Enum.GetNames(GetType(CycleDataIs)).Length - 1)
         For Ai = 0 To CycleData.Length - 1
             CycleData(Ai) = 0
         Next
@@ -396,7 +396,7 @@ Partial Friend Class FrmRtexCom
             Next
 
             '表示
-            lblCycleData_Now.Text = rm.GetString("FrmRtexCom_FrmRtexCom_tpCycle_lblCycleData_Now") & " = " & CStr(pCycle_Time.ToString(CycleFormat)) & " " & lblCycleUnit(0).Text
+            lblCycleData_Now.Text = rm.GetString("FrmRtexCom_FrmRtexCom_tpCycle_lblCycleData_Now") & " = " & pCycle_Time.ToString(CycleFormat) & " " & lblCycleUnit(0).Text
 
         End If
 
@@ -419,7 +419,7 @@ Partial Friend Class FrmRtexCom
         Dim PenInfo As Pen                  '書く度に生成するので
 
         'Graphicsオブジェクトの生成
-        If CStr(TypeName(Dev)) = "Bitmap" Then
+        If TypeName(Dev) = "Bitmap" Then
             CnvtByRef = Graphics.FromImage(Dev)
         Else
             CnvtByRef = Dev.Graphics
@@ -434,7 +434,7 @@ Partial Friend Class FrmRtexCom
             CnvtByRef.FillEllipse(BrushInfo, 0, 0, Width - PenInfo.Width, Height - PenInfo.Width)
         End Using
         PenInfo.Dispose()
-        If CStr(TypeName(Dev)) = "Bitmap" Then
+        If TypeName(Dev) = "Bitmap" Then
             CnvtByRef.Dispose()
         End If
     End Sub
@@ -454,7 +454,7 @@ Partial Friend Class FrmRtexCom
         Dim PenInfo As Pen                  '書く度に生成するので
 
         'Graphicsオブジェクトの生成
-        If CStr(TypeName(Dev)) = "Bitmap" Then
+        If TypeName(Dev) = "Bitmap" Then
             CnvtByRef = Graphics.FromImage(Dev)
         Else
             CnvtByRef = Dev.Graphics
@@ -465,7 +465,7 @@ Partial Friend Class FrmRtexCom
         PenInfo.Width = 2
         CnvtByRef.DrawEllipse(PenInfo, 0, 0, Width - PenInfo.Width, Height - PenInfo.Width)
         PenInfo.Dispose()
-        If CStr(TypeName(Dev)) = "Bitmap" Then
+        If TypeName(Dev) = "Bitmap" Then
             CnvtByRef.Dispose()
         End If
     End Sub

@@ -313,7 +313,7 @@ Partial Friend Class FrmRtexCom
             If GLB_RtexSettingItem(i).Name = Name Then
                 For j = 0 To GLB_RtexSettingItem(i).Input.Length - 1
                     If GLB_RtexSettingItem(i).Input(j).Name = StrTarget Then
-                        RetValue = CInt(GLB_RtexSettingItem(i).Input(j).SetValue)
+                        RetValue = GLB_RtexSettingItem(i).Input(j).SetValue
                         bLoopExit = True
                         Exit For
                     End If

@@ -991,7 +991,7 @@ out_send_command:   '上で表示されているエラーダイアログがで�
 
         ' Writes back in raw units: 12.5 shown with Scaling 0.1 becomes 125. Text cells are copied
         ' as they are.
-        For i = 0 To CInt(GLB_TeuSetting.Length - 1)
+        For i = 0 To GLB_TeuSetting.Length - 1
 
             Scaling = GLB_TeuSetting(i).Scaling
 
@@ -1015,7 +1015,7 @@ out_send_command:   '上で表示されているエラーダイアログがで�
 
         Next i
 
-        For i = 0 To CInt(GLB_TeuProtectSetting.Length - 1)
+        For i = 0 To GLB_TeuProtectSetting.Length - 1
 
             Scaling = GLB_TeuProtectSetting(i).Scaling
             ' There is no IsNumeric check, so every value cell in dvgProtectSetting must hold a
@@ -1228,7 +1228,7 @@ out_send_command:   '上で表示されているエラーダイアログがで�
         Dim Scaling As Double
 
         With dvgSetting
-            For i = 0 To CInt(GLB_TeuSettingCount - 1)
+            For i = 0 To GLB_TeuSettingCount - 1
 
                 'セル設定
                 Dim Cell_NotEdited As New DataGridViewTextBoxCell
@@ -1369,7 +1369,7 @@ out_send_command:   '上で表示されているエラーダイアログがで�
         Dim Scaling As Double
 
         With dvgProtectSetting
-            For i = 0 To CInt(GLB_TeuProtectSettingCount - 1)
+            For i = 0 To GLB_TeuProtectSettingCount - 1
                 Dim Cell_Edited As New DataGridViewNumericUpDownElements.DataGridViewNumericUpDownCell
 
                 Dim strFormat As String = "#0"
@@ -1512,7 +1512,7 @@ out_send_command:   '上で表示されているエラーダイアログがで�
                 MouseDownFlg(5) = True
         End Select
         ' One snapshot of the error byte, so both tests below see the same value.
-        bufReturn = CShort(trd_OutErrByt)                '取り込みタイミング考慮
+        bufReturn = trd_OutErrByt                '取り込みタイミング考慮
         ' AndAlso binds tighter than OrElse. ChkStop always passes; other buttons pass only when
         ' bit 8 is clear and no motion or ErrGet is still pending.
         If (sender.Name = "ChkStop") OrElse ((bufReturn And 8) = 0) AndAlso _
@@ -2078,7 +2078,7 @@ out_cmdon_click:
         ' Fraction 1 puts the marker at the left. With a width of 300 and bx 20, xx is 280 and the
         ' span is 280 - 1.5 - 21.5 = 257. A fraction of 0.25 gives 257 * 0.75 = 192.75, rounded to
         ' 193, plus bx + 1 gives 214.
-        stacksngDraw = CShort(CDbl((xx - 1.5 - (bx + 1.5)) * (1 - stackbufMoveValue_Max)))
+        stacksngDraw = CShort((xx - 1.5 - (bx + 1.5)) * (1 - stackbufMoveValue_Max))
         stacksngDraw = stacksngDraw + (bx + 1)
 
         '三角
@@ -2273,7 +2273,7 @@ out_cmdon_click:
             FrmSelretiaSetting.g_SetReserveSrvOffBeforeClose()
             Exit Sub
         End If
-        bufReturn = CShort(trd_OutErrByt)               '取り込みタイミング考慮
+        bufReturn = trd_OutErrByt               '取り込みタイミング考慮
         ' Deferred from Send_Command's error branch so that CmdOff_Click runs on the UI tick.
         If (m_ReserveChkOff = True) Then
             m_ReserveChkOff = False

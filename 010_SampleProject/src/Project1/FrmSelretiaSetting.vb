@@ -2342,7 +2342,7 @@ Public Class FrmSelretiaSetting
                 g = Dev.Graphics
         End Select
 
-        pn = New Pen(CType(uty.UTY_IntToColor(Col), Color))
+        pn = New Pen(uty.UTY_IntToColor(Col))
 
         g.DrawLine(pn, grpX(x), grpY(Y), grpX(x), grpY(yy))
         g.DrawLine(pn, grpX(x - 4), grpY(yy - 4), grpX(x), grpY(yy))
@@ -2400,7 +2400,7 @@ Public Class FrmSelretiaSetting
                 g = Dev.Graphics
         End Select
 
-        pn = New Pen(CType(uty.UTY_IntToColor(Col), Color))
+        pn = New Pen(uty.UTY_IntToColor(Col))
 
         g.DrawLine(pn, grpX(x), grpY(Y), grpX(x), grpY(yy))
         g.DrawLine(pn, grpX(xx), grpY(Y), grpX(xx), grpY(yy))
@@ -2419,7 +2419,7 @@ Public Class FrmSelretiaSetting
                 g = Dev.Graphics
         End Select
 
-        pn = New Pen(CType(uty.UTY_IntToColor(Col), Color))
+        pn = New Pen(uty.UTY_IntToColor(Col))
 
         g.DrawArc(pn, grpX(x), grpY(Y), grpX(xx - x) / 2, grpY(yy - Y), 90, 180)
         g.DrawLine(pn, grpX(x + 25), grpY(Y), grpX(xx - 30), grpY(Y))

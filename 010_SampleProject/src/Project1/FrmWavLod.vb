@@ -191,7 +191,7 @@ Friend Class FrmWavLod
     Private Sub ChkReference_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ChkReference.CheckStateChanged
 
         '選択条件のチェックボックスが選択されているときの処理
-        FraMeasure.Visible = CBool(Not (ChkReference.CheckState = System.Windows.Forms.CheckState.Checked))
+        FraMeasure.Visible = Not (ChkReference.CheckState = System.Windows.Forms.CheckState.Checked)
         ' Exactly one group is shown; both sit at the same place, moved there in FrmWavLod_Load.
         FraReference.Visible = Not FraMeasure.Visible
 

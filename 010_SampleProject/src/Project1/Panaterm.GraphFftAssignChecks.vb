@@ -140,7 +140,7 @@ Partial Friend Class Panaterm
 					If FormCheck() = True Then
 						If (MsgBox(GLB15.rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_Graph_Confirm").ToString(), MsgBoxStyle.YesNo, strTitle) <> MsgBoxResult.No) Then
 							'全てをクリアする。
-							Call AllClose(CType(&H40S, Short)) 'ｸﾞﾗﾌ
+							Call AllClose(&H40S) 'ｸﾞﾗﾌ
 						End If
 					Else
 						RtnCod = True
@@ -256,7 +256,7 @@ Partial Friend Class Panaterm
 				If FormCheck() = True Then
 					If (MsgBox(GLB15.rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_FFT_Confirm").ToString(), MsgBoxStyle.YesNo, strTitle) <> MsgBoxResult.No) Then
 						'全てをクリアする。
-						Call AllClose(CType(&H60S, Short)) 'FFT
+						Call AllClose(&H60S) 'FFT
 					End If
 				Else
 					RtnCod = True
@@ -295,7 +295,7 @@ Partial Friend Class Panaterm
 				If FormCheck() = True Then
 					If (MsgBox(GLB15.rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_Assign_Confirm").ToString(), MsgBoxStyle.YesNo, GLB15.rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_Assign").ToString()) <> MsgBoxResult.No) Then
 						'全てをクリアする。
-						Call AllClose(CType(&HA0S, Short)) 'COM割当
+						Call AllClose(&HA0S) 'COM割当
 					End If
 				Else
 					RtnCod = True
@@ -436,7 +436,7 @@ Partial Friend Class Panaterm
 				For ctn = 0 To GLB0.GLB_TesProtectSettingCount - 1
 					' A True from PMT_ChkAtr with mask &H180 on any protected entry stops here;
 					' the function returns False and the trial run does not open.
-					If (pmt_Renamed.PMT_ChkAtr(CShort(GLB0.GLB_TesProtectSetting(ctn).Bunrui), CShort(GLB0.GLB_TesProtectSetting(ctn).No), CType(&H180, Short)) = True) Then
+					If (pmt_Renamed.PMT_ChkAtr(GLB0.GLB_TesProtectSetting(ctn).Bunrui, GLB0.GLB_TesProtectSetting(ctn).No, CType(&H180, Short)) = True) Then
 						MsgBox(GLB15.rm.GetString("FrmSelretia_FrmSelretia_ProtectedParaUpdateFaild"), MsgBoxStyle.OkOnly, GLB15.rm.GetString("FrmSelretia_FrmSelretia_ProtectedParaUpdateFaild_Title"))
 						Exit Function '強制終了
 					End If
@@ -445,7 +445,7 @@ Partial Friend Class Panaterm
 				'追加 2008/04/30 試運転保護パラメータセットチェック
 				'試運転保護パラメータ▼より上書きされるパラメータが取得出来ていない場合は復帰させない。
 				For ctn = 0 To GLB0.GLB_TeuProtectSettingCount - 1
-					If (pmt_Renamed.PMT_ChkAtr(CShort(GLB0.GLB_TeuProtectSetting(ctn).Bunrui), CShort(GLB0.GLB_TeuProtectSetting(ctn).No), CType(&H180, Short)) = True) Then
+					If (pmt_Renamed.PMT_ChkAtr(GLB0.GLB_TeuProtectSetting(ctn).Bunrui, GLB0.GLB_TeuProtectSetting(ctn).No, CType(&H180, Short)) = True) Then
 						MsgBox(GLB15.rm.GetString("FrmSelretia_FrmSelretia_ProtectedParaUpdateFaild"), MsgBoxStyle.OkOnly, GLB15.rm.GetString("FrmSelretia_FrmSelretia_ProtectedParaUpdateFaild_Title"))
 						Exit Function '強制終了
 					End If

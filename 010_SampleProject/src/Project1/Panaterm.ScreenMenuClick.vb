@@ -331,7 +331,7 @@ Partial Friend Class Panaterm
                     End If
                     Dim product As New Minas6Tools.Common.Product With {.GantrySupport = True, .Name = Glb0.GLB_SeriesMei, .RegexString = regexText}
                     gantryDevice.Product = product
-                    gantryDevice.UsbNo = CInt(com.GLB_Port)
+                    gantryDevice.UsbNo = com.GLB_Port
                     Dim isConnected As Boolean = False
                     ' Model, serial, turn data and CPU versions are filled only online. Offline,
                     ' the device carries only product and port.

@@ -404,7 +404,7 @@ Partial Friend Class FrmPop
         ' There are always exactly eight rows, so the buffer needs entries up to VScrPrm.Value +
         ' 7.
         Idx = 0 : Do
-            LblPNo.Item(Idx).Text = UTY_Hex2(CShort(Idx + PrmStart))                        ' Ｅ／Ｅnｏ
+            LblPNo.Item(Idx).Text = UTY_Hex2(Idx + PrmStart)                        ' Ｅ／Ｅnｏ
             LblPName.Item(Idx).Text = GLB_PopParam16(Idx + PrmStart).Name                  ' バラメータ名
             LblPMin.Item(Idx).Text = GLB_PopParam16(Idx + PrmStart).Lower                   ' 下限
             LblPMax.Item(Idx).Text = GLB_PopParam16(Idx + PrmStart).Upper                   ' 上限
@@ -482,7 +482,7 @@ Partial Friend Class FrmPop
         '32ビットを越えたら強制的に限界値をセット
         If V > CDec("2147483647") Then V = CDec("2147483647")
         If V < CDec("-2147483648") Then V = CDec(-2147483648)
-        OldV = CInt(GLB_PopParam32(AxisA).Value)
+        OldV = GLB_PopParam32(AxisA).Value
 
         If POP_ChkAtr32(AxisA, 128) = False And POP_ChkAtr32(AxisA, 256) = False Then
             'if this param in not RAM param
