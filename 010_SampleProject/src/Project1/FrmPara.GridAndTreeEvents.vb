@@ -72,13 +72,11 @@ Partial Friend Class FrmPara
             If GetHelpFileName(pNode) = "" Then
                 pNode.BackColor = SystemColors.Window
                 pNode.ForeColor = SystemColors.WindowText
-                Dim fonti As Font = New System.Drawing.Font(trvFile.Font.FontFamily, trvFile.Font.Size, FontStyle.Regular, trvFile.Font.Unit, trvFile.Font.GdiCharSet)
-                pNode.NodeFont = fonti
+                pNode.NodeFont = New System.Drawing.Font(trvFile.Font.FontFamily, trvFile.Font.Size, FontStyle.Regular, trvFile.Font.Unit, trvFile.Font.GdiCharSet)
             Else
                 pNode.BackColor = SystemColors.Window
                 pNode.ForeColor = Color.DarkBlue
-                Dim fonti As Font = New System.Drawing.Font(trvFile.Font.FontFamily, trvFile.Font.Size, FontStyle.Underline, trvFile.Font.Unit, trvFile.Font.GdiCharSet)
-                pNode.NodeFont = fonti
+                pNode.NodeFont = New System.Drawing.Font(trvFile.Font.FontFamily, trvFile.Font.Size, FontStyle.Underline, trvFile.Font.Unit, trvFile.Font.GdiCharSet)
             End If
         Else
             'カレントノードの色設定

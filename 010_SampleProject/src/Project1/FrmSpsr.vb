@@ -610,11 +610,9 @@ Public Class FrmSpsr
                 PanelSp.Left = CInt(PanelBack.Left + (PanelBack.Width - PanelSp.Width) / 2)
                 lblMotor.Left = CInt(PanelBack.Left + (PanelBack.Width - lblMotor.Width) / 2)
                 lblMotor.Text = CStr(g_TeuMotor)
-                Dim img As Image
                 ' In servo off the back dial is drawn with the Up image. In servo on the front
                 ' dial is drawn with the Down image.
-                img = Rotate(ImageDial.Images(CheckImage.Up), GetDegree(GLB_StepNowValue))
-                PictureBack.BackgroundImage = img
+                PictureBack.BackgroundImage = Rotate(ImageDial.Images(CheckImage.Up), GetDegree(GLB_StepNowValue))
 
             Case StatusSenni.SrvOn
                 CmdSrvOn.Enabled = True
@@ -626,9 +624,7 @@ Public Class FrmSpsr
                 lblMotor.Left = CInt(PanelFront.Left + (PanelFront.Width - lblMotor.Width) / 2)
                 lblMotor.Text = CStr(g_TeuMotor)
 
-                Dim img As Image
-                img = Rotate(ImageDial.Images(CheckImage.Down), GetDegree(GLB_StepNowValue))
-                PictureFront.BackgroundImage = img
+                PictureFront.BackgroundImage = Rotate(ImageDial.Images(CheckImage.Down), GetDegree(GLB_StepNowValue))
 
             Case StatusSenni.Search
                 CmdSrvOn.Enabled = False

@@ -23,8 +23,7 @@ Public Class DataGridViewEx6
         If e.KeyCode = Keys.Enter Then
             If RowCount <> 0 Then
                 If 1 <= CurrentCell.ColumnIndex AndAlso CurrentCell.ColumnIndex <= 2 Then
-                    Dim ex As DataGridViewCellEventArgs = New DataGridViewCellEventArgs(CurrentCell.ColumnIndex, CurrentCell.RowIndex)
-                    OnCellClick(ex)
+                    OnCellClick(New DataGridViewCellEventArgs(CurrentCell.ColumnIndex, CurrentCell.RowIndex))
                 End If
             End If
             ' Returning without the base call keeps the grid's own Enter handling from moving to
