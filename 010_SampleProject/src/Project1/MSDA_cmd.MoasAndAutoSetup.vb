@@ -268,7 +268,7 @@ MSDA_StartMASWaveGraphic_error:
         Dim sbuf_length As Short = 131
         Dim Err_types As Short
         Dim addr As Integer
-        Dim temp As Integer
+        Dim measuredValue As Integer
 
         com.t_send_buf(0) = blockNum
         ' Byte 1 tells the drive whether this read is for an already measured capture.
@@ -328,19 +328,19 @@ MSDA_TransMASGraph_skip:
                 addr = blockNum * 32 + i + 1
                 ' Each value takes four reply bytes starting at index 2, passed in reverse order,
                 ' so one block uses bytes 2 to 129.
-                temp = UTY_BtoL(com.t_rcv_buf(i * 4 + 5), com.t_rcv_buf(i * 4 + 4), com.t_rcv_buf(i * 4 + 3), com.t_rcv_buf(i * 4 + 2))
+                measuredValue = UTY_BtoL(com.t_rcv_buf(i * 4 + 5), com.t_rcv_buf(i * 4 + 4), com.t_rcv_buf(i * 4 + 3), com.t_rcv_buf(i * 4 + 2))
                 ' In the Over state values are appended, so blocks must not be read twice.
-                wg.MeasurementDataList.Add(New MotorAutoSetup.Model.MeasurementData(addr, temp))
+                wg.MeasurementDataList.Add(New MotorAutoSetup.Model.MeasurementData(addr, measuredValue))
             Next
 
             funcSucceed = True
         ElseIf wg.NowStatus = MotorAutoSetup.Model.WaveGraphics.Status.Measured Then
             For i As Integer = 0 To 32 - 1
                 addr = blockNum * 32 + i + 1
-                temp = UTY_BtoL(com.t_rcv_buf(i * 4 + 5), com.t_rcv_buf(i * 4 + 4), com.t_rcv_buf(i * 4 + 3), com.t_rcv_buf(i * 4 + 2))
+                measuredValue = UTY_BtoL(com.t_rcv_buf(i * 4 + 5), com.t_rcv_buf(i * 4 + 4), com.t_rcv_buf(i * 4 + 3), com.t_rcv_buf(i * 4 + 2))
                 ' In the Measured state existing entries are overwritten in column 1 instead of
                 ' appended.
-                wg.SetMeasurementValue(addr, 1, temp)
+                wg.SetMeasurementValue(addr, 1, measuredValue)
             Next
 
             funcSucceed = True
@@ -366,13 +366,13 @@ MSDA_TransMASGraph_skip:
         Dim sbuf_upper As Short = 7
         Dim sbuf_length As Short = 8
         Dim Err_types As Short
-        Dim temp As Byte
+        Dim modeAndRate As Byte
 
         ' Mode takes the upper four bits and rate the lower four, so mode 2 with rate 5 gives
         ' &H25. A rate above 15 would spill into the mode bits.
-        temp = (fftParameter.MeasurementModes << 4) Or fftParameter.SamplingRate
+        modeAndRate = (fftParameter.MeasurementModes << 4) Or fftParameter.SamplingRate
 
-        com.t_send_buf(0) = temp
+        com.t_send_buf(0) = modeAndRate
         ' These 16-bit fields go out low byte first, unlike the high-first order used for the wave
         ' trigger settings.
         com.t_send_buf(1) = fftParameter.Amplitude And &HFF
@@ -437,7 +437,7 @@ MSDA_ApplyingWhiteNoise_error:
         Dim sbuf_upper As Short = 1
         Dim sbuf_length As Short = &H82
         Dim Err_types As Byte
-        Dim temp As Short
+        Dim fftValue As Short
 
         com.t_send_buf(0) = blockNum
 
@@ -480,9 +480,9 @@ MSDA_ApplyingWhiteNoise_error:
 
         For i As Integer = 0 To 64 - 1
             ' Each value takes two reply bytes starting at index 1, passed high index first.
-            temp = UTY_BtoS(com.t_rcv_buf(i * 2 + 2), com.t_rcv_buf(i * 2 + 1))
+            fftValue = UTY_BtoS(com.t_rcv_buf(i * 2 + 2), com.t_rcv_buf(i * 2 + 1))
             ' Indexes are 1-based across blocks, so block 1 covers 65 to 128.
-            fftParameter.FFTdatas.Add(New MotorAutoSetup.Model.FFTData(i + 1 + 64 * blockNum, temp))
+            fftParameter.FFTdatas.Add(New MotorAutoSetup.Model.FFTData(i + 1 + 64 * blockNum, fftValue))
         Next
         FuncSucceeded = True
 MSDA_TransmittingFFTdata_skip:

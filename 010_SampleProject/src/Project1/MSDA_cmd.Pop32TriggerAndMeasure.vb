@@ -282,8 +282,8 @@ GOUT:
     Public Function MSDA_RecvTrigerPlural(ByRef MC As WGD.MesCond) As Int32
 
         Dim pt As Int16
-        Dim work As Int16
-        Dim work2 As Int16
+        Dim triggerCondition As Int16
+        Dim sampleTime As Int16
         Dim i As Int16
 
         d_axis = GLB_axis_no
@@ -298,13 +298,13 @@ GOUT:
 
 
             pt = 1
-            work2 = UTY_BtoS(rcv_buf(pt + 1), rcv_buf(pt))      'サンプル時間
-            If work2 < 0 Then
+            sampleTime = UTY_BtoS(rcv_buf(pt + 1), rcv_buf(pt))      'サンプル時間
+            If sampleTime < 0 Then
                 MC.triger_averageing = 1
-                MC.sample_time = Math.Abs(work2)
+                MC.sample_time = Math.Abs(sampleTime)
             Else
                 MC.triger_averageing = 0
-                MC.sample_time = work2
+                MC.sample_time = sampleTime
             End If
             pt = pt + 2
             MC.triger_position = rcv_buf(pt)            '位置
@@ -313,10 +313,10 @@ GOUT:
             pt = pt + 1
             For i = 0 To 1
                 If i = 0 Then
-                    work = MC.triger_condition
+                    triggerCondition = MC.triger_condition
                     ' Condition 1 reads trigger A only, 2 reads B only, 3 and 4 read both; fields
                     ' of an unread trigger in MC keep their old values.
-                    If (work = 1) Or (work = 3) Or (work = 4) Then
+                    If (triggerCondition = 1) Or (triggerCondition = 3) Or (triggerCondition = 4) Then
                         MC.triger_object_A = rcv_buf(pt)
                         pt = pt + 1
                         MC.triger_filter_A = rcv_buf(pt)
@@ -333,8 +333,8 @@ GOUT:
                         pt = pt + 8
                     End If
                 Else
-                    work = MC.triger_condition
-                    If (work = 2) Or (work = 3) Or (work = 4) Then
+                    triggerCondition = MC.triger_condition
+                    If (triggerCondition = 2) Or (triggerCondition = 3) Or (triggerCondition = 4) Then
                         MC.triger_object_B = rcv_buf(pt)
                         pt = pt + 1
                         MC.triger_filter_B = rcv_buf(pt)
