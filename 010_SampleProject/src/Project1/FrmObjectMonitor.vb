@@ -1592,11 +1592,11 @@ PhaseChk:
     Private Function CheckIndexReduplication(ByVal Index As Integer) As Boolean
         ' True only for VS rows that continue a run with the same MainIndex and SubIndex as the
         ' row above. The first row of a run gives False, which keeps it visible.
-        Dim tmp As Integer = Index - 1
+        Dim prevIndex As Integer = Index - 1
         CheckIndexReduplication = False
-        If tmp >= 0 Then
+        If prevIndex >= 0 Then
             If (GLB_GP_Para(Index).Type = "VS") AndAlso _
-               (GLB_GP_Para(Index).MainIndex = GLB_GP_Para(tmp).MainIndex And GLB_GP_Para(Index).SubIndex = GLB_GP_Para(tmp).SubIndex) Then
+               (GLB_GP_Para(Index).MainIndex = GLB_GP_Para(prevIndex).MainIndex And GLB_GP_Para(Index).SubIndex = GLB_GP_Para(prevIndex).SubIndex) Then
                 '1つ前が存在する＆今の項目がVS＆ひとつ前の項目と中項目、小項目が同じの場合
                 CheckIndexReduplication = True
             End If

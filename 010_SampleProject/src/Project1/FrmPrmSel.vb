@@ -510,8 +510,8 @@ LoadErr:
       If index >= 0 Then
         'パスを分割する
         Dim root As System.Windows.Forms.TreeNode = Nodes.Add(Folder.Substring(0, index))
-        Dim tmp As String = Folder.Substring(index + 1, Folder.Length - index - 1)
-        AddParentNode(root.Nodes, tmp)
+        Dim subFolder As String = Folder.Substring(index + 1, Folder.Length - index - 1)
+        AddParentNode(root.Nodes, subFolder)
         root.EnsureVisible()
       ElseIf Folder.Length > 0 Then
         Nodes.Add(Folder).EnsureVisible()

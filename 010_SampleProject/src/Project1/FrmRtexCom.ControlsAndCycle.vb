@@ -369,7 +369,7 @@ Partial Friend Class FrmRtexCom
     ''' </summary>
     Private Sub SetRTEXCycleData()
         Dim Ai As Integer = 0
-        Dim Tmp As Integer = 0
+        Dim cycleTime As Integer = 0
 
         pCycle_Time = 0
 
@@ -384,8 +384,8 @@ Partial Friend Class FrmRtexCom
                 With GLB_RtexRateItem(0)
                     'GLB_PrevUserDataではなくGLB_user_dataを参照すると、周期時間1秒と周期時間10秒の切り替え時に0秒に戻ってしまう障害に対応する
                     If GLB_PrevUserData(CInt(GLB_axis_no), pAssortDef, pNoDef) = .Input(Ai).SetValue Then
-                        If Integer.TryParse(.Input(Ai).Name, Tmp) Then
-                            pCycle_Time = Tmp
+                        If Integer.TryParse(.Input(Ai).Name, cycleTime) Then
+                            pCycle_Time = cycleTime
                             Exit For
                         Else
                             pCycle_Time = GLB_PrevUserData(CInt(GLB_axis_no), pAssortExt, pNoExt) / 1000

@@ -263,20 +263,20 @@ Partial Module WGD
         Dim ii As Integer
         Dim Max1 As Double
         Dim Min1 As Double
-        Dim Temp2 As Double
+        Dim yValue As Double
 
         If WGD.DataValid Then
             For i = 0 To 1023
                 ii = CType(WGD.OffX + i, Integer)
                 If i * WGD.MultX > 1024 Then Exit For
                 If ii < 1023 Then
-                    Temp2 = WGD.YData(ii)
+                    yValue = WGD.YData(ii)
                     If i = 0 Then
-                        Max1 = Temp2
-                        Min1 = Temp2
+                        Max1 = yValue
+                        Min1 = yValue
                     Else
-                        If Temp2 > Max1 Then Max1 = Temp2
-                        If Temp2 < Min1 Then Min1 = Temp2
+                        If yValue > Max1 Then Max1 = yValue
+                        If yValue < Min1 Then Min1 = yValue
                     End If
                 Else
                     Exit For
