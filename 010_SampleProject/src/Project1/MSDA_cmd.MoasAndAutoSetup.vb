@@ -405,12 +405,12 @@ MSDA_TransMASGraph_skip:
 
         If com.t_COM_Err(&H80) Then
             ' NowStatus 4 marks an error and 2 marks a successful start.
-            fftParameter.NowStatus = 4
+            fftParameter.NowStatus = MotorAutoSetup.Model.FFTParameter.Status.Error
             fftParameter.ErrorCode = com.t_COM_GetErr(&HFF)
             GoTo MSDA_ApplyingWhiteNoise_error
         End If
 
-        fftParameter.NowStatus = 2
+        fftParameter.NowStatus = MotorAutoSetup.Model.FFTParameter.Status.Sampling
         FuncSucceeded = True
 
 MSDA_ApplyingWhiteNoise_error:
@@ -465,18 +465,18 @@ MSDA_ApplyingWhiteNoise_error:
         ' Flag &H1 leaves NowStatus at 2, reads no data and returns False.
         Err_types = &H1
         If com.t_COM_Err(Err_types) Then
-            fftParameter.NowStatus = 2
+            fftParameter.NowStatus = MotorAutoSetup.Model.FFTParameter.Status.Sampling
             GoTo MSDA_TransmittingFFTdata_skip
         End If
 
         Err_types = &H80
         If com.t_COM_Err(Err_types) Then
-            fftParameter.NowStatus = 4
+            fftParameter.NowStatus = MotorAutoSetup.Model.FFTParameter.Status.Error
             fftParameter.ErrorCode = com.t_COM_GetErr(&HFF)
             GoTo MSDA_TransmittingFFTdata_skip
         End If
 
-        fftParameter.NowStatus = 1
+        fftParameter.NowStatus = MotorAutoSetup.Model.FFTParameter.Status.DataGet
 
         For i As Integer = 0 To 64 - 1
             ' Each value takes two reply bytes starting at index 1, passed high index first.
