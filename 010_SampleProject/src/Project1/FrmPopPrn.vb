@@ -33,7 +33,7 @@ Friend Class FrmPopPrn
     Private Sub OptStep_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OptStep.CheckedChanged
         If eventSender.Checked Then
             Dim Index As Short = OptStep.GetIndex(eventSender)
-            If ChkStep.CheckState = 1 Then
+            If ChkStep.CheckState = System.Windows.Forms.CheckState.Checked Then
                 TxtNoFrom.Enabled = OptStep(OPTID_SPECIFY).Checked
                 TxtNoTo.Enabled = OptStep(OPTID_SPECIFY).Checked
             Else
@@ -48,7 +48,7 @@ Friend Class FrmPopPrn
         ' The flag is only set at the end of Exec, so this does nothing before Exec has returned
         ' once.
         If FrmPopPrnActive = False Then Exit Sub
-        Yes_ = ChkStep.CheckState = 1
+        Yes_ = ChkStep.CheckState = System.Windows.Forms.CheckState.Checked
         FraRange.Enabled = Yes_
         OptStep(OPTID_ALL).Enabled = Yes_
         OptStep(OPTID_CURRENT).Enabled = Yes_
@@ -61,11 +61,11 @@ Friend Class FrmPopPrn
 		Dim Param As String
         Param = ""
 		' Nothing selected closes with "cancel".
-		If ChkStep.CheckState = 0 And ChkPop16.CheckState = 0 And ChkPop32.CheckState = 0 Then
+		If ChkStep.CheckState = System.Windows.Forms.CheckState.Unchecked And ChkPop16.CheckState = System.Windows.Forms.CheckState.Unchecked And ChkPop32.CheckState = System.Windows.Forms.CheckState.Unchecked Then
 			Me.Close()
 			Exit Sub
 		End If
-		If ChkStep.CheckState = 1 Then
+		If ChkStep.CheckState = System.Windows.Forms.CheckState.Checked Then
 			If OptStep(OPTID_ALL).Checked = True Then
                 Param = Param & " step_all"
                 PVT_StepNoFrom = 0
@@ -88,10 +88,10 @@ Friend Class FrmPopPrn
                 PVT_StepNoTo = CShort(Val("&H" & TxtNoTo.Text))
 			End If
 		End If
-		If ChkPop16.CheckState = 1 Then
+		If ChkPop16.CheckState = System.Windows.Forms.CheckState.Checked Then
             Param = Param & " pop16"
 		End If
-		If ChkPop32.CheckState = 1 Then
+		If ChkPop32.CheckState = System.Windows.Forms.CheckState.Checked Then
             Param = Param & " pop32"
 		End If
 		PVT_RetStr = Param
