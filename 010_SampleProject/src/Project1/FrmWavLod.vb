@@ -163,7 +163,7 @@ Friend Class FrmWavLod
 
         ' Which extra windows block depends on the link state: FrmFft only when GLB_ComEnable is
         ' 0, the FrmFitGain2 pair only when online with GLB_UserLevel below 2.
-        If GLB_ComEnable = 0 Then
+        If GLB_ComEnable = Glb0.EnumComEnable.UseRs232C Then
             'オフライン
             FormName = "FrmFft"
             If UTY_IsLoad(FormName) = True Then Exit Function

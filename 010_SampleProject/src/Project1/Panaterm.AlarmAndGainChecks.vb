@@ -62,7 +62,7 @@ Namespace Project1
                         ' FrmFft blocks. Otherwise, with PTM = 0, the object monitor and both
                         ' block editors block. With both values non-zero, none of these windows is
                         ' checked.
-                        If GLB_ComEnable = 0 Then
+                        If GLB_ComEnable = Glb0.EnumComEnable.UseRs232C Then
                             If UTY_IsLoad("FrmFft") Then
                                 MsgBox(rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_ExclusionErrorForFFT").ToString() & vbCrLf & sComExpMsg, MsgBoxStyle.OkOnly, sAlmExpMsg)
                                 Exit Function
@@ -222,7 +222,7 @@ Namespace Project1
                 End If
                 '20141129
 
-                If GLB_ComEnable <> 0 AndAlso UTY_IsLoad("FrmFft") Then    '2016.04.20
+                If GLB_ComEnable <> Glb0.EnumComEnable.UseRs232C AndAlso UTY_IsLoad("FrmFft") Then    '2016.04.20
                     MsgBox(rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_ExclusionErrorForFFT") & vbCrLf & sComExpMsg, MsgBoxStyle.OkOnly, sFitGainExpMsg)
                     Exit Function
                 End If
@@ -351,7 +351,7 @@ Namespace Project1
                     End If
                     '20141129
 
-                    If GLB_ComEnable <> 0 Then    '2016.04.20
+                    If GLB_ComEnable <> Glb0.EnumComEnable.UseRs232C Then    '2016.04.20
                         If UTY_IsLoad("FrmFft") Then
                             MsgBox(rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_ExclusionErrorForFFT") & vbCrLf & sComExpMsg, MsgBoxStyle.OkOnly, sFitGainExpMsg)
                             Exit Function

@@ -121,7 +121,7 @@ Partial Friend Class Panaterm
 					Else
 						'FFT通信時(エラー) ※中止したため通過となる処理として生かしておく
 
-						If GLB0.GLB_ComEnable = 0 Then
+						If GLB0.GLB_ComEnable = Glb0.EnumComEnable.UseRs232C Then
 							' The FFT screen only blocks the graph when GLB_ComEnable is 0.
 							If uty.UTY_IsLoad("FrmFft") = True Then
 								MsgBox(GLB15.rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_ExclusionErrorForFFT").ToString & ControlChars.CrLf & strMsg2, MsgBoxStyle.OkOnly, strTitle)
@@ -228,7 +228,7 @@ Partial Friend Class Panaterm
 			Dim strTitle As String
 			strTitle = GLB15.rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_FFT").ToString
 			'FFTを使用した機能は基板との通信が確立されていないと
-			If GLB0.GLB_ComEnable <> 0 Then
+			If GLB0.GLB_ComEnable <> Glb0.EnumComEnable.UseRs232C Then
 				strMsg2 = GLB15.rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_FFTExclusionError").ToString
 
 				''情報機能※通信割付中
@@ -237,7 +237,7 @@ Partial Friend Class Panaterm
 				ElseIf uty.UTY_IsLoad("FrmRtexCom") = True Then
 					''情報※RTEX通信モニタロード中(エラー)
 					MsgBox(GLB15.rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_ExclusionErrorForRtexCom") & ControlChars.CrLf & strMsg2, MsgBoxStyle.OkOnly, strTitle)
-				ElseIf (uty.UTY_IsLoad("FrmFitGain") = True OrElse uty.UTY_IsLoad("FrmFitGain2") = True OrElse uty.UTY_IsLoad("FrmFitGain2Load") = True) AndAlso GLB0.GLB_ComEnable <> 0 Then
+				ElseIf (uty.UTY_IsLoad("FrmFitGain") = True OrElse uty.UTY_IsLoad("FrmFitGain2") = True OrElse uty.UTY_IsLoad("FrmFitGain2Load") = True) AndAlso GLB0.GLB_ComEnable <> Glb0.EnumComEnable.UseRs232C Then
 					'''ｹｲﾝ調整※ｹｲﾝ調整２時(エラー)
 					MsgBox(GLB15.rm.GetString("Panaterm_Panaterm_MnuHyouji_Click_ExclusionErrorForFitGain") & ControlChars.CrLf & strMsg2, MsgBoxStyle.OkOnly, strTitle)
 

@@ -50,7 +50,7 @@ Partial Friend Class Panaterm
         MnuHelp.DropDownItems.Clear()
 
         '通信可能の場合
-        If GLB_ComEnable <> 0 Then
+        If GLB_ComEnable <> Glb0.EnumComEnable.UseRs232C Then
 
             SetVisibleToolStrip("MenuHelp", MnuDspWelcome, True)
             SetVisibleToolStrip("MenuHelp", MnuToClipBoard, flg)

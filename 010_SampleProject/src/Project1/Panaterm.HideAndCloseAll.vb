@@ -629,7 +629,7 @@ EventExitSub:
                 ' The retry timer is stopped before any setup dialog opens, in each retry case.
                 ComRetry.Enabled = False
 
-                If GLB_ComEnable <> 0 Then
+                If GLB_ComEnable <> Glb0.EnumComEnable.UseRs232C Then
                     FrmPortCom.Exec()
                     SetVisibleCom()
                 Else

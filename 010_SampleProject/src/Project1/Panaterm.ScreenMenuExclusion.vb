@@ -73,7 +73,7 @@ Partial Friend Class Panaterm
         If uty.UTY_IsLoad("FrmFitGain2") = True Then
             ' Entry 1 is greyed only when GLB_ComEnable is nonzero and GLB_UserLevel is 0 or 1; at
             ' level 2 or above it stays available.
-            If GLB_ComEnable <> 0 AndAlso GLB_UserLevel < 2 Then
+            If GLB_ComEnable <> Glb0.EnumComEnable.UseRs232C AndAlso GLB_UserLevel < 2 Then
                 Frm.MnuHyouji(1).Enabled = False
             End If
             Frm.MnuHyouji(5).Enabled = False
@@ -87,7 +87,7 @@ Partial Friend Class Panaterm
         If uty.UTY_IsLoad("FrmFitGain2Result") = True Then
             ' The same user level rule as FrmFitGain2 applies to entry 1 here, but this window
             ' greys fewer other entries.
-            If GLB_ComEnable <> 0 AndAlso GLB_UserLevel < 2 Then
+            If GLB_ComEnable <> Glb0.EnumComEnable.UseRs232C AndAlso GLB_UserLevel < 2 Then
                 Frm.MnuHyouji(1).Enabled = False
             End If
             Frm.MnuHyouji(5).Enabled = False
@@ -101,7 +101,7 @@ Partial Friend Class Panaterm
             Frm.MnuHyouji(28).Enabled = False
             ' Entries 1 to 4 are greyed only when GLB_ComEnable is 0 and GLB_Baud_High is set;
             ' otherwise only entry 28 is affected.
-            If GLB_ComEnable = 0 AndAlso GLB_Baud_High = True Then
+            If GLB_ComEnable = Glb0.EnumComEnable.UseRs232C AndAlso GLB_Baud_High = True Then
                 Frm.MnuHyouji(1).Enabled = False
                 Frm.MnuHyouji(2).Enabled = False
                 Frm.MnuHyouji(3).Enabled = False
@@ -132,7 +132,7 @@ Partial Friend Class Panaterm
             Frm.MnuHyouji(25).Enabled = False
             Frm.MnuHyouji(28).Enabled = False
             ' For FrmAssign, entry 6 depends on GLB_ComEnable alone.
-            If GLB_ComEnable <> 0 Then
+            If GLB_ComEnable <> Glb0.EnumComEnable.UseRs232C Then
                 Frm.MnuHyouji(6).Enabled = False
             End If
             ' Entries 1 to 4 depend on GLB_Baud_High alone, whatever GLB_ComEnable is, unlike the

@@ -251,7 +251,7 @@ Module msdZ_cmd
 
         ' A non-zero GLB_ComEnable selects the status query. Otherwise the plain command 0
         ' exchange is used.
-        If GLB_ComEnable <> 0 Then
+        If GLB_ComEnable <> Glb0.EnumComEnable.UseRs232C Then
             Call SendComHeartBeat_Connection()
         Else
             Call SendComHeartBeat_RS232()
