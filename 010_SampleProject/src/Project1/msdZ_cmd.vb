@@ -855,7 +855,7 @@ Module msdZ_cmd
         'リトルを指定してくる
         Dim lo_lit, Hi_lit As Int16
         Dim i As Int16
-        Dim tmp As Integer
+        Dim offset As Integer
 
         MSDZ_RecvOneFrontProtect = False
 
@@ -877,18 +877,18 @@ Module msdZ_cmd
 
         '通信
         If COM_DriverAccess(d_axis, d_cmd, d_mode, d_N, d_RN, 0, 0, &HFF) = -1 Then
-            tmp = 0
+            offset = 0
 
             ' The reply is read past the 2-byte number and three 4-byte fields. The attribute is
             ' the 16-bit value at bytes 14-15.
-            tmp = tmp + 2 'NO(2Byte)
+            offset = offset + 2 'NO(2Byte)
 
             '安全関連 属性値
-            tmp = tmp + 4
-            tmp = tmp + 4
-            tmp = tmp + 4
-            GLB_ParaMenu(Hi_lit, lo_lit).Attrib = UTY_BtoS(rcv_buf(tmp + 1), rcv_buf(tmp))
-            tmp = tmp + 2
+            offset = offset + 4
+            offset = offset + 4
+            offset = offset + 4
+            GLB_ParaMenu(Hi_lit, lo_lit).Attrib = UTY_BtoS(rcv_buf(offset + 1), rcv_buf(offset))
+            offset = offset + 2
 
             MSDZ_RecvOneFrontProtect = True
         End If
