@@ -10,8 +10,8 @@ Friend Class FrmPort
 Private Sub FrmPort_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
     Dim SW232 As Boolean
 	Dim i As Short
-    Dim AMPName As String
-    Dim work As String
+    Dim helpPath As String
+    Dim helpFile As String
 
     ChkSeriesAutoSet.Checked = GLB_CreateSeriesAutoSet()
 
@@ -22,11 +22,11 @@ Private Sub FrmPort_Load(ByVal eventSender As System.Object, ByVal eventArgs As 
 
 	Icon = rm.GetObject("IcoWELVAREX")
     Me.Font = AppFonts.MiddleFont(False)
-    work = "help" & "\" & rm.GetString("defFileLanguage").ToString & "UsbConnect.pdf"
-    AMPName = UTY_AppFullPath(work)
+    helpFile = "help" & "\" & rm.GetString("defFileLanguage").ToString & "UsbConnect.pdf"
+    helpPath = UTY_AppFullPath(helpFile)
     ' F1 help is turned off when the language-specific PDF is missing.
-    If System.IO.File.Exists(AMPName) Then
-        HelpProvider1.HelpNamespace = AMPName
+    If System.IO.File.Exists(helpPath) Then
+        HelpProvider1.HelpNamespace = helpPath
         HelpProvider1.SetShowHelp(Me, True)
     Else
         HelpProvider1.HelpNamespace = ""
