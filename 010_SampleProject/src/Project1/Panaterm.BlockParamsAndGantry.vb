@@ -511,8 +511,8 @@ Partial Friend Class Panaterm
         '----------------------------------------------
         '   接続された機種チェック
         '----------------------------------------------
-        Dim iWork As Integer
-        Dim work As Integer
+        Dim paramValue As Integer
+        Dim paramKey As Integer
         ' When com.PTM is nonzero, the GP list is refreshed from the drive first. A failure
         ' returns 1 before any version state is cleared.
         If com.PTM <> 0 Then
@@ -555,14 +555,14 @@ Partial Friend Class Panaterm
         If Not PMT_ChkAtr(3, 39, 128) Then
             ' The dictionary key packs class and number as Assort * 256 + No. For example, Pr3.39
             ' gives 3 * 256 + 39 = 807.
-            work = 3 * &H100 + 39
-            iWork = GLB_user_data(3, 39)
-            p.ParamsDic.Add(work, iWork)
+            paramKey = 3 * &H100 + 39
+            paramValue = GLB_user_data(3, 39)
+            p.ParamsDic.Add(paramKey, paramValue)
         End If
         For LoopCount = 0 To GLB_GP_ParaCount - 1
-            work = GLB_GP_Para(LoopCount).Assort * &H100 + GLB_GP_Para(LoopCount).No
-            iWork = CType(GLB_GP_Para(LoopCount).Value, Integer)
-            p.ParamsDic.Add(work, iWork)
+            paramKey = GLB_GP_Para(LoopCount).Assort * &H100 + GLB_GP_Para(LoopCount).No
+            paramValue = CType(GLB_GP_Para(LoopCount).Value, Integer)
+            p.ParamsDic.Add(paramKey, paramValue)
         Next LoopCount
         iRet = 0
         Return iRet
