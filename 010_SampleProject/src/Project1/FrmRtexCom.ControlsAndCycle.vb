@@ -550,9 +550,8 @@ Partial Friend Class FrmRtexCom
 
             'パラメーターセル範囲選択実施
             Me.ActiveControl = dgvSetting                                                       'DものGridをアクティブ化
-            ' Cells(2) is addressed by number, not through ColItem. The row index saved in
-            ' dgvSelRow must still exist after UpdateOnePara.
-            dgvSetting.CurrentCell = dgvSetting.Rows(dgvSelRow).Cells(2)                        '再選択
+            ' The row index saved in dgvSelRow must still exist after UpdateOnePara.
+            dgvSetting.CurrentCell = dgvSetting.Rows(dgvSelRow).Cells(ColItem.Value)                        '再選択
 
             StopFlg = False
         Catch ex As Exception

@@ -15,12 +15,12 @@ Partial Friend Class FrmRtexCom
             For i = 0 To dgvSetting.RowCount - 1
                 dgR = dgvSetting.Rows(i)
                 If dgR.Selected Then
-                    If dgR.Cells(3).Value = pEditDisable Then
+                    If dgR.Cells(ColItem.Enable).Value = pEditDisable Then
                         CmdUpdVal.Enabled = False
                         Exit Sub
                     End If
 
-                    Dim tKind As Object = dgR.Cells(9).Value
+                    Dim tKind As Object = dgR.Cells(ColItem.Kind).Value
                     If tKind = KIND_TITLE OrElse tKind = KIND_CODE Then
                         'タイトルまたは2行表示なら
                         CmdUpdVal.Enabled = False
@@ -48,29 +48,29 @@ Partial Friend Class FrmRtexCom
         If e.ColumnIndex <> 2 Then SelectSet()
 
         With dgvSetting.Rows(e.RowIndex)
-            If .Cells(3).Value = pEditDisable Then
+            If .Cells(ColItem.Enable).Value = pEditDisable Then
                 CmdUpdVal.Enabled = False
                 Exit Sub
             End If
-            Dim tKind As Object = .Cells(9).Value
+            Dim tKind As Object = .Cells(ColItem.Kind).Value
             If tKind = KIND_TITLE OrElse tKind = KIND_CODE Then
                 'タイトルまたはコードなら
                 CmdUpdVal.Enabled = False
             ElseIf tKind = KIND_COMBO OrElse tKind = KIND_SPIN Then
                 CmdUpdVal.Enabled = True
             End If
-            If .Cells(9).Value = KIND_CODE Then
+            If .Cells(ColItem.Kind).Value = KIND_CODE Then
                 Try
-                    Dim tTextTemp As String = .Cells(2).Value
+                    Dim tTextTemp As String = .Cells(ColItem.Value).Value
                     Dim tTempCode As New DataGridViewButtonCell
 
                     ' The first click on a code cell only turns it into a button cell with the
                     ' same text and Tag "Button". The code dialog opens on the next click.
-                    If .Cells(2).Tag = "Button" Then
+                    If .Cells(ColItem.Value).Tag = "Button" Then
                         Dim TypeCodeVal As Integer = 0
                         '初期化中は選択できないので対応
-                        If .Cells(4).Value >= 0 And .Cells(5).Value >= 0 Then
-                            TypeCodeVal = GLB_user_data(.Cells(4).Value, .Cells(5).Value)
+                        If .Cells(ColItem.Assort).Value >= 0 And .Cells(ColItem.No).Value >= 0 Then
+                            TypeCodeVal = GLB_user_data(.Cells(ColItem.Assort).Value, .Cells(ColItem.No).Value)
                         End If
                         'カスタムコード画面の表示
                         Dim frmName As String = "FrmRtexMonCode"
@@ -86,21 +86,21 @@ Partial Friend Class FrmRtexCom
                             ' The row index is kept so the current cell can be put back on this
                             ' row's value cell after the update.
                             dgvSelRow = e.RowIndex
-                            .Cells(2).Value = GetRTEXTypeCodeText(TypeCodeVal)
+                            .Cells(ColItem.Value).Value = GetRTEXTypeCodeText(TypeCodeVal)
                             'データをセットする
                             Call UpdateOnePara(TypeCodeVal)
                             '選択行の記憶
                             Me.ActiveControl = dgvSetting
-                            dgvSetting.CurrentCell = dgvSetting.Rows(dgvSelRow).Cells(2)
+                            dgvSetting.CurrentCell = dgvSetting.Rows(dgvSelRow).Cells(ColItem.Value)
                         End If
                     Else
-                        .Cells(2) = tTempCode
+                        .Cells(ColItem.Value) = tTempCode
                         If .Cells.Count > .DataGridView.ColumnCount Then .Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
-                        .Cells(2).Style = ValStyle_Button
-                        .Cells(2).Value = tTextTemp
-                        .Cells(2).Tag = "Button"
+                        .Cells(ColItem.Value).Style = ValStyle_Button
+                        .Cells(ColItem.Value).Value = tTextTemp
+                        .Cells(ColItem.Value).Tag = "Button"
                         ' Mono keeps the replaced cell as current and would take the next click for a row change
-                        StopFlg = True : dgvSetting.CurrentCell = .Cells(2) : StopFlg = False
+                        StopFlg = True : dgvSetting.CurrentCell = .Cells(ColItem.Value) : StopFlg = False
                     End If
                     '更新ボタンは使用禁止　DropDown選択確定で実行
                     CmdUpdVal.Enabled = False
@@ -127,7 +127,7 @@ Partial Friend Class FrmRtexCom
         For i = 0 To dgvSetting.RowCount - 1
             If dgvSetting.Rows(i).Selected Then
                 ' Title rows also carry an index, so they can show help text too.
-                idxPrm = dgvSetting.Rows(i).Cells(0).Value
+                idxPrm = dgvSetting.Rows(i).Cells(ColItem.Index).Value
                 Exit For
             End If
         Next i
@@ -162,7 +162,7 @@ Partial Friend Class FrmRtexCom
             For i = 0 To dgvSetting.RowCount - 1
                 dgR = dgvSetting.Rows(i)
                 If dgR.Selected Then
-                    dgR.Cells(2).Selected = True
+                    dgR.Cells(ColItem.Value).Selected = True
                     Exit For
                 End If
                 dgR = Nothing
@@ -281,9 +281,9 @@ Partial Friend Class FrmRtexCom
                     If .Kind = KIND_TITLE Then
                         Me.dgvSetting.RowCount += 1
                         RowCount = dgvSetting.RowCount - 1
-                        dgvSetting.Rows(RowCount).Cells(1).Value = .Name
-                        dgvSetting.Rows(RowCount).Cells(0).Value = .Index
-                        dgvSetting.Rows(RowCount).Cells(9).Value = .Kind
+                        dgvSetting.Rows(RowCount).Cells(ColItem.Name).Value = .Name
+                        dgvSetting.Rows(RowCount).Cells(ColItem.Index).Value = .Index
+                        dgvSetting.Rows(RowCount).Cells(ColItem.Kind).Value = .Kind
 
                         dgvSetting.Rows(RowCount).DefaultCellStyle = RowStyle_Title
                         dgvSetting.Rows(RowCount).ReadOnly = True
@@ -408,55 +408,55 @@ Partial Friend Class FrmRtexCom
                         ' 11 bit type and bit number, 12 increment, 13 decimal places, 14 stored
                         ' value or combo index.
                         With dgvSetting.Rows(RowCount)
-                            .Cells(3).Value = pEditEnable
-                            .Cells(1).Value = name
-                            .Cells(0).Value = Index
-                            .Cells(4).Value = Assort
-                            .Cells(5).Value = No
-                            .Cells(6).Value = min
-                            .Cells(7).Value = max
-                            .Cells(8).Value = Attrib
-                            .Cells(9).Value = Kind
+                            .Cells(ColItem.Enable).Value = pEditEnable
+                            .Cells(ColItem.Name).Value = name
+                            .Cells(ColItem.Index).Value = Index
+                            .Cells(ColItem.Assort).Value = Assort
+                            .Cells(ColItem.No).Value = No
+                            .Cells(ColItem.Min).Value = min
+                            .Cells(ColItem.Max).Value = max
+                            .Cells(ColItem.Attrib).Value = Attrib
+                            .Cells(ColItem.Kind).Value = Kind
 
                             ' Rows whose Attrib has bit 16 set get the init styles.
                             If (Attrib And 16) Then
                                 '初期化ありならば
                                 .DefaultCellStyle = RowStyle_Init
-                                .Cells(2).Style = ValStyle_Init
+                                .Cells(ColItem.Value).Style = ValStyle_Init
                             Else
                                 .DefaultCellStyle = RowStyle_Normal
-                                .Cells(2).Style = ValStyle_Normal
+                                .Cells(ColItem.Value).Style = ValStyle_Normal
                             End If
 
                             '値をパラメータリストより取得
                             'ComboBoxの場合は文字列を取得,SpinBoxの場合は数値を取得
                             If Kind = KIND_COMBO Then
                                 If typ = TYPE_BIT Then
-                                    .Cells(10).Value = typ 'BitFlag
-                                    .Cells(11).Value = Bit 'Bit
+                                    .Cells(ColItem.Type).Value = typ 'BitFlag
+                                    .Cells(ColItem.Bit).Value = Bit 'Bit
                                 End If
 
                                 Dim DispText As String = ""
                                 Call ValueToCmbItem(DispText, name, setVal)
-                                .Cells(2) = comcell
+                                .Cells(ColItem.Value) = comcell
                                 If .Cells.Count > .DataGridView.ColumnCount Then .Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
-                                .Cells(2).Value = DispText
-                                .Cells(14).Value = setValIndex
+                                .Cells(ColItem.Value).Value = DispText
+                                .Cells(ColItem.oValue).Value = setValIndex
 
                             ElseIf Kind = KIND_SPIN Then
-                                .Cells(2) = numUpDownCell
+                                .Cells(ColItem.Value) = numUpDownCell
                                 If .Cells.Count > .DataGridView.ColumnCount Then .Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
-                                .Cells(2).Style.Alignment = DataGridViewContentAlignment.MiddleRight
-                                .Cells(12).Value = increase
-                                .Cells(13).Value = numUpDownCell.DecimalPlaces
+                                .Cells(ColItem.Value).Style.Alignment = DataGridViewContentAlignment.MiddleRight
+                                .Cells(ColItem.Scale).Value = increase
+                                .Cells(ColItem.DecPl).Value = numUpDownCell.DecimalPlaces
 
-                                .Cells(2).Value = setValNumeric
-                                .Cells(14).Value = setValNumericMin
+                                .Cells(ColItem.Value).Value = setValNumeric
+                                .Cells(ColItem.oValue).Value = setValNumericMin
 
                             ElseIf Kind = KIND_CODE Then
-                                .Cells(2).Value = TypeCodeText
-                                .Cells(14).Value = TypeCodeVal
-                                .Cells(2).ReadOnly = True
+                                .Cells(ColItem.Value).Value = TypeCodeText
+                                .Cells(ColItem.oValue).Value = TypeCodeVal
+                                .Cells(ColItem.Value).ReadOnly = True
                             End If
                         End With
                     End If
@@ -491,15 +491,15 @@ Partial Friend Class FrmRtexCom
             ' an earlier pass are lifted before the current conditions apply.
             For i = 0 To setRowCnt
                 With dgvSetting.Rows(i)
-                    Select Case .Cells(9).Value
+                    Select Case .Cells(ColItem.Kind).Value
                         Case KIND_TITLE
                             .ReadOnly = True
                         Case KIND_CODE
                             .ReadOnly = True
-                            .Cells(3).Value = pEditEnable
+                            .Cells(ColItem.Enable).Value = pEditEnable
                         Case KIND_COMBO, KIND_SPIN
                             .ReadOnly = False
-                            .Cells(3).Value = pEditEnable
+                            .Cells(ColItem.Enable).Value = pEditEnable
                     End Select
                 End With
             Next
@@ -516,9 +516,9 @@ Partial Friend Class FrmRtexCom
                             ' to SetValue, with its stored value from column 14 passed along, and
                             ' its name is added to the report.
                             If .SetValue <> "-" Then
-                                CngPmtVal(limitIndex, .SetValue, dgvSetting.Rows(limitIndex).Cells(14).Value)
+                                CngPmtVal(limitIndex, .SetValue, dgvSetting.Rows(limitIndex).Cells(ColItem.oValue).Value)
 
-                                SetMsg &= " - " & dgvSetting.Rows(limitIndex).Cells(1).Value & vbCrLf
+                                SetMsg &= " - " & dgvSetting.Rows(limitIndex).Cells(ColItem.Name).Value & vbCrLf
                                 msgSet = True
                             End If
 
@@ -526,7 +526,7 @@ Partial Friend Class FrmRtexCom
                             ' current-cell handlers check to keep the update button off.
                             If Not .SetEnable Then
                                 dgvSetting.Rows(limitIndex).ReadOnly = Not .SetEnable
-                                dgvSetting.Rows(limitIndex).Cells(3).Value = pEditDisable
+                                dgvSetting.Rows(limitIndex).Cells(ColItem.Enable).Value = pEditDisable
                             End If
                         End With
                     End If

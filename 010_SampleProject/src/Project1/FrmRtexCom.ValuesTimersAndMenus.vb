@@ -30,24 +30,24 @@ Partial Friend Class FrmRtexCom
 
             With dgvSetting.Rows(dgvSelRow)
 
-                Select Case .Cells(9).Value
+                Select Case .Cells(ColItem.Kind).Value
                     Case KIND_COMBO
 
                         ' wkVal is still 0 here, so it stays 0 when CmbItemToValue finds no
                         ' matching entry.
                         Dim wkIntVal As Integer = CInt(wkVal)
-                        Call CmbItemToValue(wkIntVal, CStr(.Cells(1).Value), CStr(.Cells(2).FormattedValue))
+                        Call CmbItemToValue(wkIntVal, CStr(.Cells(ColItem.Name).Value), CStr(.Cells(ColItem.Value).FormattedValue))
                         wkVal = CDbl(wkIntVal)
-                        wkOVal = CDbl(.Cells(14).Value)
+                        wkOVal = CDbl(.Cells(ColItem.oValue).Value)
 
                         ' For a bit row both values become the whole stored word. The old value is
-                        ' the word as it is now, and the new value is that word with bit Cells(11)
+                        ' the word as it is now, and the new value is that word with bit Cells(ColItem.Bit)
                         ' set or cleared.
-                        If .Cells(10).Value = TYPE_BIT Then
-                            DefAssort = CInt(.Cells(4).Value)
-                            DefNo = CInt(.Cells(5).Value)
+                        If .Cells(ColItem.Type).Value = TYPE_BIT Then
+                            DefAssort = CInt(.Cells(ColItem.Assort).Value)
+                            DefNo = CInt(.Cells(ColItem.No).Value)
                             wkOVal = CInt(GLB_user_data(DefAssort, DefNo))
-                            DefBit = CInt(.Cells(11).Value)
+                            DefBit = CInt(.Cells(ColItem.Bit).Value)
                             If CInt(wkVal) = 1 Then
                                 wkVal = SetParaBit(DefAssort, DefNo, DefBit, BitSet.bitON)
                             Else
@@ -57,13 +57,13 @@ Partial Friend Class FrmRtexCom
 
                     Case KIND_SPIN
                         'コントロールの現在の値を物理に変換する
-                        wkVal = GetTruthValue(CDbl(.Cells(2).Value), CDbl(.Cells(12).Value))
+                        wkVal = GetTruthValue(CDbl(.Cells(ColItem.Value).Value), CDbl(.Cells(ColItem.Scale).Value))
                         ' Example: display 12.34 with scaling 0.1 gives 123.4, stored as 123.
-                        wkOVal = GetTruthValue(CDbl(.Cells(14).Value), CDbl(.Cells(12).Value))
+                        wkOVal = GetTruthValue(CDbl(.Cells(ColItem.oValue).Value), CDbl(.Cells(ColItem.Scale).Value))
 
                     Case KIND_CODE
                         wkVal = newValue
-                        wkOVal = CDbl(.Cells(14).Value)
+                        wkOVal = CDbl(.Cells(ColItem.oValue).Value)
                     Case KIND_TITLE
                         ' Title rows never write anything.
                         Exit Sub
@@ -84,8 +84,8 @@ Partial Friend Class FrmRtexCom
 
 
         Try
-            Dim Assort As Short = CShort(dgvSetting.Rows(CInt(Index)).Cells(4).Value)
-            Dim No As Short = CShort(dgvSetting.Rows(CInt(Index)).Cells(5).Value)
+            Dim Assort As Short = CShort(dgvSetting.Rows(CInt(Index)).Cells(ColItem.Assort).Value)
+            Dim No As Short = CShort(dgvSetting.Rows(CInt(Index)).Cells(ColItem.No).Value)
             Dim OldVal As Integer
             Dim SendToDriver As Boolean
             Dim wkVal As Double
@@ -209,42 +209,42 @@ Partial Friend Class FrmRtexCom
             '表示データの書換え
             With dgvSetting.Rows(CInt(Index))
 
-                Select Case .Cells(9).Value
+                Select Case .Cells(ColItem.Kind).Value
 
                     Case KIND_COMBO
                         Dim wkIntVal As Integer = 0
                         Dim wkStrVal As String = ""
                         '（１）コンボボックスへの反映
-                        If .Cells(10).Value = TYPE_BIT Then
+                        If .Cells(ColItem.Type).Value = TYPE_BIT Then
 
-                            ' Cells(14) keeps the value as it is displayed: 0 or 1 for a bit row,
+                            ' Cells(ColItem.oValue) keeps the value as it is displayed: 0 or 1 for a bit row,
                             ' the raw value for other combo and code rows, and the scaled value
                             ' for spin rows. UpdateOnePara reads it back on the same terms.
-                            If ChkParaBit(GLB_user_data(Assort, No), CInt(.Cells(11).Value)) = BitSet.bitON Then
-                                .Cells(14).Value = 1
+                            If ChkParaBit(GLB_user_data(Assort, No), CInt(.Cells(ColItem.Bit).Value)) = BitSet.bitON Then
+                                .Cells(ColItem.oValue).Value = 1
                                 wkIntVal = 1
                             Else
-                                .Cells(14).Value = 0
+                                .Cells(ColItem.oValue).Value = 0
                                 wkIntVal = 0
                             End If
                         Else
-                            .Cells(14).Value = GLB_user_data(Assort, No)
+                            .Cells(ColItem.oValue).Value = GLB_user_data(Assort, No)
                             wkIntVal = CInt(GLB_user_data(Assort, No))
                         End If
 
 
                         ' If no combo entry matches, wkStrVal stays empty and the cell is blanked.
-                        Call ValueToCmbItem(wkStrVal, CStr(.Cells(1).Value), CStr(wkIntVal))
-                        .Cells(2).Value = wkStrVal
+                        Call ValueToCmbItem(wkStrVal, CStr(.Cells(ColItem.Name).Value), CStr(wkIntVal))
+                        .Cells(ColItem.Value).Value = wkStrVal
 
                     Case KIND_SPIN
                         '（２）スピンコントロールへの反映
-                        .Cells(2).Value = GetScalingValue(GLB_user_data(Assort, No), CDbl(.Cells(12).Value))
-                        .Cells(14).Value = .Cells(2).Value
+                        .Cells(ColItem.Value).Value = GetScalingValue(GLB_user_data(Assort, No), CDbl(.Cells(ColItem.Scale).Value))
+                        .Cells(ColItem.oValue).Value = .Cells(ColItem.Value).Value
 
                     Case KIND_CODE
-                        .Cells(2).Value = GetRTEXTypeCodeText(CInt(GLB_user_data(Assort, No)))
-                        .Cells(14).Value = GLB_user_data(Assort, No)
+                        .Cells(ColItem.Value).Value = GetRTEXTypeCodeText(CInt(GLB_user_data(Assort, No)))
+                        .Cells(ColItem.oValue).Value = GLB_user_data(Assort, No)
 
                     Case KIND_TITLE
                         '処理なし
@@ -268,7 +268,7 @@ Partial Friend Class FrmRtexCom
         Dim bRet As Boolean = False
 
         For i = 0 To dgvSetting.RowCount - 1
-            If tIndex = dgvSetting.Rows(i).Cells(0).Value Then
+            If tIndex = dgvSetting.Rows(i).Cells(ColItem.Index).Value Then
                 retIndex = i
                 bRet = True
                 Exit For
@@ -553,55 +553,55 @@ Partial Friend Class FrmRtexCom
 
             For j = 0 To Max
                 With dgvSetting.Rows(j)
-                    wkAssort = CInt(.Cells(4).Value)
-                    wkNo = CInt(.Cells(5).Value)
+                    wkAssort = CInt(.Cells(ColItem.Assort).Value)
+                    wkNo = CInt(.Cells(ColItem.No).Value)
 
                     ' A cell in edit mode is made read-only during the refresh and unlocked
                     ' afterwards. Cells that are read-only for other reasons stay read-only.
-                    If .Cells(2).IsInEditMode Then
-                        .Cells(2).ReadOnly = True
+                    If .Cells(ColItem.Value).IsInEditMode Then
+                        .Cells(ColItem.Value).ReadOnly = True
                         bNoUse = True
                     Else
                         bNoUse = False
                     End If
 
-                    Select Case .Cells(9).Value
+                    Select Case .Cells(ColItem.Kind).Value
 
                         Case KIND_COMBO
                             '（１）コンボボックスへの反映
-                            If .Cells(10).Value = TYPE_BIT Then
-                                If ChkParaBit(GLB_user_data(wkAssort, wkNo), CInt(.Cells(11).Value)) = BitSet.bitON Then
-                                    .Cells(14).Value = 1
+                            If .Cells(ColItem.Type).Value = TYPE_BIT Then
+                                If ChkParaBit(GLB_user_data(wkAssort, wkNo), CInt(.Cells(ColItem.Bit).Value)) = BitSet.bitON Then
+                                    .Cells(ColItem.oValue).Value = 1
                                     tmpIntVal = 1
                                 Else
-                                    .Cells(14).Value = 0
+                                    .Cells(ColItem.oValue).Value = 0
                                     tmpIntVal = 0
                                 End If
                             Else
-                                .Cells(14).Value = GLB_user_data(wkAssort, wkNo)
+                                .Cells(ColItem.oValue).Value = GLB_user_data(wkAssort, wkNo)
                                 tmpIntVal = CInt(GLB_user_data(wkAssort, wkNo))
                             End If
 
-                            Call ValueToCmbItem(tmpStrVal, CStr(.Cells(1).Value), CStr(tmpIntVal))
-                            .Cells(2).Value = tmpStrVal
+                            Call ValueToCmbItem(tmpStrVal, CStr(.Cells(ColItem.Name).Value), CStr(tmpIntVal))
+                            .Cells(ColItem.Value).Value = tmpStrVal
 
                         Case KIND_SPIN
                             '（２）スピンコントロールへの反映
-                            .Cells(2).Value = GetScalingValue(GLB_user_data(wkAssort, wkNo), CDbl(.Cells(12).Value))
-                            .Cells(14).Value = .Cells(2).Value
+                            .Cells(ColItem.Value).Value = GetScalingValue(GLB_user_data(wkAssort, wkNo), CDbl(.Cells(ColItem.Scale).Value))
+                            .Cells(ColItem.oValue).Value = .Cells(ColItem.Value).Value
 
                         Case KIND_CODE
-                            .Cells(2).Value = GetRTEXTypeCodeText(CInt(GLB_user_data(wkAssort, wkNo)))
-                            .Cells(14).Value = GLB_user_data(wkAssort, wkNo)
+                            .Cells(ColItem.Value).Value = GetRTEXTypeCodeText(CInt(GLB_user_data(wkAssort, wkNo)))
+                            .Cells(ColItem.oValue).Value = GLB_user_data(wkAssort, wkNo)
 
                         Case KIND_TITLE
                             '処理なし
 
                     End Select
 
-                    If .Cells(2).ReadOnly Then
+                    If .Cells(ColItem.Value).ReadOnly Then
                         If bNoUse Then
-                            .Cells(2).ReadOnly = False
+                            .Cells(ColItem.Value).ReadOnly = False
                         End If
                     End If
 
@@ -622,8 +622,8 @@ Partial Friend Class FrmRtexCom
                 dgvSetting.Rows(dgvSelRow).Selected = True
                 SelectSet()
 
-                If dgvSetting.Rows(dgvSelRow).Cells(9).Value = KIND_CODE _
-                    Or dgvSetting.Rows(dgvSelRow).Cells(9).Value = KIND_TITLE Then
+                If dgvSetting.Rows(dgvSelRow).Cells(ColItem.Kind).Value = KIND_CODE _
+                    Or dgvSetting.Rows(dgvSelRow).Cells(ColItem.Kind).Value = KIND_TITLE Then
 
                     CmdUpdVal.Enabled = False
                 End If
