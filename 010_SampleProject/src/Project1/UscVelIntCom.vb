@@ -136,18 +136,18 @@ Public Class UscVelIntCom
             ' row 2 OFF/ON, row 3 ON/ON. DispLogicStatus relies on the same order when it turns
             ' live inputs into a row.
             If (i And &H1) Then
-                dgvSetting1.Rows(i).Cells(0).Value = caption_on
-                dgvSetting2.Rows(i).Cells(0).Value = caption_on
+                dgvSetting1.Rows(i).Cells(ColumnName.Pin1).Value = caption_on
+                dgvSetting2.Rows(i).Cells(ColumnName.Pin1).Value = caption_on
             Else
-                dgvSetting1.Rows(i).Cells(0).Value = caption_off
-                dgvSetting2.Rows(i).Cells(0).Value = caption_off
+                dgvSetting1.Rows(i).Cells(ColumnName.Pin1).Value = caption_off
+                dgvSetting2.Rows(i).Cells(ColumnName.Pin1).Value = caption_off
             End If
             If (i And &H2) Then
-                dgvSetting1.Rows(i).Cells(1).Value = caption_on
-                dgvSetting2.Rows(i).Cells(1).Value = caption_on
+                dgvSetting1.Rows(i).Cells(ColumnName.Pin2).Value = caption_on
+                dgvSetting2.Rows(i).Cells(ColumnName.Pin2).Value = caption_on
             Else
-                dgvSetting1.Rows(i).Cells(1).Value = caption_off
-                dgvSetting2.Rows(i).Cells(1).Value = caption_off
+                dgvSetting1.Rows(i).Cells(ColumnName.Pin2).Value = caption_off
+                dgvSetting2.Rows(i).Cells(ColumnName.Pin2).Value = caption_off
             End If
         Next
 
@@ -179,48 +179,48 @@ Public Class UscVelIntCom
         '列設定
 
         'PIN1
-        dgv.Columns(0).Name = rm.GetString("FrmWizard_UscVelIntCom_PIN1Header")
-        dgv.Columns(0).ReadOnly = True
-        dgv.Columns(0).SortMode = DataGridViewColumnSortMode.NotSortable
-        dgv.Columns(0).Width = 72
+        dgv.Columns(ColumnName.Pin1).Name = rm.GetString("FrmWizard_UscVelIntCom_PIN1Header")
+        dgv.Columns(ColumnName.Pin1).ReadOnly = True
+        dgv.Columns(ColumnName.Pin1).SortMode = DataGridViewColumnSortMode.NotSortable
+        dgv.Columns(ColumnName.Pin1).Width = 72
 
         'PIN2
-        dgv.Columns(1).Name = rm.GetString("FrmWizard_UscVelIntCom_PIN2Header")
-        dgv.Columns(1).ReadOnly = True
-        dgv.Columns(1).SortMode = DataGridViewColumnSortMode.NotSortable
-        dgv.Columns(1).Width = 72
+        dgv.Columns(ColumnName.Pin2).Name = rm.GetString("FrmWizard_UscVelIntCom_PIN2Header")
+        dgv.Columns(ColumnName.Pin2).ReadOnly = True
+        dgv.Columns(ColumnName.Pin2).SortMode = DataGridViewColumnSortMode.NotSortable
+        dgv.Columns(ColumnName.Pin2).Width = 72
 
         '名称
-        dgv.Columns(2).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
-        dgv.Columns(2).Name = rm.GetString("FrmWizard_UscVelIntCom_NameHeader")
-        dgv.Columns(2).ReadOnly = True
-        dgv.Columns(2).SortMode = DataGridViewColumnSortMode.NotSortable
-        dgv.Columns(2).Width = 145
+        dgv.Columns(ColumnName.Name).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+        dgv.Columns(ColumnName.Name).Name = rm.GetString("FrmWizard_UscVelIntCom_NameHeader")
+        dgv.Columns(ColumnName.Name).ReadOnly = True
+        dgv.Columns(ColumnName.Name).SortMode = DataGridViewColumnSortMode.NotSortable
+        dgv.Columns(ColumnName.Name).Width = 145
 
         '設定値
-        dgv.Columns(3).Name = rm.GetString("FrmWizard_UscVelIntCom_ValueHeader")
-        dgv.Columns(3).SortMode = DataGridViewColumnSortMode.NotSortable
-        dgv.Columns(3).Width = 90
+        dgv.Columns(ColumnName.Value).Name = rm.GetString("FrmWizard_UscVelIntCom_ValueHeader")
+        dgv.Columns(ColumnName.Value).SortMode = DataGridViewColumnSortMode.NotSortable
+        dgv.Columns(ColumnName.Value).Width = 90
 
         '単位
-        dgv.Columns(4).Name = rm.GetString("FrmWizard_UscVelIntCom_UnitHeader")
-        dgv.Columns(4).SortMode = DataGridViewColumnSortMode.NotSortable
-        dgv.Columns(4).Visible = False
+        dgv.Columns(ColumnName.Unit).Name = rm.GetString("FrmWizard_UscVelIntCom_UnitHeader")
+        dgv.Columns(ColumnName.Unit).SortMode = DataGridViewColumnSortMode.NotSortable
+        dgv.Columns(ColumnName.Unit).Visible = False
 
         '倍率分子
-        dgv.Columns(5).Name = rm.GetString("FrmWizard_UscVelIntCom_AssortmentHeader")
-        dgv.Columns(5).SortMode = DataGridViewColumnSortMode.NotSortable
-        dgv.Columns(5).Visible = False
+        dgv.Columns(ColumnName.Assortment).Name = rm.GetString("FrmWizard_UscVelIntCom_AssortmentHeader")
+        dgv.Columns(ColumnName.Assortment).SortMode = DataGridViewColumnSortMode.NotSortable
+        dgv.Columns(ColumnName.Assortment).Visible = False
 
         'ナンバー
-        dgv.Columns(6).Name = rm.GetString("FrmWizard_UscVelIntCom_NoHeader")
-        dgv.Columns(6).SortMode = DataGridViewColumnSortMode.NotSortable
-        dgv.Columns(6).Visible = False
+        dgv.Columns(ColumnName.No).Name = rm.GetString("FrmWizard_UscVelIntCom_NoHeader")
+        dgv.Columns(ColumnName.No).SortMode = DataGridViewColumnSortMode.NotSortable
+        dgv.Columns(ColumnName.No).Visible = False
 
         '倍率分母
-        dgv.Columns(7).Name = rm.GetString("FrmWizard_UscVelIntCom_ScaleHeader")
-        dgv.Columns(7).SortMode = DataGridViewColumnSortMode.NotSortable
-        dgv.Columns(7).Visible = False
+        dgv.Columns(ColumnName.Scale).Name = rm.GetString("FrmWizard_UscVelIntCom_ScaleHeader")
+        dgv.Columns(ColumnName.Scale).SortMode = DataGridViewColumnSortMode.NotSortable
+        dgv.Columns(ColumnName.Scale).Visible = False
 
     End Sub
 
@@ -321,11 +321,11 @@ Public Class UscVelIntCom
 
             '
             'パラメータタイトル設定（プロパティ用）
-            Me.dgvSetting1.Columns(2).HeaderText = Glb0.GLB_WizardVelocityInternalCommandString(pindex).para_title
-            Me.dgvSetting2.Columns(2).HeaderText = Glb0.GLB_WizardVelocityInternalCommandString(pindex).para_title
+            Me.dgvSetting1.Columns(ColumnName.Name).HeaderText = Glb0.GLB_WizardVelocityInternalCommandString(pindex).para_title
+            Me.dgvSetting2.Columns(ColumnName.Name).HeaderText = Glb0.GLB_WizardVelocityInternalCommandString(pindex).para_title
             'パラメータタイトル設定（設定値用）
-            Me.dgvSetting1.Columns(3).HeaderText = Glb0.GLB_WizardVelocityInternalCommandString(pindex).value_title
-            Me.dgvSetting2.Columns(3).HeaderText = Glb0.GLB_WizardVelocityInternalCommandString(pindex).value_title
+            Me.dgvSetting1.Columns(ColumnName.Value).HeaderText = Glb0.GLB_WizardVelocityInternalCommandString(pindex).value_title
+            Me.dgvSetting2.Columns(ColumnName.Value).HeaderText = Glb0.GLB_WizardVelocityInternalCommandString(pindex).value_title
             'パネル説明設定
             '
             Me.lblMessage.Text = Glb0.GLB_WizardVelocityInternalCommandString(pindex).message
@@ -340,15 +340,15 @@ Public Class UscVelIntCom
                 If Glb0.GLB_LogicalSignal(i).Speed.CommunicationSign = Glb0.GLB_WizardVelocityInternalCommandString(pindex).pin_sign(0) Then                      'VelIntCom_1
                     ' The first two signals each feed a grid column header and one monitor row.
                     ' The third feeds the panel labels and monitor row 2.
-                    Me.dgvSetting1.Columns(0).HeaderText = Glb0.GLB_LogicalSignal(i).Speed.CommunicationSign
-                    Me.dgvSetting2.Columns(0).HeaderText = Glb0.GLB_LogicalSignal(i).Speed.CommunicationSign
+                    Me.dgvSetting1.Columns(ColumnName.Pin1).HeaderText = Glb0.GLB_LogicalSignal(i).Speed.CommunicationSign
+                    Me.dgvSetting2.Columns(ColumnName.Pin1).HeaderText = Glb0.GLB_LogicalSignal(i).Speed.CommunicationSign
                     Me.dgvMonitor.Rows(0).Cells("dgvCPinNo").Value = Glb0.GLB_LogicalSignal(i).PinNo
                     Me.dgvMonitor.Rows(0).Cells("dgvCPinName").Value = Glb0.GLB_LogicalSignal(i).Speed.CommunicationName
                     Me.dgvMonitor.Rows(0).Cells("dgvCSign").Value = Glb0.GLB_LogicalSignal(i).Speed.CommunicationSign
                     '
                 ElseIf Glb0.GLB_LogicalSignal(i).Speed.CommunicationSign = Glb0.GLB_WizardVelocityInternalCommandString(pindex).pin_sign(1) Then                      'VelIntCom_2
-                    Me.dgvSetting1.Columns(1).HeaderText = Glb0.GLB_LogicalSignal(i).Speed.CommunicationSign
-                    Me.dgvSetting2.Columns(1).HeaderText = Glb0.GLB_LogicalSignal(i).Speed.CommunicationSign
+                    Me.dgvSetting1.Columns(ColumnName.Pin2).HeaderText = Glb0.GLB_LogicalSignal(i).Speed.CommunicationSign
+                    Me.dgvSetting2.Columns(ColumnName.Pin2).HeaderText = Glb0.GLB_LogicalSignal(i).Speed.CommunicationSign
                     Me.dgvMonitor.Rows(1).Cells("dgvCPinNo").Value = Glb0.GLB_LogicalSignal(i).PinNo
                     Me.dgvMonitor.Rows(1).Cells("dgvCPinName").Value = Glb0.GLB_LogicalSignal(i).Speed.CommunicationName
                     Me.dgvMonitor.Rows(1).Cells("dgvCSign").Value = Glb0.GLB_LogicalSignal(i).Speed.CommunicationSign
@@ -452,15 +452,15 @@ Public Class UscVelIntCom
         ' Values 1 to 4 are the combinations with the third input off (dgvSetting1); 5 to 8 are
         ' the same combinations with it on (dgvSetting2).
         If val >= 1 AndAlso val <= 4 Then
-            msg = Me.dgvSetting1.Rows(val - 1).Cells(2).Value
+            msg = Me.dgvSetting1.Rows(val - 1).Cells(ColumnName.Name).Value
             ' For the fourth combination, the value and unit are left out while the selected type
             ' equals the third VelComSel entry.
             If val <> 4 OrElse m_VelComType <> FrmWizard.m_ParaValues_VelComSel(2) Then
-                msg = msg + " = " + Me.dgvSetting1.Rows(val - 1).Cells(3).Value.ToString + " [" + Me.dgvSetting1.Rows(val - 1).Cells(4).Value.ToString + "]"
+                msg = msg + " = " + Me.dgvSetting1.Rows(val - 1).Cells(ColumnName.Value).Value.ToString + " [" + Me.dgvSetting1.Rows(val - 1).Cells(ColumnName.Unit).Value.ToString + "]"
             End If
         ElseIf val >= 5 AndAlso val <= 8 Then
             '
-            msg = Me.dgvSetting2.Rows(val - 5).Cells(2).Value + " = " + Me.dgvSetting2.Rows(val - 5).Cells(3).Value.ToString + " [" + Me.dgvSetting2.Rows(val - 5).Cells(4).Value.ToString + "]"
+            msg = Me.dgvSetting2.Rows(val - 5).Cells(ColumnName.Name).Value + " = " + Me.dgvSetting2.Rows(val - 5).Cells(ColumnName.Value).Value.ToString + " [" + Me.dgvSetting2.Rows(val - 5).Cells(ColumnName.Unit).Value.ToString + "]"
             '
         Else
             msg = ""
