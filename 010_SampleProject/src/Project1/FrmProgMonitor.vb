@@ -171,22 +171,22 @@ Partial Friend Class FrmProgMonitor
             ' effect because the row headers are hidden on the next line.
             .RowHeadersWidth = (.Width * 5) \ 100
             .RowHeadersVisible = False '行番号を非表示 2008/12/10
-            .Columns(0).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-            .Columns(0).Name = rm.GetString("FrmGadj_dvgParam_1_No")   'No.
-            .Columns(0).FillWeight = 10
-            .Columns(0).ReadOnly = False
-            .Columns(1).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-            .Columns(1).Name = rm.GetString("FrmGadj_dvgParam_1_Setbtn")
-            .Columns(1).FillWeight = 10
-            .Columns(1).Visible = False
-            .Columns(2).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-            .Columns(2).Name = rm.GetString("FrmGadj_dvgParam_1_Setbtn")
-            .Columns(2).FillWeight = 94
-            .Columns(2).ReadOnly = True
-            .Columns(3).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-            .Columns(3).Name = rm.GetString("FrmGadj_dvgParam_1_Setbtn")
-            .Columns(3).FillWeight = 10
-            .Columns(3).Visible = False
+            .Columns(ColItem.RowNo).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+            .Columns(ColItem.RowNo).Name = rm.GetString("FrmGadj_dvgParam_1_No")   'No.
+            .Columns(ColItem.RowNo).FillWeight = 10
+            .Columns(ColItem.RowNo).ReadOnly = False
+            .Columns(ColItem.Value).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+            .Columns(ColItem.Value).Name = rm.GetString("FrmGadj_dvgParam_1_Setbtn")
+            .Columns(ColItem.Value).FillWeight = 10
+            .Columns(ColItem.Value).Visible = False
+            .Columns(ColItem.Settings).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+            .Columns(ColItem.Settings).Name = rm.GetString("FrmGadj_dvgParam_1_Setbtn")
+            .Columns(ColItem.Settings).FillWeight = 94
+            .Columns(ColItem.Settings).ReadOnly = True
+            .Columns(ColItem.Index).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+            .Columns(ColItem.Index).Name = rm.GetString("FrmGadj_dvgParam_1_Setbtn")
+            .Columns(ColItem.Index).FillWeight = 10
+            .Columns(ColItem.Index).Visible = False
             'Sort
             .Columns(ColItem.RowNo).SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns(ColItem.Value).SortMode = DataGridViewColumnSortMode.NotSortable
@@ -224,11 +224,11 @@ Partial Friend Class FrmProgMonitor
                 ' then the GLB_GP_Para index that the UTY_Exchg functions are given.
                 Dim index As Integer = GridDataPM(GPMemIndex(i))
                 'アライメント設定
-                .Rows(i).Cells(0) = cel
-                .Rows(i).Cells(0).Value = GPMemIndex(i) 'index
-                .Rows(i).Cells(1).Value = GPMemData(i)
-                .Rows(i).Cells(3).Value = index
-                .Rows(i).Cells(2).Value = DNtoHN(GPMemData(i).ToString, index, True)
+                .Rows(i).Cells(ColItem.RowNo) = cel
+                .Rows(i).Cells(ColItem.RowNo).Value = GPMemIndex(i) 'index
+                .Rows(i).Cells(ColItem.Value).Value = GPMemData(i)
+                .Rows(i).Cells(ColItem.Index).Value = index
+                .Rows(i).Cells(ColItem.Settings).Value = DNtoHN(GPMemData(i).ToString, index, True)
             Next i
             .ResumeLayout()
         End With
@@ -258,9 +258,9 @@ Partial Friend Class FrmProgMonitor
             .SuspendLayout()
             For i = 0 To P_MoniCount - 1
                 index = GridDataPM(GPMemIndex(i))
-                .Rows(i).Cells(1).Value = GPMemData(i)
-                .Rows(i).Cells(3).Value = index
-                .Rows(i).Cells(2).Value = DNtoHN(GPMemData(i).ToString, index, True) '2009/02/12
+                .Rows(i).Cells(ColItem.Value).Value = GPMemData(i)
+                .Rows(i).Cells(ColItem.Index).Value = index
+                .Rows(i).Cells(ColItem.Settings).Value = DNtoHN(GPMemData(i).ToString, index, True) '2009/02/12
             Next i
             .ResumeLayout()
         End With
@@ -355,12 +355,12 @@ Partial Friend Class FrmProgMonitor
                 ' A pending spin-cell edit is committed first, so the entry the user just picked
                 ' is polled on this pass.
                 For i = 0 To P_MoniCount - 1
-                    If .Rows(i).Cells(0).IsInEditMode Then
+                    If .Rows(i).Cells(ColItem.RowNo).IsInEditMode Then
                         .CommitEdit(DataGridViewDataErrorContexts.Commit)
                     End If
                     ' These are positions among GM/PM entries, read from column 0 and converted
                     ' implicitly under Option Strict Off.
-                    GPMemIndex(i) = .Rows(i).Cells(0).Value 'index
+                    GPMemIndex(i) = .Rows(i).Cells(ColItem.RowNo).Value 'index
                 Next i
             End With
 
