@@ -174,8 +174,7 @@ Public Class FrmRtexMonCode
             .DefaultCellStyle.WrapMode = DataGridViewTriState.False
             ' --表示列数
             .RowCount = 0                                           '　行クリア
-            ' Column index equals the ColItem value; GetGridCode fills Cells(0) to Cells(4) by
-            ' position, so the enum order and the cell order must stay matched.
+            ' Column index equals the ColItem value.
             .ColumnCount = rc                                       '　列設定
             '- - 1列目 コマンド情報 (数字でなくRtex指令の場合は空白)--
             .Columns(CInt(ColItem.Value)).Name = rm.GetString("FrmPara_FrmPara_ValueHeader")
@@ -299,11 +298,11 @@ Public Class FrmRtexMonCode
             For ctData = 0 To GridCodeSet.Length - 1
                 '----- 一覧表の更新 -----------------------------------
                 With .Rows.Item(ctData)
-                    .Cells(0).Value = GridCodeSet(ctData).CmdValue      ' 指令コード
-                    .Cells(1).Value = GridCodeSet(ctData).CmdCode       ' 指令コード（文字）
-                    .Cells(2).Value = GridCodeSet(ctData).CmdName       ' 名称
-                    .Cells(3).Value = GridCodeSet(ctData).CmdUnit       ' 単位
-                    .Cells(4).Value = GridCodeSet(ctData).CmdCValue     ' コマンド内容（内部値）
+                    .Cells(ColItem.Value).Value = GridCodeSet(ctData).CmdValue      ' 指令コード
+                    .Cells(ColItem.Code).Value = GridCodeSet(ctData).CmdCode       ' 指令コード（文字）
+                    .Cells(ColItem.Name).Value = GridCodeSet(ctData).CmdName       ' 名称
+                    .Cells(ColItem.Unit).Value = GridCodeSet(ctData).CmdUnit       ' 単位
+                    .Cells(ColItem.CValue).Value = GridCodeSet(ctData).CmdCValue     ' コマンド内容（内部値）
                     ' Preselect by numeric value first, or by the internal value held as text,
                     ' which Option Strict Off converts for the comparison; the last matching row
                     ' wins, and with no match SelIndex stays 0, the first row.
