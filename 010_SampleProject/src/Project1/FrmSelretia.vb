@@ -441,15 +441,15 @@ Public Class FrmSelretia
             .Columns(1).Name = rm.GetString("frmSelretia_FrmSelretia_Area").ToString
             .Columns(1).Width = CInt(.Width * 0.05)
             .Columns(1).Visible = False
-            .Columns(2).Name = rm.GetString("frmSelretia_FrmSelretia_JogValue").ToString
-            .Columns(2).Width = CInt(.Width * 0.14)
-            .Columns(2).ReadOnly = False
-            .Columns(3).Name = rm.GetString("frmSelretia_FrmSelretia_StepValue").ToString
-            .Columns(3).Width = CInt(.Width * 0.14)
-            .Columns(3).ReadOnly = False
-            .Columns(4).Name = rm.GetString("frmSelretia_FrmSelretia_ZeroValue").ToString
-            .Columns(4).Width = CInt(.Width * 0.14)
-            .Columns(4).ReadOnly = False
+            .Columns(p_ColumnIdx_Jog).Name = rm.GetString("frmSelretia_FrmSelretia_JogValue").ToString
+            .Columns(p_ColumnIdx_Jog).Width = CInt(.Width * 0.14)
+            .Columns(p_ColumnIdx_Jog).ReadOnly = False
+            .Columns(p_ColumnIdx_Step).Name = rm.GetString("frmSelretia_FrmSelretia_StepValue").ToString
+            .Columns(p_ColumnIdx_Step).Width = CInt(.Width * 0.14)
+            .Columns(p_ColumnIdx_Step).ReadOnly = False
+            .Columns(p_ColumnIdx_Zero).Name = rm.GetString("frmSelretia_FrmSelretia_ZeroValue").ToString
+            .Columns(p_ColumnIdx_Zero).Width = CInt(.Width * 0.14)
+            .Columns(p_ColumnIdx_Zero).ReadOnly = False
             .Columns(5).Name = rm.GetString("frmSelretia_FrmSelretia_Unit").ToString
             .Columns(5).Width = CInt(.Width * 0.16)
             .Columns(5).ReadOnly = True
@@ -459,9 +459,9 @@ Public Class FrmSelretia
 
             .Columns(0).SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns(1).SortMode = DataGridViewColumnSortMode.NotSortable
-            .Columns(2).SortMode = DataGridViewColumnSortMode.NotSortable
-            .Columns(3).SortMode = DataGridViewColumnSortMode.NotSortable
-            .Columns(4).SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns(p_ColumnIdx_Jog).SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns(p_ColumnIdx_Step).SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns(p_ColumnIdx_Zero).SortMode = DataGridViewColumnSortMode.NotSortable
             .Columns(5).SortMode = DataGridViewColumnSortMode.NotSortable
         End With
 
@@ -1290,41 +1290,41 @@ out_send_command:   '上で表示されているエラーダイアログがで�
                 ' column they read.
                 If IsNumeric(GLB_TeuSetting(i).JogValue) = True Then
 
-                    .Rows(i).Cells(2) = Cell_Edited
+                    .Rows(i).Cells(p_ColumnIdx_Jog) = Cell_Edited
                     If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
-                    .Rows(i).Cells(2).ReadOnly = False
-                    .Rows(i).Cells(2).Value = GetScalingValue(CDbl(GLB_TeuSetting(i).JogValue), Scaling)
+                    .Rows(i).Cells(p_ColumnIdx_Jog).ReadOnly = False
+                    .Rows(i).Cells(p_ColumnIdx_Jog).Value = GetScalingValue(CDbl(GLB_TeuSetting(i).JogValue), Scaling)
                 Else
-                    .Rows(i).Cells(2) = Cell_NotEdited
+                    .Rows(i).Cells(p_ColumnIdx_Jog) = Cell_NotEdited
                     If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(3) ' Mono inserts the cell rather than replacing it
-                    .Rows(i).Cells(2).ReadOnly = True
-                    .Rows(i).Cells(2).Value = GLB_TeuSetting(i).JogValue
+                    .Rows(i).Cells(p_ColumnIdx_Jog).ReadOnly = True
+                    .Rows(i).Cells(p_ColumnIdx_Jog).Value = GLB_TeuSetting(i).JogValue
                 End If
 
                 If IsNumeric(GLB_TeuSetting(i).StepValue) = True Then
 
-                    .Rows(i).Cells(3) = Cell_Edited_Step
+                    .Rows(i).Cells(p_ColumnIdx_Step) = Cell_Edited_Step
                     If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
-                    .Rows(i).Cells(3).ReadOnly = False
-                    .Rows(i).Cells(3).Value = GetScalingValue(CDbl(GLB_TeuSetting(i).StepValue), Scaling)
+                    .Rows(i).Cells(p_ColumnIdx_Step).ReadOnly = False
+                    .Rows(i).Cells(p_ColumnIdx_Step).Value = GetScalingValue(CDbl(GLB_TeuSetting(i).StepValue), Scaling)
                 Else
-                    .Rows(i).Cells(3) = Cell_StepValue
+                    .Rows(i).Cells(p_ColumnIdx_Step) = Cell_StepValue
                     If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(4) ' Mono inserts the cell rather than replacing it
-                    .Rows(i).Cells(3).ReadOnly = True
-                    .Rows(i).Cells(3).Value = GLB_TeuSetting(i).StepValue
+                    .Rows(i).Cells(p_ColumnIdx_Step).ReadOnly = True
+                    .Rows(i).Cells(p_ColumnIdx_Step).Value = GLB_TeuSetting(i).StepValue
                 End If
 
                 If IsNumeric(GLB_TeuSetting(i).ZeroValue) = True Then
 
-                    .Rows(i).Cells(4) = Cell_Edited_Zero
+                    .Rows(i).Cells(p_ColumnIdx_Zero) = Cell_Edited_Zero
                     If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(5) ' Mono inserts the cell rather than replacing it
-                    .Rows(i).Cells(4).ReadOnly = False
-                    .Rows(i).Cells(4).Value = GetScalingValue(CDbl(GLB_TeuSetting(i).ZeroValue), Scaling)
+                    .Rows(i).Cells(p_ColumnIdx_Zero).ReadOnly = False
+                    .Rows(i).Cells(p_ColumnIdx_Zero).Value = GetScalingValue(CDbl(GLB_TeuSetting(i).ZeroValue), Scaling)
                 Else
-                    .Rows(i).Cells(4) = Cell_ZeroValue
+                    .Rows(i).Cells(p_ColumnIdx_Zero) = Cell_ZeroValue
                     If .Rows(i).Cells.Count > .ColumnCount Then .Rows(i).Cells.RemoveAt(5) ' Mono inserts the cell rather than replacing it
-                    .Rows(i).Cells(4).ReadOnly = True
-                    .Rows(i).Cells(4).Value = GLB_TeuSetting(i).ZeroValue
+                    .Rows(i).Cells(p_ColumnIdx_Zero).ReadOnly = True
+                    .Rows(i).Cells(p_ColumnIdx_Zero).Value = GLB_TeuSetting(i).ZeroValue
                 End If
 
                 .Rows(i).Cells(5).Value = GLB_TeuSetting(i).Unit
