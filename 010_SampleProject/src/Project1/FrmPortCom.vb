@@ -880,8 +880,8 @@ Partial Friend Class FrmPortCom
         Dim cSio As Integer
         Dim pResult As Boolean
         Dim m As System.Windows.Forms.DataGridViewRow
-        Dim aSeriesName As String = ""
-        Dim aProductNo As String = ""
+        Dim ampProductNo As String = ""
+        Dim ampSerialNo As String = ""
         Dim flg_pinSet As Boolean = False
         Dim dlgPinCode As FrmPinCode
 
@@ -894,8 +894,8 @@ Partial Friend Class FrmPortCom
                 If m.Selected Then
                     com.GLB_IPAddr = m.Cells(0).Value
                     GLB_AmpNickName = ModAmpInfo.SetRealNickName(m.Cells(2).Value)
-                    aSeriesName = m.Cells(3).Value
-                    aProductNo = m.Cells(4).Value
+                    ampProductNo = m.Cells(3).Value
+                    ampSerialNo = m.Cells(4).Value
                     com.GLB_TimeOutT1_Selretia = m.Cells(7).Value
                     com.GLB_DongleVersion = m.Cells(8).Value
                     Exit For
@@ -953,8 +953,8 @@ Partial Friend Class FrmPortCom
 
 
                 sPortIdx = 0
-                pResult = ChkDriverInfo(sPortIdx, aSeriesName, aProductNo)
-                If pResult = False OrElse FrmAxis.SetComAxis(sPortIdx, aSeriesName, aProductNo) = False Then
+                pResult = ChkDriverInfo(sPortIdx, ampProductNo, ampSerialNo)
+                If pResult = False OrElse FrmAxis.SetComAxis(sPortIdx, ampProductNo, ampSerialNo) = False Then
                     COM_Close()
                     GLB_Port = cPort
                     GLB_Baud = cSio
@@ -1185,8 +1185,8 @@ Partial Friend Class FrmPortCom
         Dim ex_IPAddr As String = ""
         Dim tmp_CurrCommType As EnumCommType = GLB_CurrCommType
         Dim vRestored As Boolean = False
-        Dim aSeriesName As String = ""
-        Dim aProductNo As String = ""
+        Dim ampProductNo As String = ""
+        Dim ampSerialNo As String = ""
 
         If PTM Then
             c = PTM
@@ -1205,13 +1205,13 @@ Partial Friend Class FrmPortCom
                 If dvgSelectAmp.Rows(i).Selected Then
                     If GLB_CommType = EnumCommType.useusb Then
                         vPort = CUShort(dvgSelectAmp.Rows(i).Cells(6).Value)
-                        aSeriesName = CStr(dvgSelectAmp.Rows(i).Cells(2).Value)
-                        aProductNo = CStr(dvgSelectAmp.Rows(i).Cells(3).Value)
+                        ampProductNo = CStr(dvgSelectAmp.Rows(i).Cells(2).Value)
+                        ampSerialNo = CStr(dvgSelectAmp.Rows(i).Cells(3).Value)
                     ElseIf GLB_CommType = EnumCommType.usewifi Then
                         ex_IPAddr = CStr(dvgSelectAmp.Rows(i).Cells(0).Value)
                         vPort = CUShort(54321)
-                        aSeriesName = CStr(dvgSelectAmp.Rows(i).Cells(3).Value)
-                        aProductNo = CStr(dvgSelectAmp.Rows(i).Cells(4).Value)
+                        ampProductNo = CStr(dvgSelectAmp.Rows(i).Cells(3).Value)
+                        ampSerialNo = CStr(dvgSelectAmp.Rows(i).Cells(4).Value)
                     End If
                     Exit For
                 End If
@@ -1234,7 +1234,7 @@ Partial Friend Class FrmPortCom
 
                 sPortIdx = 0
 
-                If ChkDriverInfo(sPortIdx, aSeriesName, aProductNo) Then
+                If ChkDriverInfo(sPortIdx, ampProductNo, ampSerialNo) Then
                     rtn = MSDA_SendLock(sPortIdx, True)
                     Select Case rtn
                         Case ComResultStatus.stsNG_CmdErr
@@ -1568,8 +1568,8 @@ Partial Friend Class FrmPortCom
         Dim vPort As UInt16     'オープン要所
         Dim vSio As Double      'パラメータが要求する仕様はDoubleなんざんす
         Dim selectpoint As Integer = 0
-        Dim aliveMotProductNo As String = ""
-        Dim aliveMotSerialNo As String = ""
+        Dim aliveAmpProductNo As String = ""
+        Dim aliveAmpSerialNo As String = ""
         Dim c As Double = 0.0   'コメ速度保存
         Dim CommType As EnumCommType = GLB_CurrCommType
         Dim vRestored As Boolean = False
@@ -1588,8 +1588,8 @@ Partial Friend Class FrmPortCom
                     If .Rows(i).Selected Then
                         selectpoint = i
                         vPort = CUShort(.Rows(i).Cells(6).Value)
-                        aliveMotProductNo = CStr(.Rows(i).Cells(2).Value)
-                        aliveMotSerialNo = CStr(.Rows(i).Cells(3).Value)
+                        aliveAmpProductNo = CStr(.Rows(i).Cells(2).Value)
+                        aliveAmpSerialNo = CStr(.Rows(i).Cells(3).Value)
                         Exit For
                     End If
                 Next
@@ -1603,7 +1603,7 @@ Partial Friend Class FrmPortCom
 
                 Dim sPortIdx As Int16 = 0 'usbの場合ポートは事実上１のみ
 
-                If ChkDriverInfo(sPortIdx, aliveMotProductNo, aliveMotSerialNo) = True Then
+                If ChkDriverInfo(sPortIdx, aliveAmpProductNo, aliveAmpSerialNo) = True Then
                     If ChkUpdateNickName(msgstr) Then
                         Dim s As String = ModAmpInfo.ExchgNickNameStr
                         ' The USB grid is never sorted, so the row index is also the cache index.
@@ -1685,13 +1685,13 @@ Partial Friend Class FrmPortCom
     ''' </summary>
     Private Function ChkDriverInfo(ByVal axis As Short, ByRef product As String, ByVal serial As String) As Boolean
         Dim No As Byte
-        Dim pMotProductNo As String = ""
-        Dim pMotSerialNo As String = ""
+        Dim pAmpProductNo As String = ""
+        Dim pAmpSerialNo As String = ""
         Dim rtn As Boolean = False
 
-        If (ValidAxis(axis, No) = axis) AndAlso MSDA_RecvAmpProductNo(axis, pMotProductNo) AndAlso MSDA_RecvAmpSerialNo(axis, pMotSerialNo) Then
-            If pMotSerialNo = "00000000" Then pMotSerialNo = ""
-            If uty.UTY_AstToNul(pMotProductNo) = product AndAlso pMotSerialNo = serial Then
+        If (ValidAxis(axis, No) = axis) AndAlso MSDA_RecvAmpProductNo(axis, pAmpProductNo) AndAlso MSDA_RecvAmpSerialNo(axis, pAmpSerialNo) Then
+            If pAmpSerialNo = "00000000" Then pAmpSerialNo = ""
+            If uty.UTY_AstToNul(pAmpProductNo) = product AndAlso pAmpSerialNo = serial Then
                 rtn = True
             End If
         End If
