@@ -312,7 +312,7 @@ Partial Module MSDA_cmd
 
     Private Function Check_GLB_ParaMenu_NotUse(ByVal Page As Short, ByVal intIY As Short) As Boolean
         ' Bit &H80 marks a parameter as not used.
-        If (GLB_ParaMenu(Page, intIY).Attrib And &H80) Then
+        If (GLB_ParaMenu(Page, intIY).Attrib And ATR_NOT_USE) Then
             Return False
         Else
             Return True

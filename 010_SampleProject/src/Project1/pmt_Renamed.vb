@@ -135,7 +135,7 @@ Module pmt_Renamed
                     ' Online, attribute bit 128 takes the target out of use. Offline, a menu entry
                     ' with Attrib -1 never brings its target into use.
                     If fOnline Then
-                        If (GLB_ParaMenu(cls, no).Attrib And 128) Then
+                        If (GLB_ParaMenu(cls, no).Attrib And ATR_NOT_USE) Then
                             GLB_user_use(clsStart, clsEnd) = False
                         ElseIf GLB_user_use(clsStart, clsEnd) = False Then
                             GLB_user_use(clsStart, clsEnd) = True
@@ -164,7 +164,7 @@ Module pmt_Renamed
                         'FDA仕様時は、常にui_nap_user_use = False, 数値を-1としておく
                     Else
                         If fOnline Then
-                            If (GLB_ParaMenu(cls, no).Attrib And 128) Then
+                            If (GLB_ParaMenu(cls, no).Attrib And ATR_NOT_USE) Then
                                 GLB_user_use(clsStart, clsEnd) = False
                             ElseIf GLB_user_use(clsStart, clsEnd) = False Then
                                 GLB_user_use(clsStart, clsEnd) = True
