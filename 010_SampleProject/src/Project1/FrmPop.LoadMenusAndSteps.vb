@@ -144,7 +144,7 @@ Partial Friend Class FrmPop
 		
 		FraPage(0).Visible = True
 		SetLastFocusdStpCtl(0)
-		SelectAStep(0, True, 0)
+		SelectAStep(0, True, StpColumnMod)
 		' Focus starts on the first mode box of the step table.
 		CmbMod.Item(0).Focus()
 		
@@ -338,7 +338,7 @@ Partial Friend Class FrmPop
 				
 				FraPage.Item(0).Visible = True
 				
-				SelectAStep(0, True, 0)
+				SelectAStep(0, True, StpColumnMod)
 				CmbMod.Item(0).Focus()
 				MnuInput.Enabled = False
 				

@@ -151,13 +151,13 @@ Partial Friend Class FrmPop
 	Private Sub FocusToLastFocusedStp()
 		' These codes must match the Column arguments passed by the Enter and GotFocus handlers.
 		Select Case LastFocusedStpColumn
-			Case 0 : CmbMod.Item(LastIndexedStp).Focus()
-			Case 1 : TxtPos.Item(LastIndexedStp).Focus()
-			Case 2 : CmbVel.Item(LastIndexedStp).Focus()
-			Case 3 : CmbAcc.Item(LastIndexedStp).Focus()
-			Case 4 : CmbDec.Item(LastIndexedStp).Focus()
-			Case 5 : CmbBlk.Item(LastIndexedStp).Focus()
-			Case 6 : TxtStpCmt.Focus()
+			Case StpColumnMod : CmbMod.Item(LastIndexedStp).Focus()
+			Case StpColumnPos : TxtPos.Item(LastIndexedStp).Focus()
+			Case StpColumnVel : CmbVel.Item(LastIndexedStp).Focus()
+			Case StpColumnAcc : CmbAcc.Item(LastIndexedStp).Focus()
+			Case StpColumnDec : CmbDec.Item(LastIndexedStp).Focus()
+			Case StpColumnBlk : CmbBlk.Item(LastIndexedStp).Focus()
+			Case StpColumnCmt : TxtStpCmt.Focus()
 		End Select
 	End Sub
 	Private Sub SelectAStep(ByRef Index As Short, ByRef SW As Boolean, ByRef Column As Short)
@@ -179,19 +179,19 @@ Partial Friend Class FrmPop
 	Private Sub CmbMod_Enter(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbMod.Enter
 		Dim Index As Short = CmbMod.GetIndex(eventSender)
 
-		Call SelectAStep(Index, True, 0)
+		Call SelectAStep(Index, True, StpColumnMod)
 		Call setstepmsg(3, Index, True)
 
 	End Sub
 	Private Sub TxtStpCmt_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtStpCmt.GotFocus
 		Call UTY_SelectText(TxtStpCmt, True)
-		Call SelectAStep(LastIndexedStp, True, 6)
+		Call SelectAStep(LastIndexedStp, True, StpColumnCmt)
 		Call setstepmsg(6, 0, True)
 	End Sub
 	Private Sub TxtPos_Enter(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles TxtPos.Enter
 		Dim Index As Short = TxtPos.GetIndex(eventSender)
 
-		Call SelectAStep(Index, True, 1)
+		Call SelectAStep(Index, True, StpColumnPos)
 		Call UTY_SelectText(TxtPos.Item(Index), True)
 		Call setstepmsg(5, Index, True)
 
@@ -200,7 +200,7 @@ Partial Friend Class FrmPop
 	Private Sub CmbVel_Enter(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbVel.Enter
 		Dim Index As Short = CmbVel.GetIndex(eventSender)
 
-		Call SelectAStep(Index, True, 2)
+		Call SelectAStep(Index, True, StpColumnVel)
 		Call setstepmsg(0, Index, True)
 
 	End Sub
@@ -208,7 +208,7 @@ Partial Friend Class FrmPop
 	Private Sub CmbAcc_Enter(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbAcc.Enter
 		Dim Index As Short = CmbAcc.GetIndex(eventSender)
 
-		Call SelectAStep(Index, True, 3)
+		Call SelectAStep(Index, True, StpColumnAcc)
 		Call setstepmsg(1, Index, True)
 
 	End Sub
@@ -216,7 +216,7 @@ Partial Friend Class FrmPop
 	Private Sub CmbDec_Enter(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbDec.Enter
 		Dim Index As Short = CmbDec.GetIndex(eventSender)
 
-		Call SelectAStep(Index, True, 4)
+		Call SelectAStep(Index, True, StpColumnDec)
 		Call setstepmsg(2, Index, True)
 
 	End Sub
@@ -224,7 +224,7 @@ Partial Friend Class FrmPop
 	Private Sub CmbBlk_Enter(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbBlk.Enter
 		Dim Index As Short = CmbBlk.GetIndex(eventSender)
 
-		Call SelectAStep(Index, True, 5)
+		Call SelectAStep(Index, True, StpColumnBlk)
 		Call setstepmsg(4, Index, True)
 
 	End Sub
@@ -284,32 +284,32 @@ Partial Friend Class FrmPop
 
 	Private Sub CmbMod_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbMod.Leave
 		Dim Index As Short = CmbMod.GetIndex(eventSender)
-		Call SelectAStep(Index, False, 0)
+		Call SelectAStep(Index, False, StpColumnMod)
 	End Sub
 
 	Private Sub TxtPos_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles TxtPos.Leave
 		Dim Index As Short = TxtPos.GetIndex(eventSender)
-		Call SelectAStep(Index, False, 1)
+		Call SelectAStep(Index, False, StpColumnPos)
 	End Sub
 
 	Private Sub CmbVel_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbVel.Leave
 		Dim Index As Short = CmbVel.GetIndex(eventSender)
-		Call SelectAStep(Index, False, 2)
+		Call SelectAStep(Index, False, StpColumnVel)
 	End Sub
 
 	Private Sub CmbAcc_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbAcc.Leave
 		Dim Index As Short = CmbAcc.GetIndex(eventSender)
-		Call SelectAStep(Index, False, 3)
+		Call SelectAStep(Index, False, StpColumnAcc)
 	End Sub
 
 	Private Sub CmbDec_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbDec.Leave
 		Dim Index As Short = CmbDec.GetIndex(eventSender)
-		Call SelectAStep(Index, False, 4)
+		Call SelectAStep(Index, False, StpColumnDec)
 	End Sub
 
 	Private Sub CmbBlk_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbBlk.Leave
 		Dim Index As Short = CmbBlk.GetIndex(eventSender)
-		Call SelectAStep(Index, False, 5)
+		Call SelectAStep(Index, False, StpColumnBlk)
 	End Sub
 	''' <summary>
 	''' Works out the row for Up/Down and scrolls VScrStep when leaving row 0 or 7, which fetches
@@ -346,10 +346,10 @@ Partial Friend Class FrmPop
 				End If
 			Case System.Windows.Forms.Keys.PageUp
 				Call SetStepScrRel(-8)
-				Call SelectAStep(0, True, 0)
+				Call SelectAStep(0, True, StpColumnMod)
 			Case System.Windows.Forms.Keys.PageDown
 				Call SetStepScrRel(8)
-				Call SelectAStep(0, True, 0)
+				Call SelectAStep(0, True, StpColumnMod)
 		End Select
 		StepNextIndex = NextIndex
 	End Function
