@@ -382,7 +382,7 @@ Partial Friend Class FrmPom
         Dim boPos As Boolean
 
         LblTgtStp.Text = VB6.Format(PopMon.CurNo0, "0")
-        LblTgtMod.Text = GlbPop.POP_Name(3, PopMon.CurCmdMod)
+        LblTgtMod.Text = GlbPop.POP_Name(POPCMB_MOD, PopMon.CurCmdMod)
         ' Command mode 3 shows the step value in the time field and blanks and disables the
         ' position field. All other modes do the reverse.
         boPos = PopMon.CurCmdMod = 3
@@ -420,12 +420,12 @@ Partial Friend Class FrmPom
         LblTgtDec.Text = CStr(PopMon.Dec)
         LblTgtAcS.Text = CStr(PopMon.AcS)
         LblTgtDeS.Text = CStr(PopMon.DeS)
-        LblTgtVelNam.Text = GlbPop.POP_Name(0, PopMon.CurVelVel)
-        LblTgtAccNam.Text = GlbPop.POP_Name(1, PopMon.CurVelAcc)
-        LblTgtDecNam.Text = GlbPop.POP_Name(2, PopMon.CurVelDec)
-        LblTgtAcSNam.Text = GlbPop.POP_Name(7, PopMon.CurVelAcc)
-        LblTgtDeSNam.Text = GlbPop.POP_Name(8, PopMon.CurVelDec)
-        LblTgtBlk.Text = GlbPop.POP_Name(4, PopMon.CurCmdBlk)
+        LblTgtVelNam.Text = GlbPop.POP_Name(POPCMB_VEL, PopMon.CurVelVel)
+        LblTgtAccNam.Text = GlbPop.POP_Name(POPCMB_ACC, PopMon.CurVelAcc)
+        LblTgtDecNam.Text = GlbPop.POP_Name(POPCMB_DEC, PopMon.CurVelDec)
+        LblTgtAcSNam.Text = GlbPop.POP_Name(POPCMB_ACS, PopMon.CurVelAcc)
+        LblTgtDeSNam.Text = GlbPop.POP_Name(POPCMB_DES, PopMon.CurVelDec)
+        LblTgtBlk.Text = GlbPop.POP_Name(POPCMB_BLK, PopMon.CurCmdBlk)
 
     End Sub
     '------------------------------------------------------------------------------

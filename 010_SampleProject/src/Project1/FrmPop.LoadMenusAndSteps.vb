@@ -72,23 +72,23 @@ Partial Friend Class FrmPop
 		TabStrip1.TabPages(TabStrip1.TabCount - 1).ToolTipText = rm.GetString("pop_pop_FrmPop_Load_Disp32posParam").ToString
 		
 		For	Each a In CmbVel
-			LoadCmb(a, 0)
+			LoadCmb(a, POPCMB_VEL)
 		Next a
 		
 		For	Each a In CmbAcc
-			LoadCmb(a, 1)
+			LoadCmb(a, POPCMB_ACC)
 		Next a
 		
 		For	Each a In CmbDec
-			LoadCmb(a, 2)
+			LoadCmb(a, POPCMB_DEC)
 		Next a
 		
 		For	Each a In CmbBlk
-			LoadCmb(a, 4)
+			LoadCmb(a, POPCMB_BLK)
 		Next a
 		
 		For	Each a In CmbMod
-			LoadCmb(a, 3)
+			LoadCmb(a, POPCMB_MOD)
 		Next a
 		
 		PVT_PrevPages = ""

@@ -180,20 +180,20 @@ Partial Friend Class FrmPop
 		Dim Index As Short = CmbMod.GetIndex(eventSender)
 
 		Call SelectAStep(Index, True, StpColumnMod)
-		Call setstepmsg(3, Index, True)
+		Call setstepmsg(POPCMB_MOD, Index, True)
 
 	End Sub
 	Private Sub TxtStpCmt_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtStpCmt.GotFocus
 		Call UTY_SelectText(TxtStpCmt, True)
 		Call SelectAStep(LastIndexedStp, True, StpColumnCmt)
-		Call setstepmsg(6, 0, True)
+		Call setstepmsg(POPCMB_CMT, 0, True)
 	End Sub
 	Private Sub TxtPos_Enter(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles TxtPos.Enter
 		Dim Index As Short = TxtPos.GetIndex(eventSender)
 
 		Call SelectAStep(Index, True, StpColumnPos)
 		Call UTY_SelectText(TxtPos.Item(Index), True)
-		Call setstepmsg(5, Index, True)
+		Call setstepmsg(POPCMB_POS, Index, True)
 
 	End Sub
 
@@ -201,7 +201,7 @@ Partial Friend Class FrmPop
 		Dim Index As Short = CmbVel.GetIndex(eventSender)
 
 		Call SelectAStep(Index, True, StpColumnVel)
-		Call setstepmsg(0, Index, True)
+		Call setstepmsg(POPCMB_VEL, Index, True)
 
 	End Sub
 
@@ -209,7 +209,7 @@ Partial Friend Class FrmPop
 		Dim Index As Short = CmbAcc.GetIndex(eventSender)
 
 		Call SelectAStep(Index, True, StpColumnAcc)
-		Call setstepmsg(1, Index, True)
+		Call setstepmsg(POPCMB_ACC, Index, True)
 
 	End Sub
 
@@ -217,7 +217,7 @@ Partial Friend Class FrmPop
 		Dim Index As Short = CmbDec.GetIndex(eventSender)
 
 		Call SelectAStep(Index, True, StpColumnDec)
-		Call setstepmsg(2, Index, True)
+		Call setstepmsg(POPCMB_DEC, Index, True)
 
 	End Sub
 
@@ -225,7 +225,7 @@ Partial Friend Class FrmPop
 		Dim Index As Short = CmbBlk.GetIndex(eventSender)
 
 		Call SelectAStep(Index, True, StpColumnBlk)
-		Call setstepmsg(4, Index, True)
+		Call setstepmsg(POPCMB_BLK, Index, True)
 
 	End Sub
 
@@ -247,39 +247,39 @@ Partial Friend Class FrmPop
 		' Combos show the help for their selected item in line four, and Pos and the comment show
 		' fixed text.
 		Select Case Typ
-			Case 3 : Me.LblMsgStep(3).Text = GetMsgForCmb(CmbMod.Item(Index), Typ)
-			Case 5 : Me.LblMsgStep(3).Text = GLB_LblTxt(2, Typ * 4 + 3)
-			Case 0 : Me.LblMsgStep(3).Text = GetMsgForCmb(CmbVel.Item(Index), Typ)
-			Case 1 : Me.LblMsgStep(3).Text = GetMsgForCmb(CmbAcc.Item(Index), Typ)
-			Case 2 : Me.LblMsgStep(3).Text = GetMsgForCmb(CmbDec.Item(Index), Typ)
-			Case 4 : Me.LblMsgStep(3).Text = GetMsgForCmb(CmbBlk.Item(Index), Typ)
-			Case 6 : Me.LblMsgStep(3).Text = GLB_LblTxt(2, Typ * 4 + 3)
+			Case POPCMB_MOD : Me.LblMsgStep(3).Text = GetMsgForCmb(CmbMod.Item(Index), Typ)
+			Case POPCMB_POS : Me.LblMsgStep(3).Text = GLB_LblTxt(2, Typ * 4 + 3)
+			Case POPCMB_VEL : Me.LblMsgStep(3).Text = GetMsgForCmb(CmbVel.Item(Index), Typ)
+			Case POPCMB_ACC : Me.LblMsgStep(3).Text = GetMsgForCmb(CmbAcc.Item(Index), Typ)
+			Case POPCMB_DEC : Me.LblMsgStep(3).Text = GetMsgForCmb(CmbDec.Item(Index), Typ)
+			Case POPCMB_BLK : Me.LblMsgStep(3).Text = GetMsgForCmb(CmbBlk.Item(Index), Typ)
+			Case POPCMB_CMT : Me.LblMsgStep(3).Text = GLB_LblTxt(2, Typ * 4 + 3)
 		End Select
 
 	End Sub
 
 	Private Sub CmbMod_SelectedIndexChanged(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbMod.SelectedIndexChanged
 		Dim Index As Short = CmbMod.GetIndex(eventSender)
-		Call setstepmsg(3, Index, True)
+		Call setstepmsg(POPCMB_MOD, Index, True)
 	End Sub
 
 	Private Sub CmbVel_SelectedIndexChanged(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbVel.SelectedIndexChanged
 		Dim Index As Short = CmbVel.GetIndex(eventSender)
-		Call setstepmsg(0, Index, True)
+		Call setstepmsg(POPCMB_VEL, Index, True)
 	End Sub
 
 	Private Sub CmbAcc_SelectedIndexChanged(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbAcc.SelectedIndexChanged
 		Dim Index As Short = CmbAcc.GetIndex(eventSender)
-		Call setstepmsg(1, Index, True)
+		Call setstepmsg(POPCMB_ACC, Index, True)
 	End Sub
 	Private Sub CmbDec_SelectedIndexChanged(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbDec.SelectedIndexChanged
 		Dim Index As Short = CmbDec.GetIndex(eventSender)
-		Call setstepmsg(2, Index, True)
+		Call setstepmsg(POPCMB_DEC, Index, True)
 	End Sub
 
 	Private Sub Cmbblk_SelectedIndexChanged(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbBlk.SelectedIndexChanged
 		Dim Index As Short = CmbBlk.GetIndex(eventSender)
-		Call setstepmsg(4, Index, True)
+		Call setstepmsg(POPCMB_BLK, Index, True)
 	End Sub
 
 	Private Sub CmbMod_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CmbMod.Leave

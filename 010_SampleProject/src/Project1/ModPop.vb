@@ -164,23 +164,23 @@ Module ModPop
 			' Rows 0 to 4 of GLB_PopCmb hold the allowed choices for velocity, acceleration,
 			' deceleration, position mode and block. An empty Name means the step's index is not a
 			' valid choice.
-			If GLB_PopCmb(0, GLB_PopStep(i).Vel).Name = "" Then
+			If GLB_PopCmb(POPCMB_VEL, GLB_PopStep(i).Vel).Name = "" Then
 				MsgBox(rm.GetString("ModPop_ModPop_POP_ChkExtentStep_StepNo").ToString & UTY_Hex2(i) & rm.GetString("ModPop_ModPop_POP_ChkExtentStep_Vel").ToString, MsgBoxStyle.OkOnly, rm.GetString("ModPop_ModPop_POP_ChkExtentStep_StepVal").ToString)
 				Exit Function
 			End If
-			If GLB_PopCmb(1, GLB_PopStep(i).Acc).Name = "" Then
+			If GLB_PopCmb(POPCMB_ACC, GLB_PopStep(i).Acc).Name = "" Then
 				MsgBox(rm.GetString("ModPop_ModPop_POP_ChkExtentStep_StepNo").ToString & UTY_Hex2(i) & rm.GetString("ModPop_ModPop_POP_ChkExtentStep_acc").ToString, MsgBoxStyle.OkOnly, rm.GetString("ModPop_ModPop_POP_ChkExtentStep_StepVal").ToString)
 				Exit Function
 			End If
-			If GLB_PopCmb(2, GLB_PopStep(i).Dec).Name = "" Then
+			If GLB_PopCmb(POPCMB_DEC, GLB_PopStep(i).Dec).Name = "" Then
 				MsgBox(rm.GetString("ModPop_ModPop_POP_ChkExtentStep_StepNo").ToString & UTY_Hex2(i) & rm.GetString("ModPop_ModPop_POP_ChkExtentStep_dec").ToString, MsgBoxStyle.OkOnly, rm.GetString("ModPop_ModPop_POP_ChkExtentStep_StepVal").ToString)
 				Exit Function
 			End If
-			If GLB_PopCmb(3, GLB_PopStep(i).PosMod).Name = "" Then
+			If GLB_PopCmb(POPCMB_MOD, GLB_PopStep(i).PosMod).Name = "" Then
 				MsgBox(rm.GetString("ModPop_ModPop_POP_ChkExtentStep_StepNo").ToString & UTY_Hex2(i) & rm.GetString("ModPop_ModPop_POP_ChkExtentStep_mod").ToString, MsgBoxStyle.OkOnly, rm.GetString("ModPop_ModPop_POP_ChkExtentStep_StepVal").ToString)
 				Exit Function
 			End If
-			If GLB_PopCmb(4, GLB_PopStep(i).Blk).Name = "" Then
+			If GLB_PopCmb(POPCMB_BLK, GLB_PopStep(i).Blk).Name = "" Then
 				MsgBox(rm.GetString("ModPop_ModPop_POP_ChkExtentStep_StepNo").ToString & UTY_Hex2(i) & rm.GetString("ModPop_ModPop_POP_ChkExtentStep_blk").ToString, MsgBoxStyle.OkOnly, rm.GetString("ModPop_ModPop_POP_ChkExtentStep_StepVal").ToString)
 				Exit Function
 			End If

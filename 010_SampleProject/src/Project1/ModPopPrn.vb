@@ -145,12 +145,12 @@ Module ModPopPrn
                 PT.ColumContent(7) = ""
             Else
                 PT.ColumContent(0) = UTY_Hex2(j)
-                PT.ColumContent(1) = GLB_PopCmb(3, GLB_PopStep(j).PosMod).Name
+                PT.ColumContent(1) = GLB_PopCmb(POPCMB_MOD, GLB_PopStep(j).PosMod).Name
                 PT.ColumContent(2) = Str(GLB_PopStep(j).Pos)
-                PT.ColumContent(3) = GLB_PopCmb(0, GLB_PopStep(j).Vel).Name
-                PT.ColumContent(4) = GLB_PopCmb(1, GLB_PopStep(j).Acc).Name
-                PT.ColumContent(5) = GLB_PopCmb(2, GLB_PopStep(j).Dec).Name
-                PT.ColumContent(6) = GLB_PopCmb(4, GLB_PopStep(j).Blk).Name
+                PT.ColumContent(3) = GLB_PopCmb(POPCMB_VEL, GLB_PopStep(j).Vel).Name
+                PT.ColumContent(4) = GLB_PopCmb(POPCMB_ACC, GLB_PopStep(j).Acc).Name
+                PT.ColumContent(5) = GLB_PopCmb(POPCMB_DEC, GLB_PopStep(j).Dec).Name
+                PT.ColumContent(6) = GLB_PopCmb(POPCMB_BLK, GLB_PopStep(j).Blk).Name
                 PT.ColumContent(7) = GLB_PopStep(j).Cmt
             End If
             PRTTBL_line(g, PT, i + 1)
