@@ -169,6 +169,21 @@ namespace BlockEditor2.Tests
         }
 
         [Fact]
+        public void TheNextBlockLabelNamesTheTypeOfTheFollowingBlock()
+        {
+            var blocks = BlockEditorManager.Instance.Params.Blocks;
+            blocks.Clear();
+            for (int i = 0; i < BlockEditorManager.Instance.BlockCount; i++)
+            {
+                blocks.Add(new Block { Index = i });
+            }
+            blocks[0].First = 0x0A000000;
+            blocks[1].First = 0x01000000;
+
+            Assert.Equal("1 : [" + new BlockItem(blocks[1]).TypeString + "]", new BlockItem(blocks[0]).NextBlock);
+        }
+
+        [Fact]
         public void NavigationGoesBackAndForwardOverVisitedBlocks()
         {
             var nav = new NavigationManager();

@@ -41,7 +41,7 @@ namespace BlockEditor2.ViewModel
         }
         /// <summary>
         /// Label for the block after now, e.g. now 2 gives "3 : [type]", where the type is read
-        /// from blocks[now] itself; the last index gives "End".
+        /// from blocks[now + 1]; the last index gives "End".
         /// </summary>
         public string NextBlocks(int now)
         {
@@ -52,7 +52,7 @@ namespace BlockEditor2.ViewModel
 
             var blocks = BlockEditorManager.Instance.Params.Blocks;
 
-            var item = new BlockItem(blocks[now]);
+            var item = new BlockItem(blocks[now + 1]);
 
             return (now+1).ToString() + " : ["+ item.TypeString+"]";
 
