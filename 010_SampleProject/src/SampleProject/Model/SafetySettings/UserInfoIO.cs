@@ -79,6 +79,7 @@ namespace SampleProject.Model.SafetySettings
 		/// </summary>
 		public static bool WriteUserInfoFileData()
 		{
+			Directory.CreateDirectory(Path.GetDirectoryName(FilePath));
 			var writer = new StreamWriter(FilePath, false, Encoding.UTF8);
 
 			var infos = PanatermManager.Instance.SafetyUserInfos;
