@@ -94,6 +94,13 @@ Partial Friend Class FrmGraph
         Call working(mode, windw)   '操作禁止 2001.01.26.
 
         Void = ReadGraph()
+        If Void = 0 Then
+            Call MsgBox(rm.GetString("MSDA_cmd_MSDA_cmd_MSDA_trans_graph_ReciveFail").ToString, _
+                        , rm.GetString("CommunicationError").ToString)
+            windw = False : mode = False
+            Call working(windw, mode)
+            Exit Sub
+        End If
         If Me.ChkProhibition.Checked = True Then            '次の測定グラフを書かない
             Call ResrveDrawGraph(False, False)
         Else                          '次の測定グラフを書く
