@@ -727,8 +727,12 @@ Partial Friend Class FrmFitGain2
                                 .Rows(i).Cells("dgvCPattern").Value = fg_choice_md_List(i)(0).Response * scl
                                 For j As Integer = fromindex To toindex
                                     Try
-                                        .Rows(i).Cells(j).Value = _
-                                            Format(fg_choice_md_List(i)(0).Data2(j - fromindex), dgvStep5_Index_format(j - fromindex))
+                                        If Double.IsNaN(fg_choice_md_List(i)(0).Data2(j - fromindex)) Then
+                                            .Rows(i).Cells(j).Value = ""
+                                        Else
+                                            .Rows(i).Cells(j).Value = _
+                                                Format(fg_choice_md_List(i)(0).Data2(j - fromindex), dgvStep5_Index_format(j - fromindex))
+                                        End If
                                     Catch ex As Exception
                                         .Rows(i).Cells(j).Value = ""
                                     End Try

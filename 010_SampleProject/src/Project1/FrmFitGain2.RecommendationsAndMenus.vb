@@ -429,6 +429,8 @@ Partial Friend Class FrmFitGain2
                         For i As Integer = 0 To Glb0.GLB_FitGain2Step5DisplayCount - 1
                             If GetFixedIndexData(fgchk, i, R) Then
                                 data2.Add(R)
+                            Else
+                                data2.Add(Double.NaN)
                             End If
                         Next
                     End If

@@ -94,8 +94,12 @@ Partial Public Class FrmFitGain2Result
                                 For j = firstCol To lastCol
                                     Try
                                         ' A missing Data2 entry or format throws and leaves the
-                                        ' cell blank.
-                                        .Rows(i).Cells(j).Value = Format(fg_choice_md_List(i)(0).Data2(j - firstCol), dgv_Index_format(j - firstCol))
+                                        ' cell blank, as does a value that could not be computed.
+                                        If Double.IsNaN(fg_choice_md_List(i)(0).Data2(j - firstCol)) Then
+                                            .Rows(i).Cells(j).Value = ""
+                                        Else
+                                            .Rows(i).Cells(j).Value = Format(fg_choice_md_List(i)(0).Data2(j - firstCol), dgv_Index_format(j - firstCol))
+                                        End If
                                     Catch ex As Exception
                                         .Rows(i).Cells(j).Value = ""
                                     End Try
@@ -171,6 +175,8 @@ Partial Public Class FrmFitGain2Result
             For k As Integer = 0 To GLB_FitGain2Step5DisplayCount - 1
                 If GetFixedIndexData(fg_result_md.at_list(pos), k, dt) = True Then
                     data.Add(dt)
+                Else
+                    data.Add(Double.NaN)
                 End If
             Next
 
@@ -196,7 +202,11 @@ Partial Public Class FrmFitGain2Result
         firstCol = dgvCIndex1.Index
         For i = firstCol To lastCol
             Try
-                dgvStep5.Rows(IY).Cells(i).Value = Format(data(i - firstCol), dgv_Index_format(i - firstCol))
+                If Double.IsNaN(data(i - firstCol)) Then
+                    dgvStep5.Rows(IY).Cells(i).Value = ""
+                Else
+                    dgvStep5.Rows(IY).Cells(i).Value = Format(data(i - firstCol), dgv_Index_format(i - firstCol))
+                End If
             Catch ex As Exception
                 dgvStep5.Rows(IY).Cells(i).Value = ""
             End Try
@@ -490,7 +500,7 @@ Partial Public Class FrmFitGain2Result
                     If data2 IsNot Nothing Then
                         For i As Integer = 0 To GLB_FitGain2Step5DisplayCount - 1
                             g_chk = GetFixedIndexData(fgchk, i, dt)
-                            If g_chk = True Then data2.Add(dt)
+                            If g_chk = True Then data2.Add(dt) Else data2.Add(Double.NaN)
                         Next
                     End If
 
