@@ -232,6 +232,41 @@ Public Class CsvFilReaderTests
             File.Delete(name)
         End Try
     End Sub
+
+    ' A definition file of these lines loaded by DefFil's loader (FIL_LoadName, then the English FIL_LoadName_EN, as
+    ' the start reads default.DEF5): the result and the message boxes shown, each closed as it shows (a reader that
+    ' loses its place in the file stops the load with two).
+    Private Shared Function LoadDefinition(loaders() As String, ByRef boxes As Integer, ParamArray lines() As String) As Boolean
+        LoadStrings()
+        Dim name As String = TempFile(".DEF5")
+        File.WriteAllText(name, String.Join(vbCrLf, lines) & vbCrLf, Text.Encoding.UTF8)
+        Dim shown As Integer = 0
+        Dim ok As Boolean = True
+        Using closer As New System.Windows.Forms.Timer With {.Interval = 200}
+            AddHandler closer.Tick, Sub()
+                                        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray()
+                                            shown += 1 : box.Close()
+                                        Next
+                                    End Sub
+            closer.Start()
+            Try
+                For Each loader As String In loaders
+                    ok = ok And CBool(App.Call("DefFil", loader, If(loader = "FIL_LoadName", New Object() {name, False, True}, New Object() {name, False})))
+                Next
+            Finally
+                File.Delete(name)
+            End Try
+        End Using
+        boxes = shown
+        Return ok
+    End Function
+
+    <Fact>
+    Public Sub ADefinitionFileWithTheParticularApplicationGroupLoadsInBothLanguages()
+        Dim boxes As Integer
+        Assert.True(LoadDefinition({"FIL_LoadName", "FIL_LoadName_EN"}, boxes, "PARTICULAR APPLICATION,1", "DATA,0", "1", "END", "DEF END"))
+        Assert.Equal(0, boxes)
+    End Sub
 End Class
 
 ' The version list's paths from the INI's [VersionSetting] (GlbVer.ConvertEnvPath, as SetVersion reads each entry).

@@ -175,6 +175,8 @@ ResumeRead:
                         GetMODEL(ReadStr, DataNum, False)
                     Case "CPU VER"
                         GetCPUVER(ReadStr, DataNum, False)
+                    Case "PARTICULAR APPLICATION"
+                        GetPARTICULARAPPLICATION(ReadStr, DataNum, False)
                     Case "VERSION"
                         GetVERSION(ReadStr, DataNum, False)
                     Case "FILE VERSION"
