@@ -267,6 +267,32 @@ Public Class CsvFilReaderTests
         Assert.True(LoadDefinition({"FIL_LoadName", "FIL_LoadName_EN"}, boxes, "PARTICULAR APPLICATION,1", "DATA,0", "1", "END", "DEF END"))
         Assert.Equal(0, boxes)
     End Sub
+
+    <Fact>
+    Public Sub AVersion2WaveConditionReadAsReferenceInTheEnglishPassKeepsItsPlace()
+        App.Set("DefFil", "PVT_WavVersion", 2)
+        App.Set("DefFil", "GLB_DEFFIL_WavRefLoading", True)
+        Try
+            Dim boxes As Integer
+            ' 6 skipped, 10 read, 9 skipped and 12 read
+            Assert.True(LoadDefinition({"FIL_LoadName_EN"}, boxes, "WAVE GRAPH CONDITION,1", "DATA,0", String.Join(",", Enumerable.Repeat("1", 37)), "END", "DEF END"))
+            Assert.Equal(0, boxes)
+        Finally
+            App.Set("DefFil", "GLB_DEFFIL_WavRefLoading", False)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AVersion5WaveStatusInTheEnglishPassKeepsItsPlace()
+        App.Set("DefFil", "PVT_WavVersion", 5)
+        Dim mc As ValueType = CType(App.Get("WGD", "GLB_WaveMC"), ValueType)    ' its 19 channels, as the waveform window sets them
+        mc.GetType().GetMethod("Initialize").Invoke(mc, Nothing)
+        App.Type("WGD").GetField("GLB_WaveMC").SetValue(Nothing, mc)
+        Dim boxes As Integer
+        ' the channel count, 19 channels and 15 sampling and trigger values
+        Assert.True(LoadDefinition({"FIL_LoadName_EN"}, boxes, "WAVE GRAPH STATUS,1", "DATA,0", "2," & String.Join(",", Enumerable.Repeat("1", 34)), "END", "DEF END"))
+        Assert.Equal(0, boxes)
+    End Sub
 End Class
 
 ' The version list's paths from the INI's [VersionSetting] (GlbVer.ConvertEnvPath, as SetVersion reads each entry).
