@@ -80,15 +80,15 @@ Public Class FrmMppeCopy
         '-----------------------------------------------------------------
         fileNames = CType(e.Data.GetData("FileDrop", False), String())
 
+        '-----------------------------------------------------------------
+        ' CPUバージョン情報の待避
+        '-----------------------------------------------------------------
+        Dim tmpGLB_CpuVer() As Glb0.VerType = DirectCast(GLB_CpuVer.Clone, Glb0.VerType())
+        Dim tmpGLB_CpuVerExt() As Glb0.VerTypeExt = DirectCast(GLB_CpuVerExt.Clone, Glb0.VerTypeExt())
+        Dim tmpGLB_MotModel As Glb0.MotType = GLB_MotModel.Clone
         Try
             BtnRead.Enabled = False
             BtnExecute.Enabled = False
-            '-----------------------------------------------------------------
-            ' CPUバージョン情報の待避
-            '-----------------------------------------------------------------
-            Dim tmpGLB_CpuVer() As Glb0.VerType = DirectCast(GLB_CpuVer.Clone, Glb0.VerType())
-            Dim tmpGLB_CpuVerExt() As Glb0.VerTypeExt = DirectCast(GLB_CpuVerExt.Clone, Glb0.VerTypeExt())
-            Dim tmpGLB_MotModel As Glb0.MotType = GLB_MotModel.Clone
             '
             dragFilePath = fileNames(0)
             com.ComResume = False
@@ -113,6 +113,9 @@ Public Class FrmMppeCopy
             GLB_MotModel = tmpGLB_MotModel.Clone
         Catch ex As Exception
             ret = False
+            GLB_CpuVer = DirectCast(tmpGLB_CpuVer.Clone, Glb0.VerType())
+            GLB_CpuVerExt = DirectCast(tmpGLB_CpuVerExt.Clone, Glb0.VerTypeExt())
+            GLB_MotModel = tmpGLB_MotModel.Clone
             working(GLB15.rm.GetString("ReadingFailed"), False)
             Exit Sub
         Finally
@@ -136,16 +139,16 @@ Public Class FrmMppeCopy
         Dim FName As String
         Dim ret As Boolean = False
 
+        '-----------------------------------------------------------------
+        ' CPUバージョン情報の待避
+        '-----------------------------------------------------------------
+        Dim tmpGLB_CpuVer() As Glb0.VerType = DirectCast(GLB_CpuVer.Clone, Glb0.VerType())
+        Dim tmpGLB_CpuVerExt() As Glb0.VerTypeExt = DirectCast(GLB_CpuVerExt.Clone, Glb0.VerTypeExt())
+        Dim tmpGLB_MotModel As Glb0.MotType = GLB_MotModel.Clone
         Try
 
             BtnRead.Enabled = False
             BtnExecute.Enabled = False
-            '-----------------------------------------------------------------
-            ' CPUバージョン情報の待避
-            '-----------------------------------------------------------------
-            Dim tmpGLB_CpuVer() As Glb0.VerType = DirectCast(GLB_CpuVer.Clone, Glb0.VerType())
-            Dim tmpGLB_CpuVerExt() As Glb0.VerTypeExt = DirectCast(GLB_CpuVerExt.Clone, Glb0.VerTypeExt())
-            Dim tmpGLB_MotModel As Glb0.MotType = GLB_MotModel.Clone
             '
             Dim Dlg As New FrmPrmSel
             com.ComResume = False
@@ -169,6 +172,9 @@ Public Class FrmMppeCopy
             GLB_MotModel = tmpGLB_MotModel.Clone
         Catch ex As Exception
             ret = False
+            GLB_CpuVer = DirectCast(tmpGLB_CpuVer.Clone, Glb0.VerType())
+            GLB_CpuVerExt = DirectCast(tmpGLB_CpuVerExt.Clone, Glb0.VerTypeExt())
+            GLB_MotModel = tmpGLB_MotModel.Clone
             working(GLB15.rm.GetString("ReadingFailed"), False)
             Exit Sub
         Finally
