@@ -122,4 +122,45 @@ Public Class ParameterJobTests
         Assert.True(DirectCast(App.Get("Glb0", "GLB_user_use"), Boolean(,))(1, 0))
         Assert.Equal(480.0, DirectCast(App.Get("Glb0", "GLB_user_data"), Double(,))(1, 0))   ' Pr1.00 in LV1A05SD____.prm5
     End Sub
+
+    ' The EEPROM write (FrmEEP, as the parameter screen's EEPROM menu opens it) against the drive stand-in: a changed
+    ' value is listed, OK writes it and closes the dialog, and the same dialog opened again takes the next write.
+    <Fact>
+    Public Sub TheEepromDialogTakesTheNextWriteAfterAWrite()
+        OpenDriveOnUsb()
+        Dim main As Form = QuietMainWindow()
+        Dim use As Boolean(,) = DirectCast(App.Get("Glb0", "GLB_user_use"), Boolean(,))
+        Dim data As Double(,) = DirectCast(App.Get("Glb0", "GLB_user_data"), Double(,))
+        Dim prev As Integer(,,) = DirectCast(App.Get("Glb0", "GLB_PrevUserData"), Integer(,,))
+        Dim old() As Object = {use(1, 0), data(1, 0), prev(0, 1, 0), App.Get("Glb0", "GLB_ParaSync")}
+        Dim disable As Timer = CType(main.GetType().GetProperty("TimFrmEEPDisable", Instance).GetValue(main), Timer)
+        Try
+            use(1, 0) = True
+            Using eep As Form = CType(Activator.CreateInstance(App.Type("FrmEEP")), Form), t As New Timer With {.Interval = 300}
+                Dim ok As Button = CType(eep.Controls.Find("CmdOK", True)(0), Button)
+                Dim click As MethodInfo = eep.GetType().GetMethod("CmdOk_Click", Instance)
+                Dim shown As New Collections.Generic.List(Of Boolean)
+                AddHandler t.Tick, Sub()
+                                       If Not eep.Visible Then Return
+                                       shown.Add(ok.Enabled)
+                                       If shown.Count = 1 Then click.Invoke(eep, {ok, EventArgs.Empty}) Else eep.Close()
+                                   End Sub
+                t.Start()
+                For Each round As Integer In {1, 2}
+                    prev(0, 1, 0) = CInt(data(1, 0)) + round         ' the value written last differs from the table's
+                    disable.Enabled = False                          ' as its tick leaves it
+                    eep.GetType().GetMethod("Exec", {GetType(String), GetType(Boolean)}).Invoke(eep, {"/USER", False})
+                Next
+                Assert.Equal({True, True}, shown.ToArray())
+            End Using
+        Finally
+            use(1, 0) = CBool(old(0))
+            data(1, 0) = CDbl(old(1))
+            prev(0, 1, 0) = CInt(old(2))
+            App.Set("Glb0", "GLB_ParaSync", old(3))                 ' the write's read-back marks the table as the drive's
+            disable.Enabled = False
+            App.Call("com", "COM_Close")
+            main.Dispose()
+        End Try
+    End Sub
 End Class

@@ -440,12 +440,13 @@ Friend Class FrmOdsEEP
         Dim ax As Integer
         Dim pr As Integer
         ' Disabled so a second click cannot start another write while this one runs; it is enabled
-        ' again only after a failed EEPROM write.
+        ' again when the click ends, so the dialog can write again.
         Me.CmdOK.Enabled = False
         If Not msd_cmd.MSD_check(uflg, ("通信エラー")) Then
             MsgBox(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_CommunicationFailed").ToString, MsgBoxStyle.OkOnly, GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_WriteEEP").ToString)
             Panaterm.UpdStat(GLB15.rm.GetString("FrmEEP_FrmEEP_CmdOk_Click_WriteEEPFail").ToString)
             GLB_OK = 0
+            Me.CmdOK.Enabled = True
             Exit Sub
         End If
         Dim sts As Boolean
@@ -526,6 +527,7 @@ Friend Class FrmOdsEEP
                 Exit Sub
             End If
         End If
+        Me.CmdOK.Enabled = True
         Me.Close()
         Panaterm.TimFrmEEPDisable.Enabled = True
     End Sub
