@@ -481,6 +481,11 @@ Module pmt_Renamed
 
         Catch ex As Exception
             PMT_LoadSelectPara = False
+            GLB_CpuVer = CpuVer.Clone
+
+            GLB_CpuVerExt = CpuVerExt.Clone
+
+            GLB_MotModel = MotModel.Clone
         End Try
     End Function
 
@@ -567,6 +572,11 @@ Module pmt_Renamed
 
         Catch ex As Exception
             PMT_LoadSelectPara_RTEX = False
+            GLB_CpuVer = CpuVer.Clone
+
+            GLB_CpuVerExt = CpuVerExt.Clone
+
+            GLB_MotModel = MotModel.Clone
         End Try
     End Function
 
