@@ -105,20 +105,17 @@ Public Class FrmMppeCopy
             If fil_SerieseCheck(dragFilePath) Then
                 ret = Me.ReadParameter(dragFilePath)
             End If
+        Catch ex As Exception
+            ret = False
+            working(GLB15.rm.GetString("ReadingFailed"), False)
+            Exit Sub
+        Finally
             '-----------------------------------------------------------------
             ' CPUバージョン情報の戻し
             '-----------------------------------------------------------------
             GLB_CpuVer = DirectCast(tmpGLB_CpuVer.Clone, Glb0.VerType())
             GLB_CpuVerExt = DirectCast(tmpGLB_CpuVerExt.Clone, Glb0.VerTypeExt())
             GLB_MotModel = tmpGLB_MotModel.Clone
-        Catch ex As Exception
-            ret = False
-            GLB_CpuVer = DirectCast(tmpGLB_CpuVer.Clone, Glb0.VerType())
-            GLB_CpuVerExt = DirectCast(tmpGLB_CpuVerExt.Clone, Glb0.VerTypeExt())
-            GLB_MotModel = tmpGLB_MotModel.Clone
-            working(GLB15.rm.GetString("ReadingFailed"), False)
-            Exit Sub
-        Finally
             If com.ComResume = False Then
                 BtnRead.Enabled = True
                 ' Execute is enabled only after a file was read and has parameter 18-9 in use.
@@ -164,20 +161,17 @@ Public Class FrmMppeCopy
                 End If
             End If
 
+        Catch ex As Exception
+            ret = False
+            working(GLB15.rm.GetString("ReadingFailed"), False)
+            Exit Sub
+        Finally
             '-----------------------------------------------------------------
             ' CPUバージョン情報の戻し
             '-----------------------------------------------------------------
             GLB_CpuVer = DirectCast(tmpGLB_CpuVer.Clone, Glb0.VerType())
             GLB_CpuVerExt = DirectCast(tmpGLB_CpuVerExt.Clone, Glb0.VerTypeExt())
             GLB_MotModel = tmpGLB_MotModel.Clone
-        Catch ex As Exception
-            ret = False
-            GLB_CpuVer = DirectCast(tmpGLB_CpuVer.Clone, Glb0.VerType())
-            GLB_CpuVerExt = DirectCast(tmpGLB_CpuVerExt.Clone, Glb0.VerTypeExt())
-            GLB_MotModel = tmpGLB_MotModel.Clone
-            working(GLB15.rm.GetString("ReadingFailed"), False)
-            Exit Sub
-        Finally
             If com.ComResume = False Then
                 BtnRead.Enabled = True
                 BtnExecute.Enabled = ret
