@@ -70,6 +70,14 @@ namespace Minas6Tools.Tests
         }
 
         [Fact]
+        public void SetMoveOriginParamsWritesTheHomeOffset()
+        {
+            var drive = new FakeDrive(Ready);
+            Assert.True(new TestRunA5CiA(drive).SetMoveOriginParams(35, 100, 50, 0, 500, 1000, 100, 5000));
+            Assert.Contains(drive.Writes, w => w[0] == 0x22 && w[1] == 0x27 && w[2] == 500);
+        }
+
+        [Fact]
         public void WarmUpMovesBothAxesBackAndForth()
         {
             var axis1 = new FakeDrive(Ready);

@@ -808,6 +808,12 @@ namespace Minas6Tools.Drivers
             {
                 return false;
             }
+            // ホームオフセット (the object that IComm.HomeOffset reads)
+            setData = homeOffset;
+            if (!comm.SetObject(OP_INDEX, 0x27, setData))
+            {
+                return false;
+            }
             // 原点復帰中速度
             convValue = highSpeed;
             if (convValue > 0x7FFFFFFF)
