@@ -132,6 +132,7 @@ namespace SampleProject.Model.WaveGraphic
                 streamWriter.WriteLine(line);
             }
           }
+          saveMeasurementData.WaveGraphicData.IsSaved = true;
         }
         catch (Exception ex)
         {
@@ -149,7 +150,6 @@ namespace SampleProject.Model.WaveGraphic
         // to the next target.
         if (!isAllWritten && errFileWrite.HResult == -2147024784)
           return isAllWritten;
-        saveMeasurementData.WaveGraphicData.IsSaved = true;
       }
       return isAllWritten;
     }
