@@ -73,8 +73,8 @@ namespace SampleProject.Model.AITuning
         /// <returns></returns>
         public override MotorStatus PostProccess(ref ComStep comStep)
         {
-            // Resetting to Prepare before the checks means the status list below is never matched,
-            // so with parameters set this always throws.
+            // The status is reset to Prepare before the checks below, so with parameters set the
+            // Prepare entry matches and this returns Stop.
             status = STEPStatus.Prepare;
 
             if (paramStep == null)
