@@ -64,4 +64,30 @@ Public Class ConnectionJobTests
             Assert.Equal(200, sjis.GetByteCount(box.Lines(1)))
         End Using
     End Sub
+
+    ' The battery refresh (display item 22) with another tool window open asks whether to close the windows: Yes
+    ' closes them all (AllClose), as the RTEX monitor's and the gantry's checks do, and the screen waits until then.
+    <Fact>
+    Public Sub YesToTheBatteryRefreshsQuestionClosesTheOpenWindows()
+        Const Instance As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        App.Set("com", "GLB_Baud_High", False)
+        Dim main As Form = QuietMainWindow()
+        Dim closing As Timer = CType(main.GetType().GetProperty("TimAllClose", Instance).GetValue(main), Timer)
+        Try
+            Using other As New Form With {.Name = "FrmAlm"}, t As New Timer With {.Interval = 200}
+                other.Show()
+                AddHandler t.Tick, Sub()
+                                       For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray()
+                                           box.DialogResult = DialogResult.Yes     ' the answer Yes
+                                       Next
+                                   End Sub
+                t.Start()
+                Assert.False(CBool(main.GetType().GetMethod("MnuHyouji_Click_Bate_DispChk", Instance).Invoke(main, Nothing)))
+            End Using
+            Assert.True(closing.Enabled)
+        Finally
+            closing.Enabled = False
+            main.Dispose()
+        End Try
+    End Sub
 End Class

@@ -329,6 +329,7 @@ Partial Class Panaterm
             If (MsgBox(GLB15.rm.GetString("Welvarex_Welvarex_MnuHyouji_Click_Monitor_Confirm").ToString(), MsgBoxStyle.YesNo, CommandName) = MsgBoxResult.No) Then
                 Exit Function
             End If
+            Call AllClose(CShort(352))
             Exit Function
         End If
 
