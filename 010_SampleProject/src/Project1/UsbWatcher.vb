@@ -144,15 +144,15 @@ Public Class UsbWatcher
                                 ' device.
                                 usbInfo = Nothing
                                 usbInfo.DeviceID = obj("DeviceID").ToString()
-                                usbInfo.Name = obj("Name").ToString()
+                                usbInfo.Name = CStr(obj("Name"))
                                 usbInfo.Antecedent = Antecedent
                                 usbInfo.Dependent = Dependent
                                 ' The UInt16 value is stored as decimal text, e.g. "6699", not
                                 ' hex.
                                 usbInfo.VendorID = VendorID
                                 usbInfo.ProductID = ProductID
-                                usbInfo.Service = obj("Service").ToString()
-                                usbInfo.ClassGuid = New Guid(obj("ClassGuid").ToString())
+                                usbInfo.Service = CStr(obj("Service"))
+                                If obj("ClassGuid") IsNot Nothing Then usbInfo.ClassGuid = New Guid(obj("ClassGuid").ToString())
 
                                 deviceList.Add(usbInfo)
                             Next
@@ -171,7 +171,7 @@ Public Class UsbWatcher
                 End If
             End If
         Catch ex As Exception
-            ' Any missing property, such as a null Service, makes the whole result Nothing.
+            ' A failed WMI query makes the whole result Nothing.
             Return Nothing
         End Try
 
