@@ -66,7 +66,7 @@ Public Class ConnectionJobTests
     End Sub
 
     ' The battery refresh (display item 22) with another tool window open asks whether to close the windows: Yes
-    ' closes them all (AllClose), as the RTEX monitor's and the gantry's checks do, and the screen waits until then.
+    ' closes them all (AllClose), as the RTEX monitor's and the gantry's checks do, and the screen opens once they are closed.
     <Fact>
     Public Sub YesToTheBatteryRefreshsQuestionClosesTheOpenWindows()
         Const Instance As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
@@ -85,6 +85,10 @@ Public Class ConnectionJobTests
                 Assert.False(CBool(main.GetType().GetMethod("MnuHyouji_Click_Bate_DispChk", Instance).Invoke(main, Nothing)))
             End Using
             Assert.True(closing.Enabled)
+            main.GetType().GetMethod("AfterAllClose").Invoke(main, New Object() {CShort(352)})     ' what the close timer runs last
+            Dim refresh As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = "FrmBatteryRefresh")
+            Assert.NotNull(refresh)     ' the battery refresh then opens by itself
+            refresh.Close()
         Finally
             closing.Enabled = False
             main.Dispose()

@@ -730,6 +730,9 @@ EventExitSub:
                     Case 16         '16.gif
                         MnuHyouji_Click(ToolStripMenuItem8, Nothing)
 
+                    Case 22
+                        MnuHyouji_Click(ToolStripMenuItem14, Nothing)
+
                     Case 24          '24.gif
                         MnuHyouji_Click(ToolStripMenuItem16, Nothing)
 
