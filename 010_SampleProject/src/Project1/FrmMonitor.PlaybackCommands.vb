@@ -67,9 +67,8 @@ Partial Friend Class FrmMonitor
 
             '----------------------------------------------------------------------------------------------
             fLast = file_name.LastIndexOf("\")
-            ' If file_name has no backslash, LastIndexOf returns -1 and Remove throws. The
-            ' exception is caught, and the function returns False.
-            Dim fLogDirectory As String() = System.IO.Directory.GetFiles(file_name.Remove(fLast))
+            ' The folder is taken with GetDirectoryName, so a path with "/" separators works too.
+            Dim fLogDirectory As String() = System.IO.Directory.GetFiles(System.IO.Path.GetDirectoryName(file_name))
 
 
             '全ファイル
@@ -384,7 +383,7 @@ Partial Friend Class FrmMonitor
 
                     fLast = file_name.LastIndexOf("\")
 
-                    Dim fLogDirectory As String() = System.IO.Directory.GetFiles(file_name.Remove(fLast))
+                    Dim fLogDirectory As String() = System.IO.Directory.GetFiles(System.IO.Path.GetDirectoryName(file_name))
 
                     '一番目のカッコ
                     If file_name.ToUpper.IndexOf(".MON5") = -1 Then
