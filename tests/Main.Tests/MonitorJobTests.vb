@@ -174,3 +174,50 @@ Public Class MonitorSamplingTests
         End Try
     End Sub
 End Class
+
+' The monitor's (item 2) log start (FrmMonitor.TcmdStart_GO): the name is chosen in the save dialog, and the old page
+' files of that log in its folder are deleted before the new log is written.
+<Collection("drive")>
+Public Class MonitorLogTests
+    ' run2.mon5 is chosen in a folder that holds run2's old page 2 and run1 with its page 2: run2's page goes (after
+    ' the overwrite question, answered OK), run1's files stay.
+    <Fact>
+    Public Sub StartingALogDeletesItsOwnOldPagesAndKeepsAnotherLogs()
+        LoadStrings()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(dir)
+        For Each name As String In {"run1.mon5", "run1-002.mon5", "run2-002.mon5"}
+            IO.File.WriteAllText(IO.Path.Combine(dir, name), "old")
+        Next
+        Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+        Dim main As Form = QuietMainWindow()
+        Dim save As Object = main.GetType().GetField("ComDlgSave").GetValue(main)
+        Dim frm As Object = FormatterServices.GetUninitializedObject(App.Type("FrmMonitor"))
+        GC.SuppressFinalize(frm)
+        frm.GetType().GetField("fOnline", Flags).SetValue(frm, True)
+        Dim kept As Object = App.Get("Glb0", "file_name")
+        Using answer As New Timer With {.Interval = 200}
+            ' The save dialog gets the name and Save; a message box its first button (OK).
+            AddHandler answer.Tick, Sub()
+                                        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray()
+                                            Dim buttons As Object = box.GetType().GetField("buttons", Flags)?.GetValue(box)
+                                            If buttons IsNot Nothing Then
+                                                CType(buttons, Button())(0).PerformClick()
+                                            Else
+                                                CType(save.GetType().BaseType.GetField("fileNameComboBox", Flags).GetValue(save), ComboBox).Text = IO.Path.Combine(dir, "run2.mon5")
+                                                CType(save.GetType().BaseType.GetField("openSaveButton", Flags).GetValue(save), Button).PerformClick()
+                                            End If
+                                        Next
+                                    End Sub
+            answer.Start()
+            Try
+                frm.GetType().GetMethod("TcmdStart_GO", Flags).Invoke(frm, Nothing)   ' it goes on to the form's grid, which this form has not
+                Assert.Equal({"run1-002.mon5", "run1.mon5"}, IO.Directory.GetFiles(dir).Select(AddressOf IO.Path.GetFileName).OrderBy(Function(n) n, StringComparer.Ordinal))
+            Finally
+                App.Set("Glb0", "file_name", kept)
+                IO.Directory.Delete(dir, True)
+                main.Dispose()
+            End Try
+        End Using
+    End Sub
+End Class

@@ -111,7 +111,7 @@ Partial Friend Class FrmMonitor
                                 file_name = Strings.Left(file_name, KugiriFonamew - (KugiriFonamew - KugiriFleftcntw + 3 + 1)) + ".mon5"
                                 KugiriFleftcntw = file_name.ToUpper.IndexOf(".MON5")
                             End If
-                            If Strings.Left(fLogDirectory(fi), fOname - (fOname - Fleftcnt + 3 + 2)) = Strings.Left(file_name, KugiriFleftcntw - 1) Then
+                            If Strings.Left(fLogDirectory(fi), fOname - (fOname - Fleftcnt + 3 + 1)) = Strings.Left(file_name, KugiriFleftcntw) Then
 
                                 'ファイルが存在する。その状態で上書きをたらsecはい
 
