@@ -23,8 +23,6 @@ Partial Friend Class FrmMonitor
             ComResume = False
 
 
-            Dim fLast As Integer
-
             Dim strFileName As String
             strFileName = "mon"
             file_name = FIL_SelectFile(strFileName, "write", F_FILTER_MON)
@@ -66,7 +64,6 @@ Partial Friend Class FrmMonitor
             End If
 
             '----------------------------------------------------------------------------------------------
-            fLast = file_name.LastIndexOf("\")
             ' The folder is taken with GetDirectoryName, so a path with "/" separators works too.
             Dim fLogDirectory As String() = System.IO.Directory.GetFiles(System.IO.Path.GetDirectoryName(file_name))
 
@@ -341,7 +338,6 @@ Partial Friend Class FrmMonitor
         TcmdPlay_GO = False
 
         Try
-            Dim fLast As Integer
 
 
             tmrPlaySet.Interval = GetTcmbSpeed()
@@ -380,8 +376,6 @@ Partial Friend Class FrmMonitor
                     Else
                         file_name = FName
                     End If
-
-                    fLast = file_name.LastIndexOf("\")
 
                     Dim fLogDirectory As String() = System.IO.Directory.GetFiles(System.IO.Path.GetDirectoryName(file_name))
 
