@@ -259,8 +259,8 @@ Module msd_cmd
 
       CheckMsg = ""
 
-      ' When no dialog is requested, the error pattern is not examined; only the command result
-      ' decides the return value.
+      ' When no dialog is requested, no message is shown, but a nonzero error pattern still fails
+      ' the check below.
       If (ShowErrorDialog = True) Then
 
         If (tCheckErrPat <> 0) Then
@@ -288,6 +288,8 @@ Module msd_cmd
         End If
 
       End If
+
+      If (tCheckErrPat <> 0) Then Exit Function
 
       MSD_Selretia_Kidou_Check = True
 
@@ -358,6 +360,9 @@ Module msd_cmd
         End If
 
       End If
+
+      ' Without a dialog the same error pattern still fails the check.
+      If (tCheckErrPat <> 0) AndAlso ((tCheckErrPat And &H8) = 0) Then Exit Function
 
       MSD_Selretia_SrvOff = True
 
