@@ -305,11 +305,11 @@ Partial Friend Class FrmPara
                     End If
 
                     If GLB_UserLevel > 1 Then
-						If MSD_RecvUserPara(32, 76, False, True) = False Then
+						If MSD_RecvSystemPara(32, 76, True) = False Then
                             Call MsgBox(rm.GetString("bit16UserParaFailed").ToString(), MsgBoxStyle.OkOnly, rm.GetString("ParameterReception").ToString())
                         End If
                     Else
-						If MSD_RecvSystemPara(32, 76, True) = False Then
+						If MSD_RecvUserPara(32, 76, False, True) = False Then
                             Call MsgBox(rm.GetString("bit16UserParaFailed").ToString(), MsgBoxStyle.OkOnly, rm.GetString("ParameterReception").ToString())
                         End If
                     End If
