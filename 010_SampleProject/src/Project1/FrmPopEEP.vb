@@ -225,14 +225,10 @@ Friend Class FrmPopEEP
         End If
 
         ' The second argument is (Count - 1) \ 8, so 64 entries give 7 and 1 entry gives 0.
-        Void = MSDA_cmd.MSDA_RecvPopStep(0, (GlbPop.GLB_PopStepCount - 1) \ 8, GlbPop.GLB_PopStepInEEP(Glb0.GLB_axis_no).PopStep, rm.GetString("FrmPopEEP_FrmPopEEP_PopCheckPoint_PopStep").ToString())
-        Void = MSDA_cmd.MSDA_RecvPop16(0, (GlbPop.GLB_PopParam16Count - 1) \ 8, GlbPop.GLB_PopParam16InEEP(Glb0.GLB_axis_no).PopParam16, rm.GetString("FrmPopEEP_FrmPopEEP_PopCheckPoint_PopParam16").ToString())
-        Void = MSDA_cmd.MSDA_RecvPop32(0, (GlbPop.GLB_PopParam32Count - 1) \ 8, GlbPop.GLB_PopParam32InEEP(Glb0.GLB_axis_no).PopParam32, rm.GetString("FrmPopEEP_FrmPopEEP_PopCheckPoint_PopParam32").ToString())
-
-        ' The flags are set whatever the receive calls returned, because their results go to Void.
-        GlbPop.GLB_PopStepInEEP(Glb0.GLB_axis_no).Valid = True
-        GlbPop.GLB_PopParam16InEEP(Glb0.GLB_axis_no).Valid = True
-        GlbPop.GLB_PopParam32InEEP(Glb0.GLB_axis_no).Valid = True
+        ' Each copy is marked valid only when its receive returned -1 (success).
+        GlbPop.GLB_PopStepInEEP(Glb0.GLB_axis_no).Valid = (MSDA_cmd.MSDA_RecvPopStep(0, (GlbPop.GLB_PopStepCount - 1) \ 8, GlbPop.GLB_PopStepInEEP(Glb0.GLB_axis_no).PopStep, rm.GetString("FrmPopEEP_FrmPopEEP_PopCheckPoint_PopStep").ToString()) = -1)
+        GlbPop.GLB_PopParam16InEEP(Glb0.GLB_axis_no).Valid = (MSDA_cmd.MSDA_RecvPop16(0, (GlbPop.GLB_PopParam16Count - 1) \ 8, GlbPop.GLB_PopParam16InEEP(Glb0.GLB_axis_no).PopParam16, rm.GetString("FrmPopEEP_FrmPopEEP_PopCheckPoint_PopParam16").ToString()) = -1)
+        GlbPop.GLB_PopParam32InEEP(Glb0.GLB_axis_no).Valid = (MSDA_cmd.MSDA_RecvPop32(0, (GlbPop.GLB_PopParam32Count - 1) \ 8, GlbPop.GLB_PopParam32InEEP(Glb0.GLB_axis_no).PopParam32, rm.GetString("FrmPopEEP_FrmPopEEP_PopCheckPoint_PopParam32").ToString()) = -1)
 
     End Sub
 
