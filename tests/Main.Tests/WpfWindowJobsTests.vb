@@ -34,8 +34,8 @@ Public Class WpfWindowJobsTests
         Assert.Equal(10000, p.ParamsDic(34 * 256 + 46))
     End Sub
 
-    ' Item 26, save: while another holder keeps the editor's file lock past the wait, nothing is
-    ' written, and the save says so, so the editor keeps its data marked unsaved.
+    ' Item 26, save: while another holder keeps the editor's file lock past the wait, or when the
+    ' file can't be written, the save says so, so the editor keeps its data marked unsaved.
     <Fact>
     Public Sub BlockEditor2SaveWhileTheFileLockIsHeldReportsFailure()
         Assert.True(CBool(App.Call("CsvFil", "CSV_GetBlockEditorData", "")))
@@ -61,6 +61,16 @@ Public Class WpfWindowJobsTests
             release.Set()
             holder.Join()
         End Try
+        App.Set("GLB15", "culture", Globalization.CultureInfo.CurrentUICulture)     ' as the start sets it
+        Using t As New Windows.Forms.Timer With {.Interval = 200}
+            AddHandler t.Tick, Sub()
+                                   For Each box As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().ToArray()
+                                       If box.Modal Then box.DialogResult = Windows.Forms.DialogResult.OK     ' the error box
+                                   Next
+                               End Sub
+            t.Start()
+            Assert.False(CBool(main.SaveBlockParams_Sub(p, Path.Combine(name, "x.obj5"))))     ' a folder that isn't there
+        End Using
     End Sub
 
     ' Item 27: the start dialog's search finds both drives on USB, the series' gantry information

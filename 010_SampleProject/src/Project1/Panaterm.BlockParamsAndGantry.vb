@@ -455,16 +455,15 @@ Partial Friend Class Panaterm
                 ' The UI culture is switched to en-US only for the save. It is set back afterwards
                 ' to the form's culture field.
                 System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo("en-US", False)
-                FIL_SaveObjList(path, m_strMessage, x_csvReadName, GLB_GP_Para, 6)
+                bRet = FIL_SaveObjList(path, m_strMessage, x_csvReadName, GLB_GP_Para, 6)
                 System.Threading.Thread.CurrentThread.CurrentUICulture = culture
             Else
-                FIL_SaveObjList(path, m_strMessage, x_csvReadName, GLB_GP_Para, 6)
+                bRet = FIL_SaveObjList(path, m_strMessage, x_csvReadName, GLB_GP_Para, 6)
             End If
         Finally
             If owned Then mt.ReleaseMutex()
             mt.Close()
         End Try
-        bRet = True
         Return bRet
 
     End Function
